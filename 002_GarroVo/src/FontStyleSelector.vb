@@ -1,0 +1,208 @@
+Option Explicit On
+Option Strict On
+
+
+''' <summary>
+''' User control with four style toggles and the colours used to draw them. Every setter acts only
+''' on a real change, so assigning the current value raises no Change event and causes no repaint.
+''' </summary>
+Public Class FontStyleSelector
+
+#Region "Properties"
+#Region "Colors"
+    Private _IconColor As Color
+    ''' <summary>
+    ''' Gets or sets the icon color
+    ''' </summary>
+    Public Property IconColor() As Color
+        Get
+            Return Me._IconColor
+        End Get
+        Set(ByVal value As Color)
+            ' Color equality also compares the name and known-colour state. Color.Red and
+            ' Color.FromArgb(255, 0, 0) are unequal here and still trigger a repaint.
+            If value <> Me._IconColor Then
+                Me._IconColor = value
+                Me.Invalidate()
+            End If
+        End Set
+    End Property
+
+    Private _SelectColor As Color
+    ''' <summary>
+    ''' Gets or sets the color of selected icons
+    ''' </summary>
+    Public Property SelectColor() As Color
+        Get
+            Return Me._SelectColor
+        End Get
+        Set(ByVal value As Color)
+            If value <> Me._SelectColor Then
+                Me._SelectColor = value
+                ' Setting SelectColor overwrites UnselectColor. To keep a custom unselected
+                ' colour, set UnselectColor after SelectColor.
+                Me._UnselectColor = Me.CalculateTransparentColor(value)
+                Me.Invalidate()
+            End If
+        End Set
+    End Property
+
+    Private _UnselectColor As Color
+    ''' <summary>
+    ''' Gets or sets the color of unselected icons
+    ''' </summary>
+    Public Property UnselectColor() As Color
+        Get
+            Return Me._UnselectColor
+        End Get
+        Set(ByVal value As Color)
+            If value <> Me._UnselectColor Then
+                Me._UnselectColor = value
+                Me.Invalidate()
+            End If
+        End Set
+    End Property
+#End Region 'Colors
+
+
+#Region "Styles"
+    Public Event Change(ByVal sender As Object, ByVal e As System.EventArgs)
+
+    Private m_bBold As Boolean
+    ''' <summary>
+    ''' Gets or sets if the bold style is selected
+    ''' </summary>
+    Public Property Bold() As Boolean
+        Get
+            Return Me.m_bBold
+        End Get
+        Set(ByVal value As Boolean)
+            ' The new value is stored before OnChange runs, so Change handlers read the updated
+            ' state. The repaint follows the event.
+            If Not value = Me.m_bBold Then
+                Me.m_bBold = value
+                Me.OnChange()
+                Me.Invalidate()
+            End If
+        End Set
+    End Property
+
+    Private m_bItalic As Boolean
+    ''' <summary>
+    ''' Gets or sets if the italic style is selected
+    ''' </summary>
+    Public Property Italic() As Boolean
+        Get
+            Return Me.m_bItalic
+        End Get
+        Set(ByVal value As Boolean)
+            If Not value = Me.m_bItalic Then
+                Me.m_bItalic = value
+                Me.OnChange()
+                Me.Invalidate()
+            End If
+        End Set
+    End Property
+
+    Private m_bUnderline As Boolean
+    ''' <summary>
+    ''' Gets or sets if the underline style is selected
+    ''' </summary>
+    Public Property Underline() As Boolean
+        Get
+            Return Me.m_bUnderline
+        End Get
+        Set(ByVal value As Boolean)
+            If Not value = Me.m_bUnderline Then
+                Me.m_bUnderline = value
+                Me.OnChange()
+                Me.Invalidate()
+            End If
+        End Set
+    End Property
+
+    Private m_bStrike As Boolean
+    ''' <summary>
+    ''' Gets or sets if the strike style is selected
+    ''' </summary>
+    Public Property Strike() As Boolean
+        Get
+            Return Me.m_bStrike
+        End Get
+        Set(ByVal value As Boolean)
+            If Not value = Me.m_bStrike Then
+                Me.m_bStrike = value
+                Me.OnChange()
+                Me.Invalidate()
+            End If
+        End Set
+    End Property
+#End Region 'Styles
+
+
+#Region "Tooltip"
+    ''' Declaration of array of icons 
+    Private m_aImgIcons As Image()
+
+    ''' Declaration of array of rects
+    Private m_aRcRects As Rectangle()
+
+    ''' Integer fot mose hit test
+    Private m_iHitTest As Integer
+
+    ''' Declaration of tooltip string
+    Private m_sToolTip As String
+
+    Public ReadOnly Property Tooltip As String
+        Get
+            Return m_sToolTip
+        End Get
+    End Property
+    ''' <summary>
+    ''' Raised through OnToolTipChanged.
+    ''' </summary>
+    Public Event TooltipChange(ByVal sender As Object, ByVal e As System.EventArgs)
+#End Region 'Tooltip
+
+#Region "Borders"
+    Private m_iBrd As Integer
+    Private m_iSpc As Integer
+#End Region 'Borders
+
+#End Region 'Properties
+
+#Region "Protected Methods"
+    ''' <summary>
+    ''' Triggered on Switch change
+    ''' </summary>
+    Protected Overridable Sub OnChange()
+        ' Overridable; an override that skips the base call stops Change from reaching
+        ' subscribers.
+        RaiseEvent Change(Me, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' Triggered on switch tooltiptext change
+    ''' </summary>
+    Protected Overridable Sub OnToolTipChanged()
+        RaiseEvent TooltipChange(Me, EventArgs.Empty)
+    End Sub
+#End Region 'Protected Methods
+
+
+#Region "Private Methods"
+    ''' <summary>
+    ''' Halves each channel, e.g. (200, 100, 50) becomes (100, 50, 25). CInt rounds halves to even,
+    ''' so 51 gives 26.
+    ''' </summary>
+    Private Function CalculateTransparentColor(ByVal _Color As Color) As Color
+        Dim oTransColor As Color = _Color
+        ' The three-argument FromArgb sets alpha to 255, so the result is opaque and the source
+        ' alpha is dropped.
+        oTransColor = Color.FromArgb(CInt(_Color.R * 0.5), CInt(_Color.G * 0.5), CInt(_Color.B * 0.5))
+
+        Return oTransColor
+    End Function
+#End Region 'Private Methods
+
+End Class

@@ -1,0 +1,30 @@
+Imports FindDominantColour
+
+Public Class ImageSearchBox
+    'Private variables
+    Private m_imgNormal As Image
+    Private m_lstGallery As List(Of String)
+    Private m_lstEnglish As List(Of String)
+
+    'Events
+    Public Event SearchButtonClick(sender As Object, e As System.EventArgs)
+    Private WithEvents m_ttp As ToolTip
+
+    Public Overrides Property Text() As String
+        Get
+            Return SearchCombo.Text
+        End Get
+        Set(value As String)
+            SearchCombo.Text = value
+        End Set
+    End Property
+
+    Public ReadOnly Property SearchTerm As String
+        Get
+            If m_lstEnglish.Contains(Text) Then Return Text
+            ' The gallery and English lists are parallel, so the text's index in one picks the
+            ' term in the other. Text in neither list throws.
+            Return m_lstEnglish(m_lstGallery.IndexOf(Text))
+        End Get
+    End Property
+End Class

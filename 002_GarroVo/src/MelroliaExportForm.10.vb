@@ -1,0 +1,287 @@
+Imports System.Runtime.InteropServices
+
+<ComVisible(True)>
+<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
+Partial Friend Class MelroliaExportForm
+    Inherits Form
+    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+
+    Friend Function GetTargetElement(ByVal element As HtmlElement) As HtmlElement
+        Dim target As HtmlElement = Nothing
+        Try
+            If element Is Nothing Then Return target
+            If element.Id Is Nothing Then Return target
+            If Not ElementHelper.beu(element).StartsWith(StringTable.htk("", 58231)) Then Return target
+
+            Dim baseId As String = element.Id.Replace(StringTable.htk("", 58231), String.Empty)
+            Dim targetId As String = StringTable.htk("", 61956) & baseId
+            target = MainBrowser.Document.All.Item(targetId)
+
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 62047), "", False)
+        End Try
+        Return target
+    End Function
+
+    Private Sub ApplyImageStyle(ByVal element As HtmlElement, ByVal alignment As StyleModel.Alignment)
+        Try
+            Dim topElement As HtmlElement = FindStyleElement(element, True)
+            Dim bottomElement As HtmlElement = FindStyleElement(element, False)
+            Dim content As New ElementContent(element, topElement, bottomElement, Document.kue)
+            If content Is Nothing Then Exit Sub
+            With content
+                .kzk = alignment
+            End With
+            Dim styleId As String = StringTable.htk("", 63259) & content.kzc.Replace(StringTable.htk("", 58975), String.Empty)
+            Dim styleElement As HtmlElement = MainBrowser.Document.GetElementById(styleId)
+            If styleElement Is Nothing Then Exit Sub
+            ApplyStyle(StringTable.htk("", 63172), ContentEvents.ChangeKind.ImageStyle, styleElement.OuterHtml, False, styleId, Nothing, "", "", False, Nothing, 0)
+            If Document.gno(element, content, False) = True Then
+                Dim newHtml As String = content.kzt
+                styleElement.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.gda()
+                ToolbarTimer.Enabled = True
+                ApplyStyle(StringTable.htk("", 63172), ContentEvents.ChangeKind.ImageStyle, newHtml, True, styleId, Nothing, "", "", False, Nothing, 0)
+                UpdateSelectedElementControls()
+            Else
+                UndoRedo.hdb()
+            End If
+
+        Catch ex As Exception
+            ToolbarTimer.Enabled = True : UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 62286), "", False)
+        End Try
+    End Sub
+
+    Private Sub ApplySocialWidget(ByVal element As HtmlElement, ByVal alignment As StyleModel.Alignment)
+        Try
+            Dim transform As New ContentTransform(element)
+            If transform Is Nothing Then Exit Sub
+            With transform
+                .lbn = alignment
+            End With
+            ApplyStyle(StringTable.htk("", 60568), ContentEvents.ChangeKind.Social, element.OuterHtml, False, element.Id, Nothing, "", "", False, Nothing, 0)
+            If Document.gnp(element, transform) = True Then
+                Dim newHtml As String = transform.lbt
+                ApplyStyle(StringTable.htk("", 60568), ContentEvents.ChangeKind.Social, newHtml, True, element.Id, Nothing, "", "", False, Nothing, 0)
+                element.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.gda()
+                ToolbarTimer.Enabled = True
+                RefreshToolbarState()
+            Else
+                UndoRedo.hdb()
+            End If
+
+        Catch ex As Exception
+            ToolbarTimer.Enabled = True : UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 61315), "", False)
+        End Try
+    End Sub
+
+    Private Sub SetElementLocked(ByVal element As HtmlElement, ByVal locked As Boolean)
+        Try
+            Dim ctrlIsDown As Boolean = My.Computer.Keyboard.CtrlKeyDown
+            If ctrlIsDown Then
+                SetAllElementsLocked(locked, False) : Exit Sub
+            End If
+
+            Dim topElement As HtmlElement = FindStyleElement(element, True)
+            Dim bottomElement As HtmlElement = FindStyleElement(element, False)
+            Dim content As New ElementContent(element, topElement, bottomElement, Document.kue)
+            If content Is Nothing Then Exit Sub
+            content.Locked = locked
+            Dim styleId As String = StringTable.htk("", 63259) & content.kzc.Replace(StringTable.htk("", 58975), String.Empty)
+            Dim styleElement As HtmlElement = MainBrowser.Document.GetElementById(styleId)
+            If styleElement Is Nothing Then Exit Sub
+            ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageStyle, styleElement.OuterHtml, False, styleId, Nothing, "", "", False, Nothing, 0)
+            If Document.gno(element, content, False) = True Then
+                Dim newHtml As String = content.kzt
+                styleElement.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.gda()
+                ToolbarTimer.Enabled = True
+                ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageStyle, newHtml, True, styleId, Nothing, "", "", False, Nothing, 0)
+                UpdateSelectedElementControls()
+            Else
+                UndoRedo.hdb()
+            End If
+
+        Catch ex As Exception
+            ToolbarTimer.Enabled = False : UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 58138), "", False)
+        End Try
+    End Sub
+
+    Private Sub SetAllElementsLocked(ByVal locked As Boolean, ByVal silent As Boolean)
+        Try
+            If Document Is Nothing Then GoTo SkipDoingAll
+            Dim elementIds As New List(Of String)
+            For Each element As HtmlElement In MainBrowser.Document.GetElementsByTagName(StringTable.htk("", 57770))
+                Dim elementId As String = ElementHelper.beu(element)
+                If elementId.StartsWith(StringTable.htk("", 58975)) Then elementIds.Add(elementId)
+            Next
+            If elementIds.Count = 0 Then GoTo SkipDoingAll
+
+            If silent = False Then
+                If elementIds.Count > 1 Then
+                    If AppUtilities.hgp(StringTable.htk("", 59681), False) = False Then
+                        Dim messageKey As String = StringTable.htk("", 59031)
+                        Dim title As String = StringFormatter.bfz(StringTable.htk("", 60558))
+                        Dim dontAskAgain As Boolean = False
+                        SetLightboxVisible(True, True, 0UI)
+                        Dim answer As MsgBoxResult = AppUtilities.hoa(Me, StringFormatter.bfz(messageKey), CType(MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation, AppUtilities.MessageSeverity), title, dontAskAgain)
+                        If dontAskAgain = True Then AppUtilities.hgr(StringTable.htk("", 59681), True)
+                        If answer = MsgBoxResult.Cancel Then
+                            SetLightboxVisible(False, True, 0UI) : GoTo SkipDoingAll
+                        End If
+                    End If
+                End If
+            End If
+
+            If elementIds.Count > 1 AndAlso silent = False Then
+                ixr.Text = StringFormatter.bfz(StringTable.htk("", 60585)) : m_iLoadingProgressTotal = elementIds.Count : m_iLoadingProgressCurrent = 0 : ixr.Visible = True : SetLightboxVisible(True, True, 0UI)
+            End If
+
+            If silent = False Then ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageAllLock, Not locked, False, "", Nothing, "", "", False, Nothing, 0)
+
+            Dim lockValue As String = String.Empty
+            If locked = True Then lockValue = StringTable.htk("", 62646) Else lockValue = StringTable.htk("", 58604)
+            Dim progressIndex As Integer = 1
+            For Each elementId As String In elementIds
+                If silent = True Then
+                    DrawUndoRedoProgress(progressIndex, elementIds.Count) : progressIndex = progressIndex + 1
+                Else
+                    m_iLoadingProgressCurrent += 1 : ixr.Refresh()
+                End If
+
+                Dim element As HtmlElement = MainBrowser.Document.GetElementById(elementId)
+
+                Dim topElement As HtmlElement = FindStyleElement(element, True)
+                Dim bottomElement As HtmlElement = FindStyleElement(element, False)
+                Dim content As New ElementContent(element, topElement, bottomElement, Document.kue)
+                If content Is Nothing Then GoTo SkipDoingAll
+                content.Locked = locked
+                Document.gno(element, content, False)
+                element.SetAttribute(StringTable.htk("", 58878), lockValue)
+            Next
+
+            If silent = False Then ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageAllLock, locked, True, "", Nothing, "", "", False, Nothing, 0)
+            ToolbarTimer.Enabled = False : Document.gda() : ToolbarTimer.Enabled = True
+        Catch ex As Exception
+            ToolbarTimer.Enabled = True
+            If silent = False Then UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 58881), "", False)
+        End Try
+SkipDoingAll:
+        SetLightboxVisible(False, True, 0UI)
+    End Sub
+
+    Private Sub OnDropDownItemClicked(ByVal sender As Object, ByVal e As EventArgs)
+        If m_bLoaded = False Then Exit Sub
+
+        Try
+            If sender Is Nothing Then Exit Sub
+
+            Dim item As ToolStripDropDownItem = TryCast(sender, ToolStripDropDownItem)
+            If item Is Nothing Then Exit Sub
+
+            Dim scale As FontStyle2.ImageScale = Val(item.Tag)
+            ApplyTextEdit(scale)
+
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 61559), "", False)
+        End Try
+    End Sub
+
+    Private Sub OnAlignButtonClick(ByVal sender As Object, ByVal e As EventArgs)
+        If m_bLoaded = False Then Exit Sub
+
+        Try
+
+            Dim selectedId As String = Document.kus
+            If selectedId.StartsWith(StringTable.htk("", 58231)) Then
+                Dim element As HtmlElement = MainBrowser.Document.All.Item(selectedId)
+                If element Is Nothing Then Exit Sub
+
+                Dim alignment As StyleModel.Alignment = StyleModel.Alignment.Center
+                If sender Is FontJustifyLeftButton Then
+                    alignment = StyleModel.Alignment.Left
+                ElseIf sender Is FontJustifyRightButton Then
+                    alignment = StyleModel.Alignment.Right
+                End If
+                ApplyButtonAction(element, alignment)
+                Exit Sub
+            End If
+
+            If selectedId.StartsWith(StringTable.htk("", 62476)) Then
+                Dim socialElement As HtmlElement = MainBrowser.Document.All.Item(selectedId)
+                If socialElement Is Nothing Then Exit Sub
+
+                Dim socialAlignment As StyleModel.Alignment = StyleModel.Alignment.Center
+                If sender Is FontJustifyLeftButton Then
+                    socialAlignment = StyleModel.Alignment.Left
+                ElseIf sender Is FontJustifyRightButton Then
+                    socialAlignment = StyleModel.Alignment.Right
+                End If
+                ApplySocialWidget(socialElement, socialAlignment)
+                Exit Sub
+            End If
+
+            Dim button As ToolStripButton = DirectCast(sender, ToolStripButton)
+            Dim buttonAlignment As StyleModel.Alignment = StyleModel.Alignment.Left
+            Select Case StringFormatter.bgq(button.Tag.ToString)
+                Case StringTable.htk("", 63367)
+                    buttonAlignment = StyleModel.Alignment.Right
+                Case StringTable.htk("", 59997)
+                    buttonAlignment = StyleModel.Alignment.Center
+                Case StringTable.htk("", 59448)
+                    buttonAlignment = StyleModel.Alignment.Full
+            End Select
+            ApplyFormatCommand(buttonAlignment)
+
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 59075), "", False)
+        End Try
+    End Sub
+
+    Private Sub ApplyTextEdit(ByVal scale As FontStyle2.ImageScale)
+        Try
+
+            Dim element As HtmlElement = Document.gog()
+            If element Is Nothing Then Exit Sub
+            ApplyStyle(StringTable.htk("", 62414), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.beu(element), Nothing, "", "", False, Nothing, 0)
+
+            If Document.giy(StyleModel.ColorMode.LineHeight, scale) = True Then
+                Document.gde() : Document.gda() : element = MainBrowser.Document.GetElementById(ElementHelper.beu(element))
+            Else
+                UndoRedo.hdb() : Exit Sub
+            End If
+            If element Is Nothing Then Throw New Exception(StringFormatter.bfz(StringTable.htk("", 63549)))
+            ApplyStyle(StringTable.htk("", 62414), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.beu(element), Nothing, "", "", False, Nothing, 0)
+            RefreshFormatControls()
+
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 59904), "", False)
+        End Try
+    End Sub
+
+    Private Sub ApplyTextEditWithOptions(ByVal part As StyleModel.DocumentPart)
+        Try
+
+            Dim element As HtmlElement = Document.gog()
+            If element Is Nothing Then Exit Sub
+            ApplyStyle(StringTable.htk("", 62925), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.beu(element), Nothing, "", "", False, Nothing, 0)
+
+            If Document.goi(part) = True Then
+                Document.gde() : Document.gda() : element = MainBrowser.Document.GetElementById(ElementHelper.beu(element))
+            Else
+                UndoRedo.hdb() : Exit Sub
+            End If
+            If element Is Nothing Then Throw New Exception(StringFormatter.bfz(StringTable.htk("", 63549)))
+            ApplyStyle(StringTable.htk("", 62925), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.beu(element), Nothing, "", "", False, Nothing, 0)
+            RefreshFormatControls()
+
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 57968), "", False)
+        End Try
+    End Sub
+
+End Class

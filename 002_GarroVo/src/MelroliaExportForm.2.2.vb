@@ -1,0 +1,48 @@
+Partial Class MelroliaExportForm
+
+    Private Sub EditHyperlink(element As HtmlElement, skipDialog As Boolean)
+        Try
+            Dim mea As New ButtonElement(element)
+            If mea Is Nothing Then Exit Sub
+            Dim lnk As LinkData = Nothing
+            Dim bNewWindow As Boolean = False
+            If skipDialog Then
+                lnk = New LinkData() With {.Title = mea.TextTitle}
+            Else
+                Using frLin As New LinkDialog(mea)
+                    SetLightboxVisible(True, True, 0)
+                    If frLin.ShowDialog(Me) = DialogResult.OK Then
+                        lnk = frLin.ResultLink
+                        bNewWindow = frLin.chkNewWindow.Checked
+                    End If
+                    SetLightboxVisible(False, True, 0)
+                End Using
+            End If
+            If lnk IsNot Nothing Then
+                mea.TextTitle = lnk.Title
+                mea.Link = lnk.Url
+                mea.TargetBlank = bNewWindow
+                ' Round-trip the element.
+                Dim nw As HtmlElement = MainBrowser.Document.GetElementById(mea.ElementId)
+                If nw Is Nothing Then Exit Sub
+                ApplyStyle(StringTable.GetText("Insert/Update button", 62624), ContentEvents.ChangeKind.Button, nw.OuterHtml, False, ElementHelper.GetDescription(nw), Nothing, "", "", False, Nothing, 0)
+                If Document.UpdateButtonBar(element, mea, False) Then
+                    ' Successful insert-or-update, and new button prepared.
+                    Dim s As String = mea.ButtonHtml
+                    nw.OuterHtml = s
+                    ApplyStyle(StringTable.GetText("Insert/Update button", 62624), ContentEvents.ChangeKind.Button, s, True, ElementHelper.GetDescription(nw), Nothing, "", "", False, Nothing, 0)
+                    RefreshContentsAfterUndoStack()
+                Else
+                    UndoRedo.ViewOfficeDocumentRibbonGroupItems()
+                End If
+            End If
+        Catch ex As Exception
+            UndoRedo.ViewOfficeDocumentRibbonGroupItems()
+            AppUtilities.Msg(ex, StringTable.GetText("", 62077), "", False)
+            If Not AppUtilities.SuppressMessages Then
+                ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+            End If
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,457 @@
+<System.Runtime.InteropServices.ComVisible(True)>
+<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
+<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
+Partial Friend Class MelroliaExportForm
+    Inherits System.Windows.Forms.Form
+    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+
+    Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs)
+
+        AppUtilities.ProcessDpiChanges(Me, m_snLastDpi, False)
+
+        Dim eRegState As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
+
+        Dim iRnd As Integer = New Random().Next(1, 4)
+        Select Case iRnd
+            Case 1
+                eRegState = ApplicationHost.ExportHost.CheckRegistration1(False)
+            Case 2
+                eRegState = ApplicationHost.ExportHost.CheckRegistration2(False)
+            Case 3
+                eRegState = ApplicationHost.ExportHost.CheckRegistration3(False)
+            Case 4
+                eRegState = ApplicationHost.ExportHost.CheckRegistration4(False)
+        End Select
+
+        SetPanelVisibility(eRegState <= 0)
+
+        RefreshRegistrationState()
+
+        Icon = My.Resources.ifj
+        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.configurationservice,,", New String() {}), False)
+
+        AppUtilities.StopFrequencyCounter()
+        DisplayFrequencyCounter(False)
+        SetWindowTitle(String.Empty)
+        Dim sDeviceType As String = CStr(AppUtilities.GetRegistryKey("device_type", String.Empty))
+        If sDeviceType = "0" OrElse sDeviceType = "-1" Then
+            AppUtilities.SaveRegistryKey("CANVAS_SIZE_WIDTH", 0)
+        End If
+        If AppUtilities.GetRegistryKey("CANVAS_SIZE_WIDTH", 0) = 0 Then
+            AppUtilities.SaveRegistryKey("CANVAS_SIZE_WIDTH", StyleModel.GetDefaultCanvasWidth())
+            AppUtilities.SaveRegistryKey("CANVAS_SIZE_HEIGHT", StyleModel.GetDefaultCanvasHeight())
+            AppUtilities.SaveRegistryKey("CANVAS_SIZE_VARIANCE", StyleModel.GetDefaultCanvasVariance())
+        End If
+
+        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.browserengine,,", New String() {}), False)
+
+        Document = New StyleModel(MainBrowser,
+                                  CType(AppUtilities.GetRegistryKey("CANVAS_SIZE_WIDTH", StyleModel.GetDefaultCanvasWidth()), StyleModel.ThemeColor),
+                                  CType(AppUtilities.GetRegistryKey("CANVAS_SIZE_HEIGHT", StyleModel.GetDefaultCanvasHeight()), StyleModel.ThemeColor),
+                                  CType(AppUtilities.GetRegistryKey("CANVAS_SIZE_VARIANCE", StyleModel.GetDefaultCanvasVariance()), StyleModel.ThemeColor), True)
+        MainBrowser.DocumentText = Document.sDefaultBrowserHtml
+
+        RestartLibraryTimer()
+        LoadEditorTemplate()
+        TemplateBrowser.ObjectForScripting = m_ofsTPNotifications
+
+        UndoRedo = New ExportJob(Me)
+
+        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.initializingengine,,", New String() {}), False)
+
+        'It may be possible that document completed event will not happen in time.
+        'If event didn't fire after the a certain amount,of time
+        'Move forward with the initialization of the module
+
+        Const iDocCompleteTimeOutMs As Int32 = 2000 '2 seconds should be exeggerated for document complete
+
+        Dim iTimeOutAtMs As UInt64 = CULng(AppUtilities.TickCount() + iDocCompleteTimeOutMs)
+        While (Not m_bDocComplete OrElse Not m_bTPDocComplete)
+            Application.DoEvents()
+            If AppUtilities.TickCount() > iTimeOutAtMs Then
+                Exit While
+            End If
+        End While
+
+        MainBrowser.ObjectForScripting = m_objBrowserEvents
+        Document.dlgInLineTextEditRefreshBehaviour = LocaleSettings.DoNotRefresh
+
+        FocusEditFields()
+        AttachWindowHandlers()
+        AppUtilities.SetStyleTypes()
+        m_oHostFontList.Size = New Size(icbFontFamily.Width, icbFontFamily.Height)
+        icbFontFamily.Dock = DockStyle.Fill
+        m_oHostFontList.Margin = Padding.Empty
+        m_oHostFontList.Padding = Padding.Empty
+        TextPanel.Items.Insert(0, m_oHostFontList)
+
+        If AppUtilities.glb_bFontUseGoogleFonts = True Then ' Sites 
+            Dim sRootFont As AppUtilities.FontEntry
+
+            icbFontFamily.Sections.Add(0, New FontListItem("fonts.sites,,"))
+            icbFontFamily.Items.Add(StringTable.GetString("", 61008))
+
+            For Each de As KeyValuePair(Of String, AppUtilities.FontEntry) In AppUtilities.glb_sdcHtmlFonts
+                sRootFont = de.Value
+                If sRootFont.FontType = AppUtilities.ElementMode.DeviceFont Then
+                    Dim obj As FontListItem = New FontListItem(sRootFont.Name, True)
+                    obj.Localized = False
+                    obj.Tag = sRootFont.FontFamily
+                    icbFontFamily.Items.Add(obj)
+                End If
+            Next
+
+            icbFontFamily.Sections.Add(icbFontFamily.Items.Count, New FontListItem("fonts.google,,"))
+            icbFontFamily.Items.Add(StringTable.GetString("", 61008))
+
+            For Each de As KeyValuePair(Of String, AppUtilities.FontEntry) In AppUtilities.glb_sdcHtmlFonts
+                sRootFont = de.Value
+                If sRootFont.FontType = AppUtilities.ElementMode.GoogleFont Then
+                    Dim obj As FontListItem = New FontListItem(sRootFont.Name, True)
+                    obj.Localized = False
+                    obj.Tag = sRootFont.FontFamily
+                    icbFontFamily.Items.Add(obj)
+                End If
+            Next
+        Else
+            For Each de As KeyValuePair(Of String, AppUtilities.FontEntry) In AppUtilities.glb_sdcHtmlFonts
+                Dim sRootFont As AppUtilities.FontEntry = de.Value
+                If sRootFont.FontType = AppUtilities.ElementMode.DeviceFont Then
+                    Dim obj As FontListItem = New FontListItem(sRootFont.Name, True)
+                    obj.Localized = False
+                    obj.Tag = sRootFont.FontFamily
+                    icbFontFamily.Items.Add(obj)
+                End If
+            Next
+            icbFontFamily.DropDownHeight = DpiScaler.AdjustToDpi(700)
+        End If
+
+        icbFontFamily.DropDownWidth = DpiScaler.AdjustToDpi(500)
+        icbFontFamily.Texting = FontListControl.TextingMode.MainForm
+        icbFontFamily.AllItems = AppUtilities.AllFontsCaption
+        icbFontFamily.FontsUsedInFile = AppUtilities.FontsUsedInFileCaption
+
+        cbxFontSize.Items.Add("1")
+        cbxFontSize.Items.Add("2")
+        cbxFontSize.Items.Add("3")
+        cbxFontSize.Items.Add("4")
+        cbxFontSize.Items.Add("5")
+        cbxFontSize.Items.Add("6")
+        cbxFontSize.Items.Add("7")
+        cbxFontSize.Items.Add("-")
+        cbxFontSize.Width = DpiScaler.AdjustToDpi(64)
+        m_oHostFontSize.Size = New Size(cbxFontSize.Width, cbxFontSize.Height)
+        cbxFontSize.Dock = DockStyle.Fill
+        m_oHostFontSize.Margin = New Padding(DpiScaler.AdjustToDpi(4), 0, 0, 0)
+        m_oHostFontSize.Padding = Padding.Empty
+        TextPanel.Items.Insert(1, m_oHostFontSize)
+
+        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.menuinterface,,", New String() {}), False)
+
+        HostColorPickerInDropDown(FontForeColorButton, DropDownForeColorPicker)
+        HostColorPickerInDropDown(FontBackColorButton, DropDownBackColorPicker)
+
+        KeyboardHook.Install()
+
+        Dim oRenderer As New AppUtilities.ToolStripMenuRenderer
+        PageContextMenu.Renderer = oRenderer
+        BlockEditorContextMenu.Renderer = oRenderer
+
+        Dim oVistaRendered As New AppUtilities.ToolStripThemeRenderer(True, AppUtilities.SPECIAL_GREY)
+        oVistaRendered.AccentColour = AppUtilities.SPECIAL_GREY
+        TextPanel.Renderer = oVistaRendered
+        ToolStrip2.Renderer = oVistaRendered
+        ToolStrip3.Renderer = oVistaRendered
+        ToolStrip4.Renderer = oVistaRendered
+        ToolStrip5.Renderer = oVistaRendered
+        ToolStrip6.Renderer = oVistaRendered
+
+        m_oZoomUndoRenderer = New AppUtilities.ZoomUndoRenderer
+        tspUndo.Renderer = m_oZoomUndoRenderer
+
+        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.preparingmenusandlibraries,,", New String() {}), False)
+
+        m_tBrowserInfo = AppUtilities.GetApplicationInfo(StringTable.GetString("", 61858))
+        If (String.Empty & m_tBrowserInfo.FriendlyName) = String.Empty Then
+            m_tBrowserInfo = AppUtilities.GetApplicationInfo(StringTable.GetString("", 62493))
+        End If
+        m_tEmailInfo = AppUtilities.GetApplicationInfo(StringTable.GetString("", 61772))
+        m_tTxtInfo = AppUtilities.GetApplicationInfo(StringTable.GetString("", 60291))
+
+        BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
+
+        pnlStyleTools.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
+
+        BlocksComboBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        BlocksComboBox.ForeColor = Color.White
+        TextsComboBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        TextsComboBox.ForeColor = Color.White
+        ImagesComboBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ImagesComboBox.ForeColor = Color.White
+        ButtonsComboBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ButtonsComboBox.ForeColor = Color.White
+        SocialsComboBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        SocialsComboBox.ForeColor = Color.White
+
+        For Each oControl As Control In pnlStyles.Controls
+            If TypeOf oControl Is Label Then
+                oControl.ForeColor = Color.White
+                oControl.BackColor = Color.Transparent
+            ElseIf TypeOf oControl Is PictureBox Then
+                oControl.BackColor = Color.Transparent
+            End If
+        Next
+
+        tlpStyles.BackColor = Color.Transparent
+
+        StyleBackColorLabel.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        StylePaletteLabel.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        StyleExpandLabel.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        SavePagePicture.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        DeletePagePicture.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        AddPagePicture.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+
+        icbFontFamily.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        icbFontFamily.ForeColor = Color.White
+        cbxFontSize.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        cbxFontSize.ForeColor = Color.White
+        LibrariesTitleLabel.ForeColor = Color.White
+        StylesTitleLabel.ForeColor = Color.White
+
+        PageBackColorCombo.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        PageBackColorCombo.ForeColor = Color.White
+        PageBackColorCombo.CueText = AppUtilities.USERINSTRUCT_STYLESAVE
+
+        LogoPanel.BackColor = Color.White
+        MenuExportPanel.BackColor = Color.White
+        MenuHelpPanel.BackColor = Color.White
+        MenuNewPanel.BackColor = Color.White
+        MenuExtraPanel1.BackColor = Color.White
+        MenuExtraPanel2.BackColor = Color.White
+        MenuOpenPanel.BackColor = Color.White
+        MenuPreviewPanel.BackColor = Color.White
+        MenuSavePanel.BackColor = Color.White
+
+        cbxTATextSizes.ForeColor = Color.White
+
+        SocialsSearchBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        SocialsSearchButton.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ButtonsSearchBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ButtonsSearchButton.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ImagesSearchBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ImagesSearchButton.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        BlocksSearchBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        BlocksSearchButton.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        TextsSearchBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        TextsSearchButton.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+
+        BlocksHeaderPanel.BackColor = BlocksPanel.BackColor
+        ImagesHeaderPanel.BackColor = ImagesPanel.BackColor
+        TextsHeaderPanel.BackColor = TextsPanel.BackColor
+        ButtonsHeaderPanel.BackColor = ButtonsPanel.BackColor
+        SocialsHeaderPanel.BackColor = SocialsPanel.BackColor
+
+        tlpTPFields.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        templateBox.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
+
+        btnTempSaveAs.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        btnTempImportTemplate.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        MelroliaTPAdvLibButton.BackColor = AppUtilities.SPECIAL_TEMPLATETOOL_BUTTON_COLOUR
+        MelroliaTPAdvStyleButton.BackColor = AppUtilities.SPECIAL_TEMPLATETOOL_BUTTON_COLOUR
+        MelroliaTPAdvSelectorButton.BackColor = AppUtilities.SPECIAL_TEMPLATETOOL_BUTTON_COLOUR
+        tlpStyles.Location = New Point(BlocksComboBox.Location.X, tlpStyleSave.Bottom + DpiScaler.AdjustToDpi(21))
+
+        cbxTATextSizes.DrawMode = Windows.Forms.DrawMode.OwnerDrawVariable
+
+        m_bIsStyleOpen = CBool(AppUtilities.GetRegistryKey("is_style_open", False))
+        UpdateStylePanelHeight()
+        RefreshStyleImage(True)
+        PositionStylePanel()
+        TextPanel.BackColor = Me.BackColor
+        With TextPanel.OverflowButton
+            .Text = StringFormatter.Localize("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
+            .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
+        End With
+        ToolStrip2.BackColor = Me.BackColor
+        With ToolStrip2.OverflowButton
+            .Text = StringFormatter.Localize("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
+            .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
+        End With
+        ToolStrip3.BackColor = Me.BackColor
+        With ToolStrip3.OverflowButton
+            .Text = StringFormatter.Localize("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
+            .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
+        End With
+        ToolStrip4.BackColor = Me.BackColor
+        With ToolStrip4.OverflowButton
+            .Text = StringFormatter.Localize("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
+            .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
+        End With
+        ToolStrip5.BackColor = Me.BackColor
+        With ToolStrip5.OverflowButton
+            .Text = StringFormatter.Localize("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
+            .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
+        End With
+        ToolStrip6.BackColor = Me.BackColor
+        With ToolStrip6.OverflowButton
+            .Text = StringFormatter.Localize("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
+            .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
+        End With
+        tspUndo.BackColor = Me.BackColor
+        BlockDragHandler = New DragEffects
+        BlockDragHandler.Hide()
+
+        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.hintsenginewhichmaydelaystartup,,", New String() {}), False)
+
+        BlocksComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
+        BlocksComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+
+        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventtoolsets,,", New String() {}), False)
+
+        TextsComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
+        TextsComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+
+        TextAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
+        TextAddNew.Tag = TEXTLIBRARY_ADDNEW
+        TextAddNew.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Texts, 0)
+        AddHandler TextAddNew.MouseMove, AddressOf OnLibraryItemMouseDown
+        AddHandler TextAddNew.MouseUp, AddressOf ShowItemContextMenu
+        AddHandler TextAddNew.MouseDown, AddressOf OnItemDragStart
+
+        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventsocial,,", New String() {}), False)
+
+        ImagesComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
+        ImagesComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+
+        ImageAddNew.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Images, 0)
+        ImageAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
+        ImageAddNew.Tag = IMAGELIBRARY_DRAG_FROM_PC
+        AddHandler ImageAddNew.MouseMove, AddressOf OnImageMouseMove
+        AddHandler ImageAddNew.MouseUp, AddressOf OnImageMouseUp
+        AddHandler ImageAddNew.MouseDown, AddressOf OnImageMouseDown
+
+        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventbutton,,", New String() {}), False)
+
+        ButtonsComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
+        ButtonsComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+        ButtonAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
+        ButtonAddNew.Tag = BUTTONLIBRARY_ADDNEW
+        ButtonAddNew.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Buttons, 0)
+        AddHandler ButtonAddNew.MouseMove, AddressOf OnButtonMouseMove
+        AddHandler ButtonAddNew.MouseUp, AddressOf ShowButtonContextMenu
+        AddHandler ButtonAddNew.MouseDown, AddressOf OnButtonMouseDown
+
+        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventforms,,", New String() {}), False)
+
+        SocialsComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
+        SocialsComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+
+        SocialAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
+        SocialAddNew.Tag = SOCIALLIBRARY_ADDNEW
+        SocialAddNew.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Socials, 0)
+        AddHandler SocialAddNew.MouseMove, AddressOf OnSocialMouseMove
+        AddHandler SocialAddNew.MouseUp, AddressOf ShowItemContextMenu2
+        AddHandler SocialAddNew.MouseDown, AddressOf OnItemMouseDown
+
+        SetLibraryView(MelroliaLibraryViewEnum.Blocks)
+        cbxDeviceWidthFreq.ForeColor = AppUtilities.SPECIAL_GREY
+
+        Dim sArgs() As String = Environment.GetCommandLineArgs
+        If sArgs.GetUpperBound(0) > 0 Then
+            m_sCmdLineArgs = StringFormatter.SafeString(sArgs(1))
+        End If
+
+        Dim bIsLoadLastSession As Boolean = True
+        Dim eDefaultSession As ExportKind = ExportKind.FactoryDefault
+        Select Case m_sCmdLineArgs
+            Case StringTable.GetString("", 59050), StringTable.GetString("", 58232), StringTable.GetString("", 62445), StringTable.GetString("", 57837), StringTable.GetString("", 57880)
+            Case StringTable.GetString("", 61602)
+                m_eRunMode = msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.Ms2007
+            Case String.Empty
+            Case Else
+                bIsLoadLastSession = False
+        End Select
+
+        m_bIsLoadTemplate = (eDefaultSession = ExportKind.FactoryDefault)
+        If bIsLoadLastSession Then LoadDocument(eDefaultSession, True, m_eRunMode, "", False)
+        m_bIsLoadTemplate = False
+
+        If AppUtilities.glb_bLicenceRefNoMsg = True Then
+            LibrariesTitleLabel.Cursor = Cursors.Hand
+        End If
+
+        MainToolTip.OwnerDraw = True
+        StyleEffectsContainer1.Kind = ElementTypes.HeaderKind.Library
+        StyleEffectsContainer2.Kind = ElementTypes.HeaderKind.Style
+        StyleEffectsContainer3.Kind = ElementTypes.HeaderKind.Selector
+
+        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.templatewizardinterface,,", New String() {}), False)
+
+        SetupTemplateEditing(True)
+        UndoButton.Enabled = False
+        RedoButton.Enabled = False
+        UpdateItemImageForState(UndoButton)
+        UpdateItemImageForState(RedoButton)
+        CopyButton.Enabled = False
+        PasteButton.Enabled = False
+        PasteButton.Enabled = CanPasteFromClipboard
+        TextPanel.CanOverflow = True
+        ToolStrip2.CanOverflow = True
+        ToolStrip3.CanOverflow = True
+        ToolStrip4.CanOverflow = True
+        ToolStrip5.CanOverflow = True
+        ToolStrip6.CanOverflow = True
+
+        SetupUseAdvancedGoogle()
+
+        m_bLoaded = True
+        m_bSkipCoorRegSave = True
+
+        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.containerizingreadytousermode,,", New String() {}), False)
+
+        If ApplicationHost.Computer.Keyboard.CtrlKeyDown = False Then
+            Dim eWindowState As FormWindowState = CType(AppUtilities.GetRegistryKey("display_window_state", FormWindowState.Maximized), FormWindowState)
+            Dim sLast As String = CStr(AppUtilities.GetRegistryKey("display_window_size", String.Empty))
+            If sLast.Length Then
+                Dim sEntries() As String = sLast.Split("|"c)
+                If sEntries.Length = 4 Then
+                    If AppUtilities.GetRegistryKey("last_screen_count", 0) = Screen.AllScreens.Length Then
+                        Location = New Point(CInt(Val(sEntries(0))), CInt(Val(sEntries(1))))
+                        Size = New Size(CInt(Val(sEntries(2))), CInt(Val(sEntries(3))))
+                    Else
+                        'Screen returned has changed. Maximizing to given screen size seems to fail
+                        'So set screen position coordinates to 0,0 for fall back
+                        Location = New Point(0, 0)
+                        Size = MinimumSize
+                    End If
+                End If
+            End If
+
+            If eWindowState = FormWindowState.Maximized Then
+                Dim iLastScreen As Integer = CInt(AppUtilities.GetRegistryKey("last_screen_active", 0))
+
+                If iLastScreen >= 0 AndAlso iLastScreen < Screen.AllScreens.Length Then
+                    eWindowState = FormWindowState.Maximized
+                End If
+
+            End If
+            WindowState = eWindowState
+        End If
+        m_bSkipCoorRegSave = False
+
+        AppUtilities.g_BrowserEventSink = New AppUtilities.BrowserEventSink(Me)
+        TextDragTimer.Interval = 250
+
+        ApplicationHost.ExportHost.IsLoaded = True
+
+        RebuildTaskbarJumpList()
+        AppUtilities.SetupSessionBackupHandlerSystem()
+        StartFontListBuild()
+
+        If eRegState < 1 Then
+            AppUtilities.SaveRegistryKey(StringTable.GetString("", 63315), True)
+        End If
+
+    End Sub
+
+End Class

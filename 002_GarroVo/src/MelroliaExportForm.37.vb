@@ -1,0 +1,276 @@
+<System.Runtime.InteropServices.ComVisible(True)>
+<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
+<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
+Partial Friend Class MelroliaExportForm
+    Inherits Form
+    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+
+    Private Sub ShowProgressMessage(sender As Object, m As StyleModel.ProgressEventArgs)
+        Static bMessageShown As Boolean = False
+        Try
+            If m.kwy > 0 AndAlso AppUtilities.hgp(StringTable.htk("", 57927), False) = False Then
+                m_iLoadingProgressCurrent = 0
+                m_iLoadingProgressTotal = 0
+                ixr.Refresh()
+                Dim sText As String = String.Empty
+                If m.kwy = 1 Then
+                    sText = StringFormatter.bfz(StringTable.htk("", 62555)) & StringTable.htk("", 63510)
+                Else
+                    sText = StringFormatter.bfz(StringTable.htk("", 63604), m.kwy) & StringTable.htk("", 63510)
+                End If
+                sText &= StringFormatter.bfz(StringTable.htk("", 59086)) & StringTable.htk("", 63510)
+                Dim sTitle As String = StringFormatter.bfz(StringTable.htk("", 60558))
+                Dim bCancel As Boolean = False
+                SetLightboxVisible(True, True, 0UI)
+                bMessageShown = True
+                AppUtilities.hoa(Me, sText, AppUtilities.MessageSeverity.Exclamation, sTitle, bCancel)
+                bMessageShown = False
+                If bCancel Then
+                    AppUtilities.hgr(StringTable.htk("", 57927), True)
+                End If
+            End If
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 60689), "", False)
+        End Try
+        If bMessageShown Then Return
+        If m_bIsNewsletterStyle Then Return
+        SetLightboxVisible(False, True, 0UI)
+    End Sub
+
+    Private Sub FinishImageRectEdit(sender As Object, e As EventArgs)
+        Try
+            If m_tImageRectInfo.sImageRectId = String.Empty Then
+                Return
+            End If
+            Dim oElem As HtmlElement = MainBrowser.Document.All(m_tImageRectInfo.sImageRectId)
+            If oElem Is Nothing Then
+                Return
+            End If
+            If oElem.Id IsNot Nothing AndAlso ElementHelper.beu(oElem).StartsWith(StringTable.htk("", 58975)) Then
+                ' Found!
+                Dim tColumn As ElementContent = Document.ggh(oElem)
+                If tColumn IsNot Nothing Then
+                    Dim sImageRectElementId As String = StringTable.htk("", 63259) & m_tImageRectInfo.sImageRectId.Replace(StringTable.htk("", 58975), String.Empty)
+                    Dim tImageRect As HtmlElement = MainBrowser.Document.GetElementById(sImageRectElementId)
+                    If tImageRect Is Nothing Then
+                        Return
+                    End If
+                    '
+                    Dim sOuterHtml As String = tColumn.kzt
+                    tImageRect.OuterHtml = sOuterHtml
+                    '
+                    Dim composits() As Byte = Nothing
+                    If String.Empty & oElem.GetAttribute(StringTable.htk("", 63012)) <> String.Empty Then
+                        composits = Document.Composits.iqu
+                    End If
+                    '
+                    ApplyStyle(StringTable.htk("", 57375), ContentEvents.ChangeKind.ImageEdit, sOuterHtml, True, sImageRectElementId, composits, "", "", False, Nothing, 0)
+                End If
+            End If
+            Document.gcu()
+            Document.gbu(MainBrowser.Document.All(m_tImageRectInfo.sImageRectId), False, False)
+        Finally
+            Document.gfy(StyleModel.DragKind.Auto)
+
+            With m_tImageRectInfo
+                .tImageRectInitPosition = Nothing
+                .sImageRectId = String.Empty
+                If FileIO.FileSystem.FileExists(.sBackgroundFile) Then IO.File.Delete(.sBackgroundFile)
+                .sBackgroundFile = String.Empty
+                .tBackgroundOffset = Nothing
+                .bStartOk = False
+                If .sMaskFile.Length Then
+                    If FileIO.FileSystem.FileExists(.sMaskFile) Then IO.File.Delete(.sMaskFile)
+                End If
+                .sMaskFile = String.Empty
+            End With
+            UndoRedo.hdb()
+        End Try
+    End Sub
+
+    Private Sub ProcessPendingResize()
+        Static bResizeUpdate As Boolean = False
+        If bResizeUpdate Then Return
+        bResizeUpdate = True
+        Try
+            If Document.kva Then
+                Select Case Document.geu()
+                    Case StyleModel.ElementKind2.Column
+                        Dim tColumn As BlockEntry = Document.gdz(m_sLastResizedColumn)
+                        Select Case m_eLastResizedImageType
+                            Case StyleModel.CompositeMode.None
+                                ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.kso, False, tColumn.Id, Nothing, "", "", False, Nothing, 0)
+                            Case StyleModel.CompositeMode.PlainImagesOnly
+                                ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.ksk, False, tColumn.Id, Nothing, "", "", False, Nothing, 0)
+                            Case StyleModel.CompositeMode.IncludeComposits
+                                ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.ksk, False, tColumn.Id, Document.Composits.iqu, "", "", False, Nothing, 0)
+                        End Select
+                End Select
+                Select Case Document.gfu()
+                    Case StyleModel.ElementKind2.None
+                        UndoRedo.hdb()
+
+                    Case StyleModel.ElementKind2.Column
+                        Dim tColumn As BlockEntry = Document.gdz(m_sLastResizedColumn)
+                        Select Case m_eLastResizedImageType
+                            Case StyleModel.CompositeMode.None
+                                ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.kso, True, tColumn.Id, Nothing, "", "", False, Nothing, 0)
+                            Case StyleModel.CompositeMode.PlainImagesOnly
+                                ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.ksk, True, tColumn.Id, Nothing, "", "", False, Nothing, 0)
+                            Case StyleModel.CompositeMode.IncludeComposits
+                                ApplyStyle(StringTable.htk("", 59819), ContentEvents.ChangeKind.ResizeColumn, tColumn.ksk, True, tColumn.Id, Document.Composits.iqu, "", "", False, Nothing, 0)
+                        End Select
+                    Case StyleModel.ElementKind2.TopMargin
+                        ApplyStyle(StringTable.htk("", 63509), ContentEvents.ChangeKind.ResizeTop, Document.kux, True, "", Nothing, "", "", False, Nothing, 0)
+                    Case StyleModel.ElementKind2.Row
+                        Dim tStyle As mshtml.IHTMLElement = TryCast(MainBrowser.Document.GetElementById(m_sLastResizedRow).DomElement, mshtml.IHTMLElement)
+                        ApplyStyle(StringTable.htk("", 61991), ContentEvents.ChangeKind.ResizeRow, CInt(Val(tStyle.style.height)), True, m_sLastResizedRow, Nothing, "", "", False, Nothing, 0)
+                End Select
+            ElseIf Document.kvb Then
+                Document.gfy(StyleModel.DragKind.Wait)
+                CursorHelper.bfd(MainBrowser, False)
+                Try
+                    If Document.gfz() Then
+                        Dim oImageElement As HtmlElement = MainBrowser.Document.All(m_sLastResizedImage)
+                        Dim tImage As BlockEntry = Document.gdz(m_sLastResizedImage)
+                        If String.Empty & oImageElement.GetAttribute(StringTable.htk("", 63012)) = String.Empty Then
+                            ApplyStyle(StringTable.htk("", 62907), ContentEvents.ChangeKind.ResizeImage, tImage.ksk, True, tImage.Id, Nothing, "", "", False, Nothing, 0)
+                        Else
+                            ApplyStyle(StringTable.htk("", 62907), ContentEvents.ChangeKind.ResizeImage, tImage.ksk, True, tImage.Id, Document.Composits.iqu, "", "", False, Nothing, 0)
+                        End If
+                        Document.glm(tImage.Id)
+                    End If
+                Catch ex As Exception
+                    AppUtilities.hgi(ex, StringTable.htk("", 58973), "", False)
+                Finally
+                    Document.gfy(StyleModel.DragKind.Auto)
+                    CursorHelper.bfd(MainBrowser, True)
+                End Try
+            End If
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 63689), "", False)
+        End Try
+        bResizeUpdate = False
+        UndoRedo.hdb()
+    End Sub
+
+#Region "Events"
+
+    Private Sub RefreshToolbarState(sender As Object, e As EventArgs)
+        RefreshFormatControls()
+        ixv.Enabled = IsEditorModified
+    End Sub
+
+    Private Sub HandleDocumentClick(sender As Object, e As HtmlElementEventArgs)
+        Try
+            Dim t_Element As HtmlElement = MainBrowser.Document.GetElementFromPoint(e.ClientMousePosition)
+            If t_Element Is Nothing Then
+                Return
+            End If
+            Dim t_sElementId As String = t_Element.Id
+            If t_sElementId Is Nothing Then
+                Return
+            End If
+            If t_Element.Id = String.Empty Then
+                Return
+            End If
+
+            ' unhighlight last element if necessary.
+            Dim bFound As Boolean = True
+            Select Case bFound
+                Case ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 58975))
+                    If Document.kus <> t_Element.Id Then
+                        Document.gbu(t_Element, False, False)
+                        RefreshFormatControls()
+                    End If
+                    EditImageElement(t_Element, False)
+                Case ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 58231))
+                    If Document.kus <> t_Element.Id Then
+                        Document.gbu(t_Element, False, False)
+                        RefreshFormatControls()
+                    End If
+                    EditButtonElement(t_Element)
+                Case ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 62476)),
+                     ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 59811)),
+                     ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 62262)),
+                     ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 58589)),
+                     ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 59312)),
+                     ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 57834))
+                    Dim tTaElement As HtmlElement = bwx(t_Element)
+                    If tTaElement Is Nothing Then
+                        Exit Select
+                    End If
+                    If Document.kus <> tTaElement.Id Then
+                        Document.gbu(tTaElement, False, False)
+                        RefreshFormatControls()
+                    End If
+                    EditSocialElement(tTaElement)
+                Case ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 61126))
+                    ApplyCellStyle(t_Element.Id)
+                Case ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 63641))
+                    ApplyCellStyle(t_Element.Id.Replace(StringTable.htk("", 62572), String.Empty))
+                Case ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 62322))
+                    InsertOrEditLink()
+            End Select
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 60087), "", False)
+        End Try
+    End Sub
+
+    Private Sub ResetEditorState(sender As Object, e As EventArgs)
+        If Document IsNot Nothing Then
+            Document.gbg()
+            cin()
+        End If
+    End Sub
+
+    Private Sub SuppressDefaultSelection(sender As Object, e As EventArgs)
+        Try
+            CType(MainBrowser.Document.Window.DomWindow, mshtml.IHTMLWindow2).@event.returnValue = Not Document.kva And Not m_bIsSelectionExtension
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 62376), "", False)
+        End Try
+    End Sub
+
+    ' <summary>
+    ' Prevents dragging of elements on WebBrowser Control.
+    ' </summary>
+    ' <param name="sender">The sender of the event.</param>
+    ' <param name="e">Contains information for the event.</param>
+    Private Sub OnDocumentDragOver(sender As Object, e As EventArgs)
+        Try
+            Dim tIHTMLWindow2 As mshtml.IHTMLWindow2 = CType(MainBrowser.Document.Window.DomWindow, mshtml.IHTMLWindow2)
+            Dim t_IHTMLEventObj2 As mshtml.IHTMLEventObj2 = TryCast(tIHTMLWindow2.@event, mshtml.IHTMLEventObj2)
+            If t_IHTMLEventObj2 IsNot Nothing Then
+                t_IHTMLEventObj2.dataTransfer.dropEffect = StringTable.htk("", 58858)
+            End If
+            tIHTMLWindow2.@event.returnValue = False
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 60800), "", False)
+        End Try
+    End Sub
+
+    ' <summary>
+    ' Handles mouse wheel zoom for the WebBrowser Control.
+    ' </summary>
+    ' <param name="sender">The sender of the event.</param>
+    ' <param name="e">Contains information for the event.</param>
+    Private Sub HandleMouseWheelZoom(sender As Object, e As EventArgs)
+        Try
+            If My.Computer.Keyboard.CtrlKeyDown Then
+                With CType(MainBrowser.Document.Window.DomWindow, mshtml.IHTMLWindow2)
+                    .@event.returnValue = False
+                    Dim iMouseInc As Integer = CInt(TryCast(.@event, mshtml.IHTMLEventObj4).wheelDelta / 120)
+                    If Document.kuw = 25 And iMouseInc < 0 Then Return
+                    If Document.kuw = 500 And iMouseInc > 0 Then Return
+                    ChangeZoomLevel(iMouseInc > 0, Math.Abs(iMouseInc))
+                End With
+            End If
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 61049), "", False)
+        End Try
+    End Sub
+
+#End Region
+
+End Class

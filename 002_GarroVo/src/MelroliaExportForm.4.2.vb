@@ -1,0 +1,134 @@
+Partial Friend Class MelroliaExportForm
+
+    Private WithEvents MenuOpenTimer As Timer
+
+    Private Sub OnRefreshClick(ByVal sender As Object, _
+                               ByVal e As System.EventArgs)
+        Call Me.EditTextItem()
+    End Sub
+
+    Private Sub OnSymbolClick(ByVal sender As Object, _
+                              ByVal e As System.EventArgs)
+        Call Me.ToggleElementAttribute()
+    End Sub
+
+    Private Sub OnPreviewClick(ByVal sender As Object, _
+                               ByVal e As System.EventArgs)
+        Call Me.ApplyDocumentPart()
+    End Sub
+
+    Private Sub OnMenuOpenTimerTick(ByVal sender As Object, _
+                                    ByVal e As System.EventArgs) Handles MenuOpenTimer.Tick
+        Try
+
+            Dim HoverControl As Control = CursorHelper.GetControlAt(Me.Cursor)
+            If HoverControl Is Nothing Then Exit Sub
+
+            '* Stop the timer when the mouse has left the screen and the menu is closed.
+            '*****************************************************************************
+            If Not DisplayScreen.Controls.Contains(HoverControl) AndAlso HoverControl IsNot Me.PageContextMenu Then
+                If Not Me.PageContextMenu.IsShowing Then
+                    m_bMenuOnQuickAction = False
+                    Me.MenuOpenTimer.Enabled = False
+                End If
+            End If
+
+            If Not TypeOf HoverControl Is Panel Then Exit Sub
+
+            Dim HoverPanel As Panel = TryCast(HoverControl, Panel)
+            If HoverPanel Is Nothing Then Exit Sub
+
+            Dim TimerPanel As Panel = TryCast(Me.MenuOpenTimer.Tag, Panel)
+            If TimerPanel Is Nothing Then Exit Sub
+
+            If HoverPanel Is TimerPanel AndAlso Not m_bMenuOnQuickAction Then Exit Sub
+
+            Dim Item As PanelItem = TryCast(HoverPanel.Tag, PanelItem)
+            If Item Is Nothing Then Exit Sub
+
+            If Item.IsQuickAction Then
+                Me.PageContextMenu.Close()
+                m_bMenuOnQuickAction = True
+                Me.MenuOpenTimer.Enabled = True
+                Exit Sub
+            End If
+
+            Dim MousePoint As Point = HoverPanel.PointToClient(Control.MousePosition)
+
+            If Me.IsInTopHalf(HoverPanel, MousePoint.Y) Then
+                Me.PageContextMenu.Close()
+                m_bMenuOnQuickAction = True
+                Me.MenuOpenTimer.Enabled = True
+                Exit Sub
+            End If
+
+            m_bMenuOnQuickAction = False
+
+            Dim MenuArgs As New MouseEventArgs(MouseButtons.Left, 1, 0, Me.MenuNewPanel.Height, 0)
+
+            Select Case True
+
+                Case HoverPanel Is Me.MenuNewPanel
+                    Me.PageContextMenu.Close()
+                    Application.DoEvents()
+                    Me.ShowExportMenu(HoverPanel, MenuArgs)
+
+                Case HoverPanel Is Me.MenuOpenPanel
+                    If Me.IsOpenMenuEnabled Then
+                        Me.PageContextMenu.Close()
+                        Application.DoEvents()
+                        Me.ShowOpenMenu(HoverPanel, MenuArgs)
+                    End If
+
+                Case HoverPanel Is Me.MenuSavePanel
+                    Me.PageContextMenu.Close()
+                    Application.DoEvents()
+                    Me.ShowSaveMenu(HoverPanel, MenuArgs)
+
+                Case HoverPanel Is Me.MenuExportPanel
+                    If ApplicationHost.ExportHost.Plugins IsNot Nothing AndAlso _
+                       ApplicationHost.ExportHost.Plugins.Count > 0 AndAlso _
+                       m_eRunMode <> CType(3, msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum) Then
+                        Me.PageContextMenu.Close()
+                        Application.DoEvents()
+                        Me.ShowExportMenu2(HoverPanel, MenuArgs)
+                    End If
+
+                Case HoverPanel Is Me.MenuPreviewPanel
+                    Me.PageContextMenu.Close()
+                    Application.DoEvents()
+                    If AppUtilities.CanShowSource Then
+                        Me.ShowSourceMenu(HoverPanel, MenuArgs)
+                    End If
+
+                Case HoverPanel Is Me.MenuHelpPanel
+                    Me.PageContextMenu.Close()
+                    Application.DoEvents()
+                    Me.ShowHelpMenu(HoverPanel, MenuArgs)
+
+            End Select
+
+        Catch ex As System.Exception
+
+            AppUtilities.ErrorHandler(ex, StringTable.GetString("", 60411), "", False)
+
+            Me.MenuOpenTimer.Enabled = False
+            Me.MenuOpenTimer.Tag = Nothing
+
+        End Try
+    End Sub
+
+    Private Sub OnAboutClick(ByVal sender As Object, _
+                             ByVal e As System.EventArgs)
+        AppUtilities.ShowInformation(StringTable.GetString("", 59215) & _
+                                     AppUtilities.ProductName & _
+                                     StringTable.GetString("", 63577) & _
+                                     LocaleSettings.GetFolder(LocaleSettings.InstallFolder))
+    End Sub
+
+    Private Sub OnExitClick(ByVal sender As Object, _
+                            ByVal e As System.EventArgs)
+        Call Me.CheckForUpdate()
+    End Sub
+
+End Class

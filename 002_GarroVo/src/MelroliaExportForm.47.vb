@@ -1,0 +1,369 @@
+Imports System.Xml, System.Data, System.Data.SqlClient, System.Text, System.Data.SqlTypes
+Imports System.Drawing.Drawing2D, System.Runtime.InteropServices, msplugin.clsMsPlugin, HtmlAgilityPack, System.Threading
+Imports System.Security.Permissions
+
+<ComVisible(True)>
+<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
+Partial Friend Class MelroliaExportForm
+    Inherits Form
+    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+
+    Private Sub FilterLibraryPreview(ByVal p_iId As Integer)
+        Try
+            m_atContinouosScrollPreviewData(1).LibraryData = Nothing
+            m_atContinouosScrollPreviewData(1).VisibleData = Nothing
+            m_atContinouosScrollPreviewData(1).HasLibraryData = False
+            m_atContinouosScrollPreviewData(1).HasVisibleData = False
+            m_bLibraryScrollingTo = False
+            If glb_BlockData.Tables(0).Rows.Count = 0 Then Return
+            If BlocksComboBox.SelectedItem Is Nothing Then Return
+            Dim imdefMenuItem As StyleItem = TryCast(BlocksComboBox.SelectedItem, StyleItem)
+            If imdefMenuItem Is Nothing Then Return
+
+            Dim filter As String = String.Empty
+            Dim sort As String = StringTable.GetString("", 58038)
+            If imdefMenuItem.ShowsAll Then
+                filter = StringTable.GetString("", 62860)
+            ElseIf imdefMenuItem.IsCustom Then
+                filter = StringTable.GetString("", 60927) & StringFormatter.EscapeFilterValue(imdefMenuItem.Category) & StringTable.GetString("", 60323) & CStr(imdefMenuItem.CategoryKind) & StringTable.GetString("", 63446) & CStr(1000000)
+                sort = StringTable.GetString("", 61146)
+            Else
+                filter = StringTable.GetString("", 60927) & StringFormatter.EscapeFilterValue(imdefMenuItem.Category) & StringTable.GetString("", 60323) & CStr(imdefMenuItem.CategoryKind) & StringTable.GetString("", 59278) & CStr(1000000)
+            End If
+            Dim rds() As DataRow = glb_BlockData.Tables(0).Select(filter, sort)
+            If rds.Length = 0 Then Return
+
+            'hence there is data in the library
+            ReDim m_atContinouosScrollPreviewData(1).LibraryData(rds.Length - 1)
+
+            '2. right pane
+            '2.1 work out the width of the list
+            LibraryListPanel.Width = LibraryPane.Width - LibraryViewport.Margin.Left - LibraryViewport.Margin.Right + DpiScaler.ScaleDpi(SystemInformation.VerticalScrollBarWidth)
+            If LocaleSettings.IsRightToLeft Then LibraryListPanel.Dock = DockStyle.Right Else LibraryListPanel.Dock = DockStyle.Left
+            Dim iSpeh As Integer = m_iPreviewListOffset
+            Dim iItemCellWidth As Integer = LibraryListPanel.Width - DpiScaler.ScaleDpi(SystemInformation.VerticalScrollBarWidth) - m_iPreviewListOffset * 2
+            Dim iMinImageHeight As Integer = DpiScaler.ScaleDpi(20)
+
+            Dim szInfoIcon As New Size
+            Using bmp2 As Image = CopyImage(My.Resources.iga, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                szInfoIcon = bmp2.Size
+            End Using
+
+            Static factoryAddPending As Boolean = True
+            Dim iNewSelection As Integer = 0
+            Dim iBorder As Integer = DpiScaler.ScaleDpi(4)
+            For i As Integer = 0 To rds.Length - 1
+                Dim rdCurrent As DataRow = rds(i)
+
+                'get the folder containing the block stuff
+                Dim sFile As String = IO.Path.Combine(BlockFolder, CStr(rdCurrent(StringTable.GetString("", 60941))))
+                If Not IO.Directory.Exists(sFile) Then Continue For
+
+                'get the preview file
+                Dim sPreviewFile As String = IO.Path.Combine(sFile, StringTable.GetString("", 62810))
+                Dim sTooltipFile As String = IO.Path.Combine(sFile, StringTable.GetString("", 63299))
+                If Not IO.File.Exists(sPreviewFile) Then Continue For
+
+                'get the preview image
+                Dim szPreview As Size = GetImageSize(sPreviewFile, False)
+                If Not szPreview.IsEmpty Then
+                    'e.g. our pane width is 200, the bmp is 500x500 (at aspect 1) so the new image will be 200x200
+                    Dim iHeight As Integer = szPreview.Height * iItemCellWidth / szPreview.Width
+
+                    'if the image is not tall enough, extend the height but keep the image in the center
+                    Dim iPadding As Integer = 0
+                    Dim iImageHeight As Integer = iHeight
+                    If iHeight < iMinImageHeight Then
+                        iPadding = (iMinImageHeight - iHeight) / 2
+                        iHeight = iMinImageHeight
+                    End If
+                    Dim imageBounds As New Drawing.Rectangle(m_iPreviewListOffset, iSpeh, iItemCellWidth, iHeight)
+                    Dim imageBoundsOffset As New Drawing.Rectangle(m_iPreviewListOffset, imageBounds.Top + iPadding, iItemCellWidth, iImageHeight)
+
+                    Dim iconArea As New Drawing.Rectangle(imageBounds.Right - szInfoIcon.Width - iBorder * 2, imageBounds.Bottom - szInfoIcon.Height - iBorder, szInfoIcon.Width, szInfoIcon.Height)
+                    Dim iconLocation As Drawing.Point = iconArea.Location
+                    iconArea.Inflate(iBorder, iBorder)
+                    With m_atContinouosScrollPreviewData(1).LibraryData(i)
+                        .Category = rdCurrent(StringTable.GetString("", 58856))
+                        .Id = rdCurrent(StringTable.GetString("", 57912))
+                        If .Id < 1000000 Then
+                            .Description = FormatListItems(rdCurrent(StringTable.GetString("", 59317)))
+                        Else
+                            .Description = rdCurrent(StringTable.GetString("", 59317))
+                        End If
+
+                        .ImageBounds = imageBoundsOffset
+                        .PreviewBounds = imageBounds
+                        .PreviewFile = sPreviewFile
+                        .TooltipFile = sTooltipFile
+                        .InfoIconArea = iconArea
+                        .InfoIconLocation = iconLocation
+                        'e.g. a mylBlock
+                        If Not rdCurrent.IsNull(StringTable.GetString("", 57722)) Then .BlockPluginId = rdCurrent(StringTable.GetString("", 57722))
+                        If Not rdCurrent.IsNull(StringTable.GetString("", 61099)) Then .BlockPluginTag = Val(rdCurrent(StringTable.GetString("", 61099)))
+                        If rdCurrent(StringTable.GetString("", 57912)) = p_iId Then iNewSelection = iSpeh - m_iPreviewListOffset
+
+                        If factoryAddPending AndAlso imdefMenuItem.ShowsAll AndAlso p_iId = 0 AndAlso iNewSelection = 0 AndAlso rdCurrent(StringTable.GetString("", 58856)) = StringTable.GetString("", 61062) Then
+                            iNewSelection = iSpeh - m_iPreviewListOffset + 1
+                        End If
+                        m_atContinouosScrollPreviewData(1).HasLibraryData = True
+                        iSpeh += imageBounds.Height + m_iPreviewListOffset
+                    End With
+                End If
+            Next
+            factoryAddPending = False
+
+            '3. set the pane height
+            LibraryListPanel.AutoScrollMinSize = New Size(0, iSpeh)
+
+            'enable the scroll buttons when the list overflows
+            Dim bScrollerEnabled As Boolean = False
+            If iSpeh > LibraryViewport.Height Then bScrollerEnabled = True
+            ScrollUpButton.Enabled = bScrollerEnabled : ScrollDownButton.Enabled = bScrollerEnabled
+
+            'show current selection
+            If bScrollerEnabled AndAlso iNewSelection >= LibraryListPanel.VerticalScroll.Minimum AndAlso iNewSelection <= LibraryListPanel.VerticalScroll.Maximum Then
+                LibraryListPanel.VerticalScroll.Value = iNewSelection
+                LibraryListPanel.PerformLayout()
+            End If
+
+            LibraryView.Refresh()
+
+        Catch ex As Exception
+            'just in case
+            LogError(ex, StringTable.GetString("", 63038), "", False)
+            If Not IsSilent Then ShowMessageBox(ex.Message, MessageSeverity.Critical, True)
+        End Try
+    End Sub
+
+    Private Sub PrepareAsyncSave(ByVal p_etType As LibraryOperation, ByVal p_iId As Integer, ByVal p_hteItem As HtmlElement)
+        Try
+            Dim hElem As HtmlElement
+            DisposeObject(m_oAsyncSave)
+
+            Me.m_bAbortAsyncWait = False
+
+            Select Case p_etType
+                Case LibraryOperation.BlockLibrary
+                    If p_iId < 1000000 Then   'factory block
+                        m_oAsyncSave = New AsyncSaveJob(AsyncSaveJob.JobType.FactoryBlockAdd, Document.GetFactoryBlock(p_iId))
+                    Else
+                        m_oAsyncSave = New AsyncSaveJob(AsyncSaveJob.JobType.CustomBlockAdd, Document.GetCustomBlock(p_iId))
+                    End If
+                Case LibraryOperation.BlockMove
+                    m_oAsyncSave = New AsyncSaveJob(AsyncSaveJob.JobType.Contents, Document.Contents)
+                Case LibraryOperation.BlockColor, LibraryOperation.BlockTextColor, LibraryOperation.BlockLink, LibraryOperation.Image
+                    m_oAsyncSave = New AsyncSaveJob(AsyncSaveJob.JobType.LibraryDrag, Document.CreateDragSource(p_iId, String.Empty, p_etType))
+                Case LibraryOperation.None
+                Case Else
+                    hElem = Document.FindElement(p_hteItem.Id)
+                    m_oAsyncSave = New AsyncSaveJob(AsyncSaveJob.JobType.LibraryDrag, Document.CreateDragSource(p_hteItem.Id, hElem.Id, p_etType))
+            End Select
+        Catch ex As Exception
+            LogError(ex, StringTable.GetString("", 60049), "", False)
+        End Try
+    End Sub
+
+    Private Function AddLibraryBlock(ByVal p_iBlockId As Integer, ByVal p_sInstanceId As String, ByVal p_sNextBlockId As String) As BlockEntry
+        Dim elBlock As BlockEntry = Nothing
+        Dim i64Timer As ULong = 0
+        If IsTimingEnabled Then i64Timer = GetTimestamp()
+
+        Dim abCustomBlock() As Byte = Nothing
+
+        Try
+            Dim drs() As DataRow = glb_BlockData.Tables(0).Select(StringTable.GetString("", 62559) & p_iBlockId)
+            If drs.Length = 1 Then
+                Dim sCategory As String = drs(0)(StringTable.GetString("", 61411))
+
+                If Not m_oAsyncSave Is Nothing Then
+
+                    'hence it is only async when we are dragging or pasting (from external media)
+                    CommitPendingTextEdit()
+                    If p_sInstanceId = String.Empty AndAlso p_sNextBlockId = String.Empty Then
+                        Dim nextBlock As BlockEntry = Document.CurrentBlock
+                        If nextBlock Is Nothing AndAlso Document.Blocks.Count Then nextBlock = Document.Blocks.Item(Document.Blocks.Count - 1)
+                        If Not nextBlock Is Nothing Then p_sNextBlockId = nextBlock.Id
+                    End If
+
+                    While m_oAsyncSave.Status < AsyncSaveJob.JobStatus.Finished
+                        ApplicationHost.ExportHost.DoEvents()
+                        If Me.m_bAbortAsyncWait OrElse m_oAsyncSave.Status = AsyncSaveJob.JobStatus.Error Then Throw New Exception(StringFormatter.Translate(StringTable.GetString("", 57739)))
+                        Thread.Sleep(100)
+                    End While
+
+                    Dim iOldInstanceCuont As Integer = Document.ModelVersion
+
+                    Dim laContinouosScrollAdaptLayer As List(Of String) = Nothing
+                    Dim laContinouosScrollAdaptLayerImage As New List(Of StyleModel.BlockImage)
+                    Select Case m_oAsyncSave.Kind
+                        Case AsyncSaveJob.JobType.CustomBlockAdd
+                            elBlock = m_oAsyncSave.CustomBlock.Block
+                        Case AsyncSaveJob.JobType.FactoryBlockAdd
+                            elBlock = Document.CreateBlock(m_oAsyncSave.FactoryBlock)
+                    End Select
+
+                    Dim abPayload() As Byte = Nothing
+                    Dim asns As BlockAddOutcome = ConfirmBlockAdd(elBlock, laContinouosScrollAdaptLayer)
+                    Select Case asns
+                        Case BlockAddOutcome.Cancel
+                            GoTo cancel
+                        Case BlockAddOutcome.AdaptNewsletterAndImages 'save and adapt newsletter
+                            m_iLoadingProgressCurrent = 0
+                            m_iLoadingProgressTotal = 0
+                            ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 62758))
+                            ProgressIndicator.Visible = True
+                            ProgressIndicator.Refresh()
+
+                            abPayload = DocumentBytes
+
+                            If Not laContinouosScrollAdaptLayer Is Nothing AndAlso laContinouosScrollAdaptLayer.Count > 0 Then
+                                m_iLoadingProgressTotal = laContinouosScrollAdaptLayer.Count * 2 + 2
+                                ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 60413))
+                                ProgressIndicator.Visible = True
+                                ProgressIndicator.Refresh()
+                                For Each sImageId As String In laContinouosScrollAdaptLayer
+                                    m_iLoadingProgressCurrent += 1
+                                    ProgressIndicator.Refresh()
+                                    Dim ni As StyleModel.BlockImage = Document.GetImage(sImageId)
+                                    If ni.IsFilled Then laContinouosScrollAdaptLayerImage.Add(ni)
+                                Next
+                            End If
+                        Case BlockAddOutcome.AdaptNewsletterOnly 'save and adapt newsletter only
+                            m_iLoadingProgressCurrent = 0
+                            m_iLoadingProgressTotal = 2
+                            ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 62758))
+                            ProgressIndicator.Visible = True
+                            ProgressIndicator.Refresh()
+                            abPayload = DocumentBytes
+                    End Select
+
+                    m_iLoadingProgressCurrent += 1
+                    ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 62077))
+                    ProgressIndicator.Refresh()
+
+                    Document.Blocks.Add(elBlock, p_sInstanceId, p_sNextBlockId)
+                    If m_oAsyncSave.Kind = AsyncSaveJob.JobType.CustomBlockAdd AndAlso m_oAsyncSave.CustomBlock.HasComposite Then
+                        SetLightboxVisible(True, True, 0UI)
+                        ProgressIndicator.Visible = True
+                        ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 57853))
+                        ProgressIndicator.Refresh()
+
+                        Dim crc As New CompositeInfo
+                        crc.Data = m_oAsyncSave.CustomBlock.CompositeData
+                        elBlock.ApplyComposite(crc, Document.Composits)
+                    End If
+
+                    'the new way will have the cart before the horse
+                    'to resolve that the graph will init itself when it needs layers. to preview without a layer aim for the top
+                    Document.RefreshLayers(True)
+
+                    'also store a library object for preview renderring
+                    Document.StorePreviewBlock(elBlock)
+
+                    Select Case m_oAsyncSave.Kind
+                        Case AsyncSaveJob.JobType.CustomBlockAdd
+                            If elBlock.ModelVersion <> Document.ModelVersion Then
+                                SetLightboxVisible(True, True, 1000UI)
+                                ProgressIndicator.Visible = True
+                                ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 62454))
+                                ProgressIndicator.Refresh()
+                            End If
+
+                            Document.UpdateBlock(elBlock.Id, elBlock.ModelVersion <> Document.ModelVersion)
+                            Document.RenderPreview(elBlock)
+                            If elBlock.ModelVersion <> Document.ModelVersion Then Document.RefreshLayers(True)
+                    End Select
+
+
+                    Dim bAdaptNewsletter As Boolean = False
+                    Select Case asns
+                        Case BlockAddOutcome.AdaptNewsletterOnly
+                            Document.AdaptContents(-1)
+                        Case BlockAddOutcome.AdaptNewsletterAndImages
+                            bAdaptNewsletter = laContinouosScrollAdaptLayerImage.Count > 0
+                            Document.AdaptContents(-1)
+                    End Select
+
+                    If bAdaptNewsletter Then
+                        ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 57431))
+                        ProgressIndicator.Refresh()
+                        For Each newImage As StyleModel.BlockImage In laContinouosScrollAdaptLayerImage
+                            m_iLoadingProgressCurrent += 1
+                            ProgressIndicator.Refresh()
+                            Document.SaveImage(newImage)
+                        Next
+                    End If
+
+                    If iOldInstanceCuont <> Document.ModelVersion Then
+                        'do allow layer previews
+                        For Each sdf As BlockEntry In Document.Blocks
+                            If sdf.Id <> elBlock.Id Then Document.RenderPreview(sdf)
+                        Next
+                    End If
+
+                    If Not laContinouosScrollAdaptLayerImage Is Nothing Then laContinouosScrollAdaptLayerImage.Clear()
+                    If Not laContinouosScrollAdaptLayer Is Nothing Then laContinouosScrollAdaptLayer.Clear()
+
+                    m_sNextTabSelection = elBlock.Id
+                    RunRegistrationCheck(True)
+
+                    m_iLoadingProgressCurrent += 1
+                    ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 62758))
+                    ProgressIndicator.Refresh()
+
+                    If m_oAsyncSave.Kind = AsyncSaveJob.JobType.FactoryBlockAdd Then Document.LoadImages(m_oAsyncSave.FactoryBlock.ImageIds)      'im not sure but the poster script loads images via the image manager, didnt want to tamper with it
+
+                    If Not abPayload Is Nothing AndAlso abPayload.Length > 0 Then
+                        ApplyStyle(StringTable.GetString("", 61878), ContentEvents.ChangeKind.ContentsChange, abPayload, False, "", Nothing, "", "", False, Nothing, iOldInstanceCuont)
+                        'newsletter
+                        abPayload = Nothing
+                        ApplyStyle(StringTable.GetString("", 61878), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                    Else
+                        Dim bNeedsCurrentLayerData As Boolean = False
+                        Select Case m_oAsyncSave.Kind 'populate abCustomBlock from where we did the save
+                            Case AsyncSaveJob.JobType.CustomBlockAdd
+                                If m_oAsyncSave.CustomBlock.HasComposite Then abCustomBlock = m_oAsyncSave.CustomBlock.BlockData Else bNeedsCurrentLayerData = True
+                            Case AsyncSaveJob.JobType.FactoryBlockAdd
+                                bNeedsCurrentLayerData = True
+                        End Select
+                        Dim abNewsletter() As Byte = Nothing
+                        If Not bNeedsCurrentLayerData Then abNewsletter = Document.Composits.Data
+
+                        ApplyStyle(StringTable.GetString("", 61878), ContentEvents.ChangeKind.BlockAdd, elBlock.Id, False, "", abCustomBlock, "", "", False, Nothing, 0)
+                        Dim previousInstanceIndex As Integer = Document.Blocks.FindIndex(elBlock.Id)
+                        Dim isNextBlockId As String = String.Empty
+                        If previousInstanceIndex > 0 Then isNextBlockId = Document.Blocks.Item(previousInstanceIndex - 1).Id
+                        ApplyStyle(StringTable.GetString("", 61878), ContentEvents.ChangeKind.BlockAdd, elBlock.Markup, True, isNextBlockId, abNewsletter, "", "", False, Nothing, 0)
+                    End If
+
+                    RestartLibraryTimer()
+
+                    If IsTimingEnabled Then
+                        If m_oAsyncSave.Kind = AsyncSaveJob.JobType.FactoryBlockAdd Then 'only for factory blocks im afraid
+                            i64Timer = GetTimestamp() - i64Timer
+                            Dim sTimer As String = StringTable.GetString("", 63556) & CSng(i64Timer / 1000).ToString(StringTable.GetString("", 58545)) & StringTable.GetString("", 62661)
+
+                            If m_oAsyncSave.FactoryBlock.LoadTime > 0 Then
+                                sTimer &= StringTable.GetString("", 63555) & CSng(m_oAsyncSave.FactoryBlock.LoadTime / 1000).ToString(StringTable.GetString("", 58545)) & StringTable.GetString("", 62661)
+                            End If
+
+                            SetWindowTitle(CurrentFile)
+                            DirectCast(Me, Form).Text &= sTimer
+                        End If
+                    End If
+                End If
+            End If
+cancel:
+        Catch ex As Exception
+            UndoRedo.Rollback()
+            LogError(ex, StringTable.GetString("", 60113), "", False)
+            If Not IsSilent Then ShowMessageBox(ex.Message, MessageSeverity.Critical, True)
+        Finally
+            DisposeObject(m_oAsyncSave)
+            SetLightboxVisible(False, True, 0UI)
+        End Try
+        Return elBlock
+    End Function
+
+End Class

@@ -1,0 +1,337 @@
+<System.Runtime.InteropServices.ComVisible(True)>
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
+Partial Friend Class MelroliaExportForm
+    Inherits Form
+    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+
+#Region "toolbar button clicked"
+    ''' <summary>
+    ''' a menu item was clicked
+    ''' </summary>
+    Private Sub OnMenuItemClick3(ByVal sender As Object, ByVal e As EventArgs)
+        Try
+            Dim tsi As ToolStripMenuItem = TryCast(sender, ToolStripMenuItem)
+            If tsi Is Nothing Then
+                Return
+            End If
+            Select Case tsi.Tag
+                Case 1
+                    ApplyStyleByName(StringTable.GetString("", 62760))
+                Case 2
+                    ApplyStyleByName(StringTable.GetString("", 61367))
+                Case 3
+                    ApplyStyleByName(StringTable.GetString("", 58895))
+                Case 4
+                    ApplyStyleByName(StringTable.GetString("", 62282))
+                Case 5
+                    ApplyStyleByName(StringTable.GetString("", 57608))
+                Case 6, 7
+                    ApplyListType(tsi.Tag = 6)
+                Case 8, 9
+                    ApplyListState(tsi.Tag = 9)
+                Case DESIGN_MENU_BORDER
+                    ApplyFormatCommand(StyleModel.Alignment.Left)
+                Case 11
+                    ApplyFormatCommand(StyleModel.Alignment.Center)
+                Case 12
+                    ApplyFormatCommand(StyleModel.Alignment.Right)
+                Case 13
+                    InsertOrEditLink()
+                Case 14
+                    ApplyFormatCommand(StyleModel.Alignment.Full)
+                Case 15
+                    EditTextItem()
+                Case 20, 21
+                    Dim webb As HtmlElement = Document.GetCurrentTextBlock()
+                    If webb Is Nothing Then
+                        Return
+                    End If
+                    Dim texttd As StyleModel.TextDirection = StyleModel.TextDirection.LeftToRight
+                    If tsi.Tag = 21 Then
+                        texttd = StyleModel.TextDirection.RightToLeft
+                    End If
+                    Dim oStyleDefTextDir As StyleModel.TextDirection = Document.GetTextDirection()
+                    ApplyStyle(StringTable.GetString("", 58169), ContentEvents.ChangeKind.ParagraphRTL, oStyleDefTextDir, False, ElementHelper.GetElementId(webb), Nothing, "", "", False, Nothing, 0)
+                    If Document.SetParagraphTextDirection(texttd) Then
+                        ApplyStyle(StringTable.GetString("", 58169), ContentEvents.ChangeKind.ParagraphRTL, texttd, True, ElementHelper.GetElementId(webb), Nothing, "", "", False, Nothing, 0)
+                    Else
+                        UndoRedo.Refresh()
+                    End If
+                Case 22
+                    InsertSymbol(PlaceholderDialog.CharacterSet.SpecialCharacters)
+                Case 23
+                    InsertSymbol(PlaceholderDialog.CharacterSet.Emoji)
+                Case 30
+                    ApplyTextEdit2()
+                Case 31
+                    ResetEditorState()
+                Case 32
+                    PasteTextEdit()
+                Case 33
+                    Document.CleanSelectedBlocks()
+                Case 34
+                    ToggleElementAttribute()
+                Case 35
+                    ApplyDocumentPart()
+                Case 36
+                    ApplyTextEdit()
+                Case 37
+                    ApplyCellEdit()
+                Case 109 To 136
+                    Dim iContBlockType As Integer = CInt(Val(tsi.Tag) - 100)
+                    ApplySizeChange(iContBlockType)
+                Case 201 To 214
+                    ApplyStyleSelection(tsi.Text, CType(-1, Choices.ChoiceKind))
+                Case 300 To 307
+                    Dim cho As FontStyle2.ImageScale = CType(Val(tsi.Tag) - 302, FontStyle2.ImageScale)
+                    ApplyTextEdit(cho)
+                Case 310
+                    ApplyFormatFlag(tsi.Image Is Nothing)
+                Case 401
+                    ApplyTextEditWithOptions(StyleModel.DocumentPart.Header)
+                Case 402
+                    ApplyTextEditWithOptions(StyleModel.DocumentPart.Footer)
+                Case 403
+                    ApplyTextEditWithOptions(StyleModel.DocumentPart.Body)
+                Case 404
+                    ApplyTextEditWithOptions(StyleModel.DocumentPart.Title)
+                Case 1000
+                    Document.AddLink(m_tLastTextContextMousePos, tsi.Text)
+                Case 1001
+                    ApplicationHost.ExportHost.SpellChecker.AddWord(m_sLastTextContextWord)
+                Case 1002
+                    ApplicationHost.ExportHost.SpellChecker.IgnoreWord(m_sLastTextContextWord)
+                Case 1100 To 1199
+                    ApplicationHost.ExportHost.SpellChecker.LanguageTag = tsi.Text
+                Case 1200 To 1299
+                    Dim kind As Choices.ChoiceKind = CType(tsi.Tag - 1200, Choices.ChoiceKind)
+                    Select Case kind
+                        Case 0 To DESIGN_MENU_LABEL_HEIGHT
+                            ApplyStyleSelection(AppUtilities.GetChoice(kind).Caption, kind)
+                    End Select
+            End Select
+        Catch ex As Exception
+            UndoRedo.Refresh()
+            AppUtilities.LogException(ex, StringTable.GetString("", 58177), "", False)
+        End Try
+
+    End Sub
+#End Region
+
+#Region "Methods"
+
+#Region "GUI"
+
+#Region "InitGUI"
+
+#Region "InitMelrolia"
+
+    ''' <summary>
+    '''     initializes the tags of the menu panels
+    ''' </summary>
+    Private Sub ApplyButtonTags()
+        tbbChangeParagraph.Tag = New PanelItem(StringTable.GetString("", 62922), My.Resources.igk, AppUtilities.ToolTipDarkBack, AppUtilities.ToolTipDarkBack,
+                                AppUtilities.ToolTipDarkBorder, Color.White, True, True, True)
+        tbbChangeLink.Tag = New PanelItem(StringTable.GetString("", 60506), My.Resources.igk, AppUtilities.ToolTipDarkBack, AppUtilities.ToolTipDarkBack,
+                                AppUtilities.ToolTipDarkBorder, Color.White, True, True, True)
+        MenuOpenPanel.Tag = New PanelItem(StringTable.GetString("", 60461), My.Resources.igs, Color.White, AppUtilities.ToolTip3dFgDisabled, AppUtilities.ToolTip3dBottomLight, AppUtilities.ToolTip3dTopDark, False, False, True)
+        MenuSavePanel.Tag = New PanelItem(StringTable.GetString("", 60971), My.Resources.igv, Color.White, AppUtilities.ToolTip3dFgDisabled, AppUtilities.ToolTip3dBottomLight, AppUtilities.ToolTip3dTopDark, False, False, True)
+        MenuPreviewPanel.Tag = New PanelItem(StringTable.GetString("", 60895), My.Resources.igu, Color.White, AppUtilities.ToolTip3dFgDisabled, AppUtilities.ToolTip3dBottomLight, AppUtilities.ToolTip3dTopDark, Not AppUtilities.gbBordersShow, False, True)
+        MenuHelpPanel.Tag = New PanelItem(StringTable.GetString("", 62883), My.Resources.igp, Color.White, AppUtilities.ToolTip3dFgDisabled, AppUtilities.ToolTip3dBottomLight, AppUtilities.ToolTip3dTopDark, False, False, True)
+        Select Case m_eRunMode
+            Case 3
+                MenuExportPanel.Tag = New PanelItem(StringTable.GetString("", 63393), My.Resources.igo, AppUtilities.BackColorTBSplit, AppUtilities.BackColorTBSplit, AppUtilities.BackColorTBSplitBorder, Color.White, True, False, False)
+            Case Else
+                MenuExportPanel.Tag = New PanelItem(StringTable.GetString("", 63393), My.Resources.ign, Color.White, AppUtilities.ToolTip3dFgDisabled, AppUtilities.ToolTip3dBottomLight, AppUtilities.ToolTip3dTopDark, False, False, True)
+        End Select
+        ApplyTemplateTag(TemplateRowIndex)
+        PaintPanel(tbbChangeParagraph, False, True)
+        PaintPanel(tbbChangeLink, False, True)
+        PaintPanel(MenuOpenPanel, False, True)
+        PaintPanel(MenuSavePanel, False, True)
+        PaintPanel(MenuExportPanel, False, True)
+        PaintPanel(MenuPreviewPanel, False, True)
+        PaintPanel(MenuHelpPanel, False, True)
+    End Sub
+#End Region
+
+#Region "InitStyles"
+    ''' <summary>
+    ''' sets the fonts of the form, its labels and its toolbars
+    ''' </summary>
+    Private Sub ApplyFonts()
+        Dim fontXx2 As Font = AppUtilities.GetFont(8.0F, FontStyle.Regular)
+        Dim fontXx1 As Font = AppUtilities.GetFont(13.0F, FontStyle.Bold)
+        Me.Font = AppUtilities.GetFont(9.0F, FontStyle.Regular)
+        StyleBackColorLabel.Font = fontXx2
+        StylePaletteLabel.Font = fontXx2
+        LibrariesTitleLabel.Font = fontXx1
+        StylesTitleLabel.Font = fontXx1
+        StyleExpandLabel.Font = fontXx2
+        mi_Toolbar.Font = Font
+        TextPanel.Font = Font
+        tbBoxModelSpace.Font = Font
+        tsPaste.Font = Font
+        tbDesignBorders.Font = Font
+        tbPageLayout.Font = Font
+        tbFooterTools.Font = Font
+    End Sub
+
+    ''' <summary>
+    ''' builds the drop-down menus
+    ''' </summary>
+    Private Sub BuildDropDownMenu()
+        With tbbTableInsert.DropDownItems
+            .Clear()
+        End With
+
+        tbbTableInsert.ShowDropDownArrow = False
+        tbbTableInsert.DropDown.BackColor = AppUtilities.BackColor4d2Side
+
+        Dim tsiTable50 As ToolStripItem = tbbTableInsert.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 59726)))
+        tsiTable50.ForeColor = Color.White
+        tsiTable50.Tag = 5
+        tsiTable50.Image = AppUtilities.LoadBitmap(My.Resources.imr, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        AddHandler tsiTable50.Click, AddressOf OnStyleItemClicked
+
+        Dim tsiTable200 As ToolStripItem = tbbTableInsert.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 61257)))
+        tsiTable200.ForeColor = Color.White
+        tsiTable200.Tag = 6
+        tsiTable200.Image = AppUtilities.LoadBitmap(My.Resources.imq, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        AddHandler tsiTable200.Click, AddressOf OnStyleItemClicked
+
+        Dim tsiFrame50 As ToolStripItem = tbbTableInsert.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 60763)))
+        tsiFrame50.ForeColor = Color.White
+        tsiFrame50.Tag = 7
+        tsiFrame50.Image = AppUtilities.LoadBitmap(My.Resources.imo, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        AddHandler tsiFrame50.Click, AddressOf OnStyleItemClicked
+
+        Dim tsiPlainText As ToolStripItem = tbbTableInsert.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 58591)))
+        tsiPlainText.ForeColor = Color.White
+        tsiPlainText.Tag = 4
+        tsiPlainText.Image = AppUtilities.LoadBitmap(My.Resources.imp, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        AddHandler tsiPlainText.Click, AddressOf OnStyleItemClicked
+
+        tbDesignBorderCreate.DropDownItems.Clear()
+        tbDesignBorderCreate.ShowDropDownArrow = False
+        tbDesignBorderCreate.DropDown.BackColor = AppUtilities.BackColor4d2Side
+
+        Dim tsiAlignLeft As ToolStripItem = tbDesignBorderCreate.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 62561)))
+        tsiAlignLeft.ForeColor = Color.White
+        tsiAlignLeft.Tag = DESIGN_MENU_BORDER
+        tsiAlignLeft.Image = AppUtilities.LoadBitmap(My.Resources.imm, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        AddHandler tsiAlignLeft.Click, AddressOf OnStyleItemClicked
+
+        Dim tsiAlignCenter As ToolStripItem = tbDesignBorderCreate.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 61345)))
+        tsiAlignCenter.ForeColor = Color.White
+        tsiAlignCenter.Tag = 11
+        tsiAlignCenter.Image = AppUtilities.LoadBitmap(My.Resources.iml, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        AddHandler tsiAlignCenter.Click, AddressOf OnStyleItemClicked
+
+        Dim tsiAlignRight As ToolStripItem = tbDesignBorderCreate.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 57430)))
+        tsiAlignRight.ForeColor = Color.White
+        tsiAlignRight.Tag = 12
+        tsiAlignRight.Image = AppUtilities.LoadBitmap(My.Resources.imj, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        AddHandler tsiAlignRight.Click, AddressOf OnStyleItemClicked
+
+        Dim tsiListState As ToolStripItem = tbDesignBorderCreate.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 59184)))
+        tsiListState.ForeColor = Color.White
+        tsiListState.Tag = 9
+        tsiListState.Image = AppUtilities.LoadBitmap(My.Resources.imk, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        AddHandler tsiListState.Click, AddressOf OnStyleItemClicked
+    End Sub
+
+#End Region
+
+#Region "Update Styles Toolbar"
+    Private Sub UpdateSelectedElementControls()
+        Dim sElementId As String = Document.SelectedElementId
+        If Not sElementId.StartsWith(StringTable.GetString("", 58975)) Then
+            Return
+        End If
+        Dim currentSyleObject As HtmlElement = MainBrowser.Document.All(sElementId)
+        If currentSyleObject Is Nothing Then
+            Return
+        End If
+        Dim firstStyleElement As HtmlElement = FindStyleElement(currentSyleObject, True)
+        Dim lastStyleElement As HtmlElement = FindStyleElement(currentSyleObject, False)
+
+        Dim cs As New ElementContent(currentSyleObject, firstStyleElement, lastStyleElement, Document.ActivePart)
+        If cs Is Nothing Then
+            Return
+        End If
+
+        If cs.VideoImageSource > 0 Then
+            tbdSources.Visible = False
+            tbdSep_LockMedia_Crop.Visible = False
+            tbbOptionsPopupMenu.Visible = False
+        Else
+            tbbOptionsPopupMenu.Enabled = cs.VideoKeyframes.Length > 0
+            tbdSources.Visible = True
+            tbdSep_LockMedia_Crop.Visible = True
+            tbbOptionsPopupMenu.Visible = True
+        End If
+
+        If cs.Locked Then
+            tbbLockMedia.Tag = StringTable.GetString("", 61446)
+            tbbLockMedia.ToolTipText = StringFormatter.Format(StringTable.GetString("", 60053))
+        Else
+            tbbLockMedia.Tag = StringTable.GetString("", 59693)
+            tbbLockMedia.ToolTipText = StringFormatter.Format(StringTable.GetString("", 60502))
+        End If
+        ApplyPrefixedItemForeColor(tbbLockMedia, False, StringTable.GetString("", 62758))
+
+        tbbPastePlain.Enabled = Clipboard.ContainsData(StringTable.GetString("", 58843)) OrElse Clipboard.ContainsData(StringTable.GetString("", 62721)) OrElse
+                                Clipboard.ContainsData(StringTable.GetString("", 58803))
+        ApplyPrefixedItemForeColor(tbbAlignLeft, cs.ParagraphAlignment = StyleModel.Alignment.Left, StringTable.GetString("", 62758))
+        ApplyPrefixedItemForeColor(tbbAlignCenter, cs.ParagraphAlignment = StyleModel.Alignment.Center, StringTable.GetString("", 62758))
+        ApplyPrefixedItemForeColor(tbbAlignRight, cs.ParagraphAlignment = StyleModel.Alignment.Right, StringTable.GetString("", 62758))
+        ApplyPrefixedItemForeColor(tbbFloatLeft, cs.ParagraphAlignment = StyleModel.Alignment.FloatLeft, StringTable.GetString("", 62758))
+        ApplyPrefixedItemForeColor(tbbFloatRight, cs.ParagraphAlignment = StyleModel.Alignment.FloatRight, StringTable.GetString("", 62758))
+
+        If cs.Bordered Then
+            tbbOnOffBorderLines.Tag = StringTable.GetString("", 61332)
+            tbbOnOffBorderLines.ToolTipText = StringFormatter.Format(StringTable.GetString("", 59021))
+        Else
+            tbbOnOffBorderLines.Tag = StringTable.GetString("", 58519)
+            tbbOnOffBorderLines.ToolTipText = StringFormatter.Format(StringTable.GetString("", 61713))
+        End If
+        tbbTblErase.Enabled = Not cs.Bordered
+        ApplyPrefixedItemForeColor(tbbOnOffBorderLines, False, StringTable.GetString("", 62758))
+    End Sub
+
+#End Region
+
+#Region "UpdateGui"
+
+    Private Sub OnToolItemClick(ByVal sender As Object, ByVal e As EventArgs)
+        Try
+            Dim cTsi As ToolStripItem = TryCast(sender, ToolStripItem)
+            If cTsi Is Nothing OrElse cTsi.Tag Is Nothing OrElse cTsi.Tag.ToString = String.Empty Then
+                Return
+            End If
+            SetItemImageFromTag(cTsi, StringTable.GetString("", 62758))
+        Catch exnfc As Exception
+            AppUtilities.LogException(exnfc, StringTable.GetString("", 57432), "", False)
+        End Try
+    End Sub
+
+    Private Sub SetItemImageFromTag(ByVal cTsi As ToolStripItem, ByVal sFocus As String)
+        If m_oOnOffBtnColl.Count = 0 Then
+            Return
+        End If
+        If Not cTsi.Enabled Then
+            Dim sImgTxt As String = StringTable.GetString("", 58140) & sFocus & StringTable.GetString("", 63279) & cTsi.Tag & StringTable.GetString("", 60663)
+            cTsi.Image = GetOnOffButtonImage(StringFormatter.Normalize(sImgTxt))
+            Return
+        End If
+        ApplyPrefixedItemForeColor(cTsi, cTsi.ForeColor.Equals(Color.White), sFocus)
+    End Sub
+#End Region
+
+#End Region
+
+#End Region
+#End Region
+End Class

@@ -1,0 +1,503 @@
+Imports System.IO
+Imports System.IO.Path
+
+<System.Runtime.InteropServices.ComVisible(True)>
+<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
+Partial Friend Class MelroliaExportForm
+    Inherits Form
+    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+
+    Private Sub LayoutLibraryPreviews(ByVal oDataSet As DataSet, ByVal nSelectedId As Integer)
+        Try
+            Dim oPanel As Panel = Nothing
+            Dim oContainerPanel As Panel = Nothing
+            Dim sColumnPath As String = String.Empty
+            Dim eView As MelroliaLibraryViewEnum = Nothing
+            Dim pnlPreview As LibraryPanelHost = Nothing
+            Dim btnDelete As ScrollArrowButton = Nothing
+            Dim btnEdit As ScrollArrowButton = Nothing
+            Dim cmbPurpose As ComboBox = Nothing
+            If oDataSet Is glb_ImageData Then
+                eView = MelroliaLibraryViewEnum.Images
+                oPanel = m_pnlImagesPreview
+                oContainerPanel = m_plImagesForMelrolia
+                sColumnPath = glb_sImageGalleryPath
+                pnlPreview = m_oImagesPreviewHost
+                btnDelete = m_btnImagesDelete
+                btnEdit = m_btnImagesEdit
+                cmbPurpose = m_cmbImagePurposeFilter
+            ElseIf oDataSet Is glb_ButtonData Then
+                eView = MelroliaLibraryViewEnum.Buttons
+                oPanel = m_pnlButtonsPreview
+                oContainerPanel = m_plButtonsForMelrolia
+                sColumnPath = glb_sButtonGalleryPath
+                pnlPreview = m_oButtonsPreviewHost
+                btnDelete = m_btnButtonsDelete
+                btnEdit = m_btnButtonsEdit
+                cmbPurpose = m_cmbButtonPurposeFilter
+            ElseIf oDataSet Is glb_TextData Then
+                eView = MelroliaLibraryViewEnum.Texts
+                oPanel = m_pnlTextsPreview
+                oContainerPanel = m_plTextsForMelrolia
+                sColumnPath = glb_sTextGalleryPath
+                pnlPreview = m_oTextsPreviewHost
+                btnDelete = m_btnTextsDelete
+                btnEdit = m_btnTextsEdit
+                cmbPurpose = m_cmbTextPurposeFilter
+            ElseIf oDataSet Is glb_SocialData Then
+                eView = MelroliaLibraryViewEnum.Socials
+                oPanel = m_pnlSocialsPreview
+                oContainerPanel = m_plSocialForMelrolia
+                sColumnPath = glb_sSocialGalleryPath
+                pnlPreview = m_oSocialsPreviewHost
+                btnDelete = m_btnSocialsDelete
+                btnEdit = m_btnSocialsEdit
+                cmbPurpose = m_cmbSocialPurposeFilter
+            Else
+                Exit Sub
+            End If
+
+            '--reset
+            m_atContinouosScrollPreviewData(eView).LibraryData = Nothing
+            m_atContinouosScrollPreviewData(eView).VisibleData = Nothing
+            m_atContinouosScrollPreviewData(eView).HasLibraryData = False
+            m_atContinouosScrollPreviewData(eView).HasVisibleData = False
+
+            m_bLibraryScrollingTo = False
+
+            Dim nRowsLibrary As Integer = oDataSet.Tables(0).Rows.Count
+            If nRowsLibrary = 0 Then
+                Exit Sub
+            End If
+
+            If cmbPurpose.SelectedItem Is Nothing Then Exit Sub
+
+            Dim oSelectedPurpose As StyleItem = TryCast(cmbPurpose.SelectedItem, StyleItem)
+            If oSelectedPurpose Is Nothing Then
+                Exit Sub
+            End If
+
+            Dim sSelectString As String = String.Empty
+            If oSelectedPurpose.IsAllPurposes Then
+                sSelectString = "disabled=0"
+            Else
+                sSelectString = "purpose LIKE '%," & StringFormatter.EscapeString(oSelectedPurpose.Purpose) & ",%'"
+            End If
+
+            oPanel.Width = PreviewRenderer.Width - oContainerPanel.Margin.Left - oContainerPanel.Margin.Right + DpiScaler.ScaleValue(SystemInformation.VerticalScrollBarWidth)
+
+            Dim nItemTop As Integer = m_iPreviewListOffset
+            Dim nImageAreaWidth As Integer = oContainerPanel.Width - DpiScaler.ScaleValue(SystemInformation.VerticalScrollBarWidth) - m_iPreviewListOffset * 2
+
+            Dim nMinImageHeight As Integer = DpiScaler.ScaleValue(20)
+            Dim nResultOffset As Integer = 0
+            Dim nBorderAroundItem As Integer = DpiScaler.ScaleValue(4)
+            Dim szInfoIconOverlayLayer As New Size
+
+            Using oTemp As Image = LoadScaledImage(My.Resources.iga, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                szInfoIconOverlayLayer = oTemp.Size
+            End Using
+
+
+            If LocaleSettings.glb_bRightHandInterface Then
+                oPanel.Dock = DockStyle.Right
+            Else
+                oPanel.Dock = DockStyle.Left
+            End If
+
+            Dim nItemCircleSize As Integer = DpiScaler.ScaleValue(80)
+
+            'START LIBRARY IMAGES
+            If Not oSelectedPurpose.IsImageGallery Then
+                Dim aDataRows() As DataRow = oDataSet.Tables(0).Select(sSelectString, "category, id")
+                If aDataRows.Length <> 0 Then
+
+                    ReDim m_atContinouosScrollPreviewData(eView).LibraryData(aDataRows.Length - 1)
+
+                    For nRow As Integer = 0 To aDataRows.Length - 1
+                        Dim oDataRow As DataRow = aDataRows(nRow)
+                        Dim sImgFolder As String = Combine(sColumnPath, CStr(oDataRow("id_folder_name")))
+                        If Directory.Exists(sImgFolder) Then
+                            Dim sTooltipDir As String = Combine(sImgFolder, "tooltip.html")
+                            Dim sImagePath As String = Combine(sImgFolder, "preview.jpg")
+
+                            'fall back to the thumbnail when there is no preview
+                            If Not File.Exists(sImagePath) Then
+                                sImagePath = Combine(sImgFolder, "thumb.jpg")
+                            End If
+
+                            If File.Exists(sImagePath) Then
+                                Dim oImageSize As Size = GetImageFileSize(sImagePath, False)
+                                If (Not oImageSize.IsEmpty) Then
+
+                                    Dim nItemHeight As Integer = 0
+                                    Dim nItemWidth As Integer = 0
+                                    Dim nVerticalbandWidth As Integer = 0
+                                    Dim nImageActualHeight As Integer = 0
+
+                                    Select Case eView
+                                        Case MelroliaLibraryViewEnum.Buttons, MelroliaLibraryViewEnum.Texts, MelroliaLibraryViewEnum.Socials
+                                            'Proportional resize buttons/text/social images, downsize only, restricted by the image area width
+                                            If oImageSize.Width > nImageAreaWidth Then
+                                                'resize down
+                                                nItemWidth = nImageAreaWidth
+                                                nItemHeight = CInt((oImageSize.Height * nItemWidth) / oImageSize.Width)
+                                            Else
+                                                nItemWidth = oImageSize.Width
+                                                nItemHeight = oImageSize.Height
+                                                nVerticalbandWidth = CInt((nImageAreaWidth - nItemWidth) / 2)
+                                            End If
+                                        Case Else
+                                            'Then for images, always just resize images proportionately to fit image box width. 
+                                            nItemHeight = CInt((oImageSize.Height * nImageAreaWidth) / oImageSize.Width)
+                                            nItemWidth = nImageAreaWidth
+                                    End Select
+
+                                    nImageActualHeight = nItemHeight
+                                    Dim nImageActualTop As Integer = 0
+                                    If nItemHeight < nMinImageHeight Then
+                                        nImageActualTop = CInt((nMinImageHeight - nItemHeight) / 2)
+                                        nItemHeight = nMinImageHeight
+
+                                    End If
+
+                                    'dims of entire bordered white box
+                                    Dim rcWhiteBox As New Rectangle(m_iPreviewListOffset, nItemTop, nImageAreaWidth, nItemHeight)
+                                    'dims of the image enclosing box
+                                    Dim rcImageBounds As New Rectangle(
+                                                m_iPreviewListOffset + nVerticalbandWidth,
+                                                rcWhiteBox.Top + nImageActualTop, nItemWidth, nImageActualHeight)
+
+                                    'videoiconLocation
+                                    Dim ptVideoIconLocation As New Point(rcImageBounds.Left + (nBorderAroundItem * 2) + szInfoIconOverlayLayer.Width + nBorderAroundItem, rcWhiteBox.Bottom - szInfoIconOverlayLayer.Height - nBorderAroundItem)
+
+                                    'plCircleLocation Bounds
+
+                                    Dim ptPointCircleOverlayLocation As New Point(rcWhiteBox.Left + ((rcWhiteBox.Width - nItemCircleSize) / 2), rcWhiteBox.Top + ((rcWhiteBox.Height - nItemCircleSize) / 2))
+                                    Dim rcInfoAreaSize As New Rectangle(rcWhiteBox.Right - szInfoIconOverlayLayer.Width - nBorderAroundItem * 2, rcWhiteBox.Bottom - szInfoIconOverlayLayer.Height - nBorderAroundItem, szInfoIconOverlayLayer.Width, szInfoIconOverlayLayer.Height)
+                                    Dim ptInfoIconLocation As Point = rcInfoAreaSize.Location
+                                    rcInfoAreaSize.Inflate(nBorderAroundItem, nBorderAroundItem)
+
+                                    With m_atContinouosScrollPreviewData(eView).LibraryData(nRow)
+                                        .Category = CStr(oDataRow("category"))
+                                        .Description = CStr(oDataRow("description"))
+                                        .Id = CInt(oDataRow("id"))
+                                        .ImageBounds = rcImageBounds
+                                        .VideoIconLocation = ptVideoIconLocation
+                                        .PreviewBounds = rcWhiteBox
+                                        .PreviewFile = sImagePath
+                                        .TooltipFile = sTooltipDir
+                                        .InfoIconArea = rcInfoAreaSize
+                                        .InfoIconLocation = ptInfoIconLocation
+                                        If eView = MelroliaLibraryViewEnum.Images Then
+                                            .IsVideo = ContentSerializer.GetRowBoolean(oDataRow, "hasVideo")
+                                            .IsMultiFrame = ContentSerializer.GetRowBoolean(oDataRow, "multiFrame")
+                                            .GifOverlayLocation = ptPointCircleOverlayLocation
+
+                                        End If
+
+                                        If oDataRow("id") = nSelectedId Then
+                                            nResultOffset = nItemTop - m_iPreviewListOffset
+                                        End If
+                                    End With
+                                    m_atContinouosScrollPreviewData(eView).HasLibraryData = True
+                                    nItemTop += rcWhiteBox.Height + m_iPreviewListOffset
+
+                                End If
+                            End If
+                        End If
+                    Next
+                End If
+            End If
+            'END LIBRARY IMAGES
+
+            'START IMAGE GALLERY ADDiTION
+            'image gallery
+            If eView = MelroliaLibraryViewEnum.Images Then
+                If oSelectedPurpose.IsImageGallery = True Then
+
+                    Dim nCurrentLibraryDataRows As Integer = 0
+                    Dim nTotalOldLibraryDataRows As Integer = 0
+
+
+                    If Not m_atContinouosScrollPreviewData(eView).LibraryData Is Nothing Then
+                        nCurrentLibraryDataRows = m_atContinouosScrollPreviewData(eView).LibraryData.Length
+                        nTotalOldLibraryDataRows = m_atContinouosScrollPreviewData(eView).LibraryData.Length
+                    End If
+
+                    'make room for the gallery images
+                    nTotalOldLibraryDataRows = nTotalOldLibraryDataRows + (glb_ImageGalleryData.Tables(0).Rows.Count - 1)
+                    ReDim Preserve m_atContinouosScrollPreviewData(eView).LibraryData(nTotalOldLibraryDataRows)
+
+                    Dim sSelectedImageGalleryCategory As String = "images" & LocaleSettings.GetColumnSuffix(LocaleSettings.InstallFolder)
+
+
+                    Dim aDataRows() As DataRow = glb_ImageGalleryData.Tables(0).Select(sSelectString, "category_value ASC")
+
+                    For Each oDataRow As DataRow In aDataRows
+
+                        Dim nItemHeight As Integer = 0
+                        Dim nItemWidth As Integer = 0
+                        Dim nVerticalbandWidth As Integer = 0
+                        Dim nImageActualHeight As Integer = 0
+
+                        'resize images to fit image area
+                        If CInt(oDataRow("height")) > nImageAreaWidth Then
+                            nItemWidth = nImageAreaWidth
+                            nItemHeight = CInt((CInt(oDataRow("width")) * nItemWidth) / CInt(oDataRow("height")))
+                        Else
+                            nItemWidth = CInt(oDataRow("height"))
+                            nItemHeight = CInt(oDataRow("width"))
+                            nVerticalbandWidth = CInt((nImageAreaWidth - nItemWidth) / 2)
+                        End If
+
+                        nImageActualHeight = nItemHeight
+                        Dim nImageActualTop As Integer = 0
+                        If nItemHeight < nMinImageHeight Then
+                            nImageActualTop = CInt((nMinImageHeight - nItemHeight) / 2)
+                            nItemHeight = nMinImageHeight
+
+                        End If
+
+
+                        'dims of entire bordered white box
+                        Dim rcWhiteBox As New Rectangle(m_iPreviewListOffset, nItemTop, nImageAreaWidth, nItemHeight)
+                        'dims of the image enclosing box
+                        Dim rcImageBounds As New Rectangle(
+                                            m_iPreviewListOffset + nVerticalbandWidth,
+                                            rcWhiteBox.Top + nImageActualTop, nItemWidth, nImageActualHeight)
+
+                        'videoiconLocation
+                        Dim ptVideoIconLocation As New Point(rcImageBounds.Left + (nBorderAroundItem * 2) + szInfoIconOverlayLayer.Width + nBorderAroundItem, rcWhiteBox.Bottom - szInfoIconOverlayLayer.Height - nBorderAroundItem)
+
+                        Dim rcInfoAreaSize As New Rectangle(rcWhiteBox.Right - szInfoIconOverlayLayer.Width - nBorderAroundItem * 2, ptVideoIconLocation.Y, szInfoIconOverlayLayer.Width, szInfoIconOverlayLayer.Height)
+                        Dim ptInfoIconLocation As Point = rcInfoAreaSize.Location
+                        rcInfoAreaSize.Inflate(nBorderAroundItem, nBorderAroundItem)
+
+                        With m_atContinouosScrollPreviewData(eView).LibraryData(nCurrentLibraryDataRows)
+                            .Category = CStr(oDataRow(sSelectedImageGalleryCategory))
+                            .Description = CStr(oDataRow("layer_name") & " | WxH: " & oDataRow("width") & " x " & oDataRow("height"))
+                            .Id = CInt(oDataRow("id"))
+                            .ImageBounds = rcImageBounds
+                            .VideoIconLocation = ptVideoIconLocation
+                            .PreviewBounds = rcWhiteBox
+                            .InfoIconArea = rcInfoAreaSize
+                            .InfoIconLocation = ptInfoIconLocation
+                            .IsImageGallery = True
+
+                            If oDataRow("id") = nSelectedId Then
+                                nResultOffset = nItemTop - m_iPreviewListOffset
+                            End If
+                        End With
+                        m_atContinouosScrollPreviewData(eView).HasLibraryData = True
+                        nItemTop += rcWhiteBox.Height + m_iPreviewListOffset
+                        nCurrentLibraryDataRows += 1
+                    Next
+                End If
+            End If
+
+            oPanel.AutoScrollMinSize = New System.Drawing.Size(0, nItemTop)
+
+            Dim bCategoryVisibility As Boolean = False
+            If Not nItemTop > oContainerPanel.Height Then
+                'set false
+                bCategoryVisibility = False
+            Else
+                bCategoryVisibility = True
+            End If
+
+            btnDelete.Enabled = (bCategoryVisibility)
+            btnEdit.Enabled = (bCategoryVisibility)
+
+            If bCategoryVisibility Then
+                If nResultOffset >= oPanel.VerticalScroll.Minimum AndAlso nResultOffset <= oPanel.VerticalScroll.Maximum Then
+                    oPanel.VerticalScroll.Value = nResultOffset
+                    oPanel.PerformLayout()
+                End If
+            End If
+
+            pnlPreview.Refresh()
+        Catch oEx As Exception
+            ErrorAlert(oEx, "Handling Preview Library, create view for drag drops", "", False)
+        End Try
+    End Sub
+
+    Private Sub PaintHighlight2(ByVal sender As Object, ByVal e As PaintEventArgs)
+
+        Try
+            If Document Is Nothing Then
+                Exit Sub
+            End If
+
+            Dim oShapeToHighlight As HighlightState = Nothing
+            Dim eView As MelroliaLibraryViewEnum = Nothing
+            If sender Is m_pnlBlocksPreview Then
+                oShapeToHighlight = m_oBlockHighLight
+                eView = MelroliaLibraryViewEnum.Blocks
+            ElseIf sender Is m_pnlTextsPreview Then
+                oShapeToHighlight = m_oTextHighLight
+                eView = MelroliaLibraryViewEnum.Texts
+            ElseIf sender Is m_pnlImagesPreview Then
+                oShapeToHighlight = m_oImageHighLight
+                eView = MelroliaLibraryViewEnum.Images
+            ElseIf sender Is m_pnlButtonsPreview Then
+                oShapeToHighlight = m_oButtonHighLight
+                eView = MelroliaLibraryViewEnum.Buttons
+            ElseIf sender Is m_pnlSocialsPreview Then
+                oShapeToHighlight = m_oSocialHighLight
+                eView = MelroliaLibraryViewEnum.Socials
+            End If
+            If oShapeToHighlight Is Nothing Then
+                Exit Sub
+            End If
+
+            DrawLibraryPreview(CType(sender, Panel), eView, e.Graphics)
+            DrawHighlight(oShapeToHighlight, eView, e.Graphics)
+        Catch oEx As Exception
+            ErrorAlert(oEx, "Starting drag", "", False)
+        End Try
+
+    End Sub
+
+    Private Sub BeginLibraryDrag(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Try
+            If e.Button <> MouseButtons.Left Then Exit Sub
+
+            Dim eView As MelroliaLibraryViewEnum = Nothing
+            If sender Is m_pnlBlocksPreview Then
+                eView = MelroliaLibraryViewEnum.Blocks
+            ElseIf sender Is m_pnlImagesPreview Then
+                eView = MelroliaLibraryViewEnum.Images
+            ElseIf sender Is m_pnlButtonsPreview Then
+                eView = MelroliaLibraryViewEnum.Buttons
+            ElseIf sender Is m_pnlSocialsPreview Then
+                eView = MelroliaLibraryViewEnum.Socials
+            ElseIf sender Is m_pnlTextsPreview Then
+                eView = MelroliaLibraryViewEnum.Texts
+            End If
+
+            If eView = Nothing Then Exit Sub
+            If Not m_atContinouosScrollPreviewData(eView).HasVisibleData Then Exit Sub
+
+            Dim nPreviewId As Integer = 0
+
+            For Each oParmObject As PreviewItem In m_atContinouosScrollPreviewData(eView).VisibleData
+
+                If oParmObject.PreviewBounds.Contains(e.Location) Then
+                    nPreviewId = oParmObject.Id
+                    Exit For
+                End If
+            Next
+            If nPreviewId = 0 Then Exit Sub
+            m_bEscapePressed = False
+            m_iLibraryDragInit = nPreviewId
+            sender.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
+
+        Catch oEx As Exception
+            ErrorAlert(oEx, """""", "", False)
+        End Try
+    End Sub
+
+    Private Sub ShowItemContextMenu3(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Try
+            Select Case e.Button
+                Case MouseButtons.Left
+                    sender.Cursor = CursorHelper.GetDefaultCursor(Me.Cursor)
+                Case Else
+                    Dim sThumbTitle As String = String.Empty
+                    Dim sInfoTitle As String = String.Empty
+                    Dim sImageCategoryProperty As String = String.Empty
+                    Dim eView As MelroliaLibraryViewEnum = Nothing
+
+                    If sender Is m_pnlBlocksPreview Then
+                        eView = MelroliaLibraryViewEnum.Blocks
+                        sThumbTitle = StringFormatter.GetText("BlocksContextMenuThumb", New String() {}) & ChrW(10)
+                        sInfoTitle = StringFormatter.GetText("BlocksContextMenuInfo", New String() {}) & ChrW(10)
+                    ElseIf sender Is m_pnlImagesPreview Then
+                        eView = MelroliaLibraryViewEnum.Images
+                        sThumbTitle = StringFormatter.GetText("ImagesContextMenuThumb", New String() {}) & ChrW(10)
+                        sInfoTitle = StringFormatter.GetText("ImagesContextMenuInfo", New String() {}) & ChrW(10)
+                    ElseIf sender Is m_pnlButtonsPreview Then
+                        eView = MelroliaLibraryViewEnum.Buttons
+                        sThumbTitle = StringFormatter.GetText("ButtonsContextMenuThumb", New String() {}) & ChrW(10)
+                        sInfoTitle = StringFormatter.GetText("ButtonsContextMenuInfo", New String() {}) & ChrW(10)
+                    ElseIf sender Is m_pnlSocialsPreview Then
+                        eView = MelroliaLibraryViewEnum.Socials
+                        sThumbTitle = StringFormatter.GetText("SocialsContextMenuThumb", New String() {}) & ChrW(10)
+                        sInfoTitle = StringFormatter.GetText("SocialsContextMenuInfo", New String() {}) & ChrW(10)
+                    ElseIf sender Is m_pnlTextsPreview Then
+                        eView = MelroliaLibraryViewEnum.Texts
+                        sThumbTitle = StringFormatter.GetText("TextsContextMenuThumb", New String() {}) & ChrW(10)
+                        sInfoTitle = StringFormatter.GetText("TextsContextMenuInfo", New String() {}) & ChrW(10)
+                    End If
+                    If eView = Nothing Then Exit Sub
+                    If Not m_atContinouosScrollPreviewData(eView).HasVisibleData Then Exit Sub
+
+                    Dim nPreviewId As Integer = 0
+                    Dim bIsImageGalleryImage As Boolean = False
+                    For Each oParmObject As PreviewItem In m_atContinouosScrollPreviewData(eView).VisibleData
+                        If oParmObject.PreviewBounds.Contains(e.Location) Then
+                            nPreviewId = oParmObject.Id
+                            bIsImageGalleryImage = oParmObject.IsImageGallery
+                            sImageCategoryProperty = StringFormatter.GetText("Replace All ""%1""", New String() {oParmObject.Category})
+                            Exit For
+                        End If
+                    Next
+
+                    If nPreviewId < 1000000 OrElse bIsImageGalleryImage Then Exit Sub
+
+                    PageContextMenu.Items.Clear()
+                    Dim idThumb As ToolStripMenuItem = CType(PageContextMenu.Items.Add(sThumbTitle), ToolStripMenuItem)
+                    idThumb.Image = LoadScaledImage(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+                    idThumb.Tag = 1
+                    idThumb.BackColor = glb_bgbLemonTint
+                    idThumb.ForeColor = Drawing.Color.White
+                    Dim sep1 As ToolStripSeparator = CType(PageContextMenu.Items.Add("-"), ToolStripSeparator)
+                    sep1.BackColor = glb_bgbLemonTint
+                    Dim idInfo As ToolStripMenuItem = CType(PageContextMenu.Items.Add(sInfoTitle), ToolStripMenuItem)
+                    idInfo.Image = LoadScaledImage(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+                    idInfo.Tag = 2
+                    idInfo.BackColor = glb_bgbLemonTint
+                    idInfo.ForeColor = Drawing.Color.White
+                    Dim idUpdate As ToolStripMenuItem = CType(PageContextMenu.Items.Add(sImageCategoryProperty), ToolStripMenuItem)
+                    idUpdate.Image = LoadScaledImage(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+                    idUpdate.Tag = 3
+                    idUpdate.BackColor = glb_bgbLemonTint
+                    idUpdate.ForeColor = Drawing.Color.White
+
+                    'add handlers
+                    Select Case eView
+                        Case MelroliaLibraryViewEnum.Blocks
+                            AddHandler idThumb.Click, AddressOf OnLibraryMenuItemClicked
+                            AddHandler idInfo.Click, AddressOf OnLibraryMenuItemClicked
+                            AddHandler idUpdate.Click, AddressOf OnLibraryMenuItemClicked
+                        Case MelroliaLibraryViewEnum.Images
+                            AddHandler idThumb.Click, AddressOf OnClickContextMenuImage
+                            AddHandler idInfo.Click, AddressOf OnClickContextMenuImage
+                            AddHandler idUpdate.Click, AddressOf OnClickContextMenuImage
+                        Case MelroliaLibraryViewEnum.Buttons
+                            AddHandler idThumb.Click, AddressOf OnContextMenuItemClick4
+                            AddHandler idInfo.Click, AddressOf OnContextMenuItemClick4
+                            AddHandler idUpdate.Click, AddressOf OnContextMenuItemClick4
+                        Case MelroliaLibraryViewEnum.Texts
+                            AddHandler idThumb.Click, AddressOf OnContextMenuItemClick3
+                            AddHandler idInfo.Click, AddressOf OnContextMenuItemClick3
+                            AddHandler idUpdate.Click, AddressOf OnContextMenuItemClick3
+                        Case MelroliaLibraryViewEnum.Socials
+                            AddHandler idThumb.Click, AddressOf OnContextMenuItemClick5
+                            AddHandler idInfo.Click, AddressOf OnContextMenuItemClick5
+                            AddHandler idUpdate.Click, AddressOf OnContextMenuItemClick5
+                    End Select
+
+
+                    PageContextMenu.Tag = nPreviewId
+
+                    PageContextMenu.Show(CType(sender, Control), e.Location)
+            End Select
+        Catch oEx As Exception
+            ErrorAlert(oEx, """""", "", False)
+        End Try
+    End Sub
+
+End Class

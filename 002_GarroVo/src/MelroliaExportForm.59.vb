@@ -1,0 +1,425 @@
+#Region "Imports"
+
+Imports AppUtilities
+Imports DpiScaler
+Imports StringFormatter
+Imports EditorCommands
+Imports StringTable
+Imports LocaleSettings
+
+Imports System.Runtime.InteropServices
+
+#End Region
+<System.Runtime.InteropServices.ComVisible(True)> _
+Partial Friend Class MelroliaExportForm
+    Inherits System.Windows.Forms.Form
+
+    Private Sub HandlePreviewMouseDown(ByVal e As Object, ByVal m As MouseEventArgs)
+        Try
+
+            Dim ip As MelroliaLibraryViewEnum = CType(0, MelroliaLibraryViewEnum)
+            Select Case True
+                Case e Is jbf
+                    ip = MelroliaLibraryViewEnum.Blocks
+                Case e Is jav
+                    ip = MelroliaLibraryViewEnum.Images
+                Case e Is jaq
+                    ip = MelroliaLibraryViewEnum.Buttons
+                Case e Is jal
+                    ip = MelroliaLibraryViewEnum.Socials
+                Case e Is jba
+                    ip = MelroliaLibraryViewEnum.Texts
+            End Select
+
+            If ip = 0 Then Exit Sub
+
+            If Not m_atContinouosScrollPreviewData(ip).HasVisibleData Then Exit Sub
+
+            Dim iq As Integer = 0
+            Dim ir As Rectangle = Rectangle.Empty
+            Dim [is] As Boolean = False
+            For Each it As PreviewItem In m_atContinouosScrollPreviewData(ip).VisibleData
+                If it.PreviewBounds.Contains(m.Location) Then
+                    iq = it.Id
+                    ir = it.PreviewBounds
+                    [is] = it.IsImageGallery
+                    Exit For
+                End If
+            Next
+
+            If iq = 0 Then Exit Sub
+            If [is] Then Exit Sub
+
+            Select Case ip
+                Case MelroliaLibraryViewEnum.Blocks
+                    ChooseLibraryBlock(iq, ir)
+                Case MelroliaLibraryViewEnum.Images
+                    cbh(iq, ir)
+                Case MelroliaLibraryViewEnum.Buttons
+                    EditButton(iq, ir)
+                Case MelroliaLibraryViewEnum.Texts
+                    EditTextHighlight(iq, ir)
+                Case MelroliaLibraryViewEnum.Socials
+                    EditSocialItem(iq, ir)
+            End Select
+
+        Catch ex As Exception
+            hgi(ex, "", "", False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Draw all visible data for given library view.
+    ''' </summary>
+    ''' <param name="a_atPanel"></param>
+    ''' <param name="a_eView"></param>
+    ''' <param name="a_gTarget"></param>
+    Private Sub DrawLibraryPreview(ByVal a_atPanel As Panel, ByVal a_eView As MelroliaLibraryViewEnum, ByVal a_gTarget As Graphics)
+
+        Dim objImageDisplayOverlay As Pen = Nothing
+
+        Dim imgTmpVideoOverlay As Image = Nothing
+        Dim imgTmpFrameOverlay As Image = Nothing
+
+        Dim imgBlockTagTopRow As Image = Nothing
+        Dim imgBlockTagMiddleRow As Image = Nothing
+        Dim imgBlockTagBottomRow As Image = Nothing
+
+        Dim imgGalleryInfoOverlay As Image = Nothing
+        Try
+
+            If Not m_atContinouosScrollPreviewData(a_eView).HasLibraryData Then Exit Sub
+
+            ' Scroll position
+            Dim iScrollPosition As Integer = a_atPanel.VerticalScroll.Value
+            ' Visible area top and bottom values
+            Dim iVisibleAreaTop As Integer = iScrollPosition
+            Dim iVisibleAreaBottom As Integer = iScrollPosition + a_atPanel.Height
+
+            ' Reset
+            m_atContinouosScrollPreviewData(a_eView).VisibleData = Nothing
+            m_atContinouosScrollPreviewData(a_eView).HasVisibleData = False
+
+            Dim iDefaultBorderSize As StyleModel.ThemeColor = Document.kul
+            If a_eView = MelroliaLibraryViewEnum.Blocks Then iDefaultBorderSize = Document.kuj
+            Dim eUnselectedBorder As Color = Color.FromArgb(iDefaultBorderSize)
+            eUnselectedBorder = Color.FromArgb(255, eUnselectedBorder)
+
+            objImageDisplayOverlay = New Pen(eUnselectedBorder)
+
+            imgTmpFrameOverlay = hhj(My.Resources.Resources.iga, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+            If a_eView = MelroliaLibraryViewEnum.Images Then imgTmpVideoOverlay = hhj(My.Resources.Resources.igd, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+
+            Dim eTagColor As Color = Color.Empty
+            If a_eView = MelroliaLibraryViewEnum.Blocks Then
+                eTagColor = Color.FromArgb(244, 114, 0)
+                Dim sbTagMask As New Size(16, 16)
+
+                imgBlockTagTopRow = hhj(My.Resources.hwg, RotateFlipType.RotateNoneFlipNone, Nothing, eTagColor, True, 0.0F)
+                imgBlockTagMiddleRow = hhj(My.Resources.hwh, RotateFlipType.RotateNoneFlipNone, Nothing, eTagColor, True, 0.0F)
+                imgBlockTagBottomRow = hhj(My.Resources.hwi, RotateFlipType.RotateNoneFlipNone, Nothing, eTagColor, True, 0.0F)
+
+                imgGalleryInfoOverlay = hhj(My.Resources.igx, RotateFlipType.RotateNoneFlipNone, sbTagMask, eTagColor, True, 0.0F)
+            End If
+
+            Using imgListImageMask As New Bitmap(a_atPanel.ClientSize.Width, a_atPanel.ClientSize.Height)
+                Using objListBuffer As Graphics = Graphics.FromImage(imgListImageMask)
+
+                    objListBuffer.[Clear](lew)
+
+                    '---> Draw visible objects
+                    Dim iDrawIndex As Integer = 0
+                    For Each cdElement In m_atContinouosScrollPreviewData(a_eView).LibraryData
+
+                        If cdElement.[PreviewBounds].Top >= iVisibleAreaTop OrElse cdElement.PreviewBounds.Bottom >= iVisibleAreaTop Then
+                            ReDim Preserve m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex)
+                            m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex) = cdElement
+
+                            m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).ImageBounds.Offset(0, -iScrollPosition)
+                            m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).PreviewBounds.Offset(0, -iScrollPosition)
+
+                            m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).InfoIconArea.Offset(0, -iScrollPosition)
+                            m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).InfoIconLocation.Offset(0, -iScrollPosition)
+                            m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).VideoIconLocation.Offset(0, -iScrollPosition)
+                            m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).GifOverlayLocation.Offset(0, -iScrollPosition)
+
+                            m_atContinouosScrollPreviewData(a_eView).HasVisibleData = True
+
+                            Dim imgPreview As Bitmap = Nothing
+
+                            If m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).IsImageGallery Then
+                                imgPreview = CType(hmm(m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).Id), Bitmap)
+                            ElseIf IO.File.Exists(cdElement.PreviewFile) Then
+                                imgPreview = CType(Image.FromFile(cdElement.PreviewFile), Bitmap)
+                            End If
+
+                            If imgPreview IsNot Nothing Then
+                                objListBuffer.DrawImage(imgPreview, m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).ImageBounds, New Rectangle(Point.Empty, imgPreview.Size), GraphicsUnit.Pixel)
+                            End If
+
+                            hgu(imgPreview)
+
+                            If cdElement.BlockPluginId > 0 Then
+                                With m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex)
+                                    If imgGalleryInfoOverlay IsNot Nothing Then
+                                        objListBuffer.DrawImageUnscaled(imgGalleryInfoOverlay, New Point(.PreviewBounds.Left + DpiScaler.bef(12), .PreviewBounds.Top + DpiScaler.bef(2)))
+                                    End If
+                                    Dim imgTag As Image = Nothing
+                                    Select Case cdElement.BlockPluginTag
+                                        Case 1
+                                            imgTag = imgBlockTagTopRow
+                                        Case 2
+                                            imgTag = imgBlockTagMiddleRow
+                                        Case 3
+                                            imgTag = imgBlockTagBottomRow
+                                    End Select
+                                    If imgTag IsNot Nothing Then
+                                        objListBuffer.DrawImageUnscaled(imgTag, CInt(.PreviewBounds.Right - imgTag.Width - hhf(14.0F)), CInt(.PreviewBounds.Top + hhf(5.0F)))
+                                    End If
+                                End With
+                            End If
+
+                            If cdElement.IsVideo Then
+                                objListBuffer.DrawImageUnscaled(imgTmpVideoOverlay, m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).VideoIconLocation)
+                            ElseIf cdElement.IsMultiFrame Then
+                                objListBuffer.DrawImageUnscaled(m_imgPreviewMultiFrameOverlay, m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).GifOverlayLocation)
+                            End If
+
+                            objListBuffer.DrawImageUnscaled(imgTmpFrameOverlay, m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).InfoIconLocation)
+                            objListBuffer.DrawRectangle(objImageDisplayOverlay, m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).PreviewBounds)
+
+                            If cdElement.PreviewBounds.Bottom >= iVisibleAreaBottom Then Exit For
+                            iDrawIndex += 1
+
+                        End If
+
+                    Next
+                End Using
+                a_gTarget.DrawImageUnscaled(imgListImageMask, Point.Empty)
+            End Using
+
+        Catch ex As Exception
+            hgi(ex, "", "", False)
+        Finally
+
+            hgu(objImageDisplayOverlay)
+            hgu(imgTmpFrameOverlay)
+            hgu(imgTmpVideoOverlay)
+
+            hgu(imgBlockTagTopRow)
+            hgu(imgBlockTagMiddleRow)
+            hgu(imgBlockTagBottomRow)
+
+            hgu(imgGalleryInfoOverlay)
+
+        End Try
+    End Sub
+
+    Private Sub ScrollToCategory(ByVal cbView As ComboBox, ByVal eView As MelroliaLibraryViewEnum)
+        Try
+
+            If Not m_atContinouosScrollPreviewData(eView).HasLibraryData Then Exit Sub
+
+            Dim atPanel As Panel = Nothing
+            Dim tlp As TableLayoutPanel = Nothing
+
+            Select Case eView
+                Case MelroliaLibraryViewEnum.Blocks
+                    atPanel = jbf
+                    tlp = jbd
+                Case MelroliaLibraryViewEnum.Images
+                    atPanel = jav
+                    tlp = jat
+                Case MelroliaLibraryViewEnum.Buttons
+                    atPanel = jaq
+                    tlp = jao
+                Case MelroliaLibraryViewEnum.Texts
+                    atPanel = jba
+                    tlp = jay
+                Case MelroliaLibraryViewEnum.Socials
+                    atPanel = jal
+                    tlp = jaj
+            End Select
+
+            If Not atPanel.VerticalScroll.Visible Then Exit Sub
+
+            Dim cbItem As StyleItem = Nothing
+
+            If cbView IsNot Nothing AndAlso cbView.SelectedItem IsNot Nothing Then
+                cbItem = TryCast(cbView.SelectedItem, StyleItem)
+            End If
+
+            If cbItem Is Nothing Then Exit Sub
+
+            Dim iJumpTo As Integer = 0
+
+            For Each cdElement In m_atContinouosScrollPreviewData(eView).LibraryData
+
+                If cdElement.Category = cbItem.kpb Then
+                    iJumpTo = cdElement.PreviewBounds.Top - m_iPreviewListOffset + (DpiScaler.bef(1))
+                    Exit For
+                End If
+
+            Next
+
+            m_bLibraryScrollingTo = True
+            atPanel.VerticalScroll.Value = iJumpTo
+            atPanel.PerformLayout()
+
+            tlp.Refresh()
+
+        Catch ex As Exception
+            hgi(ex, "", "", False)
+        End Try
+    End Sub
+
+    Private Sub DrawHighlight(ByVal a_tHighlight As HighlightState, ByVal a_eView As MelroliaLibraryViewEnum, ByVal a_gTarget As Graphics)
+        Try
+
+            '** Do we have Highlight
+            If a_tHighlight.Alpha = 0 Then Exit Sub
+
+            If a_tHighlight.Rect = Rectangle.Empty Then Exit Sub
+            '**
+
+            Dim iDefaultHighlight As StyleModel.ThemeColor = Document.kul
+            If a_eView = MelroliaLibraryViewEnum.Blocks Then iDefaultHighlight = Document.kuj
+            Dim eHighlight As Color = Color.FromArgb(iDefaultHighlight)
+
+            Using borderFocusColor As New Pen(Color.FromArgb(a_tHighlight.Alpha, eHighlight), DpiScaler.bef(m_iHighlightPenSize))
+                borderFocusColor.Alignment = Drawing2D.PenAlignment.Inset
+                a_gTarget.DrawRectangle(borderFocusColor, a_tHighlight.Rect)
+            End Using
+
+        Catch ex As Exception
+            hgi(ex, "", "", False)
+        End Try
+    End Sub
+
+    Private Function CreateViewButtonImage(ByVal hilite As Boolean, ByVal eView As MelroliaLibraryViewEnum, Optional iWidth As Integer = 0) As Bitmap
+        Dim bmtTMP As Bitmap = Nothing
+        Try
+
+            Dim imgTMPIcon As Byte() = Nothing
+            Dim sTMPTagText As String = String.Empty
+
+            Dim objPanel As PictureBox = Nothing
+            If Me.Document IsNot Nothing Then
+
+                Select Case eView
+
+                    Case MelroliaLibraryViewEnum.Texts
+                        imgTMPIcon = My.Resources.hzh
+                        sTMPTagText = bfz("")
+                        objPanel = jcg
+                    Case MelroliaLibraryViewEnum.Buttons
+
+                        sTMPTagText = bfz("")
+                        imgTMPIcon = My.Resources.hzf
+                        objPanel = jcf
+
+                    Case MelroliaLibraryViewEnum.Images
+                        imgTMPIcon = My.Resources.hzi
+                        sTMPTagText = bfz("")
+                        objPanel = jbj
+                    Case MelroliaLibraryViewEnum.Socials
+
+                        imgTMPIcon = My.Resources.hzg
+                        sTMPTagText = bfz("")
+                        objPanel = jch
+                    Case Else
+                        Exit Try
+                End Select
+
+                'regions:
+                Dim szTarget As Size = objPanel.Size
+                If iWidth > 0 Then szTarget.Width = iWidth
+                bmtTMP = New Bitmap(szTarget.Width, szTarget.Height)
+
+                Dim rcIcon As New Rectangle
+
+                Dim rcText As New Rectangle
+                If LocaleSettings.ldn Then
+                    'icon
+                    rcIcon = New Rectangle(szTarget.Width - DpiScaler.bef(42), CInt((szTarget.Height - DpiScaler.bef(WM_SETCURSOR)) / 2.0), DpiScaler.bef(WM_SETCURSOR), DpiScaler.bef(WM_SETCURSOR))
+
+                    rcText = New Rectangle(DpiScaler.bef(DESIGN_MENU_BORDER), DpiScaler.bef(2), szTarget.Width - DpiScaler.bef(60), DpiScaler.bef(48))
+                Else
+                    'icon
+                    rcIcon = New Rectangle(DpiScaler.bef(8), CInt((szTarget.Height - DpiScaler.bef(WM_SETCURSOR)) / 2.0), DpiScaler.bef(WM_SETCURSOR), DpiScaler.bef(WM_SETCURSOR))
+
+                    rcText = New Rectangle(DpiScaler.bef(46), DpiScaler.bef(2), szTarget.Width - DpiScaler.bef(52), DpiScaler.bef(48))
+                End If
+
+                Using g As Graphics = Graphics.FromImage(bmtTMP)
+                    Dim alpha As Byte = 0
+
+                    If hilite Then
+                        alpha = 255
+                    Else
+                        alpha = COLOR_OFF_ALPHA
+                    End If
+
+                    Dim eButton As Color = Color.FromArgb(Document.kul)
+                    eButton = Color.FromArgb(CInt(alpha), eButton)
+                    Dim eFont As Color = Color.Empty
+
+                    If hilite Then
+                        g.[Clear](eButton)
+                        eFont = eButton
+                    Else
+                        g.[Clear](led)
+
+                        Dim bgRect As New Rectangle(Point.Empty, szTarget)
+
+                        Using bg As New SolidBrush(eButton)
+                            g.FillRectangle(bg, bgRect)
+                        End Using
+
+                        eFont = bmtTMP.GetPixel(5, 5)
+
+                        Using bPenColor As New Pen(Color.FromArgb(255, eButton))
+                            bgRect.Width -= 1
+                            bgRect.Height -= 1
+                            g.DrawRectangle(bPenColor, bgRect)
+                        End Using
+
+                    End If
+
+
+                    Using imgButton As Bitmap = CType(hhj(imgTMPIcon, RotateFlipType.RotateNoneFlipNone, rcIcon.Size, Nothing, False, 0.0F), Bitmap)
+                        g.DrawImageUnscaled(imgButton, rcIcon.Location)
+                    End Using
+
+                    Using objStringFormat As New StringFormat()
+
+                        objStringFormat.LineAlignment = StringAlignment.Center
+
+                        If LocaleSettings.ldn Then
+                            objStringFormat.FormatFlags = objStringFormat.FormatFlags Or StringFormatFlags.DirectionRightToLeft
+                            objStringFormat.Alignment = StringAlignment.Far
+                        End If
+                        DpiScaler.bei(g, sTMPTagText, Me.Font, Color.White, rcText, objStringFormat, Drawing.Text.TextRenderingHint.SystemDefault, eFont)
+
+                    End Using
+
+                End Using
+
+            End If
+
+        Catch ex As Exception
+            hgi(ex, "", "", False)
+            hgu(bmtTMP)
+        End Try
+        Return bmtTMP
+
+    End Function
+
+    Private Sub SetDragInfo(ByVal sender As Object, ByVal ps As StyleModel.DragElement)
+        With m_tLibraryDragInfo
+            .CellId = ps.kyc
+            .ElementId = ps.kyb
+            .Position = ps.kyd
+        End With
+    End Sub
+End Class

@@ -1,0 +1,467 @@
+<System.Runtime.InteropServices.ComVisible(True)>
+<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
+Partial Friend Class MelroliaExportForm
+    Inherits System.Windows.Forms.Form
+    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+
+#Region "Callbacks from dialog boxes"
+
+    Private Sub EditBlockStyle()
+
+        Try
+            'determine opening tab
+            Dim opentab As LibraryContentKinds.StyleTarget = LibraryContentKinds.StyleTarget.Block
+
+            If Not Me.bwz(opentab, Document.DefaultStyleBlock, Document.DefaultStyleBlock, True, False) Then
+                Exit Sub
+            End If
+
+            ApplyStyle(StringTable.htk("", 62959), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+
+            'Set the cursor to the wait state.
+            Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+
+            'Work around .Cursor property bug. 
+            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
+            While (AppUtilities.hhd() <= startTime)
+                ApplicationHost.ExportHost.DoEvents()
+            End While
+
+            'preserve course_index_mark_selected
+            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+
+            'refresh design area 
+            If (Document.gmq(StyleModel.BlockKinds.Block, True, False, 0, 0, False, Nothing)) Then
+                Me.UpdateStyleList(True, String.Empty, Nothing)
+                ApplyStyle(StringTable.htk("", 62959), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                Me.ResetBlockNavigation()
+                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 62534))
+                Document.gda()
+                Me.AddBlocksWithWidthCheck(course_index_mark_selected)
+            Else
+                UndoRedo.hdb()
+            End If
+
+            Me.SetLightboxVisible(False, True, 0)
+
+            'set the cursor to default
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            FocusBrowserDocument()
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 59109), "", False)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            If Not AppUtilities.lgt Then
+                Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+            End If
+        Finally
+            Me.SetLightboxVisible(False, True, 0)
+        End Try
+    End Sub
+    Private Sub EditCellStyle()
+
+        Try
+            'determine opening tab
+            Dim opentab As LibraryContentKinds.StyleTarget = LibraryContentKinds.StyleTarget.Cell
+
+            If Not Me.bwz(opentab, Document.DefaultStyleCell, Document.DefaultStyleCell, True, False) Then
+                Exit Sub
+            End If
+
+            ApplyStyle(StringTable.htk("", 60516), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+
+            'Set the cursor to the wait state.
+            Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+
+            'Work around .Cursor property bug. 
+            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
+            While (AppUtilities.hhd() <= startTime)
+                ApplicationHost.ExportHost.DoEvents()
+            End While
+
+            'preserve course_index_mark_selected
+            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+
+            'refresh design area 
+            If (Document.gmq(StyleModel.BlockKinds.Cell, True, False, 0, 0, False, Nothing)) Then
+                Me.UpdateStyleList(True, String.Empty, Nothing)
+                ApplyStyle(StringTable.htk("", 60516), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                Me.ResetBlockNavigation()
+                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 61190))
+                Document.gda()
+                Me.AddBlocksWithWidthCheck(course_index_mark_selected)
+            Else
+                UndoRedo.hdb()
+            End If
+
+            Me.SetLightboxVisible(False, True, 0)
+
+            'set the cursor to default
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            FocusBrowserDocument()
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 62520), "", False)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            If Not AppUtilities.lgt Then
+                Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+            End If
+        Finally
+            Me.SetLightboxVisible(False, True, 0)
+        End Try
+    End Sub
+    Private Sub EditTextStyles()
+        Dim dialogAccepted As Boolean
+        Try
+
+            Dim fontheader As FontStyle2 = Nothing
+            Dim linkheader As LinkStyle = Nothing
+
+            Dim fontTitle As FontStyle2 = Nothing
+            Dim linkTitle As LinkStyle = Nothing
+
+            Dim fontBody As FontStyle2 = Nothing
+            Dim linkBody As LinkStyle = Nothing
+
+            Dim fontFooter As FontStyle2 = Nothing
+            Dim linkFooter As LinkStyle = Nothing
+
+            Using dialog As New HeaderFooterStyleDialog(Document.DefaultFontHeader, Document.DefaultLinkHeader,
+                                                        Document.DefaultFontTitle, Document.DefaultLinkTitle,
+                                                        Document.DefaultFontBody, Document.DefaultLinkBody,
+                                                        Document.DefaultFontFooter, Document.DefaultLinkFooter,
+                                                        m_eTextStyleFormTab)
+
+                Me.SetLightboxVisible(True, True, 0)
+                If System.Windows.Forms.DialogResult.OK = dialog.ShowDialog(Me) Then
+
+                    fontheader = dialog.kmu
+                    linkheader = dialog.kmv
+
+                    fontTitle = dialog.kmw
+                    linkTitle = dialog.kmx
+
+                    fontBody = dialog.kmy
+                    linkBody = dialog.kmz
+
+                    fontFooter = dialog.kna
+                    linkFooter = dialog.knb
+
+                    dialogAccepted = True
+                End If
+
+                m_eTextStyleFormTab = dialog.knc
+            End Using
+
+            If Not dialogAccepted Then Exit Sub
+
+            Dim changedStyle As StyleModel.BlockKinds = Nothing
+            Dim changed As Boolean = False
+
+            If Not Document.DefaultFontHeader.Equals(fontheader) Then
+                Document.DefaultFontHeader.guo(fontheader)
+                changedStyle = changedStyle Or StyleModel.BlockKinds.Header
+                changed = True
+            End If
+
+            If Not Document.DefaultLinkHeader.Equals(linkheader) Then
+                Document.DefaultLinkHeader.gxw(linkheader)
+                changedStyle = changedStyle Or StyleModel.BlockKinds.Header
+                changed = True
+            End If
+
+
+            If Not Document.DefaultFontTitle.Equals(fontTitle) Then
+                Document.DefaultFontTitle.guo(fontTitle)
+                changedStyle = changedStyle Or StyleModel.BlockKinds.Title
+                changed = True
+            End If
+
+            If Not Document.DefaultLinkTitle.Equals(linkTitle) Then
+                Document.DefaultLinkTitle.gxw(linkTitle)
+                changedStyle = changedStyle Or StyleModel.BlockKinds.Title
+                changed = True
+            End If
+
+
+            If Not Document.DefaultFontBody.Equals(fontBody) Then
+                Document.DefaultFontBody.guo(fontBody)
+                changedStyle = changedStyle Or StyleModel.BlockKinds.Body
+                changed = True
+            End If
+
+            If Not Document.DefaultLinkBody.Equals(linkBody) Then
+                Document.DefaultLinkBody.gxw(linkBody)
+                changedStyle = changedStyle Or StyleModel.BlockKinds.Body
+                changed = True
+            End If
+
+
+            If Not Document.DefaultFontFooter.Equals(fontFooter) Then
+                Document.DefaultFontFooter.guo(fontFooter)
+                changedStyle = changedStyle Or StyleModel.BlockKinds.Footer
+                changed = True
+            End If
+
+            If Not Document.DefaultLinkFooter.Equals(linkFooter) Then
+                Document.DefaultLinkFooter.gxw(linkFooter)
+                changedStyle = changedStyle Or StyleModel.BlockKinds.Footer
+                changed = True
+            End If
+
+            If Not changed Then Exit Sub
+
+            'Set Cursor.WaitCursor
+            Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+            'Work around .Cursor property bug. 
+            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
+            While (AppUtilities.hhd() <= startTime)
+                ApplicationHost.ExportHost.DoEvents()
+            End While
+
+            Me.ApplyStyle(StringTable.htk("", 60652), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+
+            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+
+            'refresh design area 
+            If (Document.gmq(changedStyle, True, False, 0, 0, False, Nothing)) Then
+                Me.UpdateStyleList(True, String.Empty, Nothing)
+                ApplyStyle(StringTable.htk("", 60652), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                Me.ResetBlockNavigation()
+                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 59893))
+                Document.gda()
+                Me.AddBlocksWithWidthCheck(course_index_mark_selected)
+            Else
+                UndoRedo.hdb()
+            End If
+
+            Me.SetLightboxVisible(False, True, 0)
+
+            'Restore Cursor to default
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            FocusBrowserDocument()
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 61583), "", False)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            If Not AppUtilities.lgt Then
+                Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+            End If
+        Finally
+            Me.SetLightboxVisible(False, True, 0)
+        End Try
+    End Sub
+
+    Private Sub EditImageStyle()
+        Try
+            Dim styleImage As qq = Nothing
+
+            Using dialog As New ImageStyleDialog(Document.DefaultStyleImage)
+                Me.SetLightboxVisible(True, True, 0)
+                If System.Windows.Forms.DialogResult.OK = dialog.ShowDialog(Me) Then
+                    styleImage = dialog.kih
+                End If
+            End Using
+
+            If styleImage Is Nothing Then Exit Sub
+            Document.DefaultStyleImage = styleImage
+
+            Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
+            While (AppUtilities.hhd() <= startTime)
+                ApplicationHost.ExportHost.DoEvents()
+            End While
+
+            Me.ApplyStyle(StringTable.htk("", 60527), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+
+            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+
+            'refresh design area 
+            If (Document.gmq(StyleModel.BlockKinds.Image, True, False, 0, 0, False, Nothing)) Then
+                Me.UpdateStyleList(True, String.Empty, Nothing)
+                ApplyStyle(StringTable.htk("", 60527), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                Me.ResetBlockNavigation()
+                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 58947))
+                Document.gda()
+                Me.AddBlocksWithWidthCheck(course_index_mark_selected)
+            Else
+                UndoRedo.hdb()
+            End If
+
+            Me.SetLightboxVisible(False, True, 0)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            FocusBrowserDocument()
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 57582), "", False)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            If Not AppUtilities.lgt Then
+                Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+            End If
+        Finally
+            Me.SetLightboxVisible(False, True, 0)
+        End Try
+    End Sub
+
+    Private Sub EditButtonStyle()
+        Try
+            Dim defaultstylebutton As ButtonStyle = Nothing
+
+            Using dialog As New ButtonStyleDialog2(Document.DefaultStyleButton)
+                Me.SetLightboxVisible(True, True, 0)
+                If System.Windows.Forms.DialogResult.OK = dialog.ShowDialog(Me) Then
+                    defaultstylebutton = dialog.khq
+                End If
+            End Using
+
+            If defaultstylebutton Is Nothing Then Exit Sub
+            Document.DefaultStyleButton.fzz(defaultstylebutton)
+
+            Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
+            While (AppUtilities.hhd() <= startTime)
+                ApplicationHost.ExportHost.DoEvents()
+            End While
+
+            Me.ApplyStyle(StringTable.htk("", 62951), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+
+            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+
+            'refresh design area 
+            If (Document.gmq(StyleModel.BlockKinds.Button, True, False, 0, 0, False, Nothing)) Then
+                Me.UpdateStyleList(True, String.Empty, Nothing)
+                ApplyStyle(StringTable.htk("", 62951), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                Me.ResetBlockNavigation()
+                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 61363))
+                Document.gda()
+                Me.AddBlocksWithWidthCheck(course_index_mark_selected)
+            Else
+                UndoRedo.hdb()
+            End If
+
+            Me.SetLightboxVisible(False, True, 0)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            FocusBrowserDocument()
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 57894), "", False)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            If Not AppUtilities.lgt Then
+                Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+            End If
+        Finally
+            Me.SetLightboxVisible(False, True, 0)
+        End Try
+    End Sub
+
+
+    Private Sub EditSocialStyle()
+        Try
+            Dim defaultstylesocial As New SocialStyle()
+            Dim temdefaultstylesocial As SocialStyle = defaultstylesocial
+            temdefaultstylesocial.ham(Document.DefaultStyleSocial) 'copy 
+
+            Dim dialogAccepted As Boolean = False
+
+            Using dialog As New SocialStyleDialog(defaultstylesocial)
+                Me.SetLightboxVisible(True, True, 0)
+                If Windows.Forms.DialogResult.OK = dialog.ShowDialog(Me) Then
+                    dialogAccepted = True
+                End If
+            End Using
+
+            If Not dialogAccepted Then Exit Sub
+            Document.DefaultStyleSocial = defaultstylesocial
+
+            Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+
+            'Work around .Cursor property bug. 
+            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
+            While (AppUtilities.hhd() <= startTime)
+                ApplicationHost.ExportHost.DoEvents()
+            End While
+
+            Me.ApplyStyle(StringTable.htk("", 59889), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+
+            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+
+            'refresh design area 
+            If (Document.gmq(StyleModel.BlockKinds.Social, True, False, 0, 0, False, Nothing)) Then
+                Me.UpdateStyleList(True, String.Empty, Nothing)
+                ApplyStyle(StringTable.htk("", 59889), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                Me.ResetBlockNavigation()
+                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 59787))
+                Document.gda()
+                Me.AddBlocksWithWidthCheck(course_index_mark_selected)
+            Else
+                UndoRedo.hdb()
+            End If
+
+            Me.SetLightboxVisible(False, True, 0)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            FocusBrowserDocument()
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 60143), "", False)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            If Not AppUtilities.lgt Then
+                Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+            End If
+        Finally
+            Me.SetLightboxVisible(False, True, 0)
+        End Try
+    End Sub
+
+    Private Sub EditDocumentBodyStyle(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            Dim tabtype As Integer = AppUtilities.lfy
+            Dim dlgResult As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Cancel
+
+            Using dialog As DocumentStyleDialog = New DocumentStyleDialog(Document)
+                Me.SetLightboxVisible(True, True, 0)
+                dlgResult = dialog.ShowDialog(Me)
+            End Using
+
+            If dlgResult = System.Windows.Forms.DialogResult.OK Then
+                'Set the cursor to the wait state.
+                Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
+
+                'Work around .Cursor property bug. 
+                Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
+                While (AppUtilities.hhd() <= startTime)
+                    ApplicationHost.ExportHost.DoEvents()
+                End While
+                Me.ApplyStyle(StringTable.htk("", 62950), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+                If Document.gim(tabtype) Then
+                    Me.UpdateStyleList(True, String.Empty, Nothing)
+                    ApplyStyle(StringTable.htk("", 62950), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                    Me.ResetBlockNavigation()
+                    MainBrowser.Document.Body.Style = Document.gax(12)
+                    MainBrowser.Visible = False
+                    MainBrowser.Visible = True
+                    AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 63436))
+                Else
+                    UndoRedo.hdb()
+                End If
+                Me.SetLightboxVisible(False, True, 0)
+                'Set the cursor to default
+                Me.Cursor = System.Windows.Forms.Cursors.Default
+                FocusBrowserDocument()
+            End If
+            DrawSelectedColorIcon()
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 61016), "", False)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            If Not AppUtilities.lgt Then
+                Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+            End If
+        Finally
+            Me.SetLightboxVisible(False, True, 0)
+        End Try
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,467 @@
+<System.Runtime.InteropServices.ComVisible(True)> _
+<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")> _
+Partial Friend Class MelroliaExportForm
+    Inherits System.Windows.Forms.Form
+    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
+    Implements IEditorHost
+    Implements IDocumentHost
+
+
+    Private Sub ToggleButtonStyle()
+
+        Try
+
+            Dim strCurElementID As String = Document.CurrentElementId
+
+            If Not strCurElementID.StartsWith("") Then
+                Return
+            End If
+
+            strCurElementID = strCurElementID.Replace("", "")
+
+            Dim el As HtmlElement = MainBrowser.Document.GetElementById(strCurElementID)
+
+            If el Is Nothing Then
+                Return
+            End If
+
+            Dim Btn As New ButtonElement(el)
+            If Btn Is Nothing Then
+                Return
+            End If
+
+            ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.Button, el.OuterHtml, False, ElementHelper.GetElementId(el), Nothing, "", "", False, Nothing, 0)
+
+            Btn.Toggled = Not Btn.Toggled
+
+            If Document.EditButtonElement(el, Btn, False) Then
+
+                Dim str As String
+                str = Btn.Result
+
+                el.OuterHtml = str
+
+                ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.Button, str, True, ElementHelper.GetElementId(el), Nothing, "", "", False, Nothing, 0)
+
+                RefreshButtonToolbar()
+            Else
+                UndoRedo.CancelStep()
+            End If
+
+            Document.EndEdit()
+
+        Catch ex As Exception
+            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+        End Try
+
+    End Sub
+
+
+    Private Sub RefreshToolbarState()
+
+        Dim strCurElementID As String = Document.CurrentElementId
+
+        If strCurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
+
+            Dim el As HtmlElement
+
+            el = MainBrowser.Document.All(strCurElementID)
+
+            If Not el Is Nothing Then
+
+                Dim SI As New ContentTransform(el)
+
+                If SI Is Nothing Then
+                    Return
+                End If
+
+                m_SocialSize.Enabled = Clipboard.ContainsData(k_strClipboardType_SocialButtonObj) OrElse Clipboard.ContainsData(k_strClipboardType_SocialButtonImgObj) OrElse Clipboard.ContainsData(k_strClipboardType_SocialButtonTextObj)
+
+                ApplyPrefixedItemForeColor(m_SocialSizeLeftAlign, SI.Group_HorizAlign = StyleModel.Alignment.Left, k_strTagButtonFunction_Toggle)
+                ApplyPrefixedItemForeColor(m_SocialSizeCenterAlign, SI.Group_HorizAlign = StyleModel.Alignment.Center, k_strTagButtonFunction_Toggle)
+                ApplyPrefixedItemForeColor(m_SocialSizeRightAlign, SI.Group_HorizAlign = StyleModel.Alignment.Right, k_strTagButtonFunction_Toggle)
+
+                If SI.Group_bVertical Then
+                    sep_Align.Tag = k_strToolbarButtonRowType_Vertical
+                    sep_Align.ToolTipText = StringFormatter.Localize("Toolbar/ButtonGroup/TooltipText/Vertical")
+                Else
+                    sep_Align.Tag = k_strToolbarButtonRowType_Horizontal
+                    sep_Align.ToolTipText = StringFormatter.Localize("Toolbar/ButtonGroup/TooltipText/Horizontal")
+                End If
+
+                tbl_TransposeButton.Enabled = Not SI.Group_bVertical
+
+                ApplyPrefixedItemForeColor(sep_Align, False, k_strTagButtonFunction_Toggle)
+
+            End If
+
+        End If
+
+    End Sub
+
+
+    Private Sub OnToolItemClick2(sender As Object, e As EventArgs)
+
+        Try
+
+            Dim SelectedMenuItem As ToolStripItem = TryCast(sender, ToolStripItem)
+
+            If SelectedMenuItem Is Nothing Then
+                Return
+            ElseIf SelectedMenuItem.Tag Is Nothing Then
+                Return
+            ElseIf SelectedMenuItem.Tag.ToString = String.Empty Then
+                Return
+            End If
+
+            SetItemImageFromTag(SelectedMenuItem, k_strTagButtonFunction_Toggle)
+
+
+        Catch ex As Exception
+            AppUtilities.LogException(ex, "MelroliaStyler", "", False)
+        End Try
+
+    End Sub
+
+
+    Private Sub OnSocialStyleMenuClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            Dim strCurElementID As String = Document.CurrentElementId
+
+            If Not (strCurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial)) Then
+                Return
+            End If
+
+            Dim SelectedMenuItem As ToolStripMenuItem = TryCast(sender, ToolStripMenuItem)
+
+            If SelectedMenuItem Is Nothing Then
+                Return
+            End If
+
+            Dim sMyTag As Object
+            sMyTag = SelectedMenuItem.Tag
+
+            Select Case sMyTag
+                Case 101
+                    Document.ApplySocialStyleOption(strCurElementID, StyleModel.StyleOption.SocialStyle)
+                Case 102
+                    Document.ApplySocialStyleOption(strCurElementID, StyleModel.StyleOption.SocialStyleIcons)
+                Case 103
+                    Document.ApplySocialStyleOption(strCurElementID, StyleModel.StyleOption.SocialStyleMargins)
+
+            End Select
+
+            RefreshToolbarState()
+
+        Catch ex As Exception
+            AppUtilities.LogException(ex, "MelroliaStyler", "", False)
+        End Try
+
+    End Sub
+
+
+    Private Sub ApplySocialStyle(ByVal setval As HtmlElement)
+
+        Try
+            If setval Is Nothing Then
+                Exit Try
+            ElseIf Not (ElementHelper.GetElementId(setval).StartsWith(AppUtilities.k_strElementIDPrefixSocial)) Then
+                Exit Try
+            End If
+
+            Dim SI As New ContentTransform(setval)
+            If SI Is Nothing Then
+                Exit Try
+            End If
+
+            ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.SocialStyle, SI.Style.Html, False, ElementHelper.GetElementId(setval), Nothing, "", "", False, Nothing, 0)
+
+            m_bHoldSelectionUpdate = True
+
+            Dim NewSI As ContentTransform = Document.BuildSocialStyle(setval.Id)
+
+            If NewSI IsNot Nothing Then
+
+                Application.DoEvents()
+
+                setval.InnerHtml = NewSI.Result
+
+                Document.EndEdit()
+
+                ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.SocialStyle, NewSI.Style.Html, True, ElementHelper.GetElementId(setval), Nothing, "", "", False, Nothing, 0)
+
+            Else
+                UndoRedo.CancelStep()
+            End If
+
+        Catch ex As Exception
+            UndoRedo.CancelStep()
+            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+        End Try
+
+        m_bHoldSelectionUpdate = False
+
+    End Sub
+
+
+    Private Sub RestoreSocialElement()
+
+        Dim el As HtmlElement
+
+        Try
+
+            Dim strCurElementID As String = Document.CurrentElementId
+
+            If strCurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
+
+                el = MainBrowser.Document.GetElementById(strCurElementID)
+
+
+                If Not el Is Nothing Then
+                    Dim SI As New ContentTransform(el)
+
+                    If SI IsNot Nothing Then
+                        If SI.Group_bVertical = True Then
+                            Exit Sub
+                        End If
+
+                        ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.Social, el.OuterHtml, False, strCurElementID, Nothing, "", "", False, Nothing, 0)
+
+                        Dim lstBlocks As List(Of StyleModel.BlockImage) = Document.GetBlockImages(strCurElementID)
+                        Dim NewSI As ContentTransform = Document.BuildRestoredSocial(el.Id)
+
+                        If NewSI IsNot Nothing Then
+                            Dim str As String
+                            str = NewSI.Result
+
+                            el.OuterHtml = str
+
+                            ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.Social, str, True, strCurElementID, Nothing, "", "", False, Nothing, 0)
+
+                            AppUtilities.TrackAction(AppUtilities.ActionKind.StyleElementChange, "shrink social buttons")
+
+                            Document.EndEdit()
+
+                            AddBlocksWithWidthCheck(lstBlocks)
+                        Else
+                            UndoRedo.CancelStep()
+                        End If
+
+
+                    End If
+
+                End If
+
+            End If
+        Catch ex As Exception
+            UndoRedo.CancelStep()
+            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+        Finally
+            SetLightboxVisible(False, True, 0UI)
+        End Try
+
+    End Sub
+
+
+    Private Sub OnAlignLeftClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        ApplyAlignment(StyleModel.Alignment.Left)
+
+    End Sub
+
+
+    Private Sub OnAlignCenterClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        ApplyAlignment(StyleModel.Alignment.Center)
+
+    End Sub
+
+
+    Private Sub OnAlignRightClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        ApplyAlignment(StyleModel.Alignment.Right)
+
+    End Sub
+
+
+    Private Sub ApplyAlignment(esa As StyleModel.Alignment)
+
+        Dim el As HtmlElement
+
+        Try
+
+            Dim strElId As String = Document.CurrentElementId
+
+            If strElId.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
+
+                el = MainBrowser.Document.All(strElId)
+
+                If Not el Is Nothing Then
+                    ApplySocialWidget(el, esa)
+                End If
+            End If
+        Catch ex As Exception
+            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+        End Try
+
+    End Sub
+
+
+    Private Sub OnElementCommandClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        Dim el As HtmlElement
+
+        Try
+
+            Dim str_CurElementID As String = Document.CurrentElementId
+
+            If str_CurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
+
+                el = MainBrowser.Document.All(str_CurElementID)
+
+
+                If Not el Is Nothing Then
+                    EditTextCellElement(el)
+                End If
+
+            End If
+
+        Catch ex As Exception
+            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+        End Try
+
+    End Sub
+
+
+    Private Sub OnElementAltCommandClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        Dim el As HtmlElement
+
+        Try
+
+            Dim str_CurElementID As String = Document.CurrentElementId
+
+            If str_CurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
+
+                el = MainBrowser.Document.All(str_CurElementID)
+
+
+                If Not el Is Nothing Then
+                    EditSocialElement(el)
+                End If
+
+            End If
+
+        Catch ex As Exception
+            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+        End Try
+
+    End Sub
+
+
+    Private Sub OnApplySocialStyleClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        Dim el As HtmlElement
+
+        Try
+
+            Dim str_CurElementID As String = Document.CurrentElementId
+
+            If str_CurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
+
+                el = MainBrowser.Document.All(str_CurElementID)
+
+                If Not el Is Nothing Then
+                    ApplySocialStyle(el)
+                End If
+
+            End If
+
+        Catch ex As Exception
+            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+        End Try
+
+    End Sub
+
+
+    Private Sub OnOpenElementClick(sender As Object, e As EventArgs)
+
+        Try
+
+            Dim strID As String = Document.CurrentElementId
+
+            If Not strID.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
+
+                Exit Sub
+            End If
+
+            EditSocialItem(strID)
+
+        Catch ex As Exception
+            AppUtilities.LogException(ex, "MelroliaStyler", "", False)
+        End Try
+    End Sub
+
+
+    Private Sub OnToggleSocialClick(sender As Object, e As EventArgs)
+
+        ToggleSocialElement()
+
+    End Sub
+
+
+    Private Sub OnRestoreSocialClick(sender As Object, e As EventArgs)
+
+        RestoreSocialElement()
+
+    End Sub
+
+
+    Private Sub ToggleSocialElement()
+        Try
+
+            Dim strCurElementID As String = Document.CurrentElementId
+
+            If Not (strCurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial)) Then
+                Return
+            End If
+
+            Dim el As HtmlElement = MainBrowser.Document.GetElementById(strCurElementID)
+
+            If el Is Nothing Then
+                Return
+            End If
+
+            Dim SI As New ContentTransform(el)
+
+            If SI Is Nothing Then
+                Return
+            End If
+
+            SI.Group_bVertical = Not SI.Group_bVertical
+
+            ApplyStyle(k_strTagSS_SocialButton, ContentEvents.ChangeKind.Social, el.OuterHtml, False, el.Id, Nothing, "", "", False, Nothing, 0)
+
+            If Document.EditSocialTransform(el, SI) Then
+                Dim Str As String
+                Str = SI.Result
+
+                ApplyStyle(k_strTagSS_SocialButton, ContentEvents.ChangeKind.Social, Str, True, el.Id, Nothing, "", "", False, Nothing, 0)
+
+                el.OuterHtml = Str
+
+                RefreshToolbarState()
+            Else
+                UndoRedo.CancelStep()
+            End If
+
+            Document.EndEdit()
+
+        Catch ex As Exception
+            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+        End Try
+
+    End Sub
+
+
+End Class

@@ -1,0 +1,330 @@
+<System.Runtime.InteropServices.ComVisible(True)>
+<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
+<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
+Partial Friend Class MelroliaExportForm
+    Inherits Form
+    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+
+#Region "Block selection menu"
+
+    Private Sub UpdateMenuState()
+        Dim id = Document.kus
+        While (id.StartsWith(StringTable.htk("", 60292)))
+
+            Dim element = MainBrowser.Document.All(id)
+            If element Is Nothing Then Exit While
+            Dim styleFormat = Document.glk(id)
+            If styleFormat Is Nothing Then Exit While
+
+            ApplyPrefixedItemForeColor(izj, styleFormat.VAlign = StyleModel.CellFormat.VerticalAlign.Top, StringTable.htk("", 59777))
+            ApplyPrefixedItemForeColor(izk, styleFormat.VAlign = StyleModel.CellFormat.VerticalAlign.Middle, StringTable.htk("", 59777))
+            ApplyPrefixedItemForeColor(izl, styleFormat.VAlign = StyleModel.CellFormat.VerticalAlign.Bottom, StringTable.htk("", 59777))
+
+            Dim canMoveFirst = Document.ghn(element.Id)
+            Dim canMoveSecond = Document.ghp(element.Id)
+            Dim canMoveThird = Document.gho(element.Id)
+            Dim canMoveFourth = Document.ghq(element.Id)
+
+            Dim canMove = canMoveFirst Or canMoveSecond Or canMoveThird Or canMoveFourth
+
+            izm.DropDownItems(0).Visible = canMoveSecond
+            izn.DropDownItems(0).Visible = canMoveSecond
+            izm.DropDownItems(1).Visible = canMoveThird
+            izn.DropDownItems(1).Visible = canMoveThird
+            izm.DropDownItems(2).Visible = canMoveFourth
+            izn.DropDownItems(2).Visible = canMoveFourth
+            izm.DropDownItems(3).Visible = canMoveFirst
+            izn.DropDownItems(3).Visible = canMoveFirst
+            izm.Enabled = canMove
+            izn.Enabled = canMove
+
+            izi.Enabled = Clipboard.ContainsData(StringTable.htk("", 59271)) OrElse Clipboard.ContainsData(StringTable.htk("", 58475)) OrElse Clipboard.ContainsData(StringTable.htk("", 59725)) OrElse Clipboard.ContainsData(StringTable.htk("", 60422)) OrElse Clipboard.ContainsData(StringTable.htk("", 60970))
+            izg.Enabled = Clipboard.ContainsData(StringTable.htk("", 62199))
+            izo.Enabled = Document.ghr(element.Id)
+            Dim locked = Val(String.Empty & element.GetAttribute(StringTable.htk("", 60357))) <> 0
+
+            'Style
+            jcv.DropDownItems.Clear()
+            If locked Then
+                jcv.Tag = StringTable.htk("", 61446)
+                jcv.ToolTipText = StringFormatter.bfz(StringTable.htk("", 59021), New String() {})
+
+                Dim firstItem = jcv.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 60185), New String() {}))
+                firstItem.ForeColor = Color.White
+                firstItem.Tag = 22
+                AddHandler firstItem.Click, AddressOf OnStyleItemClicked
+                Dim secondItem = jcv.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 63344), New String() {}))
+                secondItem.ForeColor = Color.White
+                secondItem.Tag = 23
+                AddHandler secondItem.Click, AddressOf OnStyleItemClicked
+            Else
+                jcv.Tag = StringTable.htk("", 59693)
+                jcv.ToolTipText = StringFormatter.bfz(StringTable.htk("", 61713), New String() {})
+
+                Dim firstItem = jcv.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 58750), New String() {}))
+                firstItem.ForeColor = Color.White
+                firstItem.Tag = 24
+                AddHandler firstItem.Click, AddressOf OnStyleItemClicked
+                Dim secondItem = jcv.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 57346), New String() {}))
+                secondItem.ForeColor = Color.White
+                secondItem.Tag = 25
+                AddHandler secondItem.Click, AddressOf OnStyleItemClicked
+            End If
+            jcw.Enabled = Not locked
+
+            ApplyPrefixedItemForeColor(jcv, False, StringTable.htk("", 63113))
+            Exit While
+        End While
+    End Sub
+
+    Private Sub OnRefreshClicked(e As Object, m As EventArgs)
+
+        RefreshCompositeBlocks()
+
+    End Sub
+
+    Private Sub OnOpenLinkClicked(e As Object, m As EventArgs)
+        Try
+            Dim id = Document.kus
+            If Not id.StartsWith(StringTable.htk("", 60292)) Then Return
+            ReapplyBlockContents(id)
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 59706), "", False)
+        End Try
+    End Sub
+
+    Private Sub OnMenuItemTagClicked(e As Object, m As EventArgs)
+        Try
+            Dim item = TryCast(e, ToolStripItem)
+            If item Is Nothing Then Return
+            If item.Tag Is Nothing Then Return
+            If item.Tag.ToString = String.Empty Then Return
+            SetItemImageFromTag(item, StringTable.htk("", 59777))
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 62642), "", False)
+        End Try
+    End Sub
+
+    Private Sub OnStyleItemClicked(e As Object, m As EventArgs)
+        Try
+            Dim id = Document.kus
+            If Not id.StartsWith(StringTable.htk("", 60292)) Then Return
+            Dim item = TryCast(e, ToolStripMenuItem)
+            If item Is Nothing Then Return
+
+            Select Case item.Tag
+                Case 4
+                    MoveBlockInDirection(id, CellDirection.Left)
+                Case 5
+                    MoveBlockInDirection(id, CellDirection.Up)
+                Case 6
+                    MoveBlockInDirection(id, CellDirection.Right)
+                Case 7
+                    MoveBlockInDirection(id, CellDirection.Down)
+                Case 9
+                    MoveCellSelection(id, CellDirection.Left)
+                Case 10
+                    MoveCellSelection(id, CellDirection.Up)
+                Case 11
+                    MoveCellSelection(id, CellDirection.Right)
+                Case 12
+                    MoveCellSelection(id, CellDirection.Down)
+                Case 14
+                    Document.gkd(False, False, StyleModel.StyleOption.CellStyle)
+                Case 15
+                    Document.gkd(False, False, StyleModel.StyleOption.StyleBorders)
+                Case 16
+                    Document.gkd(False, False, StyleModel.StyleOption.StyleMargins)
+                Case 17
+                    Document.gkd(False, False, StyleModel.StyleOption.StyleBackground)
+                Case 18
+                    Document.gkd(False, False, StyleModel.StyleOption.CellStyleLayout)
+                Case 20
+
+                    ApplyCellStyleFromElement()
+
+                Case 21
+
+                    ProcessSelectedPage()
+
+                Case 22, 24
+                    SetCellLocked(False)
+                Case 23, 25
+                    SetCellLocked(True)
+            End Select
+
+            UpdateMenuState()
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 58079), "", False)
+        End Try
+    End Sub
+
+    Private Sub OnAlignTopClicked(e As Object, m As EventArgs)
+        SetVerticalAlign(StyleModel.CellFormat.VerticalAlign.Top)
+    End Sub
+    Private Sub OnAlignMiddleClicked(e As Object, m As EventArgs)
+        SetVerticalAlign(StyleModel.CellFormat.VerticalAlign.Middle)
+    End Sub
+    Private Sub OnAlignBottomClicked(e As Object, m As EventArgs)
+        SetVerticalAlign(StyleModel.CellFormat.VerticalAlign.Bottom)
+    End Sub
+
+    Private Sub SetVerticalAlign(e As StyleModel.CellFormat.VerticalAlign)
+        Try
+            Dim id = Document.kus
+            If Not id.StartsWith(StringTable.htk("", 60292)) Then Return
+            Dim element = MainBrowser.Document.All(id)
+            If element Is Nothing Then Return
+
+            Dim styleFormat = Document.glk(id)
+            If styleFormat Is Nothing Then Return
+
+            ApplyStyle(StringTable.htk("", 62265), ContentEvents.ChangeKind.CellStyle, styleFormat.kwx, False, id, Nothing, "", "", False, Nothing, 0)
+
+            styleFormat.VAlign = e
+
+            Dim locked = Val(String.Empty & element.GetAttribute(StringTable.htk("", 60357))) <> 0
+
+            If Document.gln(id, styleFormat, True, False, locked, True) Then
+                styleFormat = Document.glk(id)
+
+                ApplyStyle(StringTable.htk("", 62265), ContentEvents.ChangeKind.CellStyle, styleFormat.kwx, True, id, Nothing, "", "", False, Nothing, 0)
+                Document.glm(id)
+                Document.gda()
+                UpdateMenuState()
+            Else
+                UndoRedo.hdb()
+            End If
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 58643), "", False)
+        End Try
+    End Sub
+
+    Private Sub OnLayoutItemClicked(e As Object, m As EventArgs)
+        Try
+            Dim id = Document.kus
+            If Not id.StartsWith(StringTable.htk("", 60292)) Then Return
+            ApplyCellStyle(id)
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 60515), "", False)
+        End Try
+    End Sub
+
+    Private Sub OnClearItemClicked(e As Object, m As EventArgs)
+        Try
+            If Not Document.kus.StartsWith(StringTable.htk("", 60292)) Then Return
+            PasteContent(False)
+        Catch ex As Exception
+            AppUtilities.hgi(ex, StringTable.htk("", 59439), "", False)
+        End Try
+    End Sub
+
+    Private Sub OnContentsClicked(e As Object, m As EventArgs)
+        Document.gkd(False, False, StyleModel.StyleOption.CellContents)
+        UpdateMenuState()
+    End Sub
+
+    Private Sub SetCellLocked(e As Boolean)
+        Try
+            Dim id = Document.kus
+            If Not id.StartsWith(StringTable.htk("", 60292)) Then Return
+            Dim element = MainBrowser.Document.All(id)
+            If element Is Nothing Then Return
+
+            Dim locked = Val(String.Empty & element.GetAttribute(StringTable.htk("", 60357))) <> 0
+
+            Dim block = Document.gdz(id)
+            If block Is Nothing Then Return
+
+            If e Then
+                Cursor = Cursors.WaitCursor
+                ApplyStyle(StringTable.htk("", 62323), ContentEvents.ChangeKind.BlockContents, block.ksk, False, block.Id, Nothing, "", "", False, Nothing, 0)
+            Else
+                ApplyStyle(StringTable.htk("", 57962), ContentEvents.ChangeKind.CellLockStyle, locked, False, id, Nothing, "", "", False, Nothing, 0)
+            End If
+            locked = Not locked
+            element.SetAttribute(StringTable.htk("", 60357), CStr(IIf(locked, StringTable.htk("", 62646), StringTable.htk("", 58604))))
+            If Document.gdg(element, locked, e) Then
+                If e Then
+                    ApplyStyle(StringTable.htk("", 62323), ContentEvents.ChangeKind.BlockContents, block.ksk, True, block.Id, Nothing, "", "", False, Nothing, 0)
+                Else
+                    ApplyStyle(StringTable.htk("", 57962), ContentEvents.ChangeKind.CellLockStyle, locked, True, id, Nothing, "", "", False, Nothing, 0)
+                End If
+            Else
+                UndoRedo.hdb()
+            End If
+
+            If e Then Document.glm(id)
+            Document.gda()
+            UpdateMenuState()
+
+            Return
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.hgi(ex, StringTable.htk("", 60314), "", False)
+            Return
+        Finally
+            Cursor = Cursors.Default
+
+        End Try
+    End Sub
+
+    Private Sub UpdateTableMenuState()
+        Dim id = Document.kus
+        While (id.StartsWith(StringTable.htk("", 62061)))
+            Dim element = MainBrowser.Document.All(id)
+            If element Is Nothing Then Exit While
+
+            Dim block = Document.kty(id)
+            If block Is Nothing Then Exit While
+
+            jda.Enabled = block.Table.Rows(0).Cells.Count > 1
+
+            If Document.gll(id) Is Nothing Then Exit While
+
+            izu.Enabled = Clipboard.ContainsData(StringTable.htk("", 63137)) OrElse Clipboard.ContainsData(StringTable.htk("", 58475)) OrElse Clipboard.ContainsData(StringTable.htk("", 59725)) OrElse Clipboard.ContainsData(StringTable.htk("", 60422)) OrElse Clipboard.ContainsData(StringTable.htk("", 60149))
+            izs.Enabled = Clipboard.ContainsData(StringTable.htk("", 61118))
+
+
+            'Style
+            jcx.DropDownItems.Clear()
+            If block.krx Then
+                jcx.Tag = StringTable.htk("", 61446)
+                jcx.ToolTipText = StringFormatter.bfz(StringTable.htk("", 59021), New String() {})
+
+                Dim firstItem = jcx.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 58579), New String() {}))
+                firstItem.ForeColor = Color.White
+                firstItem.Tag = 22
+                AddHandler firstItem.Click, AddressOf OnDesignMenuClicked
+                Dim secondItem = jcx.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 61006), New String() {}))
+                secondItem.ForeColor = Color.White
+                secondItem.Tag = 23
+                AddHandler secondItem.Click, AddressOf OnDesignMenuClicked
+            Else
+                jcx.Tag = StringTable.htk("", 59693)
+                jcx.ToolTipText = StringFormatter.bfz(StringTable.htk("", 61713), New String() {})
+
+                Dim firstItem = jcx.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 62804), New String() {}))
+                firstItem.ForeColor = Color.White
+                firstItem.Tag = 24
+                AddHandler firstItem.Click, AddressOf OnDesignMenuClicked
+                Dim secondItem = jcx.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 58858), New String() {}))
+                secondItem.ForeColor = Color.White
+                secondItem.Tag = 25
+                AddHandler secondItem.Click, AddressOf OnDesignMenuClicked
+            End If
+            jcy.Enabled = Not block.krx
+
+            ApplyPrefixedItemForeColor(jcx, False, StringTable.htk("", 63113))
+            Exit While
+        End While
+    End Sub
+
+    Private Sub OnTableToggleClicked(e As Object, m As EventArgs)
+        PasteContent(True)
+    End Sub
+
+#End Region
+
+End Class
