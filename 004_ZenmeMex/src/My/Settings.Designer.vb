@@ -42,6 +42,19 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        '''<summary>
+        '''  Root address of Google's sign-in and of the Gmail API for the uploader; empty for Google's
+        '''  own addresses. A local stand-in is set here as http://127.0.0.1:port/.
+        '''</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public ReadOnly Property ServiceAddress() As String
+            Get
+                Return CType(Me("ServiceAddress"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
