@@ -14,7 +14,7 @@ Partial Class ColorPalettePicker
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents PaletteCombo As CustomComboBox.CustomComboBox
+    Friend WithEvents PaletteCombo As ComboBoxExtended
     Friend WithEvents Swatch As System.Windows.Forms.PictureBox
     Friend WithEvents TipHelper As System.Windows.Forms.ToolTip
 End Class

@@ -191,4 +191,23 @@ Friend Class ExportForm
         TooManyRequests = 13  'When usage has been exeeded
     End Enum
 
+    Private Sub GmailWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles GmailWorker.DoWork
+        'The uploader is late-bound from the program's folder
+        If m_oGmailAssembly Is Nothing Then
+            m_sGmailDir = Application.StartupPath
+            m_oGmailAssembly = Assembly.LoadFrom(IO.Path.Combine(m_sGmailDir, "ZenmeMex.dll")).CreateInstance("ZenmeMex.GmailUploader")
+        End If
+        m_oGmailData.Operation = MailSendRequest.SendOperation.Upload
+        Dim oResult As Object = m_oGmailAssembly.AuthenticateAndUpload(m_oGmailData.GMailPathToToken, m_oGmailData.GMailMimeMessagePath, m_sGmailCloseWindowHtml)
+        m_oGmailData.Response = If(oResult.PropertyResult, ServerResultCode.Success, ServerResultCode.UnknownError)
+        m_oGmailData.ErrorDescription = oResult.ErrorDescription
+        m_oGmailData.GMailAccount = oResult.Account
+        m_oGmailData.GmailMessageId = oResult.MessageId
+    End Sub
+
+    Private Sub GmailWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles GmailWorker.RunWorkerCompleted
+        GmailAccountLabel.Text = m_oGmailData.GMailAccount
+        GmailLogLabel.Text = m_oGmailData.ErrorDescription
+    End Sub
+
 End Class

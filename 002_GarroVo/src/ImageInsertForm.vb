@@ -32,6 +32,14 @@ Friend Class ImageInsertForm
     Private m_bAutoSetIcon As Boolean
     Private m_sResultingImageError As String
 
+    Public Overloads Function ShowDialog(ByVal Owner As Form) As DialogResult Implements IModalDialog.ShowDialog
+        Return MyBase.ShowDialog(Owner)
+    End Function
+
+    Public Shadows Sub Dispose() Implements IModalDialog.Dispose
+        MyBase.Dispose()
+    End Sub
+
     ''' <summary>
     ''' One video lookup result: site, video id, thumbnail, title and input URL. Every member is
     ''' read-only.

@@ -59,4 +59,20 @@ Partial Friend Class MelroliaUserLibrary
   Public Property TextData As DataSet
   Public Property SocialData As DataSet
 
+  Protected Overridable Sub Dispose(ByVal disposing As Boolean)
+    If Not disposedValue Then
+      If disposing Then
+        For Each oData As DataSet In {BlockData, ImageData, ButtonData, TextData, SocialData}
+          If oData IsNot Nothing Then oData.Dispose()
+        Next
+      End If
+      disposedValue = True
+    End If
+  End Sub
+
+  Public Sub Dispose() Implements IDisposable.Dispose
+    Dispose(True)
+    GC.SuppressFinalize(Me)
+  End Sub
+
 End Class

@@ -28,4 +28,13 @@ Partial Friend Class MelroliaUserLibraryRowData
   Public Property is_video As Boolean
   Public Property sourceimage As Byte()
 
+  Protected Overridable Sub Dispose(ByVal disposing As Boolean)
+    disposedValue = True
+  End Sub
+
+  Public Sub Dispose() Implements IDisposable.Dispose
+    Dispose(True)
+    GC.SuppressFinalize(Me)
+  End Sub
+
 End Class

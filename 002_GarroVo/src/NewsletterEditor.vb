@@ -451,6 +451,16 @@ Partial Friend Class NewsletterEditor
     Private m_bDisposed As Boolean = False
 
     ''' <summary>
+    ''' Disposes the block collection and the composit registry that the editor owns.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If m_bDisposed Then Return
+        If m_oBlocks IsNot Nothing Then m_oBlocks.Dispose()
+        If Composits IsNot Nothing Then Composits.Dispose()
+        m_bDisposed = True
+    End Sub
+
+    ''' <summary>
     ''' Values are explicit, so a new action must take an unused number rather than shift existing
     ''' ones. Invalid is 0, the value an unassigned EditAction field holds.
     ''' </summary>
@@ -592,6 +602,43 @@ Partial Friend Class NewsletterEditor
         End Class
 
         Public Delegate Sub SelectionItemHandler(ByVal sender As Object, ByVal e As SelectionItemEventArgs)
+
+        ''' <summary>
+        ''' Index is one-based, as in the Collection behind it.
+        ''' </summary>
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As SelectionTarget
+            Get
+                Return DirectCast(m_oSelectedObjects.Item(Index), SelectionTarget)
+            End Get
+        End Property
+
+        Public ReadOnly Property Count() As Integer Implements ICollection.Count
+            Get
+                Return m_oSelectedObjects.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property IsSynchronized() As Boolean Implements ICollection.IsSynchronized
+            Get
+                Return False
+            End Get
+        End Property
+
+        Public ReadOnly Property SyncRoot() As Object Implements ICollection.SyncRoot
+            Get
+                Return Me
+            End Get
+        End Property
+
+        Public Sub CopyTo(ByVal array As Array, ByVal index As Integer) Implements ICollection.CopyTo
+            For i As Integer = 1 To m_oSelectedObjects.Count
+                array.SetValue(m_oSelectedObjects.Item(i), index + i - 1)
+            Next
+        End Sub
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return New SelectionEnumerator(Me)
+        End Function
     End Class
 
     Partial Private Class SelectionEnumerator
@@ -603,6 +650,26 @@ Partial Friend Class NewsletterEditor
         ''' before the first item until MoveNext is called.
         ''' </summary>
         Private Cursor As Integer
+
+        Public Sub New(ByVal oSelObjs As SelectionCollection)
+            m_oSelObjs = oSelObjs
+            Cursor = 0
+        End Sub
+
+        Public ReadOnly Property Current() As Object Implements IEnumerator.Current
+            Get
+                Return m_oSelObjs.Item(Cursor)
+            End Get
+        End Property
+
+        Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
+            Cursor += 1
+            Return Cursor <= m_oSelObjs.Count
+        End Function
+
+        Public Sub Reset() Implements IEnumerator.Reset
+            Cursor = 0
+        End Sub
     End Class
 
     Public Delegate Sub ZoomChangedHandler(ByVal sender As Object, ByVal e As System.EventArgs)

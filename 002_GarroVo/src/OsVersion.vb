@@ -401,6 +401,18 @@ Partial Friend NotInheritable Class OsVersion
         End Get
     End Property
 
+    ''' <summary>
+    ''' Reads the installed Internet Explorer version from the registry. IE 10 and later keep it in
+    ''' svcVersion (Version then reads 9.10 or 9.11); without IE both stay empty and the number 0.
+    ''' </summary>
+    Private Shared Sub DetectIE()
+        Using oKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer")
+            If oKey IsNot Nothing Then m_sIEVersion = CStr(If(oKey.GetValue("svcVersion"), oKey.GetValue("Version")))
+        End Using
+        If String.IsNullOrEmpty(m_sIEVersion) Then m_sIEVersion = String.Empty
+        Integer.TryParse(m_sIEVersion.Split("."c)(0), m_iIEVersion)
+    End Sub
+
     Public Shared ReadOnly Property IEVersionNumber As Integer
         Get
             ' For Integer, Nothing means 0, so DetectIE is called on every read while the stored

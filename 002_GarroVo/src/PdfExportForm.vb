@@ -1,7 +1,6 @@
 Imports mshtml
 Imports Microsoft.Win32
 Imports MsPlugin.clsMsPlugin
-Imports MsPlugin.clsMsPlugin.IMelroliaExportPlugin
 Imports System.Drawing.Imaging
 Imports MsPlugin
 

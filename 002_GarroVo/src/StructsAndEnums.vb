@@ -156,6 +156,20 @@ Friend Class LinkItem
     Private _ID As String
     Private _TargetBlank As Boolean
 
+    ''' <summary>
+    ''' A mail link carries its subject and body in the query of its address; either is left out
+    ''' when empty.
+    ''' </summary>
+    Public Sub New(ByVal sText As String, ByVal sLink As String, ByVal sTitle As String, ByVal sSubject As String, ByVal sBody As String, ByVal bTargetBlank As Boolean)
+        _Text = sText
+        _Title = sTitle
+        _TargetBlank = bTargetBlank
+        Dim lstQuery As New List(Of String)
+        If Not String.IsNullOrEmpty(sSubject) Then lstQuery.Add("subject=" & Uri.EscapeDataString(sSubject))
+        If Not String.IsNullOrEmpty(sBody) Then lstQuery.Add("body=" & Uri.EscapeDataString(sBody))
+        _Link = If(lstQuery.Count = 0, sLink, sLink & "?" & String.Join("&", lstQuery))
+    End Sub
+
 End Class
 
 Friend Class BrowserBlock

@@ -45,6 +45,13 @@ Partial Friend Class StyleItem
 		Public Color5 As Color
 		Public IsFactory As Boolean
 
+		''' <summary>
+		''' Orders styles by name.
+		''' </summary>
+		Public Function CompareTo(ByVal obj As Object) As Integer Implements IComparable.CompareTo
+			Return String.Compare(m_name, DirectCast(obj, PageStyle2).m_name, StringComparison.CurrentCulture)
+		End Function
+
 	End Class
 
 End Class

@@ -23,6 +23,13 @@ Friend Class ToolStripExtended
 
 #End Region 'Class instance
 
+    ''' <summary>
+    ''' ToolStrip has more than one constructor without arguments; this one takes the plain one.
+    ''' </summary>
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
 #Region " Class Properties "
 
     Private WithEvents m_oOverFlow As ToolStripDropDown

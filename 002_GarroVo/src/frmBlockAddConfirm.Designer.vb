@@ -11,18 +11,18 @@ Partial Class frmBlockAddConfirm
     Friend picTitleClose As System.Windows.Forms.PictureBox
     Friend lblTitle As System.Windows.Forms.Label
     Friend lblInfo As System.Windows.Forms.Label
-    Friend WithEvents NoResizePanel As LayoutTable
+    Friend WithEvents NoResizePanel As FocusScrollTableLayoutPanel
     Friend WithEvents NoResizeIcon As System.Windows.Forms.PictureBox
     Friend WithEvents NoResizeTitle As System.Windows.Forms.Label
     Friend WithEvents NoResizeDescription As System.Windows.Forms.Label
-    Friend WithEvents ResizePanel As LayoutTable
+    Friend WithEvents ResizePanel As FocusScrollTableLayoutPanel
     Friend WithEvents ResizeIcon As System.Windows.Forms.PictureBox
     Friend WithEvents ResizeTitle As System.Windows.Forms.Label
     Friend WithEvents ResizeDescription As System.Windows.Forms.Label
     Friend WithEvents BottomPanel As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents OkLabel As System.Windows.Forms.Label
     Friend WithEvents EscLabel As System.Windows.Forms.Label
-    Friend WithEvents UndoPanel As LayoutTable
+    Friend WithEvents UndoPanel As FocusScrollTableLayoutPanel
     Friend WithEvents UndoIcon As System.Windows.Forms.PictureBox
     Friend WithEvents UndoTitle As System.Windows.Forms.Label
     Friend WithEvents UndoDescription As System.Windows.Forms.Label

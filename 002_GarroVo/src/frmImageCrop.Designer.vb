@@ -15,19 +15,19 @@ Partial Class frmImageCrop
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents SourcePane As GarroVo.CollapsiblePanel
-    Friend WithEvents ZoomTrackBar As GarroVo.TrackBarControl
+    Friend WithEvents ZoomTrackBar As GarroVo.AutoScrollTrackBar
     Friend lblZoom As System.Windows.Forms.Label
     Friend WithEvents ZoomInPicture As System.Windows.Forms.PictureBox
     Friend WithEvents ZoomOutPicture As System.Windows.Forms.PictureBox
     Friend WithEvents DestPanel As System.Windows.Forms.Panel
     Friend picDest As System.Windows.Forms.PictureBox
-    Friend tlpMain As GarroVo.LayoutTable
+    Friend tlpMain As GarroVo.FocusScrollTableLayoutPanel
     Friend lblDestZoom As System.Windows.Forms.Label
-    Friend WithEvents BottomLayout As GarroVo.LayoutTable
+    Friend WithEvents BottomLayout As GarroVo.FocusScrollTableLayoutPanel
     Friend lblOk As System.Windows.Forms.Label
     Friend lblEsc As System.Windows.Forms.Label
-    Friend tlpZoom As GarroVo.LayoutTable
-    Friend tlpTop As GarroVo.LayoutTable
+    Friend tlpZoom As GarroVo.FocusScrollTableLayoutPanel
+    Friend tlpTop As GarroVo.FocusScrollTableLayoutPanel
     Friend picHelp As System.Windows.Forms.PictureBox
     Friend picTitleClose As System.Windows.Forms.PictureBox
     Friend lblTitle As System.Windows.Forms.Label

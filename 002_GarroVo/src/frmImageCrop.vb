@@ -11,7 +11,7 @@ Friend Class frmImageCrop
     Private m_bLoaded As Boolean
     Private m_eCropMode As ImageItem.CropMode
     Private m_oSrcImage As Image
-    Private m_oCpe As CopiedElement
+    Private m_oCpe As CanvasItem
     Private m_oDstImage As Image
     Private m_oSrcFullSize As Image
     Private m_snZoom As Single

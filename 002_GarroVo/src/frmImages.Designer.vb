@@ -11,7 +11,7 @@ Partial Class frmImages
     Friend txtAlt As System.Windows.Forms.TextBox
     Friend lblAlt As System.Windows.Forms.Label
     Friend lblBorderStyle As System.Windows.Forms.Label
-    Friend WithEvents BorderColorPicker As ColorComboBox
+    Friend WithEvents BorderColorPicker As ColorPalettePicker
     Friend lblBorderColor As System.Windows.Forms.Label
     Friend WithEvents BorderSizeInput As System.Windows.Forms.NumericUpDown
     Friend lblBorderSize As System.Windows.Forms.Label
@@ -20,43 +20,43 @@ Partial Class frmImages
     Friend WithEvents MarginTopInput As System.Windows.Forms.NumericUpDown
     Friend WithEvents MarginLeftInput As System.Windows.Forms.NumericUpDown
     Friend WithEvents MarginCheckBox As System.Windows.Forms.CheckBox
-    Friend tspSource As ToolStripEx
+    Friend tspSource As ToolStripExtended
     Friend txtTitle As System.Windows.Forms.TextBox
     Friend lblTooltip As System.Windows.Forms.Label
     Friend WithEvents DestPanel As System.Windows.Forms.Panel
     Friend WithEvents DestPictureBox As System.Windows.Forms.PictureBox
-    Friend WithEvents DestToolStrip As ToolStripEx
+    Friend WithEvents DestToolStrip As ToolStripExtended
     Friend tslWidth As System.Windows.Forms.ToolStripLabel
     Friend tslHeight As System.Windows.Forms.ToolStripLabel
     Friend lblGroupBorders As System.Windows.Forms.Label
     Friend lblGroupMargin As System.Windows.Forms.Label
     Friend lblGroupLink As System.Windows.Forms.Label
-    Friend WithEvents ImageLayout As LayoutTable
+    Friend WithEvents ImageLayout As FocusScrollTableLayoutPanel
     Friend WithEvents MarginsPanel As CollapsiblePanel
     Friend lblSourceSize As System.Windows.Forms.Label
     Friend lblDestZoom As System.Windows.Forms.Label
-    Friend WithEvents BorderStyleCombo As ImageComboBox
+    Friend WithEvents BorderStyleCombo As FontListComboBox
     Friend WithEvents WidthInput As System.Windows.Forms.NumericUpDown
     Friend WithEvents HeightInput As System.Windows.Forms.NumericUpDown
-    Friend WithEvents LinksLayout As LayoutTable
+    Friend WithEvents LinksLayout As FocusScrollTableLayoutPanel
     Friend chkEmbed As System.Windows.Forms.CheckBox
     Friend chkNewWindow As System.Windows.Forms.CheckBox
     Friend tlpBorders As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents BorderWarningPicture As System.Windows.Forms.PictureBox
     Friend lblGroupAdvanced As System.Windows.Forms.Label
-    Friend tlpMain As LayoutTable
-    Friend tlpTop As LayoutTable
+    Friend tlpMain As FocusScrollTableLayoutPanel
+    Friend tlpTop As FocusScrollTableLayoutPanel
     Friend picHelp As System.Windows.Forms.PictureBox
     Friend picTitleClose As System.Windows.Forms.PictureBox
     Friend lblTitle As System.Windows.Forms.Label
     Friend pnlLeft As System.Windows.Forms.Panel
     Friend picWatermark As System.Windows.Forms.PictureBox
-    Friend WithEvents BottomLayout As LayoutTable
+    Friend WithEvents BottomLayout As FocusScrollTableLayoutPanel
     Friend lblOk As System.Windows.Forms.Label
     Friend lblEsc As System.Windows.Forms.Label
-    Friend WithEvents CompositLayout As LayoutTable
-    Friend tspTools As ToolStripEx
-    Friend tspAdd As ToolStripEx
+    Friend WithEvents CompositLayout As FocusScrollTableLayoutPanel
+    Friend tspTools As ToolStripExtended
+    Friend tspAdd As ToolStripExtended
     Friend WithEvents AddImageLibraryButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents AddTextButton As System.Windows.Forms.ToolStripButton
     Friend lblCompositInfo As System.Windows.Forms.Label
@@ -65,44 +65,44 @@ Partial Class frmImages
     Friend WithEvents SizeProportionalButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents ResizeTimer As System.Windows.Forms.Timer
     Friend pnlComposit As System.Windows.Forms.Panel
-    Friend tlpToolbarShadow As LayoutTable
-    Friend WithEvents ToolbarShadowSizeTrack As TrackBarControl
+    Friend tlpToolbarShadow As FocusScrollTableLayoutPanel
+    Friend WithEvents ToolbarShadowSizeTrack As AutoScrollTrackBar
     Friend lblToolbarShadowDistance As System.Windows.Forms.Label
     Friend lblToolbarShadowSizeValue As System.Windows.Forms.Label
     Friend lblToolbarShadowSize As System.Windows.Forms.Label
     Friend lblToolbarShadowColor As System.Windows.Forms.Label
-    Friend WithEvents ToolbarShadowColorPicker As ColorComboBox
+    Friend WithEvents ToolbarShadowColorPicker As ColorPalettePicker
     Friend WithEvents ToolbarShadowDistanceInput As System.Windows.Forms.NumericUpDown
     Friend lblToolbarShadowAngle As System.Windows.Forms.Label
-    Friend WithEvents ToolbarShadowAngleTrack As TrackBarControl
+    Friend WithEvents ToolbarShadowAngleTrack As AutoScrollTrackBar
     Friend lblToolbarShadowAngleValue As System.Windows.Forms.Label
     Friend lblToolbarShadowOpacity As System.Windows.Forms.Label
-    Friend WithEvents ToolbarShadowOpacityTrack As TrackBarControl
+    Friend WithEvents ToolbarShadowOpacityTrack As AutoScrollTrackBar
     Friend lblToolbarShadowOpacityValue As System.Windows.Forms.Label
     Friend lblToolbarShadowBlur As System.Windows.Forms.Label
-    Friend WithEvents ToolbarShadowBlurTrack As TrackBarControl
+    Friend WithEvents ToolbarShadowBlurTrack As AutoScrollTrackBar
     Friend lblToolbarShadowBlurValue As System.Windows.Forms.Label
-    Friend tlpToolbarOutline As LayoutTable
+    Friend tlpToolbarOutline As FocusScrollTableLayoutPanel
     Friend lblToolbarOutlineColor As System.Windows.Forms.Label
     Friend lblToolbarOutlineSize As System.Windows.Forms.Label
-    Friend WithEvents ToolbarOutlineColorPicker As ColorComboBox
+    Friend WithEvents ToolbarOutlineColorPicker As ColorPalettePicker
     Friend WithEvents ToolbarOutlineSizeInput As System.Windows.Forms.NumericUpDown
-    Friend tlpToolbarBorder As LayoutTable
+    Friend tlpToolbarBorder As FocusScrollTableLayoutPanel
     Friend lblToolbarBorderStyle As System.Windows.Forms.Label
     Friend lblToolbarBorderColor As System.Windows.Forms.Label
     Friend lblToolbarBorderSize As System.Windows.Forms.Label
-    Friend WithEvents ToolbarBorderStyleCombo As ImageComboBox
-    Friend WithEvents ToolbarBorderColorPicker As ColorComboBox
+    Friend WithEvents ToolbarBorderStyleCombo As FontListComboBox
+    Friend WithEvents ToolbarBorderColorPicker As ColorPalettePicker
     Friend WithEvents ToolbarBorderSizeInput As System.Windows.Forms.NumericUpDown
-    Friend WithEvents ToolbarOpacityLayout As LayoutTable
+    Friend WithEvents ToolbarOpacityLayout As FocusScrollTableLayoutPanel
     Friend lblToolbarOpacity As System.Windows.Forms.Label
-    Friend WithEvents ToolbarOpacityTrack As TrackBarControl
+    Friend WithEvents ToolbarOpacityTrack As AutoScrollTrackBar
     Friend lblToolbarOpacityValue As System.Windows.Forms.Label
-    Friend WithEvents FontFamilyCombo As ImageComboBox
+    Friend WithEvents FontFamilyCombo As FontListComboBox
     Friend WithEvents FontSizeCombo As System.Windows.Forms.ComboBox
-    Friend WithEvents TextEditor As RichTextEditor
+    Friend WithEvents TextEditor As RichTextBoxExtended
     Friend WithEvents CompositPicture As System.Windows.Forms.PictureBox
-    Friend WithEvents ImageToolStrip As ToolStripEx
+    Friend WithEvents ImageToolStrip As ToolStripExtended
     Friend WithEvents ImageLibraryButton As System.Windows.Forms.ToolStripButton
     Friend lblSourcePath As System.Windows.Forms.Label
     Friend tslImageFitMode As System.Windows.Forms.ToolStripLabel
@@ -111,14 +111,14 @@ Partial Class frmImages
     Friend WithEvents ToolbarShadowGroupLabel As System.Windows.Forms.Label
     Friend WithEvents ToolbarBorderGroupLabel As System.Windows.Forms.Label
     Friend WithEvents ToolbarOutlineGroupLabel As System.Windows.Forms.Label
-    Friend tspCompositSave As ToolStripEx
+    Friend tspCompositSave As ToolStripExtended
     Friend WithEvents CompositSaveButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents CompositCancelButton As System.Windows.Forms.ToolStripButton
     Friend tspCompositSep As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents CompositFontStyleLayout As LayoutTable
+    Friend WithEvents CompositFontStyleLayout As FocusScrollTableLayoutPanel
     Friend WithEvents CompositFontStylesPanel As System.Windows.Forms.Panel
-    Friend WithEvents FontStyleScrollUp As VerticalScrollButton
-    Friend WithEvents FontStyleScrollDown As VerticalScrollButton
+    Friend WithEvents FontStyleScrollUp As ArrowControl
+    Friend WithEvents FontStyleScrollDown As ArrowControl
     Friend WithEvents TeamModeMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents TeamStyleAddItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TeamStyleLoadImageItem As System.Windows.Forms.ToolStripMenuItem
@@ -128,11 +128,11 @@ Partial Class frmImages
     Friend WithEvents TeamStyleDeleteItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TeamStyleResetImageItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CompositFontStyleInnerPanel As System.Windows.Forms.Panel
-    Friend WithEvents CompositTextCombosLayout As LayoutTable
+    Friend WithEvents CompositTextCombosLayout As FocusScrollTableLayoutPanel
     Friend WithEvents SourceCompositButton As System.Windows.Forms.ToolStripButton
-    Friend tspImageZoom As ToolStripEx
+    Friend tspImageZoom As ToolStripExtended
     Friend tsbImageZoom As System.Windows.Forms.ToolStripDropDownButton
-    Friend tspCompositZoom As ToolStripEx
+    Friend tspCompositZoom As ToolStripExtended
     Friend WithEvents AddSelectButton As System.Windows.Forms.ToolStripButton
     Friend tsbAddZoom As System.Windows.Forms.ToolStripDropDownButton
     Friend WithEvents CropFitButton As System.Windows.Forms.ToolStripButton
@@ -150,7 +150,7 @@ Partial Class frmImages
     Friend WithEvents AddSeparator4 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents RoundnessGroupLabel As System.Windows.Forms.Label
     Friend WithEvents RoundnessInput As System.Windows.Forms.NumericUpDown
-    Friend WithEvents RoundnessTrack As TrackBarControl
+    Friend WithEvents RoundnessTrack As AutoScrollTrackBar
     Friend WithEvents RoundnessPanel As System.Windows.Forms.Panel
     Friend WithEvents BorderTypeLabel As System.Windows.Forms.Label
     Friend WithEvents BorderTypeCombo As System.Windows.Forms.ComboBox

@@ -1,5 +1,5 @@
 Partial Class frmImages
-    Implements IImageStyleEditor
+    Implements IModalDialog
 
 #Region "Declarations"
 
@@ -39,7 +39,7 @@ Partial Class frmImages
 
 
     Private m_tPreviewBackcolor As Color
-    Private m_oComposits As CompositCollection
+    Private m_oComposits As ElementRegistry
     Private m_oElm As HtmlElement
     Private m_bEditAsComposit As Boolean
     Private m_sFileGuid As String
@@ -48,8 +48,8 @@ Partial Class frmImages
 
         Private m_imgSimpleEditSourceImage As Image
         Private m_imgSimpleEditSourceImagePreview As Image
-        Private m_oImgStyle As ImageStyleInfo
-        Private m_oSrcHtmlImg As HtmlImageInfo
+        Private m_oImgStyle As BorderSettings2
+        Private m_oSrcHtmlImg As ImageItem
         Private m_oDstImage As Image
 
         ''' <summary>
@@ -83,7 +83,7 @@ Partial Class frmImages
     Private m_tCroppedSel As Rectangle
     Private m_tPtSelMoveInit As Point
     Private m_bIsMoving As Boolean
-    Private m_eSizing As SizingDirection
+    Private m_eSizing As SelectionAnchor
     Private m_tAnhorSize As Size
     Private m_atAnchors() As Rectangle
     Private m_bIsDrawing As Boolean
@@ -165,10 +165,10 @@ Partial Class frmImages
     ''' <summary>
     ''' Gets the dropdown backcolor
     ''' </summary>
-    Private WithEvents m_oDropDownBackcolor As ColorDropDown
-    Private WithEvents m_oDropDownRtfBackcolor As ColorDropDown
-    Private WithEvents m_oDropDownRtfTextColor As ColorDropDown
-    Private WithEvents m_oDropDownRtfTextBackColor As ColorDropDown
+    Private WithEvents m_oDropDownBackcolor As ColorPicker
+    Private WithEvents m_oDropDownRtfBackcolor As ColorPicker
+    Private WithEvents m_oDropDownRtfTextColor As ColorPicker
+    Private WithEvents m_oDropDownRtfTextBackColor As ColorPicker
 
     ''' <summary>
     ''' Enumerates toolbar view mode
@@ -197,14 +197,14 @@ Partial Class frmImages
     ''' <summary>
     ''' Last showing color picket
     ''' </summary>
-    Private m_oShownColorDropDown As ColorDropDown
+    Private m_oShownColorDropDown As ColorPicker
 
     Private m_bToolbarColorDropppingDown As Boolean
 
     Private m_bToolbarDropDownHasValues As Boolean
 
     Private m_iToolbarOpacity As Integer
-    Private m_eToolbarBorderStyle As ToolbarDefinitions.BorderStyleKind
+    Private m_eToolbarBorderStyle As BorderSettings.BorderLineStyle
     Private m_iToolbarBorderColor As Integer
     Private m_snToolbarBorderSize As Single
     Private m_iToolbarOutlineColor As Integer
@@ -227,7 +227,7 @@ Partial Class frmImages
 
 #Region "Composit management"
 
-    Dim m_eMouseOperation As MouseOperation
+    Dim m_eMouseOperation As DragTarget
 
     Private m_tMouseDown As Point
     Private m_tRcCompositBackMove As Rectangle
@@ -254,7 +254,7 @@ Partial Class frmImages
     ''' Holds a copy of the last copied element
     ''' </summary>
     ''' <remarks>Only one kind of element (text/image) can be contained at a time</remarks>
-    Dim m_oCopiedElement As CopiedElement
+    Dim m_oCopiedElement As CanvasItem
 
     Dim m_bCompositIsDirty As Boolean
 
@@ -277,7 +277,7 @@ Partial Class frmImages
 
 #End Region
 
-    Private WithEvents m_oComposit As CompositControl
+    Private WithEvents m_oComposit As ElementCollection
 
 #Region "Zoom management"
     ''' <summary>
@@ -309,6 +309,14 @@ Partial Class frmImages
 
     Private WithEvents m_oTtpCompositStyleText As ToolTip
     Private WithEvents m_oTmrKmeans As Timer
+
+    Public Overloads Function ShowDialog(ByVal Owner As Form) As DialogResult Implements IModalDialog.ShowDialog
+        Return MyBase.ShowDialog(Owner)
+    End Function
+
+    Public Shadows Sub Dispose() Implements IModalDialog.Dispose
+        MyBase.Dispose()
+    End Sub
 
     ''' <summary>
     ''' LockWindowUpdate is the Win32 call that stops one window from repainting until it is called
