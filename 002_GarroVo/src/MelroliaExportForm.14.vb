@@ -89,9 +89,9 @@ Partial Friend Class MelroliaExportForm
                     Case Else
                         tmpPath = "DefaultTemplateFile"
                 End Select
-                tmpPath = ApplicationHost.Computer.FileSystem.CombinePath(Application.StartupPath, tmpPath)
+                tmpPath = My.Computer.FileSystem.CombinePath(Application.StartupPath, tmpPath)
                 If Not File.Exists(tmpPath) Then
-                    tmpPath = ApplicationHost.Computer.FileSystem.CombinePath(Application.StartupPath, "DefaultTemplateFile")
+                    tmpPath = My.Computer.FileSystem.CombinePath(Application.StartupPath, "DefaultTemplateFile")
                 End If
 
                 tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.GetString("MenuDefaultTemplateMelrolia")), ToolStripMenuItem)
@@ -122,7 +122,7 @@ Partial Friend Class MelroliaExportForm
 
                 AddHandler tsmnNewItem.Click, AddressOf tsmTemplateItem_MouseDown
 
-                For Each tmpPlugin As IMelroliaExportPlugin In ApplicationHost.ExportHost.MelroliaPlugins
+                For Each tmpPlugin As IMelroliaExportPlugin In My.Application.MelroliaPlugins
                     tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.GetString("MenuTemplatePlugin", tmpPlugin.Name)), ToolStripMenuItem)
                     tsmnNewItem.Image = tmpPlugin.Icon16(AppUtilities.EditorBackColor)
 

@@ -109,7 +109,7 @@ Partial Friend Class MelroliaExportForm
             message = StringTable.GetText("", 60374)
         End Select
         If AppUtilities.AskUser(Me, message, AppUtilities.MessageSeverity.Question Or AppUtilities.MessageSeverity.YesNo) = MsgBoxResult.Yes Then
-          targetFile = Path.Combine(ApplicationHost.ExportHost.Info.DirectoryPath, targetFile)
+          targetFile = Path.Combine(My.Application.Info.DirectoryPath, targetFile)
           File.WriteAllBytes(targetFile, data)
         End If
       End If
@@ -145,7 +145,7 @@ Partial Friend Class MelroliaExportForm
         Case 3
           folder = AppUtilities.ApplicationDataFolder
         Case 4
-          folder = ApplicationHost.ExportHost.Info.DirectoryPath
+          folder = My.Application.Info.DirectoryPath
         Case 5
           Dim filePath As String = Path.Combine(AppUtilities.ApplicationDataFolder, StringTable.GetText("", 62982))
           If Not File.Exists(filePath) Then
@@ -175,16 +175,16 @@ Partial Friend Class MelroliaExportForm
   Private Sub HandleSaveAsMenuClick(ByVal sender As Object, ByVal e As EventArgs)
     Try
       Dim node As ExportNodeGroup.ExportNode = CType(CType(sender, ToolStripMenuItem).Tag, ExportNodeGroup.ExportNode)
-      If Not ApplicationHost.Computer.FileSystem.DirectoryExists(node.Path) Then
-        ApplicationHost.Computer.FileSystem.CreateDirectory(node.Path)
+      If Not My.Computer.FileSystem.DirectoryExists(node.Path) Then
+        My.Computer.FileSystem.CreateDirectory(node.Path)
       End If
       Dim fileName As String = String.Empty
       With sfdSave
         .Title = StringFormatter.FormatText(StringTable.GetText("", 57924), node.Name)
-        .Filter = StringFormatter.FormatText(StringTable.GetText("", 59288), ApplicationHost.ExportHost.Info.Title) & StringTable.GetText("", 63461)
+        .Filter = StringFormatter.FormatText(StringTable.GetText("", 59288), My.Application.Info.Title) & StringTable.GetText("", 63461)
         .InitialDirectory = CStr(AppUtilities.GetSetting(StringTable.GetText("", 63728) & node.Name.Replace(StringTable.GetText("", 62573), String.Empty), node.Path))
         If CurrentFile.Length <> 0 AndAlso Dir(CurrentFile, FileAttribute.Hidden) <> String.Empty Then
-          Dim currentInfo As FileInfo = ApplicationHost.Computer.FileSystem.GetFileInfo(CurrentFile)
+          Dim currentInfo As FileInfo = My.Computer.FileSystem.GetFileInfo(CurrentFile)
           .FileName = currentInfo.Name
         Else
           .FileName = String.Empty
@@ -206,7 +206,7 @@ Partial Friend Class MelroliaExportForm
           Return
         End If
       Else
-        AppUtilities.SaveSetting(StringTable.GetText("", 63728) & node.Name.Replace(StringTable.GetText("", 62573), String.Empty), ApplicationHost.Computer.FileSystem.GetParentPath(fileName))
+        AppUtilities.SaveSetting(StringTable.GetText("", 63728) & node.Name.Replace(StringTable.GetText("", 62573), String.Empty), My.Computer.FileSystem.GetParentPath(fileName))
       End If
       SaveDocument(True, fileName)
     Catch ex As Exception

@@ -8,7 +8,7 @@ Partial Class MelroliaExportForm
 #Region "Export"
    Private Sub ShowExportMenu2(sender As Object, e As System.Windows.Forms.MouseEventArgs)
       Try
-         If m_eRunMode = msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.MenuPopup AndAlso Not ApplicationHost.Computer.Keyboard.CtrlKeyDown Then
+         If m_eRunMode = msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.MenuPopup AndAlso Not My.Computer.Keyboard.CtrlKeyDown Then
             RunExport(ExportModes.ExportMode.SendBlaster4)
          Else
 
@@ -34,7 +34,7 @@ Partial Class MelroliaExportForm
             menuRegular.ForeColor = Color.White
             AddHandler menuRegular.Click, AddressOf Me.OnExportMenuItemClick
 
-            For Each plugin As msplugin.clsMsPlugin.IMelroliaExportPlugin In ApplicationHost.ExportHost.Plugins
+            For Each plugin As msplugin.clsMsPlugin.IMelroliaExportPlugin In My.Application.Plugins
                Dim pluginItem As ToolStripMenuItem = CType(PageContextMenu.Items.Add(plugin.MenuText(LocaleSettings.InstallFolder)), ToolStripMenuItem)
                pluginItem.Image = plugin.Icon16(AppUtilities.IconScale)
                pluginItem.Tag = plugin.PluginId
@@ -164,7 +164,7 @@ Partial Class MelroliaExportForm
 
             Case Else
                Dim selectedPlugin As msplugin.clsMsPlugin.IMelroliaExportPlugin = Nothing
-               For Each candidate As msplugin.clsMsPlugin.IMelroliaExportPlugin In ApplicationHost.ExportHost.Plugins
+               For Each candidate As msplugin.clsMsPlugin.IMelroliaExportPlugin In My.Application.Plugins
                   If commandId = candidate.PluginId Then
                      selectedPlugin = candidate
                      Exit For
@@ -236,9 +236,9 @@ Partial Class MelroliaExportForm
                       StringFormatter.Format(StringTable.GetText("", 59787), {}) & StringTable.GetText("", 62826) &
                       StringFormatter.Format(StringTable.GetText("", 57457), {}) & StringTable.GetText("", 59551)
             .FilterIndex = index
-            .InitialDirectory = CStr(AppUtilities.GetSetting(StringTable.GetText("", 57565), ApplicationHost.Computer.FileSystem.SpecialDirectories.MyPictures))
+            .InitialDirectory = CStr(AppUtilities.GetSetting(StringTable.GetText("", 57565), My.Computer.FileSystem.SpecialDirectories.MyPictures))
             If CurrentFile.Length <> 0 AndAlso Dir(CurrentFile, FileAttribute.Hidden) <> String.Empty Then
-               Dim file As IO.FileInfo = ApplicationHost.Computer.FileSystem.GetFileInfo(CurrentFile)
+               Dim file As IO.FileInfo = My.Computer.FileSystem.GetFileInfo(CurrentFile)
                .FileName = file.Name.Substring(0, file.Name.Length - file.Extension.Length)
             Else
                .FileName = String.Empty
@@ -255,7 +255,7 @@ Partial Class MelroliaExportForm
 
             imageFile = .FileName
             index = .FilterIndex
-            AppUtilities.SaveSetting(StringTable.GetText("", 57565), ApplicationHost.Computer.FileSystem.GetParentPath(imageFile))
+            AppUtilities.SaveSetting(StringTable.GetText("", 57565), My.Computer.FileSystem.GetParentPath(imageFile))
             AppUtilities.SaveSetting(StringTable.GetText("", 57446), .FilterIndex)
          End With
 

@@ -9,11 +9,11 @@ Partial Friend Class MelroliaExportForm
             Dim x As Integer = New Random().Next(1, 4)
             Select Case x
                 Case 1
-                    ApplicationHost.ExportHost.Hotspot01(True)
+                    My.Application.Hotspot01(True)
                 Case 2
-                    ApplicationHost.ExportHost.Hotspot02(True)
+                    My.Application.Hotspot02(True)
                 Case 3
-                    ApplicationHost.ExportHost.Hotspot03(True)
+                    My.Application.Hotspot03(True)
             End Select
 
             Select Case nCampaign

@@ -252,13 +252,13 @@ Partial Friend Class MelroliaExportForm
             Dim msrsPaidState As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
             Select Case New Random().Next(1, 4)
                 Case 1
-                    msrsPaidState = ApplicationHost.ExportHost.GetRegistrationState1(False)
+                    msrsPaidState = My.Application.GetRegistrationState1(False)
                 Case 2
-                    msrsPaidState = ApplicationHost.ExportHost.GetRegistrationState2(False)
+                    msrsPaidState = My.Application.GetRegistrationState2(False)
                 Case 3
-                    msrsPaidState = ApplicationHost.ExportHost.GetRegistrationState3(False)
+                    msrsPaidState = My.Application.GetRegistrationState3(False)
                 Case 4
-                    msrsPaidState = ApplicationHost.ExportHost.GetRegistrationState4(False)
+                    msrsPaidState = My.Application.GetRegistrationState4(False)
             End Select
             If msrsPaidState = AppUtilities.MelroliaRegistrationStateEnum.Basic Then
                 Dim tmiUpgrade As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("UnlockGarroVoAdvanced", 62908))), ToolStripMenuItem)
@@ -301,13 +301,13 @@ Partial Friend Class MelroliaExportForm
             '' Optimize 5
             Select Case New Random().Next(1, 4)
                 Case 1
-                    msrsPaidState = ApplicationHost.ExportHost.GetRegistrationState1(True)
+                    msrsPaidState = My.Application.GetRegistrationState1(True)
                 Case 2
-                    msrsPaidState = ApplicationHost.ExportHost.GetRegistrationState2(True)
+                    msrsPaidState = My.Application.GetRegistrationState2(True)
                 Case 3
-                    msrsPaidState = ApplicationHost.ExportHost.GetRegistrationState3(True)
+                    msrsPaidState = My.Application.GetRegistrationState3(True)
                 Case -1
-                    msrsPaidState = ApplicationHost.ExportHost.GetRegistrationState4(True)
+                    msrsPaidState = My.Application.GetRegistrationState4(True)
             End Select
             Dim screenResHeight As Integer = CInt(AppUtilities.ScreenInfo.Tables(0).Rows(0)(StringTable.GetText("LogicalScreenResolutionHeight", 59936)))
             Dim b_addedLayers As Boolean = False
@@ -320,7 +320,7 @@ Partial Friend Class MelroliaExportForm
                 AddHandler tmiOptimize.Click, AddressOf OnMenuItemClick4
                 b_addedLayers = True
             End If
-            If b_addedLayers = False AndAlso AppUtilities.ScreenInfo.Tables(0).Rows.Count <> ApplicationHost.ExportHost.DefaultLayoutCount Then
+            If b_addedLayers = False AndAlso AppUtilities.ScreenInfo.Tables(0).Rows.Count <> My.Application.DefaultLayoutCount Then
                 Dim tmiReset As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("ResetLayout", 62054))), ToolStripMenuItem)
                 tmiReset.Tag = 8
                 tmiReset.BackColor = AppUtilities.AccentColor
@@ -344,7 +344,7 @@ Partial Friend Class MelroliaExportForm
             AddHandler tmiDuplicate.Click, AddressOf OnMenuItemClick4
             DirectCast(PageContextMenu.Items.Add(StringTable.GetText("-", 61008)), ToolStripSeparator).BackColor = AppUtilities.AccentColor
             '' Theme 4
-            Dim tmiTheme As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("[ThemeName]", 59810), ApplicationHost.ExportHost.Info.Title)), ToolStripMenuItem)
+            Dim tmiTheme As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("[ThemeName]", 59810), My.Application.Info.Title)), ToolStripMenuItem)
             tmiTheme.Tag = 4
             tmiTheme.BackColor = AppUtilities.AccentColor
             tmiTheme.ForeColor = Color.White
@@ -398,13 +398,13 @@ Partial Friend Class MelroliaExportForm
         Dim msrsPaidStateBasic As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
         Select Case New Random().Next(1, 4)
             Case 1
-                msrsPaidStateBasic = ApplicationHost.ExportHost.GetRegistrationState1(False)
+                msrsPaidStateBasic = My.Application.GetRegistrationState1(False)
             Case 2
-                msrsPaidStateBasic = ApplicationHost.ExportHost.GetRegistrationState2(False)
+                msrsPaidStateBasic = My.Application.GetRegistrationState2(False)
             Case 3
-                msrsPaidStateBasic = ApplicationHost.ExportHost.GetRegistrationState3(False)
+                msrsPaidStateBasic = My.Application.GetRegistrationState3(False)
             Case 4
-                msrsPaidStateBasic = ApplicationHost.ExportHost.GetRegistrationState4(False)
+                msrsPaidStateBasic = My.Application.GetRegistrationState4(False)
         End Select
         Dim b_basic As Boolean = msrsPaidStateBasic <= 0
         SetPanelVisibility(b_basic)
@@ -412,13 +412,13 @@ Partial Friend Class MelroliaExportForm
         Dim msrsPaidState As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
         Select Case New Random().Next(1, 4)
             Case 1
-                msrsPaidState = ApplicationHost.ExportHost.GetRegistrationState1(True)
+                msrsPaidState = My.Application.GetRegistrationState1(True)
             Case 2
-                msrsPaidState = ApplicationHost.ExportHost.GetRegistrationState2(True)
+                msrsPaidState = My.Application.GetRegistrationState2(True)
             Case 3
-                msrsPaidState = ApplicationHost.ExportHost.GetRegistrationState3(True)
+                msrsPaidState = My.Application.GetRegistrationState3(True)
             Case 4
-                msrsPaidState = ApplicationHost.ExportHost.GetRegistrationState4(True)
+                msrsPaidState = My.Application.GetRegistrationState4(True)
         End Select
         If CInt(AppUtilities.ScreenInfo.Tables(0).Rows(0)(StringTable.GetText("LogicalScreenResolutionHeight", 59936))) > 800 OrElse msrsPaidState < 2 Then
             Return

@@ -150,9 +150,9 @@ Partial Friend Class MelroliaExportForm
             Dim caption As String = sCaption
             Select Case True
                 Case p Is logWeb
-                    caption = StringFormatter.FormatText(LocRM.GetString("tClickToEditSignatureUnderVariable"), New String() {ApplicationHost.ExportHost.Info.Title})
+                    caption = StringFormatter.FormatText(LocRM.GetString("tClickToEditSignatureUnderVariable"), New String() {My.Application.Info.Title})
                 Case p Is paneUnfiltered
-                    caption = StringFormatter.FormatText(LocRM.GetString("tClickToToEditUnfilteredUnderVariables"), New String() {ApplicationHost.ExportHost.Info.Title})
+                    caption = StringFormatter.FormatText(LocRM.GetString("tClickToToEditUnfilteredUnderVariables"), New String() {My.Application.Info.Title})
                 Case p Is MenuPreviewPanel
                     If AppUtilities.CompactMode Then
                         If IsInTopHalf(CType(sender, Panel), e.Y) Then

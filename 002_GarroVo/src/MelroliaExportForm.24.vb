@@ -180,7 +180,7 @@ Partial Friend Class MelroliaExportForm
                 sf.Alignment = StringAlignment.Near
                 layoutRect = New Rectangle(innerSpacing, contentRect.Top, listTop - innerSpacing - DpiScaler.bef(2), CInt(contentRect.Height / 4 - DpiScaler.bef(2)))
                 g.DrawString(StringFormatter.bfz(StringTable.htk("", 61286)).ToUpper, titleFont, Brushes.Black, layoutRect, sf)
-                nameParts = {ApplicationHost.ExportHost.Info.Title, StringTable.htk("", 63692), StringTable.htk("", 59145)}
+                nameParts = {My.Application.Info.Title, StringTable.htk("", 63692), StringTable.htk("", 59145)}
                 For k As Integer = 0 To 2
                   layoutRect.Offset(0, CInt(contentRect.Height / 4) - gapUnderContent)
                   layoutFont = boldFont
@@ -218,9 +218,9 @@ Partial Friend Class MelroliaExportForm
                   End If
                   partDate = String.Empty
                   If datePartIndex = 0 AndAlso m_dtPreheaderDateTime.Date = Now.Date Then
-                    partDate = m_dtPreheaderDateTime.ToString(ApplicationHost.ExportHost.htv.DateTimeFormat.ShortTimePattern)
+                    partDate = m_dtPreheaderDateTime.ToString(My.Application.htv.DateTimeFormat.ShortTimePattern)
                   Else
-                    partDate = m_dtPreheaderDateTime.AddDays(-datePartIndex).Date.ToString(ApplicationHost.ExportHost.htv.DateTimeFormat.ShortDatePattern)
+                    partDate = m_dtPreheaderDateTime.AddDays(-datePartIndex).Date.ToString(My.Application.htv.DateTimeFormat.ShortDatePattern)
                   End If
                   g.DrawString(partDate, Me.Font, Brushes.Black, zoneRect, sf)
                 Next

@@ -99,15 +99,15 @@ Partial Friend Class MelroliaExportForm
                         sfLeft.Alignment = StringAlignment.Far
                         gCanvas.DrawString(StringFormatter.Format(StringTable.GetString("", 60429)), fntBase, Brushes.DodgerBlue, rcFirstLine, sfLeft)
 
-                        Dim asSubject As String() = {ApplicationHost.ExportHost.Info.Title, StringTable.GetString("", 63692), StringTable.GetString("", 59145)}
+                        Dim asSubject As String() = {My.Application.Info.Title, StringTable.GetString("", 63692), StringTable.GetString("", 59145)}
                         Dim asFrom As String() = {String.Empty, StringFormatter.Format(StringTable.GetString("", 59981)), StringFormatter.Format(StringTable.GetString("", 62208))}
                         Dim asTo As String() = {String.Empty, StringFormatter.Format(StringTable.GetString("", 59931)), StringFormatter.Format(StringTable.GetString("", 60286))}
-                        Dim asTime As String() = {m_dtPreheaderDateTime.ToString(ApplicationHost.ExportHost.Culture.DateTimeFormat.ShortTimePattern),
-                                                  m_dtPreheaderDateTime.AddDays(-1).Date.ToString(ApplicationHost.ExportHost.Culture.DateTimeFormat.ShortDatePattern),
-                                                  m_dtPreheaderDateTime.AddDays(-2).Date.ToString(ApplicationHost.ExportHost.Culture.DateTimeFormat.ShortDatePattern)}
+                        Dim asTime As String() = {m_dtPreheaderDateTime.ToString(My.Application.Culture.DateTimeFormat.ShortTimePattern),
+                                                  m_dtPreheaderDateTime.AddDays(-1).Date.ToString(My.Application.Culture.DateTimeFormat.ShortDatePattern),
+                                                  m_dtPreheaderDateTime.AddDays(-2).Date.ToString(My.Application.Culture.DateTimeFormat.ShortDatePattern)}
 
                         If m_dtPreheaderDateTime.Date <> Now.Date Then
-                            asTime(0) = m_dtPreheaderDateTime.Date.ToString(ApplicationHost.ExportHost.Culture.DateTimeFormat.ShortDatePattern)
+                            asTime(0) = m_dtPreheaderDateTime.Date.ToString(My.Application.Culture.DateTimeFormat.ShortDatePattern)
                         End If
 
                         ' Paint the sender icon - SENDER IMAGE

@@ -14,7 +14,7 @@ Partial Friend Class MelroliaExportForm
         Try
             Dim requestVersion As Integer = 1
             Dim response As String = String.Empty
-            Dim versionKey = CursorHelper.FormatVersion(ApplicationHost.ExportHost.Info.Version)
+            Dim versionKey = CursorHelper.FormatVersion(My.Application.Info.Version)
             Dim versionParts() As String
             Using client As New WebClient
                 With client
@@ -34,17 +34,17 @@ Partial Friend Class MelroliaExportForm
             Dim product As AppUtilities.ProductEntry = Nothing
             Select Case productIndex
                 Case 1
-                    registrationState = ApplicationHost.ExportHost.GetProductState1(False)
-                    product = ApplicationHost.ExportHost.Product1
+                    registrationState = My.Application.GetProductState1(False)
+                    product = My.Application.Product1
                 Case 2
-                    registrationState = ApplicationHost.ExportHost.GetProductState2(False)
-                    product = ApplicationHost.ExportHost.Product2
+                    registrationState = My.Application.GetProductState2(False)
+                    product = My.Application.Product2
                 Case 3
-                    registrationState = ApplicationHost.ExportHost.GetProductState3(False)
-                    product = ApplicationHost.ExportHost.Product3
+                    registrationState = My.Application.GetProductState3(False)
+                    product = My.Application.Product3
                 Case 4
-                    registrationState = ApplicationHost.ExportHost.GetProductState4(False)
-                    product = ApplicationHost.ExportHost.Product4
+                    registrationState = My.Application.GetProductState4(False)
+                    product = My.Application.Product4
             End Select
             e.Result = New UpdateCheckResult(UpdateStatus.Invalid, String.Empty, String.Empty, Nothing, registrationState)
             Dim latestVersion As String = String.Empty
@@ -52,7 +52,7 @@ Partial Friend Class MelroliaExportForm
                 latestVersion += Format(Val(versionParts(i)), StringTable.GetString("", 61625))
             Next
             Dim currentVersion = String.Empty
-            With ApplicationHost.ExportHost.Info.Version
+            With My.Application.Info.Version
                 currentVersion = Format(.Major, StringTable.GetString("", 61625)) & Format(.Minor, StringTable.GetString("", 61625)) & Format(.Build, StringTable.GetString("", 61625)) & Format(.Revision, StringTable.GetString("", 61625))
             End With
             Dim latestNumber As Integer = CInt(Val(latestVersion))
@@ -96,7 +96,7 @@ Partial Friend Class MelroliaExportForm
             e.Result = ex
         Finally : While OwnedForms.Length > 0
                 Thread.Sleep(500)
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
             End While
         End Try
     End Sub

@@ -113,7 +113,7 @@ Partial Friend Class MelroliaExportForm
 
                                 Me.Cursor = Cursors.Default
 
-                                Dim t As String = caption & StringTable.GetString("", 63510) & StringFormatter.Format(StringTable.GetString("", 62351), ApplicationHost.ExportHost.Info.Title)
+                                Dim t As String = caption & StringTable.GetString("", 63510) & StringFormatter.Format(StringTable.GetString("", 62351), My.Application.Info.Title)
                                 ShowMessageBox(t, AppUtilities.MessageSeverity.Information, True)
                                 bIconUpdated = True
                             End If
@@ -216,7 +216,7 @@ Partial Friend Class MelroliaExportForm
 
                                     Dim addMsg As String = String.Empty
                                     Dim currentVersion As String = String.Empty
-                                    With ApplicationHost.ExportHost.Info.Version
+                                    With My.Application.Info.Version
                                         currentVersion = Format(.Major, StringTable.GetString("", 61625)) & Format(.Minor, StringTable.GetString("", 61625)) & Format(.Build, StringTable.GetString("", 61625)) & Format(.Revision, StringTable.GetString("", 61625))
                                     End With
                                     If CInt(Val(updateCheckResults.LatestVersion)) > CInt(Val(currentVersion)) Then

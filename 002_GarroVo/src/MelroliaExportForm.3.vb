@@ -22,7 +22,7 @@ Partial Friend Class MelroliaExportForm
         m_sLastTextContextWord = String.Empty
 
         ' Show spell checking menus
-        If ApplicationHost.ExportHost.hua IsNot Nothing Then
+        If My.Application.hua IsNot Nothing Then
             Try
                 ' Initialize word to use for suggestions and errors
                 m_sLastTextContextWord = Document.gec(e)
@@ -34,10 +34,10 @@ Partial Friend Class MelroliaExportForm
                 Dim bHasErrors As Boolean = False
                 Dim bHasSuggestions As Boolean = False
                 If m_sLastTextContextWord.Length > 0 Then
-                    alRet = ApplicationHost.ExportHost.hua.GetErrors(m_sLastTextContextWord)
+                    alRet = My.Application.hua.GetErrors(m_sLastTextContextWord)
                     bHasErrors = (alRet IsNot Nothing AndAlso alRet.Count > 0)
 
-                    alSugs = ApplicationHost.ExportHost.hua.GetSuggestions(m_sLastTextContextWord)
+                    alSugs = My.Application.hua.GetSuggestions(m_sLastTextContextWord)
                     bHasSuggestions = (alSugs IsNot Nothing AndAlso alSugs.Count > 0)
                 End If
 
@@ -105,8 +105,8 @@ Partial Friend Class MelroliaExportForm
                 Dim alLanguages As List(Of String) = Nothing
                 Dim sCurrentLanguage As String = ""
 
-                alLanguages = ApplicationHost.ExportHost.hua.SupportedLanguages
-                sCurrentLanguage = ApplicationHost.ExportHost.hua.LanguageTag
+                alLanguages = My.Application.hua.SupportedLanguages
+                sCurrentLanguage = My.Application.hua.LanguageTag
 
                 If alLanguages IsNot Nothing AndAlso alLanguages.Count > 0 Then
                     If bAdded Then AddMenuSeparator(Nothing)

@@ -17,13 +17,13 @@ Partial Friend Class MelroliaExportForm
             Dim state As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
             Select Case New Random().Next(1, 4)
                 Case 1
-                    state = ApplicationHost.ExportHost.wg(False)
+                    state = My.Application.wg(False)
                 Case 2
-                    state = ApplicationHost.ExportHost.wk(False)
+                    state = My.Application.wk(False)
                 Case 3
-                    state = ApplicationHost.ExportHost.wm(False)
+                    state = My.Application.wm(False)
                 Case 4
-                    state = ApplicationHost.ExportHost.wo(False)
+                    state = My.Application.wo(False)
             End Select
 
             Dim bShowExtra As Boolean = CBool(If(state < 1, False, AppUtilities.hgp(StringTable.htk("", 62674), False) = True))
@@ -46,17 +46,17 @@ Partial Friend Class MelroliaExportForm
             Dim product As AppUtilities.ProductEntry = Nothing
             Select Case iCheck
                 Case 1
-                    state = ApplicationHost.ExportHost.wg(False)
-                    product = ApplicationHost.ExportHost.huc
+                    state = My.Application.wg(False)
+                    product = My.Application.huc
                 Case 2
-                    state = ApplicationHost.ExportHost.wk(False)
-                    product = ApplicationHost.ExportHost.hud
+                    state = My.Application.wk(False)
+                    product = My.Application.hud
                 Case 3
-                    state = ApplicationHost.ExportHost.wm(False)
-                    product = ApplicationHost.ExportHost.hue
+                    state = My.Application.wm(False)
+                    product = My.Application.hue
                 Case 4
-                    state = ApplicationHost.ExportHost.wo(False)
-                    product = ApplicationHost.ExportHost.huf
+                    state = My.Application.wo(False)
+                    product = My.Application.huf
             End Select
 
             If state < 1 Then Exit Sub
@@ -132,7 +132,7 @@ Partial Friend Class MelroliaExportForm
         Finally
             Do While OwnedForms.Length > 0
                 Thread.Sleep(500)
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
             Loop
         End Try
     End Sub
@@ -160,7 +160,7 @@ Partial Friend Class MelroliaExportForm
                 End If
 
                 'Prompt to install
-                Dim sUpdateTitle As String = StringFormatter.bfz(StringTable.htk("", 62553), ApplicationHost.ExportHost.Info.Title)
+                Dim sUpdateTitle As String = StringFormatter.bfz(StringTable.htk("", 62553), My.Application.Info.Title)
                 ShowMessageBox(sUpdateTitle, AppUtilities.MessageSeverity.Exclamation, True)
                 IsSetupDownloading = False
             Else

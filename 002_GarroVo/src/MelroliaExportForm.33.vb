@@ -14,13 +14,13 @@ Partial Friend Class MelroliaExportForm
         Dim iRnd As Integer = New Random().Next(1, 4)
         Select Case iRnd
             Case 1
-                eRegState = ApplicationHost.ExportHost.CheckRegistration1(False)
+                eRegState = My.Application.CheckRegistration1(False)
             Case 2
-                eRegState = ApplicationHost.ExportHost.CheckRegistration2(False)
+                eRegState = My.Application.CheckRegistration2(False)
             Case 3
-                eRegState = ApplicationHost.ExportHost.CheckRegistration3(False)
+                eRegState = My.Application.CheckRegistration3(False)
             Case 4
-                eRegState = ApplicationHost.ExportHost.CheckRegistration4(False)
+                eRegState = My.Application.CheckRegistration4(False)
         End Select
 
         SetPanelVisibility(eRegState <= 0)
@@ -28,7 +28,7 @@ Partial Friend Class MelroliaExportForm
         RefreshRegistrationState()
 
         Icon = My.Resources.ifj
-        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.configurationservice,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.configurationservice,,", New String() {}), False)
 
         AppUtilities.StopFrequencyCounter()
         DisplayFrequencyCounter(False)
@@ -43,7 +43,7 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.SaveRegistryKey("CANVAS_SIZE_VARIANCE", StyleModel.GetDefaultCanvasVariance())
         End If
 
-        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.browserengine,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.browserengine,,", New String() {}), False)
 
         Document = New StyleModel(MainBrowser,
                                   CType(AppUtilities.GetRegistryKey("CANVAS_SIZE_WIDTH", StyleModel.GetDefaultCanvasWidth()), StyleModel.ThemeColor),
@@ -57,7 +57,7 @@ Partial Friend Class MelroliaExportForm
 
         UndoRedo = New ExportJob(Me)
 
-        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.initializingengine,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.initializingengine,,", New String() {}), False)
 
         'It may be possible that document completed event will not happen in time.
         'If event didn't fire after the a certain amount,of time
@@ -146,7 +146,7 @@ Partial Friend Class MelroliaExportForm
         m_oHostFontSize.Padding = Padding.Empty
         TextPanel.Items.Insert(1, m_oHostFontSize)
 
-        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.menuinterface,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.menuinterface,,", New String() {}), False)
 
         HostColorPickerInDropDown(FontForeColorButton, DropDownForeColorPicker)
         HostColorPickerInDropDown(FontBackColorButton, DropDownBackColorPicker)
@@ -169,7 +169,7 @@ Partial Friend Class MelroliaExportForm
         m_oZoomUndoRenderer = New AppUtilities.ZoomUndoRenderer
         tspUndo.Renderer = m_oZoomUndoRenderer
 
-        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.preparingmenusandlibraries,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.preparingmenusandlibraries,,", New String() {}), False)
 
         m_tBrowserInfo = AppUtilities.GetApplicationInfo(StringTable.GetString("", 61858))
         If (String.Empty & m_tBrowserInfo.FriendlyName) = String.Empty Then
@@ -301,12 +301,12 @@ Partial Friend Class MelroliaExportForm
         BlockDragHandler = New DragEffects
         BlockDragHandler.Hide()
 
-        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.hintsenginewhichmaydelaystartup,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.hintsenginewhichmaydelaystartup,,", New String() {}), False)
 
         BlocksComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
         BlocksComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
 
-        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventtoolsets,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventtoolsets,,", New String() {}), False)
 
         TextsComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
         TextsComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
@@ -318,7 +318,7 @@ Partial Friend Class MelroliaExportForm
         AddHandler TextAddNew.MouseUp, AddressOf ShowItemContextMenu
         AddHandler TextAddNew.MouseDown, AddressOf OnItemDragStart
 
-        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventsocial,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventsocial,,", New String() {}), False)
 
         ImagesComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
         ImagesComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
@@ -330,7 +330,7 @@ Partial Friend Class MelroliaExportForm
         AddHandler ImageAddNew.MouseUp, AddressOf OnImageMouseUp
         AddHandler ImageAddNew.MouseDown, AddressOf OnImageMouseDown
 
-        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventbutton,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventbutton,,", New String() {}), False)
 
         ButtonsComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
         ButtonsComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
@@ -341,7 +341,7 @@ Partial Friend Class MelroliaExportForm
         AddHandler ButtonAddNew.MouseUp, AddressOf ShowButtonContextMenu
         AddHandler ButtonAddNew.MouseDown, AddressOf OnButtonMouseDown
 
-        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventforms,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventforms,,", New String() {}), False)
 
         SocialsComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
         SocialsComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
@@ -385,7 +385,7 @@ Partial Friend Class MelroliaExportForm
         StyleEffectsContainer2.Kind = ElementTypes.HeaderKind.Style
         StyleEffectsContainer3.Kind = ElementTypes.HeaderKind.Selector
 
-        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.templatewizardinterface,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.templatewizardinterface,,", New String() {}), False)
 
         SetupTemplateEditing(True)
         UndoButton.Enabled = False
@@ -407,9 +407,9 @@ Partial Friend Class MelroliaExportForm
         m_bLoaded = True
         m_bSkipCoorRegSave = True
 
-        ApplicationHost.ExportHost.SetLoadingStatus(StringFormatter.Localize("loading.containerizingreadytousermode,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.containerizingreadytousermode,,", New String() {}), False)
 
-        If ApplicationHost.Computer.Keyboard.CtrlKeyDown = False Then
+        If My.Computer.Keyboard.CtrlKeyDown = False Then
             Dim eWindowState As FormWindowState = CType(AppUtilities.GetRegistryKey("display_window_state", FormWindowState.Maximized), FormWindowState)
             Dim sLast As String = CStr(AppUtilities.GetRegistryKey("display_window_size", String.Empty))
             If sLast.Length Then
@@ -442,7 +442,7 @@ Partial Friend Class MelroliaExportForm
         AppUtilities.g_BrowserEventSink = New AppUtilities.BrowserEventSink(Me)
         TextDragTimer.Interval = 250
 
-        ApplicationHost.ExportHost.IsLoaded = True
+        My.Application.IsLoaded = True
 
         RebuildTaskbarJumpList()
         AppUtilities.SetupSessionBackupHandlerSystem()

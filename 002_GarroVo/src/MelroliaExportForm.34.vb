@@ -16,11 +16,11 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            If Not ApplicationHost.ExportHost.IsJumpListSupported Then
+            If Not My.Application.IsJumpListSupported Then
                 Return
             End If
 
-            Dim sIconPath As String = ApplicationHost.Computer.FileSystem.CombinePath(ApplicationHost.ExportHost.Info.DirectoryPath, ApplicationHost.ExportHost.Info.AssemblyName & StringTable.GetText("", 62987))
+            Dim sIconPath As String = My.Computer.FileSystem.CombinePath(My.Application.Info.DirectoryPath, My.Application.Info.AssemblyName & StringTable.GetText("", 62987))
             Dim jumplist1 As JumpList = JumpList.CreateJumpList()
 
             jumplist1.ClearAllUserTasks()
@@ -32,7 +32,7 @@ Partial Friend Class MelroliaExportForm
             For i As Integer = 1 To DESIGN_MENU_BORDER
                 Dim sProfileFile As String = CStr(AppUtilities.GetSetting(StringTable.GetText("", 57813) & CStr(i), String.Empty))
                 If Not sProfileFile = String.Empty Then
-                    If ApplicationHost.Computer.FileSystem.FileExists(sProfileFile) Then
+                    If My.Computer.FileSystem.FileExists(sProfileFile) Then
                         If Dir(sProfileFile, FileAttribute.Hidden) <> String.Empty Then
                             If Not lsDocs.Contains(sProfileFile) Then
                                 lsDocs.Add(sProfileFile)
@@ -121,7 +121,7 @@ Partial Friend Class MelroliaExportForm
         Dim regState As AppUtilities.MelroliaRegistrationStateEnum
 
         Try
-            ApplicationHost.ExportHost.EnsureInitialized()
+            My.Application.EnsureInitialized()
             Me.m_bActivated = True
             ResizeEndTimer.Stop()
             ResizeEndTimer.Start()
@@ -139,24 +139,24 @@ Partial Friend Class MelroliaExportForm
             Dim intx As Integer = New System.Random().Next(1, 4)
             Select Case intx
                 Case 1
-                    regState = ApplicationHost.ExportHost.ValidateLicense1(False)
+                    regState = My.Application.ValidateLicense1(False)
                 Case 2
-                    regState = ApplicationHost.ExportHost.ValidateLicense2(False)
+                    regState = My.Application.ValidateLicense2(False)
                 Case 3
-                    regState = ApplicationHost.ExportHost.ValidateLicense3(False)
+                    regState = My.Application.ValidateLicense3(False)
                 Case 4
-                    regState = ApplicationHost.ExportHost.ValidateLicense4(False)
+                    regState = My.Application.ValidateLicense4(False)
             End Select
 
             If regState < AppUtilities.MelroliaRegistrationStateEnum.Registered Then
 
                 Try
-                    Select Case ApplicationHost.ExportHost.GetRegistrationStatus()
+                    Select Case My.Application.GetRegistrationStatus()
                         Case AppUtilities.RegistrationInfo.LicenseState.Expired
 
                             Dim blnOpenPage As Boolean = False
-                            Dim MsgText As String = StringFormatter.Localize(StringTable.GetText("", 61033)) & StringTable.GetText("", 62646) & StringFormatter.Localize(StringTable.GetText("", 59070), ApplicationHost.ExportHost.Info.Title) & StringTable.GetText("", 62093) & StringFormatter.Localize(StringTable.GetText("", 57514)) & StringTable.GetText("", 61513) & StringFormatter.Localize(StringTable.GetText("", 58872))
-                            Dim sOptionText As String = StringFormatter.Localize(StringTable.GetText("", 60067), ApplicationHost.ExportHost.Info.Title)
+                            Dim MsgText As String = StringFormatter.Localize(StringTable.GetText("", 61033)) & StringTable.GetText("", 62646) & StringFormatter.Localize(StringTable.GetText("", 59070), My.Application.Info.Title) & StringTable.GetText("", 62093) & StringFormatter.Localize(StringTable.GetText("", 57514)) & StringTable.GetText("", 61513) & StringFormatter.Localize(StringTable.GetText("", 58872))
+                            Dim sOptionText As String = StringFormatter.Localize(StringTable.GetText("", 60067), My.Application.Info.Title)
 
                             SetLightboxVisible(True, True, 0UI)
                             AppUtilities.ShowOptionMessage(Me, MsgText, AppUtilities.MessageSeverity.Exclamation, blnOpenPage, sOptionText)
@@ -180,13 +180,13 @@ Partial Friend Class MelroliaExportForm
             intx = New System.Random().Next(1, 4)
             Select Case intx
                 Case 1
-                    Me.m_eStateBeforeCheck = ApplicationHost.ExportHost.ValidateLicense1(True)
+                    Me.m_eStateBeforeCheck = My.Application.ValidateLicense1(True)
                 Case 2
-                    Me.m_eStateBeforeCheck = ApplicationHost.ExportHost.ValidateLicense2(True)
+                    Me.m_eStateBeforeCheck = My.Application.ValidateLicense2(True)
                 Case 3
-                    Me.m_eStateBeforeCheck = ApplicationHost.ExportHost.ValidateLicense3(True)
+                    Me.m_eStateBeforeCheck = My.Application.ValidateLicense3(True)
                 Case 4
-                    Me.m_eStateBeforeCheck = ApplicationHost.ExportHost.ValidateLicense4(True)
+                    Me.m_eStateBeforeCheck = My.Application.ValidateLicense4(True)
             End Select
 
             bgmSignatureValidation.RunWorkerAsync()

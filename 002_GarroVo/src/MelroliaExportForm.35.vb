@@ -64,7 +64,7 @@ Partial Friend Class MelroliaExportForm
         If title = String.Empty Then
             title = StringFormatter.Translate(StringTable.GetString("", 62297))
         End If
-        Me.Text = title & StringTable.GetString("", 59433) & ApplicationHost.ExportHost.Info.Title
+        Me.Text = title & StringTable.GetString("", 59433) & My.Application.Info.Title
         m_sLastFileTitle = title
     End Sub
 

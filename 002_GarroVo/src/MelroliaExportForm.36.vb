@@ -216,7 +216,7 @@ Partial Friend Class MelroliaExportForm
 
         SetLightboxVisible(True, False, 0UI)
 
-        ApplicationHost.ExportHost.DoEvents()
+        My.Application.DoEvents()
 
     End Sub
 

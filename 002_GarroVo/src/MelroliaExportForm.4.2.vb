@@ -86,8 +86,8 @@ Partial Friend Class MelroliaExportForm
                     Me.ShowSaveMenu(HoverPanel, MenuArgs)
 
                 Case HoverPanel Is Me.MenuExportPanel
-                    If ApplicationHost.ExportHost.Plugins IsNot Nothing AndAlso _
-                       ApplicationHost.ExportHost.Plugins.Count > 0 AndAlso _
+                    If My.Application.Plugins IsNot Nothing AndAlso _
+                       My.Application.Plugins.Count > 0 AndAlso _
                        m_eRunMode <> CType(3, msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum) Then
                         Me.PageContextMenu.Close()
                         Application.DoEvents()

@@ -23,7 +23,7 @@ Partial Friend Class MelroliaExportForm
                     Dim fileName As String = String.Empty
                     If CurrentFile.Length > 0 Then
                         If Dir(CurrentFile, FileAttribute.Hidden) <> String.Empty Then
-                            fileName = ApplicationHost.Computer.FileSystem.GetFileInfo(CurrentFile).Name
+                            fileName = My.Computer.FileSystem.GetFileInfo(CurrentFile).Name
                             previousPath = CurrentFile
                         Else
                             fileName = String.Empty

@@ -369,7 +369,7 @@ Partial Friend Class MelroliaExportForm
 
 			For iStep As Integer = 1 To DESIGN_MENU_BORDER
 				Dim uWaitUntil As ULong = CULng(AppUtilities.GetTickCount() + 10L)
-				ApplicationHost.ExportHost.DoEvents()
+				My.Application.DoEvents()
 				Do
 				Loop While AppUtilities.GetTickCount() < uWaitUntil
 			Next

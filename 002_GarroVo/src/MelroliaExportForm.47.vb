@@ -187,7 +187,7 @@ Partial Friend Class MelroliaExportForm
                     End If
 
                     While m_oAsyncSave.Status < AsyncSaveJob.JobStatus.Finished
-                        ApplicationHost.ExportHost.DoEvents()
+                        My.Application.DoEvents()
                         If Me.m_bAbortAsyncWait OrElse m_oAsyncSave.Status = AsyncSaveJob.JobStatus.Error Then Throw New Exception(StringFormatter.Translate(StringTable.GetString("", 57739)))
                         Thread.Sleep(100)
                     End While

@@ -66,13 +66,13 @@ Partial Friend Class MelroliaExportForm
                         Dim eState As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
                         Select Case New Random().Next(1, 4)
                             Case 1
-                                eState = ApplicationHost.ExportHost.CheckRegistration(False)
+                                eState = My.Application.CheckRegistration(False)
                             Case 2
-                                eState = ApplicationHost.ExportHost.VerifyRegistration(False)
+                                eState = My.Application.VerifyRegistration(False)
                             Case 3
-                                eState = ApplicationHost.ExportHost.ValidateRegistration(False)
+                                eState = My.Application.ValidateRegistration(False)
                             Case 4
-                                eState = ApplicationHost.ExportHost.QueryRegistration(False)
+                                eState = My.Application.QueryRegistration(False)
                         End Select
                         Dim bDontShowAgain As Boolean = False
                         Dim sTitle As String = StringFormatter.Translate(StringTable.GetString("", 60558), New String() {})
@@ -102,7 +102,7 @@ Partial Friend Class MelroliaExportForm
                 Case LibraryOperation.BlockMove
                     Document.HideDropMarker()
                     If Not e.Cancel AndAlso m_bLibraryDropPositionOk Then
-                        If ApplicationHost.Computer.Keyboard.CtrlKeyDown Then
+                        If My.Computer.Keyboard.CtrlKeyDown Then
                             SaveTextContent(m_oBlockCopy.Guid, m_oBlockCopy.XmlByte, m_sBlkDragInsertBefore, m_sBlkDragInsertAfter, True, "")
                         Else
                             If m_sBlkDragInsertAfter = m_oElmDragMove.Id OrElse m_sBlkDragInsertBefore = m_oElmDragMove.Id Then
@@ -225,7 +225,7 @@ Partial Friend Class MelroliaExportForm
             If m_oElmDragMove Is Nothing Then
                 Exit Sub
             End If
-            If ApplicationHost.Computer.Keyboard.CtrlKeyDown Then
+            If My.Computer.Keyboard.CtrlKeyDown Then
                 Exit Sub
             End If
             Select Case m_eLibraryOperation

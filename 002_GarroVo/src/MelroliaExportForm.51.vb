@@ -66,7 +66,7 @@ Partial Friend Class MelroliaExportForm
             Dim bCompositCancel As Byte() = Nothing
             If m_oAsyncSave IsNot Nothing Then
                 While m_oAsyncSave.Status < 2
-                    ApplicationHost.ExportHost.DoEvents()
+                    My.Application.DoEvents()
                     If m_bAbortAsyncWait OrElse m_oAsyncSave.Status = AsyncSaveJob.JobStatus.Error Then
                         Throw New Exception(StringFormatter.Format(StringTable.GetString("", 57739), New String() {}))
                     End If

@@ -244,7 +244,7 @@ Partial Friend Class MelroliaExportForm
 
                 _data.Tables(0).Rows.Remove(_dr)
 
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
 
             Next
             _data.Tables(0).DefaultView.Sort = LocaleSettings.CategoryColumn

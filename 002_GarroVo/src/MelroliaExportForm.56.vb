@@ -84,7 +84,7 @@ Partial Friend Class MelroliaExportForm
 
                 If Me.ImportImageFile(str_FilePath, album, str_ImageClassID) = True Then iCountSuccess += 1
 
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
             Next
 
             'Sortiere die glb_ImageData neu und kopiere Sie dann in die ListView um.

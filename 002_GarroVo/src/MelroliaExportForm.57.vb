@@ -112,7 +112,7 @@ Partial Friend Class MelroliaExportForm
 			in_rr_image.Item(StringTable.GetString("", 58577)) = Description
 			in_rr_image.Item(StringTable.GetString("", 58765)) = OriginalFileName
 			in_rr_image.Item(StringTable.GetString("", 57470)) = False
-			in_rr_image.Item(StringTable.GetString("", 61796)) = CursorHelper.StrVerCln(ApplicationHost.ExportHost.Info.Version)
+			in_rr_image.Item(StringTable.GetString("", 61796)) = CursorHelper.StrVerCln(My.Application.Info.Version)
 			in_rr_image.Item(StringTable.GetString("", 61456)) = False
 			File.WriteAllText(Path.Combine(tmp_folder_path, StringTable.GetString("", 63429)), csum)
 

@@ -81,7 +81,7 @@ Partial Friend Class MelroliaExportForm
             If sImageVirtualHTML = String.Empty Then Exit Try
 
             Do Until m_oAsyncSave.HTMLCIDStatus >= AsyncSaveJob.JobStatus.Finished
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
                 If m_bAbortAsyncWait OrElse m_oAsyncSave.HTMLCIDStatus = AsyncSaveJob.JobStatus.Error Then
                     Throw New Exception(StringFormatter.Format(StringTable.GetString("", 57739), New String() {}))
                 End If
@@ -90,7 +90,7 @@ Partial Friend Class MelroliaExportForm
 
             Dim sLabel As String = String.Concat(StringTable.GetString("", 63095), sHistText)
 
-            Dim bReplaceTargetBlockWithSourceBlock As Boolean = ApplicationHost.Computer.Keyboard.CtrlKeyDown
+            Dim bReplaceTargetBlockWithSourceBlock As Boolean = My.Computer.Keyboard.CtrlKeyDown
             If Not bReplaceTargetBlockWithSourceBlock Then sLabel = String.Concat(StringTable.GetString("", 63188), sHistText)
 
             Dim oSourceIdHistoryInfo As BlockEntry = Document.ElementInfo_FromElement(m_oElmDragMove.Id)
@@ -159,7 +159,7 @@ Partial Friend Class MelroliaExportForm
 
             If sNewBlockId.Length <> 0 Then
                 ResetBlockNavigation()
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
 
                 Dim bHasImageBlock As Boolean = False
 
@@ -401,7 +401,7 @@ Partial Friend Class MelroliaExportForm
             End Select
 
             Do Until m_oAsyncSave.HTMLCIDStatus >= AsyncSaveJob.JobStatus.Finished
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
                 If m_bAbortAsyncWait OrElse m_oAsyncSave.HTMLCIDStatus = AsyncSaveJob.JobStatus.Error Then
                     Throw New Exception(StringFormatter.Format(StringTable.GetString("", 57739), New String() {}))
                 End If
@@ -424,7 +424,7 @@ Partial Friend Class MelroliaExportForm
                                                                                aDataBytes)
             If sNewBlockId.Length <> 0 Then
                 ResetBlockNavigation()
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
                 If m_eLibraryOperation = LibraryOperation.Button Then
                     Document.CommandButtonRebuild()
                 End If

@@ -67,7 +67,7 @@ Partial Friend Class MelroliaExportForm
                     End Select
                 End Using
             End If
-            ApplicationHost.ExportHost.DoEvents()
+            My.Application.DoEvents()
         Catch ex As Exception
             AppUtilities.HandleError(ex, StringTable.GetString("", 58903), "", False)
         End Try

@@ -25,7 +25,7 @@ Partial Friend Class MelroliaExportForm
             'Work around .Cursor property bug. 
             Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
             While (AppUtilities.hhd() <= startTime)
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
             End While
 
             'preserve course_index_mark_selected
@@ -77,7 +77,7 @@ Partial Friend Class MelroliaExportForm
             'Work around .Cursor property bug. 
             Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
             While (AppUtilities.hhd() <= startTime)
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
             End While
 
             'preserve course_index_mark_selected
@@ -217,7 +217,7 @@ Partial Friend Class MelroliaExportForm
             'Work around .Cursor property bug. 
             Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
             While (AppUtilities.hhd() <= startTime)
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
             End While
 
             Me.ApplyStyle(StringTable.htk("", 60652), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
@@ -270,7 +270,7 @@ Partial Friend Class MelroliaExportForm
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
             While (AppUtilities.hhd() <= startTime)
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
             End While
 
             Me.ApplyStyle(StringTable.htk("", 60527), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
@@ -321,7 +321,7 @@ Partial Friend Class MelroliaExportForm
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
             While (AppUtilities.hhd() <= startTime)
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
             End While
 
             Me.ApplyStyle(StringTable.htk("", 62951), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
@@ -379,7 +379,7 @@ Partial Friend Class MelroliaExportForm
             'Work around .Cursor property bug. 
             Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
             While (AppUtilities.hhd() <= startTime)
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
             End While
 
             Me.ApplyStyle(StringTable.htk("", 59889), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
@@ -430,7 +430,7 @@ Partial Friend Class MelroliaExportForm
                 'Work around .Cursor property bug. 
                 Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
                 While (AppUtilities.hhd() <= startTime)
-                    ApplicationHost.ExportHost.DoEvents()
+                    My.Application.DoEvents()
                 End While
                 Me.ApplyStyle(StringTable.htk("", 62950), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
                 If Document.gim(tabtype) Then

@@ -16,8 +16,8 @@ Partial Friend Class MelroliaExportForm
             m_oDtsPageStyles.ReadXml(sFile)
 
             Try
-                sFile = ApplicationHost.Computer.FileSystem.CombinePath(AppUtilities.UserDataFolder, StringTable.GetString("", 62267))
-                If ApplicationHost.Computer.FileSystem.FileExists(sFile) Then
+                sFile = My.Computer.FileSystem.CombinePath(AppUtilities.UserDataFolder, StringTable.GetString("", 62267))
+                If My.Computer.FileSystem.FileExists(sFile) Then
                     Using oUserStyles As New DataSet(StringTable.GetString("", 58995))
                         oUserStyles.ReadXml(sFile)
                         If ConvertStyleRows(oUserStyles) Then

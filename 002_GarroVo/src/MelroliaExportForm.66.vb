@@ -486,7 +486,7 @@ Partial Friend Class MelroliaExportForm
 
             End Using
 
-            oInitialFilePath = ApplicationHost.Computer.FileSystem.CombinePath(AppUtilities.glb_UserDataPath, StringTable.GetString("", 62267))
+            oInitialFilePath = My.Computer.FileSystem.CombinePath(AppUtilities.glb_UserDataPath, StringTable.GetString("", 62267))
 
             Using oDs As DataSet = CopyMatchingStyleRows(False)
 

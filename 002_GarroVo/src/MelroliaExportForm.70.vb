@@ -26,13 +26,13 @@ Partial Class MelroliaExportForm
             Dim iRetry As Int32 = New Random().Next(1, 4)
             Select Case iRetry
                 Case 1
-                    oResult = ApplicationHost.ExportHost.CheckRegistrationA(False)
+                    oResult = My.Application.CheckRegistrationA(False)
                 Case 2
-                    oResult = ApplicationHost.ExportHost.CheckRegistrationB(False)
+                    oResult = My.Application.CheckRegistrationB(False)
                 Case 3
-                    oResult = ApplicationHost.ExportHost.CheckRegistrationC(False)
+                    oResult = My.Application.CheckRegistrationC(False)
                 Case 4
-                    oResult = ApplicationHost.ExportHost.CheckRegistrationD(False)
+                    oResult = My.Application.CheckRegistrationD(False)
             End Select
             If m_eStateBeforeCheck <> oResult Then
                 Exit Sub
@@ -83,16 +83,16 @@ Partial Class MelroliaExportForm
                     Dim oCode As New AppUtilities.ProductEntry With {
                         .Code = New String("0"c, 19)
                     }
-                    ApplicationHost.ExportHost.ProductCode = oCode
+                    My.Application.ProductCode = oCode
                     AppUtilities.ApplyRegistration()
                     If oDialogResult = RegistrationDialog.DialogResultCode.RevertToDemo Then
                         Dim sText As String = StringTable.GetString("", 62965)
-                        ShowMessageBox(StringFormatter.FormatText(sText, ApplicationHost.ExportHost.Info.Title), AppUtilities.MessageSeverity.Exclamation, True)
+                        ShowMessageBox(StringFormatter.FormatText(sText, My.Application.Info.Title), AppUtilities.MessageSeverity.Exclamation, True)
                     End If
                 Else
                     If m_bCodeRechecking Then
                         Dim sText As String = StringTable.GetString("", 62580)
-                        sText = StringFormatter.FormatText(sText, ApplicationHost.ExportHost.Info.Title, AppUtilities.SupportContact)
+                        sText = StringFormatter.FormatText(sText, My.Application.Info.Title, AppUtilities.SupportContact)
                         ShowMessageBox(sText, AppUtilities.MessageSeverity.Information, True)
                     End If
                 End If
@@ -123,13 +123,13 @@ Partial Class MelroliaExportForm
             Dim iRetry As Int32 = New Random().Next(1, 4)
             Select Case iRetry
                 Case 1
-                    oResult = ApplicationHost.ExportHost.CheckRegistrationA(False)
+                    oResult = My.Application.CheckRegistrationA(False)
                 Case 2
-                    oResult = ApplicationHost.ExportHost.CheckRegistrationB(False)
+                    oResult = My.Application.CheckRegistrationB(False)
                 Case 3
-                    oResult = ApplicationHost.ExportHost.CheckRegistrationC(False)
+                    oResult = My.Application.CheckRegistrationC(False)
                 Case 4
-                    oResult = ApplicationHost.ExportHost.CheckRegistrationD(False)
+                    oResult = My.Application.CheckRegistrationD(False)
             End Select
             If oResult >= AppUtilities.MelroliaRegistrationStateEnum.NotRegistered Then
                 Exit Sub
@@ -143,7 +143,7 @@ Partial Class MelroliaExportForm
                         Dim cResult As AppUtilities.RegistrationInfo = AppUtilities.RequestRegistration(cCodeDetails.SerialNumber, cCodeDetails.UserKey, sCode)
                         If sCode.Length = 0 Then
                             'success
-                            ApplicationHost.ExportHost.SaveRegistrationExpiry(cResult.CheckDate.AddDays(15), cCodeDetails.UserKey)
+                            My.Application.SaveRegistrationExpiry(cResult.CheckDate.AddDays(15), cCodeDetails.UserKey)
                         Else
                             'error
                             Throw New Exception(sCode)
@@ -158,7 +158,7 @@ Partial Class MelroliaExportForm
         Finally
             While OwnedForms.Length <> 0
                 Threading.Thread.Sleep(500)
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
             End While
         End Try
     End Sub
@@ -170,9 +170,9 @@ Partial Class MelroliaExportForm
                 'communication failed
                 Dim sTxt As String = StringFormatter.FormatText(StringTable.GetString("", 63195)) &
                     StringTable.GetString("", 62646) & e.Error.Message & StringTable.GetString("", 63510) &
-                    StringFormatter.FormatText(StringTable.GetString("", 59018), ApplicationHost.ExportHost.Info.Title) & StringTable.GetString("", 62646) &
-                    StringFormatter.FormatText(StringTable.GetString("", 57359), ApplicationHost.ExportHost.Info.Title) & StringTable.GetString("", 63510) &
-                    StringFormatter.FormatText(StringTable.GetString("", 57365), ApplicationHost.ExportHost.Info.Title)
+                    StringFormatter.FormatText(StringTable.GetString("", 59018), My.Application.Info.Title) & StringTable.GetString("", 62646) &
+                    StringFormatter.FormatText(StringTable.GetString("", 57359), My.Application.Info.Title) & StringTable.GetString("", 63510) &
+                    StringFormatter.FormatText(StringTable.GetString("", 57365), My.Application.Info.Title)
                 If ShowMessageBox(sTxt, CType(MsgBoxStyle.YesNo Or MsgBoxStyle.Question, AppUtilities.MessageSeverity), True) = MsgBoxResult.Yes Then
                     bgwRegistration.RunWorkerAsync()
                 Else
@@ -214,11 +214,11 @@ Partial Class MelroliaExportForm
             Dim bSkipAsIncompatible As Boolean = False
             Select Case oMode
                 Case DownloadImageSource.Demo
-                    If lLibraryContentCount < 2048 AndAlso AppUtilities.LibraryInfo.Tables(0).Rows.Count = ApplicationHost.ExportHost.LibraryTableCount Then
+                    If lLibraryContentCount < 2048 AndAlso AppUtilities.LibraryInfo.Tables(0).Rows.Count = My.Application.LibraryTableCount Then
                         bSkipAsIncompatible = True
                     End If
                 Case DownloadImageSource.Advanced
-                    If lLibraryContentCount > 800 AndAlso AppUtilities.LibraryInfo.Tables(0).Rows.Count = ApplicationHost.ExportHost.LibraryTableCount Then
+                    If lLibraryContentCount > 800 AndAlso AppUtilities.LibraryInfo.Tables(0).Rows.Count = My.Application.LibraryTableCount Then
                         bSkipAsIncompatible = True
                     End If
             End Select

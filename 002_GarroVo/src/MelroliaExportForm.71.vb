@@ -83,9 +83,9 @@ Partial Class MelroliaExportForm
 
             'setup files have correct name
             Dim strSetupFullPath As String
-            strSetupFullPath = ApplicationHost.Computer.FileSystem.CombinePath(AppUtilities.lff, "GarroVo Setup.msi")
+            strSetupFullPath = My.Computer.FileSystem.CombinePath(AppUtilities.lff, "GarroVo Setup.msi")
             Dim strSetupAltFullPath As String
-            strSetupAltFullPath = ApplicationHost.Computer.FileSystem.CombinePath(AppUtilities.lff, "GarroVo Setup Advanced.msi")
+            strSetupAltFullPath = My.Computer.FileSystem.CombinePath(AppUtilities.lff, "GarroVo Setup Advanced.msi")
             j += 1
             If Dir(strSetupFullPath) = "" Then
                 Throw New Exception(strErrorPrefix & "  Failed to validate or launch the setup:  " & j)
@@ -111,7 +111,7 @@ Partial Class MelroliaExportForm
         Finally
             While OwnedForms.Length <> 0
                 System.Threading.Thread.Sleep(500)
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
             End While
         End Try
     End Sub
@@ -313,7 +313,7 @@ Partial Class MelroliaExportForm
                         Dim soff As UInt64
                         soff = AppUtilities.hhd() + MENU_MIN_WAIT
                         While AppUtilities.hhd() <= soff
-                            ApplicationHost.ExportHost.DoEvents()
+                            My.Application.DoEvents()
                         End While
                     End If
                     pnlLightbox.Bounds = New Rectangle(0, 0, Me.ClientSize.Width, Me.ClientSize.Height)

@@ -306,7 +306,7 @@ Partial Friend Class MelroliaExportForm
         m_iDLTotBytes = 0
         m_bDLComplete = False
         LightboxTimer = New System.Windows.Forms.Timer() With {.Enabled = False}
-        m_bWin7OrMore = ApplicationHost.ExportHost.IsWin7OrMore
+        m_bWin7OrMore = My.Application.IsWin7OrMore
         m_oWin7Taskbar = Nothing
         m_eLibraryView = MelroliaLibraryViewEnum.Buttons
         m_iLoadingProgressCurrent = 0
@@ -339,7 +339,7 @@ Partial Friend Class MelroliaExportForm
 
         Select Case m.Msg
             Case WM_DISPLAYCHANGE
-                If ApplicationHost.ExportHost.SupportsPerMonitorDpi AndAlso AppVersion.RuntimeLevel >= 20 Then
+                If My.Application.SupportsPerMonitorDpi AndAlso AppVersion.RuntimeLevel >= 20 Then
                     Dim oDpiSource As New AppUtilities.BrowserEventSink(Me)
                     If AppUtilities.GetDpi(oDpiSource) <> m_snLastDpi Then
                         AppUtilities.DpiSource = oDpiSource
@@ -407,13 +407,13 @@ Partial Friend Class MelroliaExportForm
 
             Select Case New Random().Next(1, 4)
                 Case 1
-                    eState = ApplicationHost.ExportHost.CheckRegistrationA(True)
+                    eState = My.Application.CheckRegistrationA(True)
                 Case 2
-                    eState = ApplicationHost.ExportHost.CheckRegistrationB(True)
+                    eState = My.Application.CheckRegistrationB(True)
                 Case 3
-                    eState = ApplicationHost.ExportHost.CheckRegistrationC(True)
+                    eState = My.Application.CheckRegistrationC(True)
                 Case 4
-                    eState = ApplicationHost.ExportHost.CheckRegistrationD(True)
+                    eState = My.Application.CheckRegistrationD(True)
             End Select
 
             Dim bShowWatermark As Boolean = True

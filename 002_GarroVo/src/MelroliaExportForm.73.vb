@@ -45,7 +45,7 @@ Partial Friend Class MelroliaExportForm
     'Implement IMelroliaExportPluginHost properties
     Friend Shadows ReadOnly Property Version As String Implements IMelroliaExportPluginHost.Version
         Get
-            Return CursorHelper.FormatVersion(ApplicationHost.ExportHost.Info.Version)
+            Return CursorHelper.FormatVersion(My.Application.Info.Version)
         End Get
     End Property
     Friend Sub ShowRegistrationStatus(ByVal Owner As System.Windows.Forms.Form, ByVal ePlugin As IMelroliaExportPlugin.MelroliaPluginEnum)
@@ -58,20 +58,20 @@ Partial Friend Class MelroliaExportForm
             Dim iRand As Integer = oRand.Next(1, 4)
             Select Case iRand
                 Case 1
-                    oState = ApplicationHost.ExportHost.AliveEvent(True)
+                    oState = My.Application.AliveEvent(True)
                 Case 2
-                    oState = ApplicationHost.ExportHost.CheckEvent(True)
+                    oState = My.Application.CheckEvent(True)
                 Case 3
-                    oState = ApplicationHost.ExportHost.WarcryEvent(True)
+                    oState = My.Application.WarcryEvent(True)
                 Case 4
-                    oState = ApplicationHost.ExportHost.Check2Event(True)
+                    oState = My.Application.Check2Event(True)
             End Select
             Select Case oState
                 Case Is >= 1
 
                 Case Else
                     Dim sMessage As String = StringTable.GetString("8YWXutHYxJjZwKu5sJ/Jq83f", 60228) & AppUtilities.ProductName & StringTable.GetString("7pZSt4zc1sera4fYrsO5w8ne2pumSaWrzKqKi-HgwJq-2dO117WkqeLa1fCevKOr4-C1wqzD1Y-DsJeZ3a20hQ", 57821)
-                    Dim sTitle As String = StringFormatter.Format(StringTable.GetString("9pGSt4zc1sera4sVI", 60067), ApplicationHost.ExportHost.Info.Title)
+                    Dim sTitle As String = StringFormatter.Format(StringTable.GetString("9pGSt4zc1sera4sVI", 60067), My.Application.Info.Title)
                     Dim bSuppress As Boolean = False
                     AppUtilities.ShowSuppressibleMessage(Owner, StringFormatter.Format(sMessage), AppUtilities.MessageSeverity.Information, bSuppress, sTitle)
                     If bSuppress Then

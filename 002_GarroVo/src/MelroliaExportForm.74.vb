@@ -33,7 +33,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     Friend Sub UpdateProgress(ByVal current As Integer, ByVal total As Integer)
         Try
             If m_bIsLoadTemplate Then
-                ApplicationHost.ExportHost.SetStatusText(StringFormatter.FormatText(StringTable.GetString("", 60670), New String() {}) & StringTable.GetString("", 59433) & CStr(current) & StringTable.GetString("", 59051) & CStr(total), False)
+                My.Application.SetStatusText(StringFormatter.FormatText(StringTable.GetString("", 60670), New String() {}) & StringTable.GetString("", 59433) & CStr(current) & StringTable.GetString("", 59051) & CStr(total), False)
             End If
 
             m_iLoadingProgressCurrent = current
@@ -71,7 +71,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     Friend Sub UpdateProgressWithCaption(ByVal caption As String, ByVal current As Integer, ByVal total As Integer)
         Try
             If m_bIsLoadTemplate Then
-                ApplicationHost.ExportHost.SetStatusText(StringFormatter.FormatText(StringTable.GetString("", 60670), New String() {}) & StringTable.GetString("", 59433) & CStr(current) & StringTable.GetString("", 59051) & CStr(total), False)
+                My.Application.SetStatusText(StringFormatter.FormatText(StringTable.GetString("", 60670), New String() {}) & StringTable.GetString("", 59433) & CStr(current) & StringTable.GetString("", 59051) & CStr(total), False)
             End If
 
             m_iLoadingProgressCurrent = current

@@ -53,7 +53,7 @@ Partial Friend Class MelroliaExportForm
         Finally
             Do While (Me.OwnedForms.Length <> 0)
                 Threading.Thread.Sleep(500)
-                ApplicationHost.ExportHost.DoEvents()
+                My.Application.DoEvents()
             Loop
         End Try
     End Sub

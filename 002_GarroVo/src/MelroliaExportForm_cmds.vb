@@ -237,7 +237,7 @@ Partial Class MelroliaExportForm
                     End If
                 Case Keys.Up, Keys.Down, Keys.Left, Keys.Right
                     If ActiveControl Is MainBrowser Then
-                        If Not ApplicationHost.Computer.Keyboard.ShiftKeyDown AndAlso Not ApplicationHost.Computer.Keyboard.CtrlKeyDown AndAlso Not ApplicationHost.Computer.Keyboard.AltKeyDown Then
+                        If Not My.Computer.Keyboard.ShiftKeyDown AndAlso Not My.Computer.Keyboard.CtrlKeyDown AndAlso Not My.Computer.Keyboard.AltKeyDown Then
                             af = Document.MoveSelection(e)
                         End If
                         Exit Sub
@@ -254,7 +254,7 @@ Partial Class MelroliaExportForm
                         Exit Sub
                     End If
                 Case Keys.Subtract, Keys.Add
-                    If ApplicationHost.Computer.Keyboard.CtrlKeyDown Then
+                    If My.Computer.Keyboard.CtrlKeyDown Then
                         ChangeZoomLevel(e = Keys.Add, 1)
                         af = True
                         Exit Sub
