@@ -1,4 +1,4 @@
-Imports msplugin.clsMsPlugin.IMelroliaExportPlugin
+Imports msplugin.clsMsPlugin
 
 
 ''' <summary>
@@ -7,6 +7,7 @@ Imports msplugin.clsMsPlugin.IMelroliaExportPlugin
 ''' </summary>
 Public Class MelroliaExportPlugin
     Implements msplugin.clsMsPlugin.IMelroliaExportPlugin
+    Private ReadOnly PluginHelpers As New PluginHelpers
     Public ReadOnly Property Name() As String Implements msplugin.clsMsPlugin.IMelroliaExportPlugin.Name
         Get
             Return "bulkmail"
@@ -15,7 +16,7 @@ Public Class MelroliaExportPlugin
 
     Public ReadOnly Property PluginId() As msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum Implements msplugin.clsMsPlugin.IMelroliaExportPlugin.PluginId
         Get
-            Return MelroliaPluginEnum.BulkmailMpzMail
+            Return IMelroliaExportPlugin.MelroliaPluginEnum.MPZMail
         End Get
     End Property
 
@@ -69,16 +70,16 @@ Public Class MelroliaExportPlugin
         End Get
     End Property
 
-    Public Sub ShowExportForm(ByVal Owner As System.Windows.Forms.Form, ByVal Host As msplugin.clsMsPlugin.IMelroliaExportPluginHost, ByVal eLang As msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum, ByVal InitHtml As String, ByVal PhysicalBodyWidth As Integer, ByVal eProtocol As MelroliaExportProtocol, ByVal snFormDpi As Single, ByVal snFotnScale As Single) Implements msplugin.clsMsPlugin.IMelroliaExportPlugin.ShowExportForm
+    Public Function ShowExportForm(ByVal Owner As System.Windows.Forms.Form, ByVal Host As msplugin.clsMsPlugin.IMelroliaExportPluginHost, ByVal eLang As msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum, ByVal InitHtml As String, ByVal InitText As String, ByVal Title As String, ByVal Preheader As String, ByVal PhysicalBodyWidth As Integer, ByVal eProtocol As IMelroliaExportPlugin.MelroliaExportProtocol, ByVal snFormDpi As Single, ByVal snFotnScale As Single) As Boolean Implements msplugin.clsMsPlugin.IMelroliaExportPlugin.ShowExportForm
         With PluginHelpers
             ' IsCjkLocale is read on the next line and follows the language set on the helper,
             ' so this assignment must come first.
             .Language = eLang
             Using dlg As New frmExportMpzMail(InitHtml, Host, .IsCjkLocale, PhysicalBodyWidth)
-                ' Modal call: this Sub returns only after the user closes the dialog, and the
+                ' Modal call: this Function returns only after the user closes the dialog, and the
                 ' Using block then disposes it.
-                dlg.ShowDialog(Owner)
+                Return dlg.ShowDialog(Owner) = System.Windows.Forms.DialogResult.OK
             End Using
         End With
-    End Sub
+    End Function
 End Class
