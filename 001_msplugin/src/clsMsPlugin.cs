@@ -389,7 +389,13 @@ namespace msplugin
                 None,
                 eQuameRia,
                 MPZMail,
-                SendBlaster4
+                SendBlaster4,
+                Infographic,
+                Newsletter,
+                Mailer,
+                Ms2007,
+                MenuPopup,
+                Marketo
             }
         }
 

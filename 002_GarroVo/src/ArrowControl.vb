@@ -4,13 +4,13 @@ Imports System.Drawing.Drawing2D
 ''' Partial with the designer file, whose Dispose releases the components container. Clicks are
 ''' reported through ArrowClicked, which uses the ArrowClickedHandler signature.
 ''' </summary>
-Friend Class ArrowControl
+Friend Class ScrollArrowButton
 
 #Region "Members"
 
     Private m_oPath As System.Drawing.Drawing2D.GraphicsPath
     Private m_oPathMouse As System.Drawing.Drawing2D.GraphicsPath
-    Private m_eDirection As ArrowDirection
+    Private m_eDirection As ScrollDirection
     ''' <summary>
     ''' WithEvents lets Handles clauses bind to this timer's Tick event.
     ''' </summary>
@@ -18,7 +18,7 @@ Friend Class ArrowControl
     Private m_iTimerCount As Integer
     Private m_eMousePos As MousePosition
 
-    Public Enum ArrowDirection
+    Public Enum ScrollDirection
         Up
         Down
     End Enum
@@ -43,11 +43,11 @@ Friend Class ArrowControl
 <System.ComponentModel.Browsable(True)> _
 <System.ComponentModel.Category("Appearance")> _
 <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Visible)> _
-<System.ComponentModel.Description("The direction of the arrow")> Public Property Direction() As ArrowDirection
+<System.ComponentModel.Description("The direction of the arrow")> Public Property Direction() As ScrollDirection
         Get
             Return m_eDirection
         End Get
-        Set(ByVal Value As ArrowDirection)
+        Set(ByVal Value As ScrollDirection)
             m_eDirection = Value
         End Set
     End Property

@@ -14,9 +14,9 @@ Partial Friend Class BlockPropertiesForm
 	Private m_sSelecetdCategory As String
 	Private m_sTextHtml As String
 	Private m_sTextText As String
-	Private m_oButton As ContentInfo
-	Private m_oSocial As SocialSettings
-	Private m_oImage As ImageItem
+	Private m_oButton As ButtonElement
+	Private m_oSocial As ContentTransform
+	Private m_oImage As ElementContent
 	Private m_sImageSourceImage As String
 	Private m_sFileGuid As String
 	Private m_oInitIconPvw As Image

@@ -20,8 +20,8 @@ Partial Friend Class BorderSettingsForm
 	Private m_eViewMode As ViewMode
 
 	Private m_bLoaded As Boolean
-	Private m_oStyle As NewsletterEditor.CellStyle2,
-			m_oDefaultStyle As NewsletterEditor.CellStyle2
+	Private m_oStyle As NewsletterEditor.CellFormat,
+			m_oDefaultStyle As NewsletterEditor.CellFormat
 
 	Private m_bIsStyle As Boolean
 	Private m_bbDontStackCells As Boolean

@@ -32,7 +32,7 @@ Partial Class CharacterPickerDialog
     ''' marshalled lParam maps field for field.
     ''' </summary>
     <System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential)>
-    Private Structure NotifyHeader
+    Friend Structure NotifyHeader
         Public hwndFrom As Int32
         Public idfrom As Int32
         Public code As Int32

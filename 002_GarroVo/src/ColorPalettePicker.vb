@@ -50,5 +50,11 @@ Friend Class ColorPalettePicker
         Inherits EventArgs
 
         Private m_oCol As Color
+
+        Public ReadOnly Property SelectedColor As Color
+            Get
+                Return m_oCol
+            End Get
+        End Property
     End Class
 End Class

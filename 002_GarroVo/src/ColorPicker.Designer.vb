@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class ColorPicker
+Partial Class BrowserEvents
     Inherits System.Windows.Forms.UserControl
 
     'UserControl overrides dispose to clean up the component list.
@@ -14,5 +14,5 @@ Partial Class ColorPicker
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-	Friend WithEvents ColorToolbar As ToolStripExtended
+	Friend WithEvents ColorToolbar As CustomToolStrip
 End Class

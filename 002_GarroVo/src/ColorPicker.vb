@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Partial Friend Class ColorPicker
+Partial Friend Class BrowserEvents
 #Region " Events "
 
 #Region " ColorChanged "
@@ -192,6 +192,12 @@ Partial Friend Class ColorPicker
 		Private m_oCol As Color
 		Private m_bIsDeafult As Boolean
 
+		Public ReadOnly Property Color As Color
+			Get
+				Return m_oCol
+			End Get
+		End Property
+
 	End Class
 
 	''' <summary>
@@ -202,6 +208,12 @@ Partial Friend Class ColorPicker
 
 		Private m_tSize As Size
 
+		Public ReadOnly Property Size As Size
+			Get
+				Return m_tSize
+			End Get
+		End Property
+
 	End Class
 
 	''' <summary>
@@ -211,6 +223,16 @@ Partial Friend Class ColorPicker
 		Inherits EventArgs
 
 		Private _Owner As System.Windows.Forms.Form
+
+		''' <summary>The form that owns the dialog; the handler sets it.</summary>
+		Public Property Host As System.Windows.Forms.Form
+			Get
+				Return _Owner
+			End Get
+			Set(ByVal value As System.Windows.Forms.Form)
+				_Owner = value
+			End Set
+		End Property
 
 	End Class
 

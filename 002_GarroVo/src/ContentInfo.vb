@@ -1,9 +1,9 @@
 #Region "Content information"
 
-Friend Class ContentInfo
+Friend Class ButtonElement
 
     ''' <summary>
-    ''' BlockStyle is a class, so two ContentInfo objects given the same instance share every style
+    ''' BlockStyle is a class, so two ButtonElement objects given the same instance share every style
     ''' edit.
     ''' </summary>
     Public Style As BlockStyle
@@ -20,7 +20,7 @@ Friend Class ContentInfo
 
     'Property to keep track of changes
     Private _HasChanged As Boolean
-    Public Alignment As NewsletterEditor.BlockAlignment
+    Public Alignment As NewsletterEditor.Alignment
 
     'Styles that are locked to avoid updates
     Private _StyleLock As Boolean
@@ -61,7 +61,7 @@ Friend Class ContentInfo
 #Region " Style sets "
 
     ''' <summary>
-    ''' Auto is the zero value, so a new ContentInfo starts in Auto.
+    ''' Auto is the zero value, so a new ButtonElement starts in Auto.
     ''' </summary>
     Public Enum ContentSizeMode : Auto = 0 : Fixed = 1 : End Enum
 

@@ -3,7 +3,7 @@
 ''' <summary>
 ''' Context menu inherited class with properly working Tooltip management.
 ''' </summary>
-Friend Class ContextMenuExtended
+Friend Class CustomContextMenu
 
     Inherits ContextMenuStrip
 

@@ -1,8 +1,8 @@
 Option Strict On
 
 
-Friend Class DragHandleForm
-    Private m_eDragIcon As DragAction
+Friend Class DragEffects
+    Private m_eDragIcon As DragEffect
     Public Event DragStop(sender As Object, e As DragStopEventArgs)
     Private m_bWasCancelled As Boolean
     Public Event DragOverY(sender As Object, e As DragOverEventArgs)
@@ -26,12 +26,18 @@ Friend Class DragHandleForm
         Inherits EventArgs
 
         Private m_tPoint As Point
+
+        Public ReadOnly Property ToolPos As Point
+            Get
+                Return m_tPoint
+            End Get
+        End Property
     End Class
 
     ''' <summary>
     ''' Also the type of m_eDragIcon.
     ''' </summary>
-    Public Enum DragAction As Integer
+    Public Enum DragEffect As Integer
         Move = 0
         Copy = 1
     End Enum

@@ -27,8 +27,8 @@ Partial Class FileBrowserForm
     Friend tlpFileName As System.Windows.Forms.TableLayoutPanel
     Friend lblFileName As System.Windows.Forms.Label
     Friend txtFileName As System.Windows.Forms.TextBox
-    Friend tspMain As ToolStripExtended
-    Friend tspDelete As ToolStripExtended
+    Friend tspMain As CustomToolStrip
+    Friend tspDelete As CustomToolStrip
     Friend WithEvents DeleteButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents WebView As System.Windows.Forms.WebBrowser
     Friend WithEvents MainListView As GarroVo.MelroliaListView

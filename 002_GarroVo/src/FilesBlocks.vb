@@ -7,7 +7,7 @@ Imports System.Web.UI.HtmlControls
 ''' <summary>
 ''' Blocks collection
 ''' </summary>
-Friend Class BlockCollection
+Partial Friend Class BlockCollection
 
     Implements ICollection, IDisposable
 
@@ -131,7 +131,7 @@ End Class
 
 #Region " Block object "
 
-Friend Class HtmlBlock : Implements IDisposable
+Partial Friend Class HtmlBlock : Implements IDisposable
 
 #Region "Vars"
     Private m_sId As String
@@ -164,7 +164,7 @@ Friend Class HtmlBlock : Implements IDisposable
     'Debug
     Private m_sVerboseDebugPath As String
 
-    Private m_oStyle As NewsletterEditor.CellStyle2
+    Private m_oStyle As NewsletterEditor.CellFormat
 
     Private m_oMargins As BoxSpacing
     Private m_oBorders As BoxSpacing
@@ -396,11 +396,11 @@ Friend Class HtmlBlock : Implements IDisposable
         End Set
     End Property
 
-    Public Property Style() As NewsletterEditor.CellStyle2
+    Public Property Style() As NewsletterEditor.CellFormat
         Get
             Return m_oStyle
         End Get
-        Set(ByVal value As NewsletterEditor.CellStyle2)
+        Set(ByVal value As NewsletterEditor.CellFormat)
             m_oStyle = value
         End Set
     End Property

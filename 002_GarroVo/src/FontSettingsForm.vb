@@ -37,7 +37,7 @@ Partial Friend Class FontSettingsForm
 
     Private m_oLinkCol As Color
 
-    Private m_eTab As NewsletterEditor.TextArea
+    Private m_eTab As NewsletterEditor.DocumentPart
 
     Private m_oTextStyle As FontSettings,
             m_oLinkStyle As LinkStyle

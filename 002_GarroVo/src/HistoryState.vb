@@ -4,7 +4,7 @@ Imports System.IO.Compression
 ''' A snapshot of one editor change: what changed, where it sits in the document, and the view
 ''' position and zoom needed to restore it.
 ''' </summary>
-Friend Class HistoryState
+Friend Class ContentEvents
 
 #Region "Enumerations"
 
@@ -12,7 +12,7 @@ Friend Class HistoryState
     ''' Reset is 0, so a new state defaults to Reset. Values are list positions, so inserting a kind
     ''' in the middle changes every number after it.
     ''' </summary>
-    Public Enum StateKind
+    Public Enum ChangeKind
         ' Body change
         Reset
 
@@ -55,13 +55,15 @@ Friend Class HistoryState
         PageColor
 
         ElementMove
+
+        BodyBgColor
     End Enum
 
 #End Region ' Enumerations
 
 #Region "Members"
 
-    Private m_eType As StateKind
+    Private m_eType As ChangeKind
     Private _BodyWidth As Integer
     Private m_sDescription As String
     Private m_sGuidElement As String

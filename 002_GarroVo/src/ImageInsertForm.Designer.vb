@@ -42,7 +42,7 @@ Partial Class ImageInsertForm
     Friend WithEvents BorderSizeUpDown As System.Windows.Forms.NumericUpDown
     Friend WithEvents BorderWarningPicture As System.Windows.Forms.PictureBox
     Friend lblGroupThumbnail As System.Windows.Forms.Label
-    Friend tspSource As ToolStripExtended
+    Friend tspSource As CustomToolStrip
     Friend WithEvents VideoButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents SampleButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents SearchButton As System.Windows.Forms.ToolStripButton

@@ -5,7 +5,7 @@ Friend Class ImageInsertForm
     Private m_sInitExt As String
     Private m_oComposits As ElementRegistry
     Private m_oElm As HtmlElement
-    Private m_oSrcHtmlImg As ImageItem
+    Private m_oSrcHtmlImg As ElementContent
     Private m_oImgStyle As BorderSettings2
     Private m_sCompositGuid As String
     Private m_sFileGuid As String
@@ -16,7 +16,7 @@ Friend Class ImageInsertForm
     Private m_bLoaded As Boolean
     Private m_bTitleChanged As Boolean
     Private m_bAltChanged As Boolean
-    Private m_eImageSource As ImageItem.VideoSourceKind
+    Private m_eImageSource As ElementContent.VideoSourceKind
     Private m_sSourceFile As String
     Private m_iSelectedImageLibraryId As Integer
     Private m_sSelectedImageLibraryCat As String

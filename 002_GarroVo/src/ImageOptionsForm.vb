@@ -8,7 +8,7 @@ Friend Class ImageOptionsForm
 	Private m_iMouseX As Integer
 	Private m_iMouseY As Integer
 
-	Private m_oSocial As SocialSettings
+	Private m_oSocial As ContentTransform
 	Private m_tPreviewBackcolor As Color
 	'- Constants
 	Private Const SB_HORZ As Integer = 0

@@ -16,5 +16,5 @@ Partial Class ImageSearchBox
 
     Friend WithEvents TableLayout As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents Picture As System.Windows.Forms.PictureBox
-    Friend WithEvents SearchCombo As Global.GarroVo.SearchComboBox
+    Friend WithEvents SearchCombo As Global.GarroVo.BlockComboBox
 End Class

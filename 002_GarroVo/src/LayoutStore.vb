@@ -1,8 +1,8 @@
-Friend Module LayoutStore
+Friend Module LayoutRegistry
     ''' <summary>
-    ''' Shared by all callers; Nothing until first assigned.
+    ''' Shared by all callers.
     ''' </summary>
-    Friend glb_lstLayouts As List(Of LayoutTemplate)
+    Friend glb_lstLayouts As New List(Of LayoutTemplate)
 
 
     ''' <summary>

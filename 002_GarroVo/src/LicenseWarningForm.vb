@@ -2,7 +2,7 @@ Partial Friend Class LicenseWarningForm
 
 	'- Declarations
 	Private m_snLastDpi As Single
-	Private m_oResultingImage As ImageItem
+	Private m_oResultingImage As ElementContent
 
 	Private bDrag As Boolean
 	Private m_iMouseX As Integer

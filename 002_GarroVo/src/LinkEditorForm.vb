@@ -88,12 +88,12 @@ Friend Class LinkEditorForm
 
 #Region "Public Properties"
     ''' <summary>Gets the object that contains the link values</summary>
-    Public ReadOnly Property Data() As LinkItem
+    Public ReadOnly Property Data() As LinkData
         Get
-            ' Builds a new LinkItem on every read from the current text boxes, so it reflects
+            ' Builds a new LinkData on every read from the current text boxes, so it reflects
             ' edits up to that moment. The new-window flag comes from m_bTargetBlank, not directly
             ' from chkNewWindow.
-            Return New LinkItem(Me.txtText.Text, Me.LinkBox.Text, Me.txtTitle.Text, Me.txtMsgSubject.Text, Me.txtMsgBody.Text, Me.m_bTargetBlank)
+            Return New LinkData(Me.txtText.Text, Me.LinkBox.Text, Me.txtTitle.Text, Me.txtMsgSubject.Text, Me.txtMsgBody.Text, Me.m_bTargetBlank)
         End Get
     End Property
 #End Region 'Public Properties

@@ -1,7 +1,5 @@
 Imports System.Runtime.InteropServices
 
-<ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -11,14 +9,14 @@ Partial Friend Class MelroliaExportForm
         Try
             If element Is Nothing Then Return target
             If element.Id Is Nothing Then Return target
-            If Not ElementHelper.beu(element).StartsWith(StringTable.htk("", 58231)) Then Return target
+            If Not ElementHelper.GetElementId(element).StartsWith(StringTable.htk("", 58231)) Then Return target
 
             Dim baseId As String = element.Id.Replace(StringTable.htk("", 58231), String.Empty)
             Dim targetId As String = StringTable.htk("", 61956) & baseId
             target = MainBrowser.Document.All.Item(targetId)
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 62047), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62047), "", False)
         End Try
         Return target
     End Function
@@ -38,7 +36,7 @@ Partial Friend Class MelroliaExportForm
             ApplyStyle(StringTable.htk("", 63172), ContentEvents.ChangeKind.ImageStyle, styleElement.OuterHtml, False, styleId, Nothing, "", "", False, Nothing, 0)
             If Document.gno(element, content, False) = True Then
                 Dim newHtml As String = content.kzt
-                styleElement.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.gda()
+                styleElement.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.UpdateSelection()
                 ToolbarTimer.Enabled = True
                 ApplyStyle(StringTable.htk("", 63172), ContentEvents.ChangeKind.ImageStyle, newHtml, True, styleId, Nothing, "", "", False, Nothing, 0)
                 UpdateSelectedElementControls()
@@ -48,7 +46,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             ToolbarTimer.Enabled = True : UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 62286), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62286), "", False)
         End Try
     End Sub
 
@@ -63,7 +61,7 @@ Partial Friend Class MelroliaExportForm
             If Document.gnp(element, transform) = True Then
                 Dim newHtml As String = transform.lbt
                 ApplyStyle(StringTable.htk("", 60568), ContentEvents.ChangeKind.Social, newHtml, True, element.Id, Nothing, "", "", False, Nothing, 0)
-                element.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.gda()
+                element.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.UpdateSelection()
                 ToolbarTimer.Enabled = True
                 RefreshToolbarState()
             Else
@@ -72,7 +70,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             ToolbarTimer.Enabled = True : UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 61315), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 61315), "", False)
         End Try
     End Sub
 
@@ -94,7 +92,7 @@ Partial Friend Class MelroliaExportForm
             ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageStyle, styleElement.OuterHtml, False, styleId, Nothing, "", "", False, Nothing, 0)
             If Document.gno(element, content, False) = True Then
                 Dim newHtml As String = content.kzt
-                styleElement.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.gda()
+                styleElement.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.UpdateSelection()
                 ToolbarTimer.Enabled = True
                 ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageStyle, newHtml, True, styleId, Nothing, "", "", False, Nothing, 0)
                 UpdateSelectedElementControls()
@@ -104,7 +102,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             ToolbarTimer.Enabled = False : UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 58138), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 58138), "", False)
         End Try
     End Sub
 
@@ -113,20 +111,20 @@ Partial Friend Class MelroliaExportForm
             If Document Is Nothing Then GoTo SkipDoingAll
             Dim elementIds As New List(Of String)
             For Each element As HtmlElement In MainBrowser.Document.GetElementsByTagName(StringTable.htk("", 57770))
-                Dim elementId As String = ElementHelper.beu(element)
+                Dim elementId As String = ElementHelper.GetElementId(element)
                 If elementId.StartsWith(StringTable.htk("", 58975)) Then elementIds.Add(elementId)
             Next
             If elementIds.Count = 0 Then GoTo SkipDoingAll
 
             If silent = False Then
                 If elementIds.Count > 1 Then
-                    If AppUtilities.hgp(StringTable.htk("", 59681), False) = False Then
+                    If AppUtilities.GetSetting(StringTable.htk("", 59681), False) = False Then
                         Dim messageKey As String = StringTable.htk("", 59031)
-                        Dim title As String = StringFormatter.bfz(StringTable.htk("", 60558))
+                        Dim title As String = StringFormatter.Format(StringTable.htk("", 60558))
                         Dim dontAskAgain As Boolean = False
                         SetLightboxVisible(True, True, 0UI)
-                        Dim answer As MsgBoxResult = AppUtilities.hoa(Me, StringFormatter.bfz(messageKey), CType(MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation, AppUtilities.MessageSeverity), title, dontAskAgain)
-                        If dontAskAgain = True Then AppUtilities.hgr(StringTable.htk("", 59681), True)
+                        Dim answer As MsgBoxResult = AppUtilities.ShowMessage(Me, StringFormatter.Format(messageKey), CType(MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation, AppUtilities.MessageSeverity), title, dontAskAgain)
+                        If dontAskAgain = True Then AppUtilities.SaveSetting(StringTable.htk("", 59681), True)
                         If answer = MsgBoxResult.Cancel Then
                             SetLightboxVisible(False, True, 0UI) : GoTo SkipDoingAll
                         End If
@@ -135,7 +133,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
             If elementIds.Count > 1 AndAlso silent = False Then
-                ixr.Text = StringFormatter.bfz(StringTable.htk("", 60585)) : m_iLoadingProgressTotal = elementIds.Count : m_iLoadingProgressCurrent = 0 : ixr.Visible = True : SetLightboxVisible(True, True, 0UI)
+                ixr.Text = StringFormatter.Format(StringTable.htk("", 60585)) : m_iLoadingProgressTotal = elementIds.Count : m_iLoadingProgressCurrent = 0 : ixr.Visible = True : SetLightboxVisible(True, True, 0UI)
             End If
 
             If silent = False Then ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageAllLock, Not locked, False, "", Nothing, "", "", False, Nothing, 0)
@@ -162,11 +160,11 @@ Partial Friend Class MelroliaExportForm
             Next
 
             If silent = False Then ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageAllLock, locked, True, "", Nothing, "", "", False, Nothing, 0)
-            ToolbarTimer.Enabled = False : Document.gda() : ToolbarTimer.Enabled = True
+            ToolbarTimer.Enabled = False : Document.UpdateSelection() : ToolbarTimer.Enabled = True
         Catch ex As Exception
             ToolbarTimer.Enabled = True
             If silent = False Then UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 58881), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 58881), "", False)
         End Try
 SkipDoingAll:
         SetLightboxVisible(False, True, 0UI)
@@ -181,11 +179,11 @@ SkipDoingAll:
             Dim item As ToolStripDropDownItem = TryCast(sender, ToolStripDropDownItem)
             If item Is Nothing Then Exit Sub
 
-            Dim scale As FontStyle2.ImageScale = Val(item.Tag)
+            Dim scale As FontSettings.LineHeightStep = Val(item.Tag)
             ApplyTextEdit(scale)
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 61559), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 61559), "", False)
         End Try
     End Sub
 
@@ -194,7 +192,7 @@ SkipDoingAll:
 
         Try
 
-            Dim selectedId As String = Document.kus
+            Dim selectedId As String = Document.SelectedElementId
             If selectedId.StartsWith(StringTable.htk("", 58231)) Then
                 Dim element As HtmlElement = MainBrowser.Document.All.Item(selectedId)
                 If element Is Nothing Then Exit Sub
@@ -225,7 +223,7 @@ SkipDoingAll:
 
             Dim button As ToolStripButton = DirectCast(sender, ToolStripButton)
             Dim buttonAlignment As StyleModel.Alignment = StyleModel.Alignment.Left
-            Select Case StringFormatter.bgq(button.Tag.ToString)
+            Select Case StringFormatter.Normalize(button.Tag.ToString)
                 Case StringTable.htk("", 63367)
                     buttonAlignment = StyleModel.Alignment.Right
                 Case StringTable.htk("", 59997)
@@ -236,51 +234,51 @@ SkipDoingAll:
             ApplyFormatCommand(buttonAlignment)
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 59075), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 59075), "", False)
         End Try
     End Sub
 
-    Private Sub ApplyTextEdit(ByVal scale As FontStyle2.ImageScale)
+    Private Sub ApplyTextEdit(ByVal scale As FontSettings.LineHeightStep)
         Try
 
-            Dim element As HtmlElement = Document.gog()
+            Dim element As HtmlElement = Document.GetSelectedTextElement()
             If element Is Nothing Then Exit Sub
-            ApplyStyle(StringTable.htk("", 62414), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.beu(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 62414), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
 
-            If Document.giy(StyleModel.ColorMode.LineHeight, scale) = True Then
-                Document.gde() : Document.gda() : element = MainBrowser.Document.GetElementById(ElementHelper.beu(element))
+            If Document.ApplyFormat(StyleModel.ColorMode.LineHeight, scale) = True Then
+                Document.gde() : Document.UpdateSelection() : element = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(element))
             Else
                 UndoRedo.hdb() : Exit Sub
             End If
-            If element Is Nothing Then Throw New Exception(StringFormatter.bfz(StringTable.htk("", 63549)))
-            ApplyStyle(StringTable.htk("", 62414), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.beu(element), Nothing, "", "", False, Nothing, 0)
+            If element Is Nothing Then Throw New Exception(StringFormatter.Format(StringTable.htk("", 63549)))
+            ApplyStyle(StringTable.htk("", 62414), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
             RefreshFormatControls()
 
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 59904), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 59904), "", False)
         End Try
     End Sub
 
     Private Sub ApplyTextEditWithOptions(ByVal part As StyleModel.DocumentPart)
         Try
 
-            Dim element As HtmlElement = Document.gog()
+            Dim element As HtmlElement = Document.GetSelectedTextElement()
             If element Is Nothing Then Exit Sub
-            ApplyStyle(StringTable.htk("", 62925), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.beu(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 62925), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
 
             If Document.goi(part) = True Then
-                Document.gde() : Document.gda() : element = MainBrowser.Document.GetElementById(ElementHelper.beu(element))
+                Document.gde() : Document.UpdateSelection() : element = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(element))
             Else
                 UndoRedo.hdb() : Exit Sub
             End If
-            If element Is Nothing Then Throw New Exception(StringFormatter.bfz(StringTable.htk("", 63549)))
-            ApplyStyle(StringTable.htk("", 62925), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.beu(element), Nothing, "", "", False, Nothing, 0)
+            If element Is Nothing Then Throw New Exception(StringFormatter.Format(StringTable.htk("", 63549)))
+            ApplyStyle(StringTable.htk("", 62925), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
             RefreshFormatControls()
 
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 57968), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 57968), "", False)
         End Try
     End Sub
 

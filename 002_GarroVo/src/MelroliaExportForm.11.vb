@@ -1,5 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -9,14 +7,14 @@ Partial Friend Class MelroliaExportForm
         If Me.m_bHoldComboEvents Then Exit Sub
         If Me.m_bHoldSelectionUpdate OrElse Me.Document Is Nothing Then Exit Sub ' Exit Sub here, during a combobox operation, due to potential recursions
         Try
-            Dim sCtrlText As String = Me.Document.kus
+            Dim sCtrlText As String = Me.Document.SelectedElementId
             If sCtrlText.StartsWith("IMG_STNS") Then bjq() : Return
             If sCtrlText.StartsWith("IMG_STCS") Then UpdateSelectedElementControls() : Return
             If sCtrlText.StartsWith("IMG_NEW__") Then RefreshToolbarState() : Return
             If sCtrlText.StartsWith("IMG_TMPL_") Then UpdateMenuState() : Return
             If sCtrlText.StartsWith("IMG_HTML_") Then UpdateTableMenuState() : Return
 
-            Dim oTps As StyleModel.TextFormat = Me.Document.kvg
+            Dim oTps As StyleModel.TextFormatState = Me.Document.kvg
 
             Me.ApplyItemForeColor(Me.FontBoldButton, oTps.Bold)
             Me.ApplyItemForeColor(Me.FontItalicButton, oTps.Italic)
@@ -34,12 +32,12 @@ Partial Friend Class MelroliaExportForm
             For i As Integer = 0 To Me.m_oCboFont.Items.Count - 1
                 Dim oIt As FontListItem = TryCast(Me.m_oCboFont.Items(i), FontListItem)
                 If oIt Is Nothing Then Continue For
-                Dim sFont As String = StringFormatter.bgq(oIt.kpt)
+                Dim sFont As String = StringFormatter.Normalize(oIt.kpt)
                 oStyle = CType(-1, Choices.ChoiceKind)
                 oStyle = CType(Val(oIt.Tag), Choices.ChoiceKind)
-                If oStyle > -1 Then sFont = AppUtilities.hqr(oStyle).lht
+                If oStyle > -1 Then sFont = AppUtilities.GetChoice(oStyle).FontFamily
 
-                Dim sSelFont As String = StringFormatter.bgq(oTps.FontFamily.Replace(StringTable.htk("", 58613), String.Empty).Replace(StringTable.htk("", 60837), String.Empty))
+                Dim sSelFont As String = StringFormatter.Normalize(oTps.FontFamily.Replace(StringTable.htk("", 58613), String.Empty).Replace(StringTable.htk("", 60837), String.Empty))
                 If sSelFont = sFont Then
                     Me.m_bHoldComboEvents = True
                     Me.m_oCboFont.SelectedIndex = i
@@ -52,17 +50,17 @@ Partial Friend Class MelroliaExportForm
             Me.m_oLastTextForeColor = oTps.ForeColor
             Me.m_oLastTextBackColor = oTps.BackColor
             Me.FontEraseButton.Enabled = Me.Document.gjv
-            Dim oSel As LinkData = Me.Document.kvy
+            Dim oSel As LinkData = Me.Document.CurrentLink
             Me.m_oAcgListApply.Enabled = (Not oSel Is Nothing AndAlso oSel.laj.Length > 0)
 
 
             If Me.Document.gjx Then
                 Me.m_oAcgTemplate.Tag = "PLUS"
-                Me.m_oAcgTemplate.ToolTipText = StringFormatter.bfz("Make Current Email Content a Newsletter Template for Re-use")
+                Me.m_oAcgTemplate.ToolTipText = StringFormatter.Format("Make Current Email Content a Newsletter Template for Re-use")
                 Me.m_oAcgListSave.Enabled = False
             Else
                 Me.m_oAcgTemplate.Tag = "CLIPBOARD"
-                Me.m_oAcgTemplate.ToolTipText = StringFormatter.bfz("Save as newsletter template defaults")
+                Me.m_oAcgTemplate.ToolTipText = StringFormatter.Format("Save as newsletter template defaults")
                 Me.m_oAcgListSave.Enabled = True
             End If
 
@@ -70,26 +68,26 @@ Partial Friend Class MelroliaExportForm
 
             oTps = Nothing
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Form_mstyler.HandleSelectionChange", "", False)
+            AppUtilities.LogError(ex, "Form_mstyler.HandleSelectionChange", "", False)
         End Try
     End Sub
 
     Private Sub LoadToolbarImages()
         Dim sImgId As String = String.Empty
         Try
-            Dim iSzImage As Integer = AppUtilities.hhf(24)
+            Dim iSzImage As Integer = AppUtilities.ScaleDpi(24)
             Me.TextPanel.ImageScalingSize = New Size(iSzImage, iSzImage)
-            Dim oItSize As New Size(AppUtilities.hhf(28), AppUtilities.hhf(32))
+            Dim oItSize As New Size(AppUtilities.ScaleDpi(28), AppUtilities.ScaleDpi(32))
             For Each oIt As ToolStripItem In Me.TextPanel.Items
                 If TypeOf oIt Is ToolStripButton OrElse TypeOf oIt Is ToolStripDropDownButton Then
                     sImgId = oIt.Tag
                     If sImgId <> String.Empty Then
-                        Dim oImg As Image = AppUtilities.hhj(My.Resources.hvy.GetObject("TS_" & sImgId), RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0)
+                        Dim oImg As Image = AppUtilities.RenderMenuIcon(My.Resources.hvy.GetObject("TS_" & sImgId), RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0)
                         If Not oImg Is Nothing Then
                             ' Add normal, highlighted, and selected versions of the image...
-                            Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImage, oImg, Color.Transparent, 0), StringFormatter.bgq(oIt.Tag.ToString) & "_UP")
-                            Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImage, oImg, AppUtilities.led, 0), StringFormatter.bgq(oIt.Tag.ToString) & "_HL")
-                            Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImage, oImg, Color.Transparent, -1), StringFormatter.bgq(oIt.Tag.ToString) & "_SL")
+                            Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImage, oImg, Color.Transparent, 0), StringFormatter.Normalize(oIt.Tag.ToString) & "_UP")
+                            Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImage, oImg, AppUtilities.led, 0), StringFormatter.Normalize(oIt.Tag.ToString) & "_HL")
+                            Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImage, oImg, Color.Transparent, -1), StringFormatter.Normalize(oIt.Tag.ToString) & "_SL")
                             Me.UpdateItemImage(oIt)
                         End If
                         oIt.Size = oItSize
@@ -97,7 +95,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             Next
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Form_mstyler.AddAllResourceImagesForToolStrip", sImgId, False)
+            AppUtilities.LogError(ex, "Form_mstyler.AddAllResourceImagesForToolStrip", sImgId, False)
         End Try
     End Sub
 
@@ -105,8 +103,8 @@ Partial Friend Class MelroliaExportForm
         Dim sImgId As String = String.Empty
         Try
             ' Loop thru the strip's items and add the button images to the image collection
-            o_TS.ImageScalingSize = New Size(AppUtilities.hhf(24), AppUtilities.hhf(24))
-            Dim oItSize As New Size(AppUtilities.hhf(28), AppUtilities.hhf(32))
+            o_TS.ImageScalingSize = New Size(AppUtilities.ScaleDpi(24), AppUtilities.ScaleDpi(24))
+            Dim oItSize As New Size(AppUtilities.ScaleDpi(28), AppUtilities.ScaleDpi(32))
 
             For Each oIt As ToolStripItem In o_TS.Items
                 If TypeOf oIt Is ToolStripButton OrElse TypeOf oIt Is ToolStripDropDownButton Then
@@ -114,14 +112,14 @@ Partial Friend Class MelroliaExportForm
                     If sImgId <> String.Empty Then
                         sImgId = "TS_" & s_Suffix & "_" & sImgId
                         oIt.Size = oItSize
-                        If Me.TryAddResourceButtons(sImgId, "TS_" & s_Suffix & "_" & StringFormatter.bgq(oIt.Tag.ToString)) Then
+                        If Me.TryAddResourceButtons(sImgId, "TS_" & s_Suffix & "_" & StringFormatter.Normalize(oIt.Tag.ToString)) Then
                             Me.SetItemImageFromTag(oIt, s_Suffix)
                         End If
                     End If
                 End If
             Next
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Form_mstyler.AddAllResourceImagesForToolStrip_Suffix", sImgId, False)
+            AppUtilities.LogError(ex, "Form_mstyler.AddAllResourceImagesForToolStrip_Suffix", sImgId, False)
         End Try
     End Sub
 
@@ -129,9 +127,9 @@ Partial Friend Class MelroliaExportForm
         Dim oImgObj As Object = My.Resources.hvy.GetObject(s_Id)
         Dim oImg As Image = Nothing
         If Not TypeOf oImgObj Is Byte() Then oImg = TryCast(oImgObj, Image)
-        If TypeOf oImgObj Is Byte() Then oImg = AppUtilities.hhj(oImgObj, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0)
+        If TypeOf oImgObj Is Byte() Then oImg = AppUtilities.RenderMenuIcon(oImgObj, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0)
         If Not oImg Is Nothing Then
-            Dim iSzImage As Integer = AppUtilities.hhf(24) : Dim iSzImageY As Integer = AppUtilities.hhf(24)
+            Dim iSzImage As Integer = AppUtilities.ScaleDpi(24) : Dim iSzImageY As Integer = AppUtilities.ScaleDpi(24)
             Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImageY, oImg, AppUtilities.led, 0), s_ImgBaseKey & "_HL")
             Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImageY, oImg, Color.Transparent, 0), s_ImgBaseKey & "_UP")
             Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImageY, oImg, Color.Transparent, -1), s_ImgBaseKey & "_SL")
@@ -146,11 +144,11 @@ Partial Friend Class MelroliaExportForm
 #Region " The Form HTML stuff..."
     Private Sub SetupUndoRedoButtons()
         Try
-            Dim iSzImage As Integer = AppUtilities.hhf(24)
+            Dim iSzImage As Integer = AppUtilities.ScaleDpi(24)
             ' Add the Undo-Redo-Cut-Copy-Paste imagery etc.
             Me.tspUndo.ImageScalingSize = New Size(iSzImage, iSzImage)
             Dim fDisabledLuminence As Single = -1.0!
-            Dim oItSize As New Size(AppUtilities.hhf(28), AppUtilities.hhf(32))
+            Dim oItSize As New Size(AppUtilities.ScaleDpi(28), AppUtilities.ScaleDpi(32))
 
             Me.UndoButton.Size = oItSize
             Me.RedoButton.Size = oItSize
@@ -166,7 +164,7 @@ Partial Friend Class MelroliaExportForm
             Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImage, My.Resources.inw, Color.Transparent, 0), StringTable.htk("", 61135))
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Form_mstyler.AddHtmlContentResources", "", False)
+            AppUtilities.LogError(ex, "Form_mstyler.AddHtmlContentResources", "", False)
         End Try
     End Sub
 

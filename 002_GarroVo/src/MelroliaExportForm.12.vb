@@ -1,8 +1,5 @@
 Imports System.Drawing.Imaging
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -21,7 +18,7 @@ Partial Friend Class MelroliaExportForm
             Dim _Image As Image = Nothing
             Select Case True
                 Case TypeOf _ImageOrRawData Is Byte()
-                    _Image = AppUtilities.GetImageFromByteArray(_ImageOrRawData, RotateFlipType.RotateNoneFlipNone, New Size(ScaledWidth, ScaledHeight), Nothing, True, 0.0F)
+                    _Image = AppUtilities.RenderMenuIcon(_ImageOrRawData, RotateFlipType.RotateNoneFlipNone, New Size(ScaledWidth, ScaledHeight), Nothing, True, 0.0F)
                 Case Else
                     _Image = CType(_ImageOrRawData, Image)
             End Select
@@ -41,7 +38,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End Using
         Catch ex As Exception
-            AppUtilities.Msg(ex, StringTable.GetText("", 60817), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 60817), "", False)
         End Try
         Return BmpFile
     End Function
@@ -49,7 +46,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub UpdateDropDownChecks(sender As Object, e As EventArgs)
         Try
-            Dim scale As FontStyle2.ImageScale = Document.GetImageScale()
+            Dim scale As FontSettings.LineHeightStep = Document.GetImageScale()
             For Each itm As ToolStripDropDownItem In ImageScaleMenu.DropDownItems
                 Dim mnu As ToolStripMenuItem = TryCast(itm, ToolStripMenuItem)
                 If mnu IsNot Nothing Then
@@ -57,7 +54,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             Next
         Catch ex As Exception
-            AppUtilities.Msg(ex, StringTable.GetText("", 62372), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 62372), "", False)
         End Try
     End Sub
 
@@ -73,7 +70,7 @@ Partial Friend Class MelroliaExportForm
                 UpdateItemImage(itm)
             End If
         Catch ex As Exception
-            AppUtilities.Msg(ex, StringTable.GetText("", 61884), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 61884), "", False)
         End Try
     End Sub
 
@@ -98,7 +95,7 @@ Partial Friend Class MelroliaExportForm
             If itm Is Nothing Then Exit Sub
             UpdateItemImageForState(itm)
         Catch ex As Exception
-            AppUtilities.Msg(ex, StringTable.GetText("", 59517), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 59517), "", False)
         End Try
     End Sub
 
@@ -119,7 +116,7 @@ Partial Friend Class MelroliaExportForm
                 itm.Image = GetOnOffButtonImage(StringFormatter.StripTag(TagName))
             End If
         Catch ex As Exception
-            AppUtilities.Msg(ex, StringTable.GetText("", 59125), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 59125), "", False)
         End Try
     End Sub
 
@@ -242,7 +239,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnForeColorPickerResized(sender As Object, e As BrowserEvents.PanelSizeEventArgs) Handles DropDownForeColorPicker.PanelSizeChanged
+    Private Sub OnForeColorPickerResized(sender As Object, e As BrowserEvents.HostSizeChangedEventArgs) Handles DropDownForeColorPicker.HostSizeChanged
         Try
             Dim th As ToolStripControlHost = TryCast(FontForeColorButton.DropDown.Items(0), ToolStripControlHost)
             If th IsNot Nothing Then
@@ -252,15 +249,15 @@ Partial Friend Class MelroliaExportForm
                 Dim top As ToolStripDropDown = FontForeColorButton.DropDown
                 top.AutoSize = False
                 top.Size = New Size(th.Size.Width + top.Padding.Left * 2, th.Size.Height + top.Padding.Top + top.Padding.Bottom)
-                DropDownForeColorPicker.Location = New Point(CInt(AppUtilities.ScaleForDpi(8.0F)), 0)
+                DropDownForeColorPicker.Location = New Point(CInt(AppUtilities.ScaleDpi(8.0F)), 0)
             End If
         Catch ex As Exception
-            AppUtilities.Msg(ex, StringTable.GetText("", 58812), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 58812), "", False)
         End Try
     End Sub
 
 
-    Private Sub OnBackColorPickerResized(sender As Object, e As BrowserEvents.PanelSizeEventArgs) Handles DropDownBackColorPicker.PanelSizeChanged
+    Private Sub OnBackColorPickerResized(sender As Object, e As BrowserEvents.HostSizeChangedEventArgs) Handles DropDownBackColorPicker.HostSizeChanged
         Try
             Dim th As ToolStripControlHost = TryCast(FontBackColorButton.DropDown.Items(0), ToolStripControlHost)
             If th IsNot Nothing Then
@@ -270,15 +267,15 @@ Partial Friend Class MelroliaExportForm
                 Dim top As ToolStripDropDown = FontBackColorButton.DropDown
                 top.AutoSize = False
                 top.Size = New Size(th.Size.Width + top.Padding.Left * 2, th.Size.Height + top.Padding.Top + top.Padding.Bottom)
-                DropDownBackColorPicker.Location = New Point(CInt(AppUtilities.ScaleForDpi(8.0F)), 0)
+                DropDownBackColorPicker.Location = New Point(CInt(AppUtilities.ScaleDpi(8.0F)), 0)
             End If
         Catch ex As Exception
-            AppUtilities.Msg(ex, StringTable.GetText("", 58102), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 58102), "", False)
         End Try
     End Sub
 
 
-    Private Sub RefreshAfterLayout(sender As Object, e As EventArgs) Handles DropDownForeColorPicker.MenuLeave, DropDownBackColorPicker.MenuLeave
+    Private Sub RefreshAfterLayout(sender As Object, e As EventArgs) Handles DropDownForeColorPicker.CommonDialogClose, DropDownBackColorPicker.CommonDialogClose
         SetLightboxVisible(False, True, 0)
         Me.Focus()
         Me.Refresh()
@@ -309,12 +306,12 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub CloseForeColorDropDown(sender As Object, e As EventArgs) Handles DropDownForeColorPicker.PanelClose
+    Private Sub CloseForeColorDropDown(sender As Object, e As EventArgs) Handles DropDownForeColorPicker.HasLostFocus
         DirectCast(FontForeColorButton.DropDown, ToolStripDropDownMenu).Close()
     End Sub
 
 
-    Private Sub CloseBackColorDropDown(sender As Object, e As EventArgs) Handles DropDownBackColorPicker.PanelClose
+    Private Sub CloseBackColorDropDown(sender As Object, e As EventArgs) Handles DropDownBackColorPicker.HasLostFocus
         DirectCast(FontBackColorButton.DropDown, ToolStripDropDownMenu).Close()
     End Sub
 

@@ -1,6 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -28,7 +25,7 @@ Partial Friend Class MelroliaExportForm
 
             Else
 
-                Using SelLink As New LinkDialog(ModifyHyperlinkEx)
+                Using SelLink As New LinkEditorForm(ModifyHyperlinkEx)
 
                     Me.SetLightboxVisible(True, True, 0UI)
 
@@ -118,7 +115,7 @@ FinishLine:
             Me.ToolbarTimer.Enabled = False
             Call UndoRedo.CancelEditContent()
 
-            AppUtilities.ErrorHandler(ex, StringTable.GetString("", 62031), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 62031), "", False)
 
             If AppUtilities.SuppressErrors = False Then _
                 Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
@@ -134,7 +131,7 @@ FinishLine:
 
         Catch ex As System.Exception
 
-            AppUtilities.ErrorHandler(ex, StringTable.GetString("", 60565), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 60565), "", False)
 
             If AppUtilities.SuppressErrors = False Then _
                 Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
@@ -149,7 +146,7 @@ FinishLine:
             Dim CurrentLink As LinkData = Document.CurrentLink
             Dim CurrentStyle As LinkStyle = Document.CurrentLinkStyle
 
-            Using SelLink As New LinkDialog(CurrentLink)
+            Using SelLink As New LinkEditorForm(CurrentLink)
 
                 Me.SetLightboxVisible(True, True, 0UI)
 
@@ -172,7 +169,7 @@ FinishLine:
                        ContentEvents.ChangeKind.TextEdit, _
                        SelectedEl.OuterHtml, _
                        False, _
-                       ElementHelper.GetId(SelectedEl), _
+                       ElementHelper.GetElementId(SelectedEl), _
                        Nothing, _
                        "", _
                        "", _
@@ -219,7 +216,7 @@ FinishLine:
 
             '* Get the updated, currently selected element.
             '*************************************************
-            SelectedEl = Me.MainBrowser.Document.GetElementById(ElementHelper.GetId(SelectedEl))
+            SelectedEl = Me.MainBrowser.Document.GetElementById(ElementHelper.GetElementId(SelectedEl))
 
             If SelectedEl Is Nothing Then
                 Throw New System.Exception(StringFormatter.Format(StringTable.GetString("", 63549)))
@@ -229,7 +226,7 @@ FinishLine:
                        ContentEvents.ChangeKind.TextEdit, _
                        SelectedEl.OuterHtml, _
                        True, _
-                       ElementHelper.GetId(SelectedEl), _
+                       ElementHelper.GetElementId(SelectedEl), _
                        Nothing, _
                        "", _
                        "", _
@@ -256,7 +253,7 @@ FinishLine:
 
             Call UndoRedo.CancelEditContent()
 
-            AppUtilities.ErrorHandler(ex, StringTable.GetString("", 62061), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 62061), "", False)
 
             If AppUtilities.SuppressErrors = False Then _
                 Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)

@@ -1,9 +1,6 @@
 Imports System.IO
 Imports msplugin.clsMsPlugin
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -29,12 +26,12 @@ Partial Friend Class MelroliaExportForm
 
                 Dim tsmnNewItem As ToolStripMenuItem
 
-                tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.GetString("MenuNewTemplate")), ToolStripMenuItem)
-                tsmnNewItem.Image = AppUtilities.SkinGraphic(My.Resources.bullet_add, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Color.White, True, 0.0F)
+                tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.Format("MenuNewTemplate")), ToolStripMenuItem)
+                tsmnNewItem.Image = AppUtilities.RenderMenuIcon(My.Resources.bullet_add, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Color.White, True, 0.0F)
                 tsmnNewItem.Tag = 1
                 tsmnNewItem.BackColor = AppUtilities.MenuBackColor
                 tsmnNewItem.ForeColor = Color.White
-                tsmnNewItem.ToolTipText = StringFormatter.GetString("MenuCreateTheNewTemplate")
+                tsmnNewItem.ToolTipText = StringFormatter.Format("MenuCreateTheNewTemplate")
                 AddHandler tsmnNewItem.Click, AddressOf tsmTemplateItem_MouseDown
 
                 CType(PageContextMenu.Items.Add("-"), ToolStripSeparator).BackColor = AppUtilities.MenuBackColor
@@ -45,16 +42,16 @@ Partial Friend Class MelroliaExportForm
                 Dim bHasSeparator As Boolean = False
 
                 If File.Exists(tmpFile) Then
-                    tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.GetString("MenuDefaultTemplate")), ToolStripMenuItem)
+                    tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.Format("MenuDefaultTemplate")), ToolStripMenuItem)
                     tsmnNewItem.ShortcutKeyDisplayString = "MenuKeybF5"
-                    tsmnNewItem.Image = AppUtilities.SkinGraphic(My.Resources.document_reload, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Color.White, True, 0.0F)
+                    tsmnNewItem.Image = AppUtilities.RenderMenuIcon(My.Resources.document_reload, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Color.White, True, 0.0F)
                     tsmnNewItem.BackColor = AppUtilities.MenuBackColor
                     tsmnNewItem.ForeColor = Color.White
 
                     tempLocalParams = New LibraryTooltipData
                     With tempLocalParams
-                        .Category = StringFormatter.GetString("MenuGroupDefault")
-                        .Description = StringFormatter.GetString("ButtonTooltipStdTemplate")
+                        .Category = StringFormatter.Format("MenuGroupDefault")
+                        .Description = StringFormatter.Format("ButtonTooltipStdTemplate")
                         .HasData = True
                         .TooltipFile = tmpFile
                         .ToolTipType = LibraryTooltipType.Templates
@@ -76,15 +73,15 @@ Partial Friend Class MelroliaExportForm
 
                 ' Default Template
                 Select Case LocaleSettings.InstallFolder
-                    Case IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.eCS '1
+                    Case IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.Czech '1
                         tmpPath = "DefaultTemplateCSFile"
-                    Case IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.eHU '3
+                    Case IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.Hungarian '3
                         tmpPath = "DefaultTemplateHUFile"
-                    Case IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.eNO '6
+                    Case IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.Norwegian '6
                         tmpPath = "DefaultTemplateNOFile"
-                    Case IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.eDA '5
+                    Case IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.Danish '5
                         tmpPath = "DefaultTemplateDAFile"
-                    Case IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.eNL '7
+                    Case IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.Dutch '7
                         tmpPath = "DefaultTemplateNLFile"
                     Case Else
                         tmpPath = "DefaultTemplateFile"
@@ -94,8 +91,8 @@ Partial Friend Class MelroliaExportForm
                     tmpPath = My.Computer.FileSystem.CombinePath(Application.StartupPath, "DefaultTemplateFile")
                 End If
 
-                tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.GetString("MenuDefaultTemplateMelrolia")), ToolStripMenuItem)
-                tsmnNewItem.Image = AppUtilities.SkinGraphic(My.Resources.melrolia, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+                tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.Format("MenuDefaultTemplateMelrolia")), ToolStripMenuItem)
+                tsmnNewItem.Image = AppUtilities.RenderMenuIcon(My.Resources.melrolia, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
                 tsmnNewItem.BackColor = AppUtilities.MenuBackColor
                 tsmnNewItem.ForeColor = Color.White
 
@@ -107,8 +104,8 @@ Partial Friend Class MelroliaExportForm
 
                 tempLocalParams = New LibraryTooltipData
                 With tempLocalParams
-                    .Category = StringFormatter.GetString("MenuDefaultTemplateMelroliaCategory")
-                    .Description = StringFormatter.GetString("MenuDefaultTemplateMelroliaDescr")
+                    .Category = StringFormatter.Format("MenuDefaultTemplateMelroliaCategory")
+                    .Description = StringFormatter.Format("MenuDefaultTemplateMelroliaDescr")
                     .HasData = True
                     .TooltipFile = tmpPath
                     .ToolTipType = LibraryTooltipType.Templates
@@ -123,13 +120,13 @@ Partial Friend Class MelroliaExportForm
                 AddHandler tsmnNewItem.Click, AddressOf tsmTemplateItem_MouseDown
 
                 For Each tmpPlugin As IMelroliaExportPlugin In My.Application.MelroliaPlugins
-                    tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.GetString("MenuTemplatePlugin", tmpPlugin.Name)), ToolStripMenuItem)
-                    tsmnNewItem.Image = tmpPlugin.Icon16(AppUtilities.EditorBackColor)
+                    tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.Format("MenuTemplatePlugin", tmpPlugin.Name)), ToolStripMenuItem)
+                    tsmnNewItem.Image = tmpPlugin.Icon16(AppUtilities.IconScale)
 
                     tempLocalParams = New LibraryTooltipData
                     With tempLocalParams
                         .Category = tmpPlugin.Name
-                        .Description = StringFormatter.GetString("MenuTemplatePluginDescr", tmpPlugin.Name)
+                        .Description = StringFormatter.Format("MenuTemplatePluginDescr", tmpPlugin.Name)
                         .HasData = True
                         .TooltipFile = tmpPath
                         .ToolTipType = LibraryTooltipType.Templates
@@ -151,12 +148,12 @@ Partial Friend Class MelroliaExportForm
 
                 CType(PageContextMenu.Items.Add("-"), ToolStripSeparator).BackColor = AppUtilities.MenuBackColor
 
-                tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.GetString("MenuDocumentDefaults")), ToolStripMenuItem)
-                tsmnNewItem.Image = AppUtilities.SkinGraphic(My.Resources.text_easy_script, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Color.White, True, 0.0F)
+                tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.Format("MenuDocumentDefaults")), ToolStripMenuItem)
+                tsmnNewItem.Image = AppUtilities.RenderMenuIcon(My.Resources.text_easy_script, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Color.White, True, 0.0F)
                 tsmnNewItem.Tag = 4
                 tsmnNewItem.BackColor = AppUtilities.MenuBackColor
                 tsmnNewItem.ForeColor = Color.White
-                tsmnNewItem.ToolTipText = StringFormatter.GetString("MenuDocumentDefaultsTooltip")
+                tsmnNewItem.ToolTipText = StringFormatter.Format("MenuDocumentDefaultsTooltip")
 
                 tsmnNewItem.ShortcutKeyDisplayString = "MenuKeybF6"
 
@@ -164,7 +161,7 @@ Partial Friend Class MelroliaExportForm
 
                 ' Show the context menu
                 Dim pnt As System.Drawing.Point = Nothing
-                If LocaleSettings.MenuOnLeft Then
+                If LocaleSettings.IsRightToLeft Then
                     pnt = DisplayScreen.PointToScreen(New System.Drawing.Point((MenuNewPanel.Left - (PageContextMenu.Width - MenuNewPanel.Width)) + 2, MenuNewPanel.Top + MenuNewPanel.Height))
                     PageContextMenu.RightToLeft = RightToLeft.Yes
                 Else
@@ -178,7 +175,7 @@ Partial Friend Class MelroliaExportForm
                 PageContextMenu.Show(pnt)
             End If
         Catch ex As Exception
-            AppUtilities.ErrorMsg(ex, "ErrorTemplateButtonMenuFailed", "", False)
+            AppUtilities.LogError(ex, "ErrorTemplateButtonMenuFailed", "", False)
         End Try
     End Sub
 
@@ -198,14 +195,14 @@ Partial Friend Class MelroliaExportForm
 
             Call SetLightboxVisible(bShow, bFade, CUInt(nOpacity))
 
-            m_frmTemplates = New EditorForm(Me, Document, m_tTemplateBackground, ExportWorker.IsBusy)
+            m_frmTemplates = New TemplateSelectionForm(Me, Document, m_tTemplateBackground, ExportWorker.IsBusy)
 
             m_frmTemplates.ShowDialog(Me)
             MenuNewPanel.Tag = New PanelItem("ButtonTooltipTemplates", My.Resources.bullet_add, Color.White, AppUtilities.TemplateButtonBack, AppUtilities.TemplateButtonColBack, AppUtilities.TemplateButtonIndicatorBack, False, False, True)
 
             PaintPanel(MenuNewPanel, False, False)
 
-            Dim tChoice As EditorForm.TemplateChoice = m_frmTemplates.Choice
+            Dim tChoice As TemplateSelectionForm.TemplateChoice = m_frmTemplates.Choice
 
             Dim bEpsRes As Boolean = m_frmTemplates.ConvertEpsResources
 
@@ -213,9 +210,9 @@ Partial Friend Class MelroliaExportForm
 
             m_tTemplateBackground = m_frmTemplates.TemplateBackground
 
-            Call AppUtilities.ReleaseComReference(m_frmTemplates)
+            Call AppUtilities.SafeDispose(m_frmTemplates)
 
-            If tChoice = EditorForm.TemplateChoice.UseUnchanged Then
+            If tChoice = TemplateSelectionForm.TemplateChoice.None Then
                 Return
             End If
 
@@ -224,10 +221,10 @@ Partial Friend Class MelroliaExportForm
             Call ResetAutoSave(True)
             Call UpdateUndoRedoButtons()
 
-            Call LoadDocument(ExportKind.Template, True, IMelroliaExportPlugin.MelroliaPluginEnum.eNoPlugin, strTemplateFile, False)
+            Call LoadDocument(ExportKind.Template, True, IMelroliaExportPlugin.MelroliaPluginEnum.None, strTemplateFile, False)
         Catch ex As Exception
             Call SetLightboxVisible(False, True, 0UI)
-            AppUtilities.ErrorMsg(ex, "ErrorTemplateFailed", "", False)
+            AppUtilities.LogError(ex, "ErrorTemplateFailed", "", False)
         Finally
             Call SetLightboxVisible(False, True, 0UI)
             Cursor = Cursors.Default

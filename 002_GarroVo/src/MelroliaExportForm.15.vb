@@ -14,8 +14,8 @@ Partial Class MelroliaExportForm
             Dim sSelectedFileName As String = String.Empty
             With ofdOpen
                 .FileName = String.Empty
-                .Title = StringFormatter.Translate("Select Melrolia User Library ({0}) to open", melroliaLibraryNode.Name)
-                .Filter = StringFormatter.Translate("Melrolia User Library File (*.mnl)|*.mnl") & "|All Files (*.*)|*.*"
+                .Title = StringFormatter.Format("Select Melrolia User Library ({0}) to open", melroliaLibraryNode.Name)
+                .Filter = StringFormatter.Format("Melrolia User Library File (*.mnl)|*.mnl") & "|All Files (*.*)|*.*"
                 .InitialDirectory = CStr(AppUtilities.GetSetting(StringTable.GetString("", 63728) & melroliaLibraryNode.Name.Replace(StringTable.GetString("", 62573), String.Empty), melroliaLibraryNode.Path))
                 SetLightboxVisible(True, True, 0UI)
                 If .ShowDialog(Me) = System.Windows.Forms.DialogResult.Cancel Then
@@ -26,7 +26,7 @@ Partial Class MelroliaExportForm
             End With
             If sSelectedFileName = String.Empty Then Return
             If Not sSelectedFileName.StartsWith(melroliaLibraryNode.Path) Then
-                Dim sMsg As String = StringFormatter.Translate("The selected file is not in the '{0}' Melrolia User Library. Do you still want to open it?", melroliaLibraryNode.Name) & vbNewLine & vbNewLine & StringFormatter.Translate("Press 'OK' to load the file, otherwise press 'Cancel' to cancel the load.")
+                Dim sMsg As String = StringFormatter.Format("The selected file is not in the '{0}' Melrolia User Library. Do you still want to open it?", melroliaLibraryNode.Name) & vbNewLine & vbNewLine & StringFormatter.Format("Press 'OK' to load the file, otherwise press 'Cancel' to cancel the load.")
                 If ShowMessageBox(sMsg, AppUtilities.MessageSeverity.QuestionOKCancel, True) = MsgBoxResult.Cancel Then Return
             Else
                 AppUtilities.SaveSetting(StringTable.GetString("", 63728) & melroliaLibraryNode.Name.Replace(StringTable.GetString("", 62573), String.Empty), My.Computer.FileSystem.GetParentPath(sSelectedFileName))
@@ -34,7 +34,7 @@ Partial Class MelroliaExportForm
             LoadDocument(sSelectedFileName, False, True, True, True, True, Nothing, False, False)
         Catch ex As Exception
             AppUtilities.LogError(ex, "Failed to load Melrolia User Library", "", False)
-            If Not AppUtilities.isSP Then
+            If Not AppUtilities.SilentMode Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         End Try
@@ -45,9 +45,9 @@ Partial Class MelroliaExportForm
         Try
             Dim tsmiSender As ToolStripMenuItem = DirectCast(sender, ToolStripMenuItem)
             If tsmiSender Is Nothing Then Return
-            Dim m_lDialogResponse As DocumentIO.FileCommand = CType(CInt(Val(tsmiSender.Tag)), DocumentIO.FileCommand)
+            Dim m_lDialogResponse As FileBrowserForm.DialogMode = CType(CInt(Val(tsmiSender.Tag)), FileBrowserForm.DialogMode)
             Select Case m_lDialogResponse
-                Case DocumentIO.FileCommand.Save, DocumentIO.FileCommand.Open
+                Case FileBrowserForm.DialogMode.Save, FileBrowserForm.DialogMode.Open
                     RunCloudAction(m_lDialogResponse)
             End Select
 
@@ -56,11 +56,11 @@ Partial Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub RunCloudAction(e As DocumentIO.FileCommand)
+    Private Sub RunCloudAction(e As FileBrowserForm.DialogMode)
         Try
             If Document Is Nothing Then Return
             Select Case e
-                Case DocumentIO.FileCommand.Save
+                Case FileBrowserForm.DialogMode.Save
                     Me.Cursor = Cursors.WaitCursor
                     CommitFields(True)
                     CommitPendingTextEdit()
@@ -70,15 +70,15 @@ Partial Class MelroliaExportForm
                     End If
 
                     Dim bThumbnail As Byte() = Nothing
-                    Using imgThumbnail As Image = Document.GetThumbnail()
+                    Using imgThumbnail As Image = Document.gqm()
                         bThumbnail = DpiScaler.ImageToBytes(imgThumbnail)
                     End Using
                     If bThumbnail.Length = 0 Then
-                        Throw New Exception(StringFormatter.Translate(StringTable.GetString("", 58266)))
+                        Throw New Exception(StringFormatter.Format(StringTable.GetString("", 58266)))
                     End If
 
                     Dim imgHTMLImages As New List(Of String)
-                    Dim lstSaveFiles As New List(Of StyleModel.AttachedFile)
+                    Dim lstSaveFiles As New List(Of StyleModel.EmbeddedFile)
                     Dim lstTemplateSaved As New List(Of String)
 
                     Dim sImageSource As String
@@ -95,7 +95,7 @@ Partial Class MelroliaExportForm
                             sImageFile = ElementContent.GetImageFilePath(heImage, Document.TemplateId)
                             If System.IO.File.Exists(sImageFile) AndAlso Not lstTemplateSaved.Contains(sImageFile) Then
                                 fiImage = New System.IO.FileInfo(sImageFile)
-                                lstSaveFiles.Add(New StyleModel.AttachedFile() With {.FileName = sImageFile, .Base64Path = sBase64Path, .Extension = fiImage.Extension})
+                                lstSaveFiles.Add(New StyleModel.EmbeddedFile() With {.FileName = sImageFile, .Base64Path = sBase64Path, .Extension = fiImage.Extension})
                                 lstTemplateSaved.Add(sImageFile)
                             End If
                         End If
@@ -106,19 +106,19 @@ Partial Class MelroliaExportForm
                     Dim sCloudFilename As String = m_sCloudFileName
                     If sCloudFilename.Trim = String.Empty Then sCloudFilename = CurrentFile
 
-                    Using dlg As New DocumentIO(sCloudFilename, MainBrowser.Document.GetElementById(StringTable.GetString("", 60187)), imgHTMLImages, lstSaveFiles, Document, Me)
+                    Using dlg As New FileBrowserForm(sCloudFilename, MainBrowser.Document.GetElementById(StringTable.GetString("", 60187)), imgHTMLImages, lstSaveFiles, Document, Me)
                         dlg.ShowDialog()
                         If (dlg.sReturnFileName <> String.Empty) Then
                             If (UndoRedo IsNot Nothing) Then UndoRedo.tv_RefreshNodes()
                             m_sCloudFileName = dlg.sReturnFileName
                         End If
                     End Using
-                Case DocumentIO.FileCommand.Open
+                Case FileBrowserForm.DialogMode.Open
                     If Not PromptSaveChanges() Then Return
                     SetLightboxVisible(True, True, 0UI)
                     Dim sOpenedCloudFileName As String = String.Empty
                     Dim bFileBytes As Byte() = Nothing
-                    Using dlg As New DocumentIO(Document, Me)
+                    Using dlg As New FileBrowserForm(Document, Me)
                         dlg.ShowDialog()
                         bFileBytes = dlg.ReturnFileBytes
                         sOpenedCloudFileName = dlg.sReturnFileName
@@ -144,13 +144,13 @@ Partial Class MelroliaExportForm
 
     Private Sub RunDebugTrace(sender As Object, e As EventArgs)
         Try
-            If ShowMessageBox(StringFormatter.Translate("Are you sure you want to create 50 test Melrolia User Libraries?"), AppUtilities.MessageSeverity.QuestionOKCancel, True) = MsgBoxResult.Cancel Then Return
+            If ShowMessageBox(StringFormatter.Format("Are you sure you want to create 50 test Melrolia User Libraries?"), AppUtilities.MessageSeverity.QuestionOKCancel, True) = MsgBoxResult.Cancel Then Return
             For iTestCounter As Integer = 1 To DESIGN_MENU_BORDER
                 AppUtilities.SaveSetting("X:\WebSoftware\MM\VELTALIX\RESULTS_FILES\Test" & CStr(iTestCounter), String.Empty)
             Next
         Catch ex As Exception
             AppUtilities.LogError(ex, "Failed while creating Melrolia Library Tests.", "", False)
-            If Not AppUtilities.isSP Then
+            If Not AppUtilities.SilentMode Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         End Try
@@ -170,7 +170,7 @@ Partial Class MelroliaExportForm
 
                         Dim sFileToOpenInfo As New System.IO.FileInfo(sFileToOpen)
                         m_iLoadingProgressTotal = 0
-                        m_HdrStandardLabel.Text = StringFormatter.Translate("Loading `{0}` ...", sFileToOpenInfo.Name.Substring(0, sFileToOpenInfo.Name.Length - sFileToOpenInfo.Extension.Length))
+                        m_HdrStandardLabel.Text = StringFormatter.Format("Loading `{0}` ...", sFileToOpenInfo.Name.Substring(0, sFileToOpenInfo.Name.Length - sFileToOpenInfo.Extension.Length))
                         m_HdrStandardLabel.Visible = True
                         m_HdrStandardLabel.Refresh()
 
@@ -192,11 +192,11 @@ Partial Class MelroliaExportForm
                         DirectCast(Me, msplugin.clsMsPlugin.IMelroliaExportPluginHost).Win7TaskBarReset()
                         m_HdrStandardLabel.Visible = False
 
-                        If (mulToLoad Is Nothing) Then Throw New Exception(StringFormatter.Translate("Unable to load the specified Melrolia User Library.") & vbNewLine & sErrorMessage)
+                        If (mulToLoad Is Nothing) Then Throw New Exception(StringFormatter.Format("Unable to load the specified Melrolia User Library.") & vbNewLine & sErrorMessage)
 
                         ' Check that the Melrolia Library contains some information to load.
                         If mulToLoad.BlockCount = 0 AndAlso mulToLoad.ImageCount = 0 AndAlso mulToLoad.ButtonCount = 0 AndAlso mulToLoad.TextCount = 0 AndAlso mulToLoad.SocialCount = 0 Then
-                            Throw New Exception(StringFormatter.Translate("Selected Melrolia User Library does not contain any Blocks, Images Buttons, Text or Socials to import."))
+                            Throw New Exception(StringFormatter.Format("Selected Melrolia User Library does not contain any Blocks, Images Buttons, Text or Socials to import."))
                         End If
 
                         Dim sMelroliaExtractorVersion As String = String.Empty
@@ -206,7 +206,7 @@ Partial Class MelroliaExportForm
 
                         ' Check the Melrolia Library was not made with a higher version of Melrolia Extractor
                         If mulToLoad.Version > sMelroliaExtractorVersion Then
-                            Dim sHighVersionMsg As String = StringFormatter.Translate("The Melrolia User Library was created with a higher version of Melrolia.") & vbNewLine & vbNewLine & StringFormatter.Translate("Please update Melrolia Extractor to the latest version.")
+                            Dim sHighVersionMsg As String = StringFormatter.Format("The Melrolia User Library was created with a higher version of Melrolia.") & vbNewLine & vbNewLine & StringFormatter.Format("Please update Melrolia Extractor to the latest version.")
                             ShowMessageBox(sHighVersionMsg, AppUtilities.MessageSeverity.Exclamation, True)
                             Return
                         End If
@@ -233,7 +233,7 @@ Partial Class MelroliaExportForm
                     Dim lastMelroliaUserLibraryView As MelroliaLibraryViewEnum = Nothing
                     ' BLOCKS
                     If (dlg.ImportLibs And LibraryImportDialog.ImportOptions.ImportBlocks) = LibraryImportDialog.ImportOptions.ImportBlocks Then
-                        m_HdrStandardLabel.Text = StringFormatter.Translate("Updating Melrolia Blocks Library ...")
+                        m_HdrStandardLabel.Text = StringFormatter.Format("Updating Melrolia Blocks Library ...")
                         m_HdrStandardLabel.Visible = True
                         m_HdrStandardLabel.Refresh()
                         Application.DoEvents()
@@ -252,7 +252,7 @@ Partial Class MelroliaExportForm
 
                     ' IMAGES
                     If (dlg.ImportLibs And LibraryImportDialog.ImportOptions.ImportImages) = LibraryImportDialog.ImportOptions.ImportImages Then
-                        m_HdrStandardLabel.Text = StringFormatter.Translate("Updating Melrolia Images Library ...")
+                        m_HdrStandardLabel.Text = StringFormatter.Format("Updating Melrolia Images Library ...")
                         m_HdrStandardLabel.Visible = True
                         m_HdrStandardLabel.Refresh()
                         Application.DoEvents()
@@ -265,7 +265,7 @@ Partial Class MelroliaExportForm
 
                     ' BUTTONS
                     If (dlg.ImportLibs And LibraryImportDialog.ImportOptions.ImportButtons) = LibraryImportDialog.ImportOptions.ImportButtons Then
-                        m_HdrStandardLabel.Text = StringFormatter.Translate("Updating Melrolia Buttons Library ...")
+                        m_HdrStandardLabel.Text = StringFormatter.Format("Updating Melrolia Buttons Library ...")
                         m_HdrStandardLabel.Visible = True
                         m_HdrStandardLabel.Refresh()
                         Application.DoEvents()
@@ -278,7 +278,7 @@ Partial Class MelroliaExportForm
 
                     ' TEXTS
                     If (dlg.ImportLibs And LibraryImportDialog.ImportOptions.ImportTexts) = LibraryImportDialog.ImportOptions.ImportTexts Then
-                        m_HdrStandardLabel.Text = StringFormatter.Translate("Updating Melrolia Texts Library ...")
+                        m_HdrStandardLabel.Text = StringFormatter.Format("Updating Melrolia Texts Library ...")
                         m_HdrStandardLabel.Visible = True
                         m_HdrStandardLabel.Refresh()
                         Application.DoEvents()
@@ -291,7 +291,7 @@ Partial Class MelroliaExportForm
 
                     ' SOCIAL
                     If (dlg.ImportLibs And LibraryImportDialog.ImportOptions.ImportSocials) = LibraryImportDialog.ImportOptions.ImportSocials Then
-                        m_HdrStandardLabel.Text = StringFormatter.Translate("Updating Melrolia Social Library ...")
+                        m_HdrStandardLabel.Text = StringFormatter.Format("Updating Melrolia Social Library ...")
                         m_HdrStandardLabel.Visible = True
                         m_HdrStandardLabel.Refresh()
                         Application.DoEvents()

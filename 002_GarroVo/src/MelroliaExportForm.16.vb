@@ -3,9 +3,6 @@ Imports System.Runtime.InteropServices
 Imports System.Security.Permissions
 Imports Microsoft.VisualBasic.CompilerServices
 
-<ComVisible(True)>
-<DesignerGenerated()>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
   Inherits Form
   Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
@@ -34,7 +31,7 @@ Partial Friend Class MelroliaExportForm
         Case 6
           If AppUtilities.IsLicensed Then
             Me.Cursor = Cursors.WaitCursor
-            Using optionsDialog As New ExportOptionsDialog(String.Empty, StringFormatter.BytesToText(DocumentBytes), DpiScaler.ColorToHex(Document.GetTextColor()), Document.BackgroundColor.ToArgb(), DpiScaler.ColorToHex(Document.GetLinkColor()))
+            Using optionsDialog As New TemplateDetailsForm(String.Empty, StringFormatter.BytesToText(DocumentBytes), DpiScaler.ColorToHex(Document.GetTextColor()), Document.PageColor.ToArgb(), DpiScaler.ColorToHex(Document.GetLinkColor()))
               If optionsDialog.ShowDialog(Me) = DialogResult.OK Then
                 ShowTemplatesDialog()
               End If
@@ -58,10 +55,10 @@ Partial Friend Class MelroliaExportForm
     Try
       Dim filePath As String = Path.Combine(AppUtilities.UserTemplatesFolder, StringTable.GetText("", 57549))
       If Not File.Exists(filePath) Then
-        ShowMessageBox(StringFormatter.FormatText(StringTable.GetText("", 62708)), AppUtilities.MessageSeverity.Exclamation, True)
+        ShowMessageBox(StringFormatter.Format(StringTable.GetText("", 62708)), AppUtilities.MessageSeverity.Exclamation, True)
         Return
       End If
-      Dim message As String = StringFormatter.FormatText(StringTable.GetText("", 60769))
+      Dim message As String = StringFormatter.Format(StringTable.GetText("", 60769))
       If ShowMessageBox(message, AppUtilities.MessageSeverity.Question Or AppUtilities.MessageSeverity.OkCancel, True) <> MsgBoxResult.Ok Then
         Return
       End If
@@ -108,18 +105,18 @@ Partial Friend Class MelroliaExportForm
             targetFile = StringTable.GetText("", 57549)
             message = StringTable.GetText("", 60374)
         End Select
-        If AppUtilities.AskUser(Me, message, AppUtilities.MessageSeverity.Question Or AppUtilities.MessageSeverity.YesNo) = MsgBoxResult.Yes Then
+        If AppUtilities.ShowMessage(Me, message, AppUtilities.MessageSeverity.Question Or AppUtilities.MessageSeverity.YesNo) = MsgBoxResult.Yes Then
           targetFile = Path.Combine(My.Application.Info.DirectoryPath, targetFile)
           File.WriteAllBytes(targetFile, data)
         End If
       End If
       AppUtilities.SaveSetting(StringTable.GetText("", 63387), Document.Blocks.Count)
       If AppUtilities.GetSetting(StringTable.GetText("", 58099), False) = False Then
-        Dim noticeText As String = StringFormatter.FormatText(StringTable.GetText("", 60513))
-        Dim noticeTitle As String = StringFormatter.FormatText(StringTable.GetText("", 60558))
+        Dim noticeText As String = StringFormatter.Format(StringTable.GetText("", 60513))
+        Dim noticeTitle As String = StringFormatter.Format(StringTable.GetText("", 60558))
         Dim dontShowAgain As Boolean = False
         SetLightboxVisible(True, True, 0UI)
-        AppUtilities.ShowNotice(Me, noticeText, AppUtilities.MessageSeverity.Information, noticeTitle, dontShowAgain)
+        AppUtilities.ShowMessage(Me, noticeText, AppUtilities.MessageSeverity.Information, noticeTitle, dontShowAgain)
         If dontShowAgain Then
           AppUtilities.SaveSetting(StringTable.GetText("", 58099), True)
         End If
@@ -127,7 +124,7 @@ Partial Friend Class MelroliaExportForm
       End If
     Catch ex As Exception
       AppUtilities.LogError(ex, StringTable.GetText("", 57819), "", False)
-      If Not AppUtilities.IsSilent Then
+      If Not AppUtilities.SilentMode Then
         ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
       End If
     End Try
@@ -143,15 +140,15 @@ Partial Friend Class MelroliaExportForm
         Case 2
           folder = AppUtilities.UserTemplatesFolder
         Case 3
-          folder = AppUtilities.ApplicationDataFolder
+          folder = AppUtilities.WorkFolder
         Case 4
           folder = My.Application.Info.DirectoryPath
         Case 5
-          Dim filePath As String = Path.Combine(AppUtilities.ApplicationDataFolder, StringTable.GetText("", 62982))
+          Dim filePath As String = Path.Combine(AppUtilities.WorkFolder, StringTable.GetText("", 62982))
           If Not File.Exists(filePath) Then
             Return
           End If
-          AppUtilities.OpenDocument(filePath)
+          AppUtilities.OpenFile(filePath)
           Return
         Case 6
           Dim versionText As String = Document.EditorVersion.Trim()
@@ -180,8 +177,8 @@ Partial Friend Class MelroliaExportForm
       End If
       Dim fileName As String = String.Empty
       With sfdSave
-        .Title = StringFormatter.FormatText(StringTable.GetText("", 57924), node.Name)
-        .Filter = StringFormatter.FormatText(StringTable.GetText("", 59288), My.Application.Info.Title) & StringTable.GetText("", 63461)
+        .Title = StringFormatter.Format(StringTable.GetText("", 57924), node.Name)
+        .Filter = StringFormatter.Format(StringTable.GetText("", 59288), My.Application.Info.Title) & StringTable.GetText("", 63461)
         .InitialDirectory = CStr(AppUtilities.GetSetting(StringTable.GetText("", 63728) & node.Name.Replace(StringTable.GetText("", 62573), String.Empty), node.Path))
         If CurrentFile.Length <> 0 AndAlso Dir(CurrentFile, FileAttribute.Hidden) <> String.Empty Then
           Dim currentInfo As FileInfo = My.Computer.FileSystem.GetFileInfo(CurrentFile)
@@ -201,7 +198,7 @@ Partial Friend Class MelroliaExportForm
         Return
       End If
       If Not fileName.StartsWith(node.Path) Then
-        Dim message As String = StringFormatter.FormatText(StringTable.GetText("", 60926), node.Name) & StringTable.GetText("", 62646) & StringFormatter.FormatText(StringTable.GetText("", 62493))
+        Dim message As String = StringFormatter.Format(StringTable.GetText("", 60926), node.Name) & StringTable.GetText("", 62646) & StringFormatter.Format(StringTable.GetText("", 62493))
         If ShowMessageBox(message, AppUtilities.MessageSeverity.Question Or AppUtilities.MessageSeverity.OkCancel, True) = MsgBoxResult.Cancel Then
           Return
         End If

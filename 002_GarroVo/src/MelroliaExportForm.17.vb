@@ -1,6 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Class MelroliaExportForm
    Inherits System.Windows.Forms.Form
    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -9,7 +6,7 @@ Partial Class MelroliaExportForm
    Private Sub ShowExportMenu2(sender As Object, e As System.Windows.Forms.MouseEventArgs)
       Try
          If m_eRunMode = msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.MenuPopup AndAlso Not My.Computer.Keyboard.CtrlKeyDown Then
-            RunExport(ExportModes.ExportMode.SendBlaster4)
+            RunExport(ExportForm.WorkingMode.SendBlaster4)
          Else
 
             Dim menuPanel As Panel = TryCast(MenuOpenTimer.Tag, Panel)
@@ -21,7 +18,7 @@ Partial Class MelroliaExportForm
             End If
             If IsInTopHalf(CType(sender, Panel), e.Y) Then
                MenuOpenTimer.Enabled = False
-               RunExport(ExportModes.ExportMode.Standard)
+               RunExport(ExportForm.WorkingMode.Standard)
                Return
             End If
 
@@ -125,7 +122,7 @@ Partial Class MelroliaExportForm
             PageContextMenu.Show(menuLocation)
          End If
       Catch ex As Exception
-         AppUtilities.LogException(ex, StringTable.GetText("", 61044), "", False)
+         AppUtilities.LogError(ex, StringTable.GetText("", 61044), "", False)
          If Not AppUtilities.SilentMode Then
             ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
          End If
@@ -142,23 +139,23 @@ Partial Class MelroliaExportForm
                ShowReportDialog()
 
             Case 0
-               RunExport(ExportModes.ExportMode.Standard)
+               RunExport(ExportForm.WorkingMode.Standard)
 
             Case -2
-               RunExport(ExportModes.ExportMode.SendBlaster4)
+               RunExport(ExportForm.WorkingMode.SendBlaster4)
 
             Case -3
                SaveImageAs()
 
             Case -4
-               RunExport(ExportModes.ExportMode.Gmail)
+               RunExport(ExportForm.WorkingMode.Gmail)
             Case -5
-               RunExport(ExportModes.ExportMode.Thunderbird)
+               RunExport(ExportForm.WorkingMode.Thunderbird)
             Case -6
-               RunExport(ExportModes.ExportMode.Outlook)
+               RunExport(ExportForm.WorkingMode.Outlook)
 
             Case -7
-               RunExport(ExportModes.ExportMode.Email)
+               RunExport(ExportForm.WorkingMode.Email)
             Case -8
                ShowPluginSetup(Me)
 
@@ -180,8 +177,8 @@ Partial Class MelroliaExportForm
                      Case msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.Marketo
                         ' Check for formless HTML content that this host does not support.
                         Dim bodyHtml As String = MainBrowser.Document.Body.OuterHtml
-                        Dim contentStatus As StyleModel.FormContentStatus = Document.CheckFormContent(bodyHtml)
-                        If contentStatus <> StyleModel.FormContentStatus.Valid Then
+                        Dim contentStatus As StyleModel.ValidationResult = Document.CheckFormContent(bodyHtml)
+                        If contentStatus <> StyleModel.ValidationResult.Valid Then
                            SetLightboxVisible(True, True, 0UI)
                            If AppUtilities.ConfirmFormlessContent(contentStatus, selectedPlugin.PluginId, Me) = MsgBoxResult.Cancel Then
                               SetLightboxVisible(False, True, 0UI)
@@ -197,9 +194,9 @@ Partial Class MelroliaExportForm
 
                   SetLightboxVisible(True, True, 0UI)
                   If selectedPlugin.ShowExportForm(Me, Me, LocaleSettings.InstallFolder, MainBrowser.Document.Body.OuterHtml,
-                                                   exportHtml, Document.PageWidth, Document.PageBackColor, Document.PageTitle,
+                                                   exportHtml, Document.BodyWidth, Document.PageColor, Document.Title,
                                                    AppUtilities.glb_CloudImageMode, m_snLastDpi, AppUtilities.WorkFolder) Then
-                     AppUtilities.LogAction(AppUtilities.ActionKind.Export, selectedPlugin.Name)
+                     AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Export, selectedPlugin.Name)
                   End If
                   SetLightboxVisible(False, True, 0UI)
 
@@ -208,7 +205,7 @@ Partial Class MelroliaExportForm
          End Select
 
       Catch ex As Exception
-         AppUtilities.LogException(ex, StringTable.GetText("", 57479), "", False)
+         AppUtilities.LogError(ex, StringTable.GetText("", 57479), "", False)
          If Not AppUtilities.SilentMode Then
             ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
          End If
@@ -282,13 +279,13 @@ Partial Class MelroliaExportForm
                      image.Save(imageFile, System.Drawing.Imaging.ImageFormat.Bmp)
                      imgFormatDesc = StringTable.GetText("", 62995)
                End Select
-               AppUtilities.LogAction(AppUtilities.ActionKind.Export, imgFormatDesc)
+               AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Export, imgFormatDesc)
             End If
 
          End Using
 
       Catch ex As Exception
-         AppUtilities.LogException(ex, StringTable.GetText("", 60383), "", False)
+         AppUtilities.LogError(ex, StringTable.GetText("", 60383), "", False)
          ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
       Finally
          m_bHoldSelectionUpdate = False

@@ -1,10 +1,8 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
 
-    Private Sub RunExport(ByVal nCampaign As ExportModes.ExportMode)
+    Private Sub RunExport(ByVal nCampaign As ExportForm.WorkingMode)
         Try
             Dim x As Integer = New Random().Next(1, 4)
             Select Case x
@@ -28,14 +26,14 @@ Partial Friend Class MelroliaExportForm
             Dim nThunderbirdStatus As MailClientLocator.MailSearchResult
 
             Select Case nCampaign
-                Case ExportModes.ExportMode.SendBlaster4
+                Case ExportForm.WorkingMode.SendBlaster4
                     sSendEXE = MailClientLocator.SendBlastEXE
                     If sSendEXE = String.Empty Then
-                        AppUtilities.ShowNotification(ResStrings.DesktopAlertsMessages_Common10 & AppUtilities.ProductName & ResStrings.DesktopAlertsMessages_Common11 & LocaleSettings.GetPath(LocaleSettings.InstallFolder))
+                        AppUtilities.ShowNotification(ResStrings.DesktopAlertsMessages_Common10 & AppUtilities.ProductName & ResStrings.DesktopAlertsMessages_Common11 & LocaleSettings.GetValue(LocaleSettings.InstallFolder))
                         Exit Sub
                     End If
 
-                Case ExportModes.ExportMode.Thunderbird
+                Case ExportForm.WorkingMode.Thunderbird
                     sThunderbirdEXE = MailClientLocator.ThunderbirdEXE
                     If sThunderbirdEXE = String.Empty Then
                         Dim bDoNotAskAgain As Boolean = False
@@ -43,7 +41,7 @@ Partial Friend Class MelroliaExportForm
                         Dim strDoNotAskAgainReply As String = ResStrings.DesktopAlertsMessages_DoNotAskAgain
 
                         SetLightboxVisible(True, True, 0UI)
-                        AppUtilities.ShowCustomMessage(Me, StringFormatter.Format(strBody), AppUtilities.MessageSeverity.Exclamation, bDoNotAskAgain, StringFormatter.Format(strDoNotAskAgainReply))
+                        AppUtilities.ShowMessage(Me, StringFormatter.Format(strBody), AppUtilities.MessageSeverity.Exclamation, bDoNotAskAgain, StringFormatter.Format(strDoNotAskAgainReply))
                         SetLightboxVisible(False, True, 0UI)
 
                         If bDoNotAskAgain Then
@@ -53,7 +51,7 @@ Partial Friend Class MelroliaExportForm
                         Exit Sub
                     End If
 
-                Case ExportModes.ExportMode.Outlook
+                Case ExportForm.WorkingMode.Outlook
                     nThunderbirdStatus = MailClientLocator.OutlookStatus
                     Select Case nThunderbirdStatus
                         Case MailClientLocator.MailSearchResult.NotFound
@@ -62,7 +60,7 @@ Partial Friend Class MelroliaExportForm
                             Dim strDoNotAskAgainReply As String = ResStrings.DesktopAlertsMessages_DoNotAskAgain
 
                             SetLightboxVisible(True, True, 0UI)
-                            AppUtilities.ShowCustomMessage(Me, StringFormatter.Format(strBody), AppUtilities.MessageSeverity.Exclamation, bDoNotAskAgain, StringFormatter.Format(strDoNotAskAgainReply))
+                            AppUtilities.ShowMessage(Me, StringFormatter.Format(strBody), AppUtilities.MessageSeverity.Exclamation, bDoNotAskAgain, StringFormatter.Format(strDoNotAskAgainReply))
                             SetLightboxVisible(False, True, 0UI)
 
                             If bDoNotAskAgain Then
@@ -76,7 +74,7 @@ Partial Friend Class MelroliaExportForm
                                 SetLightboxVisible(True, True, 0UI)
                                 Dim strDoNotAskAgainReply As String = StringFormatter.Format(ResStrings.DesktopAlertsMessages_DoNotAskAgain)
                                 Dim bDoNotAskAgain As Boolean = False
-                                Dim nReply As MsgBoxResult = AppUtilities.CustomMessageBox(Me, strBody, CType(MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation, AppUtilities.MessageSeverity), strDoNotAskAgainReply, bDoNotAskAgain)
+                                Dim nReply As MsgBoxResult = AppUtilities.ShowMessage(Me, strBody, CType(MsgBoxStyle.OkCancel Or MsgBoxStyle.Exclamation, AppUtilities.MessageSeverity), strDoNotAskAgainReply, bDoNotAskAgain)
                                 If bDoNotAskAgain Then
                                     AppUtilities.SaveSetting("OutlookElevated", True)
                                 End If
@@ -91,13 +89,13 @@ Partial Friend Class MelroliaExportForm
             CommitFields(True)
             SetLightboxVisible(True, True, 0UI)
             Dim sSavedFilename As String = String.Empty
-            Using frmPostProcessor As ExportModes = New ExportModes(Document, MainBrowser.Document.Body.OuterHtml, CurrentFile, Me, nCampaign, Document.Subject, Document.MailingFilename)
+            Using frmPostProcessor As ExportForm = New ExportForm(Document, MainBrowser.Document.Body.OuterHtml, CurrentFile, Me, nCampaign, Document.Title, Document.MailingFilename)
                 frmPostProcessor.ShowDialog(Me)
                 sSavedFilename = frmPostProcessor.Campaign
             End Using
 
             Select Case nCampaign
-                Case ExportModes.ExportMode.SendBlaster4
+                Case ExportForm.WorkingMode.SendBlaster4
                     If sSavedFilename = String.Empty Then Exit Select
                     If Not System.IO.File.Exists(sSavedFilename) Then Throw New Exception(StringFormatter.Format(ResStrings.Errors_Generic3))
                     If sSendEXE = String.Empty Then Throw New Exception(StringFormatter.Format(ResStrings.Errors_Generic4))
@@ -108,20 +106,20 @@ Partial Friend Class MelroliaExportForm
                         ShowInfoMessage(ResStrings.SnackBarNotifications_CurrentFileSaved)
                         Process.Start(sSendEXE, "--file:""" & sSavedFilename & """")
                     End If
-                Case ExportModes.ExportMode.Thunderbird
+                Case ExportForm.WorkingMode.Thunderbird
                     If sSavedFilename = String.Empty Then Exit Select
                     If Not System.IO.File.Exists(sSavedFilename) Then Throw New Exception(StringFormatter.Format(ResStrings.Errors_Generic3))
 
                     If sThunderbirdEXE = String.Empty Then Throw New Exception(StringFormatter.Format(ResStrings.Errors_Generic2))
                     ShowInfoMessage(ResStrings.SnackBarNotifications_EML_file_created)
-                    Process.Start(sThunderbirdEXE, " -compose subject='" & Replace(Replace(Document.Subject, "'", "’"), """", ChrW(&H201D)) & "',message=""" & sSavedFilename & """")
+                    Process.Start(sThunderbirdEXE, " -compose subject='" & Replace(Replace(Document.Title, "'", "’"), """", ChrW(&H201D)) & "',message=""" & sSavedFilename & """")
 
-                Case ExportModes.ExportMode.Outlook
+                Case ExportForm.WorkingMode.Outlook
                     SendMailWithAttachment(sSavedFilename)
             End Select
             SetLightboxVisible(False, True, 0UI)
         Catch ex As Exception
-            AppUtilities.ErrorRoutine(ex, ResStrings.Errors_ButtonClick, "", False)
+            AppUtilities.LogError(ex, ResStrings.Errors_ButtonClick, "", False)
             If Not AppUtilities.ErrorMessageBoxWasShown AndAlso Not AppUtilities.ErrorMessageBoxWasShown Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
         End Try
     End Sub
@@ -132,7 +130,7 @@ Partial Friend Class MelroliaExportForm
         'get a reference to the Application object
         Dim oApp As New Microsoft.Office.Interop.Outlook.Application()
         Dim oMessage As Microsoft.Office.Interop.Outlook.MailItem = CType(oApp.CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem), Microsoft.Office.Interop.Outlook.MailItem)
-        oMessage.Subject = Document.Subject
+        oMessage.Subject = Document.Title
         Dim strInternetHeaders As String = String.Empty
         If Not MailClientLocator.GetInternetHeadersFromFile(oMessage, sMaiFileName, strInternetHeaders) Then
             If strInternetHeaders = String.Empty Then
@@ -154,7 +152,7 @@ Partial Friend Class MelroliaExportForm
                 Dim strDoNotAskAgainReply As String = StringFormatter.Format(ResStrings.DesktopAlertsMessages_DoNotAskAgain)
                 SetLightboxVisible(True, True, 0UI)
                 Dim bDoNotAskAgain As Boolean = False
-                AppUtilities.CustomMessageBox(Me, strBody, AppUtilities.MessageSeverity.Information, strDoNotAskAgainReply, bDoNotAskAgain)
+                AppUtilities.ShowMessage(Me, strBody, AppUtilities.MessageSeverity.Information, strDoNotAskAgainReply, bDoNotAskAgain)
                 SetLightboxVisible(False, True, 0UI)
                 If bDoNotAskAgain Then
                     AppUtilities.SaveSetting("InfoMessagesDisabled", True)
@@ -162,7 +160,7 @@ Partial Friend Class MelroliaExportForm
             End If
         Catch ex As Exception
             SetLightboxVisible(False, True, 0UI)
-            AppUtilities.ErrorRoutine(ex, "ShowInfoMessage", "", False)
+            AppUtilities.LogError(ex, "ShowInfoMessage", "", False)
         End Try
     End Sub
 
@@ -173,17 +171,17 @@ Partial Friend Class MelroliaExportForm
             End If
             CommitFields(True)
             SetLightboxVisible(True, True, 0UI)
-            Using frmReport As ReportDialog = New ReportDialog(Document, MainBrowser.Document.Body.OuterHtml, CurrentFile, Me, Document.Subject, Document.MailingFilename)
+            Using frmReport As PdfExportForm = New PdfExportForm(Document, MainBrowser.Document.Body.OuterHtml, CurrentFile, Me, Document.Title, Document.MailingFilename)
                 frmReport.ShowDialog(Me)
             End Using
             SetLightboxVisible(False, True, 0UI)
         Catch ex As Exception
-            AppUtilities.ErrorRoutine(ex, "ShowReportDialog", "", False)
+            AppUtilities.LogError(ex, "ShowReportDialog", "", False)
             If Not AppUtilities.ErrorMessageBoxWasShown AndAlso Not AppUtilities.ErrorMessageBoxWasShown Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
         End Try
     End Sub
 
-    Public Function ShowPluginSetup(ByVal ReStylingForm As Form) As Boolean Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost.ActivateExtension
+    Public Function ShowPluginSetup(ByVal ReStylingForm As Form) As Boolean
         Dim bResult As Boolean = False
         Dim bIsOwnForm As Boolean = TypeOf ReStylingForm Is MelroliaExportForm
         Try
@@ -196,7 +194,7 @@ Partial Friend Class MelroliaExportForm
                 ApplyStyle(sTagName, CType(nTagType, ContentEvents.ChangeKind), nTagData, bRtfTag, strNewText, newTagData, sNewRTB_Plain, sNewRTB_RTF, bNewUsesHTML, oldTagData, nOldPosition)
 
                 Dim bMatchFound As Boolean = False
-                Using frmSetup As PluginSetupDialog = New PluginSetupDialog(Document, Me)
+                Using frmSetup As LinksDialog = New LinksDialog(Document, Me)
                     If bIsOwnForm Then SetDialogMode(True)
                     If frmSetup.ShowDialog(ReStylingForm) = DialogResult.OK Then
                         bMatchFound = frmSetup.SearchForExistingCells
@@ -212,7 +210,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.ErrorRoutine(ex, ResStrings.Errors_PreLoading, "", False)
+            AppUtilities.LogError(ex, ResStrings.Errors_PreLoading, "", False)
         Finally
             If bIsOwnForm Then SetDialogMode(False)
         End Try

@@ -1,9 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.Security.Permissions
 
-<ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -16,7 +13,7 @@ Partial Friend Class MelroliaExportForm
             If p Is Nothing Then
 
             ElseIf p Is e Then
-                If m_ulMenuMinWait <> 0 AndAlso m_ulMenuMinWait > AppUtilities.GetTicks() Then
+                If m_ulMenuMinWait <> 0 AndAlso m_ulMenuMinWait > AppUtilities.GetTickCount() Then
                     Exit Sub
                 End If
             End If
@@ -34,9 +31,9 @@ Partial Friend Class MelroliaExportForm
             PageContextMenu.Items.Clear()
 
             ''Smart
-            Dim tmiSmart As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("Smart", 59059), StringTable.GetText("Placeholder", 58708))), ToolStripMenuItem)
+            Dim tmiSmart As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("Smart", 59059), StringTable.GetText("Placeholder", 58708))), ToolStripMenuItem)
             tmiSmart.ShortcutKeyDisplayString = StringTable.GetText("Ctrl+1", 62344)
-            tmiSmart.Image = AppUtilities.PrepareMenuImage(My.Resources.ife, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+            tmiSmart.Image = AppUtilities.RenderMenuIcon(My.Resources.ife, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
             tmiSmart.Tag = StyleModel.MenuSource.Smart
             tmiSmart.ForeColor = Color.White
             tmiSmart.BackColor = AppUtilities.AccentColor
@@ -47,9 +44,9 @@ Partial Friend Class MelroliaExportForm
             If tmp.Length <> 0 Then
                 tmp = StringTable.GetText("~", 60701) & tmp & StringTable.GetText(")", 61728)
             Else
-                tmp = StringTable.GetText("~", 60701) & StringFormatter.Localize(StringTable.GetText("Browser", 59358)) & StringTable.GetText(")", 61728)
+                tmp = StringTable.GetText("~", 60701) & StringFormatter.Format(StringTable.GetText("Browser", 59358)) & StringTable.GetText(")", 61728)
             End If
-            Dim tmiBrowser As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("Insert", 57703)) & tmp), ToolStripMenuItem)
+            Dim tmiBrowser As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("Insert", 57703)) & tmp), ToolStripMenuItem)
             tmiBrowser.Image = m_tBrowserInfo.IconBitmap
             tmiBrowser.Tag = StyleModel.MenuSource.Browser
             tmiBrowser.BackColor = Color.White
@@ -64,9 +61,9 @@ Partial Friend Class MelroliaExportForm
             If tmp.Length <> 0 Then
                 tmp = StringTable.GetText("~", 60701) & m_tEmailInfo.FriendlyName & StringTable.GetText(")", 61728)
             Else
-                tmp = StringTable.GetText("~", 60701) & StringFormatter.Localize(StringTable.GetText("Browser", 59358)) & StringTable.GetText(")", 61728)
+                tmp = StringTable.GetText("~", 60701) & StringFormatter.Format(StringTable.GetText("Browser", 59358)) & StringTable.GetText(")", 61728)
             End If
-            Dim tmiEmail As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("SpamCheck", 60373)) & tmp), ToolStripMenuItem)
+            Dim tmiEmail As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("SpamCheck", 60373)) & tmp), ToolStripMenuItem)
             tmiEmail.Image = m_tEmailInfo.IconBitmap
             tmiEmail.Tag = StyleModel.MenuSource.Email
             tmiEmail.BackColor = Color.White
@@ -94,7 +91,7 @@ Partial Friend Class MelroliaExportForm
             '' DropDown Menu to Button Right
             Dim t As Panel = DirectCast(e, Panel)
             Dim iTgt As New Point
-            If LocaleSettings.RightToLeftLayout Then
+            If LocaleSettings.IsRightToLeft Then
                 iTgt = MenuBarPanel.PointToScreen(New Point(t.Left - 2, t.Top + t.Height))
                 PageContextMenu.RightToLeft = RightToLeft.Yes
             Else
@@ -113,8 +110,8 @@ Partial Friend Class MelroliaExportForm
     Private Sub ChangeLanguage()
         Try
             Dim plug As msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum = LocaleSettings.InstallFolder
-            Dim b_ribbonChanged As Boolean = LocaleSettings.RightToLeftLayout
-            Using ddd As New ProgressDialog(Me)
+            Dim b_ribbonChanged As Boolean = LocaleSettings.IsRightToLeft
+            Using ddd As New ProgressForm(Me)
                 Dim b_OnlyLanguageChanged As Boolean = True
                 Dim b_stayInDesignDialog As Boolean = True
                 Dim uiGoToSettings As Integer = 0
@@ -126,12 +123,12 @@ Partial Friend Class MelroliaExportForm
                         m_iLoadingProgressTotal = m_oDtsPageStyles.Tables(0).Rows.Count
                         LoadingLabel.Text = String.Empty
                         LoadingLabel.Visible = True
-                        RefreshPanelState(Not (b_ribbonChanged = LocaleSettings.RightToLeftLayout))
+                        RefreshPanelState(Not (b_ribbonChanged = LocaleSettings.IsRightToLeft))
                         AutoSizePreheaderButton()
                         ResizeSendEmailButton()
                         DisposePreheaderImage()
 
-                        AppUtilities.DisposeObject(m_imgTPAnimation)
+                        AppUtilities.SafeDispose(m_imgTPAnimation)
                         TopPanel.Refresh()
                         AppUtilities.ProcessMessages()
                     End If
@@ -203,13 +200,13 @@ Partial Friend Class MelroliaExportForm
             If p Is Nothing Then
 
             ElseIf p Is e Then
-                If m_ulMenuMinWait <> 0 AndAlso m_ulMenuMinWait > AppUtilities.GetTicks() Then
+                If m_ulMenuMinWait <> 0 AndAlso m_ulMenuMinWait > AppUtilities.GetTickCount() Then
                     Exit Sub
                 End If
             End If
             If IsInTopHalf(DirectCast(e, Panel), m.Y) Then
                 MenuOpenTimer.Enabled = False
-                AppUtilities.OpenLink(LocaleSettings.GetHelpUrl(String.Empty))
+                AppUtilities.OpenUrl(LocaleSettings.GetHelpUrl(String.Empty))
                 Exit Sub
             End If
 
@@ -217,16 +214,16 @@ Partial Friend Class MelroliaExportForm
             PageContextMenu.Items.Clear()
 
             ''Open File 1
-            Dim tmiOpenFile As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("OpenHTMLFile", 62889))), ToolStripMenuItem)
+            Dim tmiOpenFile As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("OpenHTMLFile", 62889))), ToolStripMenuItem)
             tmiOpenFile.ShortcutKeys = Keys.F1
             tmiOpenFile.ShortcutKeyDisplayString = StringTable.GetText("F1", 58348)
             tmiOpenFile.Tag = 1
-            tmiOpenFile.Image = AppUtilities.PrepareMenuImage(My.Resources.ikq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+            tmiOpenFile.Image = AppUtilities.RenderMenuIcon(My.Resources.ikq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
             tmiOpenFile.BackColor = AppUtilities.AccentColor
             tmiOpenFile.ForeColor = Color.White
             AddHandler tmiOpenFile.Click, AddressOf OnMenuItemClick4
             ''Paste 2
-            Dim tmiPaste As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("Insert", 60374))), ToolStripMenuItem)
+            Dim tmiPaste As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("Insert", 60374))), ToolStripMenuItem)
             tmiPaste.Tag = 2
             tmiPaste.BackColor = AppUtilities.AccentColor
             tmiPaste.ForeColor = Color.White
@@ -234,7 +231,7 @@ Partial Friend Class MelroliaExportForm
             ''-
             DirectCast(PageContextMenu.Items.Add(StringTable.GetText("-", 61008)), ToolStripSeparator).BackColor = AppUtilities.AccentColor
             ''Remove Table Borders 7
-            Dim tmiRemoveBorders As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("RemoveTableBorders", 59849))), ToolStripMenuItem)
+            Dim tmiRemoveBorders As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("RemoveTableBorders", 59849))), ToolStripMenuItem)
             tmiRemoveBorders.Tag = 7
             tmiRemoveBorders.BackColor = AppUtilities.AccentColor
             tmiRemoveBorders.ForeColor = Color.White
@@ -242,9 +239,9 @@ Partial Friend Class MelroliaExportForm
             ''-
             DirectCast(PageContextMenu.Items.Add(StringTable.GetText("-", 61008)), ToolStripSeparator).BackColor = AppUtilities.AccentColor
             ''Convert Emmet 3
-            Dim tmiConvertEmmet As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("TransformEmmet", 61232))), ToolStripMenuItem)
+            Dim tmiConvertEmmet As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("TransformEmmet", 61232))), ToolStripMenuItem)
             tmiConvertEmmet.Tag = 3
-            tmiConvertEmmet.Image = AppUtilities.PrepareMenuImage(My.Resources.igq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+            tmiConvertEmmet.Image = AppUtilities.RenderMenuIcon(My.Resources.igq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
             tmiConvertEmmet.BackColor = AppUtilities.AccentColor
             tmiConvertEmmet.ForeColor = Color.White
             AddHandler tmiConvertEmmet.Click, AddressOf OnMenuItemClick4
@@ -261,9 +258,9 @@ Partial Friend Class MelroliaExportForm
                     msrsPaidState = My.Application.GetRegistrationState4(False)
             End Select
             If msrsPaidState = AppUtilities.MelroliaRegistrationStateEnum.Basic Then
-                Dim tmiUpgrade As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("UnlockGarroVoAdvanced", 62908))), ToolStripMenuItem)
+                Dim tmiUpgrade As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("UnlockGarroVoAdvanced", 62908))), ToolStripMenuItem)
                 tmiUpgrade.Tag = 9
-                tmiUpgrade.Image = AppUtilities.PrepareMenuImage(My.Resources.ifh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, AppUtilities.HighlightColor, True, 0.0F)
+                tmiUpgrade.Image = AppUtilities.RenderMenuIcon(My.Resources.ifh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, AppUtilities.HighlightColor, True, 0.0F)
                 tmiUpgrade.BackColor = AppUtilities.AccentColor
                 tmiUpgrade.ForeColor = AppUtilities.HighlightColor
                 AddHandler tmiUpgrade.Click, AddressOf OnMenuItemClick4
@@ -271,9 +268,9 @@ Partial Friend Class MelroliaExportForm
             If msrsPaidState < 1 Then
                 '' Login 12
                 DirectCast(PageContextMenu.Items.Add(StringTable.GetText("-", 61008)), ToolStripSeparator).BackColor = AppUtilities.AccentColor
-                Dim tmiLogin As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("Login", 62922))), ToolStripMenuItem)
+                Dim tmiLogin As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("Login", 62922))), ToolStripMenuItem)
                 tmiLogin.Tag = 12
-                tmiLogin.Image = AppUtilities.PrepareMenuImage(My.Resources.igk, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Color.White, True, 0.0F)
+                tmiLogin.Image = AppUtilities.RenderMenuIcon(My.Resources.igk, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Color.White, True, 0.0F)
                 tmiLogin.BackColor = AppUtilities.SecondaryAccentColor
                 tmiLogin.ForeColor = Color.White
                 AddHandler tmiLogin.Click, AddressOf OnMenuItemClick4
@@ -281,9 +278,9 @@ Partial Friend Class MelroliaExportForm
             '' Unlock Defaults
             If msrsPaidState >= 1 AndAlso AppUtilities.GetSetting(StringTable.GetText("k80CanUnlockDefaults", 62674), False) = True Then
                 DirectCast(PageContextMenu.Items.Add(StringTable.GetText("-", 61008)), ToolStripSeparator).BackColor = AppUtilities.AccentColor
-                Dim tmiUnlock As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("Unlock", 57435))), ToolStripMenuItem)
+                Dim tmiUnlock As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("Unlock", 57435))), ToolStripMenuItem)
                 tmiUnlock.Tag = 13
-                tmiUnlock.Image = AppUtilities.PrepareMenuImage(My.Resources.igk, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Color.White, True, 0.0F)
+                tmiUnlock.Image = AppUtilities.RenderMenuIcon(My.Resources.igk, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Color.White, True, 0.0F)
                 tmiUnlock.BackColor = AppUtilities.SecondaryAccentColor
                 tmiUnlock.ForeColor = Color.White
                 AddHandler tmiUnlock.Click, AddressOf OnMenuItemClick4
@@ -292,7 +289,7 @@ Partial Friend Class MelroliaExportForm
             ''-
             DirectCast(PageContextMenu.Items.Add(StringTable.GetText("-", 61008)), ToolStripSeparator).BackColor = AppUtilities.AccentColor
             '' Automate 6
-            Dim tmiAutomate As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("AutomateSettings", 61511))), ToolStripMenuItem)
+            Dim tmiAutomate As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("AutomateSettings", 61511))), ToolStripMenuItem)
             tmiAutomate.Tag = 6
             tmiAutomate.BackColor = AppUtilities.AccentColor
             tmiAutomate.ForeColor = Color.White
@@ -312,7 +309,7 @@ Partial Friend Class MelroliaExportForm
             Dim screenResHeight As Integer = CInt(AppUtilities.ScreenInfo.Tables(0).Rows(0)(StringTable.GetText("LogicalScreenResolutionHeight", 59936)))
             Dim b_addedLayers As Boolean = False
             If screenResHeight <= 800 AndAlso msrsPaidState >= 2 AndAlso IsLibraryDownloading = False Then
-                Dim tmiOptimize As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("OptimizeAllSections", 58846))), ToolStripMenuItem)
+                Dim tmiOptimize As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("OptimizeAllSections", 58846))), ToolStripMenuItem)
                 tmiOptimize.Tag = 5
                 tmiOptimize.BackColor = AppUtilities.AccentColor
                 tmiOptimize.ForeColor = Color.White
@@ -321,7 +318,7 @@ Partial Friend Class MelroliaExportForm
                 b_addedLayers = True
             End If
             If b_addedLayers = False AndAlso AppUtilities.ScreenInfo.Tables(0).Rows.Count <> My.Application.DefaultLayoutCount Then
-                Dim tmiReset As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("ResetLayout", 62054))), ToolStripMenuItem)
+                Dim tmiReset As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("ResetLayout", 62054))), ToolStripMenuItem)
                 tmiReset.Tag = 8
                 tmiReset.BackColor = AppUtilities.AccentColor
                 tmiReset.ForeColor = Color.White
@@ -330,21 +327,21 @@ Partial Friend Class MelroliaExportForm
             End If
             DirectCast(PageContextMenu.Items.Add(StringTable.GetText("-", 61008)), ToolStripSeparator).BackColor = AppUtilities.AccentColor
             '' Variations 11
-            Dim tmiVariations As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("Variations", 60295))), ToolStripMenuItem)
+            Dim tmiVariations As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("Variations", 60295))), ToolStripMenuItem)
             tmiVariations.Tag = 11
-            tmiVariations.Image = AppUtilities.PrepareMenuImage(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+            tmiVariations.Image = AppUtilities.RenderMenuIcon(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
             tmiVariations.BackColor = AppUtilities.AccentColor
             tmiVariations.ForeColor = Color.White
             AddHandler tmiVariations.Click, AddressOf OnMenuItemClick4
             '' Duplicate 14
-            Dim tmiDuplicate As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("Duplicate", 61085))), ToolStripMenuItem)
+            Dim tmiDuplicate As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("Duplicate", 61085))), ToolStripMenuItem)
             tmiDuplicate.Tag = 14
             tmiDuplicate.BackColor = AppUtilities.AccentColor
             tmiDuplicate.ForeColor = Color.White
             AddHandler tmiDuplicate.Click, AddressOf OnMenuItemClick4
             DirectCast(PageContextMenu.Items.Add(StringTable.GetText("-", 61008)), ToolStripSeparator).BackColor = AppUtilities.AccentColor
             '' Theme 4
-            Dim tmiTheme As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Localize(StringTable.GetText("[ThemeName]", 59810), My.Application.Info.Title)), ToolStripMenuItem)
+            Dim tmiTheme As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("[ThemeName]", 59810), My.Application.Info.Title)), ToolStripMenuItem)
             tmiTheme.Tag = 4
             tmiTheme.BackColor = AppUtilities.AccentColor
             tmiTheme.ForeColor = Color.White
@@ -366,7 +363,7 @@ Partial Friend Class MelroliaExportForm
             '' DropDown Menu to Button Right
             Dim t As Panel = DirectCast(e, Panel)
             Dim iTgt As New Point
-            If LocaleSettings.RightToLeftLayout Then
+            If LocaleSettings.IsRightToLeft Then
                 iTgt = MenuBarPanel.PointToScreen(New Point(t.Left - 2, t.Top + t.Height))
                 PageContextMenu.RightToLeft = RightToLeft.Yes
             Else
@@ -385,8 +382,8 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ShowRegistration(ByVal dddi As RegistrationDialog2.RegistrationInfo)
-        Using ddd As New RegistrationDialog2(Me, dddi)
+    Private Sub ShowRegistration(ByVal dddi As RegistrationForm.RegistrationViewMode)
+        Using ddd As New RegistrationForm(Me, dddi)
             SetLightboxVisible(True, True, 0UI)
             ddd.ShowDialog(Me)
         End Using

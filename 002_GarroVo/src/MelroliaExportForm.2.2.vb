@@ -9,7 +9,7 @@ Partial Class MelroliaExportForm
             If skipDialog Then
                 lnk = New LinkData() With {.Title = mea.TextTitle}
             Else
-                Using frLin As New LinkDialog(mea)
+                Using frLin As New LinkEditorForm(mea)
                     SetLightboxVisible(True, True, 0)
                     If frLin.ShowDialog(Me) = DialogResult.OK Then
                         lnk = frLin.ResultLink
@@ -25,12 +25,12 @@ Partial Class MelroliaExportForm
                 ' Round-trip the element.
                 Dim nw As HtmlElement = MainBrowser.Document.GetElementById(mea.ElementId)
                 If nw Is Nothing Then Exit Sub
-                ApplyStyle(StringTable.GetText("Insert/Update button", 62624), ContentEvents.ChangeKind.Button, nw.OuterHtml, False, ElementHelper.GetDescription(nw), Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetText("Insert/Update button", 62624), ContentEvents.ChangeKind.Button, nw.OuterHtml, False, ElementHelper.GetElementId(nw), Nothing, "", "", False, Nothing, 0)
                 If Document.UpdateButtonBar(element, mea, False) Then
                     ' Successful insert-or-update, and new button prepared.
                     Dim s As String = mea.ButtonHtml
                     nw.OuterHtml = s
-                    ApplyStyle(StringTable.GetText("Insert/Update button", 62624), ContentEvents.ChangeKind.Button, s, True, ElementHelper.GetDescription(nw), Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.GetText("Insert/Update button", 62624), ContentEvents.ChangeKind.Button, s, True, ElementHelper.GetElementId(nw), Nothing, "", "", False, Nothing, 0)
                     RefreshContentsAfterUndoStack()
                 Else
                     UndoRedo.ViewOfficeDocumentRibbonGroupItems()
@@ -38,8 +38,8 @@ Partial Class MelroliaExportForm
             End If
         Catch ex As Exception
             UndoRedo.ViewOfficeDocumentRibbonGroupItems()
-            AppUtilities.Msg(ex, StringTable.GetText("", 62077), "", False)
-            If Not AppUtilities.SuppressMessages Then
+            AppUtilities.LogError(ex, StringTable.GetText("", 62077), "", False)
+            If Not AppUtilities.SilentMode Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         End Try

@@ -16,7 +16,7 @@ Partial Friend Class MelroliaExportForm
                             ContentEvents.ChangeKind.TextEdit, _
                             em.OuterHtml, _
                             False, _
-                            ElementHelper.GetId(em), _
+                            ElementHelper.GetElementId(em), _
                             Nothing, _
                             "", _
                             "", _
@@ -30,7 +30,7 @@ Partial Friend Class MelroliaExportForm
             Document.RefreshDocument()
             Me.ToolbarTimer.Enabled = True
 
-            em = Me.MainBrowser.Document.GetElementById(ElementHelper.GetId(em))
+            em = Me.MainBrowser.Document.GetElementById(ElementHelper.GetElementId(em))
 
             If em Is Nothing Then
                 Throw New System.Exception(StringFormatter.Format(StringTable.GetString("", 63549)))
@@ -40,7 +40,7 @@ Partial Friend Class MelroliaExportForm
                             ContentEvents.ChangeKind.TextEdit, _
                             em.OuterHtml, _
                             True, _
-                            ElementHelper.GetId(em), _
+                            ElementHelper.GetElementId(em), _
                             Nothing, _
                             "", _
                             "", _
@@ -62,7 +62,7 @@ FinishLine:
             Call UndoRedo.CancelEditContent()
             Me.ToolbarTimer.Enabled = True
 
-            AppUtilities.ErrorHandler(ex, StringTable.GetString("", 59370), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 59370), "", False)
 
         End Try
     End Sub
@@ -140,7 +140,7 @@ FinishLine:
 
             Call UndoRedo.CancelEditContent()
 
-            AppUtilities.ErrorHandler(ex, StringTable.GetString("", 58847), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 58847), "", False)
 
         End Try
     End Sub

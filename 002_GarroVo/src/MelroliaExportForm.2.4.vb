@@ -19,10 +19,10 @@ Partial Friend Class MelroliaExportForm
         End Try
         Return eReturn
     End Function
-    Private Sub SyncLibraryViewFromItem(ByVal sender As Object, ByVal e As ElementTypes.ElementKindArgs)
+    Private Sub SyncLibraryViewFromItem(ByVal sender As Object, ByVal e As ElementTypes.AreaEventArgs)
         Try
             Dim oType As MelroliaLibraryViewEnum = Nothing
-            Select Case e.Type
+            Select Case e.Area
                 Case ElementTypes.ElementKind.Block
                     oType = MelroliaLibraryViewEnum.Blocks
                 Case ElementTypes.ElementKind.Image
@@ -78,7 +78,7 @@ Partial Friend Class MelroliaExportForm
             m_eLibraryView = e
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("5srN3MXX5pmu3MnY99Se", 58273), "", False)
-            If AppUtilities.IsQuietMode = False Then
+            If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         End Try
@@ -96,7 +96,7 @@ Partial Friend Class MelroliaExportForm
             If e.Tag.ToString = String.Empty Then Exit Sub
             m_oUndoRedoProgressButton = e
             Dim sKey As String = StringTable.GetString("12YSj4tJ5uSNyptUGk-Lq472Ekmtx6XUrtbOspaXN-Ckw6DE-6yjBYyjN8r3u8rN5cG376_3c_C3K6B-ts", 60788) & e.Tag.ToString()
-            m_oUndoRedoProgressImage = AppUtilities.TransformImage(My.Resources.ResourceManager.GetObject(sKey), RotateFlipType.RotateNoneFlipNone, Nothing, AppUtilities.AccentColor, True, 0.0F)
+            m_oUndoRedoProgressImage = AppUtilities.RenderMenuIcon(My.Resources.ResourceManager.GetObject(sKey), RotateFlipType.RotateNoneFlipNone, Nothing, AppUtilities.AccentColor, True, 0.0F)
             DrawUndoRedoProgress(0, 0)
             Me.Cursor = Cursors.WaitCursor
         Catch ex As Exception
@@ -153,7 +153,7 @@ Partial Friend Class MelroliaExportForm
             End Using
 
             If m_bUndoRedoProgressIsTemp AndAlso m_oUndoRedoProgressButton IsNot Nothing AndAlso m_oUndoRedoProgressButton.Image IsNot Nothing Then
-                AppUtilities.DisposeObject(m_oUndoRedoProgressButton.Image)
+                AppUtilities.SafeDispose(m_oUndoRedoProgressButton.Image)
             End If
             m_oUndoRedoProgressButton.Image = oCopy
             m_bUndoRedoProgressIsTemp = True
@@ -162,7 +162,7 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.LogError(ex, StringTable.GetString("4tvb4Pvl1vPU3t_1-eHl0wqf", 59346), "", False) ' Caught error setting undo/redo progress bg image
         End Try
     End Sub
-    Private Sub UpdateLoadingProgress(ByVal sender As Object, ByVal e As StyleModel.ProgressEventArgs2)
+    Private Sub UpdateLoadingProgress(ByVal sender As Object, ByVal e As StyleModel.CellProgressEventArgs)
         Try
             m_iLoadingProgressCurrent = e.ProgressStep
             m_iLoadingProgressTotal = e.ProgressStepMax

@@ -1,8 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.Security.Permissions
 
-<ComVisible(True)>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Class MelroliaExportForm
 	Inherits System.Windows.Forms.Form
 
@@ -14,7 +12,7 @@ Partial Class MelroliaExportForm
 			End If
 			result = DpiScaler.ScaleImage(DirectCast(Me.m_oOnOffBtnColl(key), Image))
 		Catch ex As Exception
-			AppUtilities.HandleException(ex, StringTable.GetString("", 59831), "", False)
+			AppUtilities.LogError(ex, StringTable.GetString("", 59831), "", False)
 		End Try
 		Return result
 	End Function

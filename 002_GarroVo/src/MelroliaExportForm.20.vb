@@ -26,15 +26,15 @@ Partial Friend Class MelroliaExportForm
             End If
             Select Case CInt(Val(em.Tag))
                 Case 1
-                    AppUtilities.LaunchHtmlInDefaultBrowser(LocaleSettings.GetColorSchemesHelpLink(String.Empty))
+                    AppUtilities.OpenUrl(LocaleSettings.GetHelpUrl(String.Empty))
                 Case 2
-                    AppUtilities.LaunchHtmlInDefaultBrowser(LocaleSettings.GetCustomizationHelpLink(String.Empty))
+                    AppUtilities.OpenUrl(LocaleSettings.GetHelpUrl(String.Empty))
                 Case 3
-                    ShowRegistration(RegistrationDialog2.RegistrationInfo.Standard)
+                    ShowRegistration(RegistrationForm.RegistrationViewMode.Standard)
                 Case 9
-                    ShowRegistration(RegistrationDialog2.RegistrationInfo.UpgradeOnly)
+                    ShowRegistration(RegistrationForm.RegistrationViewMode.UpgradeOnly)
                 Case 4
-                    Using ofrm As New OptionsDialog2()
+                    Using ofrm As New HelpDialogForm()
                         SetLightboxVisible(True, True, 0)
                         ofrm.ShowDialog(Me)
                         SetLightboxVisible(False, True, 0)
@@ -57,12 +57,12 @@ Partial Friend Class MelroliaExportForm
                 Case 11
                     ChangeLanguage()
                 Case 12
-                    AppUtilities.LaunchHtmlInDefaultBrowser(JSON_CREATOR & AppUtilities.ProductName & "/upgrade.html?from=" & LocaleSettings.UrlEncode(LocaleSettings.InstallFolder))
+                    AppUtilities.OpenUrl(JSON_CREATOR & AppUtilities.ProductName & "/upgrade.html?from=" & LocaleSettings.GetValue(LocaleSettings.InstallFolder))
                 Case 13
                     CheckForUpdate()
                 Case 14
                     SetLightboxVisible(True, True, 0)
-                    Using ofrm As New AboutDialog()
+                    Using ofrm As New InfoForm()
                         ofrm.ShowDialog(Me)
                     End Using
                     SetLightboxVisible(False, True, 0)
@@ -78,7 +78,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
     Private Sub OnHelpMenuClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        AppUtilities.LaunchHtmlInDefaultBrowser(LocaleSettings.GetCustomizationHelpLink(String.Empty))
+        AppUtilities.OpenUrl(LocaleSettings.GetHelpUrl(String.Empty))
     End Sub
 
     Private Sub OnFileDragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
@@ -150,34 +150,34 @@ Partial Friend Class MelroliaExportForm
             Dim caption As String = sCaption
             Select Case True
                 Case p Is logWeb
-                    caption = StringFormatter.FormatText(LocRM.GetString("tClickToEditSignatureUnderVariable"), New String() {My.Application.Info.Title})
+                    caption = StringFormatter.Format(LocRM.GetString("tClickToEditSignatureUnderVariable"), New String() {My.Application.Info.Title})
                 Case p Is paneUnfiltered
-                    caption = StringFormatter.FormatText(LocRM.GetString("tClickToToEditUnfilteredUnderVariables"), New String() {My.Application.Info.Title})
+                    caption = StringFormatter.Format(LocRM.GetString("tClickToToEditUnfilteredUnderVariables"), New String() {My.Application.Info.Title})
                 Case p Is MenuPreviewPanel
                     If AppUtilities.CompactMode Then
                         If IsInTopHalf(CType(sender, Panel), e.Y) Then
-                            caption = StringFormatter.FormatText(LocRM.GetString("tCaptionEditPanel"), New String() {LocRM.GetString("tHintExport")})
+                            caption = StringFormatter.Format(LocRM.GetString("tCaptionEditPanel"), New String() {LocRM.GetString("tHintExport")})
                         End If
                     Else
-                        caption = StringFormatter.FormatText(LocRM.GetString("tCaptionEditPanel"), New String() {LocRM.GetString("tHintExport")})
+                        caption = StringFormatter.Format(LocRM.GetString("tCaptionEditPanel"), New String() {LocRM.GetString("tHintExport")})
                     End If
                 Case Else
                     If IsInTopHalf(p, e.Y) Then
                         Select Case True
                             Case p Is MenuNewPanel
-                                caption = StringFormatter.FormatText("", New String() {})
+                                caption = StringFormatter.Format("", New String() {})
                             Case p Is MenuOpenPanel
-                                caption = StringFormatter.FormatText("", New String() {})
+                                caption = StringFormatter.Format("", New String() {})
                             Case p Is MenuSavePanel
-                                caption = StringFormatter.FormatText("", New String() {})
+                                caption = StringFormatter.Format("", New String() {})
                             Case p Is MenuExportPanel
                                 If m_eRunMode = 3 Then
-                                    caption = StringFormatter.FormatText(LocRM.GetString("tClickToToEditOutlookDynamicHTML"), New String() {})
+                                    caption = StringFormatter.Format(LocRM.GetString("tClickToToEditOutlookDynamicHTML"), New String() {})
                                 Else
-                                    caption = StringFormatter.FormatText(LocRM.GetString("tClickToToEditOutlookHTML"), New String() {}) & ""
+                                    caption = StringFormatter.Format(LocRM.GetString("tClickToToEditOutlookHTML"), New String() {}) & ""
                                 End If
                             Case p Is MenuHelpPanel
-                                caption = StringFormatter.FormatText(LocRM.GetString("tClickMeToDiscoverPros"), New String() {})
+                                caption = StringFormatter.Format(LocRM.GetString("tClickMeToDiscoverPros"), New String() {})
                         End Select
                     End If
             End Select
@@ -229,7 +229,7 @@ Partial Friend Class MelroliaExportForm
             Dim bAllInActions As Boolean = bSelected
 
             If Not bAllInActions Then
-                Dim cur As Control = CursorHelper.FindControlUnderMouseCursor(Me.Cursor)
+                Dim cur As Control = CursorHelper.GetControlUnderCursor(Me.Cursor)
                 If cur IsNot Nothing Then
                     If TypeOf (cur) Is Panel Then
                         Dim pCur As Panel = TryCast(cur, Panel)
@@ -301,14 +301,14 @@ Partial Friend Class MelroliaExportForm
                 End Using
 
 
-                Dim nPadding As Integer = CInt(AppUtilities.DesignOnlyUplift(10))
+                Dim nPadding As Integer = CInt(AppUtilities.ScaleDpi(10))
                 'draw image
                 If ut.imEdit IsNot Nothing Then
                     Dim rcImage As Rectangle = Rectangle.Empty
-                    If LocaleSettings.bRtl Then
-                        rcImage = New Rectangle(pToolDown.Size.Width - nPadding - ut.imEdit.Width, CInt(AppUtilities.DesignOnlyUplift(10)), ut.imEdit.Width, ut.imEdit.Height)
+                    If LocaleSettings.IsRightToLeft Then
+                        rcImage = New Rectangle(pToolDown.Size.Width - nPadding - ut.imEdit.Width, CInt(AppUtilities.ScaleDpi(10)), ut.imEdit.Width, ut.imEdit.Height)
                     Else
-                        rcImage = New Rectangle(nPadding, CInt(AppUtilities.DesignOnlyUplift(10)), ut.imEdit.Width, ut.imEdit.Height)
+                        rcImage = New Rectangle(nPadding, CInt(AppUtilities.ScaleDpi(10)), ut.imEdit.Width, ut.imEdit.Height)
                     End If
 
                     Select Case ut.mnHover
@@ -331,27 +331,27 @@ Partial Friend Class MelroliaExportForm
                         g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.ClearTypeGridFit
                         g.TextContrast = 12
                         sf.LineAlignment = StringAlignment.Center
-                        If LocaleSettings.bRtl Then
+                        If LocaleSettings.IsRightToLeft Then
                             sf.FormatFlags = StringFormatFlags.DirectionRightToLeft
                             sf.Alignment = StringAlignment.Far
                         End If
                         Dim nFontSize As Single = 7.0F
-                        If LocaleSettings.bRtl Then
+                        If LocaleSettings.IsRightToLeft Then
                             nFontSize = 9
                         End If
                         Using f As Font = AppUtilities.CreateFont(nFontSize, FontStyle.Regular)
-                            DpiScaler.DrawSpecialText(g, CStr(ut.txtData), f, colorText, rcText, sf, System.Drawing.Text.TextRenderingHint.SystemDefault, colorBar)
+                            DpiScaler.DrawText(g, CStr(ut.txtData), f, colorText, rcText, sf, System.Drawing.Text.TextRenderingHint.SystemDefault, colorBar)
                         End Using
                     End If
 
                     'draw arrow as triangle
                     If ut.mnHover > PanelItem.PanelSelectState.UnSelected AndAlso Not ut.mbAdvanced Then
                         Using br As New SolidBrush(colorText)
-                            Dim sizeTriangle As Integer = DpiScaler.DesignOnlyUpliftX(6)
+                            Dim sizeTriangle As Integer = DpiScaler.Scale(6)
                             Dim p1 As Point = Point.Empty
                             Dim p2 As Point = Point.Empty
                             Dim p3 As Point = Point.Empty
-                            If LocaleSettings.bRtl Then
+                            If LocaleSettings.IsRightToLeft Then
                                 p1 = New Point(rcText.Left, CInt(rcText.Top + (rcText.Height - sizeTriangle) / 2))
                                 p2 = New Point(rcText.Left + sizeTriangle, CInt(rcText.Top + (rcText.Height - sizeTriangle) / 2))
                                 p3 = New Point(CInt(p1.X + sizeTriangle / 2), p1.Y + sizeTriangle)
@@ -366,17 +366,17 @@ Partial Friend Class MelroliaExportForm
 
                     If ut.txtExtraAtRight.Length <> 0 Then
                         Dim rcLicense As Rectangle = New Rectangle(0, 0, pToolDown.Size.Width, pToolDown.Size.Height)
-                        Dim nOffsetInPixels As Integer = DpiScaler.DesignOnlyUpliftX(2)
+                        Dim nOffsetInPixels As Integer = DpiScaler.Scale(2)
                         rcLicense.Offset(-nOffsetInPixels, nOffsetInPixels)
                         sf.LineAlignment = StringAlignment.Near
-                        If LocaleSettings.bRtl Then
+                        If LocaleSettings.IsRightToLeft Then
                             sf.Alignment = StringAlignment.Near
                         Else
                             sf.Alignment = StringAlignment.Far
                         End If
 
                         Using fLic As Font = AppUtilities.CreateFont(9, FontStyle.Bold)
-                            Dim nOffset2 As Integer = DpiScaler.DesignOnlyUpliftX(1)
+                            Dim nOffset2 As Integer = DpiScaler.Scale(1)
                             Dim CharRangeLic() As CharacterRange = {New CharacterRange(0, ut.txtExtraAtRight.Length)}
                             sf.SetMeasurableCharacterRanges(CharRangeLic)
                             Dim srcLicenseRanges() As Region = g.MeasureCharacterRanges(ut.txtExtraAtRight, fLic, New RectangleF(Point.Empty, New Size(1000, 1000)), sf)
@@ -393,7 +393,7 @@ Partial Friend Class MelroliaExportForm
                                 End If
                                 Dim nLeft As Integer = CInt(rcLicense.Right - (nMaxWidth / 2) - (nElipseDiameter / 2))
                                 Dim nTop As Integer = CInt(rcLicense.Top + (sizeText.Height / 2) - (nElipseDiameter / 2))
-                                If LocaleSettings.bRtl Then
+                                If LocaleSettings.IsRightToLeft Then
                                     nLeft = rcLicense.Right
                                 End If
                                 Dim rectLicenseElipse As New RectangleF(nLeft, nTop, nElipseDiameter, nElipseDiameter)
@@ -406,12 +406,12 @@ Partial Friend Class MelroliaExportForm
                                 srcLicenseRanges = Nothing
                             End If
                             rcLicense.X += nOffset2
-                            DpiScaler.DrawSpecialText(g, ut.txtExtraAtRight, fLic, Color.White, rcLicense, sf, System.Drawing.Text.TextRenderingHint.AntiAliasGridFit, Nothing)
+                            DpiScaler.DrawText(g, ut.txtExtraAtRight, fLic, Color.White, rcLicense, sf, System.Drawing.Text.TextRenderingHint.AntiAliasGridFit, Nothing)
                         End Using
                     End If
 
                     If ut.imExport IsNot Nothing Then
-                        g.DrawImageUnscaled(ut.imExport, DpiScaler.DesignOnlyUpliftX(76), 0)
+                        g.DrawImageUnscaled(ut.imExport, DpiScaler.Scale(76), 0)
                     End If
                 End Using
             End Using

@@ -4,8 +4,6 @@ Imports System.Net
 Imports System.Net.Mail
 Imports System.Net.Mime
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
@@ -51,11 +49,11 @@ Partial Class MelroliaExportForm
                 AddHandler Document.ImageLeavesOutput, AddressOf HandleImageDestination
                 SetLightboxVisible(True, True, 0UI)
                 m_iLoadingProgressTotal = 0
-                lblLoadingCount.Text = StringFormatter.Translate(StringTable.GetText("", 61045), New String() {})
+                lblLoadingCount.Text = StringFormatter.Format(StringTable.GetText("", 61045), New String() {})
                 lblLoadingCount.Visible = True
                 StyleModel.PrepareBrowser(MainBrowser)
 
-                Dim html As String = Document.BuildExportHtml(MainBrowser.Document.Body.OuterHtml, Document.IsMobileOptimized, addTrialNotice, e, Document.ImageQuality, True, False, Document.PreheaderText, Document.TitleText, StringTable.GetText("", 60053), False)
+                Dim html As String = Document.BuildExportHtml(MainBrowser.Document.Body.OuterHtml, Document.BodyRtl, addTrialNotice, e, Document.BodyWidth, True, False, Document.Preheader, Document.Title, StringTable.GetText("", 60053), False)
                 If html = String.Empty Then
                     Return
                 End If
@@ -93,12 +91,12 @@ Partial Class MelroliaExportForm
                         AppUtilities.RegisterTempFile(browserPath)
 
                     Case StyleModel.MenuSource.Smart
-                        lblLoadingCount.Text = StringFormatter.Translate(StringTable.GetText("", 58550), New String() {}) & StringTable.GetText("", 59775)
+                        lblLoadingCount.Text = StringFormatter.Format(StringTable.GetText("", 58550), New String() {}) & StringTable.GetText("", 59775)
                         lblLoadingCount.Refresh()
                         CType(Me, msplugin.clsMsPlugin.IMelroliaExportPluginHost).Win7TaskBarReset()
                         Dim previewerPath As String = Path.Combine(My.Application.Info.DirectoryPath, StringTable.GetText("", 61763))
                         If Not File.Exists(previewerPath) Then
-                            Throw New System.Exception(StringFormatter.Translate(StringTable.GetText("", 62621), New String() {StringTable.GetText("", 61763)}))
+                            Throw New System.Exception(StringFormatter.Format(StringTable.GetText("", 62621), New String() {StringTable.GetText("", 61763)}))
                         End If
                         Dim extension As String = m_tBrowserInfo.Extension
                         If extension.Length > 0 AndAlso extension.Substring(0, 1) <> "." Then
@@ -110,7 +108,7 @@ Partial Class MelroliaExportForm
                         Dim previewPath As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString()) & extension
                         File.WriteAllText(previewPath, html)
                         AppUtilities.RegisterTempFile(previewPath)
-                        Dim arguments As String = Me.Handle.ToString() & StringTable.GetText("", 63665) & previewPath & StringTable.GetText("", 57412) & CInt(LocaleSettings.IsRightToLeft) & StringTable.GetText("", 62573) & Document.BodyWidth & StringTable.GetText("", 58755) & StringFormatter.Translate(StringTable.GetText("", 58840), New String() {}) & StringTable.GetText("", 62805) & StringFormatter.Translate(StringTable.GetText("", 60360), New String() {}) & StringTable.GetText("", 62805) & m_sLastFileTitle & StringTable.GetText("", 58613)
+                        Dim arguments As String = Me.Handle.ToString() & StringTable.GetText("", 63665) & previewPath & StringTable.GetText("", 57412) & CInt(LocaleSettings.IsRightToLeft) & StringTable.GetText("", 62573) & Document.BodyWidth & StringTable.GetText("", 58755) & StringFormatter.Format(StringTable.GetText("", 58840), New String() {}) & StringTable.GetText("", 62805) & StringFormatter.Format(StringTable.GetText("", 60360), New String() {}) & StringTable.GetText("", 62805) & m_sLastFileTitle & StringTable.GetText("", 58613)
                         Dim previewerProcess As Process = Process.Start(previewerPath, arguments)
                         Dim timeout As ULong = CULng(AppUtilities.GetTickCount() + 5000L)
                         Do While CInt(previewerProcess.MainWindowHandle) = 0 AndAlso AppUtilities.GetTickCount() <= timeout
@@ -179,7 +177,7 @@ Partial Class MelroliaExportForm
                 ElseIf e.FilePath <> String.Empty Then
                     outputStream = New FileStream(e.FilePath, FileMode.Open, FileAccess.Read)
                 Else
-                    Throw New System.Exception(StringFormatter.Translate("Invalid image formation for inlining, no file path or base64 string", New String() {}))
+                    Throw New System.Exception(StringFormatter.Format("Invalid image formation for inlining, no file path or base64 string", New String() {}))
                 End If
 
                 Dim linkedResource As LinkedResource = New LinkedResource(outputStream, New System.Net.Mime.ContentType() With {
@@ -198,7 +196,7 @@ Partial Class MelroliaExportForm
                     Dim bmp As Drawing.Image = AppUtilities.ConvertBase64ToImage(e.Base64)
                     Dim fp As String = My.Computer.FileSystem.CombinePath(My.Computer.FileSystem.SpecialDirectories.Temp, Guid.NewGuid().ToString() + "." + e.Extension)
                     AppUtilities.RegisterTempFile(fp)
-                    DpiScaler.SaveImageInImageColorPreservingIfPossible(bmp, fp, e.Extension, 75L, AppUtilities.ImageColorExtractionStrategy.Png24)
+                    DpiScaler.SaveImageToFile(bmp, fp, e.Extension, 75L, AppUtilities.ImageFormat.Png24)
                     e.FilePath = fp
                 End If
                 e.FilePath = "file:///" + e.FilePath
@@ -221,7 +219,7 @@ Partial Class MelroliaExportForm
     Private ReadOnly Property TemplateRowIndex As Integer
         Get
             'Determine how many templates there are for this set of options
-            Dim rowIndex As Integer = CInt(AppUtilities.GetRegistrySetting(StringTable.GetText("", 63096), 0))
+            Dim rowIndex As Integer = CInt(AppUtilities.GetSetting(StringTable.GetText("", 63096), 0))
 
             If rowIndex < 0 Then
                 rowIndex = 0
@@ -260,7 +258,7 @@ Partial Class MelroliaExportForm
     End Sub
     Private Sub LoadTemplates()
         Try
-            Using frmTemplates As New EditorForm
+            Using frmTemplates As New TemplateSelectionForm
                 With frmTemplates
                     .Hide()
                     m_tTemplateBackground = frmTemplates.zGetEmptyBackground()
@@ -296,16 +294,16 @@ Partial Class MelroliaExportForm
         Dim curentCacheSHA As String = AppUtilities.GetCatalogueSHA(indexCacheLocation)
         Dim indexDocument As String = String.Empty
         Using webClient As New WebClient()
-            webClient.Proxy = AppUtilities.gProxy
-            indexDocument = webClient.DownloadString(AppUtilities.GetBackendUrl(AppUtilities.UrlAddressType.crc, ""))
+            webClient.Proxy = AppUtilities.DefaultProxy
+            indexDocument = webClient.DownloadString(AppUtilities.GetBackendUrl(AppUtilities.IdentifierKind.crc, ""))
         End Using
         indexDocument = indexDocument.Trim
         Dim isUpdateAvailable As Boolean = False
         If indexDocument <> curentCacheSHA Then
             Dim data As Byte() = Nothing
             Using webClient As New WebClient()
-                webClient.Proxy = AppUtilities.gProxy
-                data = webClient.DownloadData(AppUtilities.GetBackendUrl(AppUtilities.UrlAddressType.index, ""))
+                webClient.Proxy = AppUtilities.DefaultProxy
+                data = webClient.DownloadData(AppUtilities.GetBackendUrl(AppUtilities.IdentifierKind.index, ""))
             End Using
             If data IsNot Nothing Then
                 If data.Length > 0 Then

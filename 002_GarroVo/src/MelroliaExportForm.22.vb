@@ -3,8 +3,6 @@ Imports msplugin.clsMsPlugin
 Imports nQuant
 Imports Svg
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Implements IMelroliaExportPluginHost
     Implements IEditorHost
@@ -20,7 +18,7 @@ Partial Friend Class MelroliaExportForm
             LayoutRegistry.glb_lstLayouts.Clear()
 
             'Load layouts from templatelibrary 
-            Dim strQuery As String = CStr(AppUtilities.ReadSetting(StringTable.GetText("", 62413), StringTable.GetText("", 60669)))
+            Dim strQuery As String = CStr(AppUtilities.GetSetting(StringTable.GetText("", 62413), StringTable.GetText("", 60669)))
             Select Case strQuery
                 Case StringTable.GetText("", 58945)
                     strQuery = StringTable.GetText("", 58601)
@@ -40,7 +38,7 @@ Partial Friend Class MelroliaExportForm
 
                         Dim drLayout As DataRow = dsTempl.Tables(0).Rows(0)
 
-                        LayoutRegistry.glb_lstLayouts.Add(New LayoutRegistry.LayoutItem With _
+                        LayoutRegistry.glb_lstLayouts.Add(New LayoutRegistry.LayoutTemplate With _
                         {
                             .Description = CStr(drLayout(StringTable.GetText("", 59317))),
                             .ImageData = CType(drLayout(StringTable.GetText("", 58947)), Byte()),
@@ -56,15 +54,15 @@ Partial Friend Class MelroliaExportForm
             Next
 
             '#Set global values
-            Dim iThumbsPadding As Int32 = DpiScaler.ScaleValue(20)
+            Dim iThumbsPadding As Int32 = DpiScaler.Scale(20)
             Dim iBackgroundWidth As Integer = m_tTemplateBackground.iInClientWidth
             'if we have more than 8 elements in the listview, we must exclude width of the scrollbar
             If AppUtilities.glb_TemplateLibrary.Tables(0).Rows.Count > 8 Then
-                iBackgroundWidth = iBackgroundWidth - DpiScaler.ScaleValue(SystemInformation.VerticalScrollBarWidth + 2)
+                iBackgroundWidth = iBackgroundWidth - DpiScaler.Scale(SystemInformation.VerticalScrollBarWidth + 2)
             End If
             Dim iThumbWidth As Int32 = (iBackgroundWidth - ((m_tTemplateBackground.iInColNum + 1) * iThumbsPadding)) / m_tTemplateBackground.iInColNum  'width of a layout
             Dim iThumbHeight As Int32 = iThumbWidth * 1.53
-            Dim iImgThumbWidth As Int32 = iThumbWidth - DpiScaler.ScaleValue(WM_SETCURSOR)  'size of the image
+            Dim iImgThumbWidth As Int32 = iThumbWidth - DpiScaler.Scale(WM_SETCURSOR)  'size of the image
             '#Calculate real background height
             Dim iColumnCounter As Integer = 1
             Dim iRowTop As Int32 = iThumbsPadding   'calculation of the position
@@ -118,7 +116,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
 
-            AppUtilities.LogException(ex, StringTable.GetText("", 63423), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 63423), "", False)
 
         End Try
 
@@ -131,7 +129,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim strData As String = AppUtilities.BytesToString(abData)
+            Dim strData As String = StringFormatter.BytesToText(abData)
             If strData.Length > 8 Then
                 Select Case CInt(Val(strData.Substring(8, 1)))
                     Case 1
@@ -143,7 +141,7 @@ Partial Friend Class MelroliaExportForm
 
 
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetText("", 62507), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 62507), "", False)
         End Try
 
         Return eRv
@@ -153,7 +151,7 @@ Partial Friend Class MelroliaExportForm
 #Region "Calculate button width"
     Private Sub AutoSizePreheaderButton()
         Dim vp As System.Drawing.SizeF = AppUtilities.MeasureText(PreheaderButton.Handle, m_sPreheaderButtonCaption, Me.Font)
-        PreheaderButton.Width = CInt(vp.Width + DpiScaler.ScaleValue(67))
+        PreheaderButton.Width = CInt(vp.Width + DpiScaler.Scale(67))
     End Sub
 #End Region
 
@@ -171,25 +169,25 @@ Partial Friend Class MelroliaExportForm
 
             'Initialize icons
             With m_tPreheaderPreviewIcons
-                .DesktopInactive = AppUtilities.LoadIcon(My.Resources.ihq, RotateFlipType.RotateNoneFlipNone, Nothing, AppUtilities.InactiveIconColor, True, 0.0F)
-                .DesktopActive = AppUtilities.LoadIcon(My.Resources.ihq, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
-                .MobileInactive = AppUtilities.LoadIcon(My.Resources.ihx, RotateFlipType.RotateNoneFlipNone, Nothing, AppUtilities.InactiveIconColor, True, 0.0F)
-                .MobileActive = AppUtilities.LoadIcon(My.Resources.ihx, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
-                .MobileVerticalInactive = AppUtilities.LoadIcon(My.Resources.ihv, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
-                .MobileVerticalActive = AppUtilities.LoadIcon(My.Resources.ihw, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
-                .MobileHorizontalInactive = AppUtilities.LoadIcon(My.Resources.iht, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
-                .MobileHorizontalActive = AppUtilities.LoadIcon(My.Resources.ihu, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
-                .PhoneVertical = AppUtilities.LoadIcon(My.Resources.ihs, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
-                .PhoneHorizontal = AppUtilities.LoadIcon(My.Resources.ihs, RotateFlipType.Rotate270FlipNone, Nothing, Nothing, True, 0.0F)
-                .StarIcon = AppUtilities.LoadIcon(My.Resources.ihy, RotateFlipType.RotateNoneFlipNone, New Size(WM_PAINT, WM_PAINT), Nothing, True, 0.0F)
-                .DesktopChromeLeft = AppUtilities.LoadIcon(My.Resources.iho, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
-                .DesktopChromeRight = AppUtilities.LoadIcon(My.Resources.ihp, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
-                .DesktopInboxIcon = AppUtilities.LoadIcon(My.Resources.ihr, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                .DesktopInactive = AppUtilities.RenderMenuIcon(My.Resources.ihq, RotateFlipType.RotateNoneFlipNone, Nothing, AppUtilities.InactiveIconColor, True, 0.0F)
+                .DesktopActive = AppUtilities.RenderMenuIcon(My.Resources.ihq, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                .MobileInactive = AppUtilities.RenderMenuIcon(My.Resources.ihx, RotateFlipType.RotateNoneFlipNone, Nothing, AppUtilities.InactiveIconColor, True, 0.0F)
+                .MobileActive = AppUtilities.RenderMenuIcon(My.Resources.ihx, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                .MobileVerticalInactive = AppUtilities.RenderMenuIcon(My.Resources.ihv, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                .MobileVerticalActive = AppUtilities.RenderMenuIcon(My.Resources.ihw, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                .MobileHorizontalInactive = AppUtilities.RenderMenuIcon(My.Resources.iht, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                .MobileHorizontalActive = AppUtilities.RenderMenuIcon(My.Resources.ihu, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                .PhoneVertical = AppUtilities.RenderMenuIcon(My.Resources.ihs, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                .PhoneHorizontal = AppUtilities.RenderMenuIcon(My.Resources.ihs, RotateFlipType.Rotate270FlipNone, Nothing, Nothing, True, 0.0F)
+                .StarIcon = AppUtilities.RenderMenuIcon(My.Resources.ihy, RotateFlipType.RotateNoneFlipNone, New Size(WM_PAINT, WM_PAINT), Nothing, True, 0.0F)
+                .DesktopChromeLeft = AppUtilities.RenderMenuIcon(My.Resources.iho, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                .DesktopChromeRight = AppUtilities.RenderMenuIcon(My.Resources.ihp, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                .DesktopInboxIcon = AppUtilities.RenderMenuIcon(My.Resources.ihr, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
             End With 'm_tPreheaderPreviewIcons
 
         Catch ex As Exception
 
-            AppUtilities.LogException(ex, StringTable.GetText("", 62545), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 62545), "", False)
 
         End Try
 
@@ -233,7 +231,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
 
-            AppUtilities.LogException(ex, StringTable.GetText("", 61565), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 61565), "", False)
 
         End Try
 
@@ -299,7 +297,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
 
-            AppUtilities.LogException(ex, StringTable.GetText("", 62379), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 62379), "", False)
 
         Finally
 
@@ -326,7 +324,7 @@ Partial Friend Class MelroliaExportForm
                     iDirection = -1
                     '#backup here thumb and save in m_imgTPAnimation
                     AppUtilities.SafeDispose(m_imgTPAnimation)
-                    Using imgPanelCapture As System.Drawing.Image = AppUtilities.CaptureWindowImage(TemplatePanelHost.Handle)
+                    Using imgPanelCapture As System.Drawing.Image = AppUtilities.hii(TemplatePanelHost.Handle)
                         If imgPanelCapture IsNot Nothing Then
                             Dim iCaptureHeaderHeight As Int32 = TemplatePanelHost.RowStyles(0).Height
                             Dim iCaptureTemplateHeight As Int32 = TemplatePanelHost.RowStyles(1).Height + TemplatePanelHost.RowStyles(2).Height + TemplatePanelHost.RowStyles(3).Height
@@ -460,7 +458,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
 
-            AppUtilities.LogException(ex, StringTable.GetText("", 62940), "", False)
+            AppUtilities.LogError(ex, StringTable.GetText("", 62940), "", False)
 
         End Try
 

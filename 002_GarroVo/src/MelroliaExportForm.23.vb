@@ -9,9 +9,6 @@ Imports System.Runtime.InteropServices
 
 #End Region 'Imports
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -31,20 +28,20 @@ Partial Friend Class MelroliaExportForm
             Dim PreheaderImage As Image = Nothing
             Select Case m_ePreheaderState
                 Case PreheaderState.Empty
-                    PreheaderImage = AppUtilities.PrepareImage(My.Resources.ila, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                    PreheaderImage = AppUtilities.RenderMenuIcon(My.Resources.ila, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
                 Case PreheaderState.Warning
-                    PreheaderImage = AppUtilities.PrepareImage(My.Resources.ilb, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                    PreheaderImage = AppUtilities.RenderMenuIcon(My.Resources.ilb, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
                 Case PreheaderState.Correct
-                    PreheaderImage = AppUtilities.PrepareImage(My.Resources.ikz, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                    PreheaderImage = AppUtilities.RenderMenuIcon(My.Resources.ikz, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
             End Select
 
             ' ### Setup the image for the mode switches.
 
             Dim PreheaderButtonImage As Image = Nothing
             If m_ePreheaderView = PreheaderView.Hidden Then
-                PreheaderButtonImage = AppUtilities.PrepareImage(My.Resources.ikf, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                PreheaderButtonImage = AppUtilities.RenderMenuIcon(My.Resources.ikf, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
             Else
-                PreheaderButtonImage = AppUtilities.PrepareImage(My.Resources.ikg, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                PreheaderButtonImage = AppUtilities.RenderMenuIcon(My.Resources.ikg, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
             End If
 
             ' ### Setup the Rectangle in which to draw the Caption String.
@@ -54,42 +51,42 @@ Partial Friend Class MelroliaExportForm
             Dim PreheaderButtonImagePoint As Point = Point.Empty
 
             ' ### Mirror left and right When RTL output is is effective.
-            If LocaleSettings.IsRtlOutputActive Then
+            If LocaleSettings.IsRightToLeft Then
                 ' ### Position the preview mode toggle switches on the left side.
-                PreheaderButtonImagePoint = New Point(DpiScaler.ScaleValue(8),
-                                                      CInt(DpiScaler.ScaleValue(2) + ((Me.PbPreheaderEditorToggleView.ClientRectangle.Height - PreheaderButtonImage.Height) / 2)))
+                PreheaderButtonImagePoint = New Point(DpiScaler.Scale(8),
+                                                      CInt(DpiScaler.Scale(2) + ((Me.PbPreheaderEditorToggleView.ClientRectangle.Height - PreheaderButtonImage.Height) / 2)))
 
 
-                Dim x As Integer = DpiScaler.ScaleValue(14) + PreheaderButtonImage.Width
+                Dim x As Integer = DpiScaler.Scale(14) + PreheaderButtonImage.Width
 
 
                 rectPreheaderImage = New Rectangle(x, Me.PbPreheaderEditorToggleView.ClientRectangle.Top,
-                                                Me.PbPreheaderEditorToggleView.Width - DpiScaler.ScaleValue(36) - x,
+                                                Me.PbPreheaderEditorToggleView.Width - DpiScaler.Scale(36) - x,
                                                 Me.PbPreheaderEditorToggleView.ClientRectangle.Height)
 
                 ' ### Position the state image accordingly.
-                rectButtonStart = New Point(Me.PbPreheaderEditorToggleView.ClientRectangle.Width - DpiScaler.ScaleValue(8) - PreheaderImage.Width,
+                rectButtonStart = New Point(Me.PbPreheaderEditorToggleView.ClientRectangle.Width - DpiScaler.Scale(8) - PreheaderImage.Width,
                                             CInt((Me.PbPreheaderEditorToggleView.ClientRectangle.Height - PreheaderImage.Height) / 2))
 
             Else
                 ' ### Position the preheader image accordingly.
-                rectButtonStart = New Point(DpiScaler.ScaleValue(8),
+                rectButtonStart = New Point(DpiScaler.Scale(8),
                                             CInt((Me.PbPreheaderEditorToggleView.ClientRectangle.Height - PreheaderImage.Height) / 2))
 
                 ' ### Position the Preheader Button Descriptor between the two buttons. 
-                Dim x As Integer = DpiScaler.ScaleValue(38)
+                Dim x As Integer = DpiScaler.Scale(38)
                 rectPreheaderImage = New Rectangle(x, Me.PbPreheaderEditorToggleView.ClientRectangle.Top,
                                                    Me.PbPreheaderEditorToggleView.Width - x,
                                                    Me.PbPreheaderEditorToggleView.ClientRectangle.Height)
 
                 ' ### Position the Preheader button view mode toggle switch icon.
-                PreheaderButtonImagePoint = New Point(Me.PbPreheaderEditorToggleView.ClientRectangle.Width - DpiScaler.ScaleValue(8) - PreheaderButtonImage.Width,
-                                                      CInt(DpiScaler.ScaleValue(2) + ((Me.PbPreheaderEditorToggleView.ClientRectangle.Height - PreheaderButtonImage.Height) / 2)))
+                PreheaderButtonImagePoint = New Point(Me.PbPreheaderEditorToggleView.ClientRectangle.Width - DpiScaler.Scale(8) - PreheaderButtonImage.Width,
+                                                      CInt(DpiScaler.Scale(2) + ((Me.PbPreheaderEditorToggleView.ClientRectangle.Height - PreheaderButtonImage.Height) / 2)))
 
             End If
 
             If (m_ePreheaderView = PreheaderView.Shown) Then
-                PreheaderButtonImagePoint.Offset(0, -DpiScaler.ScaleValue(2))
+                PreheaderButtonImagePoint.Offset(0, -DpiScaler.Scale(2))
             End If
 
             e.Graphics.DrawImageUnscaled(PreheaderImage, rectButtonStart)
@@ -101,14 +98,14 @@ Partial Friend Class MelroliaExportForm
                 pszFormat.LineAlignment = StringAlignment.Center
 
                 ' ### Align left or right depending on RTL output direction.
-                If LocaleSettings.IsRtlOutputActive Then
+                If LocaleSettings.IsRightToLeft Then
                     pszFormat.Alignment = StringAlignment.Far
                     pszFormat.FormatFlags = pszFormat.FormatFlags Or StringFormatFlags.DirectionRightToLeft
                 Else
                     pszFormat.Alignment = StringAlignment.Near
                 End If
 
-                DpiScaler.DrawTextOnGraphics(e.Graphics, m_sPreheaderButtonCaption, Me.Font, Color.White, rectPreheaderImage, pszFormat, System.Drawing.Text.TextRenderingHint.SystemDefault, BackColor)
+                DpiScaler.DrawText(e.Graphics, m_sPreheaderButtonCaption, Me.Font, Color.White, rectPreheaderImage, pszFormat, System.Drawing.Text.TextRenderingHint.SystemDefault, BackColor)
             End Using
 
             ' ### Draw the view mode toggle image at our calculated point.
@@ -134,7 +131,7 @@ Partial Friend Class MelroliaExportForm
 
         Dim rect As Rectangle = Me.LblPreheaderTitleChars.ClientRectangle
 
-        rect.Offset(0, DpiScaler.ScaleValue(4))
+        rect.Offset(0, DpiScaler.Scale(4))
 
         ' ### Get the number Of characters in the title entered in the TP body.
         DrawCharCount(e.Graphics, GetFieldLength("col_garrovo"), 60, rect, Me.LblPreheaderTitleChars.Font)
@@ -145,7 +142,7 @@ Partial Friend Class MelroliaExportForm
 
         Dim rect As Rectangle = Me.LblPreheaderPreheaderChars.ClientRectangle
 
-        rect.Offset(0, DpiScaler.ScaleValue(4))
+        rect.Offset(0, DpiScaler.Scale(4))
 
         ' ### Get the number Of characters in the preheader entered in the TP body.
 
@@ -284,7 +281,7 @@ Partial Friend Class MelroliaExportForm
             m_bPreheaderLoadingData = True
 
             Dim element As HtmlElement = Me.WbTemplateProperties.Document.GetElementById("col_garrovo")
-            Dim sTitle As String = Document.SavedTitle
+            Dim sTitle As String = Document.Title
             If element IsNot Nothing Then
                 Dim iHmtl As IHTMLInputElement = TryCast(element.DomElement, mshtml.IHTMLInputElement)
                 If (iHmtl IsNot Nothing) Then
@@ -300,7 +297,7 @@ Partial Friend Class MelroliaExportForm
 
             ' ### Fill the preheader field.
             element = Me.WbTemplateProperties.Document.GetElementById("col_garrovo")
-            Dim sPreheader As String = Document.SavedPreheader
+            Dim sPreheader As String = Document.Preheader
 
             If element IsNot Nothing Then
                 Dim iHtml As IHTMLInputElement = TryCast(element.DomElement, mshtml.IHTMLInputElement)

@@ -33,7 +33,7 @@ Partial Friend Class MelroliaExportForm
       End With
       RefreshPreheaderView()
     Catch ex As Exception
-      AppUtilities.hgi(ex, StringTable.htk("", 59192), "", False)
+      AppUtilities.LogError(ex, StringTable.htk("", 59192), "", False)
     End Try
   End Sub
 
@@ -41,14 +41,14 @@ Partial Friend Class MelroliaExportForm
     Try
       DisposePreheaderImage()
       With Me
-        AppUtilities.hgu(.m_imgTPAnimation)
+        AppUtilities.SafeDispose(.m_imgTPAnimation)
       End With
       If Me.m_ePreheaderView = PreheaderView.None Then
         Return
       End If
       Me.jbr.Refresh()
     Catch ex As Exception
-      AppUtilities.hgi(ex, StringTable.htk("", 57814), "", False)
+      AppUtilities.LogError(ex, StringTable.htk("", 57814), "", False)
     End Try
   End Sub
 
@@ -63,7 +63,7 @@ Partial Friend Class MelroliaExportForm
         DrawPreheaderPreview2(e.Graphics)
       End If
     Catch ex As Exception
-      AppUtilities.hgi(ex, StringTable.htk("", 59254), "", False)
+      AppUtilities.LogError(ex, StringTable.htk("", 59254), "", False)
     End Try
   End Sub
 
@@ -75,10 +75,10 @@ Partial Friend Class MelroliaExportForm
   Private Sub DisposePreheaderImage()
     Try
       With Me
-        AppUtilities.hgu(.m_imgPreheader)
+        AppUtilities.SafeDispose(.m_imgPreheader)
       End With
     Catch ex As Exception
-      AppUtilities.hgi(ex, StringTable.htk("", 57873), "", False)
+      AppUtilities.LogError(ex, StringTable.htk("", 57873), "", False)
     End Try
   End Sub
 
@@ -102,16 +102,16 @@ Partial Friend Class MelroliaExportForm
     Dim iconTop As Integer
     Dim datePartIndex As Integer
     Dim partDate As String
-    initialWidth = jbr.ClientRectangle.Width - DpiScaler.bef(64)
+    initialWidth = jbr.ClientRectangle.Width - DpiScaler.Scale(64)
     previewWidth = initialWidth
     If previewWidth < 1 Then
       Exit Sub
     End If
-    initialWidth = DpiScaler.bef(580)
+    initialWidth = DpiScaler.Scale(580)
     If previewWidth < initialWidth Then
       previewWidth = initialWidth
     End If
-    previewArea = New Rectangle(0, DpiScaler.bef(14), previewWidth, DpiScaler.bef(224))
+    previewArea = New Rectangle(0, DpiScaler.Scale(14), previewWidth, DpiScaler.Scale(224))
     tpImage = Nothing
     If Me.m_imgPreheader Is Nothing Then
       Dim contentRect As Rectangle
@@ -122,29 +122,29 @@ Partial Friend Class MelroliaExportForm
       Using g As Graphics = Graphics.FromImage(Me.m_imgPreheader)
         g.SmoothingMode = Drawing2D.SmoothingMode.None
         g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.ClearTypeGridFit
-        contentRect = New Rectangle(0, DpiScaler.bef(76), previewWidth, DpiScaler.bef(142))
-        innerSpacing = DpiScaler.bef(74)
-        listTop = DpiScaler.bef(188)
-        gapOnSides = DpiScaler.bef(76)
+        contentRect = New Rectangle(0, DpiScaler.Scale(76), previewWidth, DpiScaler.Scale(142))
+        innerSpacing = DpiScaler.Scale(74)
+        listTop = DpiScaler.Scale(188)
+        gapOnSides = DpiScaler.Scale(76)
         contentWidth = contentRect.Width - gapOnSides
-        gapUnderContent = DpiScaler.bef(1)
-        Dim headerRect As New Rectangle(DpiScaler.bef(24), 0, previewArea.Width - DpiScaler.bef(48), DpiScaler.bef(37))
+        gapUnderContent = DpiScaler.Scale(1)
+        Dim headerRect As New Rectangle(DpiScaler.Scale(24), 0, previewArea.Width - DpiScaler.Scale(48), DpiScaler.Scale(37))
         Using windowBar As New SolidBrush(Color.FromArgb(255, 217, 217, 217))
           g.FillRectangle(windowBar, headerRect)
         End Using
         g.DrawImageUnscaled(m_tPreheaderPreviewIcons.DesktopChromeLeft, Point.Empty)
         g.DrawImageUnscaled(m_tPreheaderPreviewIcons.DesktopChromeRight, previewArea.Width - m_tPreheaderPreviewIcons.DesktopChromeRight.Width, 0)
-        Dim toolBarRect As New Rectangle(0, DpiScaler.bef(37), previewArea.Width, DpiScaler.bef(39))
+        Dim toolBarRect As New Rectangle(0, DpiScaler.Scale(37), previewArea.Width, DpiScaler.Scale(39))
         g.FillRectangle(Brushes.White, toolBarRect)
-        g.DrawImageUnscaled(m_tPreheaderPreviewIcons.DesktopInboxIcon, DpiScaler.bef(24), CInt(toolBarRect.Top + (toolBarRect.Height - m_tPreheaderPreviewIcons.DesktopInboxIcon.Height) / 2))
+        g.DrawImageUnscaled(m_tPreheaderPreviewIcons.DesktopInboxIcon, DpiScaler.Scale(24), CInt(toolBarRect.Top + (toolBarRect.Height - m_tPreheaderPreviewIcons.DesktopInboxIcon.Height) / 2))
         g.FillRectangle(Brushes.White, contentRect)
         Using communicationArea As New SolidBrush(Color.FromArgb(255, 245, 245, 245))
           Dim communicationRect As New Rectangle(0, CInt(contentRect.Top + contentRect.Height / 2), contentRect.Width, CInt(contentRect.Height / 2))
           g.FillRectangle(communicationArea, communicationRect)
         End Using
         listLineTops = {CInt(contentRect.Top + contentRect.Height / 4), CInt(contentRect.Top + contentRect.Height / 2), CInt(contentRect.Top + contentRect.Height / 4 * 3)}
-        Using horzPen As New Pen(Color.FromArgb(255, 239, 239, 239), CSng(DpiScaler.bef(2)))
-          Dim rowWidth As Integer = DpiScaler.bef(6)
+        Using horzPen As New Pen(Color.FromArgb(255, 239, 239, 239), CSng(DpiScaler.Scale(2)))
+          Dim rowWidth As Integer = DpiScaler.Scale(6)
           For j As Integer = 0 To listLineTops.Length - 1
             Dim pointA As New Point(rowWidth, listLineTops(j))
             Dim pointB As New Point(contentRect.Width - rowWidth, listLineTops(j))
@@ -152,14 +152,14 @@ Partial Friend Class MelroliaExportForm
           Next
         End Using
         Using starPen As New Pen(Color.FromArgb(255, 207, 207, 207))
-          imageSize = New Size(DpiScaler.bef(12), DpiScaler.bef(12))
+          imageSize = New Size(DpiScaler.Scale(12), DpiScaler.Scale(12))
           For j As Integer = 0 To listLineTops.Length - 1
-            Dim starRectangle As New Rectangle(New Point(DpiScaler.bef(24), listLineTops(j) + DpiScaler.bef(DESIGN_MENU_BORDER)), imageSize)
+            Dim starRectangle As New Rectangle(New Point(DpiScaler.Scale(24), listLineTops(j) + DpiScaler.Scale(DESIGN_MENU_BORDER)), imageSize)
             g.DrawRectangle(starPen, starRectangle)
           Next
         End Using
         For j As Integer = 0 To listLineTops.Length - 1
-          imageLocation = New Point(DpiScaler.bef(48), listLineTops(j) + DpiScaler.bef(9))
+          imageLocation = New Point(DpiScaler.Scale(48), listLineTops(j) + DpiScaler.Scale(9))
           g.DrawImageUnscaled(m_tPreheaderPreviewIcons.StarIcon, imageLocation)
         Next
         Using tpPen As New Pen(Color.FromArgb(255, 230, 230, 230))
@@ -173,13 +173,13 @@ Partial Friend Class MelroliaExportForm
             Using boldFont As New Font(Me.Font, FontStyle.Bold)
               Using zoneFont As New Font(Me.Font.FontFamily.Name, Me.Font.Size + 6.0!)
                 sf.LineAlignment = StringAlignment.Center
-                toolBarRect.X = innerSpacing - DpiScaler.bef(2)
-                toolBarRect.Width -= innerSpacing + DpiScaler.bef(2)
-                g.DrawString(StringFormatter.bfz(StringTable.htk("", 61366)).ToUpper, zoneFont, Brushes.DodgerBlue, toolBarRect, sf)
+                toolBarRect.X = innerSpacing - DpiScaler.Scale(2)
+                toolBarRect.Width -= innerSpacing + DpiScaler.Scale(2)
+                g.DrawString(StringFormatter.Format(StringTable.htk("", 61366)).ToUpper, zoneFont, Brushes.DodgerBlue, toolBarRect, sf)
                 Dim layoutLineTops(2) As Integer
                 sf.Alignment = StringAlignment.Near
-                layoutRect = New Rectangle(innerSpacing, contentRect.Top, listTop - innerSpacing - DpiScaler.bef(2), CInt(contentRect.Height / 4 - DpiScaler.bef(2)))
-                g.DrawString(StringFormatter.bfz(StringTable.htk("", 61286)).ToUpper, titleFont, Brushes.Black, layoutRect, sf)
+                layoutRect = New Rectangle(innerSpacing, contentRect.Top, listTop - innerSpacing - DpiScaler.Scale(2), CInt(contentRect.Height / 4 - DpiScaler.Scale(2)))
+                g.DrawString(StringFormatter.Format(StringTable.htk("", 61286)).ToUpper, titleFont, Brushes.Black, layoutRect, sf)
                 nameParts = {My.Application.Info.Title, StringTable.htk("", 63692), StringTable.htk("", 59145)}
                 For k As Integer = 0 To 2
                   layoutRect.Offset(0, CInt(contentRect.Height / 4) - gapUnderContent)
@@ -191,10 +191,10 @@ Partial Friend Class MelroliaExportForm
                   layoutLineTops(k) = layoutRect.Top
                 Next
                 sf.Alignment = StringAlignment.Near
-                zoneRect = New Rectangle(listTop, contentRect.Top, (contentRect.Width - listTop - gapOnSides - DpiScaler.bef(2)), CInt(contentRect.Height / 4))
-                g.DrawString(StringFormatter.bfz(StringTable.htk("", 58896)).ToUpper, titleFont, Brushes.Black, zoneRect, sf)
-                notePart = {String.Empty, StringFormatter.bfz(StringTable.htk("", 59981)), StringFormatter.bfz(StringTable.htk("", 62208))}
-                partsList = {String.Empty, (StringTable.htk("", 59433) & StringFormatter.bfz(StringTable.htk("", 59931))), (StringTable.htk("", 59433) & StringFormatter.bfz(StringTable.htk("", 60286)))}
+                zoneRect = New Rectangle(listTop, contentRect.Top, (contentRect.Width - listTop - gapOnSides - DpiScaler.Scale(2)), CInt(contentRect.Height / 4))
+                g.DrawString(StringFormatter.Format(StringTable.htk("", 58896)).ToUpper, titleFont, Brushes.Black, zoneRect, sf)
+                notePart = {String.Empty, StringFormatter.Format(StringTable.htk("", 59981)), StringFormatter.Format(StringTable.htk("", 62208))}
+                partsList = {String.Empty, (StringTable.htk("", 59433) & StringFormatter.Format(StringTable.htk("", 59931))), (StringTable.htk("", 59433) & StringFormatter.Format(StringTable.htk("", 60286)))}
                 sf.Alignment = StringAlignment.Near
                 sf.FormatFlags = sf.FormatFlags Or StringFormatFlags.NoWrap
                 sf.Trimming = StringTrimming.EllipsisCharacter
@@ -210,7 +210,7 @@ Partial Friend Class MelroliaExportForm
                 End Using
                 sf.Alignment = StringAlignment.Center
                 zoneRect = New Rectangle(contentWidth, contentRect.Top, gapOnSides, CInt(contentRect.Height / 4))
-                g.DrawString(StringFormatter.bfz(StringTable.htk("", 62857)).ToUpper, titleFont, Brushes.Black, zoneRect, sf)
+                g.DrawString(StringFormatter.Format(StringTable.htk("", 62857)).ToUpper, titleFont, Brushes.Black, zoneRect, sf)
                 For datePartIndex = 0 To 2
                   zoneRect.Offset(0, CInt(contentRect.Height / 4 - gapUnderContent))
                   If Not datePartIndex = 0 Then
@@ -229,13 +229,13 @@ Partial Friend Class MelroliaExportForm
           End Using
         End Using
       End Using
-      tpImage = CType(DpiScaler.bdt(m_imgPreheader), Bitmap)
+      tpImage = CType(DpiScaler.ScaleImage(m_imgPreheader), Bitmap)
     End If
     TransitionPreheaderImage(tpImage, previewArea)
     canvas.Clear(jbr.BackColor)
     canvas.DrawImageUnscaled(m_imgPreheader, previewArea.Location)
     If Not tpImage Is Nothing Then
-      AppUtilities.hgu(Me.m_imgTPLastImage)
+      AppUtilities.SafeDispose(Me.m_imgTPLastImage)
       Me.m_imgTPLastImage = tpImage
       Me.m_tPtPreheaderLastLocation = previewArea.Location
     End If
@@ -244,7 +244,7 @@ Partial Friend Class MelroliaExportForm
   Private Sub DrawPreviewColumnText(ByVal canvas As Graphics, ByVal bounds As Rectangle, ByVal boldFont As Font, ByVal regularFont As Font, ByVal format As StringFormat, ByVal partHeader As String, ByVal partValue As String, ByVal bigger As Boolean)
     Select Case partHeader
       Case String.Empty
-        partHeader = StringFormatter.bfz(StringTable.htk("", 60680))
+        partHeader = StringFormatter.Format(StringTable.htk("", 60680))
     End Select
     Dim headerSize As SizeF
     Dim actualFont As Font = boldFont
@@ -252,7 +252,7 @@ Partial Friend Class MelroliaExportForm
       actualFont = regularFont
     End If
     canvas.DrawString(partHeader, actualFont, Brushes.Black, bounds, format)
-    headerSize = AppUtilities.hkd(canvas, partHeader, actualFont)
+    headerSize = AppUtilities.MeasureText(canvas, partHeader, actualFont)
     If bounds.Width - headerSize.Width > 0 Then
       bounds.X = CInt(bounds.X + headerSize.Width)
       bounds.Width = CInt(bounds.Width - headerSize.Width)

@@ -1,8 +1,6 @@
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -171,7 +169,7 @@ Partial Friend Class MelroliaExportForm
             If elemInput Is Nothing Then Exit Try
 
             Dim inputElement As mshtml.IHTMLInputElement = TryCast(elemInput.DomElement, mshtml.IHTMLInputElement)
-            Dim sSubject As String = StringFormatter.Clean(String.Empty & inputElement.value)
+            Dim sSubject As String = StringFormatter.NormalizeText(String.Empty & inputElement.value)
             If sSubject = String.Empty Then
                 sSubject = StringFormatter.Format(StringTable.GetString("", 60680))
             End If
@@ -180,7 +178,7 @@ Partial Friend Class MelroliaExportForm
             If elemInput Is Nothing Then Exit Try
 
             inputElement = TryCast(elemInput.DomElement, mshtml.IHTMLInputElement)
-            Dim sPreheader As String = StringFormatter.Clean(String.Empty & inputElement.value)
+            Dim sPreheader As String = StringFormatter.NormalizeText(String.Empty & inputElement.value)
             Dim sBodyText As String = MainBrowser.Document.Body.InnerText.Trim().Replace(StringTable.GetString("", 61232), StringTable.GetString("", 62573)).Replace(StringTable.GetString("", 61104), String.Empty)
             If sBodyText.Length > 255 Then
                 sBodyText = sBodyText.Substring(0, 255)

@@ -5,8 +5,6 @@ Imports System.Runtime.InteropServices
 Imports System.Net.Mail
 Imports System.Drawing.Drawing2D
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -42,8 +40,8 @@ Partial Friend Class MelroliaExportForm
         Try
             If m_eTPLastField = EditField.None Then Exit Try
 
-            Dim eCharacterSet As PlaceholderDialog.CharacterSet = PlaceholderDialog.CharacterSet.Standard
-            If sender Is InsertSymbolButton Then eCharacterSet = PlaceholderDialog.CharacterSet.Symbols
+            Dim eCharacterSet As CharacterPickerDialog.ViewMode = CharacterPickerDialog.ViewMode.Emoji
+            If sender Is InsertSymbolButton Then eCharacterSet = CharacterPickerDialog.ViewMode.SpecialCharacters
 
             Dim sFieldId As String = String.Empty
             Select Case m_eTPLastField
@@ -75,7 +73,7 @@ Partial Friend Class MelroliaExportForm
             Dim sReplText As String = String.Empty
 
             SetLightboxVisible(True, True, 0UI)
-            Using ofrmText As New PlaceholderDialog(eCharacterSet, sSelText)
+            Using ofrmText As New CharacterPickerDialog(eCharacterSet, sSelText)
                 If (ofrmText.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
                     sReplText = ofrmText.m_sText
                 End If
@@ -147,14 +145,14 @@ Partial Friend Class MelroliaExportForm
             If tElement IsNot Nothing Then
                 Dim oInput As Object = TryCast(tElement.DomElement, IHTMLInputElement)
                 If oInput IsNot Nothing Then
-                    oInput.setAttribute(StringTable.GetString("", 62037), StringFormatter.Translate(StringTable.GetString("", 60635)))
+                    oInput.setAttribute(StringTable.GetString("", 62037), StringFormatter.Format(StringTable.GetString("", 60635)))
                 End If
             End If
             tElement = TextPanelBrowser.Document.GetElementById(StringTable.GetString("", 61887))
             If tElement IsNot Nothing Then
                 Dim oInput As Object = TryCast(tElement.DomElement, IHTMLInputElement)
                 If oInput IsNot Nothing Then
-                    oInput.setAttribute(StringTable.GetString("", 62037), StringFormatter.Translate(StringTable.GetString("", 61036)))
+                    oInput.setAttribute(StringTable.GetString("", 62037), StringFormatter.Format(StringTable.GetString("", 61036)))
                 End If
             End If
         Catch ex As Exception
@@ -235,9 +233,9 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub UpdateUndoRedoButtons()
         Me.UndoButton.Enabled = Me.UndoRedo.UndoCount > 0
-        Me.UndoButton.ToolTipText = String.Concat(StringFormatter.Translate(StringTable.GetString("", 63657)), ": ", Me.UndoRedo.UndoDescription.ToLower)
+        Me.UndoButton.ToolTipText = String.Concat(StringFormatter.Format(StringTable.GetString("", 63657)), ": ", Me.UndoRedo.UndoDescription.ToLower)
         Me.RedoButton.Enabled = Me.UndoRedo.RedoCount > 0
-        Me.RedoButton.ToolTipText = String.Concat(StringFormatter.Translate(StringTable.GetString("", 57772)), ": ", Me.UndoRedo.RedoDescription.ToLower)
+        Me.RedoButton.ToolTipText = String.Concat(StringFormatter.Format(StringTable.GetString("", 57772)), ": ", Me.UndoRedo.RedoDescription.ToLower)
         DrawSelectedColorIcon()
         DrawDefaultIcon()
     End Sub
@@ -253,7 +251,7 @@ Partial Friend Class MelroliaExportForm
             If Me.UndoRedo.UndoCount <> 0 Then
                 CommitPendingTextEdit()
                 If Document Is Nothing Then Exit Sub
-                m_tUndoRedoLastColor = Document.SelectedColor
+                m_tUndoRedoLastColor = Document.PageColor
                 Me.UndoRedo.Undo()
                 UpdateUndoRedoButtons()
             End If
@@ -269,7 +267,7 @@ Partial Friend Class MelroliaExportForm
         Try
             If Me.UndoRedo.RedoCount <> 0 Then
                 CommitPendingTextEdit()
-                m_tUndoRedoLastColor = Document.SelectedColor
+                m_tUndoRedoLastColor = Document.PageColor
                 Me.UndoRedo.Redo()
                 UpdateUndoRedoButtons()
             End If

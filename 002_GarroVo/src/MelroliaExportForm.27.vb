@@ -14,9 +14,6 @@ Imports System.Drawing.Imaging
 Imports System.Web.HttpUtility
 Imports mshtml
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -89,7 +86,7 @@ Partial Friend Class MelroliaExportForm
             If Document Is Nothing Then Exit Sub
             If e Is Nothing Then Exit Sub
             If e.ContentType <> ContentEvents.ChangeKind.BodyRTL Then Exit Sub
-            Document.IsRtlEnabled = (e.NumericValue <> 0)
+            Document.BodyRtl = (e.NumericValue <> 0)
         Catch Ex As Exception
             AppUtilities.LogError(Ex, StringTable.GetString("", 62696), "", False)
         End Try
@@ -204,7 +201,7 @@ Partial Friend Class MelroliaExportForm
                 UndoRedo.Undo()
                 UpdateUndoRedoButtons()
             Else
-                Document.ApplyBodyWidth(iMelroliaBlockWidthInPixels)
+                Document.SetBodyWidth(iMelroliaBlockWidthInPixels)
             End If
 
         Catch Ex As Exception
@@ -216,7 +213,7 @@ Partial Friend Class MelroliaExportForm
 #End Region
     Private ReadOnly Property SetupDigest As String
         Get
-            Return AppUtilities.DecodeBytes(New Byte() {})
+            Return AppUtilities.DecodeUrl(New Byte() {})
         End Get
     End Property
 

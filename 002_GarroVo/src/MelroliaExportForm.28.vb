@@ -2,9 +2,6 @@ Imports System.ComponentModel
 Imports System.Net
 Imports System.Threading
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
@@ -23,15 +20,15 @@ Partial Friend Class MelroliaExportForm
                 End With
             End Using
             response = response.Trim
-            If response = String.Empty Then Throw New Exception(StringFormatter.FormatText(StringTable.GetString("", 58563)))
+            If response = String.Empty Then Throw New Exception(StringFormatter.Format(StringTable.GetString("", 58563)))
             versionParts = response.Split(CChar("."))
-            If versionParts.Length <> 4 Then Throw New Exception(StringFormatter.FormatText(StringTable.GetString("", 62289)))
+            If versionParts.Length <> 4 Then Throw New Exception(StringFormatter.Format(StringTable.GetString("", 62289)))
             For Each part In versionParts
-                If Not AppUtilities.IsValidNumber(part.Trim) Then Throw New Exception(StringFormatter.FormatText(StringTable.GetString("", 57825)))
+                If Not AppUtilities.IsValidNumber(part.Trim) Then Throw New Exception(StringFormatter.Format(StringTable.GetString("", 57825)))
             Next
             Dim registrationState As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
             Dim productIndex = New Random().Next(1, 4)
-            Dim product As AppUtilities.ProductEntry = Nothing
+            Dim product As AppUtilities.RegistrationData = Nothing
             Select Case productIndex
                 Case 1
                     registrationState = My.Application.GetProductState1(False)
@@ -58,22 +55,22 @@ Partial Friend Class MelroliaExportForm
             Dim latestNumber As Integer = CInt(Val(latestVersion))
             Dim currentNumber As Integer = CInt(Val(currentVersion))
             Dim isRevision As Boolean = (currentVersion.Substring(9) <> latestVersion.Substring(9))
-            If registrationState >= AppUtilities.MelroliaRegistrationStateEnum.Valid Then
+            If registrationState >= AppUtilities.MelroliaRegistrationStateEnum.Basic Then
                 Dim licenseCode = String.Empty
                 AppUtilities.ReadLicenseCode(product.Code, licenseCode)
                 Dim lookupError As String = String.Empty
                 Dim expiryDate As Date = Nothing
-                Dim lookupStatus As AppUtilities.LookupStatus = AppUtilities.LookupSubscription(licenseCode, expiryDate, lookupError)
+                Dim lookupStatus As AppUtilities.CodeStatus = AppUtilities.LookupSubscription(licenseCode, expiryDate, lookupError)
                 If lookupError.Length <> 0 Then Throw New Exception(lookupError)
                 If latestNumber > currentNumber Then
                     Select Case lookupStatus
-                        Case AppUtilities.LookupStatus.CodeNotFound
-                            Throw New Exception(StringFormatter.FormatText(StringTable.GetString("", 62864)))
-                        Case AppUtilities.LookupStatus.Expired
+                        Case AppUtilities.CodeStatus.CodeNotFound
+                            Throw New Exception(StringFormatter.Format(StringTable.GetString("", 62864)))
+                        Case AppUtilities.CodeStatus.Expired
                             e.Result = New UpdateCheckResult(UpdateStatus.SubscriptionExpired, latestVersion, licenseCode, expiryDate, registrationState)
-                        Case AppUtilities.LookupStatus.Invalid
-                            Throw New Exception(StringFormatter.FormatText(StringTable.GetString("", 60378)))
-                        Case AppUtilities.LookupStatus.Valid
+                        Case AppUtilities.CodeStatus.Invalid
+                            Throw New Exception(StringFormatter.Format(StringTable.GetString("", 60378)))
+                        Case AppUtilities.CodeStatus.Valid
                             If isRevision Then
                                 e.Result = New UpdateCheckResult(UpdateStatus.RevisionAvailable, latestVersion, licenseCode, expiryDate, registrationState)
                             Else

@@ -4,8 +4,6 @@ Imports System.Security.Permissions
 
 #End Region
 
-<ComVisible(True)> _
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")> _
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost,
@@ -37,7 +35,7 @@ Partial Friend Class MelroliaExportForm
 
 
                         Dim chklConnectToServer As Boolean = False
-                        AppUtilities.ShowMessageWithCheckBox(Me, messageText, AppUtilities.MessageSeverity.Exclamation, chklConnectToServer, caption)
+                        AppUtilities.ShowMessage(Me, messageText, AppUtilities.MessageSeverity.Exclamation, chklConnectToServer, caption)
 
                         SetLightboxVisible(False, True, 0UI)
 
@@ -100,7 +98,7 @@ Partial Friend Class MelroliaExportForm
                                 If answer = MsgBoxResult.Yes Then
                                     IsSetupDownloading = True
 
-                                    tlpMain.RowStyles.Item(0).Height = AppUtilities.ScaleForDpi(96.0F)
+                                    tlpMain.RowStyles.Item(0).Height = AppUtilities.ScaleDpi(96.0F)
                                     AddHandler plTipIcon.Paint, AddressOf OnPaintProgressBar
 
                                     bwDownloadSetup.RunWorkerAsync()
@@ -132,10 +130,10 @@ Partial Friend Class MelroliaExportForm
 
                             If m_bAsyncUpdateCheck Then
 
-                                Dim sLatestVersion As String = CStr(AppUtilities.ReadSetting(StringTable.GetString("", 58955), String.Empty))
+                                Dim sLatestVersion As String = CStr(AppUtilities.GetSetting(StringTable.GetString("", 58955), String.Empty))
 
-                                AppUtilities.WriteSetting(StringTable.GetString("", 58955), updateCheckResults.LatestVersion)
-                                iLatestCheck = CType(AppUtilities.ReadSetting(StringTable.GetString("", 57814), 0), Integer)
+                                AppUtilities.SaveSetting(StringTable.GetString("", 58955), updateCheckResults.LatestVersion)
+                                iLatestCheck = CType(AppUtilities.GetSetting(StringTable.GetString("", 57814), 0), Integer)
 
                                 bQuietFlag = (sLatestVersion <> updateCheckResults.LatestVersion) OrElse (iToday - iLatestCheck > 7)
 
@@ -157,7 +155,7 @@ Partial Friend Class MelroliaExportForm
 
                                 SetLightboxVisible(True, True, 0UI)
 
-                                AppUtilities.ShowMessageWithCheckBox(Me, msg, AppUtilities.MessageSeverity.Exclamation, bClose, caption)
+                                AppUtilities.ShowMessage(Me, msg, AppUtilities.MessageSeverity.Exclamation, bClose, caption)
 
                                 SetLightboxVisible(False, True, 0UI)
 
@@ -167,7 +165,7 @@ Partial Friend Class MelroliaExportForm
                                     AppUtilities.OpenUrl(StringTable.GetString("", 59215) & AppUtilities.ProductName & StringTable.GetString("", 63417) & updateCheckResults.Link & StringTable.GetString("", 57595) & LocaleSettings.GetValue(LocaleSettings.InstallFolder))
                                 End If
 
-                                AppUtilities.WriteSetting(StringTable.GetString("", 57814), iToday)
+                                AppUtilities.SaveSetting(StringTable.GetString("", 57814), iToday)
 
                             End If
 
@@ -183,7 +181,7 @@ Partial Friend Class MelroliaExportForm
 
                     If DateTime.Compare(updateCheckResults.ExpiryDate, DateTime.MinValue) > 0 AndAlso updateCheckResults.ExpiryDate.AddMonths(-1) <= Now AndAlso m_bAsyncUpdateCheck Then
 
-                        AppUtilities.WriteSetting(StringTable.GetString("", 62674), True)
+                        AppUtilities.SaveSetting(StringTable.GetString("", 62674), True)
                         Dim bContinue As Boolean = True
                         If Not bIconUpdated Then
                             Dim bShowToolTip As Boolean = False
@@ -195,7 +193,7 @@ Partial Friend Class MelroliaExportForm
                             Dim diff As Integer = CType(DateDiff(StringTable.GetString("", 58408), Now(), updateCheckResults.ExpiryDate), Integer)
                             If diff > 0 Then
 
-                                bShowToolTip = AppUtilities.ReadSetting(StringTable.GetString("", 63359), False) = False
+                                bShowToolTip = AppUtilities.GetSetting(StringTable.GetString("", 63359), False) = False
 
                                 If diff = 1 Then
                                     sTooltip = StringFormatter.Format(StringTable.GetString("", 62378)) & StringTable.GetString("", 63510)
@@ -204,7 +202,7 @@ Partial Friend Class MelroliaExportForm
                                         StringTable.GetString("", 63510)
                                 End If
                             Else
-                                Dim iLatestCheck As Integer = CType(AppUtilities.ReadSetting(StringTable.GetString("", 57643), 0), Integer)
+                                Dim iLatestCheck As Integer = CType(AppUtilities.GetSetting(StringTable.GetString("", 57643), 0), Integer)
 
                                 Dim iToday As Integer = CType(Now().ToOADate, Integer)
 
@@ -227,7 +225,7 @@ Partial Friend Class MelroliaExportForm
 
                                     AppUtilities.OpenUrl(StringTable.GetString("", 59215) & AppUtilities.ProductName & StringTable.GetString("", 61627) & LocaleSettings.GetValue(LocaleSettings.InstallFolder) & addMsg)
 
-                                    AppUtilities.WriteSetting(StringTable.GetString("", 57643), iToday)
+                                    AppUtilities.SaveSetting(StringTable.GetString("", 57643), iToday)
                                     bContinue = False
                                 End If
                             End If
@@ -239,14 +237,14 @@ Partial Friend Class MelroliaExportForm
                                 Dim bCheck As Boolean = False
                                 SetLightboxVisible(True, True, 0UI)
                                 If bContinue Then
-                                    AppUtilities.ShowMessageWithButton(Me, sTooltip, AppUtilities.MessageSeverity.Exclamation, msg, bCheck, caption, bContinueWork)
+                                    AppUtilities.ShowMessage(Me, sTooltip, AppUtilities.MessageSeverity.Exclamation, msg, bCheck, caption, bContinueWork)
                                 Else
-                                    AppUtilities.ShowMessageWithCheckBox(Me, sTooltip, AppUtilities.MessageSeverity.Exclamation, bContinueWork, caption)
+                                    AppUtilities.ShowMessage(Me, sTooltip, AppUtilities.MessageSeverity.Exclamation, bContinueWork, caption)
                                 End If
                                 SetLightboxVisible(False, True, 0UI)
                                 bIconUpdated = True
                                 If bContinue Then
-                                    AppUtilities.WriteSetting(StringTable.GetString("", 63359), bCheck)
+                                    AppUtilities.SaveSetting(StringTable.GetString("", 63359), bCheck)
                                 End If
                                 If bContinueWork Then
                                     CheckForUpdate()
@@ -258,11 +256,11 @@ Partial Friend Class MelroliaExportForm
                         RefreshRegistrationState()
                     Else
 
-                        AppUtilities.WriteSetting(StringTable.GetString("", 62674), False)
+                        AppUtilities.SaveSetting(StringTable.GetString("", 62674), False)
                     End If
 
 
-                    If AppVersion.IsNagEnabled AndAlso updateCheckResults IsNot Nothing AndAlso updateCheckResults.Tier < 1 AndAlso AppUtilities.ReadSetting(StringTable.GetString("", 60018), False) = False Then
+                    If OsVersion.IsNagEnabled AndAlso updateCheckResults IsNot Nothing AndAlso updateCheckResults.Tier < 1 AndAlso AppUtilities.GetSetting(StringTable.GetString("", 60018), False) = False Then
                         Dim msg As String = StringFormatter.Format(StringTable.GetString("", 59407))
                         Dim caption As String = StringFormatter.Format(StringTable.GetString("", 62176))
                         Dim checkBoxText As String = StringFormatter.Format(StringTable.GetString("", 60558))
@@ -271,7 +269,7 @@ Partial Friend Class MelroliaExportForm
                         Dim launchComparison As Boolean = False
 
                         SetLightboxVisible(True, True, 0UI)
-                        AppUtilities.ShowMessageWithButton(Me, msg,
+                        AppUtilities.ShowMessage(Me, msg,
                                             AppUtilities.MessageSeverity.Exclamation,
                                             checkBoxText, chklConnectToServer, caption, launchComparison)
                         SetLightboxVisible(False, True, 0UI)
@@ -279,14 +277,14 @@ Partial Friend Class MelroliaExportForm
                             AppUtilities.OpenUrl(StringTable.GetString("", 59215) & AppUtilities.ProductName & StringTable.GetString("", 63577) & LocaleSettings.GetValue(LocaleSettings.InstallFolder))
                         End If
                         If chklConnectToServer Then
-                            AppUtilities.WriteSetting(StringTable.GetString("", 60018), True)
+                            AppUtilities.SaveSetting(StringTable.GetString("", 60018), True)
                         End If
                     End If
                 End If
             End If
 
         Catch x As Exception
-            AppUtilities.AddExceptionToLog(x, StringTable.GetString("", 61476), "", False)
+            AppUtilities.LogError(x, StringTable.GetString("", 61476), "", False)
 
             If Not m_bAsyncUpdateCheck Then
                 Me.Cursor = Cursors.Default

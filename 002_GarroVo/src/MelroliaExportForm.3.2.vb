@@ -1,6 +1,6 @@
 Partial Friend Class MelroliaExportForm
 
-    Private Sub InsertSymbol(ByVal e As PlaceholderDialog.CharacterSet)
+    Private Sub InsertSymbol(ByVal e As CharacterPickerDialog.ViewMode)
         Try
             Dim InitialText As String = Document.LastSymbol
             Dim ReturnText As String = String.Empty
@@ -10,7 +10,7 @@ Partial Friend Class MelroliaExportForm
 
             Call Me.SetLightboxVisible(blnShowWait, blnShowGlass, CUInt(intPercent))
 
-            Using eEmoji As New PlaceholderDialog(e, InitialText)
+            Using eEmoji As New CharacterPickerDialog(e, InitialText)
                 If eEmoji.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                     ReturnText = eEmoji.SelectedText
                 End If
@@ -32,10 +32,10 @@ Partial Friend Class MelroliaExportForm
 
             Select Case e
 
-                Case PlaceholderDialog.CharacterSet.Emoji
+                Case CharacterPickerDialog.ViewMode.Emoji
                     EmojiText = StringTable.GetString("", 62681)
 
-                Case PlaceholderDialog.CharacterSet.SpecialCharacters
+                Case CharacterPickerDialog.ViewMode.SpecialCharacters
                     EmojiText = StringTable.GetString("", 59101)
 
             End Select
@@ -44,7 +44,7 @@ Partial Friend Class MelroliaExportForm
                                ContentEvents.ChangeKind.TextEdit, _
                                CurrentTable.OuterHtml, _
                                False, _
-                               ElementHelper.GetId(CurrentTable), _
+                               ElementHelper.GetElementId(CurrentTable), _
                                Nothing, _
                                "", _
                                "", _
@@ -55,12 +55,12 @@ Partial Friend Class MelroliaExportForm
             If Document.CopyToClipboard(ReturnText) = True Then
 
                 Application.DoEvents()
-                Document.PasteClipboard()
+                Document.PasteFromClipboard()
                 Document.RefreshDocument()
 
                 '*******************************
                 'Get the updated, currently selected cell.
-                CurrentTable = Me.MainBrowser.Document.GetElementById(ElementHelper.GetId(CurrentTable))
+                CurrentTable = Me.MainBrowser.Document.GetElementById(ElementHelper.GetElementId(CurrentTable))
 
                 If CurrentTable Is Nothing Then
                     Throw New System.Exception(StringFormatter.Format(StringTable.GetString("", 63549)))
@@ -72,7 +72,7 @@ Partial Friend Class MelroliaExportForm
                               ContentEvents.ChangeKind.TextEdit, _
                               CurrentTable.OuterHtml, _
                               True, _
-                              ElementHelper.GetId(CurrentTable), _
+                              ElementHelper.GetElementId(CurrentTable), _
                               Nothing, _
                               "", _
                               "", _
@@ -97,7 +97,7 @@ FinishLine:
 
             Call UndoRedo.CancelEditContent()
 
-            AppUtilities.ErrorHandler(ex, StringTable.GetString("", 58471), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 58471), "", False)
 
             Call Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
 

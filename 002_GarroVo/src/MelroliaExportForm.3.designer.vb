@@ -1,6 +1,3 @@
-<Global.System.Runtime.InteropServices.ComVisible(True)> _
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-<Global.System.Security.Permissions.PermissionSet(Global.System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")> _
 Partial Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
 

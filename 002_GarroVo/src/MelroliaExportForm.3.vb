@@ -1,9 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.Security.Permissions
 
-<ComVisible(True)>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
@@ -87,11 +84,11 @@ Partial Friend Class MelroliaExportForm
                     If m_sLastTextContextWord.Length > 0 Then
                         If bHasErrors Then
                             If bAdded Then AddMenuSeparator(Nothing)
-                            Dim sAdd As String = StringFormatter.bfz("Add '{0}' to Dictionary", New String() {m_sLastTextContextWord})
+                            Dim sAdd As String = StringFormatter.Format("Add '{0}' to Dictionary", New String() {m_sLastTextContextWord})
                             Dim tMenuitem As ToolStripMenuItem = AddMenuItem(sAdd, Nothing, 1001, True, Nothing, True, False)
                             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
 
-                            sAdd = StringFormatter.bfz("Ignore All Instances of '{0}'", New String() {m_sLastTextContextWord})
+                            sAdd = StringFormatter.Format("Ignore All Instances of '{0}'", New String() {m_sLastTextContextWord})
                             tMenuitem = AddMenuItem(sAdd, Nothing, 1002, True, Nothing, True, False)
                             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
                         End If
@@ -123,7 +120,7 @@ Partial Friend Class MelroliaExportForm
                 AddMenuSeparator(Nothing).Name = ""
 
             Catch ex As Exception
-                AppUtilities.hgi(ex, "", "", False)
+                AppUtilities.LogError(ex, "", "", False)
             End Try
         End If
 
@@ -139,10 +136,10 @@ Partial Friend Class MelroliaExportForm
                 tMenuitem.Font = New Font(tMenuitem.Font, FontStyle.Bold)
                 tMenuitem.Name = ""
                 For Each de In AppUtilities.glb_sdcHtmlFonts
-                    Dim [oF] As AppUtilities.FontEntry = de.Value
+                    Dim [oF] As AppUtilities.FontInfo = de.Value
                     ' Show only the safe fonts
-                    If [oF].lhs = 0 Then
-                        tMenuitem = AddMenuItem([oF].Name, IIf(StringFormatter.bgq(jdc.Text) = StringFormatter.bgq([oF].Name), My.Resources.hyx, Nothing), 1200 + [oF].lhr, True, tsmiFont, True, False)
+                    If [oF].FontType = 0 Then
+                        tMenuitem = AddMenuItem([oF].Name, IIf(StringFormatter.Normalize(jdc.Text) = StringFormatter.Normalize([oF].Name), My.Resources.hyx, Nothing), 1200 + [oF].ID, True, tsmiFont, True, False)
                         AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
                     End If
                 Next
@@ -153,9 +150,9 @@ Partial Friend Class MelroliaExportForm
 
                 ' Display Google Fonts
                 For Each de In AppUtilities.glb_sdcHtmlFonts
-                    Dim [oF] As AppUtilities.FontEntry = de.Value
-                    If [oF].lhs = AppUtilities.ElementMode.GoogleFont Then
-                        tMenuitem = AddMenuItem([oF].Name, IIf(StringFormatter.bgq(jdc.Text) = StringFormatter.bgq([oF].Name), My.Resources.hyx, Nothing), 1200 + [oF].lhr, True, tsmiFont, True, False)
+                    Dim [oF] As AppUtilities.FontInfo = de.Value
+                    If [oF].FontType = AppUtilities.FontOrigin.GoogleFont Then
+                        tMenuitem = AddMenuItem([oF].Name, IIf(StringFormatter.Normalize(jdc.Text) = StringFormatter.Normalize([oF].Name), My.Resources.hyx, Nothing), 1200 + [oF].ID, True, tsmiFont, True, False)
                         AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
                     End If
                 Next
@@ -163,10 +160,10 @@ Partial Friend Class MelroliaExportForm
             Else
                 ' Use only normal fonts
                 For Each de In AppUtilities.glb_sdcHtmlFonts
-                    Dim [oF] As AppUtilities.FontEntry = de.Value
+                    Dim [oF] As AppUtilities.FontInfo = de.Value
                     ' Show only the safe fonts
-                    If [oF].lhs = 0 Then
-                        tMenuitem = AddMenuItem([oF].Name, IIf(StringFormatter.bgq(jdc.Text) = StringFormatter.bgq([oF].Name), My.Resources.hyx, Nothing), 1200 + [oF].lhr, True, tsmiFont, True, False)
+                    If [oF].FontType = 0 Then
+                        tMenuitem = AddMenuItem([oF].Name, IIf(StringFormatter.Normalize(jdc.Text) = StringFormatter.Normalize([oF].Name), My.Resources.hyx, Nothing), 1200 + [oF].ID, True, tsmiFont, True, False)
                         AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
                     End If
                 Next
@@ -209,7 +206,7 @@ Partial Friend Class MelroliaExportForm
 
             Static bColorImagesSet As Boolean = False
             If bColorImagesSet = False Then
-                ContextMenuTextColor.fiw(AppUtilities.hhj(My.Resources.iom, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F), StringFormatter.bfz("", New String() {}))
+                ContextMenuTextColor.fiw(AppUtilities.RenderMenuIcon(My.Resources.iom, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F), StringFormatter.Format("", New String() {}))
             End If
 
             tsmiFont = AddSubMenuItem(" Font Color", My.Resources.ion, True)
@@ -219,7 +216,7 @@ Partial Friend Class MelroliaExportForm
             AddColorSwatchToMenu(tsmiFont, ContextMenuTextColor)
 
             If bColorImagesSet = False Then
-                ContextMenuTextBackColor.fiw(AppUtilities.hhj(My.Resources.iom, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F), StringFormatter.bfz("", New String() {}))
+                ContextMenuTextBackColor.fiw(AppUtilities.RenderMenuIcon(My.Resources.iom, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F), StringFormatter.Format("", New String() {}))
             End If
 
             tsmiFont = AddSubMenuItem(" Background Color", My.Resources.ioj, True)
@@ -232,17 +229,17 @@ Partial Friend Class MelroliaExportForm
             AddMenuSeparator(Nothing)
             tMenuitem = AddMenuItem("ctxDesignClearFormat", My.Resources.hzc, 33, True, Nothing, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
-            tMenuitem = AddMenuItem("ctxDesignWordWrap", IIf(IsEditorModified, DpiScaler.bdt(GetOnOffButtonImage("")), DpiScaler.bdt(GetOnOffButtonImage(""))), 30, IsEditorModified, Nothing, False, False)
+            tMenuitem = AddMenuItem("ctxDesignWordWrap", IIf(IsEditorModified, DpiScaler.ScaleImage(GetOnOffButtonImage("")), DpiScaler.ScaleImage(GetOnOffButtonImage(""))), 30, IsEditorModified, Nothing, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
-            tMenuitem = AddMenuItem("ctxDesignImgAT", IIf(IsEditorModified, DpiScaler.bdt(GetOnOffButtonImage("")), DpiScaler.bdt(GetOnOffButtonImage(""))), 31, IsEditorModified, Nothing, False, False)
+            tMenuitem = AddMenuItem("ctxDesignImgAT", IIf(IsEditorModified, DpiScaler.ScaleImage(GetOnOffButtonImage("")), DpiScaler.ScaleImage(GetOnOffButtonImage(""))), 31, IsEditorModified, Nothing, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
-            tMenuitem = AddMenuItem("", IIf(CanPasteFromClipboard, DpiScaler.bdt(GetOnOffButtonImage("")), DpiScaler.bdt(GetOnOffButtonImage(""))), 32, CanPasteFromClipboard, Nothing, False, False)
+            tMenuitem = AddMenuItem("", IIf(CanPasteFromClipboard, DpiScaler.ScaleImage(GetOnOffButtonImage("")), DpiScaler.ScaleImage(GetOnOffButtonImage(""))), 32, CanPasteFromClipboard, Nothing, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
 
             AddMenuSeparator(Nothing)
             tMenuitem = AddMenuItem("", My.Resources.iox, 13, True, Nothing, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
-            Dim oLink As LinkData = Document.kvy
+            Dim oLink As LinkData = Document.CurrentLink
             Dim bHasLink As Boolean = oLink IsNot Nothing AndAlso oLink.laj.Length > 0
             tMenuitem = AddMenuItem("", My.Resources.ipj, 36, bHasLink, Nothing, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
@@ -271,17 +268,17 @@ Partial Friend Class MelroliaExportForm
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
 
             ' Line and Paragraph spacing
-            Dim eLineSpacing As FontStyle2.ImageScale = Document.goc()
-            Dim eSpacing As FontStyle2.ImageScale = FontStyle2.ImageScale.Normal
+            Dim eLineSpacing As FontSettings.LineHeightStep = Document.goc()
+            Dim eSpacing As FontSettings.LineHeightStep = FontSettings.LineHeightStep.Normal
             tsmiFont = AddSubMenuItem("ctxDesignLineSpacing", My.Resources.iow, True)
-            tMenuitem = AddMenuItem("ctxDesignLineSpacing1", IIf(eLineSpacing = FontStyle2.ImageScale.Less25Percent, My.Resources.hyx, Nothing), 300, True, tsmiFont, True, False)
+            tMenuitem = AddMenuItem("ctxDesignLineSpacing1", IIf(eLineSpacing = FontSettings.LineHeightStep.Less25Percent, My.Resources.hyx, Nothing), 300, True, tsmiFont, True, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
-            tMenuitem = AddMenuItem("ctxDesignLineSpacing1.75", IIf(eLineSpacing = FontStyle2.ImageScale.Less10Percent, My.Resources.hyx, Nothing), 301, True, tsmiFont, True, False)
+            tMenuitem = AddMenuItem("ctxDesignLineSpacing1.75", IIf(eLineSpacing = FontSettings.LineHeightStep.Less10Percent, My.Resources.hyx, Nothing), 301, True, tsmiFont, True, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
             tMenuitem = AddMenuItem("ctxDesignLineSpacing2", IIf(eSpacing = eLineSpacing, My.Resources.hyx, Nothing), 302, True, tsmiFont, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
             For iPercent As Integer = 10 To 50 Step 10
-                eSpacing = CType(eSpacing + 1, FontStyle2.ImageScale)
+                eSpacing = CType(eSpacing + 1, FontSettings.LineHeightStep)
                 tMenuitem = AddMenuItem("ctxDesignLineSpacing" & iPercent & "*", IIf(eSpacing = eLineSpacing, My.Resources.hyx, Nothing), 302 + CInt(eSpacing), True, tsmiFont, True, False)
                 AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
             Next
@@ -337,7 +334,7 @@ Partial Friend Class MelroliaExportForm
             tsmiFont = AddSubMenuItem("ctxDesignDirection", Nothing, True)
             Dim bMenuIcon As Byte() = Nothing
             Dim bMenuIcon2 As Byte() = Nothing
-            If Document.goo() = StyleModel.TextDirection.RightToLeft Then
+            If Document.GetTextDirection() = StyleModel.TextDirection.RightToLeft Then
                 bMenuIcon2 = My.Resources.hyx
             Else
                 bMenuIcon = My.Resources.hyx
@@ -347,7 +344,7 @@ Partial Friend Class MelroliaExportForm
             tMenuitem = AddMenuItem("ctxDesignDirectionRTL", bMenuIcon2, 21, True, tsmiFont, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
         Catch ex As Exception
-            AppUtilities.hgi(ex, "clsErrorsProcessFormatStyleCommand", "", False)
+            AppUtilities.LogError(ex, "clsErrorsProcessFormatStyleCommand", "", False)
         End Try
     End Sub
 

@@ -26,7 +26,7 @@ Partial Friend Class MelroliaExportForm
                     state = My.Application.wo(False)
             End Select
 
-            Dim bShowExtra As Boolean = CBool(If(state < 1, False, AppUtilities.hgp(StringTable.htk("", 62674), False) = True))
+            Dim bShowExtra As Boolean = CBool(If(state < 1, False, AppUtilities.GetSetting(StringTable.htk("", 62674), False) = True))
             MenuExtraPanel.Visible = bShowExtra
             If bShowExtra Then
                 tlpMenu.ColumnStyles(2).Width = tlpMenu.ColumnStyles(3).Width
@@ -34,7 +34,7 @@ Partial Friend Class MelroliaExportForm
                 tlpMenu.ColumnStyles(2).Width = 0
             End If
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 61799), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 61799), "", False)
         End Try
     End Sub
 
@@ -43,7 +43,7 @@ Partial Friend Class MelroliaExportForm
         Try
             Dim state As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
             Dim iCheck As Integer = New Random().Next(1, 4)
-            Dim product As AppUtilities.ProductEntry = Nothing
+            Dim product As AppUtilities.RegistrationData = Nothing
             Select Case iCheck
                 Case 1
                     state = My.Application.wg(False)
@@ -65,9 +65,9 @@ Partial Friend Class MelroliaExportForm
             If AppUtilities.hoh(product.Code, sVersion) < 1 Then Exit Sub
             If sVersion = String.Empty Then Exit Sub
 
-            AppUtilities.hgv(StringTable.htk("", 59215) & AppUtilities.ProductName & StringTable.htk("", 63417) & sVersion & StringTable.htk("", 57595) & LocaleSettings.hex(LocaleSettings.InstallFolder))
+            AppUtilities.OpenUrl(StringTable.htk("", 59215) & AppUtilities.ProductName & StringTable.htk("", 63417) & sVersion & StringTable.htk("", 57595) & LocaleSettings.GetValue(LocaleSettings.InstallFolder))
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 60467), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 60467), "", False)
         End Try
     End Sub
 
@@ -79,11 +79,11 @@ Partial Friend Class MelroliaExportForm
     Private Sub DownloadSetupWork(sender As Object, e As DoWorkEventArgs)
         Try
             If IsLibraryDownloading Then
-                Throw New Exception(StringFormatter.bfz(StringTable.htk("", 57814)))
+                Throw New Exception(StringFormatter.Format(StringTable.htk("", 57814)))
             Else
 
                 SetupWebClient = New WebClient
-                SetupWebClient.Proxy = AppUtilities.lgv
+                SetupWebClient.Proxy = AppUtilities.DefaultProxy
 
                 m_sSetupTempFile = AppUtilities.hle(StringTable.htk("", 57622))
                 m_iSetupProgress = 0
@@ -111,7 +111,7 @@ Partial Friend Class MelroliaExportForm
                         'Check if the process takes way too long so that we can throw an error
                         iTooLongCounter += 1
                         If iTooLongCounter > WHEEL_DELTA Then
-                            Throw New Exception(StringFormatter.bfz(StringTable.htk("", 57800)))
+                            Throw New Exception(StringFormatter.Format(StringTable.htk("", 57800)))
                         End If
                     End If
 
@@ -121,13 +121,13 @@ Partial Friend Class MelroliaExportForm
 
                 'Catches if download cancelled
                 If m_iSetupTotBytes = 0 Then
-                    Throw New Exception(StringFormatter.bfz(StringTable.htk("", 60626)))
+                    Throw New Exception(StringFormatter.Format(StringTable.htk("", 60626)))
                 End If
 
             End If
             e.Result = True
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 60515), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 60515), "", False)
             e.Result = ex
         Finally
             Do While OwnedForms.Length > 0
@@ -142,7 +142,7 @@ Partial Friend Class MelroliaExportForm
         Try
             tlpMenu.Refresh()
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 60866), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 60866), "", False)
         End Try
     End Sub
 
@@ -151,30 +151,30 @@ Partial Friend Class MelroliaExportForm
         Try
             tlpMenu.Refresh()
             If e.Result Is Nothing Then
-                Throw New Exception(StringFormatter.bfz(StringTable.htk("", 62196)))
+                Throw New Exception(StringFormatter.Format(StringTable.htk("", 62196)))
             ElseIf TypeOf e.Result Is Exception Then
                 Throw DirectCast(e.Result, Exception)
             ElseIf e.Result = True Then
                 If m_sSetupTempFile = String.Empty OrElse Dir(m_sSetupTempFile) = String.Empty Then
-                    Throw New Exception(StringFormatter.bfz(StringTable.htk("", 63121)))
+                    Throw New Exception(StringFormatter.Format(StringTable.htk("", 63121)))
                 End If
 
                 'Prompt to install
-                Dim sUpdateTitle As String = StringFormatter.bfz(StringTable.htk("", 62553), My.Application.Info.Title)
+                Dim sUpdateTitle As String = StringFormatter.Format(StringTable.htk("", 62553), My.Application.Info.Title)
                 ShowMessageBox(sUpdateTitle, AppUtilities.MessageSeverity.Exclamation, True)
                 IsSetupDownloading = False
             Else
-                Throw New Exception(StringFormatter.bfz(StringTable.htk("", 63084)))
+                Throw New Exception(StringFormatter.Format(StringTable.htk("", 63084)))
             End If
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 60237), "", False)
-            If Not (AppUtilities.lgt) Then
+            AppUtilities.LogError(ex, StringTable.htk("", 60237), "", False)
+            If Not (AppUtilities.SilentMode) Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
-            AppUtilities.hgu(SetupWebClient)
+            AppUtilities.SafeDispose(SetupWebClient)
             RemoveHandler tlpMenu.Paint, AddressOf OnPaintProgressBar
-            tlpMain.RowStyles(0).Height = AppUtilities.hhf(80)
+            tlpMain.RowStyles(0).Height = AppUtilities.ScaleDpi(80)
             tlpMenu.Refresh()
         End Try
         IsSetupDownloading = False
@@ -207,19 +207,19 @@ Partial Friend Class MelroliaExportForm
             'Inside canvas section is the progress bar
             'Background position
             Const iProgressMargin As Integer = 0
-            Dim iProgressPadding As Integer = -AppUtilities.hhf(iPadding)
+            Dim iProgressPadding As Integer = -AppUtilities.ScaleDpi(iPadding)
             rcBar.Inflate(iProgressMargin, iProgressPadding)
 
             'Inside the progress bar is a label
             'Text
-            Dim strProgLabel As String = StringFormatter.bfz(StringTable.htk("", 62549))
+            Dim strProgLabel As String = StringFormatter.Format(StringTable.htk("", 62549))
 
             'Progress label
             Dim strPercent As String
             Select Case m_iSetupProgress
                 Case 0 To 100
-                    strPercent = StringFormatter.bfz(StringTable.htk("", 57791), m_iSetupProgress & StringTable.htk("", 59437))
-                    If LocaleSettings.ldn Then
+                    strPercent = StringFormatter.Format(StringTable.htk("", 57791), m_iSetupProgress & StringTable.htk("", 59437))
+                    If LocaleSettings.IsRightToLeft Then
                         rcBar.X = MenuExportPanel.Left
                     End If
                     rcBar.Width = MenuExportPanel.Right
@@ -229,16 +229,16 @@ Partial Friend Class MelroliaExportForm
             Using sf As StringFormat = New StringFormat()
                 sf.Alignment = StringAlignment.Far
                 sf.LineAlignment = StringAlignment.Far
-                If LocaleSettings.ldn Then
+                If LocaleSettings.IsRightToLeft Then
                     sf.Alignment = StringAlignment.Near
                     sf.FormatFlags = StringFormatFlags.DirectionRightToLeft
                 End If
 
                 Dim rc As Rectangle = rcBar
-                rc.Height = rc.Height - AppUtilities.hhf(2)
+                rc.Height = rc.Height - AppUtilities.ScaleDpi(2)
 
-                Using ft As Font = AppUtilities.hnd(8, FontStyle.Regular)
-                    DpiScaler.bei(e.Graphics, strPercent, ft, AppUtilities.leo, rc, sf, TextRenderingHint.SystemDefault, Nothing)
+                Using ft As Font = AppUtilities.CreateFont(8, FontStyle.Regular)
+                    DpiScaler.DrawText(e.Graphics, strPercent, ft, AppUtilities.leo, rc, sf, TextRenderingHint.SystemDefault, Nothing)
                 End Using
             End Using
 
@@ -249,7 +249,7 @@ Partial Friend Class MelroliaExportForm
             Dim iStartPixelPos1 As Integer = 0
             Dim iEndPixelPos2 As Integer = 0
             Dim iEndPixelPos1 As Integer = 0
-            If LocaleSettings.ldn Then
+            If LocaleSettings.IsRightToLeft Then
                 iStartPixelPos2 = 0
                 iEndPixelPos2 = MenuPreviewPanel.Right
                 If m_iSetupBytesReceived > 0 Then
@@ -268,8 +268,8 @@ Partial Friend Class MelroliaExportForm
                 iStartPixelPos2 = iEndPixelPos1
                 iEndPixelPos2 = MenuHelpPanel.Right
             End If
-            Dim iDarkLineTop As Integer = rcBar.Bottom - AppUtilities.hhf(12)
-            Dim iDarkLineBottom As Integer = rcBar.Bottom - AppUtilities.hhf(2)
+            Dim iDarkLineTop As Integer = rcBar.Bottom - AppUtilities.ScaleDpi(12)
+            Dim iDarkLineBottom As Integer = rcBar.Bottom - AppUtilities.ScaleDpi(2)
 
             'Draw filled part
             If iEndPixelPos1 > iStartPixelPos1 Then
@@ -288,7 +288,7 @@ Partial Friend Class MelroliaExportForm
                 End Using
             End If
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 63454), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 63454), "", False)
         End Try
     End Sub
 

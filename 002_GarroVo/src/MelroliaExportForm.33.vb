@@ -1,13 +1,10 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
 
     Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs)
 
-        AppUtilities.ProcessDpiChanges(Me, m_snLastDpi, False)
+        AppUtilities.RescaleForm(Me, m_snLastDpi, False)
 
         Dim eRegState As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
 
@@ -28,27 +25,27 @@ Partial Friend Class MelroliaExportForm
         RefreshRegistrationState()
 
         Icon = My.Resources.ifj
-        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.configurationservice,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Format("loading.configurationservice,,", New String() {}), False)
 
         AppUtilities.StopFrequencyCounter()
         DisplayFrequencyCounter(False)
         SetWindowTitle(String.Empty)
-        Dim sDeviceType As String = CStr(AppUtilities.GetRegistryKey("device_type", String.Empty))
+        Dim sDeviceType As String = CStr(AppUtilities.GetSetting("device_type", String.Empty))
         If sDeviceType = "0" OrElse sDeviceType = "-1" Then
-            AppUtilities.SaveRegistryKey("CANVAS_SIZE_WIDTH", 0)
+            AppUtilities.SaveSetting("CANVAS_SIZE_WIDTH", 0)
         End If
-        If AppUtilities.GetRegistryKey("CANVAS_SIZE_WIDTH", 0) = 0 Then
-            AppUtilities.SaveRegistryKey("CANVAS_SIZE_WIDTH", StyleModel.GetDefaultCanvasWidth())
-            AppUtilities.SaveRegistryKey("CANVAS_SIZE_HEIGHT", StyleModel.GetDefaultCanvasHeight())
-            AppUtilities.SaveRegistryKey("CANVAS_SIZE_VARIANCE", StyleModel.GetDefaultCanvasVariance())
+        If AppUtilities.GetSetting("CANVAS_SIZE_WIDTH", 0) = 0 Then
+            AppUtilities.SaveSetting("CANVAS_SIZE_WIDTH", StyleModel.GetDefaultCanvasWidth())
+            AppUtilities.SaveSetting("CANVAS_SIZE_HEIGHT", StyleModel.GetDefaultCanvasHeight())
+            AppUtilities.SaveSetting("CANVAS_SIZE_VARIANCE", StyleModel.GetDefaultCanvasVariance())
         End If
 
-        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.browserengine,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Format("loading.browserengine,,", New String() {}), False)
 
         Document = New StyleModel(MainBrowser,
-                                  CType(AppUtilities.GetRegistryKey("CANVAS_SIZE_WIDTH", StyleModel.GetDefaultCanvasWidth()), StyleModel.ThemeColor),
-                                  CType(AppUtilities.GetRegistryKey("CANVAS_SIZE_HEIGHT", StyleModel.GetDefaultCanvasHeight()), StyleModel.ThemeColor),
-                                  CType(AppUtilities.GetRegistryKey("CANVAS_SIZE_VARIANCE", StyleModel.GetDefaultCanvasVariance()), StyleModel.ThemeColor), True)
+                                  CType(AppUtilities.GetSetting("CANVAS_SIZE_WIDTH", StyleModel.GetDefaultCanvasWidth()), StyleModel.ThemeColor),
+                                  CType(AppUtilities.GetSetting("CANVAS_SIZE_HEIGHT", StyleModel.GetDefaultCanvasHeight()), StyleModel.ThemeColor),
+                                  CType(AppUtilities.GetSetting("CANVAS_SIZE_VARIANCE", StyleModel.GetDefaultCanvasVariance()), StyleModel.ThemeColor), True)
         MainBrowser.DocumentText = Document.sDefaultBrowserHtml
 
         RestartLibraryTimer()
@@ -57,7 +54,7 @@ Partial Friend Class MelroliaExportForm
 
         UndoRedo = New ExportJob(Me)
 
-        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.initializingengine,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Format("loading.initializingengine,,", New String() {}), False)
 
         'It may be possible that document completed event will not happen in time.
         'If event didn't fire after the a certain amount,of time
@@ -65,10 +62,10 @@ Partial Friend Class MelroliaExportForm
 
         Const iDocCompleteTimeOutMs As Int32 = 2000 '2 seconds should be exeggerated for document complete
 
-        Dim iTimeOutAtMs As UInt64 = CULng(AppUtilities.TickCount() + iDocCompleteTimeOutMs)
+        Dim iTimeOutAtMs As UInt64 = CULng(AppUtilities.GetTickCount() + iDocCompleteTimeOutMs)
         While (Not m_bDocComplete OrElse Not m_bTPDocComplete)
             Application.DoEvents()
-            If AppUtilities.TickCount() > iTimeOutAtMs Then
+            If AppUtilities.GetTickCount() > iTimeOutAtMs Then
                 Exit While
             End If
         End While
@@ -86,14 +83,14 @@ Partial Friend Class MelroliaExportForm
         TextPanel.Items.Insert(0, m_oHostFontList)
 
         If AppUtilities.glb_bFontUseGoogleFonts = True Then ' Sites 
-            Dim sRootFont As AppUtilities.FontEntry
+            Dim sRootFont As AppUtilities.FontInfo
 
             icbFontFamily.Sections.Add(0, New FontListItem("fonts.sites,,"))
             icbFontFamily.Items.Add(StringTable.GetString("", 61008))
 
-            For Each de As KeyValuePair(Of String, AppUtilities.FontEntry) In AppUtilities.glb_sdcHtmlFonts
+            For Each de As KeyValuePair(Of String, AppUtilities.FontInfo) In AppUtilities.glb_sdcHtmlFonts
                 sRootFont = de.Value
-                If sRootFont.FontType = AppUtilities.ElementMode.DeviceFont Then
+                If sRootFont.FontType = AppUtilities.FontOrigin.WebSafeFont Then
                     Dim obj As FontListItem = New FontListItem(sRootFont.Name, True)
                     obj.Localized = False
                     obj.Tag = sRootFont.FontFamily
@@ -104,9 +101,9 @@ Partial Friend Class MelroliaExportForm
             icbFontFamily.Sections.Add(icbFontFamily.Items.Count, New FontListItem("fonts.google,,"))
             icbFontFamily.Items.Add(StringTable.GetString("", 61008))
 
-            For Each de As KeyValuePair(Of String, AppUtilities.FontEntry) In AppUtilities.glb_sdcHtmlFonts
+            For Each de As KeyValuePair(Of String, AppUtilities.FontInfo) In AppUtilities.glb_sdcHtmlFonts
                 sRootFont = de.Value
-                If sRootFont.FontType = AppUtilities.ElementMode.GoogleFont Then
+                If sRootFont.FontType = AppUtilities.FontOrigin.GoogleFont Then
                     Dim obj As FontListItem = New FontListItem(sRootFont.Name, True)
                     obj.Localized = False
                     obj.Tag = sRootFont.FontFamily
@@ -114,20 +111,20 @@ Partial Friend Class MelroliaExportForm
                 End If
             Next
         Else
-            For Each de As KeyValuePair(Of String, AppUtilities.FontEntry) In AppUtilities.glb_sdcHtmlFonts
-                Dim sRootFont As AppUtilities.FontEntry = de.Value
-                If sRootFont.FontType = AppUtilities.ElementMode.DeviceFont Then
+            For Each de As KeyValuePair(Of String, AppUtilities.FontInfo) In AppUtilities.glb_sdcHtmlFonts
+                Dim sRootFont As AppUtilities.FontInfo = de.Value
+                If sRootFont.FontType = AppUtilities.FontOrigin.WebSafeFont Then
                     Dim obj As FontListItem = New FontListItem(sRootFont.Name, True)
                     obj.Localized = False
                     obj.Tag = sRootFont.FontFamily
                     icbFontFamily.Items.Add(obj)
                 End If
             Next
-            icbFontFamily.DropDownHeight = DpiScaler.AdjustToDpi(700)
+            icbFontFamily.DropDownHeight = DpiScaler.Scale(700)
         End If
 
-        icbFontFamily.DropDownWidth = DpiScaler.AdjustToDpi(500)
-        icbFontFamily.Texting = FontListControl.TextingMode.MainForm
+        icbFontFamily.DropDownWidth = DpiScaler.Scale(500)
+        icbFontFamily.Texting = FontListComboBox.FontListStyleType.MainForm
         icbFontFamily.AllItems = AppUtilities.AllFontsCaption
         icbFontFamily.FontsUsedInFile = AppUtilities.FontsUsedInFileCaption
 
@@ -139,25 +136,25 @@ Partial Friend Class MelroliaExportForm
         cbxFontSize.Items.Add("6")
         cbxFontSize.Items.Add("7")
         cbxFontSize.Items.Add("-")
-        cbxFontSize.Width = DpiScaler.AdjustToDpi(64)
+        cbxFontSize.Width = DpiScaler.Scale(64)
         m_oHostFontSize.Size = New Size(cbxFontSize.Width, cbxFontSize.Height)
         cbxFontSize.Dock = DockStyle.Fill
-        m_oHostFontSize.Margin = New Padding(DpiScaler.AdjustToDpi(4), 0, 0, 0)
+        m_oHostFontSize.Margin = New Padding(DpiScaler.Scale(4), 0, 0, 0)
         m_oHostFontSize.Padding = Padding.Empty
         TextPanel.Items.Insert(1, m_oHostFontSize)
 
-        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.menuinterface,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Format("loading.menuinterface,,", New String() {}), False)
 
         HostColorPickerInDropDown(FontForeColorButton, DropDownForeColorPicker)
         HostColorPickerInDropDown(FontBackColorButton, DropDownBackColorPicker)
 
         KeyboardHook.Install()
 
-        Dim oRenderer As New AppUtilities.ToolStripMenuRenderer
+        Dim oRenderer As New AppUtilities.ToolStripRenderer
         PageContextMenu.Renderer = oRenderer
         BlockEditorContextMenu.Renderer = oRenderer
 
-        Dim oVistaRendered As New AppUtilities.ToolStripThemeRenderer(True, AppUtilities.SPECIAL_GREY)
+        Dim oVistaRendered As New AppUtilities.ToolStripRenderer(True, AppUtilities.SPECIAL_GREY)
         oVistaRendered.AccentColour = AppUtilities.SPECIAL_GREY
         TextPanel.Renderer = oVistaRendered
         ToolStrip2.Renderer = oVistaRendered
@@ -166,10 +163,10 @@ Partial Friend Class MelroliaExportForm
         ToolStrip5.Renderer = oVistaRendered
         ToolStrip6.Renderer = oVistaRendered
 
-        m_oZoomUndoRenderer = New AppUtilities.ZoomUndoRenderer
+        m_oZoomUndoRenderer = New AppUtilities.ZoomRenderer
         tspUndo.Renderer = m_oZoomUndoRenderer
 
-        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.preparingmenusandlibraries,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Format("loading.preparingmenusandlibraries,,", New String() {}), False)
 
         m_tBrowserInfo = AppUtilities.GetApplicationInfo(StringTable.GetString("", 61858))
         If (String.Empty & m_tBrowserInfo.FriendlyName) = String.Empty Then
@@ -259,54 +256,54 @@ Partial Friend Class MelroliaExportForm
         MelroliaTPAdvLibButton.BackColor = AppUtilities.SPECIAL_TEMPLATETOOL_BUTTON_COLOUR
         MelroliaTPAdvStyleButton.BackColor = AppUtilities.SPECIAL_TEMPLATETOOL_BUTTON_COLOUR
         MelroliaTPAdvSelectorButton.BackColor = AppUtilities.SPECIAL_TEMPLATETOOL_BUTTON_COLOUR
-        tlpStyles.Location = New Point(BlocksComboBox.Location.X, tlpStyleSave.Bottom + DpiScaler.AdjustToDpi(21))
+        tlpStyles.Location = New Point(BlocksComboBox.Location.X, tlpStyleSave.Bottom + DpiScaler.Scale(21))
 
         cbxTATextSizes.DrawMode = Windows.Forms.DrawMode.OwnerDrawVariable
 
-        m_bIsStyleOpen = CBool(AppUtilities.GetRegistryKey("is_style_open", False))
+        m_bIsStyleOpen = CBool(AppUtilities.GetSetting("is_style_open", False))
         UpdateStylePanelHeight()
         RefreshStyleImage(True)
         PositionStylePanel()
         TextPanel.BackColor = Me.BackColor
         With TextPanel.OverflowButton
-            .Text = StringFormatter.Localize("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
+            .Text = StringFormatter.Format("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
         ToolStrip2.BackColor = Me.BackColor
         With ToolStrip2.OverflowButton
-            .Text = StringFormatter.Localize("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
+            .Text = StringFormatter.Format("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
         ToolStrip3.BackColor = Me.BackColor
         With ToolStrip3.OverflowButton
-            .Text = StringFormatter.Localize("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
+            .Text = StringFormatter.Format("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
         ToolStrip4.BackColor = Me.BackColor
         With ToolStrip4.OverflowButton
-            .Text = StringFormatter.Localize("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
+            .Text = StringFormatter.Format("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
         ToolStrip5.BackColor = Me.BackColor
         With ToolStrip5.OverflowButton
-            .Text = StringFormatter.Localize("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
+            .Text = StringFormatter.Format("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
         ToolStrip6.BackColor = Me.BackColor
         With ToolStrip6.OverflowButton
-            .Text = StringFormatter.Localize("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
+            .Text = StringFormatter.Format("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
         tspUndo.BackColor = Me.BackColor
         BlockDragHandler = New DragEffects
         BlockDragHandler.Hide()
 
-        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.hintsenginewhichmaydelaystartup,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Format("loading.hintsenginewhichmaydelaystartup,,", New String() {}), False)
 
         BlocksComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
         BlocksComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
 
-        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventtoolsets,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Format("loading.registeringeasydropeventtoolsets,,", New String() {}), False)
 
         TextsComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
         TextsComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
@@ -318,7 +315,7 @@ Partial Friend Class MelroliaExportForm
         AddHandler TextAddNew.MouseUp, AddressOf ShowItemContextMenu
         AddHandler TextAddNew.MouseDown, AddressOf OnItemDragStart
 
-        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventsocial,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Format("loading.registeringeasydropeventsocial,,", New String() {}), False)
 
         ImagesComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
         ImagesComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
@@ -330,7 +327,7 @@ Partial Friend Class MelroliaExportForm
         AddHandler ImageAddNew.MouseUp, AddressOf OnImageMouseUp
         AddHandler ImageAddNew.MouseDown, AddressOf OnImageMouseDown
 
-        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventbutton,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Format("loading.registeringeasydropeventbutton,,", New String() {}), False)
 
         ButtonsComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
         ButtonsComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
@@ -341,7 +338,7 @@ Partial Friend Class MelroliaExportForm
         AddHandler ButtonAddNew.MouseUp, AddressOf ShowButtonContextMenu
         AddHandler ButtonAddNew.MouseDown, AddressOf OnButtonMouseDown
 
-        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.registeringeasydropeventforms,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Format("loading.registeringeasydropeventforms,,", New String() {}), False)
 
         SocialsComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
         SocialsComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
@@ -385,7 +382,7 @@ Partial Friend Class MelroliaExportForm
         StyleEffectsContainer2.Kind = ElementTypes.HeaderKind.Style
         StyleEffectsContainer3.Kind = ElementTypes.HeaderKind.Selector
 
-        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.templatewizardinterface,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Format("loading.templatewizardinterface,,", New String() {}), False)
 
         SetupTemplateEditing(True)
         UndoButton.Enabled = False
@@ -407,15 +404,15 @@ Partial Friend Class MelroliaExportForm
         m_bLoaded = True
         m_bSkipCoorRegSave = True
 
-        My.Application.SetLoadingStatus(StringFormatter.Localize("loading.containerizingreadytousermode,,", New String() {}), False)
+        My.Application.SetLoadingStatus(StringFormatter.Format("loading.containerizingreadytousermode,,", New String() {}), False)
 
         If My.Computer.Keyboard.CtrlKeyDown = False Then
-            Dim eWindowState As FormWindowState = CType(AppUtilities.GetRegistryKey("display_window_state", FormWindowState.Maximized), FormWindowState)
-            Dim sLast As String = CStr(AppUtilities.GetRegistryKey("display_window_size", String.Empty))
+            Dim eWindowState As FormWindowState = CType(AppUtilities.GetSetting("display_window_state", FormWindowState.Maximized), FormWindowState)
+            Dim sLast As String = CStr(AppUtilities.GetSetting("display_window_size", String.Empty))
             If sLast.Length Then
                 Dim sEntries() As String = sLast.Split("|"c)
                 If sEntries.Length = 4 Then
-                    If AppUtilities.GetRegistryKey("last_screen_count", 0) = Screen.AllScreens.Length Then
+                    If AppUtilities.GetSetting("last_screen_count", 0) = Screen.AllScreens.Length Then
                         Location = New Point(CInt(Val(sEntries(0))), CInt(Val(sEntries(1))))
                         Size = New Size(CInt(Val(sEntries(2))), CInt(Val(sEntries(3))))
                     Else
@@ -428,7 +425,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
             If eWindowState = FormWindowState.Maximized Then
-                Dim iLastScreen As Integer = CInt(AppUtilities.GetRegistryKey("last_screen_active", 0))
+                Dim iLastScreen As Integer = CInt(AppUtilities.GetSetting("last_screen_active", 0))
 
                 If iLastScreen >= 0 AndAlso iLastScreen < Screen.AllScreens.Length Then
                     eWindowState = FormWindowState.Maximized
@@ -449,7 +446,7 @@ Partial Friend Class MelroliaExportForm
         StartFontListBuild()
 
         If eRegState < 1 Then
-            AppUtilities.SaveRegistryKey(StringTable.GetString("", 63315), True)
+            AppUtilities.SaveSetting(StringTable.GetString("", 63315), True)
         End If
 
     End Sub

@@ -3,8 +3,6 @@ Imports Microsoft.WindowsAPICodePack.Taskbar
 Imports System.Security.Permissions
 Imports System.Runtime.InteropServices
 
-<ComVisible(True)>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost,
@@ -43,7 +41,7 @@ Partial Friend Class MelroliaExportForm
             Next
 
             If lsDocs.Count <> 0 Then
-                Dim MyRecents As New JumpListCustomCategory(StringFormatter.Localize(StringTable.GetText("", 58786)))
+                Dim MyRecents As New JumpListCustomCategory(StringFormatter.Format(StringTable.GetText("", 58786)))
                 For Each ls As String In lsDocs
                     Dim ile As IO.FileInfo = New IO.FileInfo(ls)
                     Dim jli As New JumpListLink(sIconPath, ile.Name) With {.IconReference = New IconReference(sIconPath, 0), .Arguments = ls}
@@ -53,17 +51,17 @@ Partial Friend Class MelroliaExportForm
             End If
             '***************************************************************
 
-            Dim wta1 As JumpListLink = New JumpListLink(sIconPath, StringFormatter.Localize(StringTable.GetText("", 62297))) With {.IconReference = New IconReference(sIconPath, 4), .Arguments = StringTable.GetText("", 62445)}
+            Dim wta1 As JumpListLink = New JumpListLink(sIconPath, StringFormatter.Format(StringTable.GetText("", 62297))) With {.IconReference = New IconReference(sIconPath, 4), .Arguments = StringTable.GetText("", 62445)}
 
-            Dim wta2 As JumpListLink = New JumpListLink(sIconPath, StringFormatter.Localize(StringTable.GetText("", 57400))) With {.IconReference = New IconReference(sIconPath, 5), .Arguments = StringTable.GetText("", 57837)}
+            Dim wta2 As JumpListLink = New JumpListLink(sIconPath, StringFormatter.Format(StringTable.GetText("", 57400))) With {.IconReference = New IconReference(sIconPath, 5), .Arguments = StringTable.GetText("", 57837)}
 
-            Dim wta3 As JumpListLink = New JumpListLink(sIconPath, StringFormatter.Localize(StringTable.GetText("", 60971))) With {.IconReference = New IconReference(sIconPath, 7), .Arguments = StringTable.GetText("", 57880)}
+            Dim wta3 As JumpListLink = New JumpListLink(sIconPath, StringFormatter.Format(StringTable.GetText("", 60971))) With {.IconReference = New IconReference(sIconPath, 7), .Arguments = StringTable.GetText("", 57880)}
 
-            Dim wta4 As JumpListLink = New JumpListLink(sIconPath, StringFormatter.Localize(StringTable.GetText("", 63393))) With {.IconReference = New IconReference(sIconPath, 1), .Arguments = StringTable.GetText("", 59050)}
+            Dim wta4 As JumpListLink = New JumpListLink(sIconPath, StringFormatter.Format(StringTable.GetText("", 63393))) With {.IconReference = New IconReference(sIconPath, 1), .Arguments = StringTable.GetText("", 59050)}
 
-            Dim wta5 As JumpListLink = New JumpListLink(sIconPath, StringFormatter.Localize(StringTable.GetText("", 60895))) With {.IconReference = New IconReference(sIconPath, 6), .Arguments = StringTable.GetText("", 58232)}
+            Dim wta5 As JumpListLink = New JumpListLink(sIconPath, StringFormatter.Format(StringTable.GetText("", 60895))) With {.IconReference = New IconReference(sIconPath, 6), .Arguments = StringTable.GetText("", 58232)}
 
-            Dim tasks3 As JumpListCustomCategory = New JumpListCustomCategory(StringFormatter.Localize(StringTable.GetText("", 58586)))
+            Dim tasks3 As JumpListCustomCategory = New JumpListCustomCategory(StringFormatter.Format(StringTable.GetText("", 58586)))
             tasks3.AddJumpListItems(wta1, wta2, wta3, wta4, wta5)
 
             jumplist1.AddCustomCategories(tasks3)
@@ -99,10 +97,10 @@ Partial Friend Class MelroliaExportForm
                     SaveDocument(True, "")
                 Case StringTable.GetText("", 59050)
                     Select Case m_eRunMode
-                        Case msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.SendBlaster
-                            RunExport(ExportModes.ExportMode.SendBlaster4)
+                        Case msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.SendBlaster4
+                            RunExport(ExportForm.WorkingMode.SendBlaster4)
                         Case Else
-                            RunExport(ExportModes.ExportMode.Standard)
+                            RunExport(ExportForm.WorkingMode.Standard)
                     End Select
                 Case StringTable.GetText("", 58232)
                     If String.Empty & m_tBrowserInfo.FriendlyName <> String.Empty Then
@@ -148,25 +146,25 @@ Partial Friend Class MelroliaExportForm
                     regState = My.Application.ValidateLicense4(False)
             End Select
 
-            If regState < AppUtilities.MelroliaRegistrationStateEnum.Registered Then
+            If regState < AppUtilities.MelroliaRegistrationStateEnum.Basic Then
 
                 Try
                     Select Case My.Application.GetRegistrationStatus()
-                        Case AppUtilities.RegistrationInfo.LicenseState.Expired
+                        Case AppUtilities.ValidationResponse.ValidationCode.Expired
 
                             Dim blnOpenPage As Boolean = False
-                            Dim MsgText As String = StringFormatter.Localize(StringTable.GetText("", 61033)) & StringTable.GetText("", 62646) & StringFormatter.Localize(StringTable.GetText("", 59070), My.Application.Info.Title) & StringTable.GetText("", 62093) & StringFormatter.Localize(StringTable.GetText("", 57514)) & StringTable.GetText("", 61513) & StringFormatter.Localize(StringTable.GetText("", 58872))
-                            Dim sOptionText As String = StringFormatter.Localize(StringTable.GetText("", 60067), My.Application.Info.Title)
+                            Dim MsgText As String = StringFormatter.Format(StringTable.GetText("", 61033)) & StringTable.GetText("", 62646) & StringFormatter.Format(StringTable.GetText("", 59070), My.Application.Info.Title) & StringTable.GetText("", 62093) & StringFormatter.Format(StringTable.GetText("", 57514)) & StringTable.GetText("", 61513) & StringFormatter.Format(StringTable.GetText("", 58872))
+                            Dim sOptionText As String = StringFormatter.Format(StringTable.GetText("", 60067), My.Application.Info.Title)
 
                             SetLightboxVisible(True, True, 0UI)
-                            AppUtilities.ShowOptionMessage(Me, MsgText, AppUtilities.MessageSeverity.Exclamation, blnOpenPage, sOptionText)
+                            AppUtilities.ShowMessage(Me, MsgText, AppUtilities.MessageSeverity.Exclamation, blnOpenPage, sOptionText)
 
                             If blnOpenPage Then
-                                AppUtilities.OpenWebPage(StringTable.GetText("", 59215) & AppUtilities.ProductName & StringTable.GetText("", 63577) & LocaleSettings.ToUrlParameter(LocaleSettings.InstallFolder))
+                                AppUtilities.OpenUrl(StringTable.GetText("", 59215) & AppUtilities.ProductName & StringTable.GetText("", 63577) & LocaleSettings.GetValue(LocaleSettings.InstallFolder))
                             End If
                             SetLightboxVisible(False, True, 0UI)
 
-                        Case AppUtilities.RegistrationInfo.LicenseState.Invalid, AppUtilities.RegistrationInfo.LicenseState.Created, AppUtilities.RegistrationInfo.LicenseState.Valid
+                        Case AppUtilities.ValidationResponse.ValidationCode.Invalid, AppUtilities.ValidationResponse.ValidationCode.Created, AppUtilities.ValidationResponse.ValidationCode.Valid
 
                     End Select
                 Catch ex As Exception
@@ -240,11 +238,11 @@ Partial Friend Class MelroliaExportForm
                 sModestString = StringTable.GetText("", 58624) & sModestString
             End If
 
-            AppUtilities.LogAction(AppUtilities.ActionKind.Run, sModestString)
+            AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Run, sModestString)
 
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetText("", 62457), "", False)
-            If Not AppUtilities.QuietMode Then
+            If Not AppUtilities.SilentMode Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
 
@@ -266,18 +264,18 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim edition As AppVersion.EditionLevel = AppVersion.CurrentLevel
+            Dim edition As OsVersion.WindowsVersion = OsVersion.CurrentLevel
             If edition >= 14 Then
                 If AppUtilities.IsFreeEdition AndAlso AppUtilities.GetSetting(StringTable.GetText("", 63252), False) = False Then
 
                     Dim sMsgA As String = StringTable.GetText("", 62365)
-                    Dim sQuestion As String = StringFormatter.Localize(StringTable.GetText("", 60558))
+                    Dim sQuestion As String = StringFormatter.Format(StringTable.GetText("", 60558))
                     Dim blnNoMorequestions As Boolean = False
-                    Dim sYesQuestion As String = StringFormatter.Localize(StringTable.GetText("", 57695))
+                    Dim sYesQuestion As String = StringFormatter.Format(StringTable.GetText("", 57695))
                     Dim blnUserWantsAnUpdate As Boolean = False
 
                     SetLightboxVisible(True, True, 0UI)
-                    AppUtilities.ShowCheckActionMessage(Me, StringFormatter.Localize(sMsgA), AppUtilities.MessageSeverity.Exclamation, sQuestion, blnNoMorequestions, sYesQuestion, blnUserWantsAnUpdate)
+                    AppUtilities.ShowMessage(Me, StringFormatter.Format(sMsgA), AppUtilities.MessageSeverity.Exclamation, sQuestion, blnNoMorequestions, sYesQuestion, blnUserWantsAnUpdate)
 
                     If blnNoMorequestions Then
                         AppUtilities.SaveSetting(StringTable.GetText("", 63252), True)
@@ -285,18 +283,18 @@ Partial Friend Class MelroliaExportForm
                     SetLightboxVisible(False, True, 0UI)
 
                     If blnUserWantsAnUpdate Then
-                        AppUtilities.OpenWebPage(StringTable.GetText("", 57753) & LocaleSettings.ToUrlSegment(LocaleSettings.InstallFolder) & StringTable.GetText("", 57507))
+                        AppUtilities.OpenUrl(StringTable.GetText("", 57753) & LocaleSettings.GetValue(LocaleSettings.InstallFolder) & StringTable.GetText("", 57507))
                     End If
 
                 End If
             Else
                 If AppUtilities.GetSetting(StringTable.GetText("", 63341), False) = False Then
                     Dim urn As String = StringTable.GetText("", 59477)
-                    Dim MsgThing As String = StringFormatter.Localize(StringTable.GetText("", 60558))
+                    Dim MsgThing As String = StringFormatter.Format(StringTable.GetText("", 60558))
                     Dim blnNoMorequestions As Boolean = False
 
                     SetLightboxVisible(True, True, 0UI)
-                    AppUtilities.ShowCheckMessage(Me, StringFormatter.Localize(urn, AppVersion.Name), AppUtilities.MessageSeverity.Exclamation, MsgThing, blnNoMorequestions)
+                    AppUtilities.ShowMessage(Me, StringFormatter.Format(urn, OsVersion.Name), AppUtilities.MessageSeverity.Exclamation, MsgThing, blnNoMorequestions)
 
                     If blnNoMorequestions Then
                         AppUtilities.SaveSetting(StringTable.GetText("", 63341), True)

@@ -2,9 +2,6 @@ Option Explicit On
 Imports System.Runtime.InteropServices
 
 
-<System.Runtime.InteropServices.ComVisible(True), _
-System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust"), _
-Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
@@ -42,15 +39,15 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
             Select Case True
-                Case Document.SelectedId.StartsWith(StringTable.GetString("", 62061))
+                Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 62061))
                     Document.EditElement(StyleModel.ElementKind.Block, focusEditor)
-                Case Document.SelectedId.StartsWith(StringTable.GetString("", 60292))
+                Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 60292))
                     Document.EditElement(StyleModel.ElementKind.Cell, focusEditor)
-                Case Document.SelectedId.StartsWith(StringTable.GetString("", 58975))
+                Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 58975))
                     Document.EditElement(StyleModel.ElementKind.Image, focusEditor)
-                Case Document.SelectedId.StartsWith(StringTable.GetString("", 58231))
+                Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 58231))
                     Document.EditElement(StyleModel.ElementKind.Button, focusEditor)
-                Case Document.SelectedId.StartsWith(StringTable.GetString("", 62476))
+                Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 62476))
                     Document.EditElement(StyleModel.ElementKind.Social, focusEditor)
                 Case Else
                     Document.EditElement(StyleModel.ElementKind.Block, focusEditor)
@@ -62,7 +59,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub SetWindowTitle(ByVal title As String)
         If title = String.Empty Then
-            title = StringFormatter.Translate(StringTable.GetString("", 62297))
+            title = StringFormatter.Format(StringTable.GetString("", 62297))
         End If
         Me.Text = title & StringTable.GetString("", 59433) & My.Application.Info.Title
         m_sLastFileTitle = title
@@ -103,7 +100,7 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.LogError(ex, StringTable.GetString("", 61256), "", False)
         Finally
             If tooltipData.HasData Then
-                AppUtilities.DisposeObject(tooltipData.TooltipImage)
+                AppUtilities.SafeDispose(tooltipData.TooltipImage)
             End If
         End Try
     End Sub
@@ -112,20 +109,20 @@ Partial Friend Class MelroliaExportForm
         Dim result As String = String.Empty
         Dim items As String() = Split(text, StringTable.GetString("", 57729))
         For index As Integer = 0 To items.Length - 1
-            result = result & StringFormatter.Translate(StringTable.GetString("", 61190)) & StringTable.GetString("", 62573) & CStr(index + 1) & StringTable.GetString("", 59202) & StringFormatter.Normalize(StringFormatter.Translate(items(index).Trim())) & StringTable.GetString("", 62646)
+            result = result & StringFormatter.Format(StringTable.GetString("", 61190)) & StringTable.GetString("", 62573) & CStr(index + 1) & StringTable.GetString("", 59202) & StringFormatter.Normalize(StringFormatter.Format(items(index).Trim())) & StringTable.GetString("", 62646)
         Next
         result = result.Substring(0, result.Length - 2).Trim()
-        Dim marker As String = StringFormatter.Translate(StringTable.GetString("", 59606))
+        Dim marker As String = StringFormatter.Format(StringTable.GetString("", 59606))
         If result.IndexOf(marker) >= 0 Then
             result = result.Replace(marker, String.Empty).Trim() & StringTable.GetString("", 62646)
             result &= marker.Replace(StringTable.GetString("", 58227), String.Empty).Replace(StringTable.GetString("", 62872), String.Empty)
         End If
-        marker = StringFormatter.Translate(StringTable.GetString("", 59549))
+        marker = StringFormatter.Format(StringTable.GetString("", 59549))
         If result.IndexOf(marker) >= 0 Then
             result = result.Replace(marker, String.Empty).Trim() & StringTable.GetString("", 62646)
             result &= marker.Replace(StringTable.GetString("", 58227), String.Empty).Replace(StringTable.GetString("", 62872), String.Empty)
         End If
-        marker = StringFormatter.Translate(StringTable.GetString("", 57634))
+        marker = StringFormatter.Format(StringTable.GetString("", 57634))
         If result.IndexOf(marker) >= 0 Then
             result = result.Replace(marker, String.Empty).Trim() & StringTable.GetString("", 62646)
             result &= marker.Replace(StringTable.GetString("", 58227), String.Empty).Replace(StringTable.GetString("", 62872), String.Empty)
@@ -252,20 +249,20 @@ Partial Friend Class MelroliaExportForm
             If Document Is Nothing Then
                 Return
             End If
-            Dim kind As PreheaderKind = PreheaderKind.None
+            Dim kind As ElementTypes.ElementKind = ElementTypes.ElementKind.None
             Dim topPadding, labelMargin, panelPadding As Integer
             Dim toolbar As CustomToolStrip
             Select Case True
-                Case Document.SelectedId.StartsWith(StringTable.GetString("", 58975))
-                    kind = PreheaderKind.Image
-                Case Document.SelectedId.StartsWith(StringTable.GetString("", 58231))
-                    kind = PreheaderKind.Button
-                Case Document.SelectedId.StartsWith(StringTable.GetString("", 62476))
-                    kind = PreheaderKind.Social
-                Case Document.SelectedId.StartsWith(StringTable.GetString("", 60292))
-                    kind = PreheaderKind.Cell
-                Case Document.SelectedId.StartsWith(StringTable.GetString("", 62052))
-                    kind = PreheaderKind.Block
+                Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 58975))
+                    kind = ElementTypes.ElementKind.Image
+                Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 58231))
+                    kind = ElementTypes.ElementKind.Button
+                Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 62476))
+                    kind = ElementTypes.ElementKind.Social
+                Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 60292))
+                    kind = ElementTypes.ElementKind.Cell
+                Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 62052))
+                    kind = ElementTypes.ElementKind.Block
                 Case Else
                     If MainBrowser.Document Is Nothing Then
                         Return
@@ -279,7 +276,7 @@ Partial Friend Class MelroliaExportForm
                     End If
                     Do While element IsNot Nothing
                         If element.Id IsNot Nothing Then
-                            Dim elementKey As String = ElementHelper.GetElementKey(element)
+                            Dim elementKey As String = ElementHelper.GetElementId(element)
                             If elementKey = StringTable.GetString("", 62138) OrElse elementKey = StringTable.GetString("", 61074) OrElse elementKey = StringTable.GetString("", 60820) OrElse elementKey = StringTable.GetString("", 59004) OrElse elementKey = StringTable.GetString("", 63602) OrElse elementKey = StringTable.GetString("", 59135) OrElse elementKey = StringTable.GetString("", 60187) OrElse elementKey = StringTable.GetString("", 63448) OrElse elementKey = StringTable.GetString("", 59963) OrElse elementKey.StartsWith(StringTable.GetString("", 62061)) OrElse elementKey.StartsWith(StringTable.GetString("", 61259)) OrElse elementKey.StartsWith(StringTable.GetString("", 60292)) OrElse elementKey.StartsWith(StringTable.GetString("", 62572)) Then
                                 Exit Do
                             End If
@@ -287,7 +284,7 @@ Partial Friend Class MelroliaExportForm
                         If StringFormatter.Normalize(String.Empty & element.GetAttribute(StringTable.GetString("", 60684))) = StringTable.GetString("", 62509) Then
                             Dim domDocument As mshtml.IHTMLDocument2 = CType(MainBrowser.Document.DomDocument, mshtml.IHTMLDocument2)
                             If domDocument IsNot Nothing AndAlso domDocument.selection IsNot Nothing AndAlso TypeOf domDocument.selection Is mshtml.IHTMLSelectionObject2 Then
-                                kind = PreheaderKind.Text
+                                kind = ElementTypes.ElementKind.Text
                                 Exit Do
                             End If
                         Else
@@ -330,18 +327,18 @@ Partial Friend Class MelroliaExportForm
             End If
             toolbar = Nothing
             Select Case kind
-                Case PreheaderKind.Text
+                Case ElementTypes.ElementKind.Text
                     toolbar = TextPanel
                     toolbar.Margin = New Padding(DpiScaler.Scale(3), 0, 0, 0)
-                Case PreheaderKind.Image
+                Case ElementTypes.ElementKind.Image
                     toolbar = ImagePanel
-                Case PreheaderKind.Button
+                Case ElementTypes.ElementKind.Button
                     toolbar = ButtonPanel
-                Case PreheaderKind.Social
+                Case ElementTypes.ElementKind.Social
                     toolbar = SocialPanel
-                Case PreheaderKind.Cell
+                Case ElementTypes.ElementKind.Cell
                     toolbar = CellPanel
-                Case PreheaderKind.Block
+                Case ElementTypes.ElementKind.Block
                     toolbar = BlockPanel
                     UpdateBlockStyleVisibility()
             End Select
@@ -381,9 +378,9 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
     Private Sub UpdateBlockStyleVisibility()
-        Dim selectedId As String = Document.SelectedId
+        Dim selectedId As String = Document.SelectedElementId
         If selectedId.StartsWith(StringTable.GetString("", 62052)) Then
-            Dim block As BlockEntry = Document.GetBlock(selectedId)
+            Dim block As HtmlBlock = Document.GetBlock(selectedId)
             If block IsNot Nothing Then
                 If block.IsLocked Then
                     tsbBlockStyle.Visible = False

@@ -1,6 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -23,150 +20,150 @@ Partial Friend Class MelroliaExportForm
             If oElement Is Nothing Then Exit Sub
 
             If Not CurrentEditMode <= 0 AndAlso _
-               ElementHelper.GetElementID(oElement).StartsWith(bt_OptionsId, StringComparison.InvariantCultureIgnoreCase) Then
+               ElementHelper.GetElementId(oElement).StartsWith(bt_OptionsId, StringComparison.InvariantCultureIgnoreCase) Then
 
                 Select Case True
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_BlockDeleteId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockDeleteId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.BlockDelete
                         DeleteBlockItem(oElement.Id.Replace(bt_BlockDeleteId, ""), True)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_BlockEditId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockEditId, StringComparison.InvariantCultureIgnoreCase) And _
                        CurrentEditMode = StyleModel.EditAction.BlockEdit
                         ApplyBlockStyle(oElement.Id.Replace(bt_BlockEditId, ""))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_BlockWidthsDisabledId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockWidthsDisabledId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.BlockWidthsDisabled
                         'let this one fall through. It just does nothing (maybe just close the context menu)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_BlockWidthsId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockWidthsId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.BlockWidths
                         TableColumnWidths(oElement.Id.Replace(bt_BlockWidthsId, ""))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_BlockSaveId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockSaveId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.BlockSave
                         EditBlockItem(oElement.Id.Replace(bt_BlockSaveId, ""))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_BlockCopyId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockCopyId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.BlockCopy
                         Document.CopyContentsOrAttributes(True, False, StyleModel.StyleOption.None)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_BlockPasteDisabledId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockPasteDisabledId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.BlockPasteDisabled
                         'let this fall through
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_BlockPasteId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockPasteId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.BlockPaste
                         PasteContent(True)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_BlockLockId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockLockId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.BlockLock
-                        ApplyBlockLockState(ElementHelper.GetElementID(oElement).StartsWith(bt_BlockUnlockId, StringComparison.InvariantCultureIgnoreCase), False)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_BlockUnlockId, StringComparison.InvariantCultureIgnoreCase) And _
+                        ApplyBlockLockState(ElementHelper.GetElementId(oElement).StartsWith(bt_BlockUnlockId, StringComparison.InvariantCultureIgnoreCase), False)
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockUnlockId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.BlockUnlock
-                        ApplyBlockLockState(ElementHelper.GetElementID(oElement).StartsWith(bt_BlockUnlockId, StringComparison.InvariantCultureIgnoreCase), False)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_BlockRowAddId, StringComparison.InvariantCultureIgnoreCase) And _
+                        ApplyBlockLockState(ElementHelper.GetElementId(oElement).StartsWith(bt_BlockUnlockId, StringComparison.InvariantCultureIgnoreCase), False)
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockRowAddId, StringComparison.InvariantCultureIgnoreCase) And _
                          CurrentEditMode = StyleModel.EditAction.BlockRowAdd
                         ToggleBlockById(oElement.Id.Replace(bt_BlockRowAddId, ""))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_BlockRowDelId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockRowDelId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.BlockRowDel
                         ApplyBlockStateById(oElement.Id.Replace(bt_BlockRowDelId, ""))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CellEditId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CellEditId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CellEdit
                         ApplyCellStyle(oElement.Id.Replace(bt_CellEditId, ""))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CellColAddId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CellColAddId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CellColAdd
                         ApplyBlockLayoutById(oElement.Id.Replace(bt_CellColAddId, ""))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CellColDelId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CellColDelId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CellColDel
                         ApplyCellStateById(oElement.Id.Replace(bt_CellColDelId, ""))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CellLMoveId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CellLMoveId, StringComparison.InvariantCultureIgnoreCase) And _
                        CurrentEditMode = StyleModel.EditAction.CellLMove
                         MoveBlockInDirection(oElement.Id.Replace(bt_CellLMoveId, ""), CellDirection.Left)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CellTMoveId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CellTMoveId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CellTMove
                         MoveBlockInDirection(oElement.Id.Replace(bt_CellTMoveId, ""), CellDirection.Up)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CellRMoveId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CellRMoveId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CellRMove
                         MoveBlockInDirection(oElement.Id.Replace(bt_CellRMoveId, ""), CellDirection.Right)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CellBMoveId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CellBMoveId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CellBMove
                         MoveBlockInDirection(oElement.Id.Replace(bt_CellBMoveId, ""), CellDirection.Down)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CellLJoinId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CellLJoinId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CellLJoin
                         MoveCellSelection(oElement.Id.Replace(bt_CellLJoinId, ""), CellDirection.Left)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CellTJoinId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CellTJoinId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CellTJoin
                         MoveCellSelection(oElement.Id.Replace(bt_CellTJoinId, ""), CellDirection.Up)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CellRJoinId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CellRJoinId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CellRJoin
                         MoveCellSelection(oElement.Id.Replace(bt_CellRJoinId, ""), CellDirection.Right)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CellBJoinId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CellBJoinId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CellBJoin
                         MoveCellSelection(oElement.Id.Replace(bt_CellBJoinId, ""), CellDirection.Down)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CellSplitId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CellSplitId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CellSplit
                         ReapplyBlockContents(oElement.Id.Replace(bt_CellSplitId, ""))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_ImageEditId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_ImageEditId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.ImageEdit
                         Dim sImageID As String = oElement.Id.Substring(11)
 
                         EditImageElement(MainBrowser.Document.All.Item(sImageID), False)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_ButtonEditId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_ButtonEditId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.ButtonEdit
                         Dim sButtonID As String = oElement.Id.Substring(12)
 
                         EditButtonElement(MainBrowser.Document.All.Item(sButtonID))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_ButtonDeleteId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_ButtonDeleteId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.ButtonDelete
                         Dim sButtonID As String = oElement.Id.Substring(WM_PAINT)
 
                         EditSelectorCellElement(MainBrowser.Document.All.Item(sButtonID))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_ImageDeleteId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_ImageDeleteId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.ImageDelete
                         Dim sImageID As String = oElement.Id.Substring(WM_PAINT)
 
                         EditTableCellElement(MainBrowser.Document.All.Item(sImageID))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_ImageLockId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_ImageLockId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.ImageLock
                         Dim sImageID As String = oElement.Id.Replace(bt_ImageLockId, "")
                         Dim oImage As Windows.Forms.HtmlElement = MainBrowser.Document.All.Item(sImageID)
 
                         SetElementLocked(oImage, True)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_ImageUnlockId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_ImageUnlockId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.ImageUnlock
                         Dim sImageID As String = oElement.Id.Replace(bt_ImageUnlockId, "")
                         Dim oImage As Windows.Forms.HtmlElement = MainBrowser.Document.All.Item(sImageID)
 
                         SetElementLocked(oImage, False)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_ImageSaveId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_ImageSaveId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.ImageSave
                         EditImageItem(oElement.Id.Replace(bt_ImageSaveId, ""))
 
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_ButtonSaveId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_ButtonSaveId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.ButtonSave
                         EditButtonItem(oElement.Id.Replace(bt_ButtonSaveId, ""))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CopyCellContentsDisabledId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CopyCellContentsDisabledId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CopyCellContentsDisabled
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_CopyCellContentsId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_CopyCellContentsId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.CopyCellContents
                         Document.CopyContentsOrAttributes(False, False, StyleModel.StyleOption.CellContents)
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_PasteCellContentsDisabledId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_PasteCellContentsDisabledId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.PasteCellContentsDisabled
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_PasteCellContentsId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_PasteCellContentsId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.PasteCellContents
                         RefreshCompositeBlocks()
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_SocialEditId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_SocialEditId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.SocialEdit
 
                         Dim sSocialID As String = oElement.Id.Replace(bt_SocialEditId, "")
 
                         EditSocialElement(MainBrowser.Document.All.Item(sSocialID))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_SocialDeleteId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_SocialDeleteId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.SocialDelete
 
                         Dim sSocialID As String = oElement.Id.Replace(bt_SocialDeleteId, "")
 
                         EditTextCellElement(MainBrowser.Document.All.Item(sSocialID))
-                    Case ElementHelper.GetElementID(oElement).StartsWith(bt_SocialSaveId, StringComparison.InvariantCultureIgnoreCase) And _
+                    Case ElementHelper.GetElementId(oElement).StartsWith(bt_SocialSaveId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.SocialSave
 
                         EditSocialItem(oElement.Id.Replace(bt_SocialSaveId, ""))
                 End Select
             Else
                 If m_tImageRectInfo.sImageRectId <> String.Empty Then
-                    m_ulSelectionLastClickTime = AppUtilities.GetCurrentTimeMilliseconds()
+                    m_ulSelectionLastClickTime = AppUtilities.GetTickCount()
                 Else
                     ProcessPendingResize()
                     m_bIsSelectionExtension = False
@@ -210,7 +207,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub OnLoadingStarted(ByVal e As Object, ByVal m As System.EventArgs)
 
-        lblLightboxWait.Text = StringFormatter.GetString("LIGHTBOX_waiting")
+        lblLightboxWait.Text = StringFormatter.Format("LIGHTBOX_waiting")
         lblLightboxWait.Visible = True
         m_iLoadingProgressTotal = 0
 

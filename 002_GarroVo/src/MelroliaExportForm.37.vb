@@ -1,6 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -8,29 +5,29 @@ Partial Friend Class MelroliaExportForm
     Private Sub ShowProgressMessage(sender As Object, m As StyleModel.ProgressEventArgs)
         Static bMessageShown As Boolean = False
         Try
-            If m.kwy > 0 AndAlso AppUtilities.hgp(StringTable.htk("", 57927), False) = False Then
+            If m.kwy > 0 AndAlso AppUtilities.GetSetting(StringTable.htk("", 57927), False) = False Then
                 m_iLoadingProgressCurrent = 0
                 m_iLoadingProgressTotal = 0
                 ixr.Refresh()
                 Dim sText As String = String.Empty
                 If m.kwy = 1 Then
-                    sText = StringFormatter.bfz(StringTable.htk("", 62555)) & StringTable.htk("", 63510)
+                    sText = StringFormatter.Format(StringTable.htk("", 62555)) & StringTable.htk("", 63510)
                 Else
-                    sText = StringFormatter.bfz(StringTable.htk("", 63604), m.kwy) & StringTable.htk("", 63510)
+                    sText = StringFormatter.Format(StringTable.htk("", 63604), m.kwy) & StringTable.htk("", 63510)
                 End If
-                sText &= StringFormatter.bfz(StringTable.htk("", 59086)) & StringTable.htk("", 63510)
-                Dim sTitle As String = StringFormatter.bfz(StringTable.htk("", 60558))
+                sText &= StringFormatter.Format(StringTable.htk("", 59086)) & StringTable.htk("", 63510)
+                Dim sTitle As String = StringFormatter.Format(StringTable.htk("", 60558))
                 Dim bCancel As Boolean = False
                 SetLightboxVisible(True, True, 0UI)
                 bMessageShown = True
-                AppUtilities.hoa(Me, sText, AppUtilities.MessageSeverity.Exclamation, sTitle, bCancel)
+                AppUtilities.ShowMessage(Me, sText, AppUtilities.MessageSeverity.Exclamation, sTitle, bCancel)
                 bMessageShown = False
                 If bCancel Then
-                    AppUtilities.hgr(StringTable.htk("", 57927), True)
+                    AppUtilities.SaveSetting(StringTable.htk("", 57927), True)
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 60689), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 60689), "", False)
         End Try
         If bMessageShown Then Return
         If m_bIsNewsletterStyle Then Return
@@ -46,7 +43,7 @@ Partial Friend Class MelroliaExportForm
             If oElem Is Nothing Then
                 Return
             End If
-            If oElem.Id IsNot Nothing AndAlso ElementHelper.beu(oElem).StartsWith(StringTable.htk("", 58975)) Then
+            If oElem.Id IsNot Nothing AndAlso ElementHelper.GetElementId(oElem).StartsWith(StringTable.htk("", 58975)) Then
                 ' Found!
                 Dim tColumn As ElementContent = Document.ggh(oElem)
                 If tColumn IsNot Nothing Then
@@ -67,8 +64,8 @@ Partial Friend Class MelroliaExportForm
                     ApplyStyle(StringTable.htk("", 57375), ContentEvents.ChangeKind.ImageEdit, sOuterHtml, True, sImageRectElementId, composits, "", "", False, Nothing, 0)
                 End If
             End If
-            Document.gcu()
-            Document.gbu(MainBrowser.Document.All(m_tImageRectInfo.sImageRectId), False, False)
+            Document.ClearSelection()
+            Document.SelectElement(MainBrowser.Document.All(m_tImageRectInfo.sImageRectId), False, False)
         Finally
             Document.gfy(StyleModel.DragKind.Auto)
 
@@ -96,7 +93,7 @@ Partial Friend Class MelroliaExportForm
             If Document.kva Then
                 Select Case Document.geu()
                     Case StyleModel.ElementKind2.Column
-                        Dim tColumn As BlockEntry = Document.gdz(m_sLastResizedColumn)
+                        Dim tColumn As HtmlBlock = Document.gdz(m_sLastResizedColumn)
                         Select Case m_eLastResizedImageType
                             Case StyleModel.CompositeMode.None
                                 ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.kso, False, tColumn.Id, Nothing, "", "", False, Nothing, 0)
@@ -111,7 +108,7 @@ Partial Friend Class MelroliaExportForm
                         UndoRedo.hdb()
 
                     Case StyleModel.ElementKind2.Column
-                        Dim tColumn As BlockEntry = Document.gdz(m_sLastResizedColumn)
+                        Dim tColumn As HtmlBlock = Document.gdz(m_sLastResizedColumn)
                         Select Case m_eLastResizedImageType
                             Case StyleModel.CompositeMode.None
                                 ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.kso, True, tColumn.Id, Nothing, "", "", False, Nothing, 0)
@@ -128,11 +125,11 @@ Partial Friend Class MelroliaExportForm
                 End Select
             ElseIf Document.kvb Then
                 Document.gfy(StyleModel.DragKind.Wait)
-                CursorHelper.bfd(MainBrowser, False)
+                CursorHelper.SetBusy(MainBrowser, False)
                 Try
                     If Document.gfz() Then
                         Dim oImageElement As HtmlElement = MainBrowser.Document.All(m_sLastResizedImage)
-                        Dim tImage As BlockEntry = Document.gdz(m_sLastResizedImage)
+                        Dim tImage As HtmlBlock = Document.gdz(m_sLastResizedImage)
                         If String.Empty & oImageElement.GetAttribute(StringTable.htk("", 63012)) = String.Empty Then
                             ApplyStyle(StringTable.htk("", 62907), ContentEvents.ChangeKind.ResizeImage, tImage.ksk, True, tImage.Id, Nothing, "", "", False, Nothing, 0)
                         Else
@@ -141,14 +138,14 @@ Partial Friend Class MelroliaExportForm
                         Document.glm(tImage.Id)
                     End If
                 Catch ex As Exception
-                    AppUtilities.hgi(ex, StringTable.htk("", 58973), "", False)
+                    AppUtilities.LogError(ex, StringTable.htk("", 58973), "", False)
                 Finally
                     Document.gfy(StyleModel.DragKind.Auto)
-                    CursorHelper.bfd(MainBrowser, True)
+                    CursorHelper.SetBusy(MainBrowser, True)
                 End Try
             End If
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 63689), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 63689), "", False)
         End Try
         bResizeUpdate = False
         UndoRedo.hdb()
@@ -178,42 +175,42 @@ Partial Friend Class MelroliaExportForm
             ' unhighlight last element if necessary.
             Dim bFound As Boolean = True
             Select Case bFound
-                Case ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 58975))
-                    If Document.kus <> t_Element.Id Then
-                        Document.gbu(t_Element, False, False)
+                Case ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 58975))
+                    If Document.SelectedElementId <> t_Element.Id Then
+                        Document.SelectElement(t_Element, False, False)
                         RefreshFormatControls()
                     End If
                     EditImageElement(t_Element, False)
-                Case ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 58231))
-                    If Document.kus <> t_Element.Id Then
-                        Document.gbu(t_Element, False, False)
+                Case ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 58231))
+                    If Document.SelectedElementId <> t_Element.Id Then
+                        Document.SelectElement(t_Element, False, False)
                         RefreshFormatControls()
                     End If
                     EditButtonElement(t_Element)
-                Case ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 62476)),
-                     ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 59811)),
-                     ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 62262)),
-                     ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 58589)),
-                     ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 59312)),
-                     ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 57834))
+                Case ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 62476)),
+                     ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 59811)),
+                     ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 62262)),
+                     ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 58589)),
+                     ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 59312)),
+                     ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 57834))
                     Dim tTaElement As HtmlElement = bwx(t_Element)
                     If tTaElement Is Nothing Then
                         Exit Select
                     End If
-                    If Document.kus <> tTaElement.Id Then
-                        Document.gbu(tTaElement, False, False)
+                    If Document.SelectedElementId <> tTaElement.Id Then
+                        Document.SelectElement(tTaElement, False, False)
                         RefreshFormatControls()
                     End If
                     EditSocialElement(tTaElement)
-                Case ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 61126))
+                Case ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 61126))
                     ApplyCellStyle(t_Element.Id)
-                Case ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 63641))
+                Case ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 63641))
                     ApplyCellStyle(t_Element.Id.Replace(StringTable.htk("", 62572), String.Empty))
-                Case ElementHelper.beu(t_Element).StartsWith(StringTable.htk("", 62322))
+                Case ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 62322))
                     InsertOrEditLink()
             End Select
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 60087), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 60087), "", False)
         End Try
     End Sub
 
@@ -228,7 +225,7 @@ Partial Friend Class MelroliaExportForm
         Try
             CType(MainBrowser.Document.Window.DomWindow, mshtml.IHTMLWindow2).@event.returnValue = Not Document.kva And Not m_bIsSelectionExtension
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 62376), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62376), "", False)
         End Try
     End Sub
 
@@ -246,7 +243,7 @@ Partial Friend Class MelroliaExportForm
             End If
             tIHTMLWindow2.@event.returnValue = False
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 60800), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 60800), "", False)
         End Try
     End Sub
 
@@ -267,7 +264,7 @@ Partial Friend Class MelroliaExportForm
                 End With
             End If
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 61049), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 61049), "", False)
         End Try
     End Sub
 

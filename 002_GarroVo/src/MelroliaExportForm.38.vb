@@ -1,6 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
 	Inherits System.Windows.Forms.Form
 	Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -11,17 +8,17 @@ Partial Friend Class MelroliaExportForm
 
 			BeginImageRectDrag = False
 
-			If Not Document.CurrentElementId.StartsWith(StringTable.GetString("", 58975)) Then
+			If Not Document.SelectedElementId.StartsWith(StringTable.GetString("", 58975)) Then
 				Exit Function
 			End If
 
 			With Me.m_tImageRectInfo
-				.sImageRectId = Document.CurrentElementId 'so source image can be reliably identified before running the code:
+				.sImageRectId = Document.SelectedElementId 'so source image can be reliably identified before running the code:
 				.tImageRectInitPosition = e
 			End With
 
 			Dim sImgId As String
-			sImgId = StringTable.GetString("", 63259) & Document.CurrentElementId.Replace(StringTable.GetString("", 58975), String.Empty)
+			sImgId = StringTable.GetString("", 63259) & Document.SelectedElementId.Replace(StringTable.GetString("", 58975), String.Empty)
 
 			Dim oImageElement As HtmlElement 'Destination image element
 			oImageElement = Me.MainBrowser.Document.GetElementById(sImgId) 'look up destination image element / host tag
@@ -31,7 +28,7 @@ Partial Friend Class MelroliaExportForm
 			End If
 
 			Dim oImageRectElement As HtmlElement 'The point at where the mouse button was first clicked down
-			oImageRectElement = Me.MainBrowser.Document.GetElementById(Document.CurrentElementId) 'look up the element
+			oImageRectElement = Me.MainBrowser.Document.GetElementById(Document.SelectedElementId) 'look up the element
 
 			If oImageRectElement Is Nothing Then
 				Exit Function
@@ -52,31 +49,31 @@ Partial Friend Class MelroliaExportForm
 				Case StyleModel.ImageRectResult.Ok
 					Me.m_tImageRectInfo.bStartOk = True
 				Case StyleModel.ImageRectResult.SourceImageNotFound
-					sError = StringFormatter.GetMessage(StringTable.GetString("", 62345))
+					sError = StringFormatter.Format(StringTable.GetString("", 62345))
 				Case StyleModel.ImageRectResult.Locked
-					sError = StringFormatter.GetMessage(StringTable.GetString("", 57556))
+					sError = StringFormatter.Format(StringTable.GetString("", 57556))
 				Case StyleModel.ImageRectResult.ErrorUnknown
-					sError = StringFormatter.GetMessage(StringTable.GetString("", 62900)) & StringTable.GetString("", 62646) & sError
+					sError = StringFormatter.Format(StringTable.GetString("", 62900)) & StringTable.GetString("", 62646) & sError
 				Case StyleModel.ImageRectResult.VideoImage
 				Case Else
-					sError = StringFormatter.GetMessage(StringTable.GetString("", 62407)) & StringTable.GetString("", 62573) & CStr(CInt(eResult))
+					sError = StringFormatter.Format(StringTable.GetString("", 62407)) & StringTable.GetString("", 62573) & CStr(CInt(eResult))
 			End Select
 
 			If sError.Length = 0 Then
 				BeginImageRectDrag = True
 			Else
 				UndoRedo.Refresh()
-				oImageRectElement = MainBrowser.Document.All.Item(Document.CurrentElementId)
+				oImageRectElement = MainBrowser.Document.All.Item(Document.SelectedElementId)
 
 				If Not oImageRectElement Is Nothing Then
 					If Not Val(String.Empty & oImageRectElement.GetAttribute(StringTable.GetString("", 59235))) = 0 Then
-						m_sImageRectErrMsg = StringFormatter.GetMessage(StringTable.GetString("", 62912)) & StringTable.GetString("", 63510) & sError
+						m_sImageRectErrMsg = StringFormatter.Format(StringTable.GetString("", 62912)) & StringTable.GetString("", 63510) & sError
 						Dim tPos As Point
 
 						tPos = MousePosition
 
 						tPos = tPos - CType(EditorPanel.RectangleToScreen(EditorPanel.Bounds).Location, Size)
-						tPos = tPos + CType(New Point(CInt(AppUtilities.ScaleForDpi(32.0F)), 0), Size)
+						tPos = tPos + CType(New Point(CInt(AppUtilities.ScaleDpi(32.0F)), 0), Size)
 						MainToolTip.Show(m_sImageRectErrMsg, EditorPanel, tPos, AUTOSAVE_RPTDELAY)
 					End If
 				End If
@@ -84,7 +81,7 @@ Partial Friend Class MelroliaExportForm
 
 		Catch ex As Exception
 			UndoRedo.Refresh()
-			AppUtilities.HandleError(ex, StringTable.GetString("", 61832), "", False)
+			AppUtilities.LogError(ex, StringTable.GetString("", 61832), "", False)
 		End Try
 
 	End Function

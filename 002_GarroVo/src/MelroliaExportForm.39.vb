@@ -1,8 +1,5 @@
 Imports mshtml
 
-<System.Runtime.InteropServices.ComVisible(True)> _
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")> _
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -135,7 +132,7 @@ Partial Friend Class MelroliaExportForm
                         Dim eTarget As HtmlElement = Me.MainBrowser.Document.All(sTargetId)
                         If Not eTarget Is Nothing Then
 
-                            Me.m_oDragMoveImage = AppUtilities.TransformImage(Document.CreateSelectionImage(False, New Size(0, 0)), RotateFlipType.RotateNoneFlipNone, New Size(0, 0), Color.Empty, True, 0)
+                            Me.m_oDragMoveImage = AppUtilities.RenderMenuIcon(Document.CreateSelectionImage(False, New Size(0, 0)), RotateFlipType.RotateNoneFlipNone, New Size(0, 0), Color.Empty, True, 0)
                             If m_oDragMoveImage Is Nothing Then
                                 Return
 
@@ -175,7 +172,7 @@ Partial Friend Class MelroliaExportForm
                         Dim eTarget As HtmlElement = Me.MainBrowser.Document.All(sTargetId)
                         If Not eTarget Is Nothing Then
 
-                            Me.m_oDragMoveImage = AppUtilities.TransformImage(Document.CreateSelectionImage(False, New Size(0, 0)), RotateFlipType.RotateNoneFlipNone, New Size(0, 0), Color.Empty, True, 0)
+                            Me.m_oDragMoveImage = AppUtilities.RenderMenuIcon(Document.CreateSelectionImage(False, New Size(0, 0)), RotateFlipType.RotateNoneFlipNone, New Size(0, 0), Color.Empty, True, 0)
                             If m_oDragMoveImage Is Nothing Then
                                 Return
 
@@ -191,7 +188,7 @@ Partial Friend Class MelroliaExportForm
                         Dim eTarget As HtmlElement = Me.MainBrowser.Document.All(sTargetId)
                         If Not eTarget Is Nothing Then
 
-                            Me.m_oDragMoveImage = AppUtilities.TransformImage(Document.CreateSelectionImage(False, New Size(0, 0)), RotateFlipType.RotateNoneFlipNone, New Size(0, 0), Color.Empty, True, 0)
+                            Me.m_oDragMoveImage = AppUtilities.RenderMenuIcon(Document.CreateSelectionImage(False, New Size(0, 0)), RotateFlipType.RotateNoneFlipNone, New Size(0, 0), Color.Empty, True, 0)
                             If m_oDragMoveImage Is Nothing Then
                                 Return
 
@@ -215,7 +212,7 @@ Partial Friend Class MelroliaExportForm
                         Dim eTarget As HtmlElement = Me.MainBrowser.Document.All(sTargetId)
                         If Not eTarget Is Nothing Then
 
-                            Me.m_oDragMoveImage = AppUtilities.TransformImage(Document.CreateSelectionImage(False, New Size(0, 0)), RotateFlipType.RotateNoneFlipNone, New Size(0, 0), Color.Empty, True, 0)
+                            Me.m_oDragMoveImage = AppUtilities.RenderMenuIcon(Document.CreateSelectionImage(False, New Size(0, 0)), RotateFlipType.RotateNoneFlipNone, New Size(0, 0), Color.Empty, True, 0)
                             If m_oDragMoveImage Is Nothing Then
                                 Return
 
@@ -277,7 +274,7 @@ Partial Friend Class MelroliaExportForm
                 If Not eTarget Is Nothing Then
 
                     m_sLastResizedImage = sImageId
-                    Dim jhg As BlockEntry = Me.Document.GetBlockEntry(m_sLastResizedImage)
+                    Dim jhg As HtmlBlock = Me.Document.GetBlockEntry(m_sLastResizedImage)
                     If ((String.Empty & eTarget.GetAttribute(StringTable.GetString("", 63012))) = String.Empty) Then
                         Me.ApplyStyle(
                             StringTable.GetString("", 62907), _
@@ -324,7 +321,7 @@ Partial Friend Class MelroliaExportForm
                             Dim bIgnoreAllPress = False
 
                             Me.SetLightboxVisible(True, True, 0UI)
-                            Dim result As MsgBoxResult = AppUtilities.ShowMessageBox(Me, _
+                            Dim result As MsgBoxResult = AppUtilities.ShowMessage(Me, _
                                     sMessage, MsgBoxStyle.Question + MsgBoxStyle.OkCancel, _
                                     sTitle, bIgnoreAllPress)
 
@@ -791,7 +788,7 @@ Partial Friend Class MelroliaExportForm
 
             Me.Document.RefreshSelection()
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("", 58798), StringTable.GetString("", 58206) & iStep, False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 58798), StringTable.GetString("", 58206) & iStep, False)
         End Try
     End Sub
 

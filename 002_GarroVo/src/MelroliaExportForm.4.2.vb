@@ -21,7 +21,7 @@ Partial Friend Class MelroliaExportForm
                                     ByVal e As System.EventArgs) Handles MenuOpenTimer.Tick
         Try
 
-            Dim HoverControl As Control = CursorHelper.GetControlAt(Me.Cursor)
+            Dim HoverControl As Control = CursorHelper.GetControlUnderCursor(Me.Cursor)
             If HoverControl Is Nothing Then Exit Sub
 
             '* Stop the timer when the mouse has left the screen and the menu is closed.
@@ -110,7 +110,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As System.Exception
 
-            AppUtilities.ErrorHandler(ex, StringTable.GetString("", 60411), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 60411), "", False)
 
             Me.MenuOpenTimer.Enabled = False
             Me.MenuOpenTimer.Tag = Nothing
@@ -120,10 +120,10 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub OnAboutClick(ByVal sender As Object, _
                              ByVal e As System.EventArgs)
-        AppUtilities.ShowInformation(StringTable.GetString("", 59215) & _
+        AppUtilities.ShowNotification(StringTable.GetString("", 59215) & _
                                      AppUtilities.ProductName & _
                                      StringTable.GetString("", 63577) & _
-                                     LocaleSettings.GetFolder(LocaleSettings.InstallFolder))
+                                     LocaleSettings.GetValue(LocaleSettings.InstallFolder))
     End Sub
 
     Private Sub OnExitClick(ByVal sender As Object, _

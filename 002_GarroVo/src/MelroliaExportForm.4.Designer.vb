@@ -1,4 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class MelroliaExportForm
 	Inherits System.Windows.Forms.Form
 
@@ -28,7 +27,7 @@ Partial Class MelroliaExportForm
 	Friend WithEvents BackgroundWorker8 As System.ComponentModel.BackgroundWorker
 	Friend WithEvents pnlLightbox As MenuPanel
 	Friend WithEvents LightboxLabel As Label
-	Friend WithEvents tlpMain As LibraryPanelHost
+	Friend WithEvents tlpMain As FocusScrollTableLayoutPanel
 	Friend WithEvents StylesHeaderLayout As TableLayoutPanel
 	Friend WithEvents StylesTitleLabel As Label
 	Friend WithEvents StylesHeaderLabel As Label
@@ -47,8 +46,8 @@ Partial Class MelroliaExportForm
 	Friend WithEvents tlpLibraries As TableLayoutPanel
 	Friend WithEvents LibrariesInfoLabel As Label
 	Friend WithEvents LibrariesElements As ElementTypes
-	Friend WithEvents EditorLayout As LibraryPanelHost
-	Friend WithEvents tlpTPFields As LibraryPanelHost
+	Friend WithEvents EditorLayout As FocusScrollTableLayoutPanel
+	Friend WithEvents tlpTPFields As FocusScrollTableLayoutPanel
 	Friend WithEvents lblTPTitle As Label
 	Friend WithEvents lblTPPreheder As Label
 	Friend WithEvents TitleFieldPanel As Panel
@@ -63,14 +62,14 @@ Partial Class MelroliaExportForm
 	Friend WithEvents ZoomOutButton As ToolStripButton
 	Friend WithEvents ZoomInButton As ToolStripButton
 	Friend WithEvents MainBrowser As WebBrowser
-	Friend WithEvents SettingsLayout As LibraryPanelHost
+	Friend WithEvents SettingsLayout As FocusScrollTableLayoutPanel
 	Friend WithEvents SettingsLabel1 As Label
 	Friend WithEvents SettingsLabel2 As Label
 	Friend WithEvents SettingsPanel As MenuPanel
 	Friend WithEvents pnlLeft As Panel
 	Friend WithEvents ContentPanel1 As Panel
 	Friend WithEvents ContentPicture1 As PictureBox
-	Friend WithEvents ContentLayout1 As LibraryPanelHost
+	Friend WithEvents ContentLayout1 As FocusScrollTableLayoutPanel
 	Friend WithEvents ContentScrollPanel1 As Panel
 	Friend WithEvents ContentItemsPanel1 As MenuPanel
 	Friend WithEvents ContentUpArrow1 As ScrollArrowButton
@@ -79,7 +78,7 @@ Partial Class MelroliaExportForm
 	Friend WithEvents ContentPanel2 As Panel
 	Friend WithEvents ContentPicture2 As PictureBox
 	Friend WithEvents ContentLabel2 As Label
-	Friend WithEvents ContentLayout2 As LibraryPanelHost
+	Friend WithEvents ContentLayout2 As FocusScrollTableLayoutPanel
 	Friend WithEvents ContentScrollPanel2 As Panel
 	Friend WithEvents ContentItemsPanel2 As MenuPanel
 	Friend WithEvents ContentUpArrow2 As ScrollArrowButton
@@ -87,7 +86,7 @@ Partial Class MelroliaExportForm
 	Friend WithEvents ContentComboBox2 As BlockComboBox
 	Friend WithEvents ContentPanel3 As Panel
 	Friend WithEvents ContentPicture3 As PictureBox
-	Friend WithEvents ContentLayout3 As LibraryPanelHost
+	Friend WithEvents ContentLayout3 As FocusScrollTableLayoutPanel
 	Friend WithEvents ContentScrollPanel3 As Panel
 	Friend WithEvents ContentItemsPanel3 As MenuPanel
 	Friend WithEvents ContentUpArrow3 As ScrollArrowButton
@@ -95,14 +94,14 @@ Partial Class MelroliaExportForm
 	Friend WithEvents ContentComboBox3 As BlockComboBox
 	Friend WithEvents ContentPanel4 As Panel
 	Friend WithEvents ContentPicture4 As PictureBox
-	Friend WithEvents ContentLayout4 As LibraryPanelHost
+	Friend WithEvents ContentLayout4 As FocusScrollTableLayoutPanel
 	Friend WithEvents ContentScrollPanel4 As Panel
 	Friend WithEvents ContentItemsPanel4 As MenuPanel
 	Friend WithEvents ContentUpArrow4 As ScrollArrowButton
 	Friend WithEvents ContentDownArrow4 As ScrollArrowButton
 	Friend WithEvents ContentComboBox4 As BlockComboBox
 	Friend WithEvents BlocksPanel As Panel
-	Friend WithEvents BlocksLayout As LibraryPanelHost
+	Friend WithEvents BlocksLayout As FocusScrollTableLayoutPanel
 	Friend WithEvents BlocksScrollPanel As Panel
 	Friend WithEvents BlocksItemsPanel As MenuPanel
 	Friend WithEvents BlocksUpArrow As ScrollArrowButton
@@ -114,7 +113,7 @@ Partial Class MelroliaExportForm
 	Friend WithEvents RightLayout As TableLayoutPanel
 	Friend WithEvents pnlStyles As MenuPanel
 	Friend WithEvents StylesExtraElements As ElementTypes
-	Friend WithEvents PageBackColorCombo As ColorComboBox
+	Friend WithEvents PageBackColorCombo As ColorPalettePicker
 	Friend WithEvents tlpStyles As TableLayoutPanel
 	Friend WithEvents StyleBackColorLabel As Label
 	Friend WithEvents StyleExpandLabel As Label
@@ -252,7 +251,7 @@ Partial Class MelroliaExportForm
 		Me.BackgroundWorker8 = New System.ComponentModel.BackgroundWorker()
 		Me.pnlLightbox = New MenuPanel()
 		Me.LightboxLabel = New System.Windows.Forms.Label()
-		Me.tlpMain = New LibraryPanelHost()
+		Me.tlpMain = New FocusScrollTableLayoutPanel()
 		Me.StylesHeaderLayout = New System.Windows.Forms.TableLayoutPanel()
 		Me.StylesTitleLabel = New System.Windows.Forms.Label()
 		Me.StylesHeaderLabel = New System.Windows.Forms.Label()
@@ -271,8 +270,8 @@ Partial Class MelroliaExportForm
 		Me.tlpLibraries = New System.Windows.Forms.TableLayoutPanel()
 		Me.LibrariesInfoLabel = New System.Windows.Forms.Label()
 		Me.LibrariesElements = New ElementTypes()
-		Me.EditorLayout = New LibraryPanelHost()
-		Me.tlpTPFields = New LibraryPanelHost()
+		Me.EditorLayout = New FocusScrollTableLayoutPanel()
+		Me.tlpTPFields = New FocusScrollTableLayoutPanel()
 		Me.lblTPTitle = New System.Windows.Forms.Label()
 		Me.lblTPPreheder = New System.Windows.Forms.Label()
 		Me.TitleFieldPanel = New System.Windows.Forms.Panel()
@@ -287,14 +286,14 @@ Partial Class MelroliaExportForm
 		Me.ZoomOutButton = New System.Windows.Forms.ToolStripButton()
 		Me.ZoomInButton = New System.Windows.Forms.ToolStripButton()
 		Me.MainBrowser = New System.Windows.Forms.WebBrowser()
-		Me.SettingsLayout = New LibraryPanelHost()
+		Me.SettingsLayout = New FocusScrollTableLayoutPanel()
 		Me.SettingsLabel1 = New System.Windows.Forms.Label()
 		Me.SettingsLabel2 = New System.Windows.Forms.Label()
 		Me.SettingsPanel = New MenuPanel()
 		Me.pnlLeft = New System.Windows.Forms.Panel()
 		Me.ContentPanel1 = New System.Windows.Forms.Panel()
 		Me.ContentPicture1 = New System.Windows.Forms.PictureBox()
-		Me.ContentLayout1 = New LibraryPanelHost()
+		Me.ContentLayout1 = New FocusScrollTableLayoutPanel()
 		Me.ContentScrollPanel1 = New System.Windows.Forms.Panel()
 		Me.ContentItemsPanel1 = New MenuPanel()
 		Me.ContentUpArrow1 = New ScrollArrowButton()
@@ -303,7 +302,7 @@ Partial Class MelroliaExportForm
 		Me.ContentPanel2 = New System.Windows.Forms.Panel()
 		Me.ContentPicture2 = New System.Windows.Forms.PictureBox()
 		Me.ContentLabel2 = New System.Windows.Forms.Label()
-		Me.ContentLayout2 = New LibraryPanelHost()
+		Me.ContentLayout2 = New FocusScrollTableLayoutPanel()
 		Me.ContentScrollPanel2 = New System.Windows.Forms.Panel()
 		Me.ContentItemsPanel2 = New MenuPanel()
 		Me.ContentUpArrow2 = New ScrollArrowButton()
@@ -311,7 +310,7 @@ Partial Class MelroliaExportForm
 		Me.ContentComboBox2 = New BlockComboBox()
 		Me.ContentPanel3 = New System.Windows.Forms.Panel()
 		Me.ContentPicture3 = New System.Windows.Forms.PictureBox()
-		Me.ContentLayout3 = New LibraryPanelHost()
+		Me.ContentLayout3 = New FocusScrollTableLayoutPanel()
 		Me.ContentScrollPanel3 = New System.Windows.Forms.Panel()
 		Me.ContentItemsPanel3 = New MenuPanel()
 		Me.ContentUpArrow3 = New ScrollArrowButton()
@@ -319,14 +318,14 @@ Partial Class MelroliaExportForm
 		Me.ContentComboBox3 = New BlockComboBox()
 		Me.ContentPanel4 = New System.Windows.Forms.Panel()
 		Me.ContentPicture4 = New System.Windows.Forms.PictureBox()
-		Me.ContentLayout4 = New LibraryPanelHost()
+		Me.ContentLayout4 = New FocusScrollTableLayoutPanel()
 		Me.ContentScrollPanel4 = New System.Windows.Forms.Panel()
 		Me.ContentItemsPanel4 = New MenuPanel()
 		Me.ContentUpArrow4 = New ScrollArrowButton()
 		Me.ContentDownArrow4 = New ScrollArrowButton()
 		Me.ContentComboBox4 = New BlockComboBox()
 		Me.BlocksPanel = New System.Windows.Forms.Panel()
-		Me.BlocksLayout = New LibraryPanelHost()
+		Me.BlocksLayout = New FocusScrollTableLayoutPanel()
 		Me.BlocksScrollPanel = New System.Windows.Forms.Panel()
 		Me.BlocksItemsPanel = New MenuPanel()
 		Me.BlocksUpArrow = New ScrollArrowButton()
@@ -338,7 +337,7 @@ Partial Class MelroliaExportForm
 		Me.RightLayout = New System.Windows.Forms.TableLayoutPanel()
 		Me.pnlStyles = New MenuPanel()
 		Me.StylesExtraElements = New ElementTypes()
-		Me.PageBackColorCombo = New ColorComboBox()
+		Me.PageBackColorCombo = New ColorPalettePicker()
 		Me.tlpStyles = New System.Windows.Forms.TableLayoutPanel()
 		Me.StyleBackColorLabel = New System.Windows.Forms.Label()
 		Me.StyleExpandLabel = New System.Windows.Forms.Label()

@@ -7,8 +7,6 @@ Imports System.Drawing.Drawing2D
 Imports Microsoft.WindowsAPICodePack.Dialogs
 Imports msplugin
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -62,7 +60,7 @@ Partial Friend Class MelroliaExportForm
 
             Dim tsmBackup As ToolStripMenuItem = AddMenuItem( _
                 StringTable.GetString("", 60971), _
-                AppUtilities.GetMenuImage( _
+                AppUtilities.RenderMenuIcon( _
                     My.Resources.Resources.igv, _
                     RotateFlipType.RotateNoneFlipNone, _
                     PageContextMenu.ImageScalingSize, _
@@ -99,7 +97,7 @@ Partial Friend Class MelroliaExportForm
             If m_eRunMode = CType(3, clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum) Then
                 AddHandler AddMenuItem( _
                     StringFormatter.Format(StringTable.GetString("", 59375)) & StringTable.GetString("", 59775), _
-                    AppUtilities.GetMenuImage(My.Resources.Resources.igo, _
+                    AppUtilities.RenderMenuIcon(My.Resources.Resources.igo, _
                            RotateFlipType.RotateNoneFlipNone, _
                            PageContextMenu.ImageScalingSize, _
                            Color.Empty, _
@@ -114,7 +112,7 @@ Partial Friend Class MelroliaExportForm
             Else
                 Dim tsmExportFile As ToolStripMenuItem = AddMenuItem( _
                     StringFormatter.Format(StringTable.GetString("", 63393)) & StringTable.GetString("", 59775), _
-                    AppUtilities.GetMenuImage(My.Resources.Resources.ign, _
+                    AppUtilities.RenderMenuIcon(My.Resources.Resources.ign, _
                            RotateFlipType.RotateNoneFlipNone, _
                            PageContextMenu.ImageScalingSize, _
                            Color.White, _
@@ -155,16 +153,16 @@ Partial Friend Class MelroliaExportForm
             AddMenuSeparator(Nothing)
 
             ContextMenuPageBackColor.FormShowAtCursor = False
-            ContextMenuPageBackColor.SelectedColor = Document.PageBackColor
+            ContextMenuPageBackColor.SelectedColor = Document.PageColor
 
             tsmParent = AddSubMenuItem( _
                 StringTable.GetString("", 59951), _
                 AppUtilities.CreateColorSwatchImage( _
-                    Document.PageBackColor, _
+                    Document.PageColor, _
                     PageContextMenu.ImageScalingSize.Width, _
                     PageContextMenu.ImageScalingSize.Height, _
                     Color.White, _
-                    CInt(AppUtilities.ScaleToDpi(1.0F)) _
+                    CInt(AppUtilities.ScaleDpi(1.0F)) _
                 ), _
                 True _
             )
@@ -210,7 +208,7 @@ Partial Friend Class MelroliaExportForm
                 False _
             ).Click, AddressOf OnMenuItemClick2
 
-            If AppUtilities.IsAdvancedUser Then
+            If AppUtilities.AdvancedMode Then
                 AddMenuSeparator(Nothing)
 
                 AddHandler AddMenuItem( _
@@ -243,7 +241,7 @@ Partial Friend Class MelroliaExportForm
 
             Select Case True
                 Case cop Is ContextMenuPageBackColor
-                    cop.SetSelectedColor(Document.PageBackColor)
+                    cop.SetSelectedColor(Document.PageColor)
                 Case cop Is ContextMenuTextColor
                     cop.SetSelectedColor(m_oLastTextForeColor)
                 Case cop Is ContextMenuTextBackColor
@@ -270,7 +268,7 @@ Partial Friend Class MelroliaExportForm
         End If
     End Sub
 
-    Private Sub OnExportStarted(ByVal sender As Object, ByVal e As BrowserEvents.ColorEventArgs) Handles ContextMenuPageBackColor.MenuEnter, ContextMenuTextColor.MenuEnter, ContextMenuTextBackColor.MenuEnter
+    Private Sub OnExportStarted(ByVal sender As Object, ByVal e As BrowserEvents.CommonDialogOpenEventArgs) Handles ContextMenuPageBackColor.CommonDialogOpen, ContextMenuTextColor.CommonDialogOpen, ContextMenuTextBackColor.CommonDialogOpen
         e.Host = Me
 
         m_iLoadingProgressCurrent = 0
@@ -280,12 +278,12 @@ Partial Friend Class MelroliaExportForm
         PageContextMenu.Hide()
     End Sub
 
-    Private Sub OnExportCompleted(ByVal sender As Object, ByVal e As EventArgs) Handles ContextMenuPageBackColor.MenuLeave, ContextMenuTextColor.MenuLeave, ContextMenuTextBackColor.MenuLeave
+    Private Sub OnExportCompleted(ByVal sender As Object, ByVal e As EventArgs) Handles ContextMenuPageBackColor.CommonDialogClose, ContextMenuTextColor.CommonDialogClose, ContextMenuTextBackColor.CommonDialogClose
         PageContextMenu.Hide()
         SetLightboxVisible(False, True, 0UI)
     End Sub
 
-    Private Sub OnSwatchSizeChanged(ByVal sender As Object, ByVal e As BrowserEvents.PanelSizeEventArgs) Handles ContextMenuPageBackColor.PanelSizeChanged, ContextMenuTextColor.PanelSizeChanged, ContextMenuTextBackColor.PanelSizeChanged
+    Private Sub OnSwatchSizeChanged(ByVal sender As Object, ByVal e As BrowserEvents.HostSizeChangedEventArgs) Handles ContextMenuPageBackColor.HostSizeChanged, ContextMenuTextColor.HostSizeChanged, ContextMenuTextBackColor.HostSizeChanged
         Try
             Dim itm As BrowserEvents = TryCast(sender, BrowserEvents)
             If itm Is Nothing Then Return
@@ -296,22 +294,22 @@ Partial Friend Class MelroliaExportForm
             Dim ddmnu As ToolStripDropDown = TryCast(hst.Tag, ToolStripDropDown)
             If ddmnu Is Nothing Then Return
 
-            itm.Size = e.NewSize
+            itm.Size = e.Size
             hst.AutoSize = False
-            hst.Size = e.NewSize
+            hst.Size = e.Size
             With ddmnu
                 .AutoSize = False
                 .Size = New Size(hst.Size.Width + .Padding.Left * 2, hst.Size.Height + .Padding.Top + .Padding.Bottom)
             End With
 
             'Force recalc
-            itm.Location = New Point(CInt(AppUtilities.ScaleToDpi(8.0F)), 0)
+            itm.Location = New Point(CInt(AppUtilities.ScaleDpi(8.0F)), 0)
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 60315), "", False)
         End Try
     End Sub
 
-    Private Sub OnSwatchColorSelected(ByVal sender As Object, ByVal e As BrowserEvents.ColorSelectedEventArgs) Handles ContextMenuPageBackColor.PanelValueChanged, ContextMenuTextColor.PanelValueChanged, ContextMenuTextBackColor.PanelValueChanged
+    Private Sub OnSwatchColorSelected(ByVal sender As Object, ByVal e As BrowserEvents.ColorChangedEventArgs) Handles ContextMenuPageBackColor.CurrentColorCommitted, ContextMenuTextColor.CurrentColorCommitted, ContextMenuTextBackColor.CurrentColorCommitted
         Try
             If sender Is ContextMenuPageBackColor Then
                 ApplyPageColor(e.Color, True)
@@ -324,7 +322,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Public ReadOnly Property IsBodyRtl() As Boolean Implements clsMsPlugin.IMelroliaExportPluginHost.IsRTL
+    Public ReadOnly Property IsBodyRtl() As Boolean
         Get
             Return If(Document Is Nothing OrElse Document.BodyRtl = False, False, True)
         End Get
@@ -358,16 +356,16 @@ Partial Friend Class MelroliaExportForm
                         SaveDocument(True, "")
                     Case 5
                         If m_eRunMode = CType(3, clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum) Then
-                            RunExport(ExportModes.ExportMode.SendBlaster4)
+                            RunExport(ExportForm.WorkingMode.SendBlaster4)
                         Else
-                            RunExport(ExportModes.ExportMode.Standard)
+                            RunExport(ExportForm.WorkingMode.Standard)
                         End If
                     Case 8
                         ExportAndOpenPreview(StyleModel.MenuSource.Smart)
                     Case 9
                         ShowPluginSetup(Me)
                     Case 100 'prefs
-                        Using frm As New clsMelroliaPrefs(Document.Preferences)
+                        Using frm As New PreferencesForm(Document.Preferences)
                             If frm.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                                 Document.Preferences = frm.NewPrefs
                             End If

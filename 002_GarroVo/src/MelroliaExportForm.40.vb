@@ -8,8 +8,6 @@ Imports System.Drawing.Drawing2D
 Imports Newtonsoft.Json
 
 
-<ComVisible(True)>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
 
@@ -21,18 +19,18 @@ Partial Friend Class MelroliaExportForm
         Try
 
             If Nothing Is oElement Then Exit Try
-            If ElementHelper.beu(oElement) = String.Empty Then Exit Try
+            If ElementHelper.GetElementId(oElement) = String.Empty Then Exit Try
 
-            If ElementHelper.beu(oElement).StartsWith(StringTable.htk("", 58048)) Then
+            If ElementHelper.GetElementId(oElement).StartsWith(StringTable.htk("", 58048)) Then
                 oBlockElement = MainBrowser.Document.All.Item(oElement.Id.Replace(StringTable.htk("", 58048), String.Empty))
-            ElseIf ElementHelper.beu(oElement).StartsWith(StringTable.htk("", 57834)) Then
+            ElseIf ElementHelper.GetElementId(oElement).StartsWith(StringTable.htk("", 57834)) Then
                 oBlockElement = MainBrowser.Document.All.Item(oElement.Id.Replace(StringTable.htk("", 57834), String.Empty))
 
             Else
 
                 Dim m_oResultElements As HtmlElement = MainBrowser.Document.All.Item(oElement.Id)
                 Do While Not Nothing Is m_oResultElements
-                    If ElementHelper.beu(m_oResultElements).StartsWith(StringTable.htk("", 62476)) Then
+                    If ElementHelper.GetElementId(m_oResultElements).StartsWith(StringTable.htk("", 62476)) Then
                         oBlockElement = m_oResultElements
                         Exit Do
                     End If
@@ -41,7 +39,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 59100), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 59100), "", False)
         End Try
 
         Return oBlockElement
@@ -73,7 +71,7 @@ Partial Friend Class MelroliaExportForm
                 TextDragTimer.Enabled = False
                 Me.m_bTextDragStart = False
 
-                Dim m_oMoveRangeRect As New Rectangle(CInt(m_oParams.ScreenMousePosition.X - AppUtilities.hhf(1)), CInt(m_oParams.ScreenMousePosition.Y - AppUtilities.hhf(1)), CInt(AppUtilities.hhf(3)), CInt(AppUtilities.hhf(3)))
+                Dim m_oMoveRangeRect As New Rectangle(CInt(m_oParams.ScreenMousePosition.X - AppUtilities.ScaleDpi(1)), CInt(m_oParams.ScreenMousePosition.Y - AppUtilities.ScaleDpi(1)), CInt(AppUtilities.ScaleDpi(3)), CInt(AppUtilities.ScaleDpi(3)))
 
                 If m_oMoveRangeRect.Contains(Cursor.Position) AndAlso System.Windows.Forms.Control.MouseButtons = MouseButtons.Left AndAlso Not Nothing Is m_oElmDragMove AndAlso Not Me.m_bDragMoveFormShown Then
                     Dim lMousePosition As Point = m_oParams.ClientMousePosition
@@ -89,10 +87,10 @@ Partial Friend Class MelroliaExportForm
                         If Not Nothing Is lStyle AndAlso Not Nothing Is lStyle.style Then
 
                             Dim lLeftMargin As Integer = 0
-                            If StringFormatter.bgq(String.Concat("", lStyle.style.borderLeftStyle).ToString()) <> StringTable.htk("", 62361) Then lLeftMargin = CInt(Val("" & lStyle.style.borderLeftWidth))
+                            If StringFormatter.Normalize(String.Concat("", lStyle.style.borderLeftStyle).ToString()) <> StringTable.htk("", 62361) Then lLeftMargin = CInt(Val("" & lStyle.style.borderLeftWidth))
 
                             Dim lTopMargin As Integer = 0
-                            If StringFormatter.bgq(String.Concat("", lStyle.style.borderTopStyle).ToString()) <> StringTable.htk("", 62361) Then lTopMargin = CInt(Val("" & lStyle.style.borderTopWidth))
+                            If StringFormatter.Normalize(String.Concat("", lStyle.style.borderTopStyle).ToString()) <> StringTable.htk("", 62361) Then lTopMargin = CInt(Val("" & lStyle.style.borderTopWidth))
 
                             lMousePosition.X -= lLeftMargin
                             lMousePosition.Y -= lTopMargin
@@ -101,7 +99,7 @@ Partial Friend Class MelroliaExportForm
                     End If
 
                     Dim m_oImgSize As Size = Size.Empty
-                    Me.m_oDragMoveImage = CType(AppUtilities.hhj(Document.gqq(False, m_oImgSize), RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0), Bitmap)
+                    Me.m_oDragMoveImage = CType(AppUtilities.RenderMenuIcon(Document.gqq(False, m_oImgSize), RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0), Bitmap)
                     Dim m_oBrowserSize As Size = m_oImgSize
                     Dim m_oImageSize As Size = Me.m_oDragMoveImage.Size
                     lMousePosition.X = CInt(lMousePosition.X * m_oImageSize.Width / m_oBrowserSize.Width)
@@ -112,18 +110,18 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 62525), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62525), "", False)
         End Try
 
     End Sub
 
-    Private Function ShowCellFormatDialog(ByVal eTarget As LibraryContentKinds.StyleTarget, ByRef oFormat As StyleModel.CellFormat, ByRef oOriginalFormat As StyleModel.CellFormat, ByVal bStyleElement As Boolean, ByRef bApplyToAll As Boolean) As Boolean
+    Private Function ShowCellFormatDialog(ByVal eTarget As BorderSettingsForm.ViewMode, ByRef oFormat As StyleModel.CellFormat, ByRef oOriginalFormat As StyleModel.CellFormat, ByVal bStyleElement As Boolean, ByRef bApplyToAll As Boolean) As Boolean
 
         Dim bResult As Boolean = False
 
         Try
 
-            Using oCellDialog As LibraryContentKinds = New LibraryContentKinds(eTarget, oFormat, oOriginalFormat, bStyleElement, bApplyToAll)
+            Using oCellDialog As BorderSettingsForm = New BorderSettingsForm(eTarget, oFormat, oOriginalFormat, bStyleElement, bApplyToAll)
 
                 SetLightboxVisible(True, True, 0UI)
                 If oCellDialog.ShowDialog(Me) = DialogResult.OK Then
@@ -131,13 +129,13 @@ Partial Friend Class MelroliaExportForm
                     oCellDialog.fcy()
                     bResult = True
                     Dim sMessage As String = StringTable.htk("", 62534)
-                    If eTarget = LibraryContentKinds.StyleTarget.Column Then
+                    If eTarget = BorderSettingsForm.ViewMode.Column Then
                         sMessage = StringTable.htk("", 61190)
                     End If
                     If bStyleElement Then
-                        AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, sMessage)
+                        AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, sMessage)
                     Else
-                        AppUtilities.hgk(AppUtilities.ActionKind.Edit, sMessage)
+                        AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Edit, sMessage)
                     End If
 
                 End If
@@ -145,9 +143,9 @@ Partial Friend Class MelroliaExportForm
             End Using
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 62166), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62166), "", False)
 
-            If Not AppUtilities.lgt Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+            If Not AppUtilities.SilentMode Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
         End Try
 
         Return bResult
@@ -164,20 +162,20 @@ Partial Friend Class MelroliaExportForm
 
             If sBlockId = String.Empty Then Exit Try
             If Document Is Nothing Then Exit Try
-            Dim m_oStyleTable As BlockEntry = Document.gdz(sBlockId)
+            Dim m_oStyleTable As HtmlBlock = Document.gdz(sBlockId)
             If m_oStyleTable Is Nothing Then Exit Try
 
             If m_oStyleTable.Table.Rows(0).Cells.Count < 2 Then
 
-                If AppUtilities.hgp(StringTable.htk("", 63091), False) = False Then
-                    Dim sMessage As String = StringFormatter.bfz(StringTable.htk("", 59240))
-                    Dim sSuppressionText As String = StringFormatter.bfz(StringTable.htk("", 60558))
+                If AppUtilities.GetSetting(StringTable.htk("", 63091), False) = False Then
+                    Dim sMessage As String = StringFormatter.Format(StringTable.htk("", 59240))
+                    Dim sSuppressionText As String = StringFormatter.Format(StringTable.htk("", 60558))
                     Dim bDontShowAgain As Boolean = False
                     SetLightboxVisible(True, True, 0UI)
-                    AppUtilities.hoa(Me, sMessage, AppUtilities.MessageSeverity.Information, sSuppressionText, bDontShowAgain)
+                    AppUtilities.ShowMessage(Me, sMessage, AppUtilities.MessageSeverity.Information, sSuppressionText, bDontShowAgain)
 
                     If bDontShowAgain Then
-                        AppUtilities.hgr(StringTable.htk("", 63091), True)
+                        AppUtilities.SaveSetting(StringTable.htk("", 63091), True)
                     End If
 
                     SetLightboxVisible(False, True, 0UI)
@@ -189,13 +187,13 @@ Partial Friend Class MelroliaExportForm
             Dim lColWidths() As StyleModel.CellSizeInfo = {}
 
             SetLightboxVisible(True, True, 0UI)
-            m_fCellSize = New CellSizeDialog(Document, m_oStyleTable)
+            m_fCellSize = New frmBlockWidthQuery(Document, m_oStyleTable)
             If m_fCellSize.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
                 lColWidths = m_fCellSize.jga
 
             End If
-            AppUtilities.hgu(m_fCellSize)
+            AppUtilities.SafeDispose(m_fCellSize)
 
             If lColWidths.Length = 0 Then
                 Exit Try
@@ -208,7 +206,7 @@ Partial Friend Class MelroliaExportForm
             ApplyStyle(StringTable.htk("", 60219), ContentEvents.ChangeKind.BlockContents, m_oStyleTable.ksk, True, m_oStyleTable.Id, Nothing, "", "", False, Nothing, 0)
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 60403), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 60403), "", False)
             UndoRedo.hdb()
         Finally
             SetLightboxVisible(False, True, 0UI)
@@ -262,9 +260,9 @@ Partial Friend Class MelroliaExportForm
             With ofdOpen
 
                 .FileName = String.Empty
-                .Title = StringFormatter.bfz(StringTable.htk("", 60123))
-                .Filter = StringFormatter.bfz(StringTable.htk("", 62223)) & StringTable.htk("", 62544)
-                .InitialDirectory = CType(AppUtilities.hgp(StringTable.htk("", 60798), AppUtilities.lfe), String)
+                .Title = StringFormatter.Format(StringTable.htk("", 60123))
+                .Filter = StringFormatter.Format(StringTable.htk("", 62223)) & StringTable.htk("", 62544)
+                .InitialDirectory = CType(AppUtilities.GetSetting(StringTable.htk("", 60798), AppUtilities.DocumentsFolder), String)
 
                 SetLightboxVisible(True, True, 0UI)
 
@@ -277,12 +275,12 @@ Partial Friend Class MelroliaExportForm
 
                 m_sCouldFilePath = .FileName
 
-                AppUtilities.hgr(StringTable.htk("", 60798), My.Computer.FileSystem.GetParentPath(m_sCouldFilePath))
+                AppUtilities.SaveSetting(StringTable.htk("", 60798), My.Computer.FileSystem.GetParentPath(m_sCouldFilePath))
 
             End With
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 58178), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 58178), "", False)
             ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
         End Try
 
@@ -310,16 +308,16 @@ Partial Friend Class MelroliaExportForm
                     lCurrentState = My.Application.wo(False)
             End Select
 
-            Using m_oSaveFileDialog As New Microsoft.WindowsAPICodePack.Dialogs.CommonSaveFileDialog(StringTable.htk("", 61842)) With {.Title = StringFormatter.bfz(StringTable.htk("", 58340))}
-                m_oSaveFileDialog.Filters.Add(New Microsoft.WindowsAPICodePack.Dialogs.CommonFileDialogFilter(StringFormatter.bfz(StringTable.htk("", 59288), My.Application.Info.Title), StringTable.htk("", 62320)))
+            Using m_oSaveFileDialog As New Microsoft.WindowsAPICodePack.Dialogs.CommonSaveFileDialog(StringTable.htk("", 61842)) With {.Title = StringFormatter.Format(StringTable.htk("", 58340))}
+                m_oSaveFileDialog.Filters.Add(New Microsoft.WindowsAPICodePack.Dialogs.CommonFileDialogFilter(StringFormatter.Format(StringTable.htk("", 59288), My.Application.Info.Title), StringTable.htk("", 62320)))
 
-                m_oSaveFileDialog.InitialDirectory = CType(AppUtilities.hgp(StringTable.htk("", 63728), AppUtilities.lfe), String)
+                m_oSaveFileDialog.InitialDirectory = CType(AppUtilities.GetSetting(StringTable.htk("", 63728), AppUtilities.DocumentsFolder), String)
 
 
                 m_oSaveFileDialog.DefaultFileName = sDefaultFileName
                 m_oSaveFileDialog.DefaultExtension = StringTable.htk("", 59064)
 
-                Dim CbIncludeImages As New Microsoft.WindowsAPICodePack.Dialogs.Controls.CommonFileDialogCheckBox(StringFormatter.bfz(StringTable.htk("", 62651)))
+                Dim CbIncludeImages As New Microsoft.WindowsAPICodePack.Dialogs.Controls.CommonFileDialogCheckBox(StringFormatter.Format(StringTable.htk("", 62651)))
                 If CType(lCurrentState, Integer) > 1 Then
                     CbIncludeImages.IsChecked = bIncludeImages
                 Else
@@ -345,22 +343,22 @@ Partial Friend Class MelroliaExportForm
                         If CbIncludeImages.IsChecked = True Then
                             Dim bDontShowMessageAgain As Boolean = False
                             If lCurrentState = AppUtilities.MelroliaRegistrationStateEnum.Basic Then
-                                Dim SuppressionText1 As String = StringFormatter.bfz(StringTable.htk("", 62991))
-                                AppUtilities.hob(Me, StringFormatter.bfz(StringTable.htk("", 59849)), AppUtilities.MessageSeverity.Information, bDontShowMessageAgain, SuppressionText1)
+                                Dim SuppressionText1 As String = StringFormatter.Format(StringTable.htk("", 62991))
+                                AppUtilities.ShowMessage(Me, StringFormatter.Format(StringTable.htk("", 59849)), AppUtilities.MessageSeverity.Information, bDontShowMessageAgain, SuppressionText1)
                             Else
-                                Dim SuppressionText2 As String = StringFormatter.bfz(StringTable.htk("", 60067), My.Application.Info.Title)
-                                AppUtilities.hob(Me, StringFormatter.bfz(StringTable.htk("", 59849)), AppUtilities.MessageSeverity.Information, bDontShowMessageAgain, SuppressionText2)
+                                Dim SuppressionText2 As String = StringFormatter.Format(StringTable.htk("", 60067), My.Application.Info.Title)
+                                AppUtilities.ShowMessage(Me, StringFormatter.Format(StringTable.htk("", 59849)), AppUtilities.MessageSeverity.Information, bDontShowMessageAgain, SuppressionText2)
                             End If
                         End If
                     End If
                     oSaveResult.Result = Microsoft.WindowsAPICodePack.Dialogs.CommonFileDialogResult.Ok
-                    AppUtilities.hgr(StringTable.htk("", 63728), My.Computer.FileSystem.GetParentPath(sFileName))
+                    AppUtilities.SaveSetting(StringTable.htk("", 63728), My.Computer.FileSystem.GetParentPath(sFileName))
 
                 End If
             End Using
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 63453), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 63453), "", False)
         End Try
 
         Return oSaveResult

@@ -4,8 +4,6 @@ Imports System.IO
 Imports System.Security.Permissions
 Imports Microsoft.WindowsAPICodePack.Dialogs
 
-<ComVisible(True)>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -50,7 +48,7 @@ Partial Friend Class MelroliaExportForm
 
             If File.Exists(targetPath) Then
                 If IsFileLocked(New FileInfo(targetPath)) Then
-                    ShowMessageBox(StringFormatter.bfz(StringTable.htk("", 60959)), AppUtilities.MessageSeverity.Exclamation, True)
+                    ShowMessageBox(StringFormatter.Format(StringTable.htk("", 60959)), AppUtilities.MessageSeverity.Exclamation, True)
                     Return False
                 End If
             End If
@@ -69,7 +67,7 @@ Partial Friend Class MelroliaExportForm
 
             Dim dataLength As Integer = data.Length
             If dataLength < 20 Then
-                Throw New Exception(StringFormatter.bfz(StringTable.htk("", 62588)))
+                Throw New Exception(StringFormatter.Format(StringTable.htk("", 62588)))
             End If
 
             Dim tempPath As String = AppUtilities.hle(StringTable.htk("", 59064))
@@ -87,12 +85,12 @@ Partial Friend Class MelroliaExportForm
                 If saveAs Then
 
                     For index = 9 To 1 Step -1
-                        Dim recentFile As String = CStr(AppUtilities.hgp(StringTable.htk("", 57813) & index, String.Empty))
+                        Dim recentFile As String = CStr(AppUtilities.GetSetting(StringTable.htk("", 57813) & index, String.Empty))
                         If recentFile <> String.Empty AndAlso recentFile <> targetPath Then
-                            AppUtilities.hgr(StringTable.htk("", 57813) & index + 1, recentFile)
+                            AppUtilities.SaveSetting(StringTable.htk("", 57813) & index + 1, recentFile)
                         End If
                     Next
-                    AppUtilities.hgr(StringTable.htk("", 57813) & 1, targetPath)
+                    AppUtilities.SaveSetting(StringTable.htk("", 57813) & 1, targetPath)
 
                     RebuildTaskbarJumpList()
 
@@ -105,9 +103,9 @@ Partial Friend Class MelroliaExportForm
             If UndoRedo IsNot Nothing Then UndoRedo.hcj()
             Me.Cursor = Cursors.Default
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 58273), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 58273), "", False)
             Me.Cursor = Cursors.Default
-            If AppUtilities.lgt = False Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+            If AppUtilities.SilentMode = False Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             Return False
         End Try
         Return True

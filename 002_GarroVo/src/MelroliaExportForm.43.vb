@@ -9,8 +9,6 @@ Imports System.Drawing.Drawing2D
 
 #End Region ' Imports
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
 	Inherits System.Windows.Forms.Form
 	Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -49,7 +47,7 @@ Partial Friend Class MelroliaExportForm
 				If eCompositeMode = StyleModel.CompositeMode.IncludeComposits Then
 					abComposits = Document.Composits.Data
 				End If
-				Dim oBlock As BlockEntry = Document.GetBlockEntry(sBlockId)
+				Dim oBlock As HtmlBlock = Document.GetBlockEntry(sBlockId)
 				Dim sNextId As String = String.Empty
 				Dim sPreviousId As String = String.Empty
 				Dim iIndex As Integer = Document.Blocks.IndexOfId(sBlockId)
@@ -83,8 +81,8 @@ Partial Friend Class MelroliaExportForm
 			Me.Cursor = Cursors.Default
 			Document.SetDragKind(StyleModel.DragKind.Auto)
 			UndoRedo.Rollback()
-			AppUtilities.LogException(ex, StringTable.GetString("", 57994), "", False)
-			If Not AppUtilities.IsSilentMode Then
+			AppUtilities.LogError(ex, StringTable.GetString("", 57994), "", False)
+			If Not AppUtilities.SilentMode Then
 				ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
 			End If
 		End Try
@@ -93,14 +91,14 @@ Partial Friend Class MelroliaExportForm
 	' Edit block style
 	Private Sub ApplyBlockStyle(sBlockId As String)
 		Try
-			Dim oBlock As BlockEntry = Document.Blocks(sBlockId)
+			Dim oBlock As HtmlBlock = Document.Blocks(sBlockId)
 			If oBlock Is Nothing Then Return
 
 			Dim oFormat As StyleModel.CellFormat = oBlock.Format.Clone()
 			ApplyStyle(StringTable.GetString("", 61920), ContentEvents.ChangeKind.BlockStyle, oFormat.StyleText, False, sBlockId, Nothing, "", "", False, Nothing, 0)
 
 			Dim lstImages As List(Of StyleModel.BlockImage) = Document.GetImages(String.Empty)
-			If ShowStyleDialog(LibraryContentKinds.StyleTarget.Block, oFormat, Document.DefaultStyleBlock, False, oBlock.Format.DontStackCells) Then
+			If ShowStyleDialog(BorderSettingsForm.ViewMode.Block, oFormat, Document.DefaultStyleBlock, False, oBlock.Format.DontStackCells) Then
 				oBlock.CachedHtml = String.Empty
 				oBlock.Format = oFormat
 				oBlock.IsModified = True
@@ -115,7 +113,7 @@ Partial Friend Class MelroliaExportForm
 			SetLightboxVisible(False, True, 0UI)
 		Catch ex As Exception
 			UndoRedo.Rollback()
-			AppUtilities.LogException(ex, StringTable.GetString("", 62151), "", False)
+			AppUtilities.LogError(ex, StringTable.GetString("", 62151), "", False)
 		Finally
 			SetLightboxVisible(False, True, 0UI)
 		End Try
@@ -124,7 +122,7 @@ Partial Friend Class MelroliaExportForm
 	' Save block to library
 	Private Sub EditBlockItem(sBlockId As String)
 		Try
-			Dim oBlock As BlockEntry = Document.Blocks(sBlockId)
+			Dim oBlock As HtmlBlock = Document.Blocks(sBlockId)
 			If oBlock Is Nothing Then Return
 
 			Dim sLibraryName As String = String.Empty
@@ -134,7 +132,7 @@ Partial Friend Class MelroliaExportForm
 			End If
 
 			Dim iNewId As Integer = 0
-			Using dlgLibrary As New BlockLibraryDialog(oBlock, CType(Document.GetPreviewImage(True, New Size()), Image), Document, sLibraryName)
+			Using dlgLibrary As New BlockPropertiesForm(oBlock, CType(Document.GetPreviewImage(True, New Size()), Image), Document, sLibraryName)
 				SetLightboxVisible(True, True, 0UI)
 				If dlgLibrary.ShowDialog(Me) = DialogResult.OK Then
 					m_iLoadingProgressTotal = 2
@@ -161,8 +159,8 @@ Partial Friend Class MelroliaExportForm
 
 			FlashHighlight(iNewId, BlocksPanel, m_oBlockHighLight, StringTable.GetString("", 59273))
 		Catch ex As Exception
-			AppUtilities.LogException(ex, StringTable.GetString("", 57724), "", False)
-			If Not AppUtilities.IsSilentMode Then
+			AppUtilities.LogError(ex, StringTable.GetString("", 57724), "", False)
+			If Not AppUtilities.SilentMode Then
 				ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
 			End If
 		End Try
@@ -183,7 +181,7 @@ Partial Friend Class MelroliaExportForm
 			End If
 
 			Dim iNewId As Integer = 0
-			Using dlgLibrary As New BlockLibraryDialog(oElement, Document, sLibraryName)
+			Using dlgLibrary As New BlockPropertiesForm(oElement, Document, sLibraryName)
 				SetLightboxVisible(True, True, 0UI)
 				If dlgLibrary.ShowDialog(Me) = DialogResult.OK Then
 					Dim sName As String = dlgLibrary.LibraryName
@@ -200,8 +198,8 @@ Partial Friend Class MelroliaExportForm
 				FlashHighlight(iNewId, TextsPanel, m_oTextHighLight, StringTable.GetString("", 61566))
 			End If
 		Catch ex As Exception
-			AppUtilities.LogException(ex, StringTable.GetString("", 59198), "", False)
-			If Not AppUtilities.IsSilentMode Then
+			AppUtilities.LogError(ex, StringTable.GetString("", 59198), "", False)
+			If Not AppUtilities.SilentMode Then
 				ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
 			End If
 		End Try
@@ -223,7 +221,7 @@ Partial Friend Class MelroliaExportForm
 			End If
 
 			Dim iNewId As Integer = 0
-			Using dlgLibrary As New BlockLibraryDialog(oButton, Document, sLibraryName)
+			Using dlgLibrary As New BlockPropertiesForm(oButton, Document, sLibraryName)
 				SetLightboxVisible(True, True, 0UI)
 				If dlgLibrary.ShowDialog(Me) = DialogResult.OK Then
 					Dim sName As String = dlgLibrary.LibraryName
@@ -240,8 +238,8 @@ Partial Friend Class MelroliaExportForm
 				FlashHighlight(iNewId, ButtonsPanel, m_oButtonHighLight, StringTable.GetString("", 62259))
 			End If
 		Catch ex As Exception
-			AppUtilities.LogException(ex, StringTable.GetString("", 61750), "", False)
-			If Not AppUtilities.IsSilentMode Then
+			AppUtilities.LogError(ex, StringTable.GetString("", 61750), "", False)
+			If Not AppUtilities.SilentMode Then
 				ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
 			End If
 		End Try
@@ -263,7 +261,7 @@ Partial Friend Class MelroliaExportForm
 			End If
 
 			Dim iNewId As Integer = 0
-			Using dlgLibrary As New BlockLibraryDialog(oSocial, Document, sLibraryName)
+			Using dlgLibrary As New BlockPropertiesForm(oSocial, Document, sLibraryName)
 				SetLightboxVisible(True, True, 0UI)
 				If dlgLibrary.ShowDialog(Me) = DialogResult.OK Then
 					Dim sName As String = dlgLibrary.LibraryName
@@ -280,8 +278,8 @@ Partial Friend Class MelroliaExportForm
 				FlashHighlight(iNewId, SocialsPanel, m_oSocialHighLight, StringTable.GetString("", 60451))
 			End If
 		Catch ex As Exception
-			AppUtilities.LogException(ex, StringTable.GetString("", 62547), "", False)
-			If Not AppUtilities.IsSilentMode Then
+			AppUtilities.LogError(ex, StringTable.GetString("", 62547), "", False)
+			If Not AppUtilities.SilentMode Then
 				ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
 			End If
 		End Try
@@ -321,7 +319,7 @@ Partial Friend Class MelroliaExportForm
 			End If
 
 			Dim iNewId As Integer = 0
-			Using dlgLibrary As New BlockLibraryDialog(oContent, Document, sLibraryName)
+			Using dlgLibrary As New BlockPropertiesForm(oContent, Document, sLibraryName)
 				SetLightboxVisible(True, True, 0UI)
 				If dlgLibrary.ShowDialog(Me) = DialogResult.OK Then
 					Dim sName As String = dlgLibrary.LibraryName
@@ -338,8 +336,8 @@ Partial Friend Class MelroliaExportForm
 				FlashHighlight(iNewId, ImagesPanel, m_oImageHighLight, StringTable.GetString("", 59996))
 			End If
 		Catch ex As Exception
-			AppUtilities.LogException(ex, StringTable.GetString("", 59344), "", False)
-			If Not AppUtilities.IsSilentMode Then
+			AppUtilities.LogError(ex, StringTable.GetString("", 59344), "", False)
+			If Not AppUtilities.SilentMode Then
 				ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
 			End If
 		End Try
@@ -374,15 +372,15 @@ Partial Friend Class MelroliaExportForm
 				Loop While AppUtilities.GetTickCount() < uWaitUntil
 			Next
 
-			Dim eColor As StyleModel.ThemeColor = Document.HighlightColor
+			Dim eColor As StyleModel.ThemeColor = Document.ElementSelectionColor
 			If oHighlight Is m_oBlockHighLight Then
-				eColor = Document.BlockHighlightColor
+				eColor = Document.BlockSelectionColor
 			End If
 			Dim clrHighlight As Color = Color.FromArgb(CInt(eColor))
 			clrHighlight = Color.FromArgb(255, clrHighlight)
 
 			Using g As Graphics = Graphics.FromHwnd(pnlTarget.Handle)
-				Using penHighlight As New Pen(clrHighlight, AppUtilities.ScaleSingle(3.0F))
+				Using penHighlight As New Pen(clrHighlight, AppUtilities.ScaleDpi(3.0F))
 					penHighlight.Alignment = PenAlignment.Inset
 					g.DrawRectangle(penHighlight, oHighlight.Rect)
 				End Using
@@ -391,7 +389,7 @@ Partial Friend Class MelroliaExportForm
 
 				For iAlpha As Integer = 0 To 128 Step 4
 					Dim uWaitUntil As ULong = CULng(AppUtilities.GetTickCount() + 10L)
-					Using penFade As New Pen(Color.FromArgb(iAlpha, AppUtilities.HighlightFadeColor), AppUtilities.ScaleSingle(3.0F))
+					Using penFade As New Pen(Color.FromArgb(iAlpha, AppUtilities.HighlightFadeColor), AppUtilities.ScaleDpi(3.0F))
 						penFade.Alignment = PenAlignment.Inset
 						g.DrawRectangle(penFade, oHighlight.Rect)
 					End Using
@@ -400,7 +398,7 @@ Partial Friend Class MelroliaExportForm
 				Next
 			End Using
 		Catch ex As Exception
-			AppUtilities.LogException(ex, StringTable.GetString("", 58646), "", False)
+			AppUtilities.LogError(ex, StringTable.GetString("", 58646), "", False)
 		Finally
 			oHighlight.Rect = Rectangle.Empty
 			oHighlight.Alpha = 0
@@ -414,12 +412,12 @@ Partial Friend Class MelroliaExportForm
 			If Document Is Nothing Then Return
 
 			Dim oHighlight As HighlightState = Nothing
-			Dim eColor As StyleModel.ThemeColor = Document.HighlightColor
+			Dim eColor As StyleModel.ThemeColor = Document.ElementSelectionColor
 
 			Select Case True
 				Case sender Is BlocksPanel
 					oHighlight = m_oBlockHighLight
-					eColor = Document.BlockHighlightColor
+					eColor = Document.BlockSelectionColor
 				Case sender Is TextsPanel
 					oHighlight = m_oTextHighLight
 				Case sender Is ImagesPanel
@@ -439,7 +437,7 @@ Partial Friend Class MelroliaExportForm
 				e.Graphics.FillRectangle(brHighlight, oHighlight.Rect)
 			End Using
 		Catch ex As Exception
-			AppUtilities.LogException(ex, StringTable.GetString("", 62671), "", False)
+			AppUtilities.LogError(ex, StringTable.GetString("", 62671), "", False)
 		End Try
 	End Sub
 

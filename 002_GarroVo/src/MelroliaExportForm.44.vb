@@ -1,9 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.Security.Permissions
 
-<ComVisible(True)>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -12,7 +9,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim blockData As BlockEntry = Document.GetCurrentBlock
+            Dim blockData As HtmlBlock = Document.GetCurrentBlock
             If blockData Is Nothing Then Return
 
             If includeChildren Then
@@ -49,7 +46,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.Redo()
-            AppUtilities.AddWarning(ex, StringTable.Localize("Error:", 58654), "", False)
+            AppUtilities.LogError(ex, StringTable.Localize("Error:", 58654), "", False)
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -60,7 +57,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim blockData As BlockEntry = Document.GetCurrentBlock
+            Dim blockData As HtmlBlock = Document.GetCurrentBlock
             If blockData Is Nothing Then Return
             If blockData.LockStyles Then Exit Sub
             If blockData.isInvisibleForOutlook Then Exit Sub
@@ -76,14 +73,14 @@ Partial Friend Class MelroliaExportForm
             Document.RefreshBlockStyles()
             ApplyStyle(StringTable.Localize("Change style block", 62548), ContentEvents.ChangeKind.BlockStyle, blockData.StyleBlock.ID, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
 
-            AppUtilities.AddJournalEntry(AppUtilities.ActionKind.StyleElementChange, StringTable.Localize("Change style block", 57979))
+            AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.Localize("Change style block", 57979))
             Document.FinishAction()
 
             AddBlocksWithWidthCheck(images)
 
         Catch ex As Exception
             UndoRedo.Redo()
-            AppUtilities.AddWarning(ex, StringTable.Localize("Error:", 63186), "", False)
+            AppUtilities.LogError(ex, StringTable.Localize("Error:", 63186), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
         End Try
@@ -94,7 +91,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim blockData As BlockEntry = Document.GetCurrentBlock
+            Dim blockData As HtmlBlock = Document.GetCurrentBlock
             If blockData Is Nothing Then Return
             If blockData.isInvisibleForOutlook Then Exit Sub
 
@@ -111,7 +108,7 @@ Partial Friend Class MelroliaExportForm
                 ApplyStyle(StringTable.Localize("Change block contents", 62800), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
                 Document.RefreshBlockStyles()
 
-                AppUtilities.AddJournalEntry(AppUtilities.ActionKind.StyleElementChange, StringTable.Localize("", 58295))
+                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.Localize("", 58295))
                 Document.FinishAction()
 
                 AddBlocksWithWidthCheck(images)
@@ -121,7 +118,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.Redo()
-            AppUtilities.AddWarning(ex, StringTable.Localize("Error:", 59538), "", False)
+            AppUtilities.LogError(ex, StringTable.Localize("Error:", 59538), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
         End Try
@@ -132,7 +129,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim blockData As BlockEntry = Document.FindBlockDataById(id)
+            Dim blockData As HtmlBlock = Document.FindBlockDataById(id)
             If blockData Is Nothing Then Exit Sub
 
             ApplyStyle(StringTable.Localize("Toggle block lock", 58821), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
@@ -150,7 +147,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.Redo()
-            AppUtilities.AddWarning(ex, StringTable.Localize("Error:", 59959), "", False)
+            AppUtilities.LogError(ex, StringTable.Localize("Error:", 59959), "", False)
         End Try
 
     End Sub
@@ -159,7 +156,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim blockData As BlockEntry = Document.FindBlockDataById(id)
+            Dim blockData As HtmlBlock = Document.FindBlockDataById(id)
             If blockData Is Nothing Then Exit Sub
 
             Dim state As StyleModel.ArrayState = Document.GetBlockArrayState(id)
@@ -186,7 +183,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.Redo()
-            AppUtilities.AddWarning(ex, StringTable.Localize("Error:", 61177), "", False)
+            AppUtilities.LogError(ex, StringTable.Localize("Error:", 61177), "", False)
         End Try
 
     End Sub
@@ -195,7 +192,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim blockData As BlockEntry = Document.FindBlockDataById(id)
+            Dim blockData As HtmlBlock = Document.FindBlockDataById(id)
             If blockData Is Nothing Then Exit Sub
 
             ApplyStyle(StringTable.Localize("", 62695), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
@@ -216,7 +213,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.Redo()
-            AppUtilities.AddWarning(ex, StringTable.Localize("Error:", 62787), "", False)
+            AppUtilities.LogError(ex, StringTable.Localize("Error:", 62787), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
         End Try
@@ -227,7 +224,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim blockData As BlockEntry = Document.FindBlockDataById(id)
+            Dim blockData As HtmlBlock = Document.FindBlockDataById(id)
             If blockData Is Nothing Then Exit Sub
 
             Dim state As StyleModel.ArrayState = Document.GetCellArrayState(id)
@@ -254,7 +251,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.Redo()
-            AppUtilities.AddWarning(ex, StringTable.Localize("Error:", 60509), "", False)
+            AppUtilities.LogError(ex, StringTable.Localize("Error:", 60509), "", False)
         End Try
 
     End Sub
@@ -263,7 +260,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim blockData As BlockEntry = Document.FindBlockDataById(id)
+            Dim blockData As HtmlBlock = Document.FindBlockDataById(id)
             If blockData Is Nothing Then Exit Sub
 
             Dim header As String = String.Empty
@@ -316,7 +313,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.Redo()
-            AppUtilities.AddWarning(ex, StringTable.Localize("Error:", 62897), "", False)
+            AppUtilities.LogError(ex, StringTable.Localize("Error:", 62897), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
         End Try
@@ -327,7 +324,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim blockData As BlockEntry = Document.FindBlockDataById(id)
+            Dim blockData As HtmlBlock = Document.FindBlockDataById(id)
             If blockData Is Nothing Then Exit Sub
 
             Dim blockId As String = blockData.Id
@@ -351,7 +348,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.Redo()
-            AppUtilities.AddWarning(ex, StringTable.Localize("Error:", 62202), "", False)
+            AppUtilities.LogError(ex, StringTable.Localize("Error:", 62202), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
         End Try
@@ -362,10 +359,10 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim blockId As String = Document.SelectedBlockId
+            Dim blockId As String = Document.SelectedElementId
             If blockId = String.Empty Then Exit Sub
 
-            Dim blockData As BlockEntry = Document.FindBlockDataById(blockId)
+            Dim blockData As HtmlBlock = Document.FindBlockDataById(blockId)
             If blockData Is Nothing Then Exit Sub
 
             Dim compositeData As Byte() = Nothing
@@ -398,7 +395,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.Redo()
-            AppUtilities.AddWarning(ex, StringTable.Localize("Error:", 58948), "", False)
+            AppUtilities.LogError(ex, StringTable.Localize("Error:", 58948), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
         End Try
@@ -409,7 +406,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim cellId As String = Document.SelectedBlockId
+            Dim cellId As String = Document.SelectedElementId
             If Not cellId.StartsWith(StringTable.Localize("", 60292)) Then Exit Sub
 
             Dim cellElement As HtmlElement = MainBrowser.Document.GetElementById(cellId)
@@ -417,7 +414,7 @@ Partial Friend Class MelroliaExportForm
 
             If Val(String.Empty & cellElement.GetAttribute(StringTable.Localize("", 60357))) <> 0 Then Exit Sub
 
-            Dim blockData As BlockEntry = Document.FindBlockDataById(cellId)
+            Dim blockData As HtmlBlock = Document.FindBlockDataById(cellId)
             If blockData Is Nothing Then Exit Sub
             If blockData.isInvisibleForOutlook Then Exit Sub
 
@@ -437,7 +434,7 @@ Partial Friend Class MelroliaExportForm
                 ApplyStyle(StringTable.Localize("", 59887), ContentEvents.ChangeKind.CellStyle, cellFormat.ID, True, cellId, Nothing, "", "", False, Nothing, 0)
 
                 Document.DoRefreshToolBorders(cellId)
-                AppUtilities.AddJournalEntry(AppUtilities.ActionKind.StyleElementChange, StringTable.Localize("", 59987))
+                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.Localize("", 59987))
                 Document.FinishAction()
 
                 UpdateMenuState()
@@ -448,7 +445,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.Redo()
-            AppUtilities.AddWarning(ex, StringTable.Localize("Error:", 63137), "", False)
+            AppUtilities.LogError(ex, StringTable.Localize("Error:", 63137), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
         End Try

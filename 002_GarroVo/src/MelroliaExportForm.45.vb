@@ -1,6 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
 	Inherits Form
 	Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -10,7 +7,7 @@ Partial Friend Class MelroliaExportForm
 		Try
 			Dim elementId As String = Document.SelectedElementId
 			If Not elementId.StartsWith(StringTable.GetText("", 60292)) Then Return
-			Dim block As BlockEntry = Document.GetBlockEntry(elementId)
+			Dim block As HtmlBlock = Document.GetBlockEntry(elementId)
 
 			If block IsNot Nothing Then
 
@@ -22,7 +19,7 @@ Partial Friend Class MelroliaExportForm
 						block.Reload()
 						ApplyStyle(StringTable.GetText("", 58058), ContentEvents.ChangeKind.BlockContents, block.ContentData, True, block.Id, Nothing, "", "", False, Nothing, 0)
 						Document.RefreshElement(elementId)
-						AppUtilities.LogAction(AppUtilities.ActionKind.StyleElementChange, StringTable.GetText("", 59580))
+						AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.GetText("", 59580))
 						Document.NotifyDocumentChanged()
 
 						UpdateMenuState()
@@ -34,7 +31,7 @@ Partial Friend Class MelroliaExportForm
 			End If
 		Catch ex As Exception
 			Call UndoRedo.CancelPendingStep()
-			AppUtilities.HandleError(ex, StringTable.GetText("", 58058), "", False)
+			AppUtilities.LogError(ex, StringTable.GetText("", 58058), "", False)
 		Finally
 			SetLightboxVisible(False, True, 0UI)
 		End Try
@@ -43,7 +40,7 @@ Partial Friend Class MelroliaExportForm
 	Private Sub MoveCellSelection(cellId As String, direction As CellDirection)
 
 		Try
-			Dim block As BlockEntry = Document.GetBlockEntry(cellId)
+			Dim block As HtmlBlock = Document.GetBlockEntry(cellId)
 			If block Is Nothing Then Return
 			Dim actionName As String = String.Empty
 
@@ -87,24 +84,24 @@ Partial Friend Class MelroliaExportForm
 				AddBlocksWithWidthCheck(images)
 			ElseIf result = StyleModel.JoinResult.HJoinNotAllowedOnVJoinedCells Then
 				Call UndoRedo.CancelPendingStep()
-				Call ShowMessageBox(StringFormatter.FormatText(StringTable.GetText("", 59074)), AppUtilities.MessageSeverity.Exclamation, True)
+				Call ShowMessageBox(StringFormatter.Format(StringTable.GetText("", 59074)), AppUtilities.MessageSeverity.Exclamation, True)
 			ElseIf result = StyleModel.JoinResult.VJoinNotAllowedOnHJoinedCells Then
 				Call UndoRedo.CancelPendingStep()
-				Call ShowMessageBox(StringFormatter.FormatText(StringTable.GetText("", 60908)), AppUtilities.MessageSeverity.Exclamation, True)
+				Call ShowMessageBox(StringFormatter.Format(StringTable.GetText("", 60908)), AppUtilities.MessageSeverity.Exclamation, True)
 			Else
 				UndoRedo.CancelPendingStep()
 			End If
 
 		Catch ex As Exception
 			Call UndoRedo.CancelPendingStep()
-			Call AppUtilities.HandleError(ex, StringTable.GetText("", 60456), "", False)
+			Call AppUtilities.LogError(ex, StringTable.GetText("", 60456), "", False)
 		Finally
 			Call SetLightboxVisible(False, True, 0UI)
 		End Try
 
 	End Sub
 
-	Friend Function GetStyleForCell(cellId As String) As StyleModel.CellFormat Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost.GetCellStyle
+	Friend Function GetStyleForCell(cellId As String) As StyleModel.CellFormat
 		Return Document.GetCellFormat(cellId)
 	End Function
 
@@ -114,14 +111,14 @@ Partial Friend Class MelroliaExportForm
 			Dim cellFormat As StyleModel.CellFormat = Document.GetCellFormat(cellId)
 
 			If cellFormat IsNot Nothing Then
-				Dim block As BlockEntry = Document.GetBlockEntry(cellId)
+				Dim block As HtmlBlock = Document.GetBlockEntry(cellId)
 				If block Is Nothing Then Return
 
 				If Not block.IsLocked Then
 					ApplyStyle(StringTable.GetText("", 58936), ContentEvents.ChangeKind.CellStyle, cellFormat.StyleText, False, cellId, Nothing, "", "", False, Nothing, 0)
 
 					Dim images As List(Of StyleModel.BlockImage) = Document.GetBlockImages(String.Empty)
-					If EditStyle(LibraryContentKinds.StyleTarget.Cell, cellFormat, Document.DefaultStyleCell, False, False) Then
+					If EditStyle(BorderSettingsForm.ViewMode.Column, cellFormat, Document.DefaultStyleCell, False, False) Then
 						Dim cellElement As HtmlElement = MainBrowser.Document.GetElementById(cellId)
 						Dim blIsWidthSet As Boolean = (Val(String.Concat(String.Empty, cellElement.GetAttribute(StringTable.GetText("", 60357)))) <> 0)
 						If Document.ApplyCellFormat(cellId, cellFormat, True, False, blIsWidthSet, True) Then
@@ -150,7 +147,7 @@ Partial Friend Class MelroliaExportForm
 
 		Catch ex As Exception
 			Call UndoRedo.CancelPendingStep()
-			Call AppUtilities.HandleError(ex, StringTable.GetText("", 60969), "", False)
+			Call AppUtilities.LogError(ex, StringTable.GetText("", 60969), "", False)
 		Finally
 			SetLightboxVisible(False, True, 0UI)
 		End Try
@@ -202,7 +199,7 @@ Partial Friend Class MelroliaExportForm
 			SetZoomLevel(zoom, False)
 
 		Catch ex As Exception
-			AppUtilities.HandleError(ex, StringTable.GetText("", 59956), "", False)
+			AppUtilities.LogError(ex, StringTable.GetText("", 59956), "", False)
 		End Try
 
 	End Sub
@@ -214,7 +211,7 @@ Partial Friend Class MelroliaExportForm
 				m_bMapHoldOverlay = True
 				Dim activeX As Object = MainBrowser.ActiveXInstance
 				If activeX IsNot Nothing Then
-					CallByName(activeX, StringTable.GetText("", 60875), CallType.Method, AppUtilities.OLECMDID.OLECMDID_OPTICAL_ZOOM, AppUtilities.OLECMDEXECOPT.OLECMDEXECOPT_DONTPROMPTUSER, zoom - 0, IntPtr.Zero)
+					CallByName(activeX, StringTable.GetText("", 60875), CallType.Method, AppUtilities.OleCommandId.OLECMDID_OPTICAL_ZOOM, AppUtilities.OleExecOption.OLECMDEXECOPT_DONTPROMPTUSER, zoom - 0, IntPtr.Zero)
 				End If
 
 				Document.ZoomLevel = zoom
@@ -227,19 +224,19 @@ Partial Friend Class MelroliaExportForm
 			UpdateUndoRedoImages()
 
 		Catch ex As Exception
-			AppUtilities.HandleError(ex, StringTable.GetText("", 61507), "", False)
+			AppUtilities.LogError(ex, StringTable.GetText("", 61507), "", False)
 		Finally
 			m_bMapHoldOverlay = False
 		End Try
 
 	End Sub
 
-	Private Sub OnColorPicked(sender As Object, e As ColorComboBox.ColorChangeArgs)
+	Private Sub OnColorPicked(sender As Object, e As ColorPalettePicker.ColorEventArgs)
 		If Not m_bLoaded Then Return
 		Try
 			ApplyPageColor(e.SelectedColor, True)
 		Catch ex As Exception
-			AppUtilities.HandleError(ex, StringTable.GetText("", 60410), "", False)
+			AppUtilities.LogError(ex, StringTable.GetText("", 60410), "", False)
 		End Try
 	End Sub
 	Private Sub ApplyPageColor(color As Color, recordUndo As Boolean)
@@ -272,7 +269,7 @@ Partial Friend Class MelroliaExportForm
 			If recordUndo Then
 				UndoRedo.CancelPendingStep()
 			End If
-			AppUtilities.HandleError(ex, StringTable.GetText("", 62705), "", False)
+			AppUtilities.LogError(ex, StringTable.GetText("", 62705), "", False)
 		End Try
 	End Sub
 

@@ -5,8 +5,6 @@ Imports System.IO
 Imports System.Runtime.InteropServices
 Imports System.Security.Permissions
 
-<ComVisible(True)>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
 
@@ -297,7 +295,7 @@ Partial Friend Class MelroliaExportForm
 
                     If item.PreviewBounds.Contains(e.Location) Then
 
-                        cur = CursorHelper.GetLinkCursor(Me.Cursor)
+                        cur = CursorHelper.GetHandCursor(Me.Cursor)
 
                         If item.InfoIconArea.Contains(e.Location) Then
 
@@ -359,7 +357,7 @@ Partial Friend Class MelroliaExportForm
                         Dim bmp As Bitmap = Nothing
 
                         If item.IsImageGallery Then
-                            bmp = DirectCast(AppUtilities.LoadGalleryImage(item.Id), Bitmap)
+                            bmp = DirectCast(AppUtilities.LoadLibraryImage(item.Id), Bitmap)
                         ElseIf File.Exists(item.PreviewFile) AndAlso File.Exists(item.PreviewFile) Then
                             bmp = DirectCast(Image.FromFile(item.PreviewFile), Bitmap)
                         End If
@@ -387,7 +385,7 @@ Partial Friend Class MelroliaExportForm
 
                             End Using
 
-                            AppUtilities.DisposeObject(bmp)
+                            AppUtilities.SafeDispose(bmp)
 
                         End If
 
@@ -542,13 +540,13 @@ Partial Friend Class MelroliaExportForm
                 If iDelta > 0 Then Exit Sub
             End If
 
-            Dim iMove As Integer = CInt(AppUtilities.ScaleByDpi(64.0F) * iDelta)
+            Dim iMove As Integer = CInt(AppUtilities.ScaleDpi(64.0F) * iDelta)
             Dim iNew As Integer = iCurrent + iMove
 
             If iNew > pan.AutoScrollMinSize.Height Then iNew = pan.AutoScrollMinSize.Height
             If iNew < pan.VerticalScroll.Minimum Then iNew = pan.VerticalScroll.Minimum
 
-            Dim host As LibraryPanelHost = DirectCast(pan.Parent.Parent, LibraryPanelHost)
+            Dim host As FocusScrollTableLayoutPanel = DirectCast(pan.Parent.Parent, FocusScrollTableLayoutPanel)
 
             m_bLibraryScrollingTo = False
             pan.VerticalScroll.Value = iNew

@@ -2,8 +2,6 @@ Imports System.Xml, System.Data, System.Data.SqlClient, System.Text, System.Data
 Imports System.Drawing.Drawing2D, System.Runtime.InteropServices, msplugin.clsMsPlugin, HtmlAgilityPack, System.Threading
 Imports System.Security.Permissions
 
-<ComVisible(True)>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -38,20 +36,20 @@ Partial Friend Class MelroliaExportForm
 
             '2. right pane
             '2.1 work out the width of the list
-            LibraryListPanel.Width = LibraryPane.Width - LibraryViewport.Margin.Left - LibraryViewport.Margin.Right + DpiScaler.ScaleDpi(SystemInformation.VerticalScrollBarWidth)
+            LibraryListPanel.Width = LibraryPane.Width - LibraryViewport.Margin.Left - LibraryViewport.Margin.Right + DpiScaler.Scale(SystemInformation.VerticalScrollBarWidth)
             If LocaleSettings.IsRightToLeft Then LibraryListPanel.Dock = DockStyle.Right Else LibraryListPanel.Dock = DockStyle.Left
             Dim iSpeh As Integer = m_iPreviewListOffset
-            Dim iItemCellWidth As Integer = LibraryListPanel.Width - DpiScaler.ScaleDpi(SystemInformation.VerticalScrollBarWidth) - m_iPreviewListOffset * 2
-            Dim iMinImageHeight As Integer = DpiScaler.ScaleDpi(20)
+            Dim iItemCellWidth As Integer = LibraryListPanel.Width - DpiScaler.Scale(SystemInformation.VerticalScrollBarWidth) - m_iPreviewListOffset * 2
+            Dim iMinImageHeight As Integer = DpiScaler.Scale(20)
 
             Dim szInfoIcon As New Size
-            Using bmp2 As Image = CopyImage(My.Resources.iga, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+            Using bmp2 As Image = AppUtilities.RenderMenuIcon(My.Resources.iga, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
                 szInfoIcon = bmp2.Size
             End Using
 
             Static factoryAddPending As Boolean = True
             Dim iNewSelection As Integer = 0
-            Dim iBorder As Integer = DpiScaler.ScaleDpi(4)
+            Dim iBorder As Integer = DpiScaler.Scale(4)
             For i As Integer = 0 To rds.Length - 1
                 Dim rdCurrent As DataRow = rds(i)
 
@@ -132,14 +130,14 @@ Partial Friend Class MelroliaExportForm
         Catch ex As Exception
             'just in case
             LogError(ex, StringTable.GetString("", 63038), "", False)
-            If Not IsSilent Then ShowMessageBox(ex.Message, MessageSeverity.Critical, True)
+            If Not AppUtilities.SilentMode Then ShowMessageBox(ex.Message, MessageSeverity.Critical, True)
         End Try
     End Sub
 
     Private Sub PrepareAsyncSave(ByVal p_etType As LibraryOperation, ByVal p_iId As Integer, ByVal p_hteItem As HtmlElement)
         Try
             Dim hElem As HtmlElement
-            DisposeObject(m_oAsyncSave)
+            AppUtilities.SafeDispose(m_oAsyncSave)
 
             Me.m_bAbortAsyncWait = False
 
@@ -164,10 +162,10 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Function AddLibraryBlock(ByVal p_iBlockId As Integer, ByVal p_sInstanceId As String, ByVal p_sNextBlockId As String) As BlockEntry
-        Dim elBlock As BlockEntry = Nothing
+    Private Function AddLibraryBlock(ByVal p_iBlockId As Integer, ByVal p_sInstanceId As String, ByVal p_sNextBlockId As String) As HtmlBlock
+        Dim elBlock As HtmlBlock = Nothing
         Dim i64Timer As ULong = 0
-        If IsTimingEnabled Then i64Timer = GetTimestamp()
+        If IsTimingEnabled Then i64Timer = AppUtilities.GetTickCount()
 
         Dim abCustomBlock() As Byte = Nothing
 
@@ -181,14 +179,14 @@ Partial Friend Class MelroliaExportForm
                     'hence it is only async when we are dragging or pasting (from external media)
                     CommitPendingTextEdit()
                     If p_sInstanceId = String.Empty AndAlso p_sNextBlockId = String.Empty Then
-                        Dim nextBlock As BlockEntry = Document.CurrentBlock
+                        Dim nextBlock As HtmlBlock = Document.CurrentBlock
                         If nextBlock Is Nothing AndAlso Document.Blocks.Count Then nextBlock = Document.Blocks.Item(Document.Blocks.Count - 1)
                         If Not nextBlock Is Nothing Then p_sNextBlockId = nextBlock.Id
                     End If
 
                     While m_oAsyncSave.Status < AsyncSaveJob.JobStatus.Finished
                         My.Application.DoEvents()
-                        If Me.m_bAbortAsyncWait OrElse m_oAsyncSave.Status = AsyncSaveJob.JobStatus.Error Then Throw New Exception(StringFormatter.Translate(StringTable.GetString("", 57739)))
+                        If Me.m_bAbortAsyncWait OrElse m_oAsyncSave.Status = AsyncSaveJob.JobStatus.Error Then Throw New Exception(StringFormatter.Format(StringTable.GetString("", 57739)))
                         Thread.Sleep(100)
                     End While
 
@@ -211,7 +209,7 @@ Partial Friend Class MelroliaExportForm
                         Case BlockAddOutcome.AdaptNewsletterAndImages 'save and adapt newsletter
                             m_iLoadingProgressCurrent = 0
                             m_iLoadingProgressTotal = 0
-                            ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 62758))
+                            ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62758))
                             ProgressIndicator.Visible = True
                             ProgressIndicator.Refresh()
 
@@ -219,7 +217,7 @@ Partial Friend Class MelroliaExportForm
 
                             If Not laContinouosScrollAdaptLayer Is Nothing AndAlso laContinouosScrollAdaptLayer.Count > 0 Then
                                 m_iLoadingProgressTotal = laContinouosScrollAdaptLayer.Count * 2 + 2
-                                ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 60413))
+                                ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 60413))
                                 ProgressIndicator.Visible = True
                                 ProgressIndicator.Refresh()
                                 For Each sImageId As String In laContinouosScrollAdaptLayer
@@ -232,21 +230,21 @@ Partial Friend Class MelroliaExportForm
                         Case BlockAddOutcome.AdaptNewsletterOnly 'save and adapt newsletter only
                             m_iLoadingProgressCurrent = 0
                             m_iLoadingProgressTotal = 2
-                            ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 62758))
+                            ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62758))
                             ProgressIndicator.Visible = True
                             ProgressIndicator.Refresh()
                             abPayload = DocumentBytes
                     End Select
 
                     m_iLoadingProgressCurrent += 1
-                    ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 62077))
+                    ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62077))
                     ProgressIndicator.Refresh()
 
                     Document.Blocks.Add(elBlock, p_sInstanceId, p_sNextBlockId)
                     If m_oAsyncSave.Kind = AsyncSaveJob.JobType.CustomBlockAdd AndAlso m_oAsyncSave.CustomBlock.HasComposite Then
                         SetLightboxVisible(True, True, 0UI)
                         ProgressIndicator.Visible = True
-                        ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 57853))
+                        ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 57853))
                         ProgressIndicator.Refresh()
 
                         Dim crc As New CompositeInfo
@@ -266,7 +264,7 @@ Partial Friend Class MelroliaExportForm
                             If elBlock.ModelVersion <> Document.ModelVersion Then
                                 SetLightboxVisible(True, True, 1000UI)
                                 ProgressIndicator.Visible = True
-                                ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 62454))
+                                ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62454))
                                 ProgressIndicator.Refresh()
                             End If
 
@@ -286,7 +284,7 @@ Partial Friend Class MelroliaExportForm
                     End Select
 
                     If bAdaptNewsletter Then
-                        ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 57431))
+                        ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 57431))
                         ProgressIndicator.Refresh()
                         For Each newImage As StyleModel.BlockImage In laContinouosScrollAdaptLayerImage
                             m_iLoadingProgressCurrent += 1
@@ -297,7 +295,7 @@ Partial Friend Class MelroliaExportForm
 
                     If iOldInstanceCuont <> Document.ModelVersion Then
                         'do allow layer previews
-                        For Each sdf As BlockEntry In Document.Blocks
+                        For Each sdf As HtmlBlock In Document.Blocks
                             If sdf.Id <> elBlock.Id Then Document.RenderPreview(sdf)
                         Next
                     End If
@@ -309,7 +307,7 @@ Partial Friend Class MelroliaExportForm
                     RunRegistrationCheck(True)
 
                     m_iLoadingProgressCurrent += 1
-                    ProgressIndicator.Text = StringFormatter.Translate(StringTable.GetString("", 62758))
+                    ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62758))
                     ProgressIndicator.Refresh()
 
                     If m_oAsyncSave.Kind = AsyncSaveJob.JobType.FactoryBlockAdd Then Document.LoadImages(m_oAsyncSave.FactoryBlock.ImageIds)      'im not sure but the poster script loads images via the image manager, didnt want to tamper with it
@@ -341,7 +339,7 @@ Partial Friend Class MelroliaExportForm
 
                     If IsTimingEnabled Then
                         If m_oAsyncSave.Kind = AsyncSaveJob.JobType.FactoryBlockAdd Then 'only for factory blocks im afraid
-                            i64Timer = GetTimestamp() - i64Timer
+                            i64Timer = AppUtilities.GetTickCount() - i64Timer
                             Dim sTimer As String = StringTable.GetString("", 63556) & CSng(i64Timer / 1000).ToString(StringTable.GetString("", 58545)) & StringTable.GetString("", 62661)
 
                             If m_oAsyncSave.FactoryBlock.LoadTime > 0 Then
@@ -358,9 +356,9 @@ cancel:
         Catch ex As Exception
             UndoRedo.Rollback()
             LogError(ex, StringTable.GetString("", 60113), "", False)
-            If Not IsSilent Then ShowMessageBox(ex.Message, MessageSeverity.Critical, True)
+            If Not AppUtilities.SilentMode Then ShowMessageBox(ex.Message, MessageSeverity.Critical, True)
         Finally
-            DisposeObject(m_oAsyncSave)
+            AppUtilities.SafeDispose(m_oAsyncSave)
             SetLightboxVisible(False, True, 0UI)
         End Try
         Return elBlock

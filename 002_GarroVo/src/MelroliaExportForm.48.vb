@@ -1,7 +1,5 @@
 Option Explicit On
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -18,7 +16,7 @@ Partial Friend Class MelroliaExportForm
     ''' BlockAddOutcome.AdaptNewsletterOnly if the block should be added without resizing its images,
     ''' BlockAddOutcome.AdaptNewsletterAndImages if the block images should be resized as well,
     ''' BlockAddOutcome.Unnecessary if the block could already be used and no adaptage was necessary</returns>
-    Private Function ConfirmBlockAdd(ByVal oBlock As BlockEntry, ByRef sOldImageFiles As List(Of String)) As BlockAddOutcome
+    Private Function ConfirmBlockAdd(ByVal oBlock As HtmlBlock, ByRef sOldImageFiles As List(Of String)) As BlockAddOutcome
         Dim oResult As BlockAddOutcome = BlockAddOutcome.Cancel
         Try
             If oBlock Is Nothing Then Return oResult
@@ -27,7 +25,7 @@ Partial Friend Class MelroliaExportForm
             If iCurrentBlockWidth = 0 Then
                 iCurrentBlockWidth = Document.GetBlockWidth(oBlock.BlockId)
             End If
-            If (iCurrentBlockWidth > 0) AndAlso (iCurrentBlockWidth <= Document.NewsletterWidth) Then
+            If (iCurrentBlockWidth > 0) AndAlso (iCurrentBlockWidth <= Document.BodyWidth) Then
                 oResult = BlockAddOutcome.Unnecessary
                 Return oResult
             End If
@@ -41,15 +39,15 @@ Partial Friend Class MelroliaExportForm
             If (sOldImageFiles.Count = 0) Then
 
                 If (iCurrentBlockWidth = 0) Then
-                    sMessage = StringFormatter.FormatText(StringTable.GetString("", 61129)) & StringTable.GetString("", 62646) _
-                        & StringFormatter.FormatText(StringTable.GetString("", 59968)) & StringTable.GetString("", 63510) _
-                        & StringFormatter.FormatText(StringTable.GetString("", 60700))
+                    sMessage = StringFormatter.Format(StringTable.GetString("", 61129)) & StringTable.GetString("", 62646) _
+                        & StringFormatter.Format(StringTable.GetString("", 59968)) & StringTable.GetString("", 63510) _
+                        & StringFormatter.Format(StringTable.GetString("", 60700))
                 Else
-                    sMessage = StringFormatter.FormatText(StringTable.GetString("", 58292), _
+                    sMessage = StringFormatter.Format(StringTable.GetString("", 58292), _
                                            CStr(iCurrentBlockWidth), _
-                                           CStr(Document.NewsletterWidth)) _
-                        & StringTable.GetString("", 62646) & StringFormatter.FormatText(StringTable.GetString("", 58840)) _
-                        & StringTable.GetString("", 63510) & StringFormatter.FormatText(StringTable.GetString("", 60700))
+                                           CStr(Document.BodyWidth)) _
+                        & StringTable.GetString("", 62646) & StringFormatter.Format(StringTable.GetString("", 58840)) _
+                        & StringTable.GetString("", 63510) & StringFormatter.Format(StringTable.GetString("", 60700))
                 End If
 
                 SetLightboxVisible(True, True, 0UI)
@@ -59,21 +57,21 @@ Partial Friend Class MelroliaExportForm
 
             Else
                 If (iCurrentBlockWidth = 0) Then
-                    sMessage = StringFormatter.FormatText(StringTable.GetString("", 61129)) & StringTable.GetString("", 62646) _
-                        & StringFormatter.FormatText(StringTable.GetString("", 59968)) & StringTable.GetString("", 62646) _
-                        & StringFormatter.FormatText(StringTable.GetString("", 62769)) & StringTable.GetString("", 63510) _
-                        & StringFormatter.FormatText(StringTable.GetString("", 63742))
-                    sMessagePart2 = StringFormatter.FormatText(StringTable.GetString("", 61677))
-                    sMessagePart3 = StringFormatter.FormatText(StringTable.GetString("", 57946))
+                    sMessage = StringFormatter.Format(StringTable.GetString("", 61129)) & StringTable.GetString("", 62646) _
+                        & StringFormatter.Format(StringTable.GetString("", 59968)) & StringTable.GetString("", 62646) _
+                        & StringFormatter.Format(StringTable.GetString("", 62769)) & StringTable.GetString("", 63510) _
+                        & StringFormatter.Format(StringTable.GetString("", 63742))
+                    sMessagePart2 = StringFormatter.Format(StringTable.GetString("", 61677))
+                    sMessagePart3 = StringFormatter.Format(StringTable.GetString("", 57946))
                 Else
-                    sMessage = StringFormatter.FormatText(StringTable.GetString("", 58292), _
+                    sMessage = StringFormatter.Format(StringTable.GetString("", 58292), _
                                            CStr(iCurrentBlockWidth), _
-                                           CStr(Document.NewsletterWidth)) _
-                        & StringTable.GetString("", 62646) & StringFormatter.FormatText(StringTable.GetString("", 58840)) _
-                        & StringTable.GetString("", 62646) & StringFormatter.FormatText(StringTable.GetString("", 59549)) _
-                        & StringTable.GetString("", 63510) & StringFormatter.FormatText(StringTable.GetString("", 63742))
-                    sMessagePart2 = StringFormatter.FormatText(StringTable.GetString("", 58648))
-                    sMessagePart3 = StringFormatter.FormatText(StringTable.GetString("", 57939))
+                                           CStr(Document.BodyWidth)) _
+                        & StringTable.GetString("", 62646) & StringFormatter.Format(StringTable.GetString("", 58840)) _
+                        & StringTable.GetString("", 62646) & StringFormatter.Format(StringTable.GetString("", 59549)) _
+                        & StringTable.GetString("", 63510) & StringFormatter.Format(StringTable.GetString("", 63742))
+                    sMessagePart2 = StringFormatter.Format(StringTable.GetString("", 58648))
+                    sMessagePart3 = StringFormatter.Format(StringTable.GetString("", 57939))
                 End If
 
                 Using dlg As New GarroVo.frmBlockAddConfirm(sMessage, sMessagePart2, sMessagePart3)
@@ -147,7 +145,7 @@ Partial Friend Class MelroliaExportForm
             m_sSelectionBeforeDrag = Document.EntitySelection
 
             'redraw selection in case we have to (e.g. drag-drop library block on a selection)
-            Document.RedrawEntitySelection()
+            Document.RefreshSelection()
 
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 61971), "", False)
@@ -185,7 +183,7 @@ Partial Friend Class MelroliaExportForm
 
             'Open edit form
             Dim bViewModelsChanged As Boolean = False
-            Using oFrm As New BlockLibraryDialog(iId, LibraryOperation.BlockLibrary)
+            Using oFrm As New BlockPropertiesForm(iId, LibraryOperation.BlockLibrary)
                 SetLightboxVisible(True, True, 0UI)
 
                 Select Case oFrm.ShowDialog(Me)
@@ -196,7 +194,7 @@ Partial Friend Class MelroliaExportForm
                         m_iLoadingProgressTotal = 3
 
                         'show banner
-                        LoadingBanner.Text = StringFormatter.FormatText(StringTable.GetString("", 62353))
+                        LoadingBanner.Text = StringFormatter.Format(StringTable.GetString("", 62353))
                         LoadingBanner.Visible = True
                         LoadingBanner.Refresh()
 
@@ -240,7 +238,7 @@ Partial Friend Class MelroliaExportForm
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 58616), "", False)
 
-            If Not AppUtilities.SuppressMessages Then
+            If Not AppUtilities.SilentMode Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
 
@@ -281,7 +279,7 @@ Partial Friend Class MelroliaExportForm
             Dim bContinue As Boolean = True
             Dim sMessage As String
             If bConfirm Then
-                sMessage = StringFormatter.FormatText(StringTable.GetString("", 59674))
+                sMessage = StringFormatter.Format(StringTable.GetString("", 59674))
 
                 If ShowMessageBox(sMessage, AppUtilities.MessageSeverity.JaNein, False) = MsgBoxResult.Cancel Then
                     SetLightboxVisible(False, True, 0UI)
@@ -297,7 +295,7 @@ Partial Friend Class MelroliaExportForm
             'show banner
             m_iLoadingProgressTotal = 2
             m_iLoadingProgressCurrent = 0
-            LoadingBanner.Text = StringFormatter.FormatText(StringTable.GetString("", 59501))
+            LoadingBanner.Text = StringFormatter.Format(StringTable.GetString("", 59501))
             LoadingBanner.Visible = True
             LoadingBanner.Refresh()
             System.Windows.Forms.Application.DoEvents()
@@ -323,7 +321,7 @@ Partial Friend Class MelroliaExportForm
             LoadingBanner.Refresh()
 
             'delete newsletter dir
-            Dim sNewsletterDir As String = IO.Path.Combine(AppUtilities.BlockDirectory, NewsletterID)
+            Dim sNewsletterDir As String = IO.Path.Combine(AppUtilities.BlockLibraryPath, NewsletterID)
             If NewsletterID.Length > 0 AndAlso IO.Directory.Exists(sNewsletterDir) Then
                 Try
                     IO.Directory.Delete(sNewsletterDir, True)
@@ -359,7 +357,7 @@ Partial Friend Class MelroliaExportForm
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 61245), "", False)
 
-            If Not AppUtilities.SuppressMessages Then
+            If Not AppUtilities.SilentMode Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
 

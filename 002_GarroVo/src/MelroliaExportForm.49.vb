@@ -12,7 +12,7 @@ Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
 
 #Region "Preview Block Functions"
-    Private Function WriteExportFile(ByVal block As BlockEntry, ByVal folder As String, ByVal fileName As String, ByVal width As Integer) As String
+    Private Function WriteExportFile(ByVal block As HtmlBlock, ByVal folder As String, ByVal fileName As String, ByVal width As Integer) As String
         Dim result As String = String.Empty
 
         Try
@@ -100,7 +100,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.Decode("", 57663), "", False)
-            If AppUtilities.IsSilentMode = False Then
+            If AppUtilities.SilentMode = False Then
                 ShowMessageBox(
                 ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
@@ -108,7 +108,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnLibraryDragOver(ByVal sender As Object, ByVal e As DragEffects.LibraryDragArgs)
+    Private Sub OnLibraryDragOver(ByVal sender As Object, ByVal e As DragEffects.DragOverEventArgs)
         Dim panelOffset As Point
 
         Try

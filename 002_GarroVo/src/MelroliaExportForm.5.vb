@@ -1,6 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -59,9 +56,9 @@ Partial Friend Class MelroliaExportForm
                         UndoRedo.Refresh()
                     End If
                 Case 22
-                    InsertSymbol(PlaceholderDialog.CharacterSet.SpecialCharacters)
+                    InsertSymbol(CharacterPickerDialog.ViewMode.SpecialCharacters)
                 Case 23
-                    InsertSymbol(PlaceholderDialog.CharacterSet.Emoji)
+                    InsertSymbol(CharacterPickerDialog.ViewMode.Emoji)
                 Case 30
                     ApplyTextEdit2()
                 Case 31
@@ -84,7 +81,7 @@ Partial Friend Class MelroliaExportForm
                 Case 201 To 214
                     ApplyStyleSelection(tsi.Text, CType(-1, Choices.ChoiceKind))
                 Case 300 To 307
-                    Dim cho As FontStyle2.ImageScale = CType(Val(tsi.Tag) - 302, FontStyle2.ImageScale)
+                    Dim cho As FontSettings.LineHeightStep = CType(Val(tsi.Tag) - 302, FontSettings.LineHeightStep)
                     ApplyTextEdit(cho)
                 Case 310
                     ApplyFormatFlag(tsi.Image Is Nothing)
@@ -108,12 +105,12 @@ Partial Friend Class MelroliaExportForm
                     Dim kind As Choices.ChoiceKind = CType(tsi.Tag - 1200, Choices.ChoiceKind)
                     Select Case kind
                         Case 0 To DESIGN_MENU_LABEL_HEIGHT
-                            ApplyStyleSelection(AppUtilities.GetChoice(kind).Caption, kind)
+                            ApplyStyleSelection(AppUtilities.GetChoice(kind).Name, kind)
                     End Select
             End Select
         Catch ex As Exception
             UndoRedo.Refresh()
-            AppUtilities.LogException(ex, StringTable.GetString("", 58177), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 58177), "", False)
         End Try
 
     End Sub
@@ -161,9 +158,9 @@ Partial Friend Class MelroliaExportForm
     ''' sets the fonts of the form, its labels and its toolbars
     ''' </summary>
     Private Sub ApplyFonts()
-        Dim fontXx2 As Font = AppUtilities.GetFont(8.0F, FontStyle.Regular)
-        Dim fontXx1 As Font = AppUtilities.GetFont(13.0F, FontStyle.Bold)
-        Me.Font = AppUtilities.GetFont(9.0F, FontStyle.Regular)
+        Dim fontXx2 As Font = AppUtilities.CreateFont(8.0F, FontStyle.Regular)
+        Dim fontXx1 As Font = AppUtilities.CreateFont(13.0F, FontStyle.Bold)
+        Me.Font = AppUtilities.CreateFont(9.0F, FontStyle.Regular)
         StyleBackColorLabel.Font = fontXx2
         StylePaletteLabel.Font = fontXx2
         LibrariesTitleLabel.Font = fontXx1
@@ -192,25 +189,25 @@ Partial Friend Class MelroliaExportForm
         Dim tsiTable50 As ToolStripItem = tbbTableInsert.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 59726)))
         tsiTable50.ForeColor = Color.White
         tsiTable50.Tag = 5
-        tsiTable50.Image = AppUtilities.LoadBitmap(My.Resources.imr, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        tsiTable50.Image = AppUtilities.RenderMenuIcon(My.Resources.imr, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiTable50.Click, AddressOf OnStyleItemClicked
 
         Dim tsiTable200 As ToolStripItem = tbbTableInsert.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 61257)))
         tsiTable200.ForeColor = Color.White
         tsiTable200.Tag = 6
-        tsiTable200.Image = AppUtilities.LoadBitmap(My.Resources.imq, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        tsiTable200.Image = AppUtilities.RenderMenuIcon(My.Resources.imq, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiTable200.Click, AddressOf OnStyleItemClicked
 
         Dim tsiFrame50 As ToolStripItem = tbbTableInsert.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 60763)))
         tsiFrame50.ForeColor = Color.White
         tsiFrame50.Tag = 7
-        tsiFrame50.Image = AppUtilities.LoadBitmap(My.Resources.imo, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        tsiFrame50.Image = AppUtilities.RenderMenuIcon(My.Resources.imo, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiFrame50.Click, AddressOf OnStyleItemClicked
 
         Dim tsiPlainText As ToolStripItem = tbbTableInsert.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 58591)))
         tsiPlainText.ForeColor = Color.White
         tsiPlainText.Tag = 4
-        tsiPlainText.Image = AppUtilities.LoadBitmap(My.Resources.imp, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        tsiPlainText.Image = AppUtilities.RenderMenuIcon(My.Resources.imp, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiPlainText.Click, AddressOf OnStyleItemClicked
 
         tbDesignBorderCreate.DropDownItems.Clear()
@@ -220,25 +217,25 @@ Partial Friend Class MelroliaExportForm
         Dim tsiAlignLeft As ToolStripItem = tbDesignBorderCreate.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 62561)))
         tsiAlignLeft.ForeColor = Color.White
         tsiAlignLeft.Tag = DESIGN_MENU_BORDER
-        tsiAlignLeft.Image = AppUtilities.LoadBitmap(My.Resources.imm, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        tsiAlignLeft.Image = AppUtilities.RenderMenuIcon(My.Resources.imm, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiAlignLeft.Click, AddressOf OnStyleItemClicked
 
         Dim tsiAlignCenter As ToolStripItem = tbDesignBorderCreate.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 61345)))
         tsiAlignCenter.ForeColor = Color.White
         tsiAlignCenter.Tag = 11
-        tsiAlignCenter.Image = AppUtilities.LoadBitmap(My.Resources.iml, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        tsiAlignCenter.Image = AppUtilities.RenderMenuIcon(My.Resources.iml, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiAlignCenter.Click, AddressOf OnStyleItemClicked
 
         Dim tsiAlignRight As ToolStripItem = tbDesignBorderCreate.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 57430)))
         tsiAlignRight.ForeColor = Color.White
         tsiAlignRight.Tag = 12
-        tsiAlignRight.Image = AppUtilities.LoadBitmap(My.Resources.imj, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        tsiAlignRight.Image = AppUtilities.RenderMenuIcon(My.Resources.imj, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiAlignRight.Click, AddressOf OnStyleItemClicked
 
         Dim tsiListState As ToolStripItem = tbDesignBorderCreate.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 59184)))
         tsiListState.ForeColor = Color.White
         tsiListState.Tag = 9
-        tsiListState.Image = AppUtilities.LoadBitmap(My.Resources.imk, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        tsiListState.Image = AppUtilities.RenderMenuIcon(My.Resources.imk, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiListState.Click, AddressOf OnStyleItemClicked
     End Sub
 
@@ -313,7 +310,7 @@ Partial Friend Class MelroliaExportForm
             End If
             SetItemImageFromTag(cTsi, StringTable.GetString("", 62758))
         Catch exnfc As Exception
-            AppUtilities.LogException(exnfc, StringTable.GetString("", 57432), "", False)
+            AppUtilities.LogError(exnfc, StringTable.GetString("", 57432), "", False)
         End Try
     End Sub
 

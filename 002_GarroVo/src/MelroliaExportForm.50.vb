@@ -3,9 +3,6 @@ Imports msplugin.basUtility
 Imports HtmlAgilityPack
 Imports System.Runtime.InteropServices
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -13,7 +10,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region "COPY & PASTE & DELETE"
 
-    Private Sub ProcessDrop(ByVal sender As Object, ByVal e As DragEffects.DropEventArgs)
+    Private Sub ProcessDrop(ByVal sender As Object, ByVal e As DragEffects.DragStopEventArgs)
         DropDelayTimer.Stop()
         Static bDropInProgress As Boolean = False
         If bDropInProgress Then
@@ -26,7 +23,7 @@ Partial Friend Class MelroliaExportForm
                 Case LibraryOperation.BlockLibrary
                     Document.HideDropMarker()
                     If m_picLastDragItemClicked IsNot Nothing Then
-                        m_picLastDragItemClicked.Cursor = CursorHelper.GetRestoreCursor(Me.Cursor)
+                        m_picLastDragItemClicked.Cursor = CursorHelper.GetDefaultCursor(Me.Cursor)
                         m_picLastDragItemClicked = Nothing
                     End If
                     If m_iInsertLibraryId = 0 Then
@@ -41,7 +38,7 @@ Partial Friend Class MelroliaExportForm
                     If m_sBlkDragInsertBefore = StringTable.GetString("", 58858) Then
                         m_sBlkDragInsertBefore = String.Empty
                     End If
-                    Dim oBlock As BlockEntry = Nothing
+                    Dim oBlock As HtmlBlock = Nothing
                     If Not e.Cancel AndAlso m_bLibraryDropPositionOk Then
                         If BlockDragHandler IsNot Nothing AndAlso BlockDragHandler.Visible Then
                             BlockDragHandler.Hide()
@@ -53,16 +50,16 @@ Partial Friend Class MelroliaExportForm
                         Exit Select
                     End If
                     If m_iInsertLibraryId < 1000000 Then
-                        AppUtilities.TrackAction(AppUtilities.ActionKind.ElementDrag, StringTable.GetString("", 62788) & CStr(m_iInsertLibraryId))
+                        AppUtilities.AddJournalEntry(AppUtilities.CommandKind.ElementDrag, StringTable.GetString("", 62788) & CStr(m_iInsertLibraryId))
                     Else
-                        AppUtilities.TrackAction(AppUtilities.ActionKind.ElementDrag, StringTable.GetString("", 60787))
+                        AppUtilities.AddJournalEntry(AppUtilities.CommandKind.ElementDrag, StringTable.GetString("", 60787))
                     End If
                     m_iInsertLibraryId = 0
                     m_bImageGalleryDragging = False
                     m_sBlkDragInsertBefore = String.Empty
                     m_sBlkDragInsertAfter = String.Empty
                     m_bLibraryDropPositionOk = False
-                    If oBlock.RequiresRegistration AndAlso AppUtilities.ReadSetting(StringTable.GetString("", 58427), False) = False Then
+                    If oBlock.RequiresRegistration AndAlso AppUtilities.GetSetting(StringTable.GetString("", 58427), False) = False Then
                         Dim eState As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
                         Select Case New Random().Next(1, 4)
                             Case 1
@@ -75,24 +72,24 @@ Partial Friend Class MelroliaExportForm
                                 eState = My.Application.QueryRegistration(False)
                         End Select
                         Dim bDontShowAgain As Boolean = False
-                        Dim sTitle As String = StringFormatter.Translate(StringTable.GetString("", 60558), New String() {})
+                        Dim sTitle As String = StringFormatter.Format(StringTable.GetString("", 60558), New String() {})
                         If eState = AppUtilities.MelroliaRegistrationStateEnum.Basic Then
                             Dim bLinkClicked As Boolean = False
-                            Dim sLinkText As String = StringFormatter.Translate(StringTable.GetString("", 62991), New String() {})
-                            Dim sMessage As String = StringFormatter.Translate(StringTable.GetString("", 61479), New String() {}) & StringTable.GetString("", 63510) & StringFormatter.Translate(StringTable.GetString("", 60420), New String() {}) & StringTable.GetString("", 62646) & StringFormatter.Translate(StringTable.GetString("", 58741), New String() {}) & StringTable.GetString("", 63510) & StringFormatter.Translate(StringTable.GetString("", 58945), New String() {})
+                            Dim sLinkText As String = StringFormatter.Format(StringTable.GetString("", 62991), New String() {})
+                            Dim sMessage As String = StringFormatter.Format(StringTable.GetString("", 61479), New String() {}) & StringTable.GetString("", 63510) & StringFormatter.Format(StringTable.GetString("", 60420), New String() {}) & StringTable.GetString("", 62646) & StringFormatter.Format(StringTable.GetString("", 58741), New String() {}) & StringTable.GetString("", 63510) & StringFormatter.Format(StringTable.GetString("", 58945), New String() {})
                             AppUtilities.ShowMessageWithLink(Me, sMessage, AppUtilities.MessageSeverity.Information, sTitle, bDontShowAgain, sLinkText, bLinkClicked)
                             If bLinkClicked Then
-                                AppUtilities.OpenUrl(StringTable.GetString("", 59215) & AppUtilities.ProductName & StringTable.GetString("", 57740) & LocaleSettings.ReadLanguage(LocaleSettings.InstallFolder))
+                                AppUtilities.OpenUrl(StringTable.GetString("", 59215) & AppUtilities.ProductName & StringTable.GetString("", 57740) & LocaleSettings.GetValue(LocaleSettings.InstallFolder))
                             End If
                         Else
-                            Dim sMessage As String = StringFormatter.Translate(StringTable.GetString("", 61479), New String() {}) & StringTable.GetString("", 63510) & StringFormatter.Translate(StringTable.GetString("", 60420), New String() {}) & StringTable.GetString("", 62646) & StringFormatter.Translate(StringTable.GetString("", 58741), New String() {})
+                            Dim sMessage As String = StringFormatter.Format(StringTable.GetString("", 61479), New String() {}) & StringTable.GetString("", 63510) & StringFormatter.Format(StringTable.GetString("", 60420), New String() {}) & StringTable.GetString("", 62646) & StringFormatter.Format(StringTable.GetString("", 58741), New String() {})
                             AppUtilities.ShowMessage(Me, sMessage, AppUtilities.MessageSeverity.Information, sTitle, bDontShowAgain)
                         End If
                         If bDontShowAgain Then
-                            AppUtilities.WriteSetting(StringTable.GetString("", 58427), True)
+                            AppUtilities.SaveSetting(StringTable.GetString("", 58427), True)
                         End If
                     End If
-                    If oBlock IsNot Nothing AndAlso oBlock.EditImageOnInsert AndAlso AppUtilities.ReadSetting(StringTable.GetString("", 60067), True) = True Then
+                    If oBlock IsNot Nothing AndAlso oBlock.EditImageOnInsert AndAlso AppUtilities.GetSetting(StringTable.GetString("", 60067), True) = True Then
                         Dim oImage As HtmlElement = Document.FindFirstImage(oBlock)
                         If oImage IsNot Nothing Then
                             EditImageElement(oImage, False)
@@ -126,7 +123,7 @@ Partial Friend Class MelroliaExportForm
                     m_bSocialDragInit = False
                     Document.HideDropMarker()
                     If m_picLastDragItemClicked IsNot Nothing Then
-                        m_picLastDragItemClicked.Cursor = CursorHelper.GetRestoreCursor(Me.Cursor)
+                        m_picLastDragItemClicked.Cursor = CursorHelper.GetDefaultCursor(Me.Cursor)
                         m_picLastDragItemClicked = Nothing
                     End If
                     If m_iInsertLibraryId = 0 Then
@@ -141,10 +138,10 @@ Partial Friend Class MelroliaExportForm
                     If Not e.Cancel AndAlso m_bLibraryDropPositionOk AndAlso m_tLibraryDragInfo.CellId.ToLower() = StringTable.GetString("", 62493) AndAlso m_tLibraryDragInfo.ElementId.ToLower() = StringTable.GetString("", 62493) AndAlso m_tLibraryDragInfo.Position = StyleModel.DragElement.DropPosition.After AndAlso Document.Blocks.Count = 0 Then
                         Dim sTemplate, sBlockGuid, sCellGuid As String
                         Dim abtTemplate As Byte()
-                        If AppUtilities.ReadSetting(StringTable.GetString("", 61299), False) = False Then
+                        If AppUtilities.GetSetting(StringTable.GetString("", 61299), False) = False Then
                             Dim bDontShowAgain As Boolean = False
-                            AppUtilities.ShowMessage(Me, StringFormatter.Translate(StringTable.GetString("", 59876), New String() {}), AppUtilities.MessageSeverity.Information, StringFormatter.Translate(StringTable.GetString("", 60558), New String() {}), bDontShowAgain)
-                            AppUtilities.WriteSetting(StringTable.GetString("", 61299), bDontShowAgain)
+                            AppUtilities.ShowMessage(Me, StringFormatter.Format(StringTable.GetString("", 59876), New String() {}), AppUtilities.MessageSeverity.Information, StringFormatter.Format(StringTable.GetString("", 60558), New String() {}), bDontShowAgain)
+                            AppUtilities.SaveSetting(StringTable.GetString("", 61299), bDontShowAgain)
                         End If
                         sTemplate = My.Resources.hzm
                         sBlockGuid = System.Guid.NewGuid().ToString()
@@ -174,7 +171,7 @@ Partial Friend Class MelroliaExportForm
                         HandleLibraryInsertDrop()
                         m_sSelectionBeforeDrag = String.Empty
                     End If
-                    AppUtilities.TrackAction(AppUtilities.ActionKind.ElementDrag, m_eLibraryOperation.ToString())
+                    AppUtilities.AddJournalEntry(AppUtilities.CommandKind.ElementDrag, m_eLibraryOperation.ToString())
 
                 Case LibraryOperation.ImageMove, LibraryOperation.ButtonMove, LibraryOperation.TextMove, LibraryOperation.SocialMove
                     Document.HideDropMarker()
@@ -191,7 +188,7 @@ Partial Friend Class MelroliaExportForm
             m_bDragMoveFormShown = False
             m_oBlockCopy = Nothing
             m_iBlockMoveSourceIndex = -1
-            AppUtilities.DisposeObject(m_oDragMoveImage)
+            AppUtilities.SafeDispose(m_oDragMoveImage)
             m_iInsertLibraryId = 0
             m_bImageGalleryDragging = False
             m_sBlkDragInsertBefore = String.Empty

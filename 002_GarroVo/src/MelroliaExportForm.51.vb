@@ -1,6 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -14,7 +11,7 @@ Partial Friend Class MelroliaExportForm
 		If eCurrentElement Is Nothing Then Exit Sub
 		Dim eCurrentElement_Temp As HtmlElement = eCurrentElement.Parent
 		Do Until eCurrentElement_Temp Is Nothing
-			Dim bIdIsEmailStuff As Boolean = ElementHelper.GetCleanElementId(eCurrentElement_Temp).StartsWith(StringTable.GetString("", 61144))
+			Dim bIdIsEmailStuff As Boolean = ElementHelper.GetElementId(eCurrentElement_Temp).StartsWith(StringTable.GetString("", 61144))
 			If bIdIsEmailStuff Then Exit Do
 			eCurrentElement_Temp = eCurrentElement_Temp.Parent
 		Loop
@@ -26,7 +23,7 @@ Partial Friend Class MelroliaExportForm
 		End If
 	End Sub
 
-	Private Sub SetDragInsertMarkers(ByVal sender As Object, ByVal e As StyleModel.ItemIndexArgs)
+	Private Sub SetDragInsertMarkers(ByVal sender As Object, ByVal e As StyleModel.InsertEventArgs)
 
 		Try
 
@@ -47,7 +44,7 @@ Partial Friend Class MelroliaExportForm
 			End Select
 
         Catch ex As Exception
-            AppUtilities.WriteError(ex, StringTable.GetString("", 60236), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 60236), "", False)
         End Try
 
     End Sub
@@ -88,7 +85,7 @@ Partial Friend Class MelroliaExportForm
                 AppUtilities.glb_bDontRenewGuids = True
             End If
 
-            Dim oAddedLibItem As BlockEntry = Document.AddLibooToTextLibrary(sTabSel, bComposit, sSubFolder, sText, Nothing)
+            Dim oAddedLibItem As HtmlBlock = Document.AddLibooToTextLibrary(sTabSel, bComposit, sSubFolder, sText, Nothing)
 
 
             If oAddedLibItem Is Nothing Then
@@ -112,7 +109,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.HideToolTip()
-            AppUtilities.WriteError(ex, StringTable.GetString("", 58020), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 58020), "", False)
             Me.Cursor = Cursors.Default
             If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
@@ -137,14 +134,14 @@ Partial Friend Class MelroliaExportForm
 		Try
 			picTextStdView.Image = CType(CreateViewButtonImage(True, MelroliaLibraryViewEnum.Texts, 0), Image)
 		Catch ex As Exception
-			AppUtilities.WriteError(ex, StringTable.GetString("", 63212), "", False)
+			AppUtilities.LogError(ex, StringTable.GetString("", 63212), "", False)
 		End Try
 	End Sub
 	Private Sub ResetTextPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		Try
 			picTextStdView.Image = CType(CreateViewButtonImage(False, MelroliaLibraryViewEnum.Texts, 0), Image)
 		Catch ex As Exception
-			AppUtilities.WriteError(ex, StringTable.GetString("", 60496), "", False)
+			AppUtilities.LogError(ex, StringTable.GetString("", 60496), "", False)
 		End Try
 	End Sub
 	Private Sub OnLibraryItemMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -160,7 +157,7 @@ Partial Friend Class MelroliaExportForm
 			BeginBlockDrag(CInt(_picb.Tag), DpiScaler.ScaleImage(_picb.Image), e.Location, LibraryOperation.Text, False, Nothing)
 
 		Catch ex As Exception
-			AppUtilities.WriteError(ex, StringTable.GetString("", 59757), "", False)
+			AppUtilities.LogError(ex, StringTable.GetString("", 59757), "", False)
 		End Try
 
 	End Sub
@@ -185,7 +182,7 @@ Partial Friend Class MelroliaExportForm
 					PageContextMenu.Items.Clear()
 
 					Dim tsmiAddClick As ToolStripMenuItem = CType(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetString("", 62443), New String() {}) & StringTable.GetString("", 59775)), ToolStripMenuItem)
-					tsmiAddClick.Image = AppUtilities.GetScaledBitmap(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+					tsmiAddClick.Image = AppUtilities.RenderMenuIcon(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
 					tsmiAddClick.Tag = 1
 					tsmiAddClick.BackColor = AppUtilities.clrMelroliaMenuBack
 					tsmiAddClick.ForeColor = Color.White
@@ -193,13 +190,13 @@ Partial Friend Class MelroliaExportForm
 					CType(PageContextMenu.Items.Add(StringTable.GetString("", 61008)), ToolStripSeparator).BackColor = AppUtilities.clrMelroliaMenuBack
 
 					Dim tsmiAddNew As ToolStripMenuItem = CType(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetString("", 57500), New String() {}) & StringTable.GetString("", 59775)), ToolStripMenuItem)
-					tsmiAddNew.Image = AppUtilities.GetScaledBitmap(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+					tsmiAddNew.Image = AppUtilities.RenderMenuIcon(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
 					tsmiAddNew.Tag = 2
 					tsmiAddNew.BackColor = AppUtilities.clrMelroliaMenuBack
 					tsmiAddNew.ForeColor = Color.White
 					AddHandler tsmiAddNew.Click, AddressOf OnContextMenuItemClick3
 					Dim tsmiCorrectCurrent As ToolStripMenuItem = CType(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetString("", 63739), New String() {CType(cbTexts, ComboBox).Text})), ToolStripMenuItem)
-					tsmiCorrectCurrent.Image = AppUtilities.GetScaledBitmap(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+					tsmiCorrectCurrent.Image = AppUtilities.RenderMenuIcon(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
 					tsmiCorrectCurrent.Tag = 3
 					tsmiCorrectCurrent.BackColor = AppUtilities.clrMelroliaMenuBack
 					tsmiCorrectCurrent.ForeColor = Color.White
@@ -210,7 +207,7 @@ Partial Friend Class MelroliaExportForm
 			End Select
 
 		Catch ex As Exception
-			AppUtilities.WriteError(ex, StringTable.GetString("", 59511), "", False)
+			AppUtilities.LogError(ex, StringTable.GetString("", 59511), "", False)
 		End Try
 
 	End Sub
@@ -251,7 +248,7 @@ Partial Friend Class MelroliaExportForm
 			End Select
 
 		Catch ex As Exception
-			AppUtilities.WriteError(ex, StringTable.GetString("", 59140), "", False)
+			AppUtilities.LogError(ex, StringTable.GetString("", 59140), "", False)
 			If AppUtilities.SilentMode = False Then
 				ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
 			End If
@@ -276,10 +273,10 @@ Partial Friend Class MelroliaExportForm
 					m_bTextDragInit = True
 					Dim oDragStartPic As PictureBox = CType(sender, PictureBox)
 					m_picLastDragItemClicked = oDragStartPic
-					oDragStartPic.Cursor = CursorHelper.GetMoveCursor(Me.Cursor)
+					oDragStartPic.Cursor = CursorHelper.CreateGrabCursor(Me.Cursor)
 			End Select
         Catch ex As Exception
-            AppUtilities.WriteError(ex, StringTable.GetString("", 59747), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 59747), "", False)
         End Try
     End Sub
 
@@ -293,15 +290,15 @@ Partial Friend Class MelroliaExportForm
             If nPreselect < 1000000 Then Exit Sub
             m_oTextHighLight.Rect = oRect
 
-            m_oTextHighLight.Rect.Inflate(DpiScaler.ScaleDpi(m_iHighlightPenSize), DpiScaler.ScaleDpi(m_iHighlightPenSize))
+            m_oTextHighLight.Rect.Inflate(DpiScaler.Scale(m_iHighlightPenSize), DpiScaler.Scale(m_iHighlightPenSize))
             m_oTextHighLight.Alpha = 255
-            m_oTextHighLight.Rect.Width += DpiScaler.ScaleDpi(1)
-            m_oTextHighLight.Rect.Height += DpiScaler.ScaleDpi(1)
+            m_oTextHighLight.Rect.Width += DpiScaler.Scale(1)
+            m_oTextHighLight.Rect.Height += DpiScaler.Scale(1)
             pnlTextView.Refresh()
 
             Dim bModificationSuccess = False
 
-            Using dlgAddNew As New BlockLibraryDialog(nPreselect, LibraryOperation.Text)
+            Using dlgAddNew As New BlockPropertiesForm(nPreselect, LibraryOperation.Text)
 
                 SetLightboxVisible(True, True, 0UI)
                 Dim dr As DialogResult = dlgAddNew.ShowDialog(Me)
@@ -324,7 +321,7 @@ Partial Friend Class MelroliaExportForm
             FlashHighlight(nPreselect, pnlTextView, m_oTextHighLight, StringTable.GetString("", 61566))
 
         Catch ex As Exception
-            AppUtilities.WriteError(ex, StringTable.GetString("", 62095), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 62095), "", False)
             If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
@@ -348,7 +345,7 @@ Partial Friend Class MelroliaExportForm
 
             m_oTextHighLight.Rect = oRect
 
-            m_oTextHighLight.Rect.Inflate(DpiScaler.ScaleDpi(m_iHighlightPenSize), DpiScaler.ScaleDpi(m_iHighlightPenSize))
+            m_oTextHighLight.Rect.Inflate(DpiScaler.Scale(m_iHighlightPenSize), DpiScaler.Scale(m_iHighlightPenSize))
             m_oTextHighLight.Alpha = 255
             pnlTextView.Refresh()
 
@@ -367,7 +364,7 @@ Partial Friend Class MelroliaExportForm
                     Exit For
                 End If
             Next
-            AppUtilities.SaveToFileXML(AppUtilities.glb_TextData, LibraryOperation.Text)
+            AppUtilities.SaveLibraryData(AppUtilities.glb_TextData, LibraryOperation.Text)
             Dim sFull As String = IO.Path.Combine(AppUtilities.LibraryFolder, sDelete)
             ' Delete folder
             If System.IO.Directory.Exists(sFull) Then
@@ -381,7 +378,7 @@ Partial Friend Class MelroliaExportForm
 
             RefreshOnDataChange(AppUtilities.glb_TextData, 0, True)
         Catch ex As Exception
-            AppUtilities.WriteError(ex, StringTable.GetString("", 60032), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 60032), "", False)
             If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
@@ -399,7 +396,7 @@ Partial Friend Class MelroliaExportForm
             picButtonStdView.Image = CType(CreateViewButtonImage(True, MelroliaLibraryViewEnum.Buttons, 0), Image)
 
         Catch ex As Exception
-            AppUtilities.WriteError(ex, StringTable.GetString("", 63236), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 63236), "", False)
         End Try
     End Sub
     Private Sub ResetButtonPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -408,7 +405,7 @@ Partial Friend Class MelroliaExportForm
             picButtonStdView.Image = CType(CreateViewButtonImage(False, MelroliaLibraryViewEnum.Buttons, 0), Image)
 
         Catch ex As Exception
-            AppUtilities.WriteError(ex, StringTable.GetString("", 57857), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 57857), "", False)
         End Try
     End Sub
     Private Sub RefreshButtonLibrary(ByVal sender As System.Object, ByVal e As System.EventArgs)

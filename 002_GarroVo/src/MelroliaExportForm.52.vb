@@ -16,7 +16,7 @@ Partial Friend Class MelroliaExportForm
 
       Dim pb As PictureBox = TryCast(sender, PictureBox)
       If (pb Is Nothing) Then Exit Sub
-      BeginBlockDrag(CInt(pb.Tag), DpiScaler.ImageFit(pb.Image), e.Location, LibraryOperation.Button, False, Nothing)
+      BeginBlockDrag(CInt(pb.Tag), DpiScaler.ScaleImage(pb.Image), e.Location, LibraryOperation.Button, False, Nothing)
 
     Catch ex As Exception
       AppUtilities.LogError(ex, StringTable.GetString("", 61758), "", False)
@@ -41,13 +41,13 @@ Partial Friend Class MelroliaExportForm
           If pb Is m_picSpacerSnippet Then Exit Sub
           Dim iID As Integer = CInt(Val(pb.Tag))
 
-          If Not (AppUtilities.glb_APVer_sup = True) AndAlso (iID <= 999999) Then Exit Sub ' don't show menu for default items
+          If Not (AppUtilities.DeveloperMode = True) AndAlso (iID <= 999999) Then Exit Sub ' don't show menu for default items
 
           PageContextMenu.Items.Clear()
 
           'CREATE MODIFY OPTION
           Dim mItem As ToolStripMenuItem = CType(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetString("", 58111), New String() {}) & StringTable.GetString("", 59775)), ToolStripMenuItem)
-          mItem.Image = AppUtilities.CreateRotateFlip(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+          mItem.Image = AppUtilities.RenderMenuIcon(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
           mItem.Tag = 1
           mItem.BackColor = AppUtilities.colDarkerGrayBackground
           mItem.ForeColor = Color.White
@@ -57,14 +57,14 @@ Partial Friend Class MelroliaExportForm
           cmSeparator1.BackColor = AppUtilities.colDarkerGrayBackground
 
           Dim aItem As ToolStripMenuItem = CType(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetString("", 62811), New String() {}) & StringTable.GetString("", 59775)), ToolStripMenuItem)
-          aItem.Image = AppUtilities.CreateRotateFlip(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+          aItem.Image = AppUtilities.RenderMenuIcon(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
           aItem.Tag = 2
           aItem.BackColor = AppUtilities.colDarkerGrayBackground
           aItem.ForeColor = Color.White
           AddHandler aItem.Click, AddressOf OnContextMenuItemClick4
 
           Dim gItem As ToolStripMenuItem = CType(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetString("", 63739), New String() {CType(cmbxMelroliaLibType, ComboBox).Text})), ToolStripMenuItem)
-          gItem.Image = AppUtilities.CreateRotateFlip(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+          gItem.Image = AppUtilities.RenderMenuIcon(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
           gItem.Tag = 3
           gItem.BackColor = AppUtilities.colDarkerGrayBackground
           gItem.ForeColor = Color.White
@@ -122,7 +122,7 @@ Partial Friend Class MelroliaExportForm
 
     Catch ex As Exception
       AppUtilities.LogError(ex, StringTable.GetString("", 60045), "", False)
-      If Not AppUtilities.glb_NoMsgBoxDebug Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+      If Not AppUtilities.SilentMode Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
     End Try
   End Sub
 
@@ -176,7 +176,7 @@ Partial Friend Class MelroliaExportForm
 
       Dim bChanges As Boolean
 
-      Using dlg As New BlockLibraryDialog(ID, LibraryOperation.Button)
+      Using dlg As New BlockPropertiesForm(ID, LibraryOperation.Button)
         SetLightboxVisible(True, True, 0UI)
         Select Case dlg.ShowDialog(Me)
           Case Windows.Forms.DialogResult.OK  'selection made OK clicked
@@ -199,7 +199,7 @@ Partial Friend Class MelroliaExportForm
 
     Catch ex As Exception
       AppUtilities.LogError(ex, StringTable.GetString("", 61614), "", False)
-      If Not AppUtilities.glb_NoMsgBoxDebug Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+      If Not AppUtilities.SilentMode Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
 
     Finally
       m_oButtonHighLight.Rect = Rectangle.Empty
@@ -245,10 +245,10 @@ Partial Friend Class MelroliaExportForm
           Exit For
         End If
       Next idx
-      AppUtilities.WriteImageOrButtonLibraryToDisk(AppUtilities.glb_ButtonData, LibraryOperation.Button)
+      AppUtilities.SaveLibraryData(AppUtilities.glb_ButtonData, LibraryOperation.Button)
 
       'Delete dir
-      Dim sButtonDir As String = System.IO.Path.Combine(AppUtilities.pf_CurrentPaintTypeFolder, sButtonDataNode)
+      Dim sButtonDir As String = System.IO.Path.Combine(AppUtilities.ButtonLibraryPath, sButtonDataNode)
       If IO.Directory.Exists(sButtonDir) Then
         Try
           IO.Directory.Delete(sButtonDir, True)
@@ -262,7 +262,7 @@ Partial Friend Class MelroliaExportForm
 
     Catch ex As Exception
       AppUtilities.LogError(ex, StringTable.GetString("", 61168), "", False)
-      If Not AppUtilities.glb_NoMsgBoxDebug Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+      If Not AppUtilities.SilentMode Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
 
     Finally
       m_oButtonHighLight.Rect = Rectangle.Empty
@@ -281,7 +281,7 @@ Partial Friend Class MelroliaExportForm
   ''' </summary>
   Private Sub ApplyHtmlStyleChange()
     Try
-      Dim sSelectedTag As String = Document.SelectedHtmlObjectElementID
+      Dim sSelectedTag As String = Document.SelectedElementId
       If (sSelectedTag = String.Empty) Then Exit Sub
       If Not sSelectedTag.StartsWith(StringTable.GetString("", 58231)) Then Exit Sub
 
@@ -315,7 +315,7 @@ Partial Friend Class MelroliaExportForm
 
         ApplyStyle(StringTable.GetString("", 61280), ContentEvents.ChangeKind.Button, hepictureID.OuterHtml, True, sSelectedTag, Nothing, "", "", False, Nothing, 0)
 
-        AppUtilities.NotifyAction(AppUtilities.ActionKind.StyleElementChange, StringTable.GetString("", 61622))
+        AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.GetString("", 61622))
 
         Document.ReloadAndRefreshFromDB()
 
@@ -374,7 +374,7 @@ Partial Friend Class MelroliaExportForm
       Dim pb As PictureBox = TryCast(sender, PictureBox)
       If (pb Is Nothing) Then Exit Sub
       Dim ImageID As Integer = CInt(Val(pb.Tag))
-      BeginBlockDrag(Math.Abs(ImageID), DpiScaler.ImageFit(pb.Image), e.Location, LibraryOperation.Image, (ImageID < 0), Nothing)
+      BeginBlockDrag(Math.Abs(ImageID), DpiScaler.ScaleImage(pb.Image), e.Location, LibraryOperation.Image, (ImageID < 0), Nothing)
 
     Catch ex As Exception
       AppUtilities.LogError(ex, StringTable.GetString("", 59154), "", False)

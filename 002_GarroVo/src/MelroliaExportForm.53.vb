@@ -5,8 +5,6 @@ Imports System.Drawing.Drawing2D
 Imports System.Web
 Imports System.ComponentModel
 
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
-<System.Runtime.InteropServices.ComVisible(True)>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -22,12 +20,12 @@ Partial Friend Class MelroliaExportForm
 
                 Select Case (m.Button)
                     Case System.Windows.Forms.MouseButtons.Left
-                        pcb.Cursor = CursorHelper.bfg(Me.Cursor)
-                        If (pcb Is jbj AndAlso AppUtilities.hgp(StringTable.htk("", 61887), True) = True) Then
+                        pcb.Cursor = CursorHelper.CreateOpenHandCursor(Me.Cursor)
+                        If (pcb Is jbj AndAlso AppUtilities.GetSetting(StringTable.htk("", 61887), True) = True) Then
                             SetLightboxVisible(True, True, 0UI)
-                            Using frm As New OptionsDialog(StringFormatter.bfz(StringTable.htk("", 57601)), StringTable.htk("", 62583), StringTable.htk("", 60785))
+                            Using frm As New MessageDialog(StringFormatter.Format(StringTable.htk("", 57601)), StringTable.htk("", 62583), StringTable.htk("", 60785))
                                 frm.ShowDialog(Me)
-                                AppUtilities.hgr(StringTable.htk("", 61887), Not (frm.jff.Checked))
+                                AppUtilities.SaveSetting(StringTable.htk("", 61887), Not (frm.jff.Checked))
                             End Using
                             SetLightboxVisible(False, True, 0UI)
                         End If
@@ -35,27 +33,27 @@ Partial Friend Class MelroliaExportForm
                         If (pcb Is jbj) Then Exit Sub
 
                         Dim id As Integer = CInt(Val(pcb.Tag))
-                        If (Not (AppUtilities.lgh) AndAlso id < 1000000) Then Exit Sub
+                        If (Not (AppUtilities.DeveloperMode) AndAlso id < 1000000) Then Exit Sub
 
                         PageContextMenu.Items.Clear()
 
-                        Dim AddImageItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.bfz(StringTable.htk("", 62591)) & StringTable.htk("", 59775)), ToolStripMenuItem)
-                        AddImageItem.Image = AppUtilities.hhj(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0F)
+                        Dim AddImageItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.htk("", 62591)) & StringTable.htk("", 59775)), ToolStripMenuItem)
+                        AddImageItem.Image = AppUtilities.RenderMenuIcon(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0F)
                         AddImageItem.Tag = 1
                         AddImageItem.BackColor = AppUtilities.led
                         AddImageItem.ForeColor = Color.White
                         AddHandler AddImageItem.Click, AddressOf pmn_Click
                         DirectCast(PageContextMenu.Items.Add(StringTable.htk("", 61008)), ToolStripSeparator).BackColor = AppUtilities.led
 
-                        Dim ApplySelectedLibOptionItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.bfz(StringTable.htk("", 60271)) & StringTable.htk("", 59775)), ToolStripMenuItem)
-                        ApplySelectedLibOptionItem.Image = AppUtilities.hhj(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0F)
+                        Dim ApplySelectedLibOptionItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.htk("", 60271)) & StringTable.htk("", 59775)), ToolStripMenuItem)
+                        ApplySelectedLibOptionItem.Image = AppUtilities.RenderMenuIcon(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0F)
                         ApplySelectedLibOptionItem.Tag = 2
                         ApplySelectedLibOptionItem.BackColor = AppUtilities.led
                         ApplySelectedLibOptionItem.ForeColor = Color.White
                         AddHandler ApplySelectedLibOptionItem.Click, AddressOf pmn_Click
 
-                        Dim ApplyWithOption As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.bfz(StringTable.htk("", 63739), ixo.Text)), ToolStripMenuItem)
-                        ApplyWithOption.Image = AppUtilities.hhj(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0F)
+                        Dim ApplyWithOption As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.htk("", 63739), ixo.Text)), ToolStripMenuItem)
+                        ApplyWithOption.Image = AppUtilities.RenderMenuIcon(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0F)
                         ApplyWithOption.Tag = 3
                         ApplyWithOption.BackColor = AppUtilities.led
                         ApplyWithOption.ForeColor = Color.White
@@ -69,7 +67,7 @@ Partial Friend Class MelroliaExportForm
 
             End While
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 58353), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 58353), "", False)
             SetLightboxVisible(False, True, 0UI)
         End Try
 
@@ -117,8 +115,8 @@ Partial Friend Class MelroliaExportForm
                 Exit While
             End While
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 62954), "", False)
-            If (Not (AppUtilities.lgt)) Then
+            AppUtilities.LogError(ex, StringTable.htk("", 62954), "", False)
+            If (Not (AppUtilities.SilentMode)) Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         End Try
@@ -137,10 +135,10 @@ Partial Friend Class MelroliaExportForm
                 m_bImageDragInit = True
                 Dim pcb As PictureBox = DirectCast(e, PictureBox)
                 m_picLastDragItemClicked = pcb
-                pcb.Cursor = CursorHelper.bfh(Me.Cursor)
+                pcb.Cursor = CursorHelper.CreateGrabCursor(Me.Cursor)
             End If
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 62579), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62579), "", False)
         End Try
     End Sub
     Private Sub ExecuteImageSelection(ByVal pcb As PictureBox)
@@ -154,17 +152,17 @@ Partial Friend Class MelroliaExportForm
 
             With (m_oImageHighLight)
                 .Rect = m
-                .Rect.Inflate(DpiScaler.bef(m_iHighlightPenSize), DpiScaler.bef(m_iHighlightPenSize))
+                .Rect.Inflate(DpiScaler.Scale(m_iHighlightPenSize), DpiScaler.Scale(m_iHighlightPenSize))
                 .Alpha = 255
-                .Rect.Width += DpiScaler.bef(1)
-                .Rect.Height += DpiScaler.bef(1)
+                .Rect.Width += DpiScaler.Scale(1)
+                .Rect.Height += DpiScaler.Scale(1)
                 Me.jav.Refresh()
             End With
 
             Dim blnInsertSuccessful As Boolean = False
 
 
-            Using frm As New BlockLibraryDialog(e, LibraryOperation.Image)
+            Using frm As New BlockPropertiesForm(e, LibraryOperation.Image)
                 SetLightboxVisible(True, True, 0UI)
                 With (frm)
                     Select Case (.ShowDialog(Me))
@@ -185,8 +183,8 @@ Partial Friend Class MelroliaExportForm
                 FlashHighlight(e, jav, m_oImageHighLight, StringTable.htk("", 59996))
             End If
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 57355), "", False)
-            If (Not (AppUtilities.lgt)) Then
+            AppUtilities.LogError(ex, StringTable.htk("", 57355), "", False)
+            If (Not (AppUtilities.SilentMode)) Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
@@ -209,13 +207,13 @@ Partial Friend Class MelroliaExportForm
 
             With (m_oImageHighLight)
                 .Rect = m
-                .Rect.Inflate(DpiScaler.bef(m_iHighlightPenSize), DpiScaler.bef(m_iHighlightPenSize))
+                .Rect.Inflate(DpiScaler.Scale(m_iHighlightPenSize), DpiScaler.Scale(m_iHighlightPenSize))
                 .Alpha = 255
                 Me.jav.Refresh()
             End With
 
             If (confirm) Then
-                If (Me.ShowMessageBox(StringFormatter.bfz(StringTable.htk("", 58777)), AppUtilities.MessageSeverity.Question Or AppUtilities.MessageSeverity.OkCancel, True) = MsgBoxResult.Cancel) Then
+                If (Me.ShowMessageBox(StringFormatter.Format(StringTable.htk("", 58777)), AppUtilities.MessageSeverity.Question Or AppUtilities.MessageSeverity.OkCancel, True) = MsgBoxResult.Cancel) Then
                     Exit Sub
                 End If
             End If
@@ -230,8 +228,8 @@ Partial Friend Class MelroliaExportForm
                     Exit For
                 End If
             Next
-            AppUtilities.hpy(AppUtilities.glb_ImageData, LibraryOperation.Image)
-            Dim imgPath As String = Path.Combine(AppUtilities.lfq, strDirName)
+            AppUtilities.SaveLibraryData(AppUtilities.glb_ImageData, LibraryOperation.Image)
+            Dim imgPath As String = Path.Combine(AppUtilities.ImageLibraryPath, strDirName)
             If (Directory.Exists(imgPath)) Then
                 Try
                     Directory.Delete(imgPath, True)
@@ -242,8 +240,8 @@ Partial Friend Class MelroliaExportForm
             RefreshOnDataChange(AppUtilities.glb_ImageData, 0, True)
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 59635), "", False)
-            If (Not (AppUtilities.lgt)) Then
+            AppUtilities.LogError(ex, StringTable.htk("", 59635), "", False)
+            If (Not (AppUtilities.SilentMode)) Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
@@ -257,7 +255,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub UpdateJsElementsBasedOnStylePropertyChanges()
         Try
-            Dim strChangedClassId As String = Document.kus
+            Dim strChangedClassId As String = Document.SelectedElementId
 
             Select Case (strChangedClassId)
                 Case (String.Empty)
@@ -296,8 +294,8 @@ Partial Friend Class MelroliaExportForm
                     Throw New Exception(StringTable.htk("", 59727))
                 End If
                 ApplyStyle(StringTable.htk("", 58373), ContentEvents.ChangeKind.ImageStyle, iconDiv.OuterHtml, True, strSocialDivElemId, Nothing, "", "", False, Nothing, 0)
-                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 61483))
-                Document.gda()
+                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 61483))
+                Document.UpdateSelection()
                 AddBlocksWithWidthCheck(aobjListOfNodesContainingThisClass)
             Else
                 UndoRedo.hdb()
@@ -305,7 +303,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 58253), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 58253), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
         End Try
@@ -323,14 +321,14 @@ Partial Friend Class MelroliaExportForm
         Try
             jch.Image = CreateViewButtonImage(True, MelroliaLibraryViewEnum.Socials, 0)
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 63343), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 63343), "", False)
         End Try
     End Sub
     Private Sub SocialViewButton_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             jch.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Socials, 0)
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 62941), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62941), "", False)
         End Try
     End Sub
     Private Sub Social_MouseMove(ByVal e As Object, ByVal m As System.Windows.Forms.MouseEventArgs)
@@ -345,12 +343,12 @@ Partial Friend Class MelroliaExportForm
                 If (objPcb Is Nothing) Then
                     Exit Sub
                 End If
-                BeginBlockDrag(CInt(objPcb.Tag), DpiScaler.bdt(objPcb.Image), m.Location, LibraryOperation.Social, False, Nothing)
+                BeginBlockDrag(CInt(objPcb.Tag), DpiScaler.ScaleImage(objPcb.Image), m.Location, LibraryOperation.Social, False, Nothing)
                 Exit While
             End While
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 59388), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 59388), "", False)
         End Try
     End Sub
 

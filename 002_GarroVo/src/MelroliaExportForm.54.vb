@@ -7,9 +7,6 @@ Imports msplugin
 Imports System.Drawing.Imaging
 Imports System.Runtime.InteropServices
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -24,7 +21,7 @@ Partial Friend Class MelroliaExportForm
 
             Select Case m.Button
                 Case Windows.Forms.MouseButtons.Left
-                    pic.Cursor = CursorHelper.GetMouseCursor(Me.Cursor)
+                    pic.Cursor = CursorHelper.CreateOpenHandCursor(Me.Cursor)
                     Exit Sub
             End Select
 
@@ -40,7 +37,7 @@ Partial Friend Class MelroliaExportForm
 
             'show menu
             PageContextMenu.Items.Clear()
-            Dim editItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(String.Concat(StringFormatter.FormatMessage(StringTable.MsgText("", 58859), New String() {}), StringTable.MsgText("", 59775))), ToolStripMenuItem)
+            Dim editItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(String.Concat(StringFormatter.Format(StringTable.MsgText("", 58859), New String() {}), StringTable.MsgText("", 59775))), ToolStripMenuItem)
             editItem.Image = GetTransParentImage(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
             editItem.Tag = 1
             editItem.BackColor = tbContext
@@ -48,13 +45,13 @@ Partial Friend Class MelroliaExportForm
             AddHandler editItem.Click, AddressOf OnContextMenuItemClick5
             Dim sepMenuOne As ToolStripSeparator = DirectCast(PageContextMenu.Items.Add(StringTable.MsgText("", 61008)), ToolStripSeparator)
             sepMenuOne.BackColor = tbContext
-            Dim deleteItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(String.Concat(StringFormatter.FormatMessage(StringTable.MsgText("", 60671), New String() {}), StringTable.MsgText("", 59775))), ToolStripMenuItem)
+            Dim deleteItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(String.Concat(StringFormatter.Format(StringTable.MsgText("", 60671), New String() {}), StringTable.MsgText("", 59775))), ToolStripMenuItem)
             deleteItem.Image = GetTransParentImage(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
             deleteItem.Tag = 2
             deleteItem.BackColor = tbContext
             deleteItem.ForeColor = Color.White
             AddHandler deleteItem.Click, AddressOf OnContextMenuItemClick5
-            Dim deleteCategoryItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.FormatMessage(StringTable.MsgText("", 63739), New String() {DirectCast(SocialsComboBox, ComboBox).Text})), ToolStripMenuItem)
+            Dim deleteCategoryItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.MsgText("", 63739), New String() {DirectCast(SocialsComboBox, ComboBox).Text})), ToolStripMenuItem)
             deleteCategoryItem.Image = GetTransParentImage(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
             deleteCategoryItem.Tag = 3
             deleteCategoryItem.BackColor = tbContext
@@ -65,7 +62,7 @@ Partial Friend Class MelroliaExportForm
 
             PageContextMenu.Show(pic, m.Location)
         Catch ex As Exception
-            RunTimeErrorMsg(ex, StringTable.MsgText("", 58610), "", False)
+            AppUtilities.LogError(ex, StringTable.MsgText("", 58610), "", False)
         End Try
 
     End Sub
@@ -106,7 +103,7 @@ Partial Friend Class MelroliaExportForm
             End Select
 
         Catch ex As Exception
-            RunTimeErrorMsg(ex, StringTable.MsgText("", 60383), "", False)
+            AppUtilities.LogError(ex, StringTable.MsgText("", 60383), "", False)
             If Not SuppressErrorMessages Then ShowMessageBox(ex.Message, MessageSeverity.Critical, True)
         End Try
 
@@ -128,11 +125,11 @@ Partial Friend Class MelroliaExportForm
                     m_bSocialDragInit = True
                     Dim pic As PictureBox = DirectCast(e, PictureBox)
                     m_picLastDragItemClicked = pic
-                    pic.Cursor = CursorHelper.GetSmallCustomMouseCursor(Me.Cursor)
+                    pic.Cursor = CursorHelper.CreateGrabCursor(Me.Cursor)
             End Select
 
         Catch ex As Exception
-            RunTimeErrorMsg(ex, StringTable.MsgText("", 63727), "", False)
+            AppUtilities.LogError(ex, StringTable.MsgText("", 63727), "", False)
         End Try
 
     End Sub
@@ -153,16 +150,16 @@ Partial Friend Class MelroliaExportForm
             End If
 
             m_oSocialHighLight.Rect = m
-            m_oSocialHighLight.Rect.Inflate(DpiScaler.GetDisplayZoomScaling(m_iHighlightPenSize), DpiScaler.GetDisplayZoomScaling(m_iHighlightPenSize))
+            m_oSocialHighLight.Rect.Inflate(DpiScaler.Scale(m_iHighlightPenSize), DpiScaler.Scale(m_iHighlightPenSize))
 
             m_oSocialHighLight.Alpha = 255
-            m_oSocialHighLight.Rect.Width += DpiScaler.GetDisplayZoomScaling(1)
-            m_oSocialHighLight.Rect.Height += DpiScaler.GetDisplayZoomScaling(1)
+            m_oSocialHighLight.Rect.Width += DpiScaler.Scale(1)
+            m_oSocialHighLight.Rect.Height += DpiScaler.Scale(1)
             SocialsPanel.Refresh()
 
             Dim bImageDataChanged As Boolean = False
 
-            Using oAddNewSocialImage As New BlockLibraryDialog(e, LibraryOperation.Social)
+            Using oAddNewSocialImage As New BlockPropertiesForm(e, LibraryOperation.Social)
                 SetLightboxVisible(True, True, 0UI)
                 Dim answer As Windows.Forms.DialogResult = oAddNewSocialImage.ShowDialog(Me)
                 If answer = Windows.Forms.DialogResult.OK Then
@@ -183,7 +180,7 @@ Partial Friend Class MelroliaExportForm
             Exit Sub
 
         Catch ex As Exception
-            RunTimeErrorMsg(ex, StringTable.MsgText("", 62146), "", False)
+            AppUtilities.LogError(ex, StringTable.MsgText("", 62146), "", False)
             If Not SuppressErrorMessages Then ShowMessageBox(ex.Message, MessageSeverity.Critical, True)
         Finally
 
@@ -207,14 +204,14 @@ Partial Friend Class MelroliaExportForm
             End If
 
             m_oSocialHighLight.Rect = m
-            m_oSocialHighLight.Rect.Inflate(DpiScaler.GetDisplayZoomScaling(m_iHighlightPenSize), DpiScaler.GetDisplayZoomScaling(m_iHighlightPenSize))
+            m_oSocialHighLight.Rect.Inflate(DpiScaler.Scale(m_iHighlightPenSize), DpiScaler.Scale(m_iHighlightPenSize))
 
             m_oSocialHighLight.Alpha = 255
             SocialsPanel.Refresh()
 
             If o Then
                 'lets be sure 
-                Dim prompt As String = StringFormatter.FormatMessage(StringTable.MsgText("", 59705), New String() {})
+                Dim prompt As String = StringFormatter.Format(StringTable.MsgText("", 59705), New String() {})
                 Dim answer As MsgBoxResult = ShowMessageBox(prompt, CType(MsgBoxStyle.OkCancel Or MsgBoxStyle.Question, MessageSeverity), True)
                 If answer = MsgBoxResult.Cancel Then Exit Sub
 
@@ -250,7 +247,7 @@ Partial Friend Class MelroliaExportForm
             RefreshOnDataChange(glb_SocialData, 0, True)
 
         Catch ex As Exception
-            RunTimeErrorMsg(ex, StringTable.MsgText("", 60090), "", False)
+            AppUtilities.LogError(ex, StringTable.MsgText("", 60090), "", False)
             If Not SuppressErrorMessages Then ShowMessageBox(ex.Message, MessageSeverity.Critical, True)
 
         Finally
@@ -276,7 +273,7 @@ Partial Friend Class MelroliaExportForm
             PanelFitTimer.Stop()
             PanelFitTimer.Start()
         Catch ex As Exception
-            RunTimeErrorMsg(ex, StringTable.MsgText("", 57950), "", False)
+            AppUtilities.LogError(ex, StringTable.MsgText("", 57950), "", False)
         End Try
 
     End Sub
@@ -286,7 +283,7 @@ Partial Friend Class MelroliaExportForm
             PanelFitTimer.Stop()
             UpdateMapLayout(True)
         Catch ex As Exception
-            RunTimeErrorMsg(ex, StringTable.MsgText("", 61746), "", False)
+            AppUtilities.LogError(ex, StringTable.MsgText("", 61746), "", False)
         End Try
 
     End Sub
@@ -298,12 +295,12 @@ Partial Friend Class MelroliaExportForm
 
             If Document Is Nothing Then Exit Function
 
-            Dim availableWidth As Integer = CInt(ClientSize.Width - (Document.VScrollBarWidth / 100 * Document.VScrollBarPercentWidthOfClientArea) - DpiScaler.GetDisplayZoomScaling(80))
+            Dim availableWidth As Integer = CInt(ClientSize.Width - (Document.VScrollBarWidth / 100 * Document.VScrollBarPercentWidthOfClientArea) - DpiScaler.Scale(80))
 
-            Dim libraryWidth As Integer = DpiScaler.GetDisplayZoomScaling(208)
-            Dim mapWidth As Integer = DpiScaler.GetDisplayZoomScaling(208)
-            Dim largeMapWidth As Integer = DpiScaler.GetDisplayZoomScaling(416)
-            Dim wideLibraryWidth As Integer = DpiScaler.GetDisplayZoomScaling(320)
+            Dim libraryWidth As Integer = DpiScaler.Scale(208)
+            Dim mapWidth As Integer = DpiScaler.Scale(208)
+            Dim largeMapWidth As Integer = DpiScaler.Scale(416)
+            Dim wideLibraryWidth As Integer = DpiScaler.Scale(320)
 
             m_bMapCanEnlarge = False
 
@@ -335,7 +332,7 @@ Partial Friend Class MelroliaExportForm
                 BlocksButton.Refresh()
 
                 'update the size of these icons so that they dont take up silly amounts of space.
-                Dim imageWidth As Integer = libraryWidth - DpiScaler.GetDisplayZoomScaling(20)
+                Dim imageWidth As Integer = libraryWidth - DpiScaler.Scale(20)
 
                 ImagesViewPicture.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Images, imageWidth)
                 ImagesViewPicture.Refresh()
@@ -392,7 +389,7 @@ Partial Friend Class MelroliaExportForm
                 ApplyViewMode(MapStyleView.Both)
             End If
         Catch ex As Exception
-            RunTimeErrorMsg(ex, StringTable.MsgText("", 62106), "", False)
+            AppUtilities.LogError(ex, StringTable.MsgText("", 62106), "", False)
         End Try
 
         Return result
@@ -402,11 +399,11 @@ Partial Friend Class MelroliaExportForm
         Try
             'show map on new line
             m_bMapShowWhenLarge = Not m_bMapShowWhenLarge
-            StoreUserSetting(StringTable.MsgText("", 58727), m_bMapShowWhenLarge)
+            AppUtilities.SaveSetting(StringTable.MsgText("", 58727), m_bMapShowWhenLarge)
             UpdateMapLayout(True)
             ApplyViewMode(MapStyleView.Style)
         Catch ex As Exception
-            RunTimeErrorMsg(ex, StringTable.MsgText("", 60595), "", False)
+            AppUtilities.LogError(ex, StringTable.MsgText("", 60595), "", False)
         End Try
 
     End Sub
@@ -433,7 +430,7 @@ Partial Friend Class MelroliaExportForm
                 Case MapStyleView.Map
                     'show map on new line
                     m_bMapShowWhenLarge = Not m_bMapShowWhenLarge
-                    StoreUserSetting(StringTable.MsgText("", 58727), m_bMapShowWhenLarge)
+                    AppUtilities.SaveSetting(StringTable.MsgText("", 58727), m_bMapShowWhenLarge)
                     UpdateMapLayout(True)
                     If m_bMapCanEnlarge AndAlso m_bMapShowWhenLarge Then
                         ApplyViewMode(MapStyleView.Both)
@@ -445,7 +442,7 @@ Partial Friend Class MelroliaExportForm
             End Select
 
         Catch ex As Exception
-            RunTimeErrorMsg(ex, StringTable.MsgText("", 59276), "", False)
+            AppUtilities.LogError(ex, StringTable.MsgText("", 59276), "", False)
         End Try
 
     End Sub
@@ -459,7 +456,7 @@ Partial Friend Class MelroliaExportForm
 
             lbl.ForeColor = Color.White
         Catch ex As Exception
-            RunTimeErrorMsg(ex, StringTable.MsgText("", 62617), "", False)
+            AppUtilities.LogError(ex, StringTable.MsgText("", 62617), "", False)
         End Try
 
     End Sub
@@ -475,7 +472,7 @@ Partial Friend Class MelroliaExportForm
             lbl.ForeColor = LabelForeColor
 
         Catch ex As Exception
-            RunTimeErrorMsg(ex, StringTable.MsgText("", 62407), "", False)
+            AppUtilities.LogError(ex, StringTable.MsgText("", 62407), "", False)
         End Try
 
     End Sub

@@ -1,9 +1,6 @@
 Imports System.Drawing
 Imports System.Windows.Forms
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -35,7 +32,7 @@ Partial Friend Class MelroliaExportForm
                     StylesTitleLabel.Cursor = Cursors.Default
                     ViewSwitchLabel.ForeColor = Color.White
                     StylesTitleLabel.ForeColor = Color.White
-                    MainToolTip.SetToolTip(ViewSwitchLabel, StringFormatter.Translate("|Jay's Style Manager"))
+                    MainToolTip.SetToolTip(ViewSwitchLabel, StringFormatter.Format("|Jay's Style Manager"))
                     MainToolTip.SetToolTip(StylesTitleLabel, String.Empty)
                     MapSectionPanel.Visible = True
                     AppUtilities.SaveSetting(LocaleSettings.ShowMapViewKey, True)
@@ -48,7 +45,7 @@ Partial Friend Class MelroliaExportForm
                     ViewSwitchLabel.ForeColor = Color.White
                     StylesTitleLabel.ForeColor = AppUtilities.AccentColor
                     MainToolTip.SetToolTip(ViewSwitchLabel, String.Empty)
-                    MainToolTip.SetToolTip(StylesTitleLabel, StringFormatter.Translate("|Jay's Map Manager"))
+                    MainToolTip.SetToolTip(StylesTitleLabel, StringFormatter.Format("|Jay's Map Manager"))
                     MapSectionPanel.Visible = True
                     AppUtilities.SaveSetting(LocaleSettings.ShowMapViewKey, True)
                     ViewSwitchLabel.BackColor = Color.Transparent
@@ -64,7 +61,7 @@ Partial Friend Class MelroliaExportForm
                         ViewSwitchLabel.BackColor = Color.Transparent
                     End If
                     ViewSwitchLabel.ForeColor = AppUtilities.AccentColor
-                    MainToolTip.SetToolTip(ViewSwitchLabel, StringFormatter.Translate("|Jay's Style Manager"))
+                    MainToolTip.SetToolTip(ViewSwitchLabel, StringFormatter.Format("|Jay's Style Manager"))
                     MainToolTip.SetToolTip(StylesTitleLabel, String.Empty)
                     MapSectionPanel.Visible = False
 
@@ -99,7 +96,7 @@ Partial Friend Class MelroliaExportForm
     Private Sub LayoutPreviewPanel(ByVal pnl As Panel)
         Try
 
-            Dim _btn As LibraryPanelHost = Nothing, _cbo As BlockComboBox = Nothing
+            Dim _btn As FocusScrollTableLayoutPanel = Nothing, _cbo As BlockComboBox = Nothing
 
             If pnl Is SocialsPanel Then
                 _btn = SocialsLinkHost
@@ -141,7 +138,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub PaintIndicatorIcon(ByVal e As System.Object, ByVal m As System.Windows.Forms.PaintEventArgs)
         Try
-            Using bmp As Bitmap = CType(AppUtilities.TransformImage(My.Resources.eye, RotateFlipType.RotateNoneFlipNone _
+            Using bmp As Bitmap = CType(AppUtilities.RenderMenuIcon(My.Resources.eye, RotateFlipType.RotateNoneFlipNone _
                                          , New Size(DpiScaler.Scale(16), DpiScaler.Scale(16)), Nothing, True, 0.0F), Bitmap)
 
                 If LocaleSettings.IsRightToLeft = True Then
@@ -198,21 +195,21 @@ Partial Friend Class MelroliaExportForm
             If _cbo.SelectedIndex < 0 Then Exit Sub
             Dim _rows() As DataRow = _data.Tables(0).Select("Category = " & StringFormatter.EscapeFilterValue(e) & "")
             If _rows.Length = 0 Then
-                ShowMessageBox(StringFormatter.Translate("There are no resources in the specified category. (Category: {0})", New String() {e}), AppUtilities.MessageSeverity.Exclamation, True)
+                ShowMessageBox(StringFormatter.Format("There are no resources in the specified category. (Category: {0})", New String() {e}), AppUtilities.MessageSeverity.Exclamation, True)
                 Exit Sub
             End If
 
             Dim sMsg As String = String.Empty
             If _rows.Length = 1 Then
-                sMsg = StringFormatter.Translate("{gAre you sure you want to delete this resource?Delete Resource Resources")
+                sMsg = StringFormatter.Format("{gAre you sure you want to delete this resource?Delete Resource Resources")
             Else
-                sMsg = StringFormatter.Translate("{gAre you sure you want to delete these resources?Delete Resources Resources{1}There are {0} resources selected for deletion.", New String() {_rows.Length})
+                sMsg = StringFormatter.Format("{gAre you sure you want to delete these resources?Delete Resources Resources{1}There are {0} resources selected for deletion.", New String() {_rows.Length})
             End If
 
             SetLightboxVisible(True, True, 0UI)
-            sMsg = sMsg & vbNewLine & vbNewLine & StringFormatter.Translate("WARNING: This will also delete the physical Melrolia files located in the Category: {0}.", New String() {e})
+            sMsg = sMsg & vbNewLine & vbNewLine & StringFormatter.Format("WARNING: This will also delete the physical Melrolia files located in the Category: {0}.", New String() {e})
 
-            If AppUtilities.AskQuestion(Me, sMsg, AppUtilities.MessageSeverity.YesNo Or AppUtilities.MessageSeverity.Question) <> MsgBoxResult.Yes Then
+            If AppUtilities.ShowMessage(Me, sMsg, AppUtilities.MessageSeverity.YesNo Or AppUtilities.MessageSeverity.Question) <> MsgBoxResult.Yes Then
                 SetLightboxVisible(False, True, 0UI)
                 Exit Sub
             End If
@@ -220,14 +217,14 @@ Partial Friend Class MelroliaExportForm
             m_iLoadingProgressTotal = _rows.Length
             m_iLoadingProgressCurrent = 0
 
-            LoadingStatusLabel.Text = StringFormatter.Translate("Loading: {0} (Category: {1})", New String() {0.ToString("0%"), e})
+            LoadingStatusLabel.Text = StringFormatter.Format("Loading: {0} (Category: {1})", New String() {0.ToString("0%"), e})
             LoadingStatusLabel.Visible = True
 
             For _i As Integer = _rows.Length - 1 To 0 Step -1
                 Dim _dr As DataRow = _rows(_i)
 
                 m_iLoadingProgressCurrent += 1
-                LoadingStatusLabel.Text = StringFormatter.Translate("Loading: {0} (Category: {1})", New String() {(m_iLoadingProgressCurrent / m_iLoadingProgressTotal).ToString("0%"), e})
+                LoadingStatusLabel.Text = StringFormatter.Format("Loading: {0} (Category: {1})", New String() {(m_iLoadingProgressCurrent / m_iLoadingProgressTotal).ToString("0%"), e})
                 LoadingStatusLabel.Refresh()
 
                 Dim sDir As String = System.IO.Path.Combine(sPath, CStr(_dr(LocaleSettings.CategoryColumn)))
@@ -264,7 +261,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             AppUtilities.LogError(ex, "", "", False)
-            If AppUtilities.IsSilent = False Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+            If AppUtilities.SilentMode = False Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
         End Try
 
     End Sub
@@ -313,7 +310,7 @@ Partial Friend Class MelroliaExportForm
 
                 For Each _v As String In _OrderedViews
                     _itm = .Add(New StyleItem(_v))
-                    If StringFormatter.Translate(_v) = o AndAlso x = False Then
+                    If StringFormatter.Format(_v) = o AndAlso x = False Then
                         _iDefaultSel = _itm
                     End If
                 Next
@@ -323,7 +320,7 @@ Partial Friend Class MelroliaExportForm
                     .Add(New StyleItem(StringTable.catOnline, True))
                     ' Get all images and figure out the unique tags
                     Dim sqlSearch As String = LocaleSettings.PriorityColumn & LocaleSettings.GetColumnSuffix(LocaleSettings.InstallFolder)
-                    Dim _ImgRows() As DataRow = AppUtilities.ImageTagData.Tables(0).Select(String.Empty, sqlSearch)
+                    Dim _ImgRows() As DataRow = AppUtilities.glb_ImageData.Tables(0).Select(String.Empty, sqlSearch)
                     Dim lCatTags As New List(Of String)
                     Dim lCats As New List(Of String)
                     For Each dr In _ImgRows

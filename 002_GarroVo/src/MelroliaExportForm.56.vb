@@ -1,6 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
@@ -30,7 +27,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
             'Zeige AlbumEnterForm
-            Using frm As New ImageNameDialog(LibraryOperation.Image, album, fi_Current.Directory.Name)
+            Using frm As New CategoryDialog(LibraryOperation.Image, album, fi_Current.Directory.Name)
                 If frm.ShowDialog(Me) = DialogResult.OK Then
                     album = frm.AlbumName
                 End If
@@ -38,13 +35,13 @@ Partial Friend Class MelroliaExportForm
 
             If album = String.Empty Then SetLightboxVisible(False, True, 0UI) : Exit Sub
 
-            If AppUtilities.ReadSetting(StringTable.GetString("", 59235), False) = False Then
+            If AppUtilities.GetSetting(StringTable.GetString("", 59235), False) = False Then
                 Dim prompt1 As String = String.Empty
                 If str_SelectedFiles.Count = 1 Then prompt1 = StringFormatter.Format(StringTable.GetString("", 60106), album) Else prompt1 = StringFormatter.Format(StringTable.GetString("", 59826), str_SelectedFiles.Count, album)
                 Dim prompt2 As String = StringFormatter.Format(StringTable.GetString("", 60558))
                 Dim remChoice As Boolean = False
-                Dim msgResult As MsgBoxResult = AppUtilities.ShowOptionMessage(Me, prompt1, AppUtilities.MessageSeverity.OkCancel Or AppUtilities.MessageSeverity.Exclamation, prompt2, remChoice)
-                If remChoice Then AppUtilities.WriteSetting(StringTable.GetString("", 59235), True)
+                Dim msgResult As MsgBoxResult = AppUtilities.ShowMessage(Me, prompt1, AppUtilities.MessageSeverity.OkCancel Or AppUtilities.MessageSeverity.Exclamation, prompt2, remChoice)
+                If remChoice Then AppUtilities.SaveSetting(StringTable.GetString("", 59235), True)
                 If msgResult = MsgBoxResult.Cancel Then SetLightboxVisible(False, True, 0UI) : Exit Sub
             End If
 
@@ -75,11 +72,11 @@ Partial Friend Class MelroliaExportForm
                 Dim str_ImageClassID As String = str_ImageClassName
 
                 Dim int_CurrentSuffix As Integer = 0
-                Dim dra_CurrentImage() As DataRow = AppUtilities.glb_ImageData.Tables(0).Select(StringTable.GetString("", 60210) & StringFormatter.EscapeFilter(album) & StringTable.GetString("", 59526) & StringFormatter.EscapeFilter(str_ImageClassID) & StringTable.GetString("", 60837))
+                Dim dra_CurrentImage() As DataRow = AppUtilities.glb_ImageData.Tables(0).Select(StringTable.GetString("", 60210) & StringFormatter.EscapeFilterValue(album) & StringTable.GetString("", 59526) & StringFormatter.EscapeFilterValue(str_ImageClassID) & StringTable.GetString("", 60837))
                 While dra_CurrentImage.Length <> 0
                     int_CurrentSuffix += 1
                     str_ImageClassID = str_ImageClassName & StringTable.GetString("", 60701) & int_CurrentSuffix & StringTable.GetString("", 61728)
-                    dra_CurrentImage = AppUtilities.glb_ImageData.Tables(0).Select(StringTable.GetString("", 60210) & StringFormatter.EscapeFilter(album) & StringTable.GetString("", 59526) & StringFormatter.EscapeFilter(str_ImageClassID) & StringTable.GetString("", 60837))
+                    dra_CurrentImage = AppUtilities.glb_ImageData.Tables(0).Select(StringTable.GetString("", 60210) & StringFormatter.EscapeFilterValue(album) & StringTable.GetString("", 59526) & StringFormatter.EscapeFilterValue(str_ImageClassID) & StringTable.GetString("", 60837))
                 End While
 
                 If Me.ImportImageFile(str_FilePath, album, str_ImageClassID) = True Then iCountSuccess += 1
@@ -134,7 +131,7 @@ Partial Friend Class MelroliaExportForm
 
             SetLightboxVisible(True, True, 0UI)
 
-            Using frm As New ButtonStyleDialog(CTR, Document.DefaultStyleButton, e)
+            Using frm As New StyleEditorForm(CTR, Document.DefaultStyleButton, e)
                 If frm.ShowDialog(Me) = DialogResult.OK Then
                     bi_Item = frm.GetButton(False)
                 End If
@@ -161,7 +158,7 @@ Partial Friend Class MelroliaExportForm
             sls.Style.CopyFrom(Document.DefaultStyleSocial)
             SetLightboxVisible(True, True, 0UI)
 
-            Using FR As New SocialStyleDialog2(sls, e, True)
+            Using FR As New ImageOptionsForm(sls, e, True)
                 If FR.ShowDialog(Me) = DialogResult.OK Then
                     str_Result = sls.HtmlCode
                 End If
@@ -182,7 +179,7 @@ Partial Friend Class MelroliaExportForm
         Try
             SetLightboxVisible(True, True, 0UI)
 
-            Using frm As New ColorPickerDialog(Document, e)
+            Using frm As New ColorPickerForm(Document, e)
                 If frm.ShowDialog(Me) = DialogResult.OK Then
                     str_Result = frm.ColorHtml
                 End If
@@ -199,7 +196,7 @@ Partial Friend Class MelroliaExportForm
 
 
     Private Function ChooseImageHtml(ByVal e As Integer) As String
-        Dim [Type] As ElementContent.ImageSourceKind
+        Dim [Type] As ElementContent.SourceKind
         Dim str_Result As String = String.Empty
 
         Try
@@ -212,15 +209,15 @@ Partial Friend Class MelroliaExportForm
 
             Dim brds_Details As Rectangle
 
-            Dim DR_Import As ImageSourceDialog = AppUtilities.ShowImageSourceDialog(Me, True, BOL_DialogResult)
+            Dim DR_Import As StockImagePickerForm = AppUtilities.ShowImageSourceDialog(Me, True, BOL_DialogResult)
 
             If DR_Import.DialogResult = DialogResult.OK Then
                 [Type] = DR_Import.SourceKind
                 Select Case [Type]
-                    Case ElementContent.ImageSourceKind.File
+                    Case ElementContent.SourceKind.File
                         STR_Image_FilePath = DR_Import.FilePath
                         Img_Image = Image.FromFile(STR_Image_FilePath)
-                    Case ElementContent.ImageSourceKind.Library
+                    Case ElementContent.SourceKind.Library
                         Img_Image = AppUtilities.LoadLibraryImage(DR_Import.LibraryImageId)
                         AppUtilities.LastLibraryImageName = AppUtilities.GetLibraryImageName(DR_Import.LibraryImageId)
                         AppUtilities.LastLibraryImageId = DR_Import.LibraryImageId
@@ -239,13 +236,13 @@ Partial Friend Class MelroliaExportForm
                 If BOL_DialogResult = True Then
                     Dim brds_Crop As New Rectangle(Point.Empty, Img_Image.Size)
                     Dim BOL_Cropped As Boolean = False
-                    Using tfsq As CropDialog = AppUtilities.ShowCropDialog(Me, [Type], STR_Image_FilePath, INT_Image_ID, brds_Crop, ElementContent.CropMode.Crop, BOL_Cropped)
+                    Using tfsq As frmImageCrop = AppUtilities.ShowCropDialog(Me, [Type], STR_Image_FilePath, INT_Image_ID, brds_Crop, ElementContent.CropMode.Crop, BOL_Cropped)
                         If tfsq Is Nothing Then
-                            AppUtilities.DisposeObject(Img_Image)
+                            AppUtilities.SafeDispose(Img_Image)
                         Else
                             If BOL_Cropped Then
-                                AppUtilities.DisposeObject(Img_Image)
-                                Img_Image = DpiScaler.CloneImage(tfsq.Canvas.Image)
+                                AppUtilities.SafeDispose(Img_Image)
+                                Img_Image = DpiScaler.CopyImage(tfsq.Canvas.Image)
 
                                 brds_Details = New Rectangle((tfsq.CropRectangle.Left / tfsq.ScaleFactor), (tfsq.CropRectangle.Top / tfsq.ScaleFactor), _
                                                                  (tfsq.CropRectangle.Width / tfsq.ScaleFactor), (tfsq.CropRectangle.Height / tfsq.ScaleFactor))
@@ -258,7 +255,7 @@ Partial Friend Class MelroliaExportForm
                 End If
 
                 If Not Img_Image Is Nothing Then
-                    If [Type] = ElementContent.ImageSourceKind.File Then
+                    If [Type] = ElementContent.SourceKind.File Then
                         Dim str_Content As String = My.Resources.ifl
 
                         str_Content = str_Content.Replace(StringTable.GetString("", 62646), StringTable.GetString("", 62573))
@@ -311,7 +308,7 @@ Partial Friend Class MelroliaExportForm
 
                         str_Content = str_Content.Replace(StringTable.GetString("", 59691), System.Guid.NewGuid.ToString)
 
-                        Dim DRA_Image() As DataRow = AppUtilities.LibraryImageData.Tables(0).Select(StringTable.GetString("", 62559) & INT_Image_ID)
+                        Dim DRA_Image() As DataRow = AppUtilities.glb_ImageData.Tables(0).Select(StringTable.GetString("", 62559) & INT_Image_ID)
 
                         If DRA_Image.Length = 1 Then
                             str_Content = str_Content.Replace(StringTable.GetString("", 59166), INT_Image_ID)
@@ -337,7 +334,7 @@ Partial Friend Class MelroliaExportForm
                         End If
                     End If
 
-                    AppUtilities.DisposeObject(Img_Image)
+                    AppUtilities.SafeDispose(Img_Image)
                 End If
             End If
 
@@ -403,7 +400,7 @@ Partial Friend Class MelroliaExportForm
             str_Content = str_Content.Replace(StringTable.GetString("", 63226), str_Base64)
             str_Base64 = String.Empty
 
-            AppUtilities.DisposeObject(Img_Image)
+            AppUtilities.SafeDispose(Img_Image)
 
             str_Result = str_Content
             str_Content = String.Empty

@@ -1,8 +1,5 @@
 Imports System.IO
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
 	Inherits Form
 	Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -25,7 +22,7 @@ Partial Friend Class MelroliaExportForm
 			in_temp = in_temp.Replace(StringTable.GetString("", 59691), Guid.NewGuid.ToString)
 
 			' Search for the image in the library.
-			Dim ImgRows() As DataRow = AppUtilities.LibraryImageData.Tables(0).Select(StringTable.GetString("", 62559) & lib_image_id)
+			Dim ImgRows() As DataRow = AppUtilities.glb_ImageData.Tables(0).Select(StringTable.GetString("", 62559) & lib_image_id)
 
 			' searching for image id 
 			If ImgRows.Length = 1 Then
@@ -53,7 +50,7 @@ Partial Friend Class MelroliaExportForm
 				out_src = in_temp
 				in_temp = String.Empty
 
-				AppUtilities.ImageStream(AppUtilities.ActionKind.LibraryImage, ImgRows(0)(StringTable.GetString("", 58765)) & StringTable.GetString("", 59051) & ImgRows(0)(StringTable.GetString("", 62324)))
+				AppUtilities.AddJournalEntry(AppUtilities.CommandKind.LibraryImage, ImgRows(0)(StringTable.GetString("", 58765)) & StringTable.GetString("", 59051) & ImgRows(0)(StringTable.GetString("", 62324)))
 			End If
 
 		Catch ex As Exception
@@ -112,7 +109,7 @@ Partial Friend Class MelroliaExportForm
 			in_rr_image.Item(StringTable.GetString("", 58577)) = Description
 			in_rr_image.Item(StringTable.GetString("", 58765)) = OriginalFileName
 			in_rr_image.Item(StringTable.GetString("", 57470)) = False
-			in_rr_image.Item(StringTable.GetString("", 61796)) = CursorHelper.StrVerCln(My.Application.Info.Version)
+			in_rr_image.Item(StringTable.GetString("", 61796)) = CursorHelper.FormatVersion(My.Application.Info.Version)
 			in_rr_image.Item(StringTable.GetString("", 61456)) = False
 			File.WriteAllText(Path.Combine(tmp_folder_path, StringTable.GetString("", 63429)), csum)
 
@@ -121,24 +118,24 @@ Partial Friend Class MelroliaExportForm
 				DpiScaler.ApplyWeb32(in_us)
 
 				' Generate thumbnail
-				Using thumb As Image = BlockLibraryDialog.ResizeImageEx(in_us, False)
-					DpiScaler.SaveImageToFile(thumb, Path.Combine(tmp_folder_path, StringTable.GetString("", 59925)), StringTable.GetString("", 60843), 75L, AppUtilities.ImageSaveFormat.Png24)
+				Using thumb As Image = BlockPropertiesForm.ResizeImageEx(in_us, False)
+					DpiScaler.SaveImageToFile(thumb, Path.Combine(tmp_folder_path, StringTable.GetString("", 59925)), StringTable.GetString("", 60843), 75L, AppUtilities.ImageFormat.Png24)
 				End Using
 
 				' Half size thumbnail
-				Using HalfSize As Image = BlockLibraryDialog.ResizeImage_HalfSize(in_us)
-					DpiScaler.SaveImageToFile(HalfSize, Path.Combine(tmp_folder_path, StringTable.GetString("", 63299)), StringTable.GetString("", 60843), 75L, AppUtilities.ImageSaveFormat.Png24)
+				Using HalfSize As Image = BlockPropertiesForm.ResizeImage_HalfSize(in_us)
+					DpiScaler.SaveImageToFile(HalfSize, Path.Combine(tmp_folder_path, StringTable.GetString("", 63299)), StringTable.GetString("", 60843), 75L, AppUtilities.ImageFormat.Png24)
 					in_rr_image.Item(StringTable.GetString("", 61086)) = DpiScaler.ImageGetTransparentPixel(DirectCast(HalfSize, Bitmap), 0)
 				End Using
 
 				' Thumbnail image.
-				Using SmallThumb As Image = BlockLibraryDialog.ProportionalThumbStyle(in_us, 180, DpiScaler.ImageWidthSize(80))
-					DpiScaler.SaveImageToFile(SmallThumb, Path.Combine(tmp_folder_path, StringTable.GetString("", 62810)), StringTable.GetString("", 60843), 75L, AppUtilities.ImageSaveFormat.Png24)
+				Using SmallThumb As Image = BlockPropertiesForm.ProportionalThumbStyle(in_us, 180, DpiScaler.Scale(80))
+					DpiScaler.SaveImageToFile(SmallThumb, Path.Combine(tmp_folder_path, StringTable.GetString("", 62810)), StringTable.GetString("", 60843), 75L, AppUtilities.ImageFormat.Png24)
 				End Using
 
 				' Full screen dim.
 				Using fullsize As Image = DpiScaler.MakeFullSizeImage(in_us, 400)
-					DpiScaler.SaveImageToFile(fullsize, Path.Combine(tmp_folder_path, StringTable.GetString("", 61988)), StringTable.GetString("", 60843), 75L, AppUtilities.ImageSaveFormat.Png24)
+					DpiScaler.SaveImageToFile(fullsize, Path.Combine(tmp_folder_path, StringTable.GetString("", 61988)), StringTable.GetString("", 60843), 75L, AppUtilities.ImageFormat.Png24)
 					in_rr_image.Item(StringTable.GetString("", 59421)) = DpiScaler.GetImageMD5(in_us)
 				End Using
 			End Using
@@ -147,7 +144,7 @@ Partial Friend Class MelroliaExportForm
 
 		Catch ex As Exception
 			AppUtilities.LogError(ex, StringTable.GetString("", 62958), "", False)
-			AppUtilities.ErrorMsg(Me, ex.Message, AppUtilities.MessageSeverity.Critical)
+			AppUtilities.ShowMessage(Me, ex.Message, AppUtilities.MessageSeverity.Critical)
 		End Try
 	End Function
 
@@ -179,7 +176,7 @@ Partial Friend Class MelroliaExportForm
 	Private Sub PaintScrollMarkers(sender As Object, e As System.Windows.Forms.PaintEventArgs)
 		Try
 
-			Dim target As LibraryPanelHost = TryCast(sender, LibraryPanelHost)
+			Dim target As FocusScrollTableLayoutPanel = TryCast(sender, FocusScrollTableLayoutPanel)
 			If target Is Nothing Then
 				Return
 			End If
@@ -220,8 +217,8 @@ Partial Friend Class MelroliaExportForm
 			' Clear left and right borders.
 			Dim startPoint = New Point(0, intIndent)
 			Dim endPoint = New Point(0, target.Height - intIndent)
-			Dim startPoint2 = New Point(target.Width - DpiScaler.ImageWidthSize(1), intIndent)
-			Dim endPoint2 = New Point(target.Width - DpiScaler.ImageWidthSize(1), target.Height - intIndent)
+			Dim startPoint2 = New Point(target.Width - DpiScaler.Scale(1), intIndent)
+			Dim endPoint2 = New Point(target.Width - DpiScaler.Scale(1), target.Height - intIndent)
 
 			Using selectpen As Pen = AppUtilities.GradientPen(AppUtilities.EditorBorderColor)
 
@@ -255,14 +252,14 @@ Partial Friend Class MelroliaExportForm
 			Dim firstItemPoint As Integer = CInt((innerPanel.VerticalScroll.Value * (plCodeEditor.Height - pageOverflow)) / innerPanel.VerticalScroll.Maximum + intIndent)
 
 			' Set up the points for the scrollbar.
-			startPoint = New Point(target.Width - DpiScaler.ImageWidthSize(2), firstItemPoint)
-			endPoint = New Point(target.Width - DpiScaler.ImageWidthSize(2), firstItemPoint + pageHeight)
-			startPoint2 = New Point(DpiScaler.ImageWidthSize(2), firstItemPoint)
-			endPoint2 = New Point(DpiScaler.ImageWidthSize(2), firstItemPoint + pageHeight)
+			startPoint = New Point(target.Width - DpiScaler.Scale(2), firstItemPoint)
+			endPoint = New Point(target.Width - DpiScaler.Scale(2), firstItemPoint + pageHeight)
+			startPoint2 = New Point(DpiScaler.Scale(2), firstItemPoint)
+			endPoint2 = New Point(DpiScaler.Scale(2), firstItemPoint + pageHeight)
 
 			' Draw the scrollbar.
 			Using SelectPen As Pen = AppUtilities.GradientPen(AppUtilities.ScrollMarkerColor)
-				SelectPen.Width = DpiScaler.ImageWidthSize(2)
+				SelectPen.Width = DpiScaler.Scale(2)
 
 				' Right edge
 				e.Graphics.DrawLine(SelectPen, startPoint, endPoint)

@@ -1,9 +1,6 @@
 Imports System.IO
 Imports System.IO.Path
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -14,7 +11,7 @@ Partial Friend Class MelroliaExportForm
             Dim oContainerPanel As Panel = Nothing
             Dim sColumnPath As String = String.Empty
             Dim eView As MelroliaLibraryViewEnum = Nothing
-            Dim pnlPreview As LibraryPanelHost = Nothing
+            Dim pnlPreview As FocusScrollTableLayoutPanel = Nothing
             Dim btnDelete As ScrollArrowButton = Nothing
             Dim btnEdit As ScrollArrowButton = Nothing
             Dim cmbPurpose As ComboBox = Nothing
@@ -82,20 +79,20 @@ Partial Friend Class MelroliaExportForm
             If oSelectedPurpose.IsAllPurposes Then
                 sSelectString = "disabled=0"
             Else
-                sSelectString = "purpose LIKE '%," & StringFormatter.EscapeString(oSelectedPurpose.Purpose) & ",%'"
+                sSelectString = "purpose LIKE '%," & StringFormatter.EscapeFilterValue(oSelectedPurpose.Purpose) & ",%'"
             End If
 
-            oPanel.Width = PreviewRenderer.Width - oContainerPanel.Margin.Left - oContainerPanel.Margin.Right + DpiScaler.ScaleValue(SystemInformation.VerticalScrollBarWidth)
+            oPanel.Width = PreviewRenderer.Width - oContainerPanel.Margin.Left - oContainerPanel.Margin.Right + DpiScaler.Scale(SystemInformation.VerticalScrollBarWidth)
 
             Dim nItemTop As Integer = m_iPreviewListOffset
-            Dim nImageAreaWidth As Integer = oContainerPanel.Width - DpiScaler.ScaleValue(SystemInformation.VerticalScrollBarWidth) - m_iPreviewListOffset * 2
+            Dim nImageAreaWidth As Integer = oContainerPanel.Width - DpiScaler.Scale(SystemInformation.VerticalScrollBarWidth) - m_iPreviewListOffset * 2
 
-            Dim nMinImageHeight As Integer = DpiScaler.ScaleValue(20)
+            Dim nMinImageHeight As Integer = DpiScaler.Scale(20)
             Dim nResultOffset As Integer = 0
-            Dim nBorderAroundItem As Integer = DpiScaler.ScaleValue(4)
+            Dim nBorderAroundItem As Integer = DpiScaler.Scale(4)
             Dim szInfoIconOverlayLayer As New Size
 
-            Using oTemp As Image = LoadScaledImage(My.Resources.iga, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+            Using oTemp As Image = AppUtilities.RenderMenuIcon(My.Resources.iga, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
                 szInfoIconOverlayLayer = oTemp.Size
             End Using
 
@@ -106,7 +103,7 @@ Partial Friend Class MelroliaExportForm
                 oPanel.Dock = DockStyle.Left
             End If
 
-            Dim nItemCircleSize As Integer = DpiScaler.ScaleValue(80)
+            Dim nItemCircleSize As Integer = DpiScaler.Scale(80)
 
             'START LIBRARY IMAGES
             If Not oSelectedPurpose.IsImageGallery Then
@@ -319,7 +316,7 @@ Partial Friend Class MelroliaExportForm
 
             pnlPreview.Refresh()
         Catch oEx As Exception
-            ErrorAlert(oEx, "Handling Preview Library, create view for drag drops", "", False)
+            AppUtilities.LogError(oEx, "Handling Preview Library, create view for drag drops", "", False)
         End Try
     End Sub
 
@@ -355,7 +352,7 @@ Partial Friend Class MelroliaExportForm
             DrawLibraryPreview(CType(sender, Panel), eView, e.Graphics)
             DrawHighlight(oShapeToHighlight, eView, e.Graphics)
         Catch oEx As Exception
-            ErrorAlert(oEx, "Starting drag", "", False)
+            AppUtilities.LogError(oEx, "Starting drag", "", False)
         End Try
 
     End Sub
@@ -395,7 +392,7 @@ Partial Friend Class MelroliaExportForm
             sender.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
 
         Catch oEx As Exception
-            ErrorAlert(oEx, """""", "", False)
+            AppUtilities.LogError(oEx, """""", "", False)
         End Try
     End Sub
 
@@ -412,24 +409,24 @@ Partial Friend Class MelroliaExportForm
 
                     If sender Is m_pnlBlocksPreview Then
                         eView = MelroliaLibraryViewEnum.Blocks
-                        sThumbTitle = StringFormatter.GetText("BlocksContextMenuThumb", New String() {}) & ChrW(10)
-                        sInfoTitle = StringFormatter.GetText("BlocksContextMenuInfo", New String() {}) & ChrW(10)
+                        sThumbTitle = StringFormatter.Format("BlocksContextMenuThumb", New String() {}) & ChrW(10)
+                        sInfoTitle = StringFormatter.Format("BlocksContextMenuInfo", New String() {}) & ChrW(10)
                     ElseIf sender Is m_pnlImagesPreview Then
                         eView = MelroliaLibraryViewEnum.Images
-                        sThumbTitle = StringFormatter.GetText("ImagesContextMenuThumb", New String() {}) & ChrW(10)
-                        sInfoTitle = StringFormatter.GetText("ImagesContextMenuInfo", New String() {}) & ChrW(10)
+                        sThumbTitle = StringFormatter.Format("ImagesContextMenuThumb", New String() {}) & ChrW(10)
+                        sInfoTitle = StringFormatter.Format("ImagesContextMenuInfo", New String() {}) & ChrW(10)
                     ElseIf sender Is m_pnlButtonsPreview Then
                         eView = MelroliaLibraryViewEnum.Buttons
-                        sThumbTitle = StringFormatter.GetText("ButtonsContextMenuThumb", New String() {}) & ChrW(10)
-                        sInfoTitle = StringFormatter.GetText("ButtonsContextMenuInfo", New String() {}) & ChrW(10)
+                        sThumbTitle = StringFormatter.Format("ButtonsContextMenuThumb", New String() {}) & ChrW(10)
+                        sInfoTitle = StringFormatter.Format("ButtonsContextMenuInfo", New String() {}) & ChrW(10)
                     ElseIf sender Is m_pnlSocialsPreview Then
                         eView = MelroliaLibraryViewEnum.Socials
-                        sThumbTitle = StringFormatter.GetText("SocialsContextMenuThumb", New String() {}) & ChrW(10)
-                        sInfoTitle = StringFormatter.GetText("SocialsContextMenuInfo", New String() {}) & ChrW(10)
+                        sThumbTitle = StringFormatter.Format("SocialsContextMenuThumb", New String() {}) & ChrW(10)
+                        sInfoTitle = StringFormatter.Format("SocialsContextMenuInfo", New String() {}) & ChrW(10)
                     ElseIf sender Is m_pnlTextsPreview Then
                         eView = MelroliaLibraryViewEnum.Texts
-                        sThumbTitle = StringFormatter.GetText("TextsContextMenuThumb", New String() {}) & ChrW(10)
-                        sInfoTitle = StringFormatter.GetText("TextsContextMenuInfo", New String() {}) & ChrW(10)
+                        sThumbTitle = StringFormatter.Format("TextsContextMenuThumb", New String() {}) & ChrW(10)
+                        sInfoTitle = StringFormatter.Format("TextsContextMenuInfo", New String() {}) & ChrW(10)
                     End If
                     If eView = Nothing Then Exit Sub
                     If Not m_atContinouosScrollPreviewData(eView).HasVisibleData Then Exit Sub
@@ -440,7 +437,7 @@ Partial Friend Class MelroliaExportForm
                         If oParmObject.PreviewBounds.Contains(e.Location) Then
                             nPreviewId = oParmObject.Id
                             bIsImageGalleryImage = oParmObject.IsImageGallery
-                            sImageCategoryProperty = StringFormatter.GetText("Replace All ""%1""", New String() {oParmObject.Category})
+                            sImageCategoryProperty = StringFormatter.Format("Replace All ""%1""", New String() {oParmObject.Category})
                             Exit For
                         End If
                     Next
@@ -449,19 +446,19 @@ Partial Friend Class MelroliaExportForm
 
                     PageContextMenu.Items.Clear()
                     Dim idThumb As ToolStripMenuItem = CType(PageContextMenu.Items.Add(sThumbTitle), ToolStripMenuItem)
-                    idThumb.Image = LoadScaledImage(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+                    idThumb.Image = AppUtilities.RenderMenuIcon(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
                     idThumb.Tag = 1
                     idThumb.BackColor = glb_bgbLemonTint
                     idThumb.ForeColor = Drawing.Color.White
                     Dim sep1 As ToolStripSeparator = CType(PageContextMenu.Items.Add("-"), ToolStripSeparator)
                     sep1.BackColor = glb_bgbLemonTint
                     Dim idInfo As ToolStripMenuItem = CType(PageContextMenu.Items.Add(sInfoTitle), ToolStripMenuItem)
-                    idInfo.Image = LoadScaledImage(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+                    idInfo.Image = AppUtilities.RenderMenuIcon(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
                     idInfo.Tag = 2
                     idInfo.BackColor = glb_bgbLemonTint
                     idInfo.ForeColor = Drawing.Color.White
                     Dim idUpdate As ToolStripMenuItem = CType(PageContextMenu.Items.Add(sImageCategoryProperty), ToolStripMenuItem)
-                    idUpdate.Image = LoadScaledImage(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+                    idUpdate.Image = AppUtilities.RenderMenuIcon(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
                     idUpdate.Tag = 3
                     idUpdate.BackColor = glb_bgbLemonTint
                     idUpdate.ForeColor = Drawing.Color.White
@@ -496,7 +493,7 @@ Partial Friend Class MelroliaExportForm
                     PageContextMenu.Show(CType(sender, Control), e.Location)
             End Select
         Catch oEx As Exception
-            ErrorAlert(oEx, """""", "", False)
+            AppUtilities.LogError(oEx, """""", "", False)
         End Try
     End Sub
 

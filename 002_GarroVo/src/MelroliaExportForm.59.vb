@@ -10,7 +10,6 @@ Imports LocaleSettings
 Imports System.Runtime.InteropServices
 
 #End Region
-<System.Runtime.InteropServices.ComVisible(True)> _
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
 
@@ -100,8 +99,8 @@ Partial Friend Class MelroliaExportForm
             m_atContinouosScrollPreviewData(a_eView).VisibleData = Nothing
             m_atContinouosScrollPreviewData(a_eView).HasVisibleData = False
 
-            Dim iDefaultBorderSize As StyleModel.ThemeColor = Document.kul
-            If a_eView = MelroliaLibraryViewEnum.Blocks Then iDefaultBorderSize = Document.kuj
+            Dim iDefaultBorderSize As StyleModel.ThemeColor = Document.ElementSelectionColor
+            If a_eView = MelroliaLibraryViewEnum.Blocks Then iDefaultBorderSize = Document.BlockSelectionColor
             Dim eUnselectedBorder As Color = Color.FromArgb(iDefaultBorderSize)
             eUnselectedBorder = Color.FromArgb(255, eUnselectedBorder)
 
@@ -162,7 +161,7 @@ Partial Friend Class MelroliaExportForm
                             If cdElement.BlockPluginId > 0 Then
                                 With m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex)
                                     If imgGalleryInfoOverlay IsNot Nothing Then
-                                        objListBuffer.DrawImageUnscaled(imgGalleryInfoOverlay, New Point(.PreviewBounds.Left + DpiScaler.bef(12), .PreviewBounds.Top + DpiScaler.bef(2)))
+                                        objListBuffer.DrawImageUnscaled(imgGalleryInfoOverlay, New Point(.PreviewBounds.Left + DpiScaler.Scale(12), .PreviewBounds.Top + DpiScaler.Scale(2)))
                                     End If
                                     Dim imgTag As Image = Nothing
                                     Select Case cdElement.BlockPluginTag
@@ -256,7 +255,7 @@ Partial Friend Class MelroliaExportForm
             For Each cdElement In m_atContinouosScrollPreviewData(eView).LibraryData
 
                 If cdElement.Category = cbItem.kpb Then
-                    iJumpTo = cdElement.PreviewBounds.Top - m_iPreviewListOffset + (DpiScaler.bef(1))
+                    iJumpTo = cdElement.PreviewBounds.Top - m_iPreviewListOffset + (DpiScaler.Scale(1))
                     Exit For
                 End If
 
@@ -282,11 +281,11 @@ Partial Friend Class MelroliaExportForm
             If a_tHighlight.Rect = Rectangle.Empty Then Exit Sub
             '**
 
-            Dim iDefaultHighlight As StyleModel.ThemeColor = Document.kul
-            If a_eView = MelroliaLibraryViewEnum.Blocks Then iDefaultHighlight = Document.kuj
+            Dim iDefaultHighlight As StyleModel.ThemeColor = Document.ElementSelectionColor
+            If a_eView = MelroliaLibraryViewEnum.Blocks Then iDefaultHighlight = Document.BlockSelectionColor
             Dim eHighlight As Color = Color.FromArgb(iDefaultHighlight)
 
-            Using borderFocusColor As New Pen(Color.FromArgb(a_tHighlight.Alpha, eHighlight), DpiScaler.bef(m_iHighlightPenSize))
+            Using borderFocusColor As New Pen(Color.FromArgb(a_tHighlight.Alpha, eHighlight), DpiScaler.Scale(m_iHighlightPenSize))
                 borderFocusColor.Alignment = Drawing2D.PenAlignment.Inset
                 a_gTarget.DrawRectangle(borderFocusColor, a_tHighlight.Rect)
             End Using
@@ -310,22 +309,22 @@ Partial Friend Class MelroliaExportForm
 
                     Case MelroliaLibraryViewEnum.Texts
                         imgTMPIcon = My.Resources.hzh
-                        sTMPTagText = bfz("")
+                        sTMPTagText = StringFormatter.Format("")
                         objPanel = jcg
                     Case MelroliaLibraryViewEnum.Buttons
 
-                        sTMPTagText = bfz("")
+                        sTMPTagText = StringFormatter.Format("")
                         imgTMPIcon = My.Resources.hzf
                         objPanel = jcf
 
                     Case MelroliaLibraryViewEnum.Images
                         imgTMPIcon = My.Resources.hzi
-                        sTMPTagText = bfz("")
+                        sTMPTagText = StringFormatter.Format("")
                         objPanel = jbj
                     Case MelroliaLibraryViewEnum.Socials
 
                         imgTMPIcon = My.Resources.hzg
-                        sTMPTagText = bfz("")
+                        sTMPTagText = StringFormatter.Format("")
                         objPanel = jch
                     Case Else
                         Exit Try
@@ -339,16 +338,16 @@ Partial Friend Class MelroliaExportForm
                 Dim rcIcon As New Rectangle
 
                 Dim rcText As New Rectangle
-                If LocaleSettings.ldn Then
+                If LocaleSettings.IsRightToLeft Then
                     'icon
-                    rcIcon = New Rectangle(szTarget.Width - DpiScaler.bef(42), CInt((szTarget.Height - DpiScaler.bef(WM_SETCURSOR)) / 2.0), DpiScaler.bef(WM_SETCURSOR), DpiScaler.bef(WM_SETCURSOR))
+                    rcIcon = New Rectangle(szTarget.Width - DpiScaler.Scale(42), CInt((szTarget.Height - DpiScaler.Scale(WM_SETCURSOR)) / 2.0), DpiScaler.Scale(WM_SETCURSOR), DpiScaler.Scale(WM_SETCURSOR))
 
-                    rcText = New Rectangle(DpiScaler.bef(DESIGN_MENU_BORDER), DpiScaler.bef(2), szTarget.Width - DpiScaler.bef(60), DpiScaler.bef(48))
+                    rcText = New Rectangle(DpiScaler.Scale(DESIGN_MENU_BORDER), DpiScaler.Scale(2), szTarget.Width - DpiScaler.Scale(60), DpiScaler.Scale(48))
                 Else
                     'icon
-                    rcIcon = New Rectangle(DpiScaler.bef(8), CInt((szTarget.Height - DpiScaler.bef(WM_SETCURSOR)) / 2.0), DpiScaler.bef(WM_SETCURSOR), DpiScaler.bef(WM_SETCURSOR))
+                    rcIcon = New Rectangle(DpiScaler.Scale(8), CInt((szTarget.Height - DpiScaler.Scale(WM_SETCURSOR)) / 2.0), DpiScaler.Scale(WM_SETCURSOR), DpiScaler.Scale(WM_SETCURSOR))
 
-                    rcText = New Rectangle(DpiScaler.bef(46), DpiScaler.bef(2), szTarget.Width - DpiScaler.bef(52), DpiScaler.bef(48))
+                    rcText = New Rectangle(DpiScaler.Scale(46), DpiScaler.Scale(2), szTarget.Width - DpiScaler.Scale(52), DpiScaler.Scale(48))
                 End If
 
                 Using g As Graphics = Graphics.FromImage(bmtTMP)
@@ -360,7 +359,7 @@ Partial Friend Class MelroliaExportForm
                         alpha = COLOR_OFF_ALPHA
                     End If
 
-                    Dim eButton As Color = Color.FromArgb(Document.kul)
+                    Dim eButton As Color = Color.FromArgb(Document.ElementSelectionColor)
                     eButton = Color.FromArgb(CInt(alpha), eButton)
                     Dim eFont As Color = Color.Empty
 
@@ -395,11 +394,11 @@ Partial Friend Class MelroliaExportForm
 
                         objStringFormat.LineAlignment = StringAlignment.Center
 
-                        If LocaleSettings.ldn Then
+                        If LocaleSettings.IsRightToLeft Then
                             objStringFormat.FormatFlags = objStringFormat.FormatFlags Or StringFormatFlags.DirectionRightToLeft
                             objStringFormat.Alignment = StringAlignment.Far
                         End If
-                        DpiScaler.bei(g, sTMPTagText, Me.Font, Color.White, rcText, objStringFormat, Drawing.Text.TextRenderingHint.SystemDefault, eFont)
+                        DpiScaler.DrawText(g, sTMPTagText, Me.Font, Color.White, rcText, objStringFormat, Drawing.Text.TextRenderingHint.SystemDefault, eFont)
 
                     End Using
 

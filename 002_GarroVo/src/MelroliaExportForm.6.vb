@@ -23,7 +23,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-959123", 58538), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-959123", 58538), "", False)
         End Try
 
     End Sub
@@ -62,7 +62,7 @@ Partial Friend Class MelroliaExportForm
                 If k IsNot Nothing Then ApplyImageStyle(k, e)
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-961783", 61995), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-961783", 61995), "", False)
         End Try
     End Sub
 #End Region
@@ -77,7 +77,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-962839", 62764), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-962839", 62764), "", False)
         End Try
     End Sub
 
@@ -91,7 +91,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-960912", 61539), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-960912", 61539), "", False)
         End Try
 
     End Sub
@@ -103,7 +103,7 @@ Partial Friend Class MelroliaExportForm
                 ToggleElementStyle(l)
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-958764", 60773), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-958764", 60773), "", False)
         End Try
     End Sub
 
@@ -123,7 +123,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-958118", 58118), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-958118", 58118), "", False)
         End Try
     End Sub
 
@@ -144,7 +144,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-961937", 61937), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-961937", 61937), "", False)
         End Try
     End Sub
 #End Region
@@ -183,7 +183,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-959034", 59034), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-959034", 59034), "", False)
         End Try
     End Sub
 
@@ -243,7 +243,7 @@ Partial Friend Class MelroliaExportForm
             If k.Tag.ToString = String.Empty Then Return
             SetItemImageFromTag(k, StringTable.GetString("ButtonImageSelectedTag", 58427))
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-957591", 57591), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-957591", 57591), "", False)
         End Try
     End Sub
 
@@ -273,7 +273,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-959350", 59350), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-959350", 59350), "", False)
         End Try
 
     End Sub
@@ -304,7 +304,7 @@ Partial Friend Class MelroliaExportForm
                 If k IsNot Nothing Then ApplyButtonAction(k, e)
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-961113", 61113), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-961113", 61113), "", False)
         End Try
     End Sub
 
@@ -321,7 +321,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-962139", 62139), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-962139", 62139), "", False)
         End Try
     End Sub
 
@@ -335,7 +335,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-962428", 62428), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-962428", 62428), "", False)
         End Try
     End Sub
 
@@ -351,7 +351,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-961947", 61947), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-961947", 61947), "", False)
         End Try
     End Sub
 
@@ -363,7 +363,7 @@ Partial Friend Class MelroliaExportForm
                 ToggleElementStyle(l)
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-959113", 59113), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-959113", 59113), "", False)
         End Try
     End Sub
 
@@ -376,7 +376,7 @@ Partial Friend Class MelroliaExportForm
                 EditButtonItem(l)
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("EXM-958397", 58397), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("EXM-958397", 58397), "", False)
         End Try
     End Sub
 

@@ -5,9 +5,6 @@ Imports System.Threading
 
 #End Region
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -48,7 +45,7 @@ Partial Friend Class MelroliaExportForm
                         Dim oLinkElmPrev As HtmlElement = FindStyleElement(m_oElmDragMove, True)
                         Dim oLinkElmNext As HtmlElement = FindStyleElement(m_oElmDragMove, False)
                         If oLinkElmPrev IsNot Nothing AndAlso oLinkElmNext IsNot Nothing Then
-                            Dim oInfo As New ElementContent(m_oElmDragMove, oLinkElmPrev, oLinkElmNext, Document.ImageTagsRDSPath)
+                            Dim oInfo As New ElementContent(m_oElmDragMove, oLinkElmPrev, oLinkElmNext, Document.ImagePath)
                             If oInfo IsNot Nothing Then
                                 oInfo.Layout.ImageLeftAlign = ElementHelper.GetInfluenced_StartAlignDirectionByImagePosition(iOldImageWidth)
                                 sImageVirtualHTML = oInfo.ImageOutput
@@ -93,8 +90,8 @@ Partial Friend Class MelroliaExportForm
             Dim bReplaceTargetBlockWithSourceBlock As Boolean = My.Computer.Keyboard.CtrlKeyDown
             If Not bReplaceTargetBlockWithSourceBlock Then sLabel = String.Concat(StringTable.GetString("", 63188), sHistText)
 
-            Dim oSourceIdHistoryInfo As BlockEntry = Document.ElementInfo_FromElement(m_oElmDragMove.Id)
-            Dim oTargetIdHistoryInfo As BlockEntry = Document.ElementInfo_FromElement(m_tLibraryDragInfo.CellId)
+            Dim oSourceIdHistoryInfo As HtmlBlock = Document.ElementInfo_FromElement(m_oElmDragMove.Id)
+            Dim oTargetIdHistoryInfo As HtmlBlock = Document.ElementInfo_FromElement(m_tLibraryDragInfo.CellId)
 
             Dim sSourceBlockId As String = oSourceIdHistoryInfo.Id
 
@@ -153,7 +150,7 @@ Partial Friend Class MelroliaExportForm
                 iHistoryWidth = oSourceRect.Width
             End If
 
-            Dim iRevisionStatus As Integer = Document.CurrentRevision
+            Dim iRevisionStatus As Integer = Document.ModelVersion
             Dim sNewBlockId As String = Document.ContentBased_InsertLibraryOrElement(sImageVirtualHTML, m_tLibraryDragInfo.CellId, m_tLibraryDragInfo.ElementId, m_tLibraryDragInfo.Position, m_eLibraryOperation,
                                                                                aHistoryImageDataBytes)
 
@@ -179,7 +176,7 @@ Partial Friend Class MelroliaExportForm
                                     Dim oLinkElmPrev As HtmlElement = FindStyleElement(oNewImgElement, True)
                                     Dim oLinkElmNext As HtmlElement = FindStyleElement(oNewImgElement, False)
 
-                                    Dim oInfo As New ElementContent(oNewImgElement, oLinkElmPrev, oLinkElmNext, Document.ImageTagsRDSPath)
+                                    Dim oInfo As New ElementContent(oNewImgElement, oLinkElmPrev, oLinkElmNext, Document.ImagePath)
 
                                     Document.ContentBasedImage_Move_Bck(oNewImgElement, oInfo, False)
                                 End If
@@ -262,7 +259,7 @@ Partial Friend Class MelroliaExportForm
             UndoRedo.UndoRecent()
 
             Dim sAddInfo As String = String.Empty
-            AppUtilities.Trace_INI(oEx, StringTable.GetString("", 60310), sAddInfo, False)
+            AppUtilities.LogError(oEx, StringTable.GetString("", 60310), sAddInfo, False)
 
             If AppUtilities.NeverShowAgain = False Then
                 Me.ShowMessageBox(oEx.Message, AppUtilities.MessageSeverity.Critical, True)
@@ -294,16 +291,16 @@ Partial Friend Class MelroliaExportForm
             Select Case m_eLibraryOperation
                 Case LibraryOperation.Text
                     oDataSet = AppUtilities.glb_TextData
-                    sFilePath = AppUtilities.FP_Text
+                    sFilePath = AppUtilities.TextLibraryPath
                 Case LibraryOperation.Image
                     oDataSet = AppUtilities.glb_ImageData
-                    sFilePath = AppUtilities.FP_Image
+                    sFilePath = AppUtilities.ImageLibraryPath
                 Case LibraryOperation.Button
                     oDataSet = AppUtilities.glb_ButtonData
-                    sFilePath = AppUtilities.FP_Button
+                    sFilePath = AppUtilities.ButtonLibraryPath
                 Case LibraryOperation.Social
                     oDataSet = AppUtilities.glb_SocialData
-                    sFilePath = AppUtilities.FP_Social
+                    sFilePath = AppUtilities.SocialLibraryPath
             End Select
 
             Dim iNewWidth As Integer = 0
@@ -378,7 +375,7 @@ Partial Friend Class MelroliaExportForm
                     sElementHTML = File.ReadAllText(
                         Path.Combine(Path.Combine(sFilePath, CStr(aDRBlock(0).Item(StringTable.GetString("", 60941)))), StringTable.GetString("", 63429)))
                     If m_eLibraryOperation = LibraryOperation.Image Then
-                        Dim sImagePathData As String = Path.Combine(AppUtilities.FP_Image, CStr(aDRBlock(0).Item(StringTable.GetString("", 60941))))
+                        Dim sImagePathData As String = Path.Combine(AppUtilities.ImageLibraryPath, CStr(aDRBlock(0).Item(StringTable.GetString("", 60941))))
                         sImagePathData = Path.Combine(sImagePathData, StringTable.GetString("", 57835))
                         If File.Exists(sImagePathData) Then
                             aDataBytes = File.ReadAllBytes(sImagePathData)
@@ -408,7 +405,7 @@ Partial Friend Class MelroliaExportForm
                 Thread.Sleep(100)
             Loop
 
-            Dim oIdHistoryInfo As BlockEntry = Document.ElementInfo_FromElement(m_tLibraryDragInfo.CellId)
+            Dim oIdHistoryInfo As HtmlBlock = Document.ElementInfo_FromElement(m_tLibraryDragInfo.CellId)
             If oIdHistoryInfo Is Nothing Then
                 Throw New Exception(StringFormatter.Format(StringTable.GetString("", 57739), New String() {}))
             End If
@@ -419,7 +416,7 @@ Partial Friend Class MelroliaExportForm
                        oIdHistoryInfo.Id, m_oAsyncSave.HTMLCID.HTMLCID_ProcessBytes,
                        "", "", False, Nothing, 0)
 
-            Dim iRevisionStatus As Integer = Document.CurrentRevision
+            Dim iRevisionStatus As Integer = Document.ModelVersion
             Dim sNewBlockId As String = Document.ContentBased_InsertLibraryOrElement(sElementHTML, m_tLibraryDragInfo.CellId, m_tLibraryDragInfo.ElementId, m_tLibraryDragInfo.Position, m_eLibraryOperation,
                                                                                aDataBytes)
             If sNewBlockId.Length <> 0 Then
@@ -476,7 +473,7 @@ Partial Friend Class MelroliaExportForm
                     Case BodyWidthAction.AdaptNewsletterOnly
                 End Select
 
-                If m_eLibraryOperation = LibraryOperation.Image AndAlso AppUtilities.ValueGet(StringTable.GetString("", 60067), True) = True Then
+                If m_eLibraryOperation = LibraryOperation.Image AndAlso AppUtilities.GetSetting(StringTable.GetString("", 60067), True) = True Then
                     Dim oNew As HtmlElement = MainBrowser.Document.All(sNewBlockId)
                     If Val(String.Empty & oNew.GetAttribute(StringTable.GetString("", 60945))) > 0 Then
                         If Val(String.Empty & oNew.GetAttribute(StringTable.GetString("", 59235))) = 0 Then
@@ -492,7 +489,7 @@ Partial Friend Class MelroliaExportForm
             UndoRedo.UndoRecent()
 
             Dim sAddInfo As String = String.Empty
-            AppUtilities.Trace_INI(oEx, StringTable.GetString("", 58222), sAddInfo, False)
+            AppUtilities.LogError(oEx, StringTable.GetString("", 58222), sAddInfo, False)
 
             If AppUtilities.NeverShowAgain = False Then
                 Me.ShowMessageBox(oEx.Message, AppUtilities.MessageSeverity.Critical, True)
@@ -515,7 +512,7 @@ Partial Friend Class MelroliaExportForm
             If Document Is Nothing Then Exit Sub
             PreviewRenderer.CaretCursor_RefreshPosition(MapLibraryViewToItemKind(m_eLibraryView))
         Catch ex As Exception
-            AppUtilities.Trace_INI(ex, StringTable.GetString("", 62559), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 62559), "", False)
         End Try
     End Sub
 

@@ -3,9 +3,6 @@ Imports msplugin.clsMsPlugin
 Imports System.Runtime.InteropServices
 Imports System.Security.Permissions
 
-<ComVisible(True)> _
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")> _
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements IMelroliaExportPluginHost
@@ -21,7 +18,7 @@ Partial Friend Class MelroliaExportForm
     Private Function ResolveWidthChange(ByVal p_nIncomingBlockBaseWidth As Integer, ByVal p_nIncomingBlockFinalWidth As Integer) As BodyWidthAction
         Dim objResult As BodyWidthAction = BodyWidthAction.Undo
         Try
-            If p_nIncomingBlockBaseWidth >= Document.BlockBaseWidth Then
+            If p_nIncomingBlockBaseWidth >= Document.BodyWidth Then
                 Return BodyWidthAction.Unnecessary
             End If
 
@@ -31,7 +28,7 @@ Partial Friend Class MelroliaExportForm
             Dim strCancelText As String = String.Empty
 
             If p_nIncomingBlockFinalWidth = 0 Then
-                strMessage = StringFormatter.Translate(StringTable.GetString("", 58623), CStr(p_nIncomingBlockBaseWidth), CStr(Document.BlockBaseWidth)) & vbNewLine & StringFormatter.Translate(StringTable.GetString("", 61468), CStr(Document.BlockBaseWidth))
+                strMessage = StringFormatter.Format(StringTable.GetString("", 58623), CStr(p_nIncomingBlockBaseWidth), CStr(Document.BodyWidth)) & vbNewLine & StringFormatter.Format(StringTable.GetString("", 61468), CStr(Document.BodyWidth))
                 SetLightboxVisible(True, True, 0UI)
                 If AppUtilities.ShowMessage(Me, strMessage, CType(MsgBoxStyle.Question Or MsgBoxStyle.OkCancel, AppUtilities.MessageSeverity)) = MsgBoxResult.Cancel Then
                     Return objResult
@@ -39,13 +36,13 @@ Partial Friend Class MelroliaExportForm
 
                 objResult = BodyWidthAction.AdaptNewsletterOnly
             Else
-                strMessage = StringFormatter.Translate(StringTable.GetString("", 58623), CStr(p_nIncomingBlockBaseWidth), CStr(Document.BlockBaseWidth)) & vbNewLine & _
-                             StringFormatter.Translate(StringTable.GetString("", 59549)) & vbNewLine & _
-                             StringFormatter.Translate(StringTable.GetString("", 63742))
+                strMessage = StringFormatter.Format(StringTable.GetString("", 58623), CStr(p_nIncomingBlockBaseWidth), CStr(Document.BodyWidth)) & vbNewLine & _
+                             StringFormatter.Format(StringTable.GetString("", 59549)) & vbNewLine & _
+                             StringFormatter.Format(StringTable.GetString("", 63742))
 
-                strResizeImagesText = StringFormatter.Translate(StringTable.GetString("", 59309))
-                strKeepImagesText = StringFormatter.Translate(StringTable.GetString("", 61018))
-                strCancelText = StringFormatter.Translate(StringTable.GetString("", 63584))
+                strResizeImagesText = StringFormatter.Format(StringTable.GetString("", 59309))
+                strKeepImagesText = StringFormatter.Format(StringTable.GetString("", 61018))
+                strCancelText = StringFormatter.Format(StringTable.GetString("", 63584))
 
                 Using frm As New GarroVo.frmBlockAddConfirm(strMessage, strResizeImagesText, strKeepImagesText, strCancelText)
                     SetLightboxVisible(True, True, 0UI)
@@ -69,7 +66,7 @@ Partial Friend Class MelroliaExportForm
             End If
             My.Application.DoEvents()
         Catch ex As Exception
-            AppUtilities.HandleError(ex, StringTable.GetString("", 58903), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 58903), "", False)
         End Try
 
         Return objResult
@@ -109,7 +106,7 @@ Partial Friend Class MelroliaExportForm
             If p_bState = True Then
                 'select recent item - prepare item
                 Dim oIcon As Object = Nothing
-                Dim srtNewStyleName As String = StringFormatter.Translate(StringTable.GetString("", 59201))
+                Dim srtNewStyleName As String = StringFormatter.Format(StringTable.GetString("", 59201))
 
                 If nCurrentRecentIndex < 0 Then
                     If p_strStyleName = String.Empty Then
@@ -205,7 +202,7 @@ Partial Friend Class MelroliaExportForm
                 cboStyles.Items.RemoveAt(nCurrentRecentIndex)
             End If
         Catch ex As Exception
-            AppUtilities.HandleError(ex, StringTable.GetString("", 59484), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 59484), "", False)
         End Try
     End Sub
 
@@ -218,8 +215,8 @@ Partial Friend Class MelroliaExportForm
             Return
         End If
 
-        p_oRecentStyleInfo.Entry = New StyleItem.StyleData
-        Dim oStyleEntry As StyleItem.StyleData = p_oRecentStyleInfo.Entry
+        p_oRecentStyleInfo.Entry = New StyleItem.PageStyle2
+        Dim oStyleEntry As StyleItem.PageStyle2 = p_oRecentStyleInfo.Entry
 
         With oStyleEntry
             .Name = p_strStyleText
@@ -240,15 +237,15 @@ Partial Friend Class MelroliaExportForm
             .Color2 = Document.DefaultFontBody.Forecolor
             .Color3 = Document.DefaultFontTitle.Forecolor
             .Color4 = Document.DefaultStyleButton.TitleStyle.Backcolor
-            .Color5 = Document.PageBackColor
+            .Color5 = Document.PageColor
         End With
     End Sub
 
     ''' <summary>
     ''' Opens the style editor that matches the element kind
     ''' </summary>
-    Private Sub DispatchElementAction(ByVal sender As Object, ByVal e As ElementTypes.ElementKindArgs)
-        Select Case e.Kind
+    Private Sub DispatchElementAction(ByVal sender As Object, ByVal e As ElementTypes.AreaEventArgs)
+        Select Case e.Area
             Case ElementTypes.ElementKind.Newsletter
 
                 EditNewsletterStyle()
@@ -283,24 +280,24 @@ Partial Friend Class MelroliaExportForm
     ''' <summary>
     ''' Sets the translated caption of the element kind.
     ''' </summary>
-    Private Sub SetElementCaption(ByVal sender As Object, ByVal e As ElementTypes.ElementCaptionArgs)
+    Private Sub SetElementCaption(ByVal sender As Object, ByVal e As ElementTypes.LibraryEventArgs)
         Try
-            Select Case e.Kind
+            Select Case e.Area
                 Case ElementTypes.ElementKind.Block
-                    e.Caption = StringFormatter.Translate(StringTable.GetString("", 62086))
+                    e.ToolTipText = StringFormatter.Format(StringTable.GetString("", 62086))
                 Case ElementTypes.ElementKind.Cell
-                    e.Caption = StringFormatter.Translate(StringTable.GetString("", 59772))
+                    e.ToolTipText = StringFormatter.Format(StringTable.GetString("", 59772))
                 Case ElementTypes.ElementKind.Image
-                    e.Caption = StringFormatter.Translate(StringTable.GetString("", 59464))
+                    e.ToolTipText = StringFormatter.Format(StringTable.GetString("", 59464))
                 Case ElementTypes.ElementKind.Button
-                    e.Caption = StringFormatter.Translate(StringTable.GetString("", 59058))
+                    e.ToolTipText = StringFormatter.Format(StringTable.GetString("", 59058))
                 Case ElementTypes.ElementKind.Social
-                    e.Caption = StringFormatter.Translate(StringTable.GetString("", 60202))
+                    e.ToolTipText = StringFormatter.Format(StringTable.GetString("", 60202))
                 Case ElementTypes.ElementKind.Text
-                    e.Caption = StringFormatter.Translate(StringTable.GetString("", 62335))
+                    e.ToolTipText = StringFormatter.Format(StringTable.GetString("", 62335))
             End Select
         Catch ex As Exception
-            AppUtilities.HandleError(ex, StringTable.GetString("", 60078), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 60078), "", False)
         End Try
     End Sub
 
@@ -316,16 +313,16 @@ Partial Friend Class MelroliaExportForm
             Dim nNewWidth As Integer = 0
             Dim nCurrentWidth As Integer = 0
             SetLightboxVisible(True, True, 0UI)
-            Using dlg As New NewsletterSettingsDialog(Document)
+            Using dlg As New PageColorDialog(Document)
                 If dlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     Dim nAskChange As Integer = 0
                     Dim nAffectedChanges As Integer = 0
 
-                    If Not (Document.IsRTL = (dlg.cboRtl.SelectedIndex = 1)) Then
+                    If Not (Document.BodyRtl = (dlg.cboRtl.SelectedIndex = 1)) Then
                         nAffectedChanges += 1
                     End If
 
-                    If Document.PageBackColor <> dlg.ccbPagecolor.SelectedColor Then
+                    If Document.PageColor <> dlg.ccbPagecolor.SelectedColor Then
                         nAffectedChanges += 1
                     End If
 
@@ -333,7 +330,7 @@ Partial Friend Class MelroliaExportForm
                         nAffectedChanges += 1
                     End If
 
-                    If CType(Document.BlockBaseWidth, Decimal) <> dlg.nudBodyWidth.Value Then
+                    If CType(Document.BodyWidth, Decimal) <> dlg.nudBodyWidth.Value Then
                         Select Case Document.GetCompositeMode("")
                             Case StyleModel.CompositeMode.None
                                 If nAffectedChanges > 0 Then
@@ -355,9 +352,9 @@ Partial Friend Class MelroliaExportForm
 
                         If nEvaluateBoolean = (nAffectedChanges > 1) Then
                             nAskChange = 2
-                        ElseIf nEvaluateBoolean = (Not Document.IsRTL = (dlg.cboRtl.SelectedIndex = 1)) Then
+                        ElseIf nEvaluateBoolean = (Not Document.BodyRtl = (dlg.cboRtl.SelectedIndex = 1)) Then
                             nAskChange = 4
-                        ElseIf nEvaluateBoolean = (Document.PageBackColor <> dlg.ccbPagecolor.SelectedColor) Then
+                        ElseIf nEvaluateBoolean = (Document.PageColor <> dlg.ccbPagecolor.SelectedColor) Then
                             nAskChange = 5
                         ElseIf nEvaluateBoolean = (Not AppUtilities.DefaultSplit = dlg.cboSplitMode.SplitId) Then
                             nAskChange = 2
@@ -367,7 +364,7 @@ Partial Friend Class MelroliaExportForm
                     Select Case nAskChange
                         Case 1
                             'Resize body
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.BlockBaseWidth, False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.BodyWidth, False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 2
                             'Resize body(Include images)
                             ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyWidthValue(False, False), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
@@ -376,24 +373,24 @@ Partial Friend Class MelroliaExportForm
                             ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyWidthValue(True, False), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 4
                             'BodyRTL
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyRTL, Document.IsRTL, False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyRTL, Document.BodyRtl, False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 5
                             'BodyBgColor
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyBgColor, Document.PageBackColor.ToArgb(), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyBgColor, Document.PageColor.ToArgb(), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                     End Select
 
                     Me.m_bIsNewsletterStyle = True
 
                     'if body width was different, get actual base width for correct conversion (depending if internal change was accepted)
-                    If CType(Document.BlockBaseWidth, Decimal) <> dlg.nudBodyWidth.Value Then
+                    If CType(Document.BodyWidth, Decimal) <> dlg.nudBodyWidth.Value Then
                         nCurrentWidth = Convert.ToInt32(dlg.nudBodyWidth.Value)
                         nNewWidth = Document.GetBlockBaseWidthFromPercent(nCurrentWidth)
                     End If
 
                     'set new globals independent of verification result
-                    Document.IsRTL = (dlg.cboRtl.SelectedIndex = 1)
+                    Document.BodyRtl = (dlg.cboRtl.SelectedIndex = 1)
 
-                    If Document.PageBackColor <> dlg.ccbPagecolor.SelectedColor Then
+                    If Document.PageColor <> dlg.ccbPagecolor.SelectedColor Then
                         ApplyPageColor(dlg.ccbPagecolor.SelectedColor, False)
                     End If
 
@@ -413,7 +410,7 @@ Partial Friend Class MelroliaExportForm
                     Select Case nAskChange
                         Case 1
                             'Resize body
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.BlockBaseWidth, True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.BodyWidth, True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 2
                             'Resize body(Include images)
                             ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyWidthValue(False, False), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
@@ -422,16 +419,16 @@ Partial Friend Class MelroliaExportForm
                             ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyWidthValue(True, False), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 4
                             'BodyRTL
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyRTL, Document.IsRTL, True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyRTL, Document.BodyRtl, True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 5
                             'BodyBgColor
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyBgColor, Document.PageBackColor.ToArgb(), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyBgColor, Document.PageColor.ToArgb(), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                     End Select
 
                     If bDidSetNewSplit Then
                         ResetBlockNavigation()
 
-                        MainBrowser.Document.Body.Style = Document.GetStyle(12)
+                        MainBrowser.Document.Body.Style = Document.GetBodyStyle(12)
 
                         MainBrowser.Visible = False : MainBrowser.Visible = True
 
@@ -441,18 +438,18 @@ Partial Friend Class MelroliaExportForm
             End Using
 
             If nNewWidth <> nCurrentWidth AndAlso AppUtilities.GetSetting(StringTable.GetString("", 58035), False) = False Then
-                Dim strMessage As String = StringFormatter.Translate(StringTable.GetString("", 58409), CStr(nCurrentWidth))
-                strMessage = strMessage & vbNewLine & StringFormatter.Translate(StringTable.GetString("", 61631), CStr(nNewWidth))
-                Dim strCheckText As String = StringFormatter.Translate(StringTable.GetString("", 60558))
+                Dim strMessage As String = StringFormatter.Format(StringTable.GetString("", 58409), CStr(nCurrentWidth))
+                strMessage = strMessage & vbNewLine & StringFormatter.Format(StringTable.GetString("", 61631), CStr(nNewWidth))
+                Dim strCheckText As String = StringFormatter.Format(StringTable.GetString("", 60558))
                 Dim bDontShowAgain As Boolean = False
                 SetLightboxVisible(True, True, 0UI)
-                AppUtilities.ShowCheckedMessage(Me, strMessage, AppUtilities.MessageSeverity.Information, strCheckText, bDontShowAgain)
+                AppUtilities.ShowMessage(Me, strMessage, AppUtilities.MessageSeverity.Information, strCheckText, bDontShowAgain)
                 If bDontShowAgain Then
-                    AppUtilities.SetSetting(StringTable.GetString("", 58035), True)
+                    AppUtilities.SaveSetting(StringTable.GetString("", 58035), True)
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.HandleError(ex, StringTable.GetString("", 57519), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 57519), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
 

@@ -1,6 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -11,7 +8,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
             'determine opening tab
-            Dim opentab As LibraryContentKinds.StyleTarget = LibraryContentKinds.StyleTarget.Block
+            Dim opentab As BorderSettingsForm.ViewMode = BorderSettingsForm.ViewMode.Block
 
             If Not Me.bwz(opentab, Document.DefaultStyleBlock, Document.DefaultStyleBlock, True, False) Then
                 Exit Sub
@@ -23,8 +20,8 @@ Partial Friend Class MelroliaExportForm
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
             'Work around .Cursor property bug. 
-            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
-            While (AppUtilities.hhd() <= startTime)
+            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.GetTickCount() + 100)
+            While (AppUtilities.GetTickCount() <= startTime)
                 My.Application.DoEvents()
             End While
 
@@ -36,8 +33,8 @@ Partial Friend Class MelroliaExportForm
                 Me.UpdateStyleList(True, String.Empty, Nothing)
                 ApplyStyle(StringTable.htk("", 62959), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
-                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 62534))
-                Document.gda()
+                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 62534))
+                Document.UpdateSelection()
                 Me.AddBlocksWithWidthCheck(course_index_mark_selected)
             Else
                 UndoRedo.hdb()
@@ -50,9 +47,9 @@ Partial Friend Class MelroliaExportForm
             FocusBrowserDocument()
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 59109), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 59109), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
-            If Not AppUtilities.lgt Then
+            If Not AppUtilities.SilentMode Then
                 Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
@@ -63,7 +60,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
             'determine opening tab
-            Dim opentab As LibraryContentKinds.StyleTarget = LibraryContentKinds.StyleTarget.Cell
+            Dim opentab As BorderSettingsForm.ViewMode = BorderSettingsForm.ViewMode.Column
 
             If Not Me.bwz(opentab, Document.DefaultStyleCell, Document.DefaultStyleCell, True, False) Then
                 Exit Sub
@@ -75,8 +72,8 @@ Partial Friend Class MelroliaExportForm
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
             'Work around .Cursor property bug. 
-            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
-            While (AppUtilities.hhd() <= startTime)
+            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.GetTickCount() + 100)
+            While (AppUtilities.GetTickCount() <= startTime)
                 My.Application.DoEvents()
             End While
 
@@ -88,8 +85,8 @@ Partial Friend Class MelroliaExportForm
                 Me.UpdateStyleList(True, String.Empty, Nothing)
                 ApplyStyle(StringTable.htk("", 60516), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
-                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 61190))
-                Document.gda()
+                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 61190))
+                Document.UpdateSelection()
                 Me.AddBlocksWithWidthCheck(course_index_mark_selected)
             Else
                 UndoRedo.hdb()
@@ -102,9 +99,9 @@ Partial Friend Class MelroliaExportForm
             FocusBrowserDocument()
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 62520), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62520), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
-            If Not AppUtilities.lgt Then
+            If Not AppUtilities.SilentMode Then
                 Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
@@ -115,19 +112,19 @@ Partial Friend Class MelroliaExportForm
         Dim dialogAccepted As Boolean
         Try
 
-            Dim fontheader As FontStyle2 = Nothing
+            Dim fontheader As FontSettings = Nothing
             Dim linkheader As LinkStyle = Nothing
 
-            Dim fontTitle As FontStyle2 = Nothing
+            Dim fontTitle As FontSettings = Nothing
             Dim linkTitle As LinkStyle = Nothing
 
-            Dim fontBody As FontStyle2 = Nothing
+            Dim fontBody As FontSettings = Nothing
             Dim linkBody As LinkStyle = Nothing
 
-            Dim fontFooter As FontStyle2 = Nothing
+            Dim fontFooter As FontSettings = Nothing
             Dim linkFooter As LinkStyle = Nothing
 
-            Using dialog As New HeaderFooterStyleDialog(Document.DefaultFontHeader, Document.DefaultLinkHeader,
+            Using dialog As New FontSettingsForm(Document.DefaultFontHeader, Document.DefaultLinkHeader,
                                                         Document.DefaultFontTitle, Document.DefaultLinkTitle,
                                                         Document.DefaultFontBody, Document.DefaultLinkBody,
                                                         Document.DefaultFontFooter, Document.DefaultLinkFooter,
@@ -215,8 +212,8 @@ Partial Friend Class MelroliaExportForm
             'Set Cursor.WaitCursor
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             'Work around .Cursor property bug. 
-            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
-            While (AppUtilities.hhd() <= startTime)
+            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.GetTickCount() + 100)
+            While (AppUtilities.GetTickCount() <= startTime)
                 My.Application.DoEvents()
             End While
 
@@ -229,8 +226,8 @@ Partial Friend Class MelroliaExportForm
                 Me.UpdateStyleList(True, String.Empty, Nothing)
                 ApplyStyle(StringTable.htk("", 60652), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
-                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 59893))
-                Document.gda()
+                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 59893))
+                Document.UpdateSelection()
                 Me.AddBlocksWithWidthCheck(course_index_mark_selected)
             Else
                 UndoRedo.hdb()
@@ -243,9 +240,9 @@ Partial Friend Class MelroliaExportForm
             FocusBrowserDocument()
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 61583), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 61583), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
-            If Not AppUtilities.lgt Then
+            If Not AppUtilities.SilentMode Then
                 Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
@@ -255,9 +252,9 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub EditImageStyle()
         Try
-            Dim styleImage As qq = Nothing
+            Dim styleImage As BorderSettings2 = Nothing
 
-            Using dialog As New ImageStyleDialog(Document.DefaultStyleImage)
+            Using dialog As New BorderMarginForm(Document.DefaultStyleImage)
                 Me.SetLightboxVisible(True, True, 0)
                 If System.Windows.Forms.DialogResult.OK = dialog.ShowDialog(Me) Then
                     styleImage = dialog.kih
@@ -268,8 +265,8 @@ Partial Friend Class MelroliaExportForm
             Document.DefaultStyleImage = styleImage
 
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
-            While (AppUtilities.hhd() <= startTime)
+            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.GetTickCount() + 100)
+            While (AppUtilities.GetTickCount() <= startTime)
                 My.Application.DoEvents()
             End While
 
@@ -282,8 +279,8 @@ Partial Friend Class MelroliaExportForm
                 Me.UpdateStyleList(True, String.Empty, Nothing)
                 ApplyStyle(StringTable.htk("", 60527), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
-                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 58947))
-                Document.gda()
+                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 58947))
+                Document.UpdateSelection()
                 Me.AddBlocksWithWidthCheck(course_index_mark_selected)
             Else
                 UndoRedo.hdb()
@@ -294,9 +291,9 @@ Partial Friend Class MelroliaExportForm
             FocusBrowserDocument()
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 57582), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 57582), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
-            If Not AppUtilities.lgt Then
+            If Not AppUtilities.SilentMode Then
                 Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
@@ -306,9 +303,9 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub EditButtonStyle()
         Try
-            Dim defaultstylebutton As ButtonStyle = Nothing
+            Dim defaultstylebutton As BlockStyle = Nothing
 
-            Using dialog As New ButtonStyleDialog2(Document.DefaultStyleButton)
+            Using dialog As New StyleEditorForm2(Document.DefaultStyleButton)
                 Me.SetLightboxVisible(True, True, 0)
                 If System.Windows.Forms.DialogResult.OK = dialog.ShowDialog(Me) Then
                     defaultstylebutton = dialog.khq
@@ -319,8 +316,8 @@ Partial Friend Class MelroliaExportForm
             Document.DefaultStyleButton.fzz(defaultstylebutton)
 
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
-            While (AppUtilities.hhd() <= startTime)
+            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.GetTickCount() + 100)
+            While (AppUtilities.GetTickCount() <= startTime)
                 My.Application.DoEvents()
             End While
 
@@ -333,8 +330,8 @@ Partial Friend Class MelroliaExportForm
                 Me.UpdateStyleList(True, String.Empty, Nothing)
                 ApplyStyle(StringTable.htk("", 62951), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
-                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 61363))
-                Document.gda()
+                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 61363))
+                Document.UpdateSelection()
                 Me.AddBlocksWithWidthCheck(course_index_mark_selected)
             Else
                 UndoRedo.hdb()
@@ -345,9 +342,9 @@ Partial Friend Class MelroliaExportForm
             FocusBrowserDocument()
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 57894), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 57894), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
-            If Not AppUtilities.lgt Then
+            If Not AppUtilities.SilentMode Then
                 Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
@@ -358,13 +355,13 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub EditSocialStyle()
         Try
-            Dim defaultstylesocial As New SocialStyle()
-            Dim temdefaultstylesocial As SocialStyle = defaultstylesocial
+            Dim defaultstylesocial As New IconSettings()
+            Dim temdefaultstylesocial As IconSettings = defaultstylesocial
             temdefaultstylesocial.ham(Document.DefaultStyleSocial) 'copy 
 
             Dim dialogAccepted As Boolean = False
 
-            Using dialog As New SocialStyleDialog(defaultstylesocial)
+            Using dialog As New LayoutSettingsForm(defaultstylesocial)
                 Me.SetLightboxVisible(True, True, 0)
                 If Windows.Forms.DialogResult.OK = dialog.ShowDialog(Me) Then
                     dialogAccepted = True
@@ -377,8 +374,8 @@ Partial Friend Class MelroliaExportForm
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
             'Work around .Cursor property bug. 
-            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
-            While (AppUtilities.hhd() <= startTime)
+            Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.GetTickCount() + 100)
+            While (AppUtilities.GetTickCount() <= startTime)
                 My.Application.DoEvents()
             End While
 
@@ -391,8 +388,8 @@ Partial Friend Class MelroliaExportForm
                 Me.UpdateStyleList(True, String.Empty, Nothing)
                 ApplyStyle(StringTable.htk("", 59889), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
-                AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 59787))
-                Document.gda()
+                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 59787))
+                Document.UpdateSelection()
                 Me.AddBlocksWithWidthCheck(course_index_mark_selected)
             Else
                 UndoRedo.hdb()
@@ -403,9 +400,9 @@ Partial Friend Class MelroliaExportForm
             FocusBrowserDocument()
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 60143), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 60143), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
-            If Not AppUtilities.lgt Then
+            If Not AppUtilities.SilentMode Then
                 Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
@@ -418,7 +415,7 @@ Partial Friend Class MelroliaExportForm
             Dim tabtype As Integer = AppUtilities.lfy
             Dim dlgResult As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Cancel
 
-            Using dialog As DocumentStyleDialog = New DocumentStyleDialog(Document)
+            Using dialog As StyleEditorForm3 = New StyleEditorForm3(Document)
                 Me.SetLightboxVisible(True, True, 0)
                 dlgResult = dialog.ShowDialog(Me)
             End Using
@@ -428,8 +425,8 @@ Partial Friend Class MelroliaExportForm
                 Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
                 'Work around .Cursor property bug. 
-                Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.hhd() + 100)
-                While (AppUtilities.hhd() <= startTime)
+                Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.GetTickCount() + 100)
+                While (AppUtilities.GetTickCount() <= startTime)
                     My.Application.DoEvents()
                 End While
                 Me.ApplyStyle(StringTable.htk("", 62950), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
@@ -437,10 +434,10 @@ Partial Friend Class MelroliaExportForm
                     Me.UpdateStyleList(True, String.Empty, Nothing)
                     ApplyStyle(StringTable.htk("", 62950), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                     Me.ResetBlockNavigation()
-                    MainBrowser.Document.Body.Style = Document.gax(12)
+                    MainBrowser.Document.Body.Style = Document.GetBodyStyle(12)
                     MainBrowser.Visible = False
                     MainBrowser.Visible = True
-                    AppUtilities.hgk(AppUtilities.ActionKind.StyleElementChange, StringTable.htk("", 63436))
+                    AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 63436))
                 Else
                     UndoRedo.hdb()
                 End If
@@ -452,9 +449,9 @@ Partial Friend Class MelroliaExportForm
             DrawSelectedColorIcon()
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 61016), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 61016), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
-            If Not AppUtilities.lgt Then
+            If Not AppUtilities.SilentMode Then
                 Me.ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally

@@ -1,7 +1,5 @@
 Imports msplugin
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -18,7 +16,7 @@ Partial Friend Class MelroliaExportForm
                 For Each styleRow As DataRow In m_oDtsPageStyles.Tables(0).Rows
                     Dim rowName As String = CType(styleRow(StringTable.GetString("", 63114)), String)
                     rowName = StringFormatter.CleanName(rowName.Trim)
-                    If rowName = currentText OrElse StringFormatter.Localize(rowName).Trim = currentText Then
+                    If rowName = currentText OrElse StringFormatter.Format(rowName).Trim = currentText Then
                         isFactoryStyle = CBool(styleRow(StringTable.GetString("", 59701)))
                         Exit For
                     End If
@@ -31,13 +29,13 @@ Partial Friend Class MelroliaExportForm
             If styleName.StartsWith(StringTable.GetString("", 62920)) Then styleName = styleName.Substring(2)
             Dim prompt As String = String.Empty
             If styleName.Length() = 0 OrElse isFactoryStyle Then
-                prompt = StringFormatter.Localize(StringTable.GetString("", 61812)) & StringTable.GetString("", 63510) & StringFormatter.Localize(StringTable.GetString("", 61063))
+                prompt = StringFormatter.Format(StringTable.GetString("", 61812)) & StringTable.GetString("", 63510) & StringFormatter.Format(StringTable.GetString("", 61063))
             Else
-                prompt = StringFormatter.Localize(StringTable.GetString("", 60476)) & StringTable.GetString("", 63510) & StringFormatter.Localize(StringTable.GetString("", 63605)) & StringTable.GetString("", 62646) & StringFormatter.Localize(StringTable.GetString("", 57946))
+                prompt = StringFormatter.Format(StringTable.GetString("", 60476)) & StringTable.GetString("", 63510) & StringFormatter.Format(StringTable.GetString("", 63605)) & StringTable.GetString("", 62646) & StringFormatter.Format(StringTable.GetString("", 57946))
             End If
 get_name:
 
-            Using dialog As New StyleNameDialog(StringFormatter.Localize(StringTable.GetString("", 60584)), prompt, styleName)
+            Using dialog As New TextInputDialog(StringFormatter.Format(StringTable.GetString("", 60584)), prompt, styleName)
                 SetLightboxVisible(True, True, 0UI)
                 Dim result As DialogResult = dialog.ShowDialog(Me)
                 SetLightboxVisible(False, True, 0UI)
@@ -54,9 +52,9 @@ get_name:
                 For Each existingRow As DataRow In m_oDtsPageStyles.Tables(0).Rows
                     Dim existingName As String = CType(existingRow(StringTable.GetString("", 63114)), String)
                     existingName = existingName.Trim.ToLower
-                    If existingName = lowerName OrElse StringFormatter.Localize(existingName).ToLower = lowerName Then
+                    If existingName = lowerName OrElse StringFormatter.Format(existingName).ToLower = lowerName Then
                         If CBool(existingRow(StringTable.GetString("", 59701))) Then
-                            Dim message As String = StringFormatter.Localize(StringTable.GetString("", 59611), CStr(styleName))
+                            Dim message As String = StringFormatter.Format(StringTable.GetString("", 59611), CStr(styleName))
                             ShowMessageBox(message, AppUtilities.MessageSeverity.Exclamation, True)
                             GoTo get_name
                         Else
@@ -66,14 +64,14 @@ get_name:
                 Next
 
                 If lowerName = StringTable.GetString("", 61081) Then
-                    Dim reservedMessage As String = StringFormatter.Localize(StringTable.GetString("", 59611), CStr(styleName))
+                    Dim reservedMessage As String = StringFormatter.Format(StringTable.GetString("", 59611), CStr(styleName))
                     ShowMessageBox(reservedMessage, AppUtilities.MessageSeverity.Exclamation, True)
                     GoTo get_name
                 End If
             End If
 
             If Not IsValidStyleName(styleName) Then
-                Dim invalidMessage As String = StringFormatter.Localize(StringTable.GetString("", 59981), CStr(styleName))
+                Dim invalidMessage As String = StringFormatter.Format(StringTable.GetString("", 59981), CStr(styleName))
                 ShowMessageBox(invalidMessage, AppUtilities.MessageSeverity.Exclamation, True)
                 GoTo get_name
             End If
@@ -93,7 +91,7 @@ get_name:
                         loadStyleLogo = True
 
                         Dim fieldIndex As Integer = 1
-                        For Each item As AppUtilities.StyleFieldItem In optionsDialog.LogoFieldsList.CheckedItems
+                        For Each item As AppUtilities.LabeledItem In optionsDialog.LogoFieldsList.CheckedItems
                             Select Case fieldIndex
                                 Case 1
                                     logoWidth = CInt(item.Value)
@@ -137,12 +135,12 @@ get_name:
                     m_iLoadingProgressCurrent = 0
                 End If
                 SetLightboxVisible(True, True, 0UI)
-                LoadingIndicator.Text = StringFormatter.Localize(StringTable.GetString("", 58196))
+                LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 58196))
                 LoadingIndicator.Visible = True
                 LoadingIndicator.Refresh()
 
                 WriteStyleRow(matches(0), CStr(matches(0)(StringTable.GetString("", 63114))), loadStyleLogo, CStr(matches(0)(StringTable.GetString("", 61411))), logo)
-                AppUtilities.LogAction(AppUtilities.ActionKind.StyleSave, StringTable.GetString("", 57576))
+                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleSave, StringTable.GetString("", 57576))
             Else
                 'Not exists
 
@@ -154,13 +152,13 @@ get_name:
                     m_iLoadingProgressCurrent = 0
                 End If
                 SetLightboxVisible(True, True, 0UI)
-                LoadingIndicator.Text = StringFormatter.Localize(StringTable.GetString("", 58196))
+                LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 58196))
                 LoadingIndicator.Visible = True
                 LoadingIndicator.Refresh()
 
                 Dim newRow As DataRow = m_oDtsPageStyles.Tables(0).Rows.Add()
                 WriteStyleRow(newRow, styleName, loadStyleLogo, Guid.NewGuid.ToString, logo)
-                AppUtilities.LogAction(AppUtilities.ActionKind.StyleSave, StringTable.GetString("", 58026))
+                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleSave, StringTable.GetString("", 58026))
 
             End If
             m_iLoadingProgressCurrent += 1
@@ -224,7 +222,7 @@ get_name:
                 Dim currentItem As StyleItem = TryCast(StyleComboBox.SelectedItem, StyleItem)
                 If currentItem IsNot Nothing Then
                     If Document.CurrentStyle Is Nothing Then
-                        Document.CurrentStyle = New StyleItem.StyleData
+                        Document.CurrentStyle = New StyleItem.PageStyle2
                     End If
                     Document.CurrentStyle = currentItem.Data
                 End If
@@ -232,7 +230,7 @@ get_name:
 
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 63584), "", False)
-            If Not AppUtilities.IsSilentMode Then
+            If Not AppUtilities.SilentMode Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
@@ -244,7 +242,7 @@ get_name:
         row(StringTable.GetString("", 63114)) = styleName
         row(StringTable.GetString("", 59701)) = isFactory
         If CBool(row(StringTable.GetString("", 59701))) Then
-            row(StringTable.GetString("", 59386)) = StringFormatter.Localize(styleName)
+            row(StringTable.GetString("", 59386)) = StringFormatter.Format(styleName)
         Else
             row(StringTable.GetString("", 59386)) = styleName
         End If
@@ -258,7 +256,7 @@ get_name:
         row(StringTable.GetString("", 61449)) = Document.DefaultFontFooter.FontText
         row(StringTable.GetString("", 57383)) = Document.DefaultFontTitle.FontText
 
-        row(StringTable.GetString("", 61714)) = Document.BackgroundColor.ToArgb
+        row(StringTable.GetString("", 61714)) = Document.PageColor.ToArgb
         row(StringTable.GetString("", 63628)) = Document.DefaultStyleImage.ImageText
 
         row(StringTable.GetString("", 62119)) = Document.DefaultLinkHeader.LinkMode

@@ -1,5 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)> _
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")> _
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -16,7 +14,7 @@ Partial Friend Class MelroliaExportForm
             m_oDtsPageStyles.ReadXml(sFile)
 
             Try
-                sFile = My.Computer.FileSystem.CombinePath(AppUtilities.UserDataFolder, StringTable.GetString("", 62267))
+                sFile = My.Computer.FileSystem.CombinePath(AppUtilities.WorkFolder, StringTable.GetString("", 62267))
                 If My.Computer.FileSystem.FileExists(sFile) Then
                     Using oUserStyles As New DataSet(StringTable.GetString("", 58995))
                         oUserStyles.ReadXml(sFile)
@@ -99,7 +97,7 @@ Partial Friend Class MelroliaExportForm
                     lblLoadingStatus.Refresh()
                 End If
 
-                Dim oData As New StyleItem.StyleData()
+                Dim oData As New StyleItem.PageStyle2()
                 oData.Color1 = Color.FromArgb(CInt(oRow(StringTable.GetString("", 59965))))
                 oData.Color2 = Color.FromArgb(CInt(oRow(StringTable.GetString("", 58499))))
                 oData.Color3 = Color.FromArgb(CInt(oRow(StringTable.GetString("", 57657))))
@@ -130,7 +128,7 @@ Partial Friend Class MelroliaExportForm
             For Each oEntry As StyleItem In cboPageStyle.Items
                 Dim oItem As StyleItem = oEntry
                 If Not CBool(oItem.IsHeader) Then
-                    Dim oData As StyleItem.StyleData = oItem.Data
+                    Dim oData As StyleItem.PageStyle2 = oItem.Data
                     If oData IsNot Nothing Then
                         If oData.IsFactory Then
                             oItem.StyleName = oData.Name

@@ -1,5 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -92,15 +90,15 @@ Partial Friend Class MelroliaExportForm
                     End If
 
                     '...Convert from existing style layers - label, text, title
-                    Dim oLayer As New FontStyle2()
+                    Dim oLayer As New FontSettings()
                     oLayer.LayerName = CStr(rwNewStyleDef("Style_ListLabelName"))
                     rwOrig("LabelforeColor") = oLayer.Forecolor.ToArgb
 
-                    oLayer = New FontStyle2()
+                    oLayer = New FontSettings()
                     oLayer.LayerName = CStr(rwNewStyleDef("Style_ListTextName"))
                     rwOrig("TitleForecolor") = oLayer.Forecolor.ToArgb
 
-                    Dim oTitleLayer As New ButtonStyle
+                    Dim oTitleLayer As New BlockStyle
                     oTitleLayer.StyleName = CStr(rwNewStyleDef("Style_ListTitleName"))
                     rwOrig("TitleForegroundColor") = oTitleLayer.TitleStyle.Backcolor.ToArgb
 
@@ -125,7 +123,7 @@ Partial Friend Class MelroliaExportForm
                     rwOrig("Style_ListTextFaxHTMLcolor") = rwNewStyleDef("Style_ListTextFaxHTMLcolor")
                     rwOrig("Style_UnformattedLinkHTMLColor") = rwNewStyleDef("Style_UnformattedLinkHTMLColor")
 
-                    AppUtilities.ReleaseDataSet(dsStyleDef)
+                    AppUtilities.SafeDispose(dsStyleDef)
                 Next 'row
 
                 data.Tables(0).Columns.Remove("Val")
@@ -134,7 +132,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
         Catch err As Exception
-            AppUtilities.HandleError(err, "Converting style sets table for version 1.1.0.1.", "", False)
+            AppUtilities.LogError(err, "Converting style sets table for version 1.1.0.1.", "", False)
         End Try
 
         Return bReturn
@@ -144,7 +142,7 @@ Partial Friend Class MelroliaExportForm
     Private Sub OnStyleChangeApply(ByVal sender As Object, ByVal e As EventArgs)
         Try
             Dim eCurrent As AppUtilities.StyleApplyChoice = AppUtilities.glb_StyleChangeApply
-            If eCurrent <> AppUtilities.StyleApplyChoice.Silent Then
+            If eCurrent <> AppUtilities.StyleApplyChoice.Apply Then
 
                 Dim bCloseFlags As Boolean = True
                 Dim bReadOnly As Boolean = True
@@ -178,7 +176,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.Revert()
-            AppUtilities.HandleError(ex, "Completing table record conversion.", "", False)
+            AppUtilities.LogError(ex, "Completing table record conversion.", "", False)
 
         Finally
             SetLightboxVisible(False, True, 0)

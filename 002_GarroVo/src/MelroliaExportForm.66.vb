@@ -1,6 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -45,11 +42,11 @@ Partial Friend Class MelroliaExportForm
                             Dim oDontAskInSession as Boolean = false
 
                             SetLightboxVisible(true, true, 0UI)
-                            Select Case AppUtilities.ShowAskDialog(Me, StringFormatter.FormatText(StringTable.GetString("", 57441)) _
+                            Select Case AppUtilities.ShowMessage(Me, StringFormatter.Format(StringTable.GetString("", 57441)) _
                                                 & StringTable.GetString("", 63510) _
-                                                & StringFormatter.FormatText(StringTable.GetString("", 61178)) _
+                                                & StringFormatter.Format(StringTable.GetString("", 61178)) _
                                                 & StringTable.GetString("", 62646) _
-                                                & StringFormatter.FormatText(StringTable.GetString("", 62099)), AppUtilities.MessageSeverity.Question Or AppUtilities.MessageSeverity.YesNoCancel, StringFormatter.FormatText(StringTable.GetString("", 58266)), oDontAskInSession)
+                                                & StringFormatter.Format(StringTable.GetString("", 62099)), AppUtilities.MessageSeverity.Question Or AppUtilities.MessageSeverity.YesNoCancel, StringFormatter.Format(StringTable.GetString("", 58266)), oDontAskInSession)
 
                                 Case MsgBoxResult.Cancel
                                     if not m_oLastValidStyle is nothing then
@@ -151,7 +148,7 @@ Partial Friend Class MelroliaExportForm
                         MainBrowser.Visible = False
                         MainBrowser.Visible = True
 
-                        Document.CurrentStyleId = oIdValue
+                        Document.StyleId = oIdValue
 
                         if not Document is nothing then
                             Document.CurrentStyleData = Nothing
@@ -161,8 +158,8 @@ Partial Friend Class MelroliaExportForm
                             end if
                         end If
                         ApplySelectedStyle = True
-                        AppUtilities.LogAction(AppUtilities.ActionKind.StyleElementChange, StringTable.GetString("", 59860))
-                        Document.RefreshPage()
+                        AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.GetString("", 59860))
+                        Document.RefreshDocument()
 
                         ' Do a page block check
 
@@ -196,7 +193,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Function
 
-    Private Sub UpdateLoadingProgress(ByVal e As Object, ByVal m As StyleModel.ProgressArgs)
+    Private Sub UpdateLoadingProgress(ByVal e As Object, ByVal m As StyleModel.ProgressEventArgs)
         Try
             If pnlLightbox.Visible = False Then Exit Sub
 
@@ -212,9 +209,9 @@ Partial Friend Class MelroliaExportForm
             If LoadingOverlay.Visible = False Then LoadingOverlay.Visible = True
 
             if m.IsReload = true then
-                LoadingOverlay.Text = StringFormatter.FormatText(StringTable.GetString("", 61505), ((m.Current/m.Total)).ToString(StringTable.GetString("", 57842)))
+                LoadingOverlay.Text = StringFormatter.Format(StringTable.GetString("", 61505), ((m.Current/m.Total)).ToString(StringTable.GetString("", 57842)))
             Else
-                LoadingOverlay.Text = StringFormatter.FormatText(StringTable.GetString("", 61113), ((m.Current/m.Total)).ToString(StringTable.GetString("", 57842)))
+                LoadingOverlay.Text = StringFormatter.Format(StringTable.GetString("", 61113), ((m.Current/m.Total)).ToString(StringTable.GetString("", 57842)))
             end if
 
             LoadingOverlay.Refresh()
@@ -228,7 +225,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            using pt as new DeletedStylesDialog(m_oDtsPageStyles)
+            using pt as new StyleDeleteForm(m_oDtsPageStyles)
 
                 Dim lastState As Boolean = true
                 Dim wasMaximized As Boolean = true
@@ -242,10 +239,10 @@ Partial Friend Class MelroliaExportForm
 
                     case System.Windows.Forms.DialogResult.OK
 
-                        Dim StylePrevious As StyleItem.StyleData = Nothing
+                        Dim StylePrevious As StyleItem.PageStyle2 = Nothing
                         Dim oStyleCurrent As StyleItem = TryCast(cboStyles.SelectedItem, StyleItem)
                         if not oStyleCurrent is Nothing then
-                            StylePrevious = New StyleItem.StyleData
+                            StylePrevious = New StyleItem.PageStyle2
                             StylePrevious.Settings = oStyleCurrent.Data.Settings
                         end if
 
@@ -321,7 +318,7 @@ Partial Friend Class MelroliaExportForm
                         End If
 
                         If Document.CurrentStyleData Is Nothing Then
-                            Document.CurrentStyleData = New StyleItem.StyleData
+                            Document.CurrentStyleData = New StyleItem.PageStyle2
                         End If
 
                         Document.CurrentStyleData.Settings = StylePrevious.Settings
@@ -336,7 +333,7 @@ Partial Friend Class MelroliaExportForm
         Catch ex As System.Exception
 
             AppUtilities.LogError(ex, StringTable.GetString("", 60177), "", False)
-            If AppUtilities.glb_HideProjectObjectManagement = False Then   ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
+            If AppUtilities.SilentMode = False Then   ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
 
         End Try
 
@@ -355,15 +352,15 @@ Partial Friend Class MelroliaExportForm
             Dim by As Boolean = AppUtilities.GetSetting(StringTable.GetString("", 58385), False) = False
 
             If by = True Then
-                Dim as1 As String = StringFormatter.FormatText(StringTable.GetString("", 58811))
-                Dim by1 As String = StringFormatter.FormatText(StringTable.GetString("", 60558))
+                Dim as1 As String = StringFormatter.Format(StringTable.GetString("", 58811))
+                Dim by1 As String = StringFormatter.Format(StringTable.GetString("", 60558))
 
                 Dim oMsgButtons As AppUtilities.MessageSeverity
                 oMsgButtons = AppUtilities.MessageSeverity.Question Or AppUtilities.MessageSeverity.OkCancel
 
                 Dim iGetDontAskAgain As Boolean = False
 
-                Dim x As MsgBoxResult = AppUtilities.ShowAskDialog(Me, as1, oMsgButtons, by1, iGetDontAskAgain)
+                Dim x As MsgBoxResult = AppUtilities.ShowMessage(Me, as1, oMsgButtons, by1, iGetDontAskAgain)
 
                 If iGetDontAskAgain = True Then
                     AppUtilities.SaveSetting(StringTable.GetString("", 58385), True)
@@ -374,12 +371,12 @@ Partial Friend Class MelroliaExportForm
 
             SetLightboxVisible(true, true, 0UI)
 
-            AppUtilities.LogAction(AppUtilities.ActionKind.StyleElementChange, StringTable.GetString("", 58513))
+            AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.GetString("", 58513))
 
             m_iLoadingProgressCurrent = 0
             m_iLoadingProgressTotal = 0
 
-            LoadingOverlay.Text = StringFormatter.FormatText(StringTable.GetString("", 62758))
+            LoadingOverlay.Text = StringFormatter.Format(StringTable.GetString("", 62758))
             LoadingOverlay.Visible = True
             Me.Refresh()
 
@@ -411,9 +408,9 @@ Partial Friend Class MelroliaExportForm
                 ' put it back if undo performed
                 ApplyStyle(StringTable.GetString("", 63309), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
 
-                AppUtilities.LogAction(AppUtilities.ActionKind.StyleElementChange, StringTable.GetString("", 59860))
+                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.GetString("", 59860))
 
-                Document.RefreshPage()
+                Document.RefreshDocument()
 
                 ' Do a page block check
 
@@ -486,7 +483,7 @@ Partial Friend Class MelroliaExportForm
 
             End Using
 
-            oInitialFilePath = My.Computer.FileSystem.CombinePath(AppUtilities.glb_UserDataPath, StringTable.GetString("", 62267))
+            oInitialFilePath = My.Computer.FileSystem.CombinePath(AppUtilities.WorkFolder, StringTable.GetString("", 62267))
 
             Using oDs As DataSet = CopyMatchingStyleRows(False)
 

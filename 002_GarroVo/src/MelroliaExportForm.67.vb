@@ -15,7 +15,7 @@ Partial Class MelroliaExportForm
                 End If
             Next
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Failed to generate styles dataset.", "", False)
+            AppUtilities.LogError(ex, "Failed to generate styles dataset.", "", False)
             Throw ex
         End Try
         Return oDtsTmp
@@ -37,15 +37,15 @@ Partial Class MelroliaExportForm
     Private Sub UpdateStylePanelHeight()
         Try
             If m_bIsStyleOpen Then
-                StyleExpandLabel.Image = AppUtilities.hhj(My.Resources.ikg, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
-                tlpStyles.Height = CInt(AppUtilities.hhf(420))
+                StyleExpandLabel.Image = AppUtilities.RenderMenuIcon(My.Resources.ikg, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                tlpStyles.Height = CInt(AppUtilities.ScaleDpi(420))
             Else
-                StyleExpandLabel.Image = AppUtilities.hhj(My.Resources.ikf, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
-                tlpStyles.Height = CInt(AppUtilities.hhf(110))
+                StyleExpandLabel.Image = AppUtilities.RenderMenuIcon(My.Resources.ikf, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+                tlpStyles.Height = CInt(AppUtilities.ScaleDpi(110))
             End If
         Catch ex As Exception
-            AppUtilities.hgi(ex, "failed to update style header images", "", False)
-            If Not AppUtilities.lgt Then
+            AppUtilities.LogError(ex, "failed to update style header images", "", False)
+            If Not AppUtilities.SilentMode Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         End Try
@@ -53,9 +53,9 @@ Partial Class MelroliaExportForm
 
     Private Sub AnimateStylePanel(sender As Object, e As EventArgs)
         Try
-            Dim lStepSwingOut = CInt(AppUtilities.hhf(30))
-            Dim lStepSwingIn = CInt(AppUtilities.hhf(40))
-            Dim lStepBackOut = CInt(AppUtilities.hhf(20))
+            Dim lStepSwingOut = CInt(AppUtilities.ScaleDpi(30))
+            Dim lStepSwingIn = CInt(AppUtilities.ScaleDpi(40))
+            Dim lStepBackOut = CInt(AppUtilities.ScaleDpi(20))
             If Me.m_oStyleAniImage Is Nothing Then
                 If Me.m_bIsStyleOpen Then
                     UpdateStylePanelHeight()
@@ -133,19 +133,19 @@ Partial Class MelroliaExportForm
             Else
                 ' im open, scroll the add link down if we need to..
                 If m_bIsStyleOpen Then
-                    Dim iTargetAddTop As Integer = CInt(tlpStyles.Top + m_iStyleAniHeight + AppUtilities.hhf(20))
+                    Dim iTargetAddTop As Integer = CInt(tlpStyles.Top + m_iStyleAniHeight + AppUtilities.ScaleDpi(20))
                     If iTargetAddTop > Me.jai.Top Then
                         Me.jai.Location = New Point(tlpStyles.Left, iTargetAddTop)
                     End If
                 Else
-                    If CInt(tlpStyles.Top + m_iStyleAniHeight + AppUtilities.hhf(48)) > tlpStyles.Top + AppUtilities.hhf(170) Then
-                        Me.jai.Location = New Point(tlpStyles.Left, CInt((tlpStyles.Top + m_iStyleAniHeight) + AppUtilities.hhf(48)))
+                    If CInt(tlpStyles.Top + m_iStyleAniHeight + AppUtilities.ScaleDpi(48)) > tlpStyles.Top + AppUtilities.ScaleDpi(170) Then
+                        Me.jai.Location = New Point(tlpStyles.Left, CInt((tlpStyles.Top + m_iStyleAniHeight) + AppUtilities.ScaleDpi(48)))
                     End If
                 End If
             End If
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Style animation failed", "", False)
+            AppUtilities.LogError(ex, "Style animation failed", "", False)
             Me.StyleAnimationTimer.Enabled = False
             UpdateStylePanelHeight()
             PositionStylePanel()
@@ -157,7 +157,7 @@ Partial Class MelroliaExportForm
     Private Sub RefreshStyleImage(ByVal bResetSelection As Boolean)
         Try
             Dim bmpTemp As Image = m_oStyleAniImage
-            AppUtilities.hgu(bmpTemp)
+            AppUtilities.SafeDispose(bmpTemp)
             m_oStyleAniImage = bmpTemp
 
             Application.DoEvents()
@@ -174,7 +174,7 @@ Partial Class MelroliaExportForm
                 End Using
             End Using
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Failed to cache selected style image data", "", False)
+            AppUtilities.LogError(ex, "Failed to cache selected style image data", "", False)
         End Try
     End Sub
 
@@ -233,10 +233,10 @@ Partial Class MelroliaExportForm
                 End Using
             End Using
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Failed to show border for style", "", False)
+            AppUtilities.LogError(ex, "Failed to show border for style", "", False)
         End Try
 
-        StylePaletteLabel.Image = AppUtilities.hhj(bmpTmp, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        StylePaletteLabel.Image = AppUtilities.RenderMenuIcon(bmpTmp, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
     End Sub
 
 
@@ -247,7 +247,7 @@ Partial Class MelroliaExportForm
             Using g As Graphics = Graphics.FromImage(bmpTmp)
                 g.Clear(Color.Transparent)
                 Dim rectDraw As New Rectangle(0, 0, 30, 30)
-                Using bg As New SolidBrush(Document.kvk)
+                Using bg As New SolidBrush(Document.PageColor)
                     g.FillRectangle(bg, rectDraw)
                 End Using
                 Using p As New Pen(Color.White)
@@ -258,10 +258,10 @@ Partial Class MelroliaExportForm
                 End Using
             End Using
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Failed to show border for style", "", False)
+            AppUtilities.LogError(ex, "Failed to show border for style", "", False)
         End Try
 
-        StyleBackColorLabel.Image = AppUtilities.hhj(bmpTmp, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+        StyleBackColorLabel.Image = AppUtilities.RenderMenuIcon(bmpTmp, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
     End Sub
 
 
@@ -277,7 +277,7 @@ Partial Class MelroliaExportForm
                     Me.jah.kjc = ElementTypes.ElementKind.StyleBackground
             End Select
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Failed to update palette or background color preview", "", False)
+            AppUtilities.LogError(ex, "Failed to update palette or background color preview", "", False)
         End Try
     End Sub
 
@@ -289,7 +289,7 @@ Partial Class MelroliaExportForm
             Me.jah.kjc = ElementTypes.ElementKind.None
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Failed to restore palette color preview", "", False)
+            AppUtilities.LogError(ex, "Failed to restore palette color preview", "", False)
         End Try
     End Sub
 
@@ -300,12 +300,12 @@ Partial Class MelroliaExportForm
             .SuspendLayout()
 
             If Me.m_bIsStyleOpen AndAlso Me.pnlStyles.Height >= Me.m_iStyleMaxHeight Then
-                Me.jai.Location = New Point(Me.tlpStyles.Left, CInt(Me.tlpStyles.Bottom + AppUtilities.hhf(20)))
+                Me.jai.Location = New Point(Me.tlpStyles.Left, CInt(Me.tlpStyles.Bottom + AppUtilities.ScaleDpi(20)))
                 jai.Visible = True
             ElseIf Me.m_bIsStyleOpen Then
                 jai.Visible = False
             Else
-                Me.jai.Location = New Point(Me.tlpStyles.Left, CInt(Me.tlpStyles.Bottom + AppUtilities.hhf(60)))
+                Me.jai.Location = New Point(Me.tlpStyles.Left, CInt(Me.tlpStyles.Bottom + AppUtilities.ScaleDpi(60)))
                 jai.Visible = True
             End If
             ' even though we have changed our size other layouts havent had the opportunity to draw / update yet
@@ -336,7 +336,7 @@ Partial Class MelroliaExportForm
         End Select
     End Sub
 
-    Private Sub SyncSelectionToDocument(ByVal sender As Object, ByVal ev As StyleModel.SelectionChangedArgs)
+    Private Sub SyncSelectionToDocument(ByVal sender As Object, ByVal ev As StyleModel.SelectionEventArgs)
         Try
             If m_bHoldSelectionUpdate = True Then Exit Sub
             Dim eSelectedType As StyleModel.ElementKind = Nothing
@@ -392,7 +392,7 @@ Partial Class MelroliaExportForm
                         Else
                             sTooltip = fn.bgM()
                         End If
-                        Me.izy.ToolTipText = StringFormatter.bfz(sTooltip)
+                        Me.izy.ToolTipText = StringFormatter.Format(sTooltip)
                     End If
                 End If
                 RefreshFormatControls()
@@ -402,7 +402,7 @@ Partial Class MelroliaExportForm
             m_sNextTabSelection = String.Empty
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Error updating selection controls", "", False)
+            AppUtilities.LogError(ex, "Error updating selection controls", "", False)
         End Try
 
     End Sub

@@ -7,13 +7,11 @@ Imports msplugin.clsMsPlugin
 
 Imports System.Security.Permissions
 
-<ComVisible(True)>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements IMelroliaExportPluginHost, IEditorHost, IDocumentHost
 
-    Private Sub HandleElementAction(ByVal e As Object, ByVal m As ElementTypes.ElementKindArgs)
+    Private Sub HandleElementAction(ByVal e As Object, ByVal m As ElementTypes.AreaEventArgs)
         Try
             'do we need to change the current tab selection on the next screen?
             If m_sNextTabSelection <> String.Empty Then
@@ -25,16 +23,16 @@ Partial Friend Class MelroliaExportForm
                     If m_sNextTabSelection.StartsWith(CS_ELEMENT_ID_BACKGROUND) Then
                         ApplyEditTarget(False)
                     Else
-                        Document.gdx(StyleModel.ElementKind.Block, My.Computer.Keyboard.ShiftKeyDown)
+                        Document.UpdateSelection(StyleModel.ElementKind.Block, My.Computer.Keyboard.ShiftKeyDown)
                     End If
                 Case ElementTypes.ElementKind.Cell
-                    Document.gdx(StyleModel.ElementKind.Cell, My.Computer.Keyboard.ShiftKeyDown)
+                    Document.UpdateSelection(StyleModel.ElementKind.Cell, My.Computer.Keyboard.ShiftKeyDown)
                 Case ElementTypes.ElementKind.Image
                     'did we just choose a background image? if so, set the tab as background image
                     If m_sNextTabSelection.StartsWith(CS_ELEMENT_ID_BACKGROUND_IMAGE) Then
                         ApplyEditTarget(False)
                     Else
-                        Document.gdx(StyleModel.ElementKind.Image, My.Computer.Keyboard.ShiftKeyDown)
+                        Document.UpdateSelection(StyleModel.ElementKind.Image, My.Computer.Keyboard.ShiftKeyDown)
                     End If
 
                 Case ElementTypes.ElementKind.Button
@@ -42,19 +40,19 @@ Partial Friend Class MelroliaExportForm
                     If m_sNextTabSelection.StartsWith(CS_ELEMENT_ID_FOR_HOP) Then
                         ApplyEditTarget(False)
                     Else
-                        Document.gdx(StyleModel.ElementKind.Button, My.Computer.Keyboard.ShiftKeyDown)
+                        Document.UpdateSelection(StyleModel.ElementKind.Button, My.Computer.Keyboard.ShiftKeyDown)
                     End If
 
                 Case ElementTypes.ElementKind.Social
                     If m_sNextTabSelection.StartsWith(StringTable.htk("", 59781)) Then
                         ApplyEditTarget(False)
                     Else
-                        Document.gdx(StyleModel.ElementKind.Social, My.Computer.Keyboard.ShiftKeyDown)
+                        Document.UpdateSelection(StyleModel.ElementKind.Social, My.Computer.Keyboard.ShiftKeyDown)
                     End If
 
                 Case ElementTypes.ElementKind.SelectorDeselect
                     'no content selected
-                    Document.gcu()
+                    Document.ClearSelection()
                     m.ResetCursor = True
 
                 Case Else
@@ -62,7 +60,7 @@ Partial Friend Class MelroliaExportForm
             End Select
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, "MouseEvent", "", False)
+            AppUtilities.LogError(ex, "MouseEvent", "", False)
         End Try
     End Sub
 
@@ -70,10 +68,10 @@ Partial Friend Class MelroliaExportForm
         Dim m_ResultElement As HtmlElement = Nothing
 
         Try
-            m_ResultElement = Document.gdt(ElementHelper.beu(e))
+            m_ResultElement = Document.gdt(ElementHelper.GetElementId(e))
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, "GetHTMLElement", "", False)
+            AppUtilities.LogError(ex, "GetHTMLElement", "", False)
         End Try
 
         Return m_ResultElement
@@ -86,7 +84,7 @@ Partial Friend Class MelroliaExportForm
         Try
             If e Is Nothing Then Return
 
-            Dim bMoveableImageEditMode As Boolean = ElementHelper.beu(e).StartsWith(CS_ELEMENT_ID_BACKGROUND_IMAGE)
+            Dim bMoveableImageEditMode As Boolean = ElementHelper.GetElementId(e).StartsWith(CS_ELEMENT_ID_BACKGROUND_IMAGE)
 
             Do While bMoveableImageEditMode
                 Dim oStyleElement As HtmlElement = FindStyleElement(e, True)
@@ -110,15 +108,15 @@ Partial Friend Class MelroliaExportForm
                 SetLightboxVisible(True, True, 0)
                 m_iLoadingProgressTotal = 0
                 'switch to "working message"
-                LoadingIndicator.Text = StringFormatter.bfz("Opening Movable Table Editor...", New String() {})
+                LoadingIndicator.Text = StringFormatter.Format("Opening Movable Table Editor...", New String() {})
                 LoadingIndicator.Visible = True
                 LoadingIndicator.Refresh()
 
                 Dim newLayerImageData As ElementContent = Nothing
 
-                Dim frm As ba = Nothing
+                Dim frm As frmImages = Nothing
                 If oImage.VideoImageSource > 0 Then
-                    frm = New fm(e, oImage, Document.DefaultStyleImage, bg_Color, Document.Composits, Document.kue)
+                    frm = New frmImages(e, oImage, Document.DefaultStyleImage, bg_Color, Document.Composits, Document.kue)
                 Else
                     frm = New GarroVo.frmImages(e, oImage, Document.DefaultStyleImage, bg_Color, Document.Composits, m, Document.kue)
                 End If
@@ -126,7 +124,7 @@ Partial Friend Class MelroliaExportForm
                 If frm.__nda994ae702706699db344975(Me) = DialogResult.OK Then
 
                     'switch to "working message"
-                    LoadingIndicator.Text = StringFormatter.bfz("Formatting movable table...", New String() {})
+                    LoadingIndicator.Text = StringFormatter.Format("Formatting movable table...", New String() {})
                     LoadingIndicator.Visible = True
                     LoadingIndicator.Refresh()
 
@@ -134,12 +132,12 @@ Partial Friend Class MelroliaExportForm
                     'get the new image values
                     newLayerImageData = frm.iuh
                     sError = frm.iui
-                    AppUtilities.hgk(AppUtilities.ActionKind.Edit, "MoveableTable")
+                    AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Edit, "MoveableTable")
                 End If
                 frm.Dispose()
 
                 If sError.Length <> 0 Then
-                    Throw New Exception(StringFormatter.bfz("Action not completed successfully", New String() {}) & ", no error information was given: " & sError)
+                    Throw New Exception(StringFormatter.Format("Action not completed successfully", New String() {}) & ", no error information was given: " & sError)
                 ElseIf newLayerImageData Is Nothing Then
                     Exit Do
                 End If
@@ -152,7 +150,7 @@ Partial Friend Class MelroliaExportForm
                     ApplyStyle("Dropped image", ContentEvents.ChangeKind.ImageEdit, sOldImageHTML, False, sElementId, sGUID, "", "", False, Nothing, 0)
                 End If
 
-                Dim OldUndoState As List(Of StyleModel.BlockImage) = Document.gml(ElementHelper.beu(e))
+                Dim OldUndoState As List(Of StyleModel.BlockImage) = Document.gml(ElementHelper.GetElementId(e))
 
                 sOldImageHTML = String.Empty
                 sGUID = Nothing
@@ -164,7 +162,7 @@ Partial Friend Class MelroliaExportForm
                     HTMLOriginalElement.OuterHtml = sInnerHtml_Bookmark
                     'we want the DOM to be updated IMMEDIATELY not at idle
                     ToolbarTimer.Enabled = False
-                    Document.gda()      'get it to refresh the table's properties panel
+                    Document.UpdateSelection()      'get it to refresh the table's properties panel
                     ToolbarTimer.Enabled = True
                     If bManualRichMediaDetection Then
                         ApplyStyle("Dropped image", ContentEvents.ChangeKind.ImageEdit, sInnerHtml_Bookmark, True, sElementId, Nothing, "", "", False, Nothing, 0)
@@ -198,7 +196,7 @@ Partial Friend Class MelroliaExportForm
                 End If
 
                 'show it at a mouse over too
-                SelectionStatusLabel.ToolTipText = StringFormatter.bfz(sTooltip, New String() {})
+                SelectionStatusLabel.ToolTipText = StringFormatter.Format(sTooltip, New String() {})
                 Exit Do
             Loop
 
@@ -208,9 +206,9 @@ Partial Friend Class MelroliaExportForm
         Catch ex As Exception
             ToolbarTimer.Enabled = True
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, "cmdEditImage_Click", "", False)
+            AppUtilities.LogError(ex, "cmdEditImage_Click", "", False)
             LoadingIndicator.Visible = False
-            If AppUtilities.lgt = False Then
+            If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
@@ -226,7 +224,7 @@ Partial Friend Class MelroliaExportForm
 
             Do While Not e Is Nothing
                 'e is an element - either a spacer or the TABLE containing it
-                If ElementHelper.beu(e) = String.Empty OrElse ElementHelper.beu(e).StartsWith(CS_ELEMENT_ID_BACKGROUND_IMAGE) = False Then
+                If ElementHelper.GetElementId(e) = String.Empty OrElse ElementHelper.GetElementId(e).StartsWith(CS_ELEMENT_ID_BACKGROUND_IMAGE) = False Then
                     Exit Do
                 End If
 
@@ -251,7 +249,7 @@ Partial Friend Class MelroliaExportForm
                         sGUID2 = Document.Composits.iqu
                     End If
                     ApplyStyle("Dropped image", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, True, e2.Id, sGUID2, "", "", False, Nothing, 0)
-                    Document.gcu()
+                    Document.ClearSelection()
                 Else
                     'stop the editing of this instance immedately
                     UndoRedo.hdb()
@@ -262,8 +260,8 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, "cmdEditCell_Click", "", False)
-            If AppUtilities.lgt = False Then
+            AppUtilities.LogError(ex, "cmdEditCell_Click", "", False)
+            If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         End Try
@@ -274,7 +272,7 @@ Partial Friend Class MelroliaExportForm
             Dim e2 As HtmlElement
 
             Do While Not e Is Nothing
-                If ElementHelper.beu(e) = String.Empty OrElse e.Id.StartsWith(CS_ELEMENT_ID_FOR_HOP) = False Then
+                If ElementHelper.GetElementId(e) = String.Empty OrElse e.Id.StartsWith(CS_ELEMENT_ID_FOR_HOP) = False Then
                     Exit Do
                 End If
 
@@ -289,7 +287,7 @@ Partial Friend Class MelroliaExportForm
                     e2.InnerHtml = Document.gjn(e2.Id)
 
                     ApplyStyle("Hop-over editor", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, True, e2.Id, Nothing, "", "", False, Nothing, 0)
-                    Document.gcu()
+                    Document.ClearSelection()
                 Else
                     UndoRedo.hdb()
                 End If
@@ -299,8 +297,8 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, "cmdEditHopper_Click", "", False)
-            If AppUtilities.lgt = False Then
+            AppUtilities.LogError(ex, "cmdEditHopper_Click", "", False)
+            If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         End Try
@@ -311,7 +309,7 @@ Partial Friend Class MelroliaExportForm
         Try
             'validation
             If e Is Nothing Then Return
-            Dim bDefinedDefaultBG As Boolean = ElementHelper.beu(e).StartsWith(CS_ELEMENT_ID_FOR_HOP)
+            Dim bDefinedDefaultBG As Boolean = ElementHelper.GetElementId(e).StartsWith(CS_ELEMENT_ID_FOR_HOP)
 
             Do While bDefinedDefaultBG
 
@@ -319,7 +317,7 @@ Partial Friend Class MelroliaExportForm
 
                 Dim bg_Color As Color = Document.gqk(e)           'get the colour of a parent style item. If null then white is approritate
 
-                Using frm As New ButtonStyleDialog(oParent, Document.DefaultStyleButton, bg_Color)
+                Using frm As New StyleEditorForm(oParent, Document.DefaultStyleButton, bg_Color)
                     Dim bCanDisplayImage As Boolean = True
                     Dim bInsertMode As Boolean = True
                     Dim iOpenTab As Integer = 0
@@ -331,7 +329,7 @@ Partial Friend Class MelroliaExportForm
                         Dim x As HtmlElement = MainBrowser.Document.GetElementById(oParent.kth)
                         Do While Not x Is Nothing
 
-                            ApplyStyle(CS_DEFAULT_UNDO_CAPTION_BUTTON, ContentEvents.ChangeKind.Button, x.OuterHtml, False, ElementHelper.beu(x), Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(CS_DEFAULT_UNDO_CAPTION_BUTTON, ContentEvents.ChangeKind.Button, x.OuterHtml, False, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
 
                             Dim OldUndoState As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
 
@@ -345,14 +343,14 @@ Partial Friend Class MelroliaExportForm
 
                                 x.OuterHtml = sHTML
 
-                                ApplyStyle(CS_DEFAULT_UNDO_CAPTION_BUTTON, ContentEvents.ChangeKind.Button, sHTML, True, ElementHelper.beu(x), Nothing, "", "", False, Nothing, 0)
+                                ApplyStyle(CS_DEFAULT_UNDO_CAPTION_BUTTON, ContentEvents.ChangeKind.Button, sHTML, True, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
 
                                 'we want the DOM to be updated IMMEDIATELY not at idle
                                 ToolbarTimer.Enabled = False
-                                Document.gda()      'get it to refresh the table's properties panel
+                                Document.UpdateSelection()      'get it to refresh the table's properties panel
                                 ToolbarTimer.Enabled = True
                                 AddBlocksWithWidthCheck(OldUndoState)
-                                AppUtilities.hgk(AppUtilities.ActionKind.Edit, "Button")
+                                AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Edit, "Button")
                             Else
                                 UndoRedo.hdb()
                             End If
@@ -369,8 +367,8 @@ Partial Friend Class MelroliaExportForm
         Catch ex As Exception
             UndoRedo.hdb()
             ToolbarTimer.Enabled = True
-            AppUtilities.hgi(ex, "CreateButtonLink", "", False)
-            If AppUtilities.lgt = False Then
+            AppUtilities.LogError(ex, "CreateButtonLink", "", False)
+            If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
@@ -385,7 +383,7 @@ Partial Friend Class MelroliaExportForm
         Try
             'validation
             If e Is Nothing Then Return
-            Dim bDefinedDefaultBG As Boolean = ElementHelper.beu(e).StartsWith(CS_ELEMENT_ID_SOCIAL)
+            Dim bDefinedDefaultBG As Boolean = ElementHelper.GetElementId(e).StartsWith(CS_ELEMENT_ID_SOCIAL)
 
             Do While bDefinedDefaultBG
 
@@ -394,7 +392,7 @@ Partial Friend Class MelroliaExportForm
                 Dim bg_Color As Color = Document.gqk(e)           'get the colour of a parent style item. If null then white is approritate
                 Dim sOldImageHTML As String = e.OuterHtml
 
-                Using frmLS As New SocialStyleDialog2(oImage, bg_Color, m_bSocialFormViewURL)
+                Using frmLS As New ImageOptionsForm(oImage, bg_Color, m_bSocialFormViewURL)
                     Dim bCanDisplayImage As Boolean = True
                     Dim bInsertMode As Boolean = True
                     Dim iOpenTab As Integer = 0
@@ -417,10 +415,10 @@ Partial Friend Class MelroliaExportForm
                             e.OuterHtml = sHTML
                             'we want the DOM to be updated IMMEDIATELY not at idle
                             ToolbarTimer.Enabled = False
-                            Document.gda()      'get it to refresh the table's properties panel
+                            Document.UpdateSelection()      'get it to refresh the table's properties panel
                             ToolbarTimer.Enabled = True
                             AddBlocksWithWidthCheck(OldUndoState)
-                            AppUtilities.hgk(AppUtilities.ActionKind.Edit, "Social links")
+                            AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Edit, "Social links")
                         Else
                             UndoRedo.hdb()
                         End If
@@ -435,8 +433,8 @@ Partial Friend Class MelroliaExportForm
             Loop
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, "cmdEditSocial_Click", "", False)
-            If AppUtilities.lgt = False Then
+            AppUtilities.LogError(ex, "cmdEditSocial_Click", "", False)
+            If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
@@ -449,7 +447,7 @@ Partial Friend Class MelroliaExportForm
             Dim e2 As HtmlElement
 
             Do While Not e Is Nothing
-                If ElementHelper.beu(e) = String.Empty OrElse e.Id.StartsWith(CS_ELEMENT_ID_SOCIAL) = False Then Exit Do
+                If ElementHelper.GetElementId(e) = String.Empty OrElse e.Id.StartsWith(CS_ELEMENT_ID_SOCIAL) = False Then Exit Do
 
                 e2 = Document.gdt(e.Id)
                 If e2 Is Nothing Then
@@ -461,7 +459,7 @@ Partial Friend Class MelroliaExportForm
                 If Document.gnr(e) = True Then
                     e2.InnerHtml = Document.gjn(e2.Id)
                     ApplyStyle("Social links editor", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, True, e2.Id, Nothing, "", "", False, Nothing, 0)
-                    Document.gcu()
+                    Document.ClearSelection()
                 Else
                     'undo the container object
                     UndoRedo.hdb()
@@ -472,8 +470,8 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, "cmdEditSocial_Click", "", False)
-            If AppUtilities.lgt = False Then
+            AppUtilities.LogError(ex, "cmdEditSocial_Click", "", False)
+            If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         End Try
@@ -482,8 +480,8 @@ Partial Friend Class MelroliaExportForm
 
 #Region "MAIN FORM"
 
-    Private WithEvents WebBrowserSubClass As TooltipWindow
-    Private WithEvents TooltipSubClass As TooltipWindow
+    Private WithEvents WebBrowserSubClass As CharacterPickerDialog.WindowSubclass
+    Private WithEvents TooltipSubClass As CharacterPickerDialog.WindowSubclass
 
     'hook the browser window so we can tweak its tooltips
     Private Sub OnDocumentNavigated(ByVal e As Object, ByVal m As WebBrowserNavigatedEventArgs)
@@ -491,13 +489,13 @@ Partial Friend Class MelroliaExportForm
         'do this once
         If m_bMailHTMLViewerHooked = False Then
             Try
-                WebBrowserSubClass = New TooltipWindow(AppUtilities.hpm(MainBrowser.Handle))
+                WebBrowserSubClass = New CharacterPickerDialog.WindowSubclass(AppUtilities.hpm(MainBrowser.Handle))
                 WebBrowserSubClass.jfa = True
 
                 m_bMailHTMLViewerHooked = True
 
             Catch ex As Exception
-                AppUtilities.hgi(ex, "CreateTooltip", "", False)
+                AppUtilities.LogError(ex, "CreateTooltip", "", False)
             End Try
         End If
 

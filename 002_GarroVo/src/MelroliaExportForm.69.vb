@@ -1,9 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.ComponentModel
 
-<ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -24,14 +21,14 @@ Partial Friend Class MelroliaExportForm
                     End If
 
                 Case WM_NOTIFY 'tooltip-message
-                    Dim nmhdr As TooltipNotifyHeader = DirectCast(Runtime.InteropServices.Marshal.PtrToStructure(e.LParam, GetType(TooltipNotifyHeader)), TooltipNotifyHeader)
+                    Dim nmhdr As CharacterPickerDialog.NotifyHeader = DirectCast(Runtime.InteropServices.Marshal.PtrToStructure(e.LParam, GetType(CharacterPickerDialog.NotifyHeader)), CharacterPickerDialog.NotifyHeader)
                     If nmhdr.code = TTN_SHOW AndAlso (m_ptrBrowserTooltipHwnd = IntPtr.Zero OrElse TooltipSubClass Is Nothing) Then
-                        TooltipSubClass = New TooltipWindow(nmhdr.hwndFrom)
+                        TooltipSubClass = New CharacterPickerDialog.WindowSubclass(nmhdr.hwndFrom)
                         TooltipSubClass.jfa = True
                         m_ptrBrowserTooltipHwnd = nmhdr.hwndFrom
                     ElseIf nmhdr.code = TTN_SHOW AndAlso TooltipSubClass.Handle <> nmhdr.hwndFrom Then
                         TooltipSubClass.ReleaseHandle() : TooltipSubClass = Nothing
-                        TooltipSubClass = New TooltipWindow(nmhdr.hwndFrom)
+                        TooltipSubClass = New CharacterPickerDialog.WindowSubclass(nmhdr.hwndFrom)
                         TooltipSubClass.jfa = True
                         m_ptrBrowserTooltipHwnd = nmhdr.hwndFrom
                     End If
@@ -45,13 +42,13 @@ Partial Friend Class MelroliaExportForm
                     cfh(lhwnd, WM_AFTERLMOUSEDOWN, 0, 0)
 
                 Case &H401
-                    Document.gcs(m_sIdOfClickedElement)
+                    Document.Cursor_SelectElmById(m_sIdOfClickedElement)
                     m_sIdOfClickedElement = String.Empty
 
             End Select
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 62255), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62255), "", False)
         End Try
     End Sub
     ''' <summary>
@@ -83,14 +80,14 @@ Partial Friend Class MelroliaExportForm
             End Select
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 58207), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 58207), "", False)
         End Try
     End Sub
     ''' <summary>
     ''' Textelement-context menu
     ''' </summary>
     Private Sub BuildContextMenu(ByVal e As Object, ByVal m As EventArgs)
-        If Not AppUtilities.lgh Then Return
+        If Not AppUtilities.DeveloperMode Then Return
         Try
             Using loDs = My.Application.huj
                 If My.Computer.Keyboard.CtrlKeyDown Then
@@ -133,12 +130,12 @@ Partial Friend Class MelroliaExportForm
                     loSubMenuItem.Tag = lrow(StringTable.htk("", 57912))
                     loSubMenuItem.BackColor = Color.White
                     loSubMenuItem.ForeColor = AppUtilities.led
-                    Dim lsSnippetPath = IO.Path.Combine(AppUtilities.lfo, lrow(StringTable.htk("", 60941)))
+                    Dim lsSnippetPath = IO.Path.Combine(AppUtilities.BlockLibraryPath, lrow(StringTable.htk("", 60941)))
                     If IO.Directory.Exists(lsSnippetPath) = True Then
                         lsSnippetPath = IO.Path.Combine(lsSnippetPath, StringTable.htk("", 62810))
                         If IO.File.Exists(lsSnippetPath) = True Then
                             Dim ltBytes = IO.File.ReadAllBytes(lsSnippetPath)
-                            loSubMenuItem.Image = DpiScaler.bdl(DpiScaler.bdr(ltBytes, True), Color.White, 128)
+                            loSubMenuItem.Image = DpiScaler.bdl(DpiScaler.ImageFromBytes(ltBytes, True), Color.White, 128)
                             loSubMenuItem.ImageScaling = ToolStripItemImageScaling.None
                             ltBytes = Nothing
                         End If
@@ -154,7 +151,7 @@ Partial Friend Class MelroliaExportForm
             Me.Cursor = Cursors.Default
             BlockEditorContextMenu.Show(lo)
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 60049), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 60049), "", False)
             Me.Cursor = Cursors.Default
             ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
         End Try
@@ -171,7 +168,7 @@ Partial Friend Class MelroliaExportForm
     ''' </summary>
     Private Sub EditBlock(ByVal e As Integer)
         Try
-            Using loDyn As New BlockEditDialog(e)
+            Using loDyn As New BlockEditorForm(e)
                 Dim loResult = loDyn.ShowDialog(Me)
                 If loResult = DialogResult.OK Then
                     m_iLastEditedBlock = loDyn.jwi
@@ -183,8 +180,8 @@ Partial Friend Class MelroliaExportForm
 
                     HandleWindowRefresh(m_iLastEditedBlock, True)
 
-                    Do While Document.kty.Count <> 0
-                        Document.kty.fue(Document.kty.Item(0).Id, Document.Composits)
+                    Do While Document.Blocks.Count <> 0
+                        Document.Blocks.fue(Document.Blocks.Item(0).Id, Document.Composits)
                     Loop
 
                     Me.m_oAsyncSave = New AsyncSaveJob(AsyncSaveJob.JobType.FactoryBlockAdd, Document.glv(m_iLastEditedBlock))
@@ -195,8 +192,8 @@ Partial Friend Class MelroliaExportForm
                 End If
             End Using
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 61956), "", False)
-            AppUtilities.hnz(Me, ex.Message, AppUtilities.MessageSeverity.Critical)
+            AppUtilities.LogError(ex, StringTable.htk("", 61956), "", False)
+            AppUtilities.ShowMessage(Me, ex.Message, AppUtilities.MessageSeverity.Critical)
         End Try
     End Sub
     ''' <summary>
@@ -219,11 +216,11 @@ Partial Friend Class MelroliaExportForm
                 Dim loRes As Boolean = False
 
                 SetLightboxVisible(True, True, 0UI)
-                AppUtilities.hob(Me, StringFormatter.bfz(StringTable.htk("", 63653), New String() {My.Application.Info.Title}), AppUtilities.MessageSeverity.Information, loRes, StringFormatter.bfz(StringTable.htk("", 60067), New String() {My.Application.Info.Title}))
+                AppUtilities.ShowMessage(Me, StringFormatter.Format(StringTable.htk("", 63653), New String() {My.Application.Info.Title}), AppUtilities.MessageSeverity.Information, loRes, StringFormatter.Format(StringTable.htk("", 60067), New String() {My.Application.Info.Title}))
                 SetLightboxVisible(False, True, 0UI)
                 If loRes Then
 
-                    AppUtilities.hgv(StringTable.htk("", 59215) & AppUtilities.ProductName & StringTable.htk("", 63577) & LocaleSettings.hex(LocaleSettings.InstallFolder))
+                    AppUtilities.OpenUrl(StringTable.htk("", 59215) & AppUtilities.ProductName & StringTable.htk("", 63577) & LocaleSettings.GetValue(LocaleSettings.InstallFolder))
                 End If
                 Return False
 
@@ -242,7 +239,7 @@ Partial Friend Class MelroliaExportForm
             Dim ldmayaReg = AppUtilities.MelroliaRegistrationStateEnum.Unset
             Dim lRandom As New Random
             Dim li = lRandom.Next(1, 4)
-            Dim lre As AppUtilities.ProductEntry = Nothing
+            Dim lre As AppUtilities.RegistrationData = Nothing
             Select Case li
                 Case 1 : ldmayaReg = My.Application.wg(False) : lre = My.Application.huc
                 Case 2 : ldmayaReg = My.Application.wk(False) : lre = My.Application.hud
@@ -266,7 +263,7 @@ Partial Friend Class MelroliaExportForm
             If lenma = AppUtilities.MelroliaRegistrationStateEnum.Unset Then Return
             Dim lDayDiff As Integer = DateDiff(DateInterval.Day, lVal, Now.Date)
             Dim lResult As String = String.Empty
-            Dim lRsa = AppUtilities.hol(lsLine, AppUtilities.LicenseCheckMode.Check, lResult, String.Empty, lre.Email)
+            Dim lRsa = AppUtilities.hol(lsLine, AppUtilities.LicenseAction.Check, lResult, String.Empty, lre.Email)
             If lRsa Is Nothing OrElse lResult.Length > 0 Then
                 If lDayDiff < 15 Then
                     m.Result = New RegistrationResult(New AppUtilities.LicenseInfo(StringTable.htk("", 60053), String.Empty, String.Empty), lenma)
@@ -296,7 +293,7 @@ Partial Friend Class MelroliaExportForm
             End Select
             My.Application.hub = True
 
-        Catch ex As Exception : AppUtilities.hgi(ex, StringTable.htk("", 59333), "", False)
+        Catch ex As Exception : AppUtilities.LogError(ex, StringTable.htk("", 59333), "", False)
         Finally
             Do While OwnedForms.Length
                 Threading.Thread.Sleep(500)

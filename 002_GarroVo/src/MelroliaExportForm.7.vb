@@ -1,5 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)> _
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")> _
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
@@ -11,7 +9,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim strCurElementID As String = Document.CurrentElementId
+            Dim strCurElementID As String = Document.SelectedElementId
 
             If Not strCurElementID.StartsWith("") Then
                 Return
@@ -51,7 +49,7 @@ Partial Friend Class MelroliaExportForm
             Document.EndEdit()
 
         Catch ex As Exception
-            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+            AppUtilities.LogError(ex, "MelroliaSocialStyler", "", False)
         End Try
 
     End Sub
@@ -59,7 +57,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub RefreshToolbarState()
 
-        Dim strCurElementID As String = Document.CurrentElementId
+        Dim strCurElementID As String = Document.SelectedElementId
 
         If strCurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
 
@@ -83,10 +81,10 @@ Partial Friend Class MelroliaExportForm
 
                 If SI.Group_bVertical Then
                     sep_Align.Tag = k_strToolbarButtonRowType_Vertical
-                    sep_Align.ToolTipText = StringFormatter.Localize("Toolbar/ButtonGroup/TooltipText/Vertical")
+                    sep_Align.ToolTipText = StringFormatter.Format("Toolbar/ButtonGroup/TooltipText/Vertical")
                 Else
                     sep_Align.Tag = k_strToolbarButtonRowType_Horizontal
-                    sep_Align.ToolTipText = StringFormatter.Localize("Toolbar/ButtonGroup/TooltipText/Horizontal")
+                    sep_Align.ToolTipText = StringFormatter.Format("Toolbar/ButtonGroup/TooltipText/Horizontal")
                 End If
 
                 tbl_TransposeButton.Enabled = Not SI.Group_bVertical
@@ -118,7 +116,7 @@ Partial Friend Class MelroliaExportForm
 
 
         Catch ex As Exception
-            AppUtilities.LogException(ex, "MelroliaStyler", "", False)
+            AppUtilities.LogError(ex, "MelroliaStyler", "", False)
         End Try
 
     End Sub
@@ -126,7 +124,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub OnSocialStyleMenuClick(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Dim strCurElementID As String = Document.CurrentElementId
+            Dim strCurElementID As String = Document.SelectedElementId
 
             If Not (strCurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial)) Then
                 Return
@@ -154,7 +152,7 @@ Partial Friend Class MelroliaExportForm
             RefreshToolbarState()
 
         Catch ex As Exception
-            AppUtilities.LogException(ex, "MelroliaStyler", "", False)
+            AppUtilities.LogError(ex, "MelroliaStyler", "", False)
         End Try
 
     End Sub
@@ -196,7 +194,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             UndoRedo.CancelStep()
-            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+            AppUtilities.LogError(ex, "MelroliaSocialStyler", "", False)
         End Try
 
         m_bHoldSelectionUpdate = False
@@ -210,7 +208,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim strCurElementID As String = Document.CurrentElementId
+            Dim strCurElementID As String = Document.SelectedElementId
 
             If strCurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
 
@@ -238,7 +236,7 @@ Partial Friend Class MelroliaExportForm
 
                             ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.Social, str, True, strCurElementID, Nothing, "", "", False, Nothing, 0)
 
-                            AppUtilities.TrackAction(AppUtilities.ActionKind.StyleElementChange, "shrink social buttons")
+                            AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, "shrink social buttons")
 
                             Document.EndEdit()
 
@@ -255,7 +253,7 @@ Partial Friend Class MelroliaExportForm
             End If
         Catch ex As Exception
             UndoRedo.CancelStep()
-            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+            AppUtilities.LogError(ex, "MelroliaSocialStyler", "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
         End Try
@@ -290,7 +288,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim strElId As String = Document.CurrentElementId
+            Dim strElId As String = Document.SelectedElementId
 
             If strElId.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
 
@@ -301,7 +299,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
         Catch ex As Exception
-            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+            AppUtilities.LogError(ex, "MelroliaSocialStyler", "", False)
         End Try
 
     End Sub
@@ -313,7 +311,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim str_CurElementID As String = Document.CurrentElementId
+            Dim str_CurElementID As String = Document.SelectedElementId
 
             If str_CurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
 
@@ -327,7 +325,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
         Catch ex As Exception
-            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+            AppUtilities.LogError(ex, "MelroliaSocialStyler", "", False)
         End Try
 
     End Sub
@@ -339,7 +337,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim str_CurElementID As String = Document.CurrentElementId
+            Dim str_CurElementID As String = Document.SelectedElementId
 
             If str_CurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
 
@@ -353,7 +351,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
         Catch ex As Exception
-            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+            AppUtilities.LogError(ex, "MelroliaSocialStyler", "", False)
         End Try
 
     End Sub
@@ -365,7 +363,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim str_CurElementID As String = Document.CurrentElementId
+            Dim str_CurElementID As String = Document.SelectedElementId
 
             If str_CurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
 
@@ -378,7 +376,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
         Catch ex As Exception
-            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+            AppUtilities.LogError(ex, "MelroliaSocialStyler", "", False)
         End Try
 
     End Sub
@@ -388,7 +386,7 @@ Partial Friend Class MelroliaExportForm
 
         Try
 
-            Dim strID As String = Document.CurrentElementId
+            Dim strID As String = Document.SelectedElementId
 
             If Not strID.StartsWith(AppUtilities.k_strElementIDPrefixSocial) Then
 
@@ -398,7 +396,7 @@ Partial Friend Class MelroliaExportForm
             EditSocialItem(strID)
 
         Catch ex As Exception
-            AppUtilities.LogException(ex, "MelroliaStyler", "", False)
+            AppUtilities.LogError(ex, "MelroliaStyler", "", False)
         End Try
     End Sub
 
@@ -420,7 +418,7 @@ Partial Friend Class MelroliaExportForm
     Private Sub ToggleSocialElement()
         Try
 
-            Dim strCurElementID As String = Document.CurrentElementId
+            Dim strCurElementID As String = Document.SelectedElementId
 
             If Not (strCurElementID.StartsWith(AppUtilities.k_strElementIDPrefixSocial)) Then
                 Return
@@ -458,7 +456,7 @@ Partial Friend Class MelroliaExportForm
             Document.EndEdit()
 
         Catch ex As Exception
-            AppUtilities.LogException(ex, "MelroliaSocialStyler", "", False)
+            AppUtilities.LogError(ex, "MelroliaSocialStyler", "", False)
         End Try
 
     End Sub

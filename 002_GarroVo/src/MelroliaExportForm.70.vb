@@ -12,8 +12,6 @@ Imports HtmlAgilityPack
 Imports FindDominantColour.clsDominantColour
 Imports FindDominantColour
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
@@ -40,36 +38,36 @@ Partial Class MelroliaExportForm
             Dim cState As RegistrationResult = TryCast(e.Result, RegistrationResult)
             If Not cState Is Nothing Then
                 Dim bIsDemo As Boolean = True
-                Dim oDialogResult As RegistrationDialog.DialogResultCode = RegistrationDialog.DialogResultCode.Invalid
-                If cState.State > -1 AndAlso cState.State <= AppUtilities.MelroliaRegistrationStateEnum.Dev Then
+                Dim oDialogResult As LicenseWarningForm.WarningChoice = LicenseWarningForm.WarningChoice.Invalid
+                If cState.State > -1 AndAlso cState.State <= AppUtilities.MelroliaRegistrationStateEnum.Server Then
                     'successful check
                     If cState.RetryFailed Then
                         'retry failed
-                        If m_bCodeRechecking And cState.State < AppUtilities.MelroliaRegistrationStateEnum.NotRegistered Then
+                        If m_bCodeRechecking And cState.State < AppUtilities.MelroliaRegistrationStateEnum.Demo Then
                             Dim sText As String = StringTable.GetString("", 63406)
-                            ShowMessageBox(StringFormatter.FormatText(sText), AppUtilities.MessageSeverity.Exclamation, True)
+                            ShowMessageBox(StringFormatter.Format(sText), AppUtilities.MessageSeverity.Exclamation, True)
                         End If
                         Do
                             'ask user
-                            Using oDialog As New RegistrationDialog
+                            Using oDialog As New LicenseWarningForm
                                 SetLightboxVisible(True, True, 0)
                                 oDialog.ShowDialog(Me)
                                 oDialogResult = oDialog.SelectedAction
                                 SetLightboxVisible(False, True, 0)
                             End Using
                             Select Case oDialogResult
-                                Case RegistrationDialog.DialogResultCode.Recheck
+                                Case LicenseWarningForm.WarningChoice.Recheck
                                     'try again
                                     m_bCodeRechecking = True
                                     bgwCodeCheck.RunWorkerAsync()
                                     Exit Sub
-                                Case RegistrationDialog.DialogResultCode.Quit
+                                Case LicenseWarningForm.WarningChoice.Quit
                                     'quit app
                                     End
-                                Case RegistrationDialog.DialogResultCode.Invalid
+                                Case LicenseWarningForm.WarningChoice.Invalid
                                     'show dialog again
                                     Dim sText As String = StringTable.GetString("", 57989)
-                                    ShowMessageBox(StringFormatter.FormatText(sText), AppUtilities.MessageSeverity.Exclamation, True)
+                                    ShowMessageBox(StringFormatter.Format(sText), AppUtilities.MessageSeverity.Exclamation, True)
                                 Case Else
                                     'continue
                                     Exit Do
@@ -80,19 +78,19 @@ Partial Class MelroliaExportForm
                 End If
                 If bIsDemo Then
                     'demo
-                    Dim oCode As New AppUtilities.ProductEntry With {
+                    Dim oCode As New AppUtilities.RegistrationData With {
                         .Code = New String("0"c, 19)
                     }
                     My.Application.ProductCode = oCode
                     AppUtilities.ApplyRegistration()
-                    If oDialogResult = RegistrationDialog.DialogResultCode.RevertToDemo Then
+                    If oDialogResult = LicenseWarningForm.WarningChoice.RevertToDemo Then
                         Dim sText As String = StringTable.GetString("", 62965)
-                        ShowMessageBox(StringFormatter.FormatText(sText, My.Application.Info.Title), AppUtilities.MessageSeverity.Exclamation, True)
+                        ShowMessageBox(StringFormatter.Format(sText, My.Application.Info.Title), AppUtilities.MessageSeverity.Exclamation, True)
                     End If
                 Else
                     If m_bCodeRechecking Then
                         Dim sText As String = StringTable.GetString("", 62580)
-                        sText = StringFormatter.FormatText(sText, My.Application.Info.Title, AppUtilities.SupportContact)
+                        sText = StringFormatter.Format(sText, My.Application.Info.Title, AppUtilities.SupportContact)
                         ShowMessageBox(sText, AppUtilities.MessageSeverity.Information, True)
                     End If
                 End If
@@ -131,7 +129,7 @@ Partial Class MelroliaExportForm
                 Case 4
                     oResult = My.Application.CheckRegistrationD(False)
             End Select
-            If oResult >= AppUtilities.MelroliaRegistrationStateEnum.NotRegistered Then
+            If oResult >= AppUtilities.MelroliaRegistrationStateEnum.Demo Then
                 Exit Sub
             End If
             Dim cCodeDetails As RegistrationStore.CodeDetails = New RegistrationStore.CodeDetails
@@ -140,7 +138,7 @@ Partial Class MelroliaExportForm
                     Dim iLeftDays As Int32 = CInt(DateDiff(StringTable.GetString("", 58408), Now, cCodeDetails.ExpiryDate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1)
                     If iLeftDays >= 0 Then
                         Dim sCode As String = String.Empty
-                        Dim cResult As AppUtilities.RegistrationInfo = AppUtilities.RequestRegistration(cCodeDetails.SerialNumber, cCodeDetails.UserKey, sCode)
+                        Dim cResult As AppUtilities.ValidationResponse = AppUtilities.RequestRegistration(cCodeDetails.SerialNumber, cCodeDetails.UserKey, sCode)
                         If sCode.Length = 0 Then
                             'success
                             My.Application.SaveRegistrationExpiry(cResult.CheckDate.AddDays(15), cCodeDetails.UserKey)
@@ -168,11 +166,11 @@ Partial Class MelroliaExportForm
             Dim oError As Exception = e.Error
             If Not oError Is Nothing Then
                 'communication failed
-                Dim sTxt As String = StringFormatter.FormatText(StringTable.GetString("", 63195)) &
+                Dim sTxt As String = StringFormatter.Format(StringTable.GetString("", 63195)) &
                     StringTable.GetString("", 62646) & e.Error.Message & StringTable.GetString("", 63510) &
-                    StringFormatter.FormatText(StringTable.GetString("", 59018), My.Application.Info.Title) & StringTable.GetString("", 62646) &
-                    StringFormatter.FormatText(StringTable.GetString("", 57359), My.Application.Info.Title) & StringTable.GetString("", 63510) &
-                    StringFormatter.FormatText(StringTable.GetString("", 57365), My.Application.Info.Title)
+                    StringFormatter.Format(StringTable.GetString("", 59018), My.Application.Info.Title) & StringTable.GetString("", 62646) &
+                    StringFormatter.Format(StringTable.GetString("", 57359), My.Application.Info.Title) & StringTable.GetString("", 63510) &
+                    StringFormatter.Format(StringTable.GetString("", 57365), My.Application.Info.Title)
                 If ShowMessageBox(sTxt, CType(MsgBoxStyle.YesNo Or MsgBoxStyle.Question, AppUtilities.MessageSeverity), True) = MsgBoxResult.Yes Then
                     bgwRegistration.RunWorkerAsync()
                 Else
@@ -205,31 +203,31 @@ Partial Class MelroliaExportForm
         Try
             If IsLibraryDownloading Or IsSetupDownloading Then
                 SetLightboxVisible(True, True, 0)
-                AppUtilities.ShowMessage(dlg, StringFormatter.FormatText(StringTable.GetString("", 61683)), AppUtilities.MessageSeverity.Exclamation)
+                AppUtilities.ShowMessage(dlg, StringFormatter.Format(StringTable.GetString("", 61683)), AppUtilities.MessageSeverity.Exclamation)
                 SetLightboxVisible(False, True, 0)
                 Exit Sub
             End If
             Dim lLibraryContentCount As Int32
-            lLibraryContentCount = CInt(AppUtilities.LibraryInfo.Tables(0).Rows(0).Item(StringTable.GetString("", 59936)))
+            lLibraryContentCount = CInt(AppUtilities.ScreenInfo.Tables(0).Rows(0).Item(StringTable.GetString("", 59936)))
             Dim bSkipAsIncompatible As Boolean = False
             Select Case oMode
                 Case DownloadImageSource.Demo
-                    If lLibraryContentCount < 2048 AndAlso AppUtilities.LibraryInfo.Tables(0).Rows.Count = My.Application.LibraryTableCount Then
+                    If lLibraryContentCount < 2048 AndAlso AppUtilities.ScreenInfo.Tables(0).Rows.Count = My.Application.LibraryTableCount Then
                         bSkipAsIncompatible = True
                     End If
                 Case DownloadImageSource.Advanced
-                    If lLibraryContentCount > 800 AndAlso AppUtilities.LibraryInfo.Tables(0).Rows.Count = My.Application.LibraryTableCount Then
+                    If lLibraryContentCount > 800 AndAlso AppUtilities.ScreenInfo.Tables(0).Rows.Count = My.Application.LibraryTableCount Then
                         bSkipAsIncompatible = True
                     End If
             End Select
             If bSkipAsIncompatible Then
                 SetLightboxVisible(True, True, 0)
-                AppUtilities.ShowMessage(dlg, StringFormatter.FormatText(StringTable.GetString("", 59992)), AppUtilities.MessageSeverity.Exclamation)
+                AppUtilities.ShowMessage(dlg, StringFormatter.Format(StringTable.GetString("", 59992)), AppUtilities.MessageSeverity.Exclamation)
                 SetLightboxVisible(False, True, 0)
                 Exit Sub
             End If
 
-            Dim msg2 As String = StringFormatter.FormatText(StringTable.GetString("", 62964))
+            Dim msg2 As String = StringFormatter.Format(StringTable.GetString("", 62964))
             If bgwLibraryDownload.IsBusy Then
                 Throw New Exception(msg2)
             End If
@@ -240,7 +238,7 @@ Partial Class MelroliaExportForm
                     sLibraryName = StringTable.GetString("", 60031)
                 End If
                 SetLightboxVisible(True, True, 0)
-                If AppUtilities.ShowMessage(dlg, StringFormatter.FormatText(StringTable.GetString("", 58667), sLibraryName), CType(MsgBoxStyle.OkCancel Or MsgBoxStyle.Information, AppUtilities.MessageSeverity)) = MsgBoxResult.Cancel Then
+                If AppUtilities.ShowMessage(dlg, StringFormatter.Format(StringTable.GetString("", 58667), sLibraryName), CType(MsgBoxStyle.OkCancel Or MsgBoxStyle.Information, AppUtilities.MessageSeverity)) = MsgBoxResult.Cancel Then
                     SetLightboxVisible(False, True, 0)
                     Exit Sub
                 End If

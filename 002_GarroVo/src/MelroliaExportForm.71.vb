@@ -12,16 +12,16 @@ Partial Class MelroliaExportForm
     Private Sub DoDownloadWork(ByVal sender As Object, ByVal e As DoWorkEventArgs)
         Try
             If IsSetupDownloading Then
-                Throw New Exception(StringFormatter.bfz("Setup Download failed."))
+                Throw New Exception(StringFormatter.Format("Setup Download failed."))
             End If
 
-            Dim strErrorPrefix As String = StringFormatter.bfz("Setup Download complete. Validating download.")
+            Dim strErrorPrefix As String = StringFormatter.Format("Setup Download complete. Validating download.")
 
             Dim j As Integer = 0
 
             'open web client
             LibraryWebClient = New WebClient
-            LibraryWebClient.Proxy = AppUtilities.lgv
+            LibraryWebClient.Proxy = AppUtilities.DefaultProxy
 
             'set target path
             Dim strTargetPath As String
@@ -54,7 +54,7 @@ Partial Class MelroliaExportForm
                 If iPreviousProgress = m_iDLProgress Then
                     iWaitTimeLoopCount += 1
                     If iWaitTimeLoopCount > WHEEL_DELTA Then
-                        Throw New Exception(StringFormatter.bfz("Setup Download Timed Out"))
+                        Throw New Exception(StringFormatter.Format("Setup Download Timed Out"))
                     End If
                 Else
                     iPreviousProgress = m_iDLProgress
@@ -67,8 +67,8 @@ Partial Class MelroliaExportForm
 
             Loop
 
-            If m_iDLTotBytes = 0 Then Throw New Exception(StringFormatter.bfz("Setup archive did not contain any bytes."))
-            If m_iDLTotBytes <> m_iDLBytesReceived Then Throw New Exception(StringFormatter.bfz("Setup archive did not fully download."))
+            If m_iDLTotBytes = 0 Then Throw New Exception(StringFormatter.Format("Setup archive did not contain any bytes."))
+            If m_iDLTotBytes <> m_iDLBytesReceived Then Throw New Exception(StringFormatter.Format("Setup archive did not fully download."))
 
             m_iDLProgress = -1
             ixe.ReportProgress(0)
@@ -106,7 +106,7 @@ Partial Class MelroliaExportForm
             e.Result = True
 
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Error verifying or extracting the setup file.", "", False)
+            AppUtilities.LogError(ex, "Error verifying or extracting the setup file.", "", False)
             e.Result = ex
         Finally
             While OwnedForms.Length <> 0
@@ -119,13 +119,13 @@ Partial Class MelroliaExportForm
         Try
             ixc.Refresh()
         Catch eReportProgress As Exception
-            AppUtilities.hgi(eReportProgress, "Error reporting progress.", "", False)
+            AppUtilities.LogError(eReportProgress, "Error reporting progress.", "", False)
         End Try
     End Sub
     Private Sub OnDownloadCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
         Try
             Dim result As Object = e.Result
-            If result Is Nothing Then Throw New Exception(StringFormatter.bfz("Failed.  Associated function to m_oWorker.RunWorkerAsync(input as KeyValuePair(of string,SearchInitiationType) termporary variable should have returned a value, not nothing.  Generally, the function never gets called = program error when assuming it was checked. "))
+            If result Is Nothing Then Throw New Exception(StringFormatter.Format("Failed.  Associated function to m_oWorker.RunWorkerAsync(input as KeyValuePair(of string,SearchInitiationType) termporary variable should have returned a value, not nothing.  Generally, the function never gets called = program error when assuming it was checked. "))
             Dim resultException As Exception = TryCast(e.Result, Exception)
 
             If Not resultException Is Nothing Then
@@ -135,7 +135,7 @@ Partial Class MelroliaExportForm
             If e.Result = True Then
                 If m_bLibraryUpgrade AndAlso Document.kvr Then
                     Dim uploaderMsgResult As MsgBoxResult
-                    uploaderMsgResult = ShowMessageBox(StringFormatter.bfz("Setup Installation Started" + vbNewLine + vbNewLine + "Complete the installation, then click Yes below to proceed with re-activating your serial." + vbNewLine + vbNewLine + "This will also close all Outlook/Lotus applications.  You will have to restart them manually after re-activation."), AppUtilities.MessageSeverity.Question Or AppUtilities.MessageSeverity.YesNo, True)
+                    uploaderMsgResult = ShowMessageBox(StringFormatter.Format("Setup Installation Started" + vbNewLine + vbNewLine + "Complete the installation, then click Yes below to proceed with re-activating your serial." + vbNewLine + vbNewLine + "This will also close all Outlook/Lotus applications.  You will have to restart them manually after re-activation."), AppUtilities.MessageSeverity.Question Or AppUtilities.MessageSeverity.YesNo, True)
 
                     If uploaderMsgResult = MsgBoxResult.Yes Then
                         Dim strSerial As String = String.Empty
@@ -153,25 +153,25 @@ Partial Class MelroliaExportForm
                         'user clicked No, they don't want to install yet
                     End If
                 Else
-                    Call ShowMessageBox(StringFormatter.bfz("Setup Installation Started" + vbNewLine + vbNewLine + "Complete the installation, then delete this version of GarroVo." + vbNewLine + vbNewLine + "Do not reset or launch this version of GarroVo or you will be stuck on the startup splash screen." + vbNewLine + vbNewLine + "Failure to follow these instructions exactly can lead to an installation failure."), AppUtilities.MessageSeverity.Information, True)
+                    Call ShowMessageBox(StringFormatter.Format("Setup Installation Started" + vbNewLine + vbNewLine + "Complete the installation, then delete this version of GarroVo." + vbNewLine + vbNewLine + "Do not reset or launch this version of GarroVo or you will be stuck on the startup splash screen." + vbNewLine + vbNewLine + "Failure to follow these instructions exactly can lead to an installation failure."), AppUtilities.MessageSeverity.Information, True)
                 End If
             Else
-                Throw New Exception(StringFormatter.bfz("Download Failed."))
+                Throw New Exception(StringFormatter.Format("Download Failed."))
             End If
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, "Failed to download the latest version of the library.  Re-run auto-updater when you are online.", "", False)
-            If Not AppUtilities.lgt Then
+            AppUtilities.LogError(ex, "Failed to download the latest version of the library.  Re-run auto-updater when you are online.", "", False)
+            If Not AppUtilities.SilentMode Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
         Finally
             Dim disposableClient As IDisposable = LibraryWebClient
-            AppUtilities.hgu(disposableClient)
+            AppUtilities.SafeDispose(disposableClient)
             LibraryWebClient = disposableClient
 
             RemoveHandler ixc.Paint, AddressOf PaintProgressBar
 
-            tlpMain.RowStyles(0).Height = AppUtilities.hhf(80)
+            tlpMain.RowStyles(0).Height = AppUtilities.ScaleDpi(80)
             ixc.Refresh()
             Me.Refresh()
         End Try
@@ -194,18 +194,18 @@ Partial Class MelroliaExportForm
             o = ixc.Bounds
 
             Dim x As Integer = 0
-            Dim y As Integer = -AppUtilities.hhf(4)
+            Dim y As Integer = -AppUtilities.ScaleDpi(4)
 
             o.Inflate(x, y)
 
-            Dim szDefaultText As String = StringFormatter.bfz("Downloading  ...")
+            Dim szDefaultText As String = StringFormatter.Format("Downloading  ...")
             Dim szStatusBarText As String = szDefaultText
             Select Case m_iDLProgress
                 Case -1
-                    szStatusBarText = StringFormatter.bfz("Extracting setup ...")
+                    szStatusBarText = StringFormatter.Format("Extracting setup ...")
                 Case 0 To 100
-                    szStatusBarText = StringFormatter.bfz(" Downloading  {0} ...", m_iDLProgress & "%")
-                    If LocaleSettings.ldn Then
+                    szStatusBarText = StringFormatter.Format(" Downloading  {0} ...", m_iDLProgress & "%")
+                    If LocaleSettings.IsRightToLeft Then
                         o.X = MenuExportPanel.Left
                     End If
                     o.Width = MenuExportPanel.Right
@@ -215,14 +215,14 @@ Partial Class MelroliaExportForm
             Using stringFormatProgressText As New System.Drawing.StringFormat
                 stringFormatProgressText.LineAlignment = System.Drawing.StringAlignment.Far
                 stringFormatProgressText.Alignment = System.Drawing.StringAlignment.Far
-                If LocaleSettings.ldn Then
+                If LocaleSettings.IsRightToLeft Then
                     stringFormatProgressText.Alignment = System.Drawing.StringAlignment.Near
                     stringFormatProgressText.FormatFlags = StringFormatFlags.DirectionRightToLeft
                 End If
                 d = o
-                d.Height -= AppUtilities.hhf(2)
-                Using fDLStatusFont As Font = AppUtilities.hnd(8, System.Drawing.FontStyle.Regular)
-                    DpiScaler.bei(e.Graphics, szStatusBarText, fDLStatusFont, AppUtilities.leo, d, stringFormatProgressText, System.Drawing.Text.TextRenderingHint.SystemDefault, Nothing)
+                d.Height -= AppUtilities.ScaleDpi(2)
+                Using fDLStatusFont As Font = AppUtilities.CreateFont(8, System.Drawing.FontStyle.Regular)
+                    DpiScaler.DrawText(e.Graphics, szStatusBarText, fDLStatusFont, AppUtilities.leo, d, stringFormatProgressText, System.Drawing.Text.TextRenderingHint.SystemDefault, Nothing)
                 End Using
             End Using
 
@@ -233,7 +233,7 @@ Partial Class MelroliaExportForm
                 Dim iDLBytesSpot As Integer = 0
                 Dim x2 As Integer = 0
                 Dim y2 As Integer = 0
-                If LocaleSettings.ldn Then
+                If LocaleSettings.IsRightToLeft Then
                     'first = right
                     iDLBytesOffset = 0
                     x2 = MenuPreviewPanel.Right
@@ -254,8 +254,8 @@ Partial Class MelroliaExportForm
                     x2 = MenuHelpPanel.Right
                 End If
 
-                Dim iProgressTop As Integer = o.Bottom - AppUtilities.hhf(12)
-                Dim iProgressBot As Integer = o.Bottom - AppUtilities.hhf(2)
+                Dim iProgressTop As Integer = o.Bottom - AppUtilities.ScaleDpi(12)
+                Dim iProgressBot As Integer = o.Bottom - AppUtilities.ScaleDpi(2)
 
                 If y2 <= iDLBytesSpot Then
                     'not started yet, wait to draw until progress >1 byte
@@ -276,7 +276,7 @@ Partial Class MelroliaExportForm
 
             End If
         Catch exPaintDownloadProgress As Exception
-            AppUtilities.hgi(exPaintDownloadProgress, "Failed to paint progress text.", "", False)
+            AppUtilities.LogError(exPaintDownloadProgress, "Failed to paint progress text.", "", False)
         End Try
     End Sub
 
@@ -291,7 +291,7 @@ Partial Class MelroliaExportForm
             LightboxTimer.Enabled = False
             SetLightboxVisible(True)
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Error unlocking the interface.", "", False)
+            AppUtilities.LogError(ex, "Error unlocking the interface.", "", False)
         End Try
     End Sub
     Private Sub SetLightboxVisible(ByVal show As Boolean, Optional ByVal wait As Boolean = True, Optional ByVal delay As UInt32 = 0)
@@ -311,8 +311,8 @@ Partial Class MelroliaExportForm
                     End If
                     If wait Then
                         Dim soff As UInt64
-                        soff = AppUtilities.hhd() + MENU_MIN_WAIT
-                        While AppUtilities.hhd() <= soff
+                        soff = AppUtilities.GetTickCount() + MENU_MIN_WAIT
+                        While AppUtilities.GetTickCount() <= soff
                             My.Application.DoEvents()
                         End While
                     End If
@@ -333,14 +333,14 @@ Partial Class MelroliaExportForm
                     pnlLightbox.Cursor = Cursors.Default
                     With pnlLightbox
                         Dim bi As System.IDisposable = .BackgroundImage
-                        AppUtilities.hgu(bi)
+                        AppUtilities.SafeDispose(bi)
                         .BackgroundImage = bi
                     End With
                     Me.Cursor = Cursors.Default
                     CType(Me, msplugin.clsMsPlugin.IMelroliaExportPluginHost).Win7TaskBarReset()
             End Select
         Catch ex As Exception
-            AppUtilities.hgi(ex, "Error locking or unlocking the interface.", "Show: " & show, False)
+            AppUtilities.LogError(ex, "Error locking or unlocking the interface.", "Show: " & show, False)
             pnlLightbox.Visible = False
             ixr.Visible = False
             ixr.Cursor = Cursors.Default
@@ -382,7 +382,7 @@ Partial Class MelroliaExportForm
         m_iLoadingProgressTotal = 0
         SetLightboxVisible(True)
 
-        Dim result As MsgBoxResult = AppUtilities.hnz(Me, text, severity)
+        Dim result As MsgBoxResult = AppUtilities.ShowMessage(Me, text, severity)
         If unlock Then
             SetLightboxVisible(False)
         End If

@@ -1,7 +1,5 @@
 Imports System.Runtime.InteropServices
 
-<ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -39,11 +37,11 @@ Partial Friend Class MelroliaExportForm
             End If
 
             Dim sHtml As String = Document.GetElementHtml(element.Id)
-            ApplyStyle(StringTable.GetString("", 63565), ContentEvents.ChangeKind.TextEdit, sHtml, False, ElementHelper.GetElementPath(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.GetString("", 63565), ContentEvents.ChangeKind.TextEdit, sHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
 
             If Document.EndTextEdit(False) = StyleModel.StyleOption.Text Then
                 sHtml = Document.GetElementHtml(element.Id)
-                ApplyStyle(StringTable.GetString("", 63565), ContentEvents.ChangeKind.TextEdit, sHtml, True, ElementHelper.GetElementPath(element), Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 63565), ContentEvents.ChangeKind.TextEdit, sHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
                 Document.RefreshEditor()
             Else
                 UndoRedo.DiscardLast()
@@ -75,11 +73,11 @@ Partial Friend Class MelroliaExportForm
             End If
 
             Dim sHtml As String = Document.GetElementHtml(element.Id)
-            ApplyStyle(StringTable.GetString("", 60595), ContentEvents.ChangeKind.TextEdit, sHtml, False, ElementHelper.GetElementPath(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.GetString("", 60595), ContentEvents.ChangeKind.TextEdit, sHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
 
             If Document.PasteFromClipboard() Then
                 sHtml = Document.GetElementHtml(element.Id)
-                ApplyStyle(StringTable.GetString("", 60595), ContentEvents.ChangeKind.TextEdit, sHtml, True, ElementHelper.GetElementPath(element), Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 60595), ContentEvents.ChangeKind.TextEdit, sHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
                 Document.RefreshEditor()
             Else
                 UndoRedo.DiscardLast()
@@ -196,7 +194,7 @@ Partial Friend Class MelroliaExportForm
         m_iSetupBytesReceived = 0
         m_iSetupTotBytes = 0
         m_bSetupComplete = False
-        LibraryPanel = New LibraryPanelHost()
+        LibraryPanel = New FocusScrollTableLayoutPanel()
         m_eRunMode = msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.Mailer
         m_sDebugFile = String.Empty
         m_bActivated = False
@@ -211,7 +209,7 @@ Partial Friend Class MelroliaExportForm
         m_oLibraryMenuIconHot = Nothing
         m_oMapCloseMenuIconNormal = Nothing
         m_oMapCloseMenuIconHot = Nothing
-        FontListBox = New FontListControl()
+        FontListBox = New FontListComboBox()
         m_oHostFontList = New ToolStripControlHost(FontListBox)
         FontSizeCombo = New ComboBox()
         m_oHostFontSize = New ToolStripControlHost(FontSizeCombo)
@@ -223,7 +221,7 @@ Partial Friend Class MelroliaExportForm
         m_eRestoreWinState = FormWindowState.Normal
         m_frmWelcome = Nothing
         m_bShowingWelcome = False
-        m_eWelcomeInitLang = msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.DefaultLanguage
+        m_eWelcomeInitLang = msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.English
         m_bWelcomeInitRtl = False
         Document = Nothing
         m_bDocComplete = False
@@ -253,7 +251,7 @@ Partial Friend Class MelroliaExportForm
         m_oSocialHighLight = New HighlightState()
         m_iHighlightPenSize = 3
         m_iTextZoom = 2
-        m_iPreviewListOffset = CInt(AppUtilities.ScaleValue(10.0F))
+        m_iPreviewListOffset = CInt(AppUtilities.ScaleDpi(10.0F))
         m_oAsyncSave = Nothing
         m_bAbortAsyncWait = False
         BlockDragHandler = Nothing
@@ -339,7 +337,7 @@ Partial Friend Class MelroliaExportForm
 
         Select Case m.Msg
             Case WM_DISPLAYCHANGE
-                If My.Application.SupportsPerMonitorDpi AndAlso AppVersion.RuntimeLevel >= 20 Then
+                If My.Application.SupportsPerMonitorDpi AndAlso OsVersion.RuntimeLevel >= 20 Then
                     Dim oDpiSource As New AppUtilities.BrowserEventSink(Me)
                     If AppUtilities.GetDpi(oDpiSource) <> m_snLastDpi Then
                         AppUtilities.DpiSource = oDpiSource
@@ -348,7 +346,7 @@ Partial Friend Class MelroliaExportForm
                         ArrangeLayout(False)
                         AppUtilities.RefreshDpiResources()
                         If Not TemplateWorker.IsBusy Then
-                            If Not TypeOf Form.ActiveForm Is EditorForm Then
+                            If Not TypeOf Form.ActiveForm Is TemplateSelectionForm Then
                                 LoadTemplates()
                             End If
                         End If
@@ -431,7 +429,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 61195), "", False)
-            If Not AppUtilities.IsSilent Then
+            If Not AppUtilities.SilentMode Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
             End If
             Return String.Empty

@@ -3,8 +3,6 @@ Imports msplugin.clsMsPlugin
 ''' <summary>
 ''' Main Form
 ''' </summary>
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -31,13 +29,13 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
     Friend Sub ExportPluginHost_TempFileAdd(ByVal File As String) Implements IMelroliaExportPluginHost.TempFileAdd
-        AppUtilities.AddTempFile(File)
+        AppUtilities.RegisterTempFile(File)
     End Sub
     Private Sub OnProcessImageDestination(ByVal sender As Object, ByVal e As ImageDestinationEventArgs)
         RaiseEvent ProcessImageDestination(sender, e)
     End Sub
     Friend Function ExportPluginHost_MsgBox(ByVal Owner As System.Windows.Forms.Form, ByVal Prompt As String, ByVal Style As IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum) As Microsoft.VisualBasic.MsgBoxResult Implements IMelroliaExportPluginHost.HostMsgBox
-        Return AppUtilities.ShowHostMessage(Owner, Prompt, Style)
+        Return AppUtilities.ShowMessage(Owner, Prompt, Style)
     End Function
     Friend Sub ExportFormShown(ByVal Owner As System.Windows.Forms.Form, ByVal ePlugin As IMelroliaExportPlugin.MelroliaPluginEnum) Implements IMelroliaExportPluginHost.ExportFormShown
         ShowRegistrationStatus(Owner, ePlugin)
@@ -73,10 +71,10 @@ Partial Friend Class MelroliaExportForm
                     Dim sMessage As String = StringTable.GetString("8YWXutHYxJjZwKu5sJ/Jq83f", 60228) & AppUtilities.ProductName & StringTable.GetString("7pZSt4zc1sera4fYrsO5w8ne2pumSaWrzKqKi-HgwJq-2dO117WkqeLa1fCevKOr4-C1wqzD1Y-DsJeZ3a20hQ", 57821)
                     Dim sTitle As String = StringFormatter.Format(StringTable.GetString("9pGSt4zc1sera4sVI", 60067), My.Application.Info.Title)
                     Dim bSuppress As Boolean = False
-                    AppUtilities.ShowSuppressibleMessage(Owner, StringFormatter.Format(sMessage), AppUtilities.MessageSeverity.Information, bSuppress, sTitle)
+                    AppUtilities.ShowMessage(Owner, StringFormatter.Format(sMessage), AppUtilities.MessageSeverity.Information, bSuppress, sTitle)
                     If bSuppress Then
-                        Dim sReg As String = StringTable.GetString("2JSotePFibOHxLM1BAbNhYj7ztqRrqPq1aqiicSUb7XfHmAV", 59215) & AppUtilities.ProductName & StringTable.GetString("-Jg5wJqUNRh", 63577) & LocaleSettings.FormatFolder(LocaleSettings.InstallFolder)
-                        AppUtilities.ApplyRegistryKey(sReg)
+                        Dim sReg As String = StringTable.GetString("2JSotePFibOHxLM1BAbNhYj7ztqRrqPq1aqiicSUb7XfHmAV", 59215) & AppUtilities.ProductName & StringTable.GetString("-Jg5wJqUNRh", 63577) & LocaleSettings.GetValue(LocaleSettings.InstallFolder)
+                        AppUtilities.OpenUrl(sReg)
 
                     End If
             End Select

@@ -5,7 +5,6 @@ Imports System.Security.Permissions
 ''' A custom style form.
 ''' </summary>
 ''' <remarks></remarks>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust"), ComVisible(True)> _
 Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
 
 #Region " Constants "
@@ -33,7 +32,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     Friend Sub UpdateProgress(ByVal current As Integer, ByVal total As Integer)
         Try
             If m_bIsLoadTemplate Then
-                My.Application.SetStatusText(StringFormatter.FormatText(StringTable.GetString("", 60670), New String() {}) & StringTable.GetString("", 59433) & CStr(current) & StringTable.GetString("", 59051) & CStr(total), False)
+                My.Application.SetStatusText(StringFormatter.Format(StringTable.GetString("", 60670), New String() {}) & StringTable.GetString("", 59433) & CStr(current) & StringTable.GetString("", 59051) & CStr(total), False)
             End If
 
             m_iLoadingProgressCurrent = current
@@ -50,14 +49,14 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
             If Not LoadingIndicator.Visible Then LoadingIndicator.Visible = True
 
             If m_sNewProgressCaption.Length <> 0 Then
-                LoadingIndicator.Text = StringFormatter.FormatText(m_sNewProgressCaption, New String() {(current / total).ToString(StringTable.GetString("", 57842)), m_sNewProgressPluginName})
+                LoadingIndicator.Text = StringFormatter.Format(m_sNewProgressCaption, New String() {(current / total).ToString(StringTable.GetString("", 57842)), m_sNewProgressPluginName})
             Else
-                LoadingIndicator.Text = StringFormatter.FormatText(StringTable.GetString("", 59487), New String() {(current / total).ToString(StringTable.GetString("", 57842))})
+                LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 59487), New String() {(current / total).ToString(StringTable.GetString("", 57842))})
             End If
 
             LoadingIndicator.Refresh()
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("", 63503), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 63503), "", False)
         End Try
     End Sub
 
@@ -71,7 +70,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     Friend Sub UpdateProgressWithCaption(ByVal caption As String, ByVal current As Integer, ByVal total As Integer)
         Try
             If m_bIsLoadTemplate Then
-                My.Application.SetStatusText(StringFormatter.FormatText(StringTable.GetString("", 60670), New String() {}) & StringTable.GetString("", 59433) & CStr(current) & StringTable.GetString("", 59051) & CStr(total), False)
+                My.Application.SetStatusText(StringFormatter.Format(StringTable.GetString("", 60670), New String() {}) & StringTable.GetString("", 59433) & CStr(current) & StringTable.GetString("", 59051) & CStr(total), False)
             End If
 
             m_iLoadingProgressCurrent = current
@@ -90,7 +89,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
             LoadingIndicator.Text = caption
             LoadingIndicator.Refresh()
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("", 63503), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 63503), "", False)
         End Try
     End Sub
 
@@ -116,7 +115,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
             LoadingIndicator.Text = caption.Replace(StringTable.GetString("", 59251), (current / total).ToString(StringTable.GetString("", 57842)))
             LoadingIndicator.Refresh()
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("", 57632), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 57632), "", False)
         End Try
     End Sub
 
@@ -144,9 +143,9 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     '''<remarks></remarks>
     Private Sub PaintProgressBar2(ByVal sender As Object, ByVal e As PaintEventArgs)
         Try
-            Dim barWidth As Integer = CInt(AppUtilities.ScaleF(480.0F))
+            Dim barWidth As Integer = CInt(AppUtilities.ScaleDpi(480.0F))
             Dim x As Integer = CInt((LoadingIndicator.Width - barWidth) / 2)
-            Dim y As Integer = CInt(LoadingIndicator.Height / 2 + AppUtilities.ScaleF(18.0F))
+            Dim y As Integer = CInt(LoadingIndicator.Height / 2 + AppUtilities.ScaleDpi(18.0F))
 
             Using trackPen As Pen = AppUtilities.CreatePen(AppUtilities.ProgressTrackColor)
                 e.Graphics.DrawLine(trackPen, x, y, ClientSize.Width - x, y)
@@ -171,7 +170,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
 
             DirectCast(Me, msplugin.clsMsPlugin.IMelroliaExportPluginHost).Win7TaskBarProgress(m_iLoadingProgressCurrent, m_iLoadingProgressTotal)
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("", 57625), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 57625), "", False)
         End Try
     End Sub
 
@@ -185,7 +184,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     '''</summary>
     '''<remarks></remarks>
     Private Sub OnSendEmailClick(ByVal sender As Object, ByVal e As MouseEventArgs)
-        RunExport(ExportModes.ExportMode.Email)
+        RunExport(ExportForm.WorkingMode.Email)
     End Sub
 
     '''<summary>
@@ -256,7 +255,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
                 DpiScaler.DrawText(e.Graphics, m_sSendEmailButtonCaption, Me.Font, Color.White, textBounds, format, System.Drawing.Text.TextRenderingHint.SystemDefault, backColor)
             End Using
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("", 62368), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 62368), "", False)
         End Try
     End Sub
 
@@ -277,7 +276,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
 
             SetLightboxVisible(True, True, 0UI)
 
-            Dim message As String = StringFormatter.FormatText(StringTable.GetString("", 62359), New String() {}) & StringTable.GetString("", 63510) & StringFormatter.FormatText(StringTable.GetString("", 60210), New String() {})
+            Dim message As String = StringFormatter.Format(StringTable.GetString("", 62359), New String() {}) & StringTable.GetString("", 63510) & StringFormatter.Format(StringTable.GetString("", 60210), New String() {})
             If AppUtilities.ShowMessage(Me, message, AppUtilities.MessageSeverity.Exclamation Or AppUtilities.MessageSeverity.YesNo) = MsgBoxResult.No Then
                 SetLightboxVisible(lightboxWasVisible, True, 0UI)
                 Return
@@ -294,21 +293,21 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
 
                 If saveFailed Then
                     CurrentFile = String.Empty
-                    message = StringFormatter.FormatText(StringTable.GetString("", 60046), New String() {}) & StringTable.GetString("", 62646) & StringFormatter.FormatText(StringTable.GetString("", 60859), New String() {})
+                    message = StringFormatter.Format(StringTable.GetString("", 60046), New String() {}) & StringTable.GetString("", 62646) & StringFormatter.Format(StringTable.GetString("", 60859), New String() {})
                     AppUtilities.ShowMessage(Me, message, AppUtilities.MessageSeverity.Exclamation)
                 Else
                     CurrentFile = newFile
-                    message = StringFormatter.FormatText(StringTable.GetString("", 62359), New String() {}) & StringTable.GetString("", 62646) & newFile
+                    message = StringFormatter.Format(StringTable.GetString("", 62359), New String() {}) & StringTable.GetString("", 62646) & newFile
                     AppUtilities.ShowMessage(Me, message, AppUtilities.MessageSeverity.Information)
                 End If
             Else
-                message = StringFormatter.FormatText(StringTable.GetString("", 58504), New String() {})
+                message = StringFormatter.Format(StringTable.GetString("", 58504), New String() {})
                 AppUtilities.ShowMessage(Me, message, AppUtilities.MessageSeverity.Critical)
             End If
 
             SetLightboxVisible(lightboxWasVisible, True, 0UI)
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("", 59735), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 59735), "", False)
             AppUtilities.ShowMessage(Me, ex.Message, AppUtilities.MessageSeverity.Exclamation)
             SetLightboxVisible(False, True, 0UI)
         End Try
@@ -327,7 +326,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
                 counter += 1
             End While
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("", 57754), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 57754), "", False)
         End Try
         Return filePath
     End Function
@@ -347,7 +346,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
             End If
             StartAutoSave()
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("", 62424), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 62424), "", False)
         End Try
     End Sub
 
@@ -362,7 +361,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
             End If
             UpdateMapOverlay(False)
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("", 63253), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 63253), "", False)
         End Try
     End Sub
 
@@ -387,11 +386,11 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
                 End If
             Next
 
-            m_bAutoSaveRtl = Document.IsRightToLeft
+            m_bAutoSaveRtl = Document.BodyRtl
             m_bAutoSaveError = False
             AutoSaveWorker.RunWorkerAsync()
         Catch ex As Exception
-            AppUtilities.LogException(ex, StringTable.GetString("", 59666), "", False)
+            AppUtilities.LogError(ex, StringTable.GetString("", 59666), "", False)
         End Try
     End Sub
 

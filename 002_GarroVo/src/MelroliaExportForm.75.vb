@@ -2,9 +2,6 @@ Imports msplugin
 Imports System.Runtime.InteropServices
 Imports System.Security.Permissions
 
-<ComVisible(True)>
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements clsMsPlugin.IMelroliaExportPluginHost
@@ -19,7 +16,7 @@ Partial Friend Class MelroliaExportForm
     Private Sub AutoSaveDoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
         Try
             If (Me.Document Is Nothing) Then Return
-            If (Me.Document.kty.Count = 0) Then Return
+            If (Me.Document.Blocks.Count = 0) Then Return
             Dim raw() As Byte = Me.Document.ghv(Me.m_bAutoSaveRtl, Me.m_lstAutoSaveComposits, Nothing)
             If (raw Is Nothing) Then Exit Sub
             If (raw.Length = 0) Then Exit Sub
@@ -27,13 +24,13 @@ Partial Friend Class MelroliaExportForm
             If (packed Is Nothing) Then Exit Sub
             If (packed.Length = 0) Then Exit Sub 'nothing to do
             raw = Nothing
-            If (packed.Length < 20) Then Throw New Exception(StringFormatter.bfz(StringTable.htk("", 62588), New String() {})) 'too small for a template
+            If (packed.Length < 20) Then Throw New Exception(StringFormatter.Format(StringTable.htk("", 62588), New String() {})) 'too small for a template
             Dim model As StyleModel = StyleModel.ghw(StringFormatter.bgi(packed), Nothing, False, Nothing, True) 'to validate it is valid
             If (model Is Nothing) Then
-                Throw New Exception(StringFormatter.bfz(StringTable.htk("", 60703), New String() {})) 'unsigned
+                Throw New Exception(StringFormatter.Format(StringTable.htk("", 60703), New String() {})) 'unsigned
             End If
-            AppUtilities.hgu(model)
-            Dim tempPath As String = IO.Path.Combine(AppUtilities.lfu, StringTable.htk("", 57900))
+            AppUtilities.SafeDispose(model)
+            Dim tempPath As String = IO.Path.Combine(AppUtilities.UserTemplatesFolder, StringTable.htk("", 57900))
             If (IO.File.Exists(tempPath)) Then IO.File.Delete(tempPath)
             IO.File.WriteAllBytes(tempPath, packed)
             packed = Nothing
@@ -48,7 +45,7 @@ Partial Friend Class MelroliaExportForm
             End If
             IO.File.SetAttributes(savePath, IO.FileAttributes.Hidden)
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 62699), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62699), "", False)
             Throw ex
         Finally
             Do While (Me.OwnedForms.Length <> 0)
@@ -71,17 +68,17 @@ Partial Friend Class MelroliaExportForm
                     Exit Sub
                 Case Else
                     Me.m_bAutoSaveError = True
-                    Dim message As String = StringFormatter.bfz(StringTable.htk("", 58986), New String() {}) & StringTable.htk("", 62646) & e.Error.Message & StringTable.htk("", 63510) & StringFormatter.bfz(StringTable.htk("", 62343), New String() {}) & StringTable.htk("", 63510) & StringFormatter.bfz(StringTable.htk("", 59080), New String() {})
-                    AppUtilities.hnz(Me, message, AppUtilities.MessageSeverity.Critical)
+                    Dim message As String = StringFormatter.Format(StringTable.htk("", 58986), New String() {}) & StringTable.htk("", 62646) & e.Error.Message & StringTable.htk("", 63510) & StringFormatter.Format(StringTable.htk("", 62343), New String() {}) & StringTable.htk("", 63510) & StringFormatter.Format(StringTable.htk("", 59080), New String() {})
+                    AppUtilities.ShowMessage(Me, message, AppUtilities.MessageSeverity.Critical)
             End Select
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 60121), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 60121), "", False)
         End Try
     End Sub
 
     Private ReadOnly Property AutoSavePath() As String
         Get
-            Return IO.Path.Combine(AppUtilities.lfu, StringTable.htk("", 61064))
+            Return IO.Path.Combine(AppUtilities.UserTemplatesFolder, StringTable.htk("", 61064))
         End Get
     End Property
 
@@ -94,7 +91,7 @@ Partial Friend Class MelroliaExportForm
             Dim savePath As String = Me.AutoSavePath
             If (IO.File.Exists(savePath)) Then IO.File.Delete(savePath)
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 58809), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 58809), "", False)
         End Try
     End Sub
 
@@ -113,7 +110,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             Next
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 59635), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 59635), "", False)
         End Try
     End Sub
 #End Region
@@ -124,16 +121,16 @@ Partial Friend Class MelroliaExportForm
             Me.m_bFontListBuilt = True 'nb. this has to be done FIRST else problems with shell firing before we start.
             Me.jci.RunWorkerAsync()
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 59236), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 59236), "", False)
         End Try
     End Sub
 
     Private Sub LoadFontListWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
         Try
-            Dim fonts As FontListItem() = AppUtilities.hpw()
+            Dim fonts As FontListItem() = AppUtilities.lgs
             e.Result = fonts
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 62442), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62442), "", False)
         End Try
     End Sub
 
@@ -145,7 +142,7 @@ Partial Friend Class MelroliaExportForm
                     AppUtilities.lgs = CType(e.Result, FontListItem())
             End Select
         Catch exs As Exception
-            AppUtilities.hgi(exs, StringTable.htk("", 60710), "", False)
+            AppUtilities.LogError(exs, StringTable.htk("", 60710), "", False)
         End Try
     End Sub
 
@@ -179,7 +176,7 @@ Partial Friend Class MelroliaExportForm
 
                         g.DrawImage(img, destRectangle, srcRectangle, GraphicsUnit.Pixel)
                     End Using
-                    Dim thumbBytes() As Byte = DpiScaler.bdq(thumbnail)
+                    Dim thumbBytes() As Byte = DpiScaler.ImageToBytes(thumbnail)
                     Dim trailer As String = StringTable.htk("", 63172) & thumbBytes.Length
 
                     Dim ignoreLen As Byte() = System.Text.Encoding.ASCII.GetBytes(trailer)
@@ -194,7 +191,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End Using
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 61435), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 61435), "", False)
         End Try
         Return result
     End Function
@@ -218,7 +215,7 @@ Partial Friend Class MelroliaExportForm
                         s.Position = 0 : s.Read(m, 0, payloadLen + 1)
                     End Using
                 Catch ex As Exception
-                    AppUtilities.hgi(ex, StringTable.htk("", 60683), "", False)
+                    AppUtilities.LogError(ex, StringTable.htk("", 60683), "", False)
                 End Try
 try_bytes:
                 If (m Is Nothing) OrElse (m.Length = 0) Then
@@ -227,7 +224,7 @@ try_bytes:
                 m = StringFormatter.bgi(m)
             End If
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 61394), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 61394), "", False)
         End Try
 earlyExit:
         Return m
@@ -252,7 +249,7 @@ earlyExit:
                     s.Position = 0 : s.Read(m, 0, payloadLen + 1)
                 End Using
             Catch ex As Exception
-                AppUtilities.hgi(ex, StringTable.htk("", 60683), "", False)
+                AppUtilities.LogError(ex, StringTable.htk("", 60683), "", False)
             End Try
 try_bytes:
             If (m Is Nothing) OrElse (m.Length = 0) Then
@@ -260,7 +257,7 @@ try_bytes:
             End If
             m = StringFormatter.bgi(m)
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 61394), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 61394), "", False)
         End Try
 earlyExit:
         Return m
@@ -286,7 +283,7 @@ earlyExit:
             Me.MapProcessTimer.Stop()
             Me.MapProcessTimer.Start()
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 62604), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62604), "", False)
         End Try
     End Sub
 
@@ -298,7 +295,7 @@ earlyExit:
             End If
             Me.m_oMapThread = New Threading.Thread(AddressOf Me.CaptureMapBase) With {.Name = StringTable.htk("", 60114)}
             Me.m_oMapThread.SetApartmentState(Threading.ApartmentState.STA)
-            AppUtilities.hgu(Me.m_imgMapBase)
+            AppUtilities.SafeDispose(Me.m_imgMapBase)
             Me.MapProcessStatus = MapProcessStatus2.Processing
             Me.m_oMapThread.Start(Me.MainBrowser.Document.GetElementById(StringTable.htk("", 60187)))
             Me.MapProcessTimer.Stop()

@@ -1,6 +1,3 @@
-<System.Runtime.InteropServices.ComVisible(True)>
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
@@ -8,7 +5,7 @@ Partial Friend Class MelroliaExportForm
 #Region "Block selection menu"
 
     Private Sub UpdateMenuState()
-        Dim id = Document.kus
+        Dim id = Document.SelectedElementId
         While (id.StartsWith(StringTable.htk("", 60292)))
 
             Dim element = MainBrowser.Document.All(id)
@@ -47,25 +44,25 @@ Partial Friend Class MelroliaExportForm
             jcv.DropDownItems.Clear()
             If locked Then
                 jcv.Tag = StringTable.htk("", 61446)
-                jcv.ToolTipText = StringFormatter.bfz(StringTable.htk("", 59021), New String() {})
+                jcv.ToolTipText = StringFormatter.Format(StringTable.htk("", 59021), New String() {})
 
-                Dim firstItem = jcv.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 60185), New String() {}))
+                Dim firstItem = jcv.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 60185), New String() {}))
                 firstItem.ForeColor = Color.White
                 firstItem.Tag = 22
                 AddHandler firstItem.Click, AddressOf OnStyleItemClicked
-                Dim secondItem = jcv.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 63344), New String() {}))
+                Dim secondItem = jcv.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 63344), New String() {}))
                 secondItem.ForeColor = Color.White
                 secondItem.Tag = 23
                 AddHandler secondItem.Click, AddressOf OnStyleItemClicked
             Else
                 jcv.Tag = StringTable.htk("", 59693)
-                jcv.ToolTipText = StringFormatter.bfz(StringTable.htk("", 61713), New String() {})
+                jcv.ToolTipText = StringFormatter.Format(StringTable.htk("", 61713), New String() {})
 
-                Dim firstItem = jcv.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 58750), New String() {}))
+                Dim firstItem = jcv.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 58750), New String() {}))
                 firstItem.ForeColor = Color.White
                 firstItem.Tag = 24
                 AddHandler firstItem.Click, AddressOf OnStyleItemClicked
-                Dim secondItem = jcv.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 57346), New String() {}))
+                Dim secondItem = jcv.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 57346), New String() {}))
                 secondItem.ForeColor = Color.White
                 secondItem.Tag = 25
                 AddHandler secondItem.Click, AddressOf OnStyleItemClicked
@@ -85,11 +82,11 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub OnOpenLinkClicked(e As Object, m As EventArgs)
         Try
-            Dim id = Document.kus
+            Dim id = Document.SelectedElementId
             If Not id.StartsWith(StringTable.htk("", 60292)) Then Return
             ReapplyBlockContents(id)
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 59706), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 59706), "", False)
         End Try
     End Sub
 
@@ -101,13 +98,13 @@ Partial Friend Class MelroliaExportForm
             If item.Tag.ToString = String.Empty Then Return
             SetItemImageFromTag(item, StringTable.htk("", 59777))
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 62642), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 62642), "", False)
         End Try
     End Sub
 
     Private Sub OnStyleItemClicked(e As Object, m As EventArgs)
         Try
-            Dim id = Document.kus
+            Dim id = Document.SelectedElementId
             If Not id.StartsWith(StringTable.htk("", 60292)) Then Return
             Dim item = TryCast(e, ToolStripMenuItem)
             If item Is Nothing Then Return
@@ -130,15 +127,15 @@ Partial Friend Class MelroliaExportForm
                 Case 12
                     MoveCellSelection(id, CellDirection.Down)
                 Case 14
-                    Document.gkd(False, False, StyleModel.StyleOption.CellStyle)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.CellStyle)
                 Case 15
-                    Document.gkd(False, False, StyleModel.StyleOption.StyleBorders)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.StyleBorders)
                 Case 16
-                    Document.gkd(False, False, StyleModel.StyleOption.StyleMargins)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.StyleMargins)
                 Case 17
-                    Document.gkd(False, False, StyleModel.StyleOption.StyleBackground)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.StyleBackground)
                 Case 18
-                    Document.gkd(False, False, StyleModel.StyleOption.CellStyleLayout)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.CellStyleLayout)
                 Case 20
 
                     ApplyCellStyleFromElement()
@@ -155,7 +152,7 @@ Partial Friend Class MelroliaExportForm
 
             UpdateMenuState()
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 58079), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 58079), "", False)
         End Try
     End Sub
 
@@ -171,7 +168,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub SetVerticalAlign(e As StyleModel.CellFormat.VerticalAlign)
         Try
-            Dim id = Document.kus
+            Dim id = Document.SelectedElementId
             If Not id.StartsWith(StringTable.htk("", 60292)) Then Return
             Dim element = MainBrowser.Document.All(id)
             If element Is Nothing Then Return
@@ -190,44 +187,44 @@ Partial Friend Class MelroliaExportForm
 
                 ApplyStyle(StringTable.htk("", 62265), ContentEvents.ChangeKind.CellStyle, styleFormat.kwx, True, id, Nothing, "", "", False, Nothing, 0)
                 Document.glm(id)
-                Document.gda()
+                Document.UpdateSelection()
                 UpdateMenuState()
             Else
                 UndoRedo.hdb()
             End If
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 58643), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 58643), "", False)
         End Try
     End Sub
 
     Private Sub OnLayoutItemClicked(e As Object, m As EventArgs)
         Try
-            Dim id = Document.kus
+            Dim id = Document.SelectedElementId
             If Not id.StartsWith(StringTable.htk("", 60292)) Then Return
             ApplyCellStyle(id)
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 60515), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 60515), "", False)
         End Try
     End Sub
 
     Private Sub OnClearItemClicked(e As Object, m As EventArgs)
         Try
-            If Not Document.kus.StartsWith(StringTable.htk("", 60292)) Then Return
+            If Not Document.SelectedElementId.StartsWith(StringTable.htk("", 60292)) Then Return
             PasteContent(False)
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 59439), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 59439), "", False)
         End Try
     End Sub
 
     Private Sub OnContentsClicked(e As Object, m As EventArgs)
-        Document.gkd(False, False, StyleModel.StyleOption.CellContents)
+        Document.CopySelection(False, False, StyleModel.StyleOption.CellContents)
         UpdateMenuState()
     End Sub
 
     Private Sub SetCellLocked(e As Boolean)
         Try
-            Dim id = Document.kus
+            Dim id = Document.SelectedElementId
             If Not id.StartsWith(StringTable.htk("", 60292)) Then Return
             Dim element = MainBrowser.Document.All(id)
             If element Is Nothing Then Return
@@ -256,13 +253,13 @@ Partial Friend Class MelroliaExportForm
             End If
 
             If e Then Document.glm(id)
-            Document.gda()
+            Document.UpdateSelection()
             UpdateMenuState()
 
             Return
         Catch ex As Exception
             UndoRedo.hdb()
-            AppUtilities.hgi(ex, StringTable.htk("", 60314), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 60314), "", False)
             Return
         Finally
             Cursor = Cursors.Default
@@ -271,12 +268,12 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
     Private Sub UpdateTableMenuState()
-        Dim id = Document.kus
+        Dim id = Document.SelectedElementId
         While (id.StartsWith(StringTable.htk("", 62061)))
             Dim element = MainBrowser.Document.All(id)
             If element Is Nothing Then Exit While
 
-            Dim block = Document.kty(id)
+            Dim block = Document.Blocks(id)
             If block Is Nothing Then Exit While
 
             jda.Enabled = block.Table.Rows(0).Cells.Count > 1
@@ -291,25 +288,25 @@ Partial Friend Class MelroliaExportForm
             jcx.DropDownItems.Clear()
             If block.krx Then
                 jcx.Tag = StringTable.htk("", 61446)
-                jcx.ToolTipText = StringFormatter.bfz(StringTable.htk("", 59021), New String() {})
+                jcx.ToolTipText = StringFormatter.Format(StringTable.htk("", 59021), New String() {})
 
-                Dim firstItem = jcx.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 58579), New String() {}))
+                Dim firstItem = jcx.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 58579), New String() {}))
                 firstItem.ForeColor = Color.White
                 firstItem.Tag = 22
                 AddHandler firstItem.Click, AddressOf OnDesignMenuClicked
-                Dim secondItem = jcx.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 61006), New String() {}))
+                Dim secondItem = jcx.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 61006), New String() {}))
                 secondItem.ForeColor = Color.White
                 secondItem.Tag = 23
                 AddHandler secondItem.Click, AddressOf OnDesignMenuClicked
             Else
                 jcx.Tag = StringTable.htk("", 59693)
-                jcx.ToolTipText = StringFormatter.bfz(StringTable.htk("", 61713), New String() {})
+                jcx.ToolTipText = StringFormatter.Format(StringTable.htk("", 61713), New String() {})
 
-                Dim firstItem = jcx.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 62804), New String() {}))
+                Dim firstItem = jcx.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 62804), New String() {}))
                 firstItem.ForeColor = Color.White
                 firstItem.Tag = 24
                 AddHandler firstItem.Click, AddressOf OnDesignMenuClicked
-                Dim secondItem = jcx.DropDownItems.Add(StringFormatter.bfz(StringTable.htk("", 58858), New String() {}))
+                Dim secondItem = jcx.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 58858), New String() {}))
                 secondItem.ForeColor = Color.White
                 secondItem.Tag = 25
                 AddHandler secondItem.Click, AddressOf OnDesignMenuClicked

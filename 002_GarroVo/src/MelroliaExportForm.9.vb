@@ -1,7 +1,5 @@
 Imports msplugin.clsMsPlugin
 
-<System.Security.Permissions.PermissionSetAttribute(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")> _
-<System.Runtime.InteropServices.ComVisible(True)> _
 Partial Friend Class MelroliaExportForm
     Implements IMelroliaExportPluginHost, IEditorHost, IDocumentHost
     Private Sub OnToolItemClicked(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -12,7 +10,7 @@ Partial Friend Class MelroliaExportForm
             If o.Tag.ToString() = String.Empty Then Exit Sub
             SetItemImageFromTag(o, "")
         Catch ex As Exception
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
     Private Sub OnDesignMenuClicked(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -48,7 +46,7 @@ Partial Friend Class MelroliaExportForm
             End Select
             UpdateTableMenuState()
         Catch ex As Exception
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
     Private Sub OnPreviewLinkClicked(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -57,7 +55,7 @@ Partial Friend Class MelroliaExportForm
             If Not sElementId.StartsWith("") Then Exit Sub
             ApplyBlockStyle(sElementId)
         Catch ex As Exception
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
     Private Sub OnEditLinkClicked(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -66,7 +64,7 @@ Partial Friend Class MelroliaExportForm
             If Not sElementId.StartsWith("") Then Exit Sub
             EditBlockLink(sElementId)
         Catch ex As Exception
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
     Private Sub OnRefreshClicked2(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -74,7 +72,7 @@ Partial Friend Class MelroliaExportForm
             If Not Document.SelectedElementId.StartsWith("") Then Exit Sub
             PasteContent(False)
         Catch ex As Exception
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
     Private Sub OnResetClicked(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -87,7 +85,7 @@ Partial Friend Class MelroliaExportForm
             If Not sElementId.StartsWith("") Then Exit Sub
             DeleteBlockItem(sElementId, True)
         Catch ex As Exception
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
     Private Sub OnCloseClicked(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -100,7 +98,7 @@ Partial Friend Class MelroliaExportForm
             If Not sElementId.StartsWith("") Then Exit Sub
             EditBlockItem(sElementId)
         Catch ex As Exception
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
     Private Sub OnReloadClicked(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -121,12 +119,12 @@ Partial Friend Class MelroliaExportForm
                 sFontName = item.DisplayText
             End With
             If eConfig > Choices.ChoiceKind.Configuration_000 Then
-                sFontName = AppUtilities.GetChoice(eConfig).FontName
+                sFontName = AppUtilities.GetChoice(eConfig).FontFamily
             End If
             If sFontName = String.Empty Then Exit Sub
             ApplyStyleSelection(sFontName, eConfig)
         Catch ex As Exception
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
     Private Sub ApplyStyleSelection(ByVal sFont As String, ByVal eConfig As Choices.ChoiceKind)
@@ -135,18 +133,18 @@ Partial Friend Class MelroliaExportForm
             If (familyElement Is Nothing) Then Exit Sub
             Dim UseGFonts As Boolean = AppUtilities.glb_bFontUseGoogleFonts
             If UseGFonts = True Then
-                Dim config As AppUtilities.ElementMode = AppUtilities.GetChoice(eConfig).Mode
+                Dim config As AppUtilities.FontOrigin = AppUtilities.GetChoice(eConfig).FontType
                 Select Case config
-                    Case AppUtilities.ElementMode.ConfigComplex
+                    Case AppUtilities.FontOrigin.GoogleFont
                         Dim showNotice As Boolean = False
-                        showNotice = (AppUtilities.GetPreference("FontUseGoogleFonts", False) = False)
+                        showNotice = (AppUtilities.GetSetting("FontUseGoogleFonts", False) = False)
                         If showNotice = True Then
-                            Dim complexMsg As String = StringFormatter.Localize("This font is only available from Google Fonts.", New String() {}) + vbCrLf + StringFormatter.Localize("If you want to use this font, you must turn on the ""Use Google Fonts"" preference.", New String() {})
-                            Dim btnText As String = StringFormatter.Localize("Preferences...", New String() {})
+                            Dim complexMsg As String = StringFormatter.Format("This font is only available from Google Fonts.", New String() {}) + vbCrLf + StringFormatter.Format("If you want to use this font, you must turn on the ""Use Google Fonts"" preference.", New String() {})
+                            Dim btnText As String = StringFormatter.Format("Preferences...", New String() {})
                             Dim bFlag As Boolean = False
                             SetLightboxVisible(True, True, 0UI)
-                            Dim r As MsgBoxResult = AppUtilities.ShowMessageWithOption(Me, complexMsg, 49, btnText, bFlag)
-                            If bFlag Then AppUtilities.SetPreference("FontUseGoogleFonts", True)
+                            Dim r As MsgBoxResult = AppUtilities.ShowMessage(Me, complexMsg, 49, btnText, bFlag)
+                            If bFlag Then AppUtilities.SaveSetting("FontUseGoogleFonts", True)
                             SetLightboxVisible(False, True, 0UI)
                             If r = MsgBoxResult.Cancel Then
                                 RefreshFormatControls()
@@ -160,7 +158,7 @@ Partial Friend Class MelroliaExportForm
                 Document.CleanupContent()
                 Document.UpdateSelection()
                 familyElement = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(familyElement))
-                If (familyElement Is Nothing) Then Throw New Exception(StringFormatter.Localize("Internal error", New String() {}))
+                If (familyElement Is Nothing) Then Throw New Exception(StringFormatter.Format("Internal error", New String() {}))
                 ApplyStyle("", ContentEvents.ChangeKind.TextEdit, familyElement.OuterHtml, True, ElementHelper.GetElementId(familyElement), Nothing, "", "", False, Nothing, 0)
                 RefreshFormatControls()
             Else
@@ -168,7 +166,7 @@ Partial Friend Class MelroliaExportForm
             End If
         Catch ex As Exception
             UndoRedo.DiscardPending()
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
         End Try
@@ -190,7 +188,7 @@ Partial Friend Class MelroliaExportForm
             m_bHoldComboEvents = True
             ApplySizeChange(iValue)
         Catch ex As Exception
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
         m_bHoldComboEvents = False
     End Sub
@@ -203,7 +201,7 @@ Partial Friend Class MelroliaExportForm
                 Document.CleanupContent()
                 Document.UpdateSelection()
                 sizeElement = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(sizeElement))
-                If (sizeElement Is Nothing) Then Throw New Exception(StringFormatter.Localize("Internal error", New String() {}))
+                If (sizeElement Is Nothing) Then Throw New Exception(StringFormatter.Format("Internal error", New String() {}))
                 ApplyStyle("", ContentEvents.ChangeKind.TextEdit, sizeElement.OuterHtml, True, ElementHelper.GetElementId(sizeElement), Nothing, "", "", False, Nothing, 0)
                 RefreshFormatControls()
             Else
@@ -211,7 +209,7 @@ Partial Friend Class MelroliaExportForm
             End If
         Catch ex As Exception
             UndoRedo.DiscardPending()
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
 #End Region
@@ -241,7 +239,7 @@ Partial Friend Class MelroliaExportForm
             End If
         Catch ex As Exception
             UndoRedo.DiscardPending()
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
     ' End text method.
@@ -261,7 +259,7 @@ Partial Friend Class MelroliaExportForm
             End If
             foundElement = MainBrowser.Document.All(sSearchId)
         Catch ex As Exception
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
         Return foundElement
     End Function
@@ -280,7 +278,7 @@ Partial Friend Class MelroliaExportForm
             End If
             foundElement = MainBrowser.Document.All(sSearchId)
         Catch ex As Exception
-            AppUtilities.ReportError(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
         Return foundElement
     End Function

@@ -2,9 +2,6 @@ Imports System.ComponentModel
 Imports System.Runtime.InteropServices
 Imports System.Security.Permissions
 
-<ComVisible(True)>
-<CompilerServices.DesignerGenerated()>
-<PermissionSet(SecurityAction.Demand, Name:="FullTrust")>
 Partial Class MelroliaExportForm
    Inherits Form
    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IDocumentHost, IEditorHost
@@ -38,7 +35,7 @@ Partial Class MelroliaExportForm
                   ApplyStyle(StringTable.GetString("", 63599), ContentEvents.ChangeKind.CellEdit, tCell.InnerHtml, True, tCell.Id, Nothing, "", "", False, Nothing, 0)
 
                   'say what we did
-                  AppUtilities.ShowStatus(AppUtilities.ActionKind.Edit, StringTable.GetString("", 59893))
+                  AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Edit, StringTable.GetString("", 59893))
 
                Else
 
@@ -54,13 +51,13 @@ Partial Class MelroliaExportForm
                'add the undo storage
                ApplyStyle(StringTable.GetString("", 63599), ContentEvents.ChangeKind.TextEdit, m_tTextUndo.Html, False, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
 
-               If Document.CommitTextChanges() Then
+               If Document.CommitTextEdit() Then
 
                   'ok the undo worked, add the redo
                   ApplyStyle(StringTable.GetString("", 63599), ContentEvents.ChangeKind.TextEdit, x.OuterHtml, True, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
 
                   'say what we did
-                  AppUtilities.ShowStatus(AppUtilities.ActionKind.Edit, StringTable.GetString("", 59893))
+                  AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Edit, StringTable.GetString("", 59893))
 
                Else
 
@@ -85,7 +82,7 @@ Partial Class MelroliaExportForm
    End Sub
 
 
-   Private Sub OnCommandReceived(ByVal e As Object, ByVal m As ExportJob.CommandEventArgs)
+   Private Sub OnCommandReceived(ByVal e As Object, ByVal m As ExportJob.StepEventArgs)
       '-------------------------------------------------------------------------------
       ' Purpose: this function processes the undo/redo request from the undo function
       '          which retrieved data from the database
@@ -261,10 +258,10 @@ lReset:
             'get the block html out of the dataset
             Dim sBlockHtml As String = CStr(vBlockData.Tables(0).Rows(0)(StringTable.GetString("", 58313)))
             'cleanup
-            AppUtilities.DisposeDataSet(vBlockData)
+            AppUtilities.SafeDispose(vBlockData)
 
             'add the block to the block corral
-            Dim vReturnedBlock As BlockEntry = Document.Blocks.Add(sBlockHtml, sAfterID, sBeforeID)
+            Dim vReturnedBlock As HtmlBlock = Document.Blocks.Add(sBlockHtml, sAfterID, sBeforeID)
 
             'prevent block add code from recording another undo
             vReturnedBlock.Host = Nothing
@@ -314,7 +311,7 @@ lReset:
          If e Is Nothing Then Return
          If Not e.Kind = ContentEvents.ChangeKind.ElementMove Then Return
 
-         Dim tMovedElement As BlockEntry = Document.FindBlock(e.Header)
+         Dim tMovedElement As HtmlBlock = Document.FindBlock(e.Header)
 
          'restore the attributes
          If Not tMovedElement Is Nothing Then
@@ -328,7 +325,7 @@ lReset:
          'restore the container
          If Not e.ContainerData Is Nothing AndAlso e.ContainerData.Length > 0 Then
 
-            Dim tMovedContainerElement As BlockEntry = Document.FindBlock(e.SecondaryId)
+            Dim tMovedContainerElement As HtmlBlock = Document.FindBlock(e.SecondaryId)
 
             If Not tMovedContainerElement Is Nothing Then
 
@@ -471,7 +468,7 @@ lReset:
          If e Is Nothing Then Return
          If Not e.Kind = ContentEvents.ChangeKind.BlockContents Then Return
 
-         Dim mBlock As BlockEntry = Document.FindBlock(e.Header)
+         Dim mBlock As HtmlBlock = Document.FindBlock(e.Header)
 
          Do Until mBlock Is Nothing
 
@@ -530,7 +527,7 @@ lReset:
          If Not e.Kind = ContentEvents.ChangeKind.BlockLock Then Return
 
          'reset the block lock values
-         Dim mBlock As BlockEntry = Document.FindBlock(e.Header)
+         Dim mBlock As HtmlBlock = Document.FindBlock(e.Header)
          If mBlock Is Nothing Then Return
 
          mBlock.Locked = (e.Flag <> 0)
@@ -558,7 +555,7 @@ lReset:
          If e.ControlId = String.Empty Then Return
 
          'get the actual block out of the corral and reset
-         Dim tBlock As BlockEntry = Document.Blocks(e.Header)
+         Dim tBlock As HtmlBlock = Document.Blocks(e.Header)
          If tBlock Is Nothing Then Return
 
          Dim tBlockStyle As New StyleModel.CellFormat(e.ControlId)
@@ -620,10 +617,10 @@ lReset:
             'get the block html out of the dataset
             Dim sBlockHtml As String = CStr(vBlockData.Tables(0).Rows(0)(StringTable.GetString("", 58313)))
             'cleanup
-            AppUtilities.DisposeDataSet(vBlockData)
+            AppUtilities.SafeDispose(vBlockData)
 
             'add the block to the block corral
-            Dim vReturnedBlock As BlockEntry = Document.Blocks.Add(sBlockHtml, sAfterID, sBeforeID)
+            Dim vReturnedBlock As HtmlBlock = Document.Blocks.Add(sBlockHtml, sAfterID, sBeforeID)
 
             'prevent block add code from recording another undo
             vReturnedBlock.Host = Nothing
@@ -682,7 +679,7 @@ lReset:
          If e.HasComposite Then Document.Composits.Snapshot = e.CompositeData
 
          'the block manage code produces an id, so we use the id to get the block
-         Dim vBlock As BlockEntry = Document.FindBlock(e.Header)
+         Dim vBlock As HtmlBlock = Document.FindBlock(e.Header)
          If vBlock Is Nothing Then Return
 
          'disconnect block add code
@@ -732,7 +729,7 @@ lReset:
          iCell.style.height = DpiScaler.ToPixelString(e.Position)
 
          'change the size of the row of content in the root
-         Dim lRootRow As BlockEntry = Document.FindBlock(e.Header)
+         Dim lRootRow As HtmlBlock = Document.FindBlock(e.Header)
          If lRootRow Is Nothing Then Return
 
          'we only use row type blocks for all multi column type rows
@@ -808,7 +805,7 @@ lReset:
                End If
 
                'get the actual block with the style to reset
-               Dim mBlock As BlockEntry = Document.FindBlock(e.Header)
+               Dim mBlock As HtmlBlock = Document.FindBlock(e.Header)
 
                Do Until mBlock Is Nothing
 
@@ -829,7 +826,7 @@ lReset:
                Loop
 
             Case Else
-               Dim mBlock As BlockEntry = Document.FindBlock(e.Header)
+               Dim mBlock As HtmlBlock = Document.FindBlock(e.Header)
 
                Do Until mBlock Is Nothing
 

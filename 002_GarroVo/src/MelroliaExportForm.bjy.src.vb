@@ -2,15 +2,13 @@ Imports System.Drawing.Imaging
 Imports System.Drawing.Printing
 Imports Microsoft.VisualBasic.ControlChars
 
-<System.Runtime.InteropServices.ComVisible(True)>
-<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
 
     Private Sub BuildElementMenu2(ByVal e As HtmlElement)
         m_oContextMenuElm = e
-        Dim oShape As BlockEntry = Document.gdz(e.Id)
+        Dim oShape As HtmlBlock = Document.gdz(e.Id)
         If oShape IsNot Nothing AndAlso (Not oShape.ksb) Then
             Dim oCellStyle As StyleModel.CellFormat = Document.glk(m_oContextMenuElm.Id)
             If oCellStyle IsNot Nothing Then
@@ -79,7 +77,7 @@ Partial Friend Class MelroliaExportForm
                 AddMenuSeparator(Nothing)
                 AddHandler AddMenuItem("_2126_W_Soh_Rwr_Udk_Ahsm_", My.Resources.ikh, 8, True, Nothing, False, False).Click, AddressOf OnMenuItemClick
 
-                If AppUtilities.lgh Then
+                If AppUtilities.DeveloperMode Then
                     AddMenuSeparator(Nothing)
 
                     AddHandler AddMenuItem("_3156_N_Qjoy_Gdqma_Cud_Krui", GetOnOffButtonImage("_2748_D_Qjoy_Homh_YC_DQ_Ourline"), 100, True, Nothing, True, False).Click, AddressOf OnMenuItemClick
@@ -108,7 +106,7 @@ Partial Friend Class MelroliaExportForm
                     MoveBlockInDirection(m_oContextMenuElm.Id, CellDirection.Down)
                 Case 8
                     Dim oElm As HtmlElement = Document.gdn(m_oContextMenuElm.Id)
-                    Document.gbu(oElm, True, False)
+                    Document.SelectElement(oElm, True, False)
                 Case 9
                     MoveCellSelection(m_oContextMenuElm.Id, CellDirection.Left)
                 Case 10
@@ -120,15 +118,15 @@ Partial Friend Class MelroliaExportForm
                 Case 13
                     ReapplyBlockContents(m_oContextMenuElm.Id)
                 Case 14
-                    Document.gkd(False, False, StyleModel.StyleOption.CellStyle)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.CellStyle)
                 Case 15
-                    Document.gkd(False, False, StyleModel.StyleOption.StyleBorders)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.StyleBorders)
                 Case 16
-                    Document.gkd(False, False, StyleModel.StyleOption.StyleMargins)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.StyleMargins)
                 Case 17
-                    Document.gkd(False, False, StyleModel.StyleOption.StyleBackground)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.StyleBackground)
                 Case 18
-                    Document.gkd(False, False, StyleModel.StyleOption.CellStyleLayout)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.CellStyleLayout)
                 Case 19
                     PasteContent(False)
                 Case 20
@@ -138,7 +136,7 @@ Partial Friend Class MelroliaExportForm
                 Case 22
                     SetVerticalAlign(StyleModel.CellFormat.VerticalAlign.Bottom)
                 Case 30
-                    Document.gkd(False, False, StyleModel.StyleOption.CellContents)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.CellContents)
                 Case 31
                     RefreshCompositeBlocks()
                 Case 32
@@ -160,7 +158,7 @@ Partial Friend Class MelroliaExportForm
 
             UpdateMenuState()
         Catch ex As Exception
-            AppUtilities.hgi(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
 
@@ -183,7 +181,7 @@ Partial Friend Class MelroliaExportForm
                     Else
                         sTxt = "_1281_B_Aoxm_Pia_Ynnel"
                     End If
-                    If oParams.VideoImageSource = PlaceholderVideoImageSource.FromFile Then
+                    If oParams.VideoImageSource = ElementContent.VideoSourceKind.File Then
                         AddHandler AddMenuItem(sTxt, My.Resources.inb, 15, True, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
                         AddHandler AddMenuItem("_2775_DSP_TD_Pia_Ynnel_DQ_Qdum_Ni_Javaqd", My.Resources.inh, 2, True, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
                         AddHandler AddMenuItem("_2615_T_Qdum_DQ_Kdnms_Fd_Pia_Ynnel_DQ_Qdum", My.Resources.inr, 16, oParams.kzm.Length > 0, Nothing, False, False).Click, AddressOf OnMainMenuItemClick

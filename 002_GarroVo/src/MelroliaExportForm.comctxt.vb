@@ -26,20 +26,20 @@ Partial Friend Class MelroliaExportForm
             Else
                 'Determine if an object is selected.
                 Dim oSelectedObjElm As HtmlElement = Nothing
-                If Document.kuv <> 0 AndAlso Document.kus <> String.Empty Then
-                    oSelectedObjElm = MainBrowser.Document.All(Document.kus)
+                If Document.kuv <> 0 AndAlso Document.SelectedElementId <> String.Empty Then
+                    oSelectedObjElm = MainBrowser.Document.All(Document.SelectedElementId)
                 End If
                 'Create context menue.
                 Select Case True
-                    Case (oSelectedObjElm IsNot Nothing AndAlso ElementHelper.beu(oSelectedObjElm).StartsWith(StringTable.htk("", 62052)))
+                    Case (oSelectedObjElm IsNot Nothing AndAlso ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 62052)))
                         BuildElementMenu(oSelectedObjElm)
-                    Case (oSelectedObjElm IsNot Nothing AndAlso ElementHelper.beu(oSelectedObjElm).StartsWith(StringTable.htk("", 60292)))
+                    Case (oSelectedObjElm IsNot Nothing AndAlso ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 60292)))
                         BuildElementMenu2(oSelectedObjElm)
-                    Case (oSelectedObjElm IsNot Nothing AndAlso (ElementHelper.beu(oSelectedObjElm).StartsWith(StringTable.htk("", 58975)) OrElse ElementHelper.beu(oSelectedObjElm).StartsWith(StringTable.htk("", 60861)) OrElse ElementHelper.beu(oSelectedObjElm).StartsWith(StringTable.htk("", 58575))))
+                    Case (oSelectedObjElm IsNot Nothing AndAlso (ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 58975)) OrElse ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 60861)) OrElse ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 58575))))
                         BuildObjectMenu(oSelectedObjElm)
-                    Case (oSelectedObjElm IsNot Nothing AndAlso (ElementHelper.beu(oSelectedObjElm).StartsWith(StringTable.htk("", 58231)) OrElse ElementHelper.beu(oSelectedObjElm).StartsWith(StringTable.htk("", 61956))))
+                    Case (oSelectedObjElm IsNot Nothing AndAlso (ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 58231)) OrElse ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 61956))))
                         BuildMainContextMenu(oSelectedObjElm)
-                    Case (oSelectedObjElm IsNot Nothing AndAlso (ElementHelper.beu(oSelectedObjElm).StartsWith(StringTable.htk("", 62476)) OrElse ElementHelper.beu(oSelectedObjElm).StartsWith(StringTable.htk("", 59811)) OrElse ElementHelper.beu(oSelectedObjElm).StartsWith(StringTable.htk("", 62262)) OrElse ElementHelper.beu(oSelectedObjElm).StartsWith(StringTable.htk("", 58589)) OrElse ElementHelper.beu(oSelectedObjElm).StartsWith(StringTable.htk("", 59312))))
+                    Case (oSelectedObjElm IsNot Nothing AndAlso (ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 62476)) OrElse ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 59811)) OrElse ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 62262)) OrElse ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 58589)) OrElse ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 59312))))
                         BuildSocialContextMenu(oSelectedObjElm)
                     Case Document.gju(element)
                         BuildTextContextMenu(menuLocation)
@@ -51,7 +51,7 @@ Partial Friend Class MelroliaExportForm
             'Display context menu.
             PageContextMenu.Show(MainBrowser, menuLocation)
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 59193), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 59193), "", False)
             Return
         Finally
             Me.Cursor = Cursors.Default
@@ -62,7 +62,7 @@ Partial Friend Class MelroliaExportForm
         Dim menuItem As ToolStripMenuItem = Nothing
         Try
             If Not keepText Then
-                itemText = StringFormatter.bfz(itemText, New String() {})
+                itemText = StringFormatter.Format(itemText, New String() {})
             End If
             If parentItem Is Nothing Then
                 menuItem = PageContextMenu.Items.Add(itemText)
@@ -71,10 +71,10 @@ Partial Friend Class MelroliaExportForm
             End If
             Try
                 If itemImage IsNot Nothing Then
-                    menuItem.Image = AppUtilities.hhj(itemImage, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+                    menuItem.Image = AppUtilities.RenderMenuIcon(itemImage, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
                 End If
             Catch exImg As Exception
-                AppUtilities.hgi(exImg, StringTable.htk("", 62556), "", False)
+                AppUtilities.LogError(exImg, StringTable.htk("", 62556), "", False)
             End Try
             menuItem.BackColor = AppUtilities.led
             menuItem.Enabled = itemEnabled
@@ -82,15 +82,15 @@ Partial Friend Class MelroliaExportForm
             menuItem.Checked = isChecked
             menuItem.Tag = itemTag
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 59985), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 59985), "", False)
         End Try
         Return menuItem
     End Function
 
     Private Function AddSubMenuItem(ByVal itemText As String, ByVal itemImage As Object, Optional ByVal itemEnabled As Boolean = True) As System.Windows.Forms.ToolStripMenuItem
-        Dim menuItem As ToolStripMenuItem = PageContextMenu.Items.Add(StringFormatter.bfz(itemText, New String() {}))
+        Dim menuItem As ToolStripMenuItem = PageContextMenu.Items.Add(StringFormatter.Format(itemText, New String() {}))
         If itemImage IsNot Nothing Then
-            menuItem.Image = AppUtilities.hhj(itemImage, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+            menuItem.Image = AppUtilities.RenderMenuIcon(itemImage, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         End If
         menuItem.BackColor = AppUtilities.led
         menuItem.Enabled = itemEnabled
@@ -113,14 +113,14 @@ Partial Friend Class MelroliaExportForm
     Private Sub BuildElementMenu(ByVal element As System.Windows.Forms.HtmlElement)
         With Me
             .m_oContextMenuElm = element
-            Dim entry As BlockEntry = Document.gdz(element.Id)
+            Dim entry As HtmlBlock = Document.gdz(element.Id)
             If entry Is Nothing Then
                 Return
             End If
             PageContextMenu.Items.Clear()
             If Not entry.ksb Then
                 AddHandler AddMenuItem(StringTable.htk("", 61263), My.Resources.ili, 1, True, Nothing, False, False).Click, AddressOf OnContextMenuItemClick
-                If AppUtilities.lgh Then
+                If AppUtilities.DeveloperMode Then
                     AddHandler AddMenuItem(StringTable.htk("", 60219), My.Resources.hxe, 4, entry.Table.Rows(0).Cells.Count > 1, Nothing, False, False).Click, AddressOf OnContextMenuItemClick
                 End If
                 AddMenuSeparator()
@@ -188,21 +188,21 @@ Partial Friend Class MelroliaExportForm
                 Case 21
                     ApplyBlockLockState(True, True)
                 Case 6
-                    Document.gkd(True, False, StyleModel.StyleOption.None)
+                    Document.CopySelection(True, False, StyleModel.StyleOption.None)
                 Case 7
                     PasteContent(True)
                 Case 9
                     EditBlockItem(m_oContextMenuElm.Id)
                 Case DESIGN_MENU_BORDER
-                    Document.gkd(False, False, StyleModel.StyleOption.BlockStyle)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.BlockStyle)
                 Case 11
-                    Document.gkd(False, False, StyleModel.StyleOption.StyleBorders)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.StyleBorders)
                 Case 12
-                    Document.gkd(False, False, StyleModel.StyleOption.StyleMargins)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.StyleMargins)
                 Case 13
-                    Document.gkd(False, False, StyleModel.StyleOption.StyleBackground)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.StyleBackground)
                 Case 14
-                    Document.gkd(False, False, StyleModel.StyleOption.BlockStyleLayout)
+                    Document.CopySelection(False, False, StyleModel.StyleOption.BlockStyleLayout)
                 Case 15
                     PasteContent(False)
                 Case 16
@@ -212,7 +212,7 @@ Partial Friend Class MelroliaExportForm
             End Select
             UpdateTableMenuState()
         Catch ex As Exception
-            AppUtilities.hgi(ex, StringTable.htk("", 57897), "", False)
+            AppUtilities.LogError(ex, StringTable.htk("", 57897), "", False)
         End Try
     End Sub
 End Class

@@ -1,4 +1,5 @@
 <System.Runtime.InteropServices.ComVisible(True)>
+<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
 <System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form

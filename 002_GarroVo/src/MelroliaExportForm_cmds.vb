@@ -81,7 +81,7 @@ Partial Class MelroliaExportForm
                         Exit Sub
                     ElseIf x AndAlso Not y AndAlso o Then
                         'save library
-                        RunCloudAction(DocumentIO.FileCommand.Save)
+                        RunCloudAction(FileBrowserForm.DialogMode.Save)
                         af = True
                         Exit Sub
                     End If
@@ -103,7 +103,7 @@ Partial Class MelroliaExportForm
                         Exit Sub
                     ElseIf x AndAlso Not y AndAlso o Then
                         'open library
-                        RunCloudAction(DocumentIO.FileCommand.Open)
+                        RunCloudAction(FileBrowserForm.DialogMode.Open)
                         af = True
                         Exit Sub
                     End If
@@ -245,10 +245,10 @@ Partial Class MelroliaExportForm
                 Case Keys.E
                     If ActiveControl Is MainBrowser AndAlso x AndAlso Not y AndAlso Not o Then
                         '(export)
-                        If m_eRunMode = msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.Blaster4 Then
-                            RunExport(ExportModes.ExportMode.SendBlaster4)
+                        If m_eRunMode = msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.SendBlaster4 Then
+                            RunExport(ExportForm.WorkingMode.SendBlaster4)
                         Else
-                            RunExport(ExportModes.ExportMode.Standard)
+                            RunExport(ExportForm.WorkingMode.Standard)
                         End If
                         af = True
                         Exit Sub
@@ -285,7 +285,7 @@ Partial Class MelroliaExportForm
 
         Catch oException As Exception
             UndoRedo.ClearPending()
-            AppUtilities.ReportError(oException, StringTable.GetString("", 59381), "", False)
+            AppUtilities.LogError(oException, StringTable.GetString("", 59381), "", False)
         End Try
 
     End Sub
@@ -372,7 +372,7 @@ Partial Class MelroliaExportForm
 
         Catch oException As Exception
             UndoRedo.ClearPending()
-            AppUtilities.ReportError(oException, StringTable.GetString("", 60739), "", False)
+            AppUtilities.LogError(oException, StringTable.GetString("", 60739), "", False)
         End Try
     End Sub
 
@@ -397,7 +397,7 @@ Partial Class MelroliaExportForm
                     Exit Sub
                 End If
                 Dim tCellGuid As String = Document.GetCellGuid(oCell.Id)
-                ApplyStyle(StringTable.GetString("", 60285), ContentEvents.ChangeKind.TextEdit, tCellGuid, False, ElementHelper.GetElementPath(oCell), Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 60285), ContentEvents.ChangeKind.TextEdit, tCellGuid, False, ElementHelper.GetElementId(oCell), Nothing, "", "", False, Nothing, 0)
             ElseIf oTextSelectionType = StyleModel.StyleOption.CellStyle OrElse oTextSelectionType = StyleModel.StyleOption.CellStyleLayout Then
                 bRedoCellStyle = True
             ElseIf oTextSelectionType = StyleModel.StyleOption.BlockStyle OrElse oTextSelectionType = StyleModel.StyleOption.BlockStyleLayout Then
@@ -411,7 +411,7 @@ Partial Class MelroliaExportForm
             End If
 
             If bRedoCellStyle Then
-                Dim oStyleCheck As BlockEntry = Document.FindBlockEntry(sContent)
+                Dim oStyleCheck As HtmlBlock = Document.FindBlockEntry(sContent)
                 If oStyleCheck Is Nothing Then
                     Exit Sub
                 ElseIf oStyleCheck.IsLocked Then
@@ -424,7 +424,7 @@ Partial Class MelroliaExportForm
                 ApplyStyle(StringTable.GetString("", 61752), ContentEvents.ChangeKind.CellStyle, oCellStyle.StyleText, False, sContent, Nothing, "", "", False, Nothing, 0)
             ElseIf bRedoBlockStyle Then
 
-                Dim oStyleCheck As BlockEntry = Document.FindBlockEntry(sContent)
+                Dim oStyleCheck As HtmlBlock = Document.FindBlockEntry(sContent)
                 If oStyleCheck Is Nothing Then
                     Exit Sub
                 ElseIf oStyleCheck.IsLocked Then
@@ -455,7 +455,7 @@ Partial Class MelroliaExportForm
                         End If
                         Dim tCellGuid As String = Document.GetCellGuid(oCell.Id)
 
-                        ApplyStyle(StringTable.GetString("", 60285), ContentEvents.ChangeKind.TextEdit, tCellGuid, True, ElementHelper.GetElementPath(oCell), Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.GetString("", 60285), ContentEvents.ChangeKind.TextEdit, tCellGuid, True, ElementHelper.GetElementId(oCell), Nothing, "", "", False, Nothing, 0)
                     Case StyleModel.StyleOption.CellStyle, StyleModel.StyleOption.CellStyleLayout
                         bRedoCellStyle = True
                     Case StyleModel.StyleOption.BlockStyle, StyleModel.StyleOption.BlockStyleLayout
@@ -501,7 +501,7 @@ Partial Class MelroliaExportForm
         Catch oException As Exception
 
             UndoRedo.ClearPending()
-            AppUtilities.ReportError(oException, StringTable.GetString("", 58117), "", False)
+            AppUtilities.LogError(oException, StringTable.GetString("", 58117), "", False)
         End Try
     End Sub
 
@@ -574,7 +574,7 @@ Partial Class MelroliaExportForm
 
         Catch oException As Exception
             UndoRedo.ClearPending()
-            AppUtilities.ReportError(oException, StringTable.GetString("", 60642), "", False)
+            AppUtilities.LogError(oException, StringTable.GetString("", 60642), "", False)
         End Try
     End Sub
 
@@ -611,7 +611,7 @@ Partial Class MelroliaExportForm
                 End If
             End If
         Catch oException As Exception
-            AppUtilities.ReportError(oException, StringTable.GetString("", 57735), "", False)
+            AppUtilities.LogError(oException, StringTable.GetString("", 57735), "", False)
         End Try
     End Sub
 

@@ -15,7 +15,7 @@ Partial Friend Class MessageDialog
     ''' <summary>
     ''' The dialog style.
     ''' </summary>
-    Private m_eStyle As AppUtilities.MessageBoxOptions
+    Private m_eStyle As AppUtilities.MessageSeverity
 
     ''' <summary>
     ''' For optional flag checkbox display, this is the text.

@@ -20,9 +20,9 @@ Partial Friend Class NewsletterEditor
     Private _FileInfo As String
     Private _FileGuid As String
     Private m_bShowRuler As Boolean
-    Private m_eSelectionBlockColor As SelectionColor
-    Private m_eSelectionCellColor As SelectionColor
-    Private m_eSelectionContentsColor As SelectionColor
+    Private m_eSelectionBlockColor As ThemeColor
+    Private m_eSelectionCellColor As ThemeColor
+    Private m_eSelectionContentsColor As ThemeColor
     Private m_clrSelectionBlockColorDark As Color
     Private m_clrSelectionCellColorDark As Color
     Private m_clrSelectionContentsColorDark As Color
@@ -493,8 +493,8 @@ Partial Friend Class NewsletterEditor
         ButtonEdit = 21
         ButtonDelete = 22
         ''' <summary>
-        ''' The eight resize handles run clockwise from NW, and CursorMode uses the same order at
-        ''' 1–8. ImageResizeX minus 22 gives the matching CursorMode member, e.g. ImageResizeE 26 −
+        ''' The eight resize handles run clockwise from NW, and DragKind uses the same order at
+        ''' 1–8. ImageResizeX minus 22 gives the matching DragKind member, e.g. ImageResizeE 26 −
         ''' 22 = 4 = ResizeE.
         ''' </summary>
         ImageResizeNW = 23
@@ -533,7 +533,7 @@ Partial Friend Class NewsletterEditor
         BlockWidthsDisabled = 52
     End Enum
 
-    Public Enum SelectionColor
+    Public Enum ThemeColor
         ''' <summary>
         ''' Every value is below 16,777,216 (2^24), so each fits in three 8-bit colour channels.
         ''' </summary>
@@ -674,7 +674,7 @@ Partial Friend Class NewsletterEditor
 
     Public Delegate Sub ZoomChangedHandler(ByVal sender As Object, ByVal e As System.EventArgs)
 
-    Public Enum HitTarget
+    Public Enum ElementKind
         None = 0
         Block = 1
         Cell = 2
@@ -683,7 +683,7 @@ Partial Friend Class NewsletterEditor
         Social = 5
     End Enum
 
-    Friend Class CellStyle2
+    Friend Class CellFormat
         Public Left As BorderSettings
         Public Top As BorderSettings
         Public Right As BorderSettings
@@ -698,7 +698,7 @@ Partial Friend Class NewsletterEditor
         Private m_eResponsiveView As ResponsiveViewMode
 
         ''' <summary>
-        ''' Top is 0, so a new CellStyle2 aligns to the top. AlwaysShow is likewise the default view
+        ''' Top is 0, so a new CellFormat aligns to the top. AlwaysShow is likewise the default view
         ''' mode.
         ''' </summary>
         Public Enum VerticalAlign
@@ -733,7 +733,7 @@ Partial Friend Class NewsletterEditor
     ''' <summary>
     ''' None comes first, so m_tResizeData.eResizeOperation is None until it is assigned.
     ''' </summary>
-    Enum DropTarget
+    Enum ElementKind2
         None
         TopMargin
         NewsletterBody
@@ -754,7 +754,7 @@ Partial Friend Class NewsletterEditor
         Dim ptResizeStart As Point
         Dim bHasResized As Boolean
         Dim bResizing As Boolean
-        Dim eResizeOperation As DropTarget
+        Dim eResizeOperation As ElementKind2
         Dim CtrlKeyDown As Boolean
     End Structure
     ''' <summary>
@@ -773,7 +773,7 @@ Partial Friend Class NewsletterEditor
         BoydWidth = 3
     End Enum
 
-    Enum CursorMode
+    Enum DragKind
         Auto
         ResizeNW
         ResizeN
@@ -787,18 +787,19 @@ Partial Friend Class NewsletterEditor
         DragMove
         DragCopy
         Wait
+        Disabled
         ''' <summary>
-        ''' Update is set to 1000, far past the consecutive 0–12 range, so cursor shapes added after
+        ''' Update is set to 1000, far past the consecutive 0–13 range, so cursor shapes added after
         ''' Wait do not collide with it.
         ''' </summary>
         Update = 1000
     End Enum
 
     ''' <summary>
-    ''' Ok is 0, so an ImageOperationResult variable that was never assigned reads as success. Set a
+    ''' Ok is 0, so an ImageRectResult variable that was never assigned reads as success. Set a
     ''' failure value explicitly if the checks may not all run.
     ''' </summary>
-    Enum ImageOperationResult
+    Enum ImageRectResult
         Ok
         HtmlElementNotFound
         Locked
@@ -822,7 +823,7 @@ Partial Friend Class NewsletterEditor
         Proportional16_9
     End Enum
 
-    Structure ImageResizeInfo
+    Structure BlockImage
         Dim ImageID As String
         Dim BorderTableID As String
         Dim PaddingTableID As String
@@ -835,8 +836,8 @@ Partial Friend Class NewsletterEditor
         Dim IsFilled As Boolean
         Dim WidthPercent As Single
     End Structure
-    Private m_lstBlockResizeFit As Generic.List(Of ImageResizeInfo)
-    Private m_lstBlockImageResize As Generic.List(Of ImageResizeInfo)
+    Private m_lstBlockResizeFit As Generic.List(Of BlockImage)
+    Private m_lstBlockImageResize As Generic.List(Of BlockImage)
 
     Public Delegate Sub ResizeEndImagesStartedHandler(ByVal sender As Object, ByVal e As System.EventArgs)
     Public Delegate Sub ResizeEndImagesProgressHandler(ByVal sender As Object, ByVal e As ImageProgressEventArgs)
@@ -907,7 +908,7 @@ Partial Friend Class NewsletterEditor
         Dim InitSizeMode As EditAction
         Dim NewSize As Size
         Dim SourceImage As System.Drawing.Image
-        Dim MelroliaImage As ImageItem
+        Dim MelroliaImage As ElementContent
     End Structure
     ''' <summary>
     ''' This is also a structure, so edit the fields through m_tImgResize itself and not through a
@@ -927,7 +928,7 @@ Partial Friend Class NewsletterEditor
         AllNotFound = 5
     End Enum
 
-    Enum CopyFilter
+    Enum CompositeMode
         None
         PlainImagesOnly
         IncludeComposits
@@ -1028,7 +1029,7 @@ Partial Friend Class NewsletterEditor
         Public FontSize As Integer
     End Class
 
-    Public Enum FontStyleProperty
+    Public Enum ColorMode
         Reset = 0
         Family = 1
         Size = 2
@@ -1040,7 +1041,7 @@ Partial Friend Class NewsletterEditor
     End Enum
 
     Private Structure StyleChange
-        Dim Style As FontStyleProperty
+        Dim Style As ColorMode
         Dim Value As Object
     End Structure
 
@@ -1067,10 +1068,10 @@ Partial Friend Class NewsletterEditor
     End Structure
 
     ''' <summary>
-    ''' ElementKind values are consecutive, not bit flags, so unlike ElementKinds they cannot be
+    ''' StyleOption values are consecutive, not bit flags, so unlike BlockKinds they cannot be
     ''' combined.
     ''' </summary>
-    Public Enum ElementKind
+    Public Enum StyleOption
         None = 0
         Text = 1
         Block = 2
@@ -1093,6 +1094,14 @@ Partial Friend Class NewsletterEditor
         SocialStyle = 19
         SocialStyleIcons = 20
         SocialStyleMargins = 21
+        ImageCaption = 22
+        Cell = 23
+        Changed = 24
+    End Enum
+
+    Public Enum UIElementType
+        UIElementTypeNone = 0
+        UIElementTypeImageBlock = 1
     End Enum
 
     Private Structure ElementHitInfo
@@ -1106,7 +1115,7 @@ Partial Friend Class NewsletterEditor
     ''' e.g. Header Or Footer = 4 + 32 = 36. No member is 0, so an empty set has no name.
     ''' </summary>
     <Flags()>
-    Public Enum ElementKinds
+    Public Enum BlockKinds
         Block = 1
         Cell = 2
         Header = 4
@@ -1129,7 +1138,7 @@ Partial Friend Class NewsletterEditor
         DontApply = 2
     End Enum
 
-    Public Enum TextArea
+    Public Enum DocumentPart
         Header = 1
         Title = 2
         Body = 3
@@ -1143,7 +1152,7 @@ Partial Friend Class NewsletterEditor
         ConsistentOff = 3
     End Enum
 
-    Public Enum BlockAlignment
+    Public Enum Alignment
         Left = 0
         Center = 1
         Right = 2
@@ -1171,7 +1180,8 @@ Partial Friend Class NewsletterEditor
         Public Embed As Boolean
     End Class
 
-    Public Enum OutputMode
+    Public Enum MenuSource
+        None = -1
         Browser = 0
         Email = 1
         Smart = 2
@@ -1187,7 +1197,7 @@ Partial Friend Class NewsletterEditor
         Public CharEnd As Integer
     End Class
 
-    Private m_eLastFixedCursor As NewsletterEditor.CursorMode
+    Private m_eLastFixedCursor As NewsletterEditor.DragKind
     ''' <summary>
     ''' This is the Win32 WM_SETREDRAW message. Sent with wParam 0, it stops the window from
     ''' repainting until it is sent again with 1. After that, the window must be invalidated to show
@@ -1202,7 +1212,7 @@ Partial Friend Class NewsletterEditor
     Private m_iLastInsert As Integer
     Private m_sLastLibraryInsertionCell As String
     Private m_sLastLibraryInsertionElement As String
-    Private m_eLastLibraryInsertionPosition As LibraryInsertEventArgs.InsertPosition2
+    Private m_eLastLibraryInsertionPosition As DragElement.DropPosition
     Private m_oWebRender As WebBrowser
     Private m_bRenderReady As Boolean
 
@@ -1220,8 +1230,8 @@ Partial Friend Class NewsletterEditor
         Private m_oImageStyle As BorderSettings2
         Private m_oButtonsStyle As BlockStyle
         Private m_oSocialStyle As IconSettings
-        Private m_oBlockStyle As NewsletterEditor.CellStyle2
-        Private m_oCellStyle As NewsletterEditor.CellStyle2
+        Private m_oBlockStyle As NewsletterEditor.CellFormat
+        Private m_oCellStyle As NewsletterEditor.CellFormat
         Public ReadOnly Property BlockId() As Integer
             Get
                 Return m_iBlockId
@@ -1287,12 +1297,12 @@ Partial Friend Class NewsletterEditor
                 Return m_oSocialStyle
             End Get
         End Property
-        Public ReadOnly Property BlockStyle2() As NewsletterEditor.CellStyle2
+        Public ReadOnly Property BlockStyle2() As NewsletterEditor.CellFormat
             Get
                 Return m_oBlockStyle
             End Get
         End Property
-        Public ReadOnly Property CellStyle2() As NewsletterEditor.CellStyle2
+        Public ReadOnly Property CellStyle2() As NewsletterEditor.CellFormat
             Get
                 Return m_oCellStyle
             End Get
@@ -1303,8 +1313,8 @@ Partial Friend Class NewsletterEditor
     Public DefaultFontTitle As FontSettings
     Public DefaultFontBody As FontSettings
     Public DefaultFontFooter As FontSettings
-    Public DefaultStyleBlock As CellStyle2
-    Public DefaultStyleCell As CellStyle2
+    Public DefaultStyleBlock As CellFormat
+    Public DefaultStyleCell As CellFormat
     Public DefaultStyleImage As BorderSettings2
     Public DefaultLinkHeader As LinkStyle
     Public DefaultLinkTitle As LinkStyle
@@ -1375,7 +1385,7 @@ Partial Friend Class NewsletterEditor
     Public Class BlockDragPayload
         Private m_oHtml As NewsletterEditor
         Private m_abCompositsXML As Byte()
-        Private m_lstImages As Generic.List(Of ImageResizeInfo)
+        Private m_lstImages As Generic.List(Of BlockImage)
         Private m_sElementDrag As String
         Private m_bHasComposits As Boolean
         Private m_abSourceBlockXml As Byte()
@@ -1410,7 +1420,7 @@ Partial Friend Class NewsletterEditor
     Friend Class InsertEventArgs
         Inherits System.EventArgs
         Private m_iInsertAt As Integer
-        Public ReadOnly Property InsertAt() As Integer
+        Public ReadOnly Property Index() As Integer
             Get
                 Return m_iInsertAt
             End Get
@@ -1418,8 +1428,8 @@ Partial Friend Class NewsletterEditor
     End Class
 
     Public Delegate Sub InsertHandler(ByVal sender As Object, ByVal e As InsertEventArgs)
-    Public Delegate Sub LibraryInsertHandler(ByVal sender As Object, ByVal e As LibraryInsertEventArgs)
-    Public Delegate Sub LibraryTestHandler(ByVal sender As Object, ByVal e As LibraryInsertEventArgs)
+    Public Delegate Sub LibraryInsertHandler(ByVal sender As Object, ByVal e As DragElement)
+    Public Delegate Sub LibraryTestHandler(ByVal sender As Object, ByVal e As DragElement)
 
     Public Event BlockDragInsert As InsertHandler
     Private m_bLastButtonRight As Boolean
@@ -1427,11 +1437,11 @@ Partial Friend Class NewsletterEditor
     Public Event LibraryDragInsert As LibraryInsertHandler
     Public Event LibraryDragTest As LibraryTestHandler
 
-    Friend Class LibraryInsertEventArgs
+    Friend Class DragElement
         Inherits System.EventArgs
         Private m_sInsertElementId As String
         Private m_sInsertCell As String
-        Private m_eInsertPosition As InsertPosition2
+        Private m_eInsertPosition As DropPosition
         Private _Cancel As Boolean
         ''' <summary>
         ''' Cancel is the only writable member, so a handler reports its decision through it. The
@@ -1456,7 +1466,7 @@ Partial Friend Class NewsletterEditor
                 Return m_sInsertCell
             End Get
         End Property
-        Public ReadOnly Property InsertPosition() As InsertPosition2
+        Public ReadOnly Property Position() As DropPosition
             Get
                 Return m_eInsertPosition
             End Get
@@ -1465,7 +1475,7 @@ Partial Friend Class NewsletterEditor
         ''' None is 0, so a field of this type, such as m_eLastLibraryInsertionPosition, stays None
         ''' until it is assigned.
         ''' </summary>
-        Enum InsertPosition2
+        Enum DropPosition
             None
             Before
             After
@@ -1489,12 +1499,12 @@ Partial Friend Class NewsletterEditor
             m_iCell = iCell
             m_bIsPaletteChange = bIsPaletteChange
         End Sub
-        Public ReadOnly Property TotalCells() As Integer
+        Public ReadOnly Property ProgressStepMax() As Integer
             Get
                 Return m_iTotCells
             End Get
         End Property
-        Public ReadOnly Property CellIndex() As Integer
+        Public ReadOnly Property ProgressStep() As Integer
             Get
                 Return m_iCell
             End Get
@@ -1524,7 +1534,7 @@ Partial Friend Class NewsletterEditor
                 Return m_iTot
             End Get
         End Property
-        Public ReadOnly Property Current2() As Integer
+        Public ReadOnly Property Current() As Integer
             Get
                 Return m_iCurrent
             End Get

@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
 Imports System.Drawing
 
-Friend Class SearchComboBox
+Friend Class BlockComboBox
 	Inherits System.Windows.Forms.ComboBox
 
 	Private m_sCueBanner As String

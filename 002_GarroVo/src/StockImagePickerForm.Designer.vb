@@ -25,7 +25,7 @@ Partial Class StockImagePickerForm
         picWatermark = New PictureBox
         tlpTop = New TableLayoutPanel
         ToolstripPanel = New Panel
-        LibraryToolStripControl = New ToolStripExtended
+        LibraryToolStripControl = New CustomToolStrip
         GarroVoButton = New ToolStripButton
         FileButton = New ToolStripButton
         tssSep1 = New ToolStripSeparator
@@ -435,7 +435,7 @@ Partial Class StockImagePickerForm
     Friend WithEvents EnterSearchTermLabel As Label
     Friend picSpinner As PictureBox
     Friend lblResults As Label
-    Friend WithEvents LibraryToolStripControl As ToolStripExtended
+    Friend WithEvents LibraryToolStripControl As CustomToolStrip
     Friend WithEvents GarroVoButton As ToolStripButton
     Friend WithEvents UnsplashButton As ToolStripButton
     Friend WithEvents BottomLayoutPanel As TableLayoutPanel

@@ -37,7 +37,7 @@ Partial Class StockImagePickerForm
     Private m_iInfoHeightSmall As Integer
     Private m_objSync As Object
     Private m_bSafeToDraw As Boolean
-    Private m_eImageSource As ImageItem.SourceKind
+    Private m_eImageSource As ElementContent.SourceKind
     Private m_eLibraryId As Integer
     Private m_sFileName As String
     Private m_oMouseOver As ImageThumbnail
@@ -81,7 +81,7 @@ Partial Class StockImagePickerForm
         End Set
     End Property
 
-    Public ReadOnly Property CurrentImageSource As ImageItem.SourceKind
+    Public ReadOnly Property CurrentImageSource As ElementContent.SourceKind
         Get
             Return m_eImageSource
         End Get

@@ -32,7 +32,7 @@ Friend Class FontSettings
 
 End Class
 
-Friend Class ImageItem
+Friend Class ElementContent
 
     Private m_sFileGuid As String
     Private m_sBase64 As String
@@ -43,7 +43,7 @@ Friend Class ImageItem
     Private _Style As BorderSettings2
     Private m_sImageExt As String
     Private _HasChanged As Boolean
-    Private _Alignment As NewsletterEditor.BlockAlignment
+    Private _Alignment As NewsletterEditor.Alignment
     Private _Alt As String
     Private _Link As String
     Private _Title As String
@@ -147,7 +147,7 @@ Friend Class BorderSettings2
 
 End Class
 
-Friend Class LinkItem
+Friend Class LinkData
 
     Private _Style As LinkStyle
     Private _Title As String
@@ -155,6 +155,12 @@ Friend Class LinkItem
     Private _Text As String
     Private _ID As String
     Private _TargetBlank As Boolean
+
+    ''' <summary>
+    ''' An empty link, filled in by the caller.
+    ''' </summary>
+    Public Sub New()
+    End Sub
 
     ''' <summary>
     ''' A mail link carries its subject and body in the query of its address; either is left out
@@ -187,7 +193,7 @@ Friend Class BrowserBlock
     Private m_sInitUrl As String
     Private m_sInitTitle As String
     Private m_bInitBlank As Boolean
-    Private m_eSocialType As SocialSettings.SocialNetwork
+    Private m_eSocialType As ContentTransform.SocialNetwork
     Private _Url As String
     Private _Title As String
     Private _TargetBlank As Boolean
@@ -255,14 +261,14 @@ Friend Module FontCatalog
 
 End Module
 
-Friend Class SocialSettings
+Friend Class ContentTransform
 
     Public Style As IconSettings
     Private _StyleLock As Boolean
     Private _TargetBlank As Boolean
     Private _Embed As Boolean
     Private _HasChanged As Boolean
-    Private _Alignment As NewsletterEditor.BlockAlignment
+    Private _Alignment As NewsletterEditor.Alignment
     Private m_colSocials As Collection
     Private m_aeDefaulSequence() As SocialNetwork
     Private m_sGuid As String

@@ -7,7 +7,7 @@ Partial Class StyleEditorForm
     Private bDrag As Boolean
     Private m_iMouseX As Integer
     Private m_iMouseY As Integer
-    Private m_oInitButton As ContentInfo
+    Private m_oInitButton As ButtonElement
 
     Private m_oDefaultStyle As BlockStyle
 

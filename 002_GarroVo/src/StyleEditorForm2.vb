@@ -20,5 +20,5 @@ Friend Class StyleEditorForm2
     ''' </summary>
     Public ReadOnly Property InitialStyle As BlockStyle
 
-    Private ReadOnly Property PreviewContent As ContentInfo
+    Private ReadOnly Property PreviewContent As ButtonElement
 End Class

@@ -1,7 +1,7 @@
 Option Explicit On
 Option Strict On
 
-Friend Class StyleLibraryControl
+Friend Class ElementTypes
     Inherits System.Windows.Forms.Control
 
 #Region "Class Values"
@@ -59,13 +59,13 @@ Friend Class StyleLibraryControl
     Public Class AreaEventArgs
         Inherits System.EventArgs
 
-        Private m_eArea As HitArea
+        Private m_eArea As ElementKind
         ''' <summary>
         ''' Public field rather than a property, so it can be set directly on the args instance.
         ''' </summary>
         Public ResetCursor As Boolean
 
-        Public ReadOnly Property Area As HitArea
+        Public ReadOnly Property Area As ElementKind
             Get
                 Return Me.m_eArea
             End Get
@@ -75,8 +75,8 @@ Friend Class StyleLibraryControl
     Public Class LibraryEventArgs
         Inherits System.EventArgs
 
-        Private m_eLibrary As HitArea
-        Public ReadOnly Property Area As HitArea
+        Private m_eLibrary As ElementKind
+        Public ReadOnly Property Area As ElementKind
             Get
                 Return Me.m_eLibrary
             End Get
@@ -102,7 +102,7 @@ Friend Class StyleLibraryControl
 #End Region 'Class Values
 
 #Region "Enums"
-    Public Enum HitArea
+    Public Enum ElementKind
         [Newsletter] = 0
         Block = 1
         Cell = 2
@@ -111,7 +111,7 @@ Friend Class StyleLibraryControl
         Text = 5
         Social = 6
         ''' <summary>
-        ''' None is 7, not 0. A HitArea that was never assigned reads as Newsletter, so "no hit"
+        ''' None is 7, not 0. A ElementKind that was never assigned reads as Newsletter, so "no hit"
         ''' must be set explicitly.
         ''' </summary>
         [None] = 7
@@ -133,7 +133,7 @@ Friend Class StyleLibraryControl
     ''' <summary>
     ''' Library is 0, so ActivePanel starts as Library until assigned.
     ''' </summary>
-    Public Enum PanelMode
+    Public Enum HeaderKind
         Library = 0
         Style = 1
         Selector = 2
@@ -181,17 +181,17 @@ Friend Class StyleLibraryControl
     ''' <summary>Array para guardar los textos de los tooltips de las plantillas</summary>
     Private m_asTooltips As String()
 
-    Private m_eStyle As PanelMode
+    Private m_eStyle As HeaderKind
     ''' <summary>
-    ''' Like every HitArea field, this starts as Newsletter, not None.
+    ''' Like every ElementKind field, this starts as Newsletter, not None.
     ''' </summary>
-    Private m_eMouseHitTest As HitArea
-    Private m_eMouseHitTestStyle As HitArea
+    Private m_eMouseHitTest As ElementKind
+    Private m_eMouseHitTestStyle As ElementKind
 #End Region 'Private Variables
 
 #Region "Control Values"
     ''' <summary>Saves the element selection</summary>
-    Private m_eSelection As HitArea
+    Private m_eSelection As ElementKind
 
     ''' <summary>Default behaviour for allow interactions with the drawing layers</summary>
     Private m_bCanHighLightElements As Boolean
@@ -212,12 +212,12 @@ Friend Class StyleLibraryControl
 #End Region 'Control Coords
 
 #Region "Public Properties"
-    Public Property ActivePanel As PanelMode
+    Public Property ActivePanel As HeaderKind
 
     ''' <summary>
     ''' Auto-property; starts as Newsletter until assigned.
     ''' </summary>
-    Public Property CurrentHit As HitArea
+    Public Property CurrentHit As ElementKind
 
     Public Property HighlightEnabled As Boolean
 #End Region 'Public Properties

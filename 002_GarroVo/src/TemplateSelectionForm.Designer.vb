@@ -37,5 +37,5 @@ Partial Class TemplateSelectionForm
     Friend WithEvents SubscriptionWorker As System.ComponentModel.BackgroundWorker
     Friend WithEvents OverwriteMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents WaitPicture As System.Windows.Forms.PictureBox
-    Friend WithEvents CategoriesComboBox As SearchComboBox
+    Friend WithEvents CategoriesComboBox As BlockComboBox
 End Class

@@ -3,7 +3,7 @@
 ''' <summary>
 ''' Toolstrip inherited class with properly working Tooltip.
 ''' </summary>
-Friend Class ToolStripExtended
+Friend Class CustomToolStrip
 
     Inherits ToolStrip
 

@@ -4,7 +4,7 @@ Imports System.IO.Compression
 ''' Keeps a list of UndoEntry items. Each entry holds one state to apply when undoing and one to
 ''' apply when redoing. The Byte type caps the level limit at 255.
 ''' </summary>
-Friend Class UndoHistory
+Friend Class ExportJob
 
 #Region "Members"
 
@@ -16,10 +16,10 @@ Friend Class UndoHistory
 
         ''' <summary> Meta data for undo cycle</summary>
         '''
-        Public Property UndoState As HistoryState
+        Public Property UndoState As ContentEvents
         ''' <summary> Meta data for redo cycle</summary>
         '''
-        Public Property RedoState As HistoryState
+        Public Property RedoState As ContentEvents
 
     End Class
 
@@ -63,9 +63,9 @@ Friend Class UndoHistory
         ''' <summary>
         ''' May be Nothing; handlers should check before use.
         ''' </summary>
-        Private m_oData As HistoryState
+        Private m_oData As ContentEvents
 
-        Public ReadOnly Property Direction As StepDirection
+        Public ReadOnly Property Result As StepDirection
             Get
                 Return m_eDir
             End Get
@@ -73,7 +73,7 @@ Friend Class UndoHistory
 
         ''' <summary> The state data of the step </summary>
         '''
-        Public ReadOnly Property Data As HistoryState
+        Public ReadOnly Property Entry As ContentEvents
             Get
                 Return m_oData
             End Get
@@ -86,7 +86,7 @@ Friend Class UndoHistory
     Public Delegate Sub StepSavedHandler(sender As Object, e As EventArgs)
 
     ''' <summary>
-    ''' Handlers read Direction to decide whether Data is applied as an undo or a redo.
+    ''' Handlers read Result to decide whether Entry is applied as an undo or a redo.
     ''' </summary>
     Public Event StepChanged As StepChangedHandler
 

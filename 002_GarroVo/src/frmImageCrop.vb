@@ -9,7 +9,7 @@ Friend Class frmImageCrop
     Private m_snLowResScale As Single
     Private m_snLastDpi As Single
     Private m_bLoaded As Boolean
-    Private m_eCropMode As ImageItem.CropMode
+    Private m_eCropMode As ElementContent.CropMode
     Private m_oSrcImage As Image
     Private m_oCpe As CanvasItem
     Private m_oDstImage As Image

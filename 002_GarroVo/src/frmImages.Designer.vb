@@ -20,12 +20,12 @@ Partial Class frmImages
     Friend WithEvents MarginTopInput As System.Windows.Forms.NumericUpDown
     Friend WithEvents MarginLeftInput As System.Windows.Forms.NumericUpDown
     Friend WithEvents MarginCheckBox As System.Windows.Forms.CheckBox
-    Friend tspSource As ToolStripExtended
+    Friend tspSource As CustomToolStrip
     Friend txtTitle As System.Windows.Forms.TextBox
     Friend lblTooltip As System.Windows.Forms.Label
     Friend WithEvents DestPanel As System.Windows.Forms.Panel
     Friend WithEvents DestPictureBox As System.Windows.Forms.PictureBox
-    Friend WithEvents DestToolStrip As ToolStripExtended
+    Friend WithEvents DestToolStrip As CustomToolStrip
     Friend tslWidth As System.Windows.Forms.ToolStripLabel
     Friend tslHeight As System.Windows.Forms.ToolStripLabel
     Friend lblGroupBorders As System.Windows.Forms.Label
@@ -55,8 +55,8 @@ Partial Class frmImages
     Friend lblOk As System.Windows.Forms.Label
     Friend lblEsc As System.Windows.Forms.Label
     Friend WithEvents CompositLayout As FocusScrollTableLayoutPanel
-    Friend tspTools As ToolStripExtended
-    Friend tspAdd As ToolStripExtended
+    Friend tspTools As CustomToolStrip
+    Friend tspAdd As CustomToolStrip
     Friend WithEvents AddImageLibraryButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents AddTextButton As System.Windows.Forms.ToolStripButton
     Friend lblCompositInfo As System.Windows.Forms.Label
@@ -102,7 +102,7 @@ Partial Class frmImages
     Friend WithEvents FontSizeCombo As System.Windows.Forms.ComboBox
     Friend WithEvents TextEditor As RichTextBoxExtended
     Friend WithEvents CompositPicture As System.Windows.Forms.PictureBox
-    Friend WithEvents ImageToolStrip As ToolStripExtended
+    Friend WithEvents ImageToolStrip As CustomToolStrip
     Friend WithEvents ImageLibraryButton As System.Windows.Forms.ToolStripButton
     Friend lblSourcePath As System.Windows.Forms.Label
     Friend tslImageFitMode As System.Windows.Forms.ToolStripLabel
@@ -111,14 +111,14 @@ Partial Class frmImages
     Friend WithEvents ToolbarShadowGroupLabel As System.Windows.Forms.Label
     Friend WithEvents ToolbarBorderGroupLabel As System.Windows.Forms.Label
     Friend WithEvents ToolbarOutlineGroupLabel As System.Windows.Forms.Label
-    Friend tspCompositSave As ToolStripExtended
+    Friend tspCompositSave As CustomToolStrip
     Friend WithEvents CompositSaveButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents CompositCancelButton As System.Windows.Forms.ToolStripButton
     Friend tspCompositSep As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents CompositFontStyleLayout As FocusScrollTableLayoutPanel
     Friend WithEvents CompositFontStylesPanel As System.Windows.Forms.Panel
-    Friend WithEvents FontStyleScrollUp As ArrowControl
-    Friend WithEvents FontStyleScrollDown As ArrowControl
+    Friend WithEvents FontStyleScrollUp As ScrollArrowButton
+    Friend WithEvents FontStyleScrollDown As ScrollArrowButton
     Friend WithEvents TeamModeMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents TeamStyleAddItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TeamStyleLoadImageItem As System.Windows.Forms.ToolStripMenuItem
@@ -130,9 +130,9 @@ Partial Class frmImages
     Friend WithEvents CompositFontStyleInnerPanel As System.Windows.Forms.Panel
     Friend WithEvents CompositTextCombosLayout As FocusScrollTableLayoutPanel
     Friend WithEvents SourceCompositButton As System.Windows.Forms.ToolStripButton
-    Friend tspImageZoom As ToolStripExtended
+    Friend tspImageZoom As CustomToolStrip
     Friend tsbImageZoom As System.Windows.Forms.ToolStripDropDownButton
-    Friend tspCompositZoom As ToolStripExtended
+    Friend tspCompositZoom As CustomToolStrip
     Friend WithEvents AddSelectButton As System.Windows.Forms.ToolStripButton
     Friend tsbAddZoom As System.Windows.Forms.ToolStripDropDownButton
     Friend WithEvents CropFitButton As System.Windows.Forms.ToolStripButton

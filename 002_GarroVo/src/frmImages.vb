@@ -49,7 +49,7 @@ Partial Class frmImages
         Private m_imgSimpleEditSourceImage As Image
         Private m_imgSimpleEditSourceImagePreview As Image
         Private m_oImgStyle As BorderSettings2
-        Private m_oSrcHtmlImg As ImageItem
+        Private m_oSrcHtmlImg As ElementContent
         Private m_oDstImage As Image
 
         ''' <summary>
@@ -165,10 +165,10 @@ Partial Class frmImages
     ''' <summary>
     ''' Gets the dropdown backcolor
     ''' </summary>
-    Private WithEvents m_oDropDownBackcolor As ColorPicker
-    Private WithEvents m_oDropDownRtfBackcolor As ColorPicker
-    Private WithEvents m_oDropDownRtfTextColor As ColorPicker
-    Private WithEvents m_oDropDownRtfTextBackColor As ColorPicker
+    Private WithEvents m_oDropDownBackcolor As BrowserEvents
+    Private WithEvents m_oDropDownRtfBackcolor As BrowserEvents
+    Private WithEvents m_oDropDownRtfTextColor As BrowserEvents
+    Private WithEvents m_oDropDownRtfTextBackColor As BrowserEvents
 
     ''' <summary>
     ''' Enumerates toolbar view mode
@@ -197,7 +197,7 @@ Partial Class frmImages
     ''' <summary>
     ''' Last showing color picket
     ''' </summary>
-    Private m_oShownColorDropDown As ColorPicker
+    Private m_oShownColorDropDown As BrowserEvents
 
     Private m_bToolbarColorDropppingDown As Boolean
 

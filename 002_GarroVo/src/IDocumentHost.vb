@@ -1,0 +1,6 @@
+''' <summary>
+''' The main window as the host that opens a newsletter file (MelroliaExportForm.OpenFile).
+''' </summary>
+Friend Interface IDocumentHost
+    Sub afn(ByVal sFilePath As String)
+End Interface
