@@ -15,17 +15,26 @@ namespace mshtml
         object paddingLeft { get; set; }
         object paddingRight { get; set; }
         bool removeAttribute(string strAttributeName, int lFlags = 1);
+        string cssText { get; set; }
     }
 
     public interface IHTMLElement
     {
         IHTMLStyle style { get; }
         string outerHTML { get; set; }
+        string id { get; set; }
+        IHTMLElement parentElement { get; }
+    }
+
+    public interface IHTMLBodyElement
+    {
+        IHTMLTxtRange createTextRange();
     }
 
     public interface IHTMLElement2
     {
         void blur();
+        IHTMLStyle runtimeStyle { get; }
     }
 
     public interface IHTMLInputElement
@@ -44,11 +53,20 @@ namespace mshtml
         IHTMLTxtRange duplicate();
         bool expand(string Unit);
         void setEndPoint(string how, IHTMLTxtRange SourceRange);
+        string htmlText { get; }
+        void pasteHTML(string html);
+        IHTMLElement parentElement();
+        void moveToPoint(int x, int y);
+        void moveToElementText(IHTMLElement element);
+        int moveStart(string Unit, int Count = 1);
+        void collapse(bool Start = true);
+        void select();
     }
 
     public interface IHTMLSelectionObject
     {
         object createRange();
+        string type { get; }
     }
 
     public interface IHTMLSelectionObject2
@@ -58,6 +76,8 @@ namespace mshtml
     public interface IHTMLDocument2
     {
         IHTMLSelectionObject selection { get; }
+        bool queryCommandState(string cmdID);
+        object queryCommandValue(string cmdID);
     }
 
     public interface IHTMLDocument3
