@@ -87,8 +87,9 @@ Partial Friend Class NewsletterEditor
         Return oElm IsNot Nothing AndAlso oElm.GetAttribute(ATTR_LOCKED) = "1"
     End Function
 
+    ''' <summary>A new id: the prefix and a guid (the form reads the guid off the end of an id).</summary>
     Private Shared Function NewElementId(ByVal sPrefix As String) As String
-        Return sPrefix & Guid.NewGuid.ToString("N").Substring(0, 12)
+        Return sPrefix & Guid.NewGuid.ToString()
     End Function
 
     ''' <summary>All descendants of oRoot (or of the page body) of the given kind, in page order.</summary>
@@ -1040,7 +1041,7 @@ Partial Friend Class HtmlBlock
                 For Each oAttr As HtmlAgilityPack.HtmlAttribute In oTd.Attributes
                     If oAttr.Name = "id" Then oCell.ID = oAttr.Value Else oCell.Attributes(oAttr.Name) = oAttr.Value
                 Next
-                If String.IsNullOrEmpty(oCell.ID) Then oCell.ID = "cell" & Guid.NewGuid.ToString("N").Substring(0, 12)
+                If String.IsNullOrEmpty(oCell.ID) Then oCell.ID = "cell" & Guid.NewGuid.ToString()
                 oCell.Attributes(NewsletterEditor.ATTR_KIND) = NewsletterEditor.KIND_CELL
                 oCell.InnerHtml = oTd.InnerHtml
                 oRow.Cells.Add(oCell)
@@ -1163,7 +1164,7 @@ Partial Friend Class BlockCollection
 
     ''' <summary>Adds the block whose TABLE is sBlockHtml (see Add).</summary>
     Public Function Add(ByVal sBlockHtml As String, ByVal sAfterId As String, ByVal sBeforeId As String) As HtmlBlock
-        Dim oBlock As HtmlBlock = HtmlBlock.FromHtml(sBlockHtml, "blk" & Guid.NewGuid.ToString("N").Substring(0, 12), m_oWebBrowser)
+        Dim oBlock As HtmlBlock = HtmlBlock.FromHtml(sBlockHtml, "blk" & Guid.NewGuid.ToString(), m_oWebBrowser)
         If oBlock Is Nothing Then Return Nothing
         Add(oBlock, sAfterId, sBeforeId)
         PlaceOnPage(oBlock, sAfterId, sBeforeId)
@@ -2678,6 +2679,59 @@ Partial Friend Class NewsletterEditor
         SetDragKind(DragKind.DragMove)
         If oBrowser IsNot Nothing AndAlso oBrowser IsNot m_oWebBrowser Then oBrowser.Cursor = CursorOf(DragKind.DragMove)
     End Sub
+
+#End Region
+
+End Class
+
+Partial Friend Class NewsletterEditor
+
+#Region " Moving images "
+
+    ''' <summary>The block that holds the element sId, for the undo steps of a move.</summary>
+    Friend Function ElementInfo_FromElement(ByVal sId As String) As HtmlBlock
+        Return GetBlockEntry(sId)
+    End Function
+
+    ''' <summary>
+    ''' An image is moved away: it leaves the page with its frame (its link or the element around
+    ''' it in the cell). sCompositKey gets the key of its composit, which the caller drops once the
+    ''' image stands at its new place; with bKeepData the composit stays.
+    ''' </summary>
+    Friend Function ContentBasedImage_Edit_FrameAndData(ByVal oImage As HtmlElement, ByVal bKeepData As Boolean, ByRef sCompositKey As String) As Boolean
+        If oImage Is Nothing OrElse IsLockedElement(oImage) Then Return False
+        Dim oBlock As HtmlBlock = GetBlockEntry(oImage.Id)
+        If oBlock IsNot Nothing AndAlso oBlock.Locked Then Return False
+        sCompositKey = If(bKeepData, String.Empty, String.Empty & oImage.GetAttribute(ATTR_COMPOSIT))
+        Dim oFrame As HtmlElement = oImage
+        Do While oFrame.Parent IsNot Nothing AndAlso KindOf(oFrame.Parent) <> KIND_CELL AndAlso ElementsOfKind(oFrame.Parent, KIND_IMAGE).Count = 1 AndAlso
+                 String.IsNullOrEmpty(If(oFrame.Parent.InnerText, String.Empty).Trim)
+            oFrame = oFrame.Parent
+        Loop
+        Dim oCell As HtmlElement = ClosestOfKind(oFrame, KIND_CELL)
+        oFrame.OuterHtml = String.Empty
+        If oCell IsNot Nothing Then UpdateCellArray(oCell.Id)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The moved image sImageId takes the width iWidth of the frame it came from (at least 8
+    ''' pixels), its height in proportion with bProportional. iSourceNo is the number of its picture
+    ''' source, taken along from its old place.
+    ''' </summary>
+    Friend Function ContentBasedImage_Edit_OnlyData(ByVal sImageId As String, ByVal iSourceNo As Integer, ByVal iWidth As Integer, ByVal bProportional As Boolean) As Boolean
+        Dim oImg As HtmlElement = ElementById(sImageId)
+        If oImg Is Nothing OrElse iWidth <= 0 Then Return False
+        Dim tImage As BlockImage = ImageInfo(oImg)
+        tImage.NewWidth = Math.Max(8, iWidth)
+        tImage.NewHeight = If(bProportional, ProportionalHeight(tImage.InitWidth, tImage.InitHeight, tImage.NewWidth), tImage.InitHeight)
+        If iSourceNo > 0 AndAlso (String.Empty & oImg.GetAttribute(ATTR_SOURCE)) = String.Empty Then oImg.SetAttribute(ATTR_SOURCE, CStr(iSourceNo))
+        SaveImage(tImage)
+        Return True
+    End Function
+
+    ''' <summary>The number of the picture source of an image (kept when the image moves).</summary>
+    Friend Const ATTR_SOURCE As String = "data-source"
 
 #End Region
 

@@ -821,6 +821,15 @@ Partial Friend Class NewsletterEditor
         Return oElm
     End Function
 
+    ''' <summary>The link at the caret (its text, address, title and window), Nothing outside links.</summary>
+    Public ReadOnly Property CurrentLink() As LinkData
+        Get
+            Dim oAnchor As HtmlElement = CurrentAnchor()
+            If oAnchor Is Nothing Then Return Nothing
+            Return New LinkData(If(oAnchor.InnerText, String.Empty), oAnchor.GetAttribute("href"), oAnchor.GetAttribute("title"), String.Empty, String.Empty, String.Equals(oAnchor.GetAttribute("target"), "_blank", StringComparison.OrdinalIgnoreCase))
+        End Get
+    End Property
+
     ''' <summary>The link style at the caret: the body's, with the colour of the link there.</summary>
     Public ReadOnly Property CurrentLinkStyle() As LinkStyle
         Get
@@ -958,7 +967,7 @@ Partial Friend Class NewsletterEditor
         m_ePendingCopyKind = If(eStyle <> StyleOption.None, eStyle, If(bBlock, StyleOption.Block, SelectionKind(TargetTypeOf(lstElms(0).Id))))
         If bCut AndAlso eStyle = StyleOption.None Then
             For Each oElm As HtmlElement In lstElms
-                oElm.OuterHtml = String.Empty
+                If TargetOf(oElm) = ElementKind.Block Then DeleteBlock(oElm.Id, True) Else oElm.OuterHtml = String.Empty
             Next
             UpdateSelection()
         End If
@@ -1044,15 +1053,15 @@ Partial Friend Class NewsletterEditor
             Case StyleOption.Block
                 Dim oBlock As HtmlElement = ContainerOf(oTarget, ElementKind.Block)
                 If oBlock Is Nothing Then Return StyleOption.None
-                Dim sCopies As String = String.Empty
+                Dim sAfterId As String = oBlock.Id
                 For Each sHtml As String In m_lstPendingCopy
-                    sCopies &= WithNewIds(sHtml)
+                    Dim oNew As HtmlBlock = Blocks.Add(WithNewIds(sHtml), sAfterId, String.Empty)
+                    If oNew IsNot Nothing Then sAfterId = oNew.Id
                 Next
-                oBlock.OuterHtml = oBlock.OuterHtml & sCopies
-                sElementId = oBlock.Id
+                sElementId = sAfterId
             Case StyleOption.Image, StyleOption.Button, StyleOption.Social, StyleOption.CellContents
-                Dim oCopy = HtmlAgilityPack.HtmlNode.CreateNode("<div>" & m_lstPendingCopy(0) & "</div>")
-                oTarget.InnerHtml = If(eKind = StyleOption.CellContents, oCopy.InnerHtml, oCopy.FirstChild.InnerHtml)
+                Dim oCopy As HtmlAgilityPack.HtmlNode = HtmlAgilityPack.HtmlNode.CreateNode("<div>" & m_lstPendingCopy(0) & "</div>")
+                oTarget.InnerHtml = If(eKind = StyleOption.CellContents, oCopy.InnerHtml, oCopy.SelectSingleNode("*").InnerHtml)
             Case Else
                 oTarget.Style = MergeCss(oTarget.Style, m_lstPendingCopy(0), StylePartOf(eKind))
         End Select
