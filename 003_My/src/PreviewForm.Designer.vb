@@ -40,6 +40,7 @@ Partial Class PreviewForm
         Me.lblWait = New System.Windows.Forms.Label
         Me.MainBrowser = New System.Windows.Forms.WebBrowser
         Me.WaitTimer = New System.Windows.Forms.Timer(Me.components)
+        Me.tmrReady = New System.Windows.Forms.Timer(Me.components)
         Me.tlpMain.SuspendLayout()
         Me.pnlLeft.SuspendLayout()
         CType(Me.ToggleViewButton, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -236,6 +237,11 @@ Partial Class PreviewForm
         Me.WaitTimer.Enabled = True
         Me.WaitTimer.Interval = 300
         '
+        'tmrReady
+        '
+        Me.tmrReady.Enabled = True
+        Me.tmrReady.Interval = 100
+        '
         'PreviewForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
@@ -275,6 +281,7 @@ Partial Class PreviewForm
     Friend pnlCont As System.Windows.Forms.Panel
     Friend lblWait As System.Windows.Forms.Label
     Friend WithEvents WaitTimer As System.Windows.Forms.Timer
+    Friend WithEvents tmrReady As System.Windows.Forms.Timer
     Friend WithEvents ToggleColorButton As System.Windows.Forms.PictureBox
     Friend WithEvents ToggleViewButton As System.Windows.Forms.PictureBox
     Friend WithEvents HelpButton As System.Windows.Forms.PictureBox

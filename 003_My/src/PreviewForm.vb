@@ -144,7 +144,8 @@ Public Class PreviewForm
         End Try
     End Function
 
-    Private Sub tmrReady_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tmrReady_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrReady.Tick
+        tmrReady.Enabled = False
         DoReady()
 
     End Sub
@@ -387,7 +388,7 @@ Public Class PreviewForm
         End Get
     End Property
 
-    Private m_sRegSection As String
+    Private m_sRegSection As String = "Software\" & My.Application.Info.AssemblyName
     Private Sub cnt_colorize(ByVal collection As Control.ControlCollection)
         For Each ctrl As Control In collection
             If ctrl.Name = "pnlLeft" Then

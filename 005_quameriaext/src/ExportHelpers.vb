@@ -1049,6 +1049,24 @@ Friend Module ExportHelpers
         End Select
     End Sub
 
+    ''' <summary>Gives every control of the form the font that CreateFont picks for its size and style.</summary>
+    Private Sub ScaleFormControls(ByVal form As System.Windows.Forms.Form, ByVal controls As System.Windows.Forms.Control.ControlCollection)
+        For Each ctrl As System.Windows.Forms.Control In controls
+            ctrl.Font = CreateFont(ctrl.Font.Size, ctrl.Font.Style)
+            ScaleFormControls(form, ctrl.Controls)
+        Next
+    End Sub
+
+    ''' <summary>Draws an outline of the given width around an svg element and its children.</summary>
+    Public Sub ApplySvgOutline(ByVal element As Svg.SvgElement, ByVal outline As Single)
+        Try
+            element.StrokeWidth = New Svg.SvgUnit(outline)
+            For Each elem In element.Children
+                ApplySvgOutline(elem, outline)
+            Next
+        Catch : End Try
+    End Sub
+
     Friend Sub SelectAllOnFocus(ByVal sender As Object, ByVal e As EventArgs)
         Try : Dim cbobjText As System.Windows.Forms.TextBox = TryCast(sender, System.Windows.Forms.TextBox)
 
@@ -1292,6 +1310,8 @@ Friend Module ExportHelpers
     Public Enum ImageSaveMode
         [Default] = 0
         Quantized = 1
+        Standard = [Default]
+        Optimized = Quantized
     End Enum
 
 End Module

@@ -11,7 +11,7 @@ Public Class MelroliaExportPlugin
         Dim bSuccess As Boolean = False
         ' IsOfflineMode is set to True only for the listed machine IDs, and this method never sets
         ' it back to False.
-        Select Case RuntimeInfo.MachineId
+        Select Case ExportHelpers.ComputeAppHash()
             Case StringTable.wy(9844), StringTable.wy(9850), StringTable.wy(9749), StringTable.wy(9755), StringTable.wy(9783), StringTable.wy(9787)
                 ExportHelpers.IsOfflineMode = True
         End Select
@@ -62,7 +62,7 @@ Public Class MelroliaExportPlugin
     End Property
     Public ReadOnly Property PluginId As msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum Implements msplugin.clsMsPlugin.IMelroliaExportPlugin.PluginId
         Get
-            Return msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.QuameRiaEmailBuilder
+            Return msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.eQuameRia
         End Get
     End Property
     Public ReadOnly Property DefaultFileXml1 As Byte() Implements msplugin.clsMsPlugin.IMelroliaExportPlugin.DefaultFileXml1

@@ -469,7 +469,7 @@ Partial Public Class frmExportQuameRia
 
     Private Sub frmExportQuameRia_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
-        _pluginHost.ExportFormShown(Me, clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.QuameRia)
+        _pluginHost.ExportFormShown(Me, clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.eQuameRia)
 
     End Sub
 #End Region

@@ -23,4 +23,9 @@ Partial Class frmExportQuameRia
     Friend WithEvents LoginPicture As System.Windows.Forms.PictureBox
     Friend WithEvents CredentialsPicture As System.Windows.Forms.PictureBox
     Friend WithEvents CredentialsProgressLabel As System.Windows.Forms.Label
+    Friend WithEvents HeaderLabel As System.Windows.Forms.Label
+    Friend WithEvents TitleLabel As System.Windows.Forms.Label
+    Friend WithEvents SubtitleLabel As System.Windows.Forms.Label
+    Friend WithEvents FooterLabel As System.Windows.Forms.Label
+    Friend WithEvents ContentPanel As System.Windows.Forms.Panel
 End Class

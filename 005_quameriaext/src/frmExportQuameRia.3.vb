@@ -42,7 +42,7 @@ Partial Public Class frmExportQuameRia
             Case Else
                 Exit Sub
         End Select
-        RefreshStage()
+        UpdateStage()
     End Sub
 
     Private Sub OnActionClicked(ByVal sender As Object, ByVal e As EventArgs) Handles NextLabel.Click
@@ -58,11 +58,11 @@ Partial Public Class frmExportQuameRia
                     ' Validate the entered data
                     If (LoginUsernameBox.Text.Trim = String.Empty) Then
                         LoginUsernameBox.Focus()
-                        _pluginHost.HostMsgBox(Me, ExportHelpers.GetLocalizedString(StringTable.GetString(12423), StringTable.GetString(9838)), clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.vbExclamation)
+                        _pluginHost.HostMsgBox(Me, ExportHelpers.GetLocalizedString(StringTable.GetString(12423), StringTable.GetString(9838)), clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Exclamation)
                         Exit Sub
                     ElseIf (LoginPasswordBox.Text.Trim = String.Empty) Then
                         LoginPasswordBox.Focus()
-                        _pluginHost.HostMsgBox(Me, ExportHelpers.GetLocalizedString(StringTable.GetString(12444)), clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.vbExclamation)
+                        _pluginHost.HostMsgBox(Me, ExportHelpers.GetLocalizedString(StringTable.GetString(12444)), clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Exclamation)
                         Exit Sub
                     Else
                         ' Try out the authentication using a test API access to retrieve the lists data
@@ -111,15 +111,15 @@ Partial Public Class frmExportQuameRia
                 Me.Close()
                 Exit Sub
         End Select
-        RefreshStage()
+        UpdateStage()
     End Sub
 
-    Private Sub OnSignupLinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles SignupLink.LinkClicked
+    Private Sub OnSignupLinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles LoginLink.LinkClicked
         ' We need an account!
         ExportHelpers.OpenInBrowser(StringTable.GetString(12468))
     End Sub
 
-    Private Sub OnHelpLinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles HelpLink.LinkClicked
+    Private Sub OnHelpLinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles LoginInfoLink.LinkClicked
         ' Need to see the help?
         ExportHelpers.OpenInBrowser(StringTable.GetString(12373))
     End Sub
@@ -197,10 +197,10 @@ Partial Public Class frmExportQuameRia
         End Try
     End Sub
 
-    Private Sub OnSwitchModeClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles SwitchModeLink.LinkClicked
+    Private Sub OnSwitchModeClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles CredentialsChangeLink.LinkClicked
         ' Enter other credentials
         _currentStage = ExportStage.Login
-        RefreshStage()
+        UpdateStage()
     End Sub
 
     Private Function LoadCampaigns(
@@ -244,7 +244,7 @@ Partial Public Class frmExportQuameRia
             For Each menuItem As ToolStripMenuItem In ImageMenu.Items
                 Dim campaign As QuameRiaCampaign = TryCast(menuItem.Tag, QuameRiaCampaign)
                 If Not campaign Is Nothing AndAlso campaign.name = _campaignName Then
-                    ResetSelection(False, False)
+                    DestinationSelectionChange(False, False)
                     ' A nonzero Tag marks the selected panel; RunExport and OnPanelPaint both read
                     ' it.
                     CampaignSelectPanel.Tag = 1
@@ -260,7 +260,7 @@ Partial Public Class frmExportQuameRia
             For Each menuItem As ToolStripMenuItem In AutoResponderCampaignMenu.Items
                 Dim responder As QuameRiaCampaign = TryCast(menuItem.Tag, QuameRiaCampaign)
                 If Not responder Is Nothing AndAlso responder.name = _campaignName Then
-                    ResetSelection(False, False)
+                    DestinationSelectionChange(False, False)
                     ResponderSelectPanel.Tag = 1
                     ResponderSelectPanel.BackColor = _accentColor
                     ResponderSelectPanel.Refresh()
@@ -281,7 +281,7 @@ Partial Public Class frmExportQuameRia
             _completedProgressSteps = 0
             statusLabel.Text = String.Empty
             statusLabel.Refresh()
-            _pluginHost.HostMsgBox(Me, ex.Message, clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.vbCritical)
+            _pluginHost.HostMsgBox(Me, ex.Message, clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Critical)
             ' Clearing the name stops a later successful load from restoring an old selection.
             _campaignName = String.Empty
             Return False
@@ -340,7 +340,7 @@ Partial Public Class frmExportQuameRia
             CompleteExport()
 
         Catch ex As Exception
-            _pluginHost.HostMsgBox(Me, ex.Message, clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.vbCritical)
+            _pluginHost.HostMsgBox(Me, ex.Message, clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Critical)
         End Try
     End Sub
 
@@ -489,9 +489,9 @@ Partial Public Class frmExportQuameRia
                         Dim menuItem As New ToolStripMenuItem(campaign.name)
                         menuItem.Font = itemFont
                         If isAutoResponder = False Then
-                            AddHandler menuItem.Click, AddressOf OnCampaignItemClicked
+                            AddHandler menuItem.Click, AddressOf CampaignMenuItem_Click
                         Else
-                            AddHandler menuItem.Click, AddressOf OnAutoResponderItemClicked
+                            AddHandler menuItem.Click, AddressOf ResponderMenuItem_Click
                         End If
                         menuItem.Tag = campaign
                         menuItem.ImageKey = StringTable.GetString(12409)
@@ -523,7 +523,7 @@ Partial Public Class frmExportQuameRia
             If ex.Message.Contains(StringTable.GetString(16067)) = True Then
                 message = ExportHelpers.GetLocalizedString(StringTable.GetString(16079))
             End If
-            _pluginHost.HostMsgBox(Me, message, clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.vbCritical)
+            _pluginHost.HostMsgBox(Me, message, clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Critical)
             Return False
 
         Finally
@@ -706,7 +706,7 @@ Partial Public Class frmExportQuameRia
         Catch ex As Exception
             ProgressMaximum = 0
             Me.Cursor = Cursors.Default
-            _pluginHost.HostMsgBox(Me, ex.Message, clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.vbCritical)
+            _pluginHost.HostMsgBox(Me, ex.Message, clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Critical)
             Return String.Empty
 
         Finally

@@ -541,15 +541,15 @@ Partial Public Class frmExportQuameRia
 
   End Sub
 
-  Private Sub OnOkClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
+  Private Sub OnOkClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles StoreLabel.Click
     'Validate fields
     If LoginUsernameBox.Text.Trim = String.Empty Then
       LoginUsernameBox.Focus()
-      _pluginHost.HostMsgBox(Me, ExportHelpers.GetLocalizedString("Please insert your {0} e-mail", New String() {"QuameRia"}), IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.msgWarning)
+      _pluginHost.HostMsgBox(Me, ExportHelpers.GetLocalizedString("Please insert your {0} e-mail", New String() {"QuameRia"}), IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Exclamation)
       Exit Sub
     ElseIf LoginPasswordBox.Text.Trim = String.Empty Then
       LoginPasswordBox.Focus()
-      _pluginHost.HostMsgBox(Me, ExportHelpers.GetLocalizedString("Please insert your QuameRia password", New String() {}), IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.msgWarning)
+      _pluginHost.HostMsgBox(Me, ExportHelpers.GetLocalizedString("Please insert your QuameRia password", New String() {}), IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Exclamation)
       Exit Sub
     End If
 
@@ -564,10 +564,10 @@ Partial Public Class frmExportQuameRia
       Dim ErrorMessage As String = String.Empty
 
       If SaveCredentials(ErrorMessage) Then
-        _pluginHost.HostMsgBox(Me, ExportHelpers.GetLocalizedString("You don't have at least one campaign or autoresponder to export to: please create at least one campaign in your QuameRia panel", New String() {}), IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.msgInfo)
+        _pluginHost.HostMsgBox(Me, ExportHelpers.GetLocalizedString("You don't have at least one campaign or autoresponder to export to: please create at least one campaign in your QuameRia panel", New String() {}), IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Information)
         Close()
       Else
-        _pluginHost.HostMsgBox(Me, ErrorMessage, IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.msgError)
+        _pluginHost.HostMsgBox(Me, ErrorMessage, IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Critical)
       End If
 
     End If
@@ -645,7 +645,7 @@ Partial Public Class frmExportQuameRia
 
     Catch ex As Exception
       Cursor = Cursors.Default
-      _pluginHost.HostMsgBox(Me, ex.Message, IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.msgError)
+      _pluginHost.HostMsgBox(Me, ex.Message, IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Critical)
     Finally
       If Not response Is Nothing Then
         response.Close()

@@ -253,10 +253,14 @@ Partial Public Class frmExportQuameRia
            ''' </summary>
            Public Enum ExportKind
                Unset = 0
-               Small = 1
-               Medium = 2
-               Large = 3
-               Huge = 4
+               NewCampaign = 1
+               ExistingCampaign = 2
+               NewAutoResponder = 3
+               ExistingAutoResponder = 4
+               None = Unset
+               ModifyCampaign = ExistingCampaign
+               NewAutoreponder = NewAutoResponder
+               ModifyAutoresponder = ExistingAutoResponder
            End Enum
        End Class
 
@@ -283,16 +287,19 @@ Partial Public Class frmExportQuameRia
 		End Property
 	End Structure
 	Private Enum ExportTarget
-		Pending = 1
-		Active = 2
-		Expired = 3
+		Small = 1
+		Medium = 2
+		Large = 3
 	End Enum
 	Private Enum ExportStage
-		Start = 0
-		Connect = 1
+		Login = 0
+		Account = 1
 		Upload = 2
-		Verify = 3
-		Finish = 4
+		Campaign = 3
+		Compression = 4
+		Credentials = Account
+		Target = Campaign
+		Options = Compression
 	End Enum
 	Private Structure ExportProgress
 		Public Left As Integer

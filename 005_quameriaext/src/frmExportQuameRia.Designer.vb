@@ -83,7 +83,7 @@ Partial Class frmExportQuameRia
     Friend WithEvents lblJpegCompression As System.Windows.Forms.Label
     Friend WithEvents lblReportJpeg As System.Windows.Forms.Label
     Friend WithEvents lblReportPng As System.Windows.Forms.Label
-    Friend WithEvents lblReportRefresh As ActionLabel
+    Friend WithEvents lblReportRefresh As ClickableLabel
     Friend WithEvents tkbJpgCompression As DoubleBufferedTrackbar
     Friend WithEvents lblReportWeightTitle As System.Windows.Forms.Label
     Friend WithEvents lblReportImagesValue As System.Windows.Forms.Label
@@ -97,7 +97,7 @@ Partial Class frmExportQuameRia
     Friend WithEvents lblGroupOptions As System.Windows.Forms.Label
     Friend WithEvents chkCopyToClipboard As System.Windows.Forms.CheckBox
     Friend WithEvents chkShellTemplate As System.Windows.Forms.CheckBox
-    Friend WithEvents lblCheckLinks As ActionLabel
+    Friend WithEvents lblCheckLinks As ClickableLabel
 
     Private EmbedImages As Boolean
     Private ExportProtocol As msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaExportProtocol

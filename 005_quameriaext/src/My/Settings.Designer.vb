@@ -17,6 +17,12 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        Public Shared ReadOnly Property [Default]() As MySettings
+            Get
+                Return defaultInstance
+            End Get
+        End Property
     End Class
 End Namespace
 
