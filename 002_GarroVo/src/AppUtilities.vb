@@ -783,7 +783,7 @@ Friend Module AppUtilities
 #Region "ActivationProcess"
 
   Private m_eRegState As MelroliaRegistrationStateEnum
-  Private m_oRegData As RegistrationData
+  Friend m_oRegData As RegistrationData
 
   ''' <summary>
   ''' The maximal number of allowed codes

@@ -105,6 +105,33 @@ Partial Class CharacterPickerDialog
 
         Public Event MessageProc As MessageCallback
 
+        Public Sub New()
+        End Sub
+
+        ''' <summary>Takes the window hWnd; its messages reach MessageProc once jfa is True.</summary>
+        Public Sub New(ByVal hWnd As IntPtr)
+            AssignHandle(hWnd)
+        End Sub
+
+        ''' <summary>True: each message of the window goes to MessageProc first, and a handled one stops there.</summary>
+        Public Property jfa As Boolean
+            Get
+                Return m_Subclassed
+            End Get
+            Set(ByVal value As Boolean)
+                m_Subclassed = value
+            End Set
+        End Property
+
+        Protected Overrides Sub WndProc(ByRef m As Message)
+            If m_Subclassed Then
+                Dim bHandled As Boolean = False
+                RaiseEvent MessageProc(m, bHandled)
+                If bHandled Then Return
+            End If
+            MyBase.WndProc(m)
+        End Sub
+
         ''' <summary>
         ''' The handler can set handled to True through the ByRef argument to mark the message as
         ''' consumed.

@@ -43,6 +43,83 @@ Friend Class ColorPalettePicker
     Public Event CurrentColorCommitted(sender As Object, e As ColorEventArgs)
     Public Event AboutToCommitColor(sender As Object, e As EventArgs)
 
+    ''' <summary>The colour showing in the swatch (kkh is the same colour, as the designer sets it).</summary>
+    Public Property SelectedColor As Color
+        Get
+            Return m_oCol
+        End Get
+        Set(value As Color)
+            m_oCol = value
+            RedrawSwatch()
+        End Set
+    End Property
+
+    Public Property kkh As Color
+        Get
+            Return SelectedColor
+        End Get
+        Set(value As Color)
+            SelectedColor = value
+        End Set
+    End Property
+
+    ''' <summary>The colour of the Default swatch.</summary>
+    Public Property kki As Color
+        Get
+            Return _DefaultColor
+        End Get
+        Set(value As Color)
+            _DefaultColor = value
+        End Set
+    End Property
+
+    ''' <summary>Whether the drop down shows a Default swatch.</summary>
+    Public Property kkl As Boolean
+        Get
+            Return m_bDefaultEnabled
+        End Get
+        Set(value As Boolean)
+            m_bDefaultEnabled = value
+        End Set
+    End Property
+
+    ''' <summary>The text colour of the History label.</summary>
+    Public Property kkj As Color
+        Get
+            Return _HistoryLabelColor
+        End Get
+        Set(value As Color)
+            _HistoryLabelColor = value
+        End Set
+    End Property
+
+    ''' <summary>Whether the drop down shows a Transparent swatch.</summary>
+    Public Property kkk As Boolean
+        Get
+            Return m_bTransparentEnabled
+        End Get
+        Set(value As Boolean)
+            m_bTransparentEnabled = value
+        End Set
+    End Property
+
+    ''' <summary>The hint shown as the swatch's tooltip.</summary>
+    Public Property CueText As String
+        Get
+            Return If(TipHelper Is Nothing OrElse Swatch Is Nothing, String.Empty, TipHelper.GetToolTip(Swatch))
+        End Get
+        Set(value As String)
+            If TipHelper IsNot Nothing AndAlso Swatch IsNot Nothing Then TipHelper.SetToolTip(Swatch, value)
+        End Set
+    End Property
+
+    ''' <summary>Paints the swatch in the selected colour (a transparent colour shows the control's back colour).</summary>
+    Public Sub RedrawSwatch()
+        If Swatch Is Nothing Then Return
+        Swatch.BackColor = If(m_oCol.A = 0, Me.BackColor, m_oCol)
+        Swatch.Invalidate()
+    End Sub
+
     ''' <summary>
     ''' Event data for CurrentColorCommitted, holding a single colour.
     ''' </summary>

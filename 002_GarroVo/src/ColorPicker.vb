@@ -166,6 +166,97 @@ Partial Friend Class BrowserEvents
 	''' <summary>
 	''' Kept per instance, so each picker can hold a different default; it starts as Color.Empty.
 	''' </summary>
+	''' <summary>The colour shown as chosen, set without raising CurrentColorCommitted (kno is the same).</summary>
+	Public Sub SetSelectedColor(ByVal oColor As Color)
+		Me.m_oCol = oColor
+		Me.Invalidate()
+	End Sub
+
+	Public Property kno() As Color
+		Get
+			Return Me.m_oCol
+		End Get
+		Set(ByVal value As Color)
+			SetSelectedColor(value)
+		End Set
+	End Property
+
+	Private m_lstDocumentColors As New List(Of Color)
+
+	''' <summary>The colours the document uses, offered beside the palette.</summary>
+	Public Property DocumentColors() As IEnumerable(Of Color)
+		Get
+			Return m_lstDocumentColors
+		End Get
+		Set(ByVal value As IEnumerable(Of Color))
+			m_lstDocumentColors = If(value Is Nothing, New List(Of Color), value.Distinct().ToList())
+		End Set
+	End Property
+
+	''' <summary>Back to its opening state for another pick: oColor shown as chosen, lost focus no longer held.</summary>
+	Public Sub Reset(ByVal oColor As Color)
+		Me.m_bHoldLostFocus = False
+		SetSelectedColor(oColor)
+	End Sub
+
+	Private m_bShowBorder As Boolean = True
+
+	Public Property ShowBorder() As Boolean
+		Get
+			Return m_bShowBorder
+		End Get
+		Set(ByVal value As Boolean)
+			m_bShowBorder = value
+			Me.BorderStyle = If(value, BorderStyle.FixedSingle, BorderStyle.None)
+		End Set
+	End Property
+
+	''' <summary>Whether the toolbar (the picker's header with its buttons) is shown.</summary>
+	Public Property ShowHeader() As Boolean
+		Get
+			Return ColorToolbar IsNot Nothing AndAlso ColorToolbar.Visible
+		End Get
+		Set(ByVal value As Boolean)
+			If ColorToolbar IsNot Nothing Then ColorToolbar.Visible = value
+		End Set
+	End Property
+
+	Private m_bShowCaption As Boolean = True
+
+	''' <summary>Whether the toolbar's buttons show their text beside their image.</summary>
+	Public Property ShowCaption() As Boolean
+		Get
+			Return m_bShowCaption
+		End Get
+		Set(ByVal value As Boolean)
+			m_bShowCaption = value
+			If ColorToolbar Is Nothing Then Return
+			For Each oItem As ToolStripItem In ColorToolbar.Items
+				oItem.DisplayStyle = If(value, ToolStripItemDisplayStyle.ImageAndText, ToolStripItemDisplayStyle.Image)
+			Next
+		End Set
+	End Property
+
+	''' <summary>Whether a drop-down that hosts the picker draws a shadow.</summary>
+	Public Property DropShadowEnabled() As Boolean
+
+	''' <summary>Whether a dialog the picker opens is placed at the cursor (else centred on its owner).</summary>
+	Public Property FormShowAtCursor() As Boolean = True
+
+	''' <summary>The image and tooltip of the toolbar's colour picker (pipette) button.</summary>
+	Public Sub fiw(ByVal oImage As Image, ByVal sToolTip As String)
+		If ColorToolbar Is Nothing Then Return
+		Dim oButton As ToolStripItem = ColorToolbar.Items("Picker")
+		If oButton Is Nothing Then
+			oButton = New ToolStripButton With {.Name = "Picker"}
+			AddHandler oButton.Click, Sub(s, e) RaiseEvent ColorPickerClicked(Me, EventArgs.Empty)
+			ColorToolbar.Items.Add(oButton)
+		End If
+		oButton.Image = oImage
+		oButton.ToolTipText = sToolTip
+		oButton.Visible = m_bPickerVisible
+	End Sub
+
 	Private _DefaultColor As Color
 
 	''' <summary>

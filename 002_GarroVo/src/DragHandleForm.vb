@@ -20,7 +20,59 @@ Friend Class DragEffects
         Inherits EventArgs
 
         Private m_bWasCancelled As Boolean
+
+        Public Sub New(bWasCancelled As Boolean)
+            m_bWasCancelled = bWasCancelled
+        End Sub
     End Class
+
+    ''' <summary>Where the drag image is held: the point of the image that sits at the mouse.</summary>
+    Private m_ptHotspot As Point
+
+    ''' <summary>Move or copy; the form shows it as the cursor over the image (UpdateDragFeedback).</summary>
+    Public Property DragOperation As DragEffect
+        Get
+            Return m_eDragIcon
+        End Get
+        Set(value As DragEffect)
+            m_eDragIcon = value
+            UpdateDragFeedback()
+        End Set
+    End Property
+
+    ''' <summary>The same effect as DragOperation, set while the drag runs (Ctrl switches to copy).</summary>
+    Public Property Effect As DragEffect
+        Get
+            Return m_eDragIcon
+        End Get
+        Set(value As DragEffect)
+            m_eDragIcon = value
+        End Set
+    End Property
+
+    Public Sub UpdateDragFeedback()
+        Me.Cursor = If(m_eDragIcon = DragEffect.Copy, Cursors.UpArrow, Cursors.SizeAll)
+    End Sub
+
+    ''' <summary>
+    ''' The image dragged, and the point of it (such as its top centre) that follows the mouse.
+    ''' </summary>
+    Public Sub SetImageAndHotspot(oImage As Image, ptHotspot As Point)
+        m_ptHotspot = ptHotspot
+        m_bWasCancelled = False
+        If oImage Is Nothing Then Return
+        If MainPicture IsNot Nothing Then MainPicture.Image = oImage
+        Me.ClientSize = oImage.Size
+        Me.Location = New Point(Control.MousePosition.X - ptHotspot.X, Control.MousePosition.Y - ptHotspot.Y)
+    End Sub
+
+    ''' <summary>Ends the drag without a drop: hides the image and tells DragStop that it was cancelled.</summary>
+    Public Sub CancelDrag()
+        m_bWasCancelled = True
+        Me.Capture = False
+        Me.Hide()
+        RaiseEvent DragStop(Me, New DragStopEventArgs(True))
+    End Sub
 
     Friend Class DragOverEventArgs
         Inherits EventArgs

@@ -419,6 +419,307 @@ Partial Friend Class HtmlBlock : Implements IDisposable
 
 #End Region
 
+#Region "Names the editor form uses"
+
+    Public ReadOnly Property BlockId() As String
+        Get
+            Return Me.m_sId
+        End Get
+    End Property
+
+    ''' <summary>The block's lock (IsLocked, LockStyles and krx are the same lock as Locked).</summary>
+    Public ReadOnly Property IsLocked() As Boolean
+        Get
+            Return _Locked
+        End Get
+    End Property
+
+    Public Property LockStyles() As Boolean
+        Get
+            Return _Locked
+        End Get
+        Set(ByVal value As Boolean)
+            _Locked = value
+        End Set
+    End Property
+
+    Public ReadOnly Property krx() As Boolean
+        Get
+            Return _Locked
+        End Get
+    End Property
+
+    ''' <summary>The block is a spacer: it has no cells or style of its own to edit.</summary>
+    Public ReadOnly Property ksb() As Boolean
+        Get
+            Return m_bIsSpacer
+        End Get
+    End Property
+
+    Public Property IsModified() As Boolean
+        Get
+            Return _HasChanged
+        End Get
+        Set(ByVal value As Boolean)
+            _HasChanged = value
+        End Set
+    End Property
+
+    ''' <summary>The block's format (its borders, margins, background); StyleBlock and Format are Style.</summary>
+    Public Property StyleBlock() As NewsletterEditor.CellFormat
+        Get
+            Return m_oStyle
+        End Get
+        Set(ByVal value As NewsletterEditor.CellFormat)
+            m_oStyle = value
+        End Set
+    End Property
+
+    Public Property Format() As NewsletterEditor.CellFormat
+        Get
+            Return m_oStyle
+        End Get
+        Set(ByVal value As NewsletterEditor.CellFormat)
+            m_oStyle = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Gives the block the format oFormat: its CSS becomes the format's; bMarkChanged marks the
+    ''' block as changed.
+    ''' </summary>
+    Public Sub ApplyFormat(ByVal oFormat As NewsletterEditor.CellFormat, ByVal bMarkChanged As Boolean)
+        m_oStyle = oFormat
+        Me.CssStyle = If(oFormat Is Nothing, String.Empty, oFormat.StyleText)
+        If bMarkChanged Then _HasChanged = True
+    End Sub
+
+    Private m_bFormatChanged As Boolean
+    Private m_bHasIndividualStyle As Boolean
+
+    ''' <summary>The format was set since the block was last written to the page.</summary>
+    Public Property FormatChanged() As Boolean
+        Get
+            Return m_bFormatChanged
+        End Get
+        Set(ByVal value As Boolean)
+            m_bFormatChanged = value
+        End Set
+    End Property
+
+    ''' <summary>The block has a format of its own rather than the document's block style.</summary>
+    Public Property HasIndividualStyle() As Boolean
+        Get
+            Return m_bHasIndividualStyle
+        End Get
+        Set(ByVal value As Boolean)
+            m_bHasIndividualStyle = value
+        End Set
+    End Property
+
+    ''' <summary>The HTML kept for the block's fixed data; set to empty to have it made anew.</summary>
+    Public WriteOnly Property CachedHtml() As String
+        Set(ByVal value As String)
+            m_sDataFixed = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Outlook does not show the block: its TABLE carries mso-hide:all, the style Outlook hides
+    ''' an element by.
+    ''' </summary>
+    Public ReadOnly Property isInvisibleForOutlook() As Boolean
+        Get
+            Dim sStyle As String = If(m_oTable IsNot Nothing AndAlso m_oTable.Attributes("style") IsNot Nothing, m_oTable.Attributes("style"), m_sCssStyle)
+            Return (String.Empty & sStyle).Replace(" ", String.Empty).ToLowerInvariant.Contains("mso-hide:all")
+        End Get
+    End Property
+
+    ''' <summary>The width (pixels) of the block's TABLE; 0 when its HTML gives none.</summary>
+    Public Property Width() As Integer
+        Get
+            If Grid() Is Nothing Then Return 0
+            Return CInt(Val(String.Empty & m_oTable.Attributes("width")))
+        End Get
+        Set(ByVal value As Integer)
+            If Grid() Is Nothing Then Return
+            m_oTable.Attributes("width") = CStr(value)
+            m_iSaveWidth = value
+            Store()
+        End Set
+    End Property
+
+    ''' <summary>Takes the block anew from its TABLE on the page, after the page was changed around it.</summary>
+    Public Sub Reload()
+        PageGrid()
+        m_sDataFixed = Nothing
+    End Sub
+
+#End Region
+
+#Region "Undo snapshot"
+
+    Private m_oHost As IEditorHost
+    Private m_abAttributes As Byte()
+
+    ''' <summary>The editor the block reports to; Nothing while an undo step puts it back.</summary>
+    Public Property Host() As IEditorHost
+        Get
+            Return m_oHost
+        End Get
+        Set(ByVal value As IEditorHost)
+            m_oHost = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The block as an undo step keeps it: a DataSet (written as XML with its schema) of one
+    ''' table "Block" with one row: its HTML, lock, CSS and whether the style is its own.
+    ''' BorderStyleBlock, Content, Markup, Group, ImageSize and ksk give the same.
+    ''' </summary>
+    Public ReadOnly Property ContentData() As Byte()
+        Get
+            Using oSet As New DataSet("Block"), oMs As New IO.MemoryStream
+                Dim oTable As DataTable = oSet.Tables.Add("Block")
+                oTable.Columns.Add("html", GetType(String))
+                oTable.Columns.Add("locked", GetType(Boolean))
+                oTable.Columns.Add("style", GetType(String))
+                oTable.Columns.Add("individual", GetType(Boolean))
+                oTable.Rows.Add(If(RenderTable(), String.Empty), _Locked, If(m_oStyle Is Nothing, String.Empty & m_sCssStyle, m_oStyle.StyleText), m_bHasIndividualStyle)
+                oSet.WriteXml(oMs, XmlWriteMode.WriteSchema)
+                Return oMs.ToArray
+            End Using
+        End Get
+    End Property
+
+    Public ReadOnly Property BorderStyleBlock() As Byte()
+        Get
+            Return ContentData
+        End Get
+    End Property
+
+    Public ReadOnly Property Content() As Byte()
+        Get
+            Return ContentData
+        End Get
+    End Property
+
+    Public ReadOnly Property Markup() As Byte()
+        Get
+            Return ContentData
+        End Get
+    End Property
+
+    Public ReadOnly Property Group() As Byte()
+        Get
+            Return ContentData
+        End Get
+    End Property
+
+    Public ReadOnly Property ImageSize() As Byte()
+        Get
+            Return ContentData
+        End Get
+    End Property
+
+    Public ReadOnly Property ksk() As Byte()
+        Get
+            Return ContentData
+        End Get
+    End Property
+
+    ''' <summary>A snapshot (as ContentData gives) to put back with LoadAttributes.</summary>
+    Public WriteOnly Property Attributes() As Byte()
+        Set(ByVal value As Byte())
+            m_abAttributes = value
+        End Set
+    End Property
+
+    ''' <summary>Puts the block back as the snapshot set in Attributes holds it (the page is left as it is).</summary>
+    Public Sub LoadAttributes()
+        If m_abAttributes Is Nothing OrElse m_abAttributes.Length = 0 Then Return
+        Using oSet As New DataSet, oMs As New IO.MemoryStream(m_abAttributes)
+            oSet.ReadXml(oMs, XmlReadMode.ReadSchema)
+            If oSet.Tables.Count = 0 OrElse oSet.Tables(0).Rows.Count = 0 Then Return
+            Dim oRow As DataRow = oSet.Tables(0).Rows(0)
+            m_sOuterHTML = CStr(oRow("html"))
+            _Locked = CBool(oRow("locked"))
+            m_sCssStyle = CStr(oRow("style"))
+            m_oStyle = If(m_sCssStyle = String.Empty, Nothing, New NewsletterEditor.CellFormat(m_sCssStyle))
+            m_bHasIndividualStyle = CBool(oRow("individual"))
+        End Using
+        m_abAttributes = Nothing
+        m_sDataFixed = Nothing
+        Grid()
+    End Sub
+
+#End Region
+
+#Region "Block image"
+
+    Private m_sFileName As String
+    Private m_bIsThumbnail As Boolean
+    Private m_abImage As Byte()
+
+    ''' <summary>The name (without extension) the block's image is saved under.</summary>
+    Public Property FileName() As String
+        Get
+            Return If(m_sFileName, m_sId)
+        End Get
+        Set(ByVal value As String)
+            m_sFileName = value
+        End Set
+    End Property
+
+    ''' <summary>Render makes a quarter-size image when True.</summary>
+    Public Property IsThumbnail() As Boolean
+        Get
+            Return m_bIsThumbnail
+        End Get
+        Set(ByVal value As Boolean)
+            m_bIsThumbnail = value
+        End Set
+    End Property
+
+    ''' <summary>The PNG that Render made; Nothing before.</summary>
+    Public ReadOnly Property ImageData() As Byte()
+        Get
+            Return m_abImage
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Draws the block's TABLE as the browser shows it into a PNG (ImageData): at Width when set,
+    ''' at a quarter when IsThumbnail. Where the browser has no page, ImageData stays as it was.
+    ''' </summary>
+    Public Sub Render()
+        If m_oWebBrowser Is Nothing OrElse m_oWebBrowser.Document Is Nothing Then Return
+        Dim oElm As System.Windows.Forms.HtmlElement = m_oWebBrowser.Document.GetElementById(m_sId)
+        If oElm Is Nothing Then Return
+        Dim tRect As Rectangle = oElm.OffsetRectangle
+        Dim oParent As System.Windows.Forms.HtmlElement = oElm.OffsetParent
+        Do While oParent IsNot Nothing
+            tRect.Offset(oParent.OffsetRectangle.Location)
+            oParent = oParent.OffsetParent
+        Loop
+        If tRect.Width <= 0 OrElse tRect.Height <= 0 Then Return
+        Dim tSize As Size = m_oWebBrowser.Document.Body.ScrollRectangle.Size
+        Using oPage As New Bitmap(Math.Max(tSize.Width, tRect.Right), Math.Max(tSize.Height, tRect.Bottom))
+            m_oWebBrowser.DrawToBitmap(oPage, New Rectangle(Point.Empty, oPage.Size))
+            Dim iWidth As Integer = If(Width > 0, Width, tRect.Width)
+            If m_bIsThumbnail Then iWidth = Math.Max(1, iWidth \ 4)
+            Dim iHeight As Integer = Math.Max(1, CInt(tRect.Height * iWidth / tRect.Width))
+            Using oImg As New Bitmap(iWidth, iHeight), g As Graphics = Graphics.FromImage(oImg), oMs As New IO.MemoryStream
+                g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                g.DrawImage(oPage, New Rectangle(0, 0, iWidth, iHeight), tRect, GraphicsUnit.Pixel)
+                oImg.Save(oMs, Imaging.ImageFormat.Png)
+                m_abImage = oMs.ToArray
+            End Using
+        End Using
+    End Sub
+
+#End Region
+
     ''' <summary>
     ''' Only records disposal; the browser and table references are not released here.
     ''' </summary>

@@ -4,6 +4,6 @@ Friend Class FocusScrollTableLayoutPanel
     ''' <summary>
     ''' Auto-property; reads False until a caller sets it.
     ''' </summary>
-    Public Property PreventAutoScroll As Boolean
+    Public Property jus As Boolean
 
 End Class

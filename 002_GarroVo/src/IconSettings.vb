@@ -67,6 +67,46 @@ Friend Class IconSettings
         End Set
     End Property
 
+    ''' <summary>Takes every setting of oSource (ham does the same).</summary>
+    Public Sub CopyFrom(ByVal oSource As IconSettings)
+        If oSource Is Nothing Then Return
+        OuterMargins = oSource.OuterMargins
+        _IconRoundness = oSource._IconRoundness
+        _IconSize = oSource._IconSize
+        _IconColorScheme = oSource._IconColorScheme
+        _IconColorOverlay = oSource._IconColorOverlay
+        _IconSpacing = oSource._IconSpacing
+    End Sub
+
+    Public Sub ham(ByVal oSource As IconSettings)
+        CopyFrom(oSource)
+    End Sub
+
+    ''' <summary>
+    ''' The settings as one line of text, which SocialList reads back: roundness, size, colour
+    ''' scheme, overlay colour (ARGB), spacing and the four outer margins, separated by ";".
+    ''' </summary>
+    Public ReadOnly Property Html() As String
+        Get
+            Return String.Join(";", New String() {CStr(_IconRoundness), _IconSize.ToString, _IconColorScheme.ToString, CStr(_IconColorOverlay.ToArgb),
+                                                  CStr(_IconSpacing), CStr(OuterMargins.Left), CStr(OuterMargins.Top), CStr(OuterMargins.Right), CStr(OuterMargins.Bottom)})
+        End Get
+    End Property
+
+    ''' <summary>Takes the settings from text that Html gave; text of another form leaves them as they are.</summary>
+    Public WriteOnly Property SocialList() As String
+        Set(ByVal value As String)
+            Dim asPart As String() = If(value, String.Empty).Split(";"c)
+            If asPart.Length <> 9 Then Return
+            _IconRoundness = CInt(asPart(0))
+            _IconSize = CType([Enum].Parse(GetType(IconSizeOption), asPart(1)), IconSizeOption)
+            _IconColorScheme = CType([Enum].Parse(GetType(IconColorScheme), asPart(2)), IconColorScheme)
+            _IconColorOverlay = Color.FromArgb(CInt(asPart(3)))
+            _IconSpacing = CInt(asPart(4))
+            OuterMargins = New Padding(CInt(asPart(5)), CInt(asPart(6)), CInt(asPart(7)), CInt(asPart(8)))
+        End Set
+    End Property
+
 #End Region
 
 #Region "Enumerations"

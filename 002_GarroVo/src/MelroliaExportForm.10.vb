@@ -3,6 +3,7 @@ Imports System.Runtime.InteropServices
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bLoaded As Boolean
 
     Friend Function GetTargetElement(ByVal element As HtmlElement) As HtmlElement
         Dim target As HtmlElement = Nothing
@@ -133,7 +134,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
             If elementIds.Count > 1 AndAlso silent = False Then
-                ixr.Text = StringFormatter.Format(StringTable.htk("", 60585)) : m_iLoadingProgressTotal = elementIds.Count : m_iLoadingProgressCurrent = 0 : ixr.Visible = True : SetLightboxVisible(True, True, 0UI)
+                LoadingIndicator.Text = StringFormatter.Format(StringTable.htk("", 60585)) : m_iLoadingProgressTotal = elementIds.Count : m_iLoadingProgressCurrent = 0 : LoadingIndicator.Visible = True : SetLightboxVisible(True, True, 0UI)
             End If
 
             If silent = False Then ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageAllLock, Not locked, False, "", Nothing, "", "", False, Nothing, 0)
@@ -145,7 +146,7 @@ Partial Friend Class MelroliaExportForm
                 If silent = True Then
                     DrawUndoRedoProgress(progressIndex, elementIds.Count) : progressIndex = progressIndex + 1
                 Else
-                    m_iLoadingProgressCurrent += 1 : ixr.Refresh()
+                    m_iLoadingProgressCurrent += 1 : LoadingIndicator.Refresh()
                 End If
 
                 Dim element As HtmlElement = MainBrowser.Document.GetElementById(elementId)

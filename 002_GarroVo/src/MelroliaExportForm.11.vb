@@ -1,6 +1,13 @@
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_oOnOffBtnColl As New Collection
+    Private m_oAcgTemplate As ToolStripItem
+    Private m_oCboFont As ComboBox
+    Private m_oAcgListSave As ToolStripItem
+    Private m_oCboSize As ComboBox
+    Private m_oBtnJustify As ToolStripItem
+    Private m_oAcgListApply As ToolStripItem
 #Region " General Form Related Code "
     Private Sub RefreshFormatControls()
         If Me.m_oOnOffBtnColl.Count = 0 Then Exit Sub

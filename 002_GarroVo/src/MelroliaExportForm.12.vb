@@ -3,6 +3,8 @@ Imports System.Drawing.Imaging
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_oLastTextForeColor As Color
+    Private m_oLastTextBackColor As Color
 
     Private WithEvents DropDownForeColorPicker As BrowserEvents
     Private WithEvents DropDownBackColorPicker As BrowserEvents

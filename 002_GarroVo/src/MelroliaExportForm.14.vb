@@ -4,6 +4,7 @@ Imports msplugin.clsMsPlugin
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_frmTemplates As TemplateSelectionForm
 
     Private Sub ShowExportMenu(sender As System.Object, e As MouseEventArgs)
         Try
@@ -119,7 +120,7 @@ Partial Friend Class MelroliaExportForm
 
                 AddHandler tsmnNewItem.Click, AddressOf tsmTemplateItem_MouseDown
 
-                For Each tmpPlugin As IMelroliaExportPlugin In My.Application.MelroliaPlugins
+                For Each tmpPlugin As IMelroliaExportPlugin In My.Application.Plugins
                     tsmnNewItem = CType(PageContextMenu.Items.Add(StringFormatter.Format("MenuTemplatePlugin", tmpPlugin.Name)), ToolStripMenuItem)
                     tsmnNewItem.Image = tmpPlugin.Icon16(AppUtilities.IconScale)
 

@@ -1,6 +1,12 @@
 Partial Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_sCloudFileName As String = String.Empty
+    Private m_iStreamReadPercent As Integer
+    Private m_lstTextsCurrentImages As BlockComboBox
+    Private m_lstSocialsCurrentImages As BlockComboBox
+    Private m_lstImagesCurrentImages As BlockComboBox
+    Private m_lstButtonsCurrentImages As BlockComboBox
 
     ''' <summary>
     ''' Called when a menu item from the 'Load Library from Melrolia' drop down is pressed.
@@ -109,7 +115,7 @@ Partial Class MelroliaExportForm
                     Using dlg As New FileBrowserForm(sCloudFilename, MainBrowser.Document.GetElementById(StringTable.GetString("", 60187)), imgHTMLImages, lstSaveFiles, Document, Me)
                         dlg.ShowDialog()
                         If (dlg.sReturnFileName <> String.Empty) Then
-                            If (UndoRedo IsNot Nothing) Then UndoRedo.tv_RefreshNodes()
+                            If (UndoRedo IsNot Nothing) Then UndoRedo.hcj()
                             m_sCloudFileName = dlg.sReturnFileName
                         End If
                     End Using
@@ -170,9 +176,9 @@ Partial Class MelroliaExportForm
 
                         Dim sFileToOpenInfo As New System.IO.FileInfo(sFileToOpen)
                         m_iLoadingProgressTotal = 0
-                        m_HdrStandardLabel.Text = StringFormatter.Format("Loading `{0}` ...", sFileToOpenInfo.Name.Substring(0, sFileToOpenInfo.Name.Length - sFileToOpenInfo.Extension.Length))
-                        m_HdrStandardLabel.Visible = True
-                        m_HdrStandardLabel.Refresh()
+                        LoadingIndicator.Text = StringFormatter.Format("Loading `{0}` ...", sFileToOpenInfo.Name.Substring(0, sFileToOpenInfo.Name.Length - sFileToOpenInfo.Extension.Length))
+                        LoadingIndicator.Visible = True
+                        LoadingIndicator.Refresh()
 
                         Dim sErrorMessage As String = String.Empty
                         Try
@@ -190,7 +196,7 @@ Partial Class MelroliaExportForm
                             sErrorMessage = ex.Message
                         End Try
                         DirectCast(Me, msplugin.clsMsPlugin.IMelroliaExportPluginHost).Win7TaskBarReset()
-                        m_HdrStandardLabel.Visible = False
+                        LoadingIndicator.Visible = False
 
                         If (mulToLoad Is Nothing) Then Throw New Exception(StringFormatter.Format("Unable to load the specified Melrolia User Library.") & vbNewLine & sErrorMessage)
 
@@ -233,28 +239,28 @@ Partial Class MelroliaExportForm
                     Dim lastMelroliaUserLibraryView As MelroliaLibraryViewEnum = Nothing
                     ' BLOCKS
                     If (dlg.ImportLibs And LibraryImportDialog.ImportOptions.ImportBlocks) = LibraryImportDialog.ImportOptions.ImportBlocks Then
-                        m_HdrStandardLabel.Text = StringFormatter.Format("Updating Melrolia Blocks Library ...")
-                        m_HdrStandardLabel.Visible = True
-                        m_HdrStandardLabel.Refresh()
+                        LoadingIndicator.Text = StringFormatter.Format("Updating Melrolia Blocks Library ...")
+                        LoadingIndicator.Visible = True
+                        LoadingIndicator.Refresh()
                         Application.DoEvents()
 
                         PopulateLibraryCombo(dlg.cImportBlocks, True)
                         m_iLoadingProgressCurrent += 1
 
-                        m_HdrStandardLabel.Refresh()
+                        LoadingIndicator.Refresh()
 
                         HandleWindowRefresh(dlg.cImportBlocksUsed, True)
                         m_iLoadingProgressCurrent += 1
 
-                        m_HdrStandardLabel.Refresh()
+                        LoadingIndicator.Refresh()
                         If (lastMelroliaUserLibraryView = Nothing) Then lastMelroliaUserLibraryView = MelroliaLibraryViewEnum.Blocks
                     End If
 
                     ' IMAGES
                     If (dlg.ImportLibs And LibraryImportDialog.ImportOptions.ImportImages) = LibraryImportDialog.ImportOptions.ImportImages Then
-                        m_HdrStandardLabel.Text = StringFormatter.Format("Updating Melrolia Images Library ...")
-                        m_HdrStandardLabel.Visible = True
-                        m_HdrStandardLabel.Refresh()
+                        LoadingIndicator.Text = StringFormatter.Format("Updating Melrolia Images Library ...")
+                        LoadingIndicator.Visible = True
+                        LoadingIndicator.Refresh()
                         Application.DoEvents()
 
                         SetLibraryView(MelroliaLibraryViewEnum.Images)
@@ -265,9 +271,9 @@ Partial Class MelroliaExportForm
 
                     ' BUTTONS
                     If (dlg.ImportLibs And LibraryImportDialog.ImportOptions.ImportButtons) = LibraryImportDialog.ImportOptions.ImportButtons Then
-                        m_HdrStandardLabel.Text = StringFormatter.Format("Updating Melrolia Buttons Library ...")
-                        m_HdrStandardLabel.Visible = True
-                        m_HdrStandardLabel.Refresh()
+                        LoadingIndicator.Text = StringFormatter.Format("Updating Melrolia Buttons Library ...")
+                        LoadingIndicator.Visible = True
+                        LoadingIndicator.Refresh()
                         Application.DoEvents()
 
                         SetLibraryView(MelroliaLibraryViewEnum.Buttons)
@@ -278,9 +284,9 @@ Partial Class MelroliaExportForm
 
                     ' TEXTS
                     If (dlg.ImportLibs And LibraryImportDialog.ImportOptions.ImportTexts) = LibraryImportDialog.ImportOptions.ImportTexts Then
-                        m_HdrStandardLabel.Text = StringFormatter.Format("Updating Melrolia Texts Library ...")
-                        m_HdrStandardLabel.Visible = True
-                        m_HdrStandardLabel.Refresh()
+                        LoadingIndicator.Text = StringFormatter.Format("Updating Melrolia Texts Library ...")
+                        LoadingIndicator.Visible = True
+                        LoadingIndicator.Refresh()
                         Application.DoEvents()
 
                         SetLibraryView(MelroliaLibraryViewEnum.Texts)
@@ -291,9 +297,9 @@ Partial Class MelroliaExportForm
 
                     ' SOCIAL
                     If (dlg.ImportLibs And LibraryImportDialog.ImportOptions.ImportSocials) = LibraryImportDialog.ImportOptions.ImportSocials Then
-                        m_HdrStandardLabel.Text = StringFormatter.Format("Updating Melrolia Social Library ...")
-                        m_HdrStandardLabel.Visible = True
-                        m_HdrStandardLabel.Refresh()
+                        LoadingIndicator.Text = StringFormatter.Format("Updating Melrolia Social Library ...")
+                        LoadingIndicator.Visible = True
+                        LoadingIndicator.Refresh()
                         Application.DoEvents()
 
                         SetLibraryView(MelroliaLibraryViewEnum.Socials)
@@ -323,7 +329,7 @@ Partial Class MelroliaExportForm
             m_iStreamReadPercent = iOverallPercent
             m_iLoadingProgressTotal = 100
             m_iLoadingProgressCurrent = iOverallPercent
-            m_HdrStandardLabel.Refresh()
+            LoadingIndicator.Refresh()
         Catch ex As Exception
             AppUtilities.LogError(ex, "Failed while Updating the Melrolia Library Load progress.", "", False)
         End Try

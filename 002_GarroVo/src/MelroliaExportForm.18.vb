@@ -7,11 +7,11 @@ Partial Friend Class MelroliaExportForm
             Dim x As Integer = New Random().Next(1, 4)
             Select Case x
                 Case 1
-                    My.Application.Hotspot01(True)
+                    My.Application.VerifyRegistration(True)
                 Case 2
-                    My.Application.Hotspot02(True)
+                    My.Application.VerifyRegistration(True)
                 Case 3
-                    My.Application.Hotspot03(True)
+                    My.Application.VerifyRegistration(True)
             End Select
 
             Select Case nCampaign
@@ -206,7 +206,7 @@ Partial Friend Class MelroliaExportForm
                     ResetBlockNavigation()
                     bResult = True
                 Else
-                    UndoRedo.Undo()
+                    UndoRedo.CancelPendingStep()
                 End If
             End If
         Catch ex As Exception

@@ -4,6 +4,10 @@ Imports System.Security.Permissions
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_tBrowserInfo As AppUtilities.FileTypeInfo
+    Private m_ulMenuMinWait As ULong
+    Private m_tEmailInfo As AppUtilities.FileTypeInfo
+    Private m_tTxtInfo As AppUtilities.FileTypeInfo
 
     Private Sub ShowSourceMenu(ByVal e As Object, ByVal m As MouseEventArgs)
         Try
@@ -121,8 +125,8 @@ Partial Friend Class MelroliaExportForm
                     If plug <> LocaleSettings.InstallFolder Then
                         m_iLoadingProgressCurrent = 0
                         m_iLoadingProgressTotal = m_oDtsPageStyles.Tables(0).Rows.Count
-                        LoadingLabel.Text = String.Empty
-                        LoadingLabel.Visible = True
+                        LoadingIndicator.Text = String.Empty
+                        LoadingIndicator.Visible = True
                         RefreshPanelState(Not (b_ribbonChanged = LocaleSettings.IsRightToLeft))
                         AutoSizePreheaderButton()
                         ResizeSendEmailButton()
@@ -249,13 +253,13 @@ Partial Friend Class MelroliaExportForm
             Dim msrsPaidState As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
             Select Case New Random().Next(1, 4)
                 Case 1
-                    msrsPaidState = My.Application.GetRegistrationState1(False)
+                    msrsPaidState = My.Application.VerifyRegistration(False)
                 Case 2
-                    msrsPaidState = My.Application.GetRegistrationState2(False)
+                    msrsPaidState = My.Application.VerifyRegistration(False)
                 Case 3
-                    msrsPaidState = My.Application.GetRegistrationState3(False)
+                    msrsPaidState = My.Application.VerifyRegistration(False)
                 Case 4
-                    msrsPaidState = My.Application.GetRegistrationState4(False)
+                    msrsPaidState = My.Application.VerifyRegistration(False)
             End Select
             If msrsPaidState = AppUtilities.MelroliaRegistrationStateEnum.Basic Then
                 Dim tmiUpgrade As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetText("UnlockGarroVoAdvanced", 62908))), ToolStripMenuItem)
@@ -298,13 +302,13 @@ Partial Friend Class MelroliaExportForm
             '' Optimize 5
             Select Case New Random().Next(1, 4)
                 Case 1
-                    msrsPaidState = My.Application.GetRegistrationState1(True)
+                    msrsPaidState = My.Application.VerifyRegistration(True)
                 Case 2
-                    msrsPaidState = My.Application.GetRegistrationState2(True)
+                    msrsPaidState = My.Application.VerifyRegistration(True)
                 Case 3
-                    msrsPaidState = My.Application.GetRegistrationState3(True)
+                    msrsPaidState = My.Application.VerifyRegistration(True)
                 Case -1
-                    msrsPaidState = My.Application.GetRegistrationState4(True)
+                    msrsPaidState = My.Application.VerifyRegistration(True)
             End Select
             Dim screenResHeight As Integer = CInt(AppUtilities.ScreenInfo.Tables(0).Rows(0)(StringTable.GetText("LogicalScreenResolutionHeight", 59936)))
             Dim b_addedLayers As Boolean = False
@@ -395,13 +399,13 @@ Partial Friend Class MelroliaExportForm
         Dim msrsPaidStateBasic As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
         Select Case New Random().Next(1, 4)
             Case 1
-                msrsPaidStateBasic = My.Application.GetRegistrationState1(False)
+                msrsPaidStateBasic = My.Application.VerifyRegistration(False)
             Case 2
-                msrsPaidStateBasic = My.Application.GetRegistrationState2(False)
+                msrsPaidStateBasic = My.Application.VerifyRegistration(False)
             Case 3
-                msrsPaidStateBasic = My.Application.GetRegistrationState3(False)
+                msrsPaidStateBasic = My.Application.VerifyRegistration(False)
             Case 4
-                msrsPaidStateBasic = My.Application.GetRegistrationState4(False)
+                msrsPaidStateBasic = My.Application.VerifyRegistration(False)
         End Select
         Dim b_basic As Boolean = msrsPaidStateBasic <= 0
         SetPanelVisibility(b_basic)
@@ -409,13 +413,13 @@ Partial Friend Class MelroliaExportForm
         Dim msrsPaidState As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
         Select Case New Random().Next(1, 4)
             Case 1
-                msrsPaidState = My.Application.GetRegistrationState1(True)
+                msrsPaidState = My.Application.VerifyRegistration(True)
             Case 2
-                msrsPaidState = My.Application.GetRegistrationState2(True)
+                msrsPaidState = My.Application.VerifyRegistration(True)
             Case 3
-                msrsPaidState = My.Application.GetRegistrationState3(True)
+                msrsPaidState = My.Application.VerifyRegistration(True)
             Case 4
-                msrsPaidState = My.Application.GetRegistrationState4(True)
+                msrsPaidState = My.Application.VerifyRegistration(True)
         End Select
         If CInt(AppUtilities.ScreenInfo.Tables(0).Rows(0)(StringTable.GetText("LogicalScreenResolutionHeight", 59936))) > 800 OrElse msrsPaidState < 2 Then
             Return

@@ -33,11 +33,11 @@ Partial Class MelroliaExportForm
                     ApplyStyle(StringTable.GetText("Insert/Update button", 62624), ContentEvents.ChangeKind.Button, s, True, ElementHelper.GetElementId(nw), Nothing, "", "", False, Nothing, 0)
                     RefreshContentsAfterUndoStack()
                 Else
-                    UndoRedo.ViewOfficeDocumentRibbonGroupItems()
+                    UndoRedo.CancelPendingStep()
                 End If
             End If
         Catch ex As Exception
-            UndoRedo.ViewOfficeDocumentRibbonGroupItems()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.GetText("", 62077), "", False)
             If Not AppUtilities.SilentMode Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)

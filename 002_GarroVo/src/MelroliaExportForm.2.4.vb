@@ -1,4 +1,10 @@
 Partial Friend Class MelroliaExportForm
+    Private m_bUndoRedoProgressIsTemp As Boolean
+    Private m_oUndoRedoProgressImage As Image
+    Private m_oUndoRedoProgressButton As ToolStripButton
+    Private m_eLibraryView As MelroliaLibraryViewEnum
+    Private m_oLibraryMenuIconNormal As Image
+    Private m_oLibraryMenuIconHot As Image
     Private Function MapLibraryViewToItemKind(ByVal e As MelroliaLibraryViewEnum) As ElementTypes.ElementKind
         Dim eReturn As ElementTypes.ElementKind = ElementTypes.ElementKind.None
         Try
@@ -60,19 +66,19 @@ Partial Friend Class MelroliaExportForm
             End If
             Select Case e
                 Case MelroliaLibraryViewEnum.Blocks
-                    pbBlocksFullView.Enabled = tlpBlocks.VerticalScroll.Visible
+                    pbBlocksFullView.Enabled = BlocksLayout.VerticalScroll.Visible
                     pbBlocksSearch.Enabled = pbBlocksFullView.Enabled
                 Case MelroliaLibraryViewEnum.Images
-                    pbImagesFullView.Enabled = tlpImages.VerticalScroll.Visible
+                    pbImagesFullView.Enabled = ContentLayout3.VerticalScroll.Visible
                     pbImagesSearch.Enabled = pbImagesFullView.Enabled
                 Case MelroliaLibraryViewEnum.Buttons
-                    pbButtonsFullView.Enabled = tlpButtons.VerticalScroll.Visible
+                    pbButtonsFullView.Enabled = ContentLayout2.VerticalScroll.Visible
                     pbButtonsSearch.Enabled = pbButtonsFullView.Enabled
                 Case MelroliaLibraryViewEnum.Texts
-                    pbTextsFullView.Enabled = tlpTexts.VerticalScroll.Visible
+                    pbTextsFullView.Enabled = ContentLayout1.VerticalScroll.Visible
                     pbTextsSearch.Enabled = pbTextsFullView.Enabled
                 Case MelroliaLibraryViewEnum.Socials
-                    pbSocialsFullView.Enabled = tlpSocials.VerticalScroll.Visible
+                    pbSocialsFullView.Enabled = ContentLayout4.VerticalScroll.Visible
                     pbSocialsSearch.Enabled = pbSocialsFullView.Enabled
             End Select
             m_eLibraryView = e
@@ -170,9 +176,9 @@ Partial Friend Class MelroliaExportForm
                 DrawUndoRedoProgress(e.ProgressStep, e.ProgressStepMax)
             ElseIf pnlLightbox.Visible Then
                 If e.ProgressStep = 0 OrElse e.ProgressStepMax = 0 Then Exit Sub
-                If lblLoadingProgress.Visible = False Then lblLoadingProgress.Visible = True
-                lblLoadingProgress.Text = StringFormatter.Format(StringTable.GetString("5amW6M3i25ac092128uionu81q3amt5dW-.XYzabcd0", 60395), (e.ProgressStep / e.ProgressStepMax).ToString(StringTable.GetString("6pCU6NLe6YOF-dw", 57842)))
-                lblLoadingProgress.Refresh()
+                If LoadingIndicator.Visible = False Then LoadingIndicator.Visible = True
+                LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("5amW6M3i25ac092128uionu81q3amt5dW-.XYzabcd0", 60395), (e.ProgressStep / e.ProgressStepMax).ToString(StringTable.GetString("6pCU6NLe6YOF-dw", 57842)))
+                LoadingIndicator.Refresh()
             End If
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("8pW-1sOU3uLBn8nYx9PW18Xi2uG6Gcz72oe-0NrX18zVueyksteWnJq0", 63203), "", False) ' Caught error setting library load progress

@@ -3,6 +3,8 @@ Imports System.IO
 Imports System.Drawing.Drawing2D
 
 Partial Friend Class MelroliaExportForm
+    Private Const SETTINGS_FILE_EXT_ONLY As String = ".mle"
+    Private Shared ReadOnly JSON_CREATOR As String = AppUtilities.BackendBaseUrl
 
     Private Sub SetPanelVisibility(ByVal bFade As Boolean)
         Try

@@ -9,6 +9,9 @@ Partial Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
     Implements IEditorHost
     Implements IDocumentHost
+    Private m_bPreviewIsEml As Boolean
+    Private m_sLastFileTitle As String = String.Empty
+    Private m_alstLinkResources As List(Of Net.Mail.LinkedResource)
 
 
 #Region " Saving As Browser "
@@ -20,13 +23,13 @@ Partial Class MelroliaExportForm
                 Dim checkNumber As Integer = New Random().Next(1, 4)
                 Select Case checkNumber
                     Case 1
-                        registrationState = My.Application.VerifyRegistrationA(True)
+                        registrationState = My.Application.VerifyRegistration(True)
                     Case 2
-                        registrationState = My.Application.VerifyRegistrationB(True)
+                        registrationState = My.Application.VerifyRegistration(True)
                     Case 3
-                        registrationState = My.Application.VerifyRegistrationC(True)
+                        registrationState = My.Application.VerifyRegistration(True)
                     Case 4
-                        registrationState = My.Application.VerifyRegistrationD(True)
+                        registrationState = My.Application.VerifyRegistration(True)
                 End Select
                 Dim addTrialNotice As Boolean = registrationState < 1
 
@@ -49,8 +52,8 @@ Partial Class MelroliaExportForm
                 AddHandler Document.ImageLeavesOutput, AddressOf HandleImageDestination
                 SetLightboxVisible(True, True, 0UI)
                 m_iLoadingProgressTotal = 0
-                lblLoadingCount.Text = StringFormatter.Format(StringTable.GetText("", 61045), New String() {})
-                lblLoadingCount.Visible = True
+                LoadingIndicator.Text = StringFormatter.Format(StringTable.GetText("", 61045), New String() {})
+                LoadingIndicator.Visible = True
                 StyleModel.PrepareBrowser(MainBrowser)
 
                 Dim html As String = Document.BuildExportHtml(MainBrowser.Document.Body.OuterHtml, Document.BodyRtl, addTrialNotice, e, Document.BodyWidth, True, False, Document.Preheader, Document.Title, StringTable.GetText("", 60053), False)
@@ -91,8 +94,8 @@ Partial Class MelroliaExportForm
                         AppUtilities.RegisterTempFile(browserPath)
 
                     Case StyleModel.MenuSource.Smart
-                        lblLoadingCount.Text = StringFormatter.Format(StringTable.GetText("", 58550), New String() {}) & StringTable.GetText("", 59775)
-                        lblLoadingCount.Refresh()
+                        LoadingIndicator.Text = StringFormatter.Format(StringTable.GetText("", 58550), New String() {}) & StringTable.GetText("", 59775)
+                        LoadingIndicator.Refresh()
                         CType(Me, msplugin.clsMsPlugin.IMelroliaExportPluginHost).Win7TaskBarReset()
                         Dim previewerPath As String = Path.Combine(My.Application.Info.DirectoryPath, StringTable.GetText("", 61763))
                         If Not File.Exists(previewerPath) Then
@@ -166,8 +169,8 @@ Partial Class MelroliaExportForm
         Try
             Me.m_iLoadingProgressTotal = e.TotExternalImages
             m_iLoadingProgressCurrent += 1
-            If lblLoadingCount.Visible Then
-                lblLoadingCount.Refresh()
+            If LoadingIndicator.Visible Then
+                LoadingIndicator.Refresh()
             End If
 
             Dim outputStream As Stream = Nothing

@@ -7,6 +7,18 @@ Partial Friend Class MelroliaExportForm
     Implements IMelroliaExportPluginHost
     Implements IEditorHost
     Implements IDocumentHost
+    Private m_sPreheaderButtonCaption As String = String.Empty
+    Private m_ePreheaderView As PreheaderView
+    Private m_tTemplateBackground As TemplateBackgroundInfo
+    Private m_imgTPAnimation As Bitmap
+    Private m_aiTPPanelHeights As Integer()
+    Friend Structure TemplateBackgroundInfo
+        Dim iInClientWidth As Integer
+        Dim iInColNum As Integer
+        Dim iOutTotHeight As Integer
+        Dim tOutScrollMinSize As Size
+        Dim bOutNeedsSyncing As Boolean
+    End Structure
 
 #Region "Calculate Layout Dimensions"
     ''' <summary>

@@ -12,6 +12,20 @@ Imports System.Runtime.InteropServices
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bTPDocComplete As Boolean
+    Private m_bPreheaderLoadingData As Boolean
+    Private m_sTPLastSavedTitle As String = String.Empty
+    Private m_sTPLastSavedPreheader As String = String.Empty
+    Private m_ePreheaderPreviewMode As PreviewMode
+    Private m_tPreheaderPreviewIcons As PreheaderPreviewIcons
+    Private m_ePreheaderState As PreheaderState
+    Private m_ePreheaderMobileTransition As MobileTransition
+    Private m_ePreheaderPreviewMobile As MobileOrientation
+    Private Structure PreheaderPreviewIcons
+        Dim DesktopInactive, DesktopActive, MobileInactive, MobileActive As Image
+        Dim MobileVerticalInactive, MobileVerticalActive, MobileHorizontalInactive, MobileHorizontalActive As Image
+        Dim PhoneVertical, PhoneHorizontal, StarIcon, DesktopChromeLeft, DesktopChromeRight, DesktopInboxIcon As Image
+    End Structure
 
 #Region " Preheader Property Changes "
 

@@ -1,4 +1,5 @@
 Partial Friend Class MelroliaExportForm
+    Private m_imgPreheader As Bitmap
 
   Private Sub UpdatePreviewLabels(ByVal m_eGroupIsVertical As Boolean)
     Try

@@ -4,6 +4,9 @@ Imports System.Drawing.Imaging
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_imgTPLastImage As Image
+    Private m_dtPreheaderDateTime As DateTime
+    Private m_tPtPreheaderLastLocation As Point
 
 #Region " Timer Calls "
     Private WithEvents IconTimer As System.Windows.Forms.Timer

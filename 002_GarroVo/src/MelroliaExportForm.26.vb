@@ -8,6 +8,9 @@ Imports System.Drawing.Drawing2D
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bTPHoldWindowBlur As Boolean
+    Private m_eTPLastField As EditField
+    Private m_tUndoRedoLastColor As Color
 
 #Region "Plugin Text Panel"
     Private Sub UpdateButtonImages()
@@ -52,11 +55,11 @@ Partial Friend Class MelroliaExportForm
             End Select
 
             If sFieldId = String.Empty Then Exit Try
-            Dim tElement As HtmlElement = TextPanelBrowser.Document.GetElementById(sFieldId)
+            Dim tElement As HtmlElement = FieldsBrowser.Document.GetElementById(sFieldId)
             If tElement Is Nothing Then Exit Try
             Dim oInput As IHTMLInputElement = TryCast(tElement.DomElement, IHTMLInputElement)
             If oInput Is Nothing Then Exit Try
-            Dim tDocument As mshtml.IHTMLDocument2 = TextPanelBrowser.Document.DomDocument
+            Dim tDocument As mshtml.IHTMLDocument2 = FieldsBrowser.Document.DomDocument
             If tDocument Is Nothing Then Exit Try
             Dim tRange As mshtml.IHTMLTxtRange = TryCast(tDocument.selection.createRange(), mshtml.IHTMLTxtRange)
             If tRange Is Nothing Then Exit Try
@@ -127,7 +130,7 @@ Partial Friend Class MelroliaExportForm
         Try
             Dim sHtml As String = My.Resources.iky
             sHtml = sHtml.Replace("[FONTSIZE]", String.Concat(CStr(CInt(Me.Font.Size)), "px"))
-            TextPanelBrowser.DocumentText = sHtml
+            FieldsBrowser.DocumentText = sHtml
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 60777), "", False)
         End Try
@@ -141,14 +144,14 @@ Partial Friend Class MelroliaExportForm
         Try
             If Not m_bTPDocComplete Then Exit Sub
 
-            Dim tElement As HtmlElement = TextPanelBrowser.Document.GetElementById(StringTable.GetString("", 60640))
+            Dim tElement As HtmlElement = FieldsBrowser.Document.GetElementById(StringTable.GetString("", 60640))
             If tElement IsNot Nothing Then
                 Dim oInput As Object = TryCast(tElement.DomElement, IHTMLInputElement)
                 If oInput IsNot Nothing Then
                     oInput.setAttribute(StringTable.GetString("", 62037), StringFormatter.Format(StringTable.GetString("", 60635)))
                 End If
             End If
-            tElement = TextPanelBrowser.Document.GetElementById(StringTable.GetString("", 61887))
+            tElement = FieldsBrowser.Document.GetElementById(StringTable.GetString("", 61887))
             If tElement IsNot Nothing Then
                 Dim oInput As Object = TryCast(tElement.DomElement, IHTMLInputElement)
                 If oInput IsNot Nothing Then
@@ -171,8 +174,8 @@ Partial Friend Class MelroliaExportForm
     Private Sub AttachWindowHandlers()
         Try
             If Not m_bTPDocComplete Then Exit Sub
-            TextPanelBrowser.Document.Window.AttachEventHandler(StringTable.GetString("", 58579), AddressOf RestartBlurTimer)
-            TextPanelBrowser.Document.Window.AttachEventHandler(StringTable.GetString("", 60334), AddressOf OnBlurTimerTick)
+            FieldsBrowser.Document.Window.AttachEventHandler(StringTable.GetString("", 58579), AddressOf RestartBlurTimer)
+            FieldsBrowser.Document.Window.AttachEventHandler(StringTable.GetString("", 60334), AddressOf OnBlurTimerTick)
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 58830), "", False)
         End Try
@@ -210,7 +213,7 @@ Partial Friend Class MelroliaExportForm
         Dim sSelectedElementId As String = Document.SelectedElementId
         Dim sStyleNameMasterButton As String = sStyleNameCurrent
         If sStyleNameMasterButton = String.Empty Then
-            Dim tItem As StyleItem = CType(StyleComboBox.SelectedItem, StyleItem)
+            Dim tItem As StyleItem = CType(cboStyles.SelectedItem, StyleItem)
             If tItem IsNot Nothing Then
                 sStyleNameMasterButton = tItem.StyleName
                 bStyleNameIsMasterButton = tItem.IsMasterButton
@@ -301,17 +304,17 @@ Partial Friend Class MelroliaExportForm
             ToolbarTimer.Enabled = True
 
             If tEvent.StyleName = String.Empty Then
-                StyleComboBox.SelectedItem = Nothing
+                cboStyles.SelectedItem = Nothing
                 m_oLastValidStyle = Nothing
             Else
                 Dim iCount As Integer
-                For iCount = 0 To StyleComboBox.Items.Count - 1
-                    Dim tStyle As StyleItem = CType(StyleComboBox.Items(iCount), StyleItem)
+                For iCount = 0 To cboStyles.Items.Count - 1
+                    Dim tStyle As StyleItem = CType(cboStyles.Items(iCount), StyleItem)
                     If tEvent.StyleIsMasterButton Then
                         UpdateStyleList(True, tEvent.StyleName, Nothing)
                     ElseIf tStyle IsNot Nothing AndAlso tStyle.StyleName = tEvent.StyleName Then
-                        StyleComboBox.SelectedItem = tStyle
-                        m_oLastValidStyle = CType(StyleComboBox.SelectedItem, StyleItem)
+                        cboStyles.SelectedItem = tStyle
+                        m_oLastValidStyle = CType(cboStyles.SelectedItem, StyleItem)
                         Exit For
                     End If
                 Next iCount

@@ -17,6 +17,7 @@ Imports mshtml
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_oTmrUpdates As Timer
 
 #Region "ControlCallbacks"
 
@@ -32,7 +33,7 @@ Partial Friend Class MelroliaExportForm
                 div = MainBrowser.Document.GetElementById(e.ElementContentId)
             End If
             If div Is Nothing Then Exit Sub
-            div.OuterHtml = e.NewContent
+            div.OuterHtml = e.ControlId
             Dim diva As HtmlElement = Document.GetPreviewDiv(div.Id)
             If diva Is Nothing Then Exit Sub
             Document.UpdateElementSelectionPInStyleDesigner(diva, False)
@@ -52,7 +53,7 @@ Partial Friend Class MelroliaExportForm
             If erg Is Nothing Then Exit Try
             m_bHoldSelectionUpdate = True
             ToolbarTimer.Enabled = False
-            erg.Style.SocialList = e.NewContent
+            erg.Style.SocialList = e.ControlId
             Document.ApplyList(conteElement, erg)
             conteElement.InnerHtml = erg.ListXhtml
         Catch ex As Exception
@@ -86,7 +87,7 @@ Partial Friend Class MelroliaExportForm
             If Document Is Nothing Then Exit Sub
             If e Is Nothing Then Exit Sub
             If e.ContentType <> ContentEvents.ChangeKind.BodyRTL Then Exit Sub
-            Document.BodyRtl = (e.NumericValue <> 0)
+            Document.BodyRtl = (e.Position <> 0)
         Catch Ex As Exception
             AppUtilities.LogError(Ex, StringTable.GetString("", 62696), "", False)
         End Try
@@ -97,7 +98,7 @@ Partial Friend Class MelroliaExportForm
             If e Is Nothing Then Exit Sub
             If e.ContentType <> ContentEvents.ChangeKind.CellStyle Then Exit Sub
             If e.ElementId = String.Empty Then Exit Sub
-            Dim c As String = e.NewContent
+            Dim c As String = e.ControlId
             If c = String.Empty Then Exit Sub
             Dim css As New StyleModel.CellFormat(c)
             Dim tables = MainBrowser.Document.All(e.ElementId)
@@ -117,7 +118,7 @@ Partial Friend Class MelroliaExportForm
             If e Is Nothing Then Exit Sub
             If e.ContentType <> ContentEvents.ChangeKind.CellLockStyle Then Exit Sub
             If e.ElementId = String.Empty Then Exit Sub
-            Dim LockStyle As Boolean = e.NumericValue <> 0
+            Dim LockStyle As Boolean = e.Position <> 0
             Dim tables = MainBrowser.Document.All(e.ElementId)
             If tables Is Nothing Then Exit Sub
             tables.SetAttribute(StringTable.GetString("", 60357), CStr(IIf(LockStyle, StringTable.GetString("", 62646), StringTable.GetString("", 58604))))
@@ -189,7 +190,7 @@ Partial Friend Class MelroliaExportForm
                                 Document.RefreshLayout(True)
                                 ApplyStyle(StringTable.GetString("", 60489), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                             Else
-                                UndoRedo.Restore()
+                                UndoRedo.CancelPendingStep()
                             End If
                         Case GarroVo.frmBlockAddConfirm.MelroliaBlockWidthCheckResult.Undo
                             NoUpdate = True

@@ -31,17 +31,17 @@ Partial Friend Class MelroliaExportForm
             Dim product As AppUtilities.RegistrationData = Nothing
             Select Case productIndex
                 Case 1
-                    registrationState = My.Application.GetProductState1(False)
-                    product = My.Application.Product1
+                    registrationState = My.Application.VerifyRegistration(False)
+                    product = My.Application.ProductCode
                 Case 2
-                    registrationState = My.Application.GetProductState2(False)
-                    product = My.Application.Product2
+                    registrationState = My.Application.VerifyRegistration(False)
+                    product = My.Application.ProductCode
                 Case 3
-                    registrationState = My.Application.GetProductState3(False)
-                    product = My.Application.Product3
+                    registrationState = My.Application.VerifyRegistration(False)
+                    product = My.Application.ProductCode
                 Case 4
-                    registrationState = My.Application.GetProductState4(False)
-                    product = My.Application.Product4
+                    registrationState = My.Application.VerifyRegistration(False)
+                    product = My.Application.ProductCode
             End Select
             e.Result = New UpdateCheckResult(UpdateStatus.Invalid, String.Empty, String.Empty, Nothing, registrationState)
             Dim latestVersion As String = String.Empty

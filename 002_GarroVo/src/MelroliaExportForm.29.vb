@@ -8,6 +8,8 @@ Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost,
                 IEditorHost, IDocumentHost
+    Private m_bAsyncUpdateCheck As Boolean
+    Private m_bShown As Boolean
 
     Private Sub OnWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
         Try

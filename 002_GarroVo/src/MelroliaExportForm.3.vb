@@ -6,6 +6,8 @@ Partial Friend Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
     Implements IDocumentHost
     Implements IEditorHost
+    Private m_sLastTextContextWord As String = String.Empty
+    Private m_tLastTextContextMousePos As Point
 
 
 #Region "MMC - Main Menu Context Menu"

@@ -8,6 +8,12 @@ Partial Friend Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
     Implements IEditorHost
     Implements IDocumentHost
+    Private m_bSetupComplete As Boolean
+    Private m_iSetupBytesReceived As Long
+    Private m_sSetupTempFile As String = String.Empty
+    Private m_iSetupTotBytes As Long
+    Private m_iSetupProgress As Integer
+    Private Const WHEEL_DELTA As Integer = 120
 
 #Region "Registration"
 
@@ -17,13 +23,13 @@ Partial Friend Class MelroliaExportForm
             Dim state As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
             Select Case New Random().Next(1, 4)
                 Case 1
-                    state = My.Application.wg(False)
+                    state = My.Application.VerifyRegistration(False)
                 Case 2
-                    state = My.Application.wk(False)
+                    state = My.Application.VerifyRegistration(False)
                 Case 3
-                    state = My.Application.wm(False)
+                    state = My.Application.VerifyRegistration(False)
                 Case 4
-                    state = My.Application.wo(False)
+                    state = My.Application.VerifyRegistration(False)
             End Select
 
             Dim bShowExtra As Boolean = CBool(If(state < 1, False, AppUtilities.GetSetting(StringTable.htk("", 62674), False) = True))
@@ -46,17 +52,17 @@ Partial Friend Class MelroliaExportForm
             Dim product As AppUtilities.RegistrationData = Nothing
             Select Case iCheck
                 Case 1
-                    state = My.Application.wg(False)
-                    product = My.Application.huc
+                    state = My.Application.VerifyRegistration(False)
+                    product = My.Application.ProductCode
                 Case 2
-                    state = My.Application.wk(False)
-                    product = My.Application.hud
+                    state = My.Application.VerifyRegistration(False)
+                    product = My.Application.ProductCode
                 Case 3
-                    state = My.Application.wm(False)
-                    product = My.Application.hue
+                    state = My.Application.VerifyRegistration(False)
+                    product = My.Application.ProductCode
                 Case 4
-                    state = My.Application.wo(False)
-                    product = My.Application.huf
+                    state = My.Application.VerifyRegistration(False)
+                    product = My.Application.ProductCode
             End Select
 
             If state < 1 Then Exit Sub

@@ -1,6 +1,20 @@
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bIsLoadTemplate As Boolean
+    Private m_bSkipCoorRegSave As Boolean
+    Private m_bDocComplete As Boolean
+    Private m_eRunMode As msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum
+    Private m_oHostFontList As ToolStripControlHost
+    Private m_oHostFontSize As ToolStripControlHost
+    Private m_oZoomUndoRenderer As AppUtilities.ZoomRenderer
+    Private m_ofsTPNotifications As ObjectForScriptingTitlePreheader
+    Private m_objBrowserEvents As ObjectForScriptingMainBrowser
+    'Library ids of the "add new" tiles (real library items have positive ids)
+        Private Const TEXTLIBRARY_ADDNEW As Integer = -1
+        Private Const BUTTONLIBRARY_ADDNEW As Integer = -2
+        Private Const SOCIALLIBRARY_ADDNEW As Integer = -3
+        Private Const IMAGELIBRARY_DRAG_FROM_PC As Integer = -4
 
     Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs)
 
@@ -11,13 +25,13 @@ Partial Friend Class MelroliaExportForm
         Dim iRnd As Integer = New Random().Next(1, 4)
         Select Case iRnd
             Case 1
-                eRegState = My.Application.CheckRegistration1(False)
+                eRegState = My.Application.VerifyRegistration(False)
             Case 2
-                eRegState = My.Application.CheckRegistration2(False)
+                eRegState = My.Application.VerifyRegistration(False)
             Case 3
-                eRegState = My.Application.CheckRegistration3(False)
+                eRegState = My.Application.VerifyRegistration(False)
             Case 4
-                eRegState = My.Application.CheckRegistration4(False)
+                eRegState = My.Application.VerifyRegistration(False)
         End Select
 
         SetPanelVisibility(eRegState <= 0)
@@ -157,11 +171,11 @@ Partial Friend Class MelroliaExportForm
         Dim oVistaRendered As New AppUtilities.ToolStripRenderer(True, AppUtilities.SPECIAL_GREY)
         oVistaRendered.AccentColour = AppUtilities.SPECIAL_GREY
         TextPanel.Renderer = oVistaRendered
-        ToolStrip2.Renderer = oVistaRendered
-        ToolStrip3.Renderer = oVistaRendered
-        ToolStrip4.Renderer = oVistaRendered
-        ToolStrip5.Renderer = oVistaRendered
-        ToolStrip6.Renderer = oVistaRendered
+        ToolPanel1.Renderer = oVistaRendered
+        ToolPanel2.Renderer = oVistaRendered
+        ToolPanel3.Renderer = oVistaRendered
+        ToolPanel4.Renderer = oVistaRendered
+        BlockPanel.Renderer = oVistaRendered
 
         m_oZoomUndoRenderer = New AppUtilities.ZoomRenderer
         tspUndo.Renderer = m_oZoomUndoRenderer
@@ -181,14 +195,14 @@ Partial Friend Class MelroliaExportForm
 
         BlocksComboBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
         BlocksComboBox.ForeColor = Color.White
-        TextsComboBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
-        TextsComboBox.ForeColor = Color.White
-        ImagesComboBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
-        ImagesComboBox.ForeColor = Color.White
-        ButtonsComboBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
-        ButtonsComboBox.ForeColor = Color.White
-        SocialsComboBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
-        SocialsComboBox.ForeColor = Color.White
+        ContentComboBox1.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ContentComboBox1.ForeColor = Color.White
+        ContentComboBox3.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ContentComboBox3.ForeColor = Color.White
+        ContentComboBox2.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ContentComboBox2.ForeColor = Color.White
+        ContentComboBox4.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ContentComboBox4.ForeColor = Color.White
 
         For Each oControl As Control In pnlStyles.Controls
             If TypeOf oControl Is Label Then
@@ -243,10 +257,10 @@ Partial Friend Class MelroliaExportForm
         TextsSearchButton.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
 
         BlocksHeaderPanel.BackColor = BlocksPanel.BackColor
-        ImagesHeaderPanel.BackColor = ImagesPanel.BackColor
-        TextsHeaderPanel.BackColor = TextsPanel.BackColor
-        ButtonsHeaderPanel.BackColor = ButtonsPanel.BackColor
-        SocialsHeaderPanel.BackColor = SocialsPanel.BackColor
+        ImagesHeaderPanel.BackColor = ContentPanel3.BackColor
+        TextsHeaderPanel.BackColor = ContentPanel1.BackColor
+        ButtonsHeaderPanel.BackColor = ContentPanel2.BackColor
+        SocialsHeaderPanel.BackColor = ContentPanel4.BackColor
 
         tlpTPFields.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
         templateBox.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
@@ -269,28 +283,28 @@ Partial Friend Class MelroliaExportForm
             .Text = StringFormatter.Format("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
-        ToolStrip2.BackColor = Me.BackColor
-        With ToolStrip2.OverflowButton
+        ToolPanel1.BackColor = Me.BackColor
+        With ToolPanel1.OverflowButton
             .Text = StringFormatter.Format("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
-        ToolStrip3.BackColor = Me.BackColor
-        With ToolStrip3.OverflowButton
+        ToolPanel2.BackColor = Me.BackColor
+        With ToolPanel2.OverflowButton
             .Text = StringFormatter.Format("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
-        ToolStrip4.BackColor = Me.BackColor
-        With ToolStrip4.OverflowButton
+        ToolPanel3.BackColor = Me.BackColor
+        With ToolPanel3.OverflowButton
             .Text = StringFormatter.Format("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
-        ToolStrip5.BackColor = Me.BackColor
-        With ToolStrip5.OverflowButton
+        ToolPanel4.BackColor = Me.BackColor
+        With ToolPanel4.OverflowButton
             .Text = StringFormatter.Format("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
-        ToolStrip6.BackColor = Me.BackColor
-        With ToolStrip6.OverflowButton
+        BlockPanel.BackColor = Me.BackColor
+        With BlockPanel.OverflowButton
             .Text = StringFormatter.Format("toolstrip.toolbartitle.texttoolsheading,,", New String() {})
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
@@ -305,8 +319,8 @@ Partial Friend Class MelroliaExportForm
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.registeringeasydropeventtoolsets,,", New String() {}), False)
 
-        TextsComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
-        TextsComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+        ContentComboBox1.AutoCompleteSource = AutoCompleteSource.ListItems
+        ContentComboBox1.AutoCompleteMode = AutoCompleteMode.SuggestAppend
 
         TextAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
         TextAddNew.Tag = TEXTLIBRARY_ADDNEW
@@ -317,8 +331,8 @@ Partial Friend Class MelroliaExportForm
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.registeringeasydropeventsocial,,", New String() {}), False)
 
-        ImagesComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
-        ImagesComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+        ContentComboBox3.AutoCompleteSource = AutoCompleteSource.ListItems
+        ContentComboBox3.AutoCompleteMode = AutoCompleteMode.SuggestAppend
 
         ImageAddNew.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Images, 0)
         ImageAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
@@ -329,8 +343,8 @@ Partial Friend Class MelroliaExportForm
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.registeringeasydropeventbutton,,", New String() {}), False)
 
-        ButtonsComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
-        ButtonsComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+        ContentComboBox2.AutoCompleteSource = AutoCompleteSource.ListItems
+        ContentComboBox2.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         ButtonAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
         ButtonAddNew.Tag = BUTTONLIBRARY_ADDNEW
         ButtonAddNew.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Buttons, 0)
@@ -340,8 +354,8 @@ Partial Friend Class MelroliaExportForm
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.registeringeasydropeventforms,,", New String() {}), False)
 
-        SocialsComboBox.AutoCompleteSource = AutoCompleteSource.ListItems
-        SocialsComboBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+        ContentComboBox4.AutoCompleteSource = AutoCompleteSource.ListItems
+        ContentComboBox4.AutoCompleteMode = AutoCompleteMode.SuggestAppend
 
         SocialAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
         SocialAddNew.Tag = SOCIALLIBRARY_ADDNEW
@@ -393,11 +407,11 @@ Partial Friend Class MelroliaExportForm
         PasteButton.Enabled = False
         PasteButton.Enabled = CanPasteFromClipboard
         TextPanel.CanOverflow = True
-        ToolStrip2.CanOverflow = True
-        ToolStrip3.CanOverflow = True
-        ToolStrip4.CanOverflow = True
-        ToolStrip5.CanOverflow = True
-        ToolStrip6.CanOverflow = True
+        ToolPanel1.CanOverflow = True
+        ToolPanel2.CanOverflow = True
+        ToolPanel3.CanOverflow = True
+        ToolPanel4.CanOverflow = True
+        BlockPanel.CanOverflow = True
 
         SetupUseAdvancedGoogle()
 

@@ -9,12 +9,16 @@ Partial Friend Class MelroliaExportForm
                 IEditorHost,
                 IDocumentHost
 
+    Private m_bShowingWelcome As Boolean
+    Private m_sCmdLineArgs As String = String.Empty
+    Private m_eStateBeforeCheck As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
+    Private Const AUTOSAVE_RPTDELAY As Integer = 5000
     '  Sets taskbar icon actions
     Private Sub RebuildTaskbarJumpList()
 
         Try
 
-            If Not My.Application.IsJumpListSupported Then
+            If Not My.Application.IsWin7OrMore Then
                 Return
             End If
 
@@ -129,7 +133,7 @@ Partial Friend Class MelroliaExportForm
             LayoutPreviewPanel(ContentPanel)
             LayoutPreviewPanel(StylePanel)
             LayoutPreviewPanel(LayoutPanel)
-            LayoutPreviewPanel(ImagePanel)
+            LayoutPreviewPanel(ToolPanel1)
             PageBackColorCombo.Visible = False
             AttachWindowHooks(Me.Handle)
             FocusBrowserDocument()
@@ -137,13 +141,13 @@ Partial Friend Class MelroliaExportForm
             Dim intx As Integer = New System.Random().Next(1, 4)
             Select Case intx
                 Case 1
-                    regState = My.Application.ValidateLicense1(False)
+                    regState = My.Application.VerifyRegistration(False)
                 Case 2
-                    regState = My.Application.ValidateLicense2(False)
+                    regState = My.Application.VerifyRegistration(False)
                 Case 3
-                    regState = My.Application.ValidateLicense3(False)
+                    regState = My.Application.VerifyRegistration(False)
                 Case 4
-                    regState = My.Application.ValidateLicense4(False)
+                    regState = My.Application.VerifyRegistration(False)
             End Select
 
             If regState < AppUtilities.MelroliaRegistrationStateEnum.Basic Then
@@ -178,13 +182,13 @@ Partial Friend Class MelroliaExportForm
             intx = New System.Random().Next(1, 4)
             Select Case intx
                 Case 1
-                    Me.m_eStateBeforeCheck = My.Application.ValidateLicense1(True)
+                    Me.m_eStateBeforeCheck = My.Application.VerifyRegistration(True)
                 Case 2
-                    Me.m_eStateBeforeCheck = My.Application.ValidateLicense2(True)
+                    Me.m_eStateBeforeCheck = My.Application.VerifyRegistration(True)
                 Case 3
-                    Me.m_eStateBeforeCheck = My.Application.ValidateLicense3(True)
+                    Me.m_eStateBeforeCheck = My.Application.VerifyRegistration(True)
                 Case 4
-                    Me.m_eStateBeforeCheck = My.Application.ValidateLicense4(True)
+                    Me.m_eStateBeforeCheck = My.Application.VerifyRegistration(True)
             End Select
 
             bgmSignatureValidation.RunWorkerAsync()

@@ -7,6 +7,8 @@ Partial Friend Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
     Implements IEditorHost
     Implements IDocumentHost
+    Private m_bActivated As Boolean
+    Private m_eRestoreWinState As FormWindowState
 
     Private Sub CloseDocument()
         Try
@@ -75,16 +77,16 @@ Partial Friend Class MelroliaExportForm
             End If
             Dim panel As Panel = Nothing
             Select Case True
-                Case (control Is BlocksLibraryPanel)
-                    panel = BlocksLibraryPanel
-                Case (control Is TextLibraryPanel)
-                    panel = TextLibraryPanel
-                Case (control Is ImageLibraryPanel)
-                    panel = ImageLibraryPanel
-                Case (control Is ButtonLibraryPanel)
-                    panel = ButtonLibraryPanel
-                Case (control Is SocialLibraryPanel)
-                    panel = SocialLibraryPanel
+                Case (control Is BlocksScrollPanel)
+                    panel = BlocksScrollPanel
+                Case (control Is ContentScrollPanel1)
+                    panel = ContentScrollPanel1
+                Case (control Is ContentScrollPanel3)
+                    panel = ContentScrollPanel3
+                Case (control Is ContentScrollPanel2)
+                    panel = ContentScrollPanel2
+                Case (control Is ContentScrollPanel4)
+                    panel = ContentScrollPanel4
             End Select
             If panel IsNot Nothing AndAlso TypeOf panel.Tag Is LibraryTooltipData Then
                 tooltipData = CType(panel.Tag, LibraryTooltipData)
@@ -148,16 +150,16 @@ Partial Friend Class MelroliaExportForm
             End If
             Dim panel As Panel = Nothing
             Select Case True
-                Case (control Is BlocksLibraryPanel)
-                    panel = BlocksLibraryPanel
-                Case (control Is TextLibraryPanel)
-                    panel = TextLibraryPanel
-                Case (control Is ImageLibraryPanel)
-                    panel = ImageLibraryPanel
-                Case (control Is ButtonLibraryPanel)
-                    panel = ButtonLibraryPanel
-                Case (control Is SocialLibraryPanel)
-                    panel = SocialLibraryPanel
+                Case (control Is BlocksScrollPanel)
+                    panel = BlocksScrollPanel
+                Case (control Is ContentScrollPanel1)
+                    panel = ContentScrollPanel1
+                Case (control Is ContentScrollPanel3)
+                    panel = ContentScrollPanel3
+                Case (control Is ContentScrollPanel2)
+                    panel = ContentScrollPanel2
+                Case (control Is ContentScrollPanel4)
+                    panel = ContentScrollPanel4
             End Select
             If panel IsNot Nothing AndAlso TypeOf panel.Tag Is LibraryTooltipData Then
                 tooltipData = CType(panel.Tag, LibraryTooltipData)
@@ -213,7 +215,7 @@ Partial Friend Class MelroliaExportForm
             If WindowState <> FormWindowState.Minimized Then
                 Me.m_eRestoreWinState = WindowState
             End If
-            If TextPanel.Parent IsNot ToolbarLayout Then
+            If TextPanel.Parent IsNot TemplatePanelHost Then
                 Return
             End If
             Dim panelRect As Rectangle = TextPanel.ClientRectangle
@@ -300,14 +302,14 @@ Partial Friend Class MelroliaExportForm
             End If
             TextPanel.Visible = False
             TextPanel.Parent = Me
-            ImagePanel.Visible = False
-            ImagePanel.Parent = Me
-            ButtonPanel.Visible = False
-            ButtonPanel.Parent = Me
-            SocialPanel.Visible = False
-            SocialPanel.Parent = Me
-            CellPanel.Visible = False
-            CellPanel.Parent = Me
+            ToolPanel1.Visible = False
+            ToolPanel1.Parent = Me
+            ToolPanel2.Visible = False
+            ToolPanel2.Parent = Me
+            ToolPanel3.Visible = False
+            ToolPanel3.Parent = Me
+            ToolPanel4.Visible = False
+            ToolPanel4.Parent = Me
             BlockPanel.Visible = False
             BlockPanel.Parent = Me
             topPadding = DpiScaler.Scale(21)
@@ -318,9 +320,9 @@ Partial Friend Class MelroliaExportForm
                 PreheaderPanel.Parent = Me
                 panelPadding = topPadding
             Else
-                PreheaderPanel.Parent = ToolbarLayout
+                PreheaderPanel.Parent = TemplatePanelHost
                 PreheaderLabel.Margin = New Padding(3, labelMargin, 0, DpiScaler.Scale(1))
-                ToolbarLayout.SetCellPosition(PreheaderPanel, New TableLayoutPanelCellPosition(0, 0))
+                TemplatePanelHost.SetCellPosition(PreheaderPanel, New TableLayoutPanelCellPosition(0, 0))
                 PreheaderPanel.Visible = True
                 PreheaderPanel.Padding = New Padding(0, DpiScaler.Scale(17), 0, 0)
                 panelPadding = DpiScaler.Scale(4)
@@ -331,32 +333,32 @@ Partial Friend Class MelroliaExportForm
                     toolbar = TextPanel
                     toolbar.Margin = New Padding(DpiScaler.Scale(3), 0, 0, 0)
                 Case ElementTypes.ElementKind.Image
-                    toolbar = ImagePanel
+                    toolbar = ToolPanel1
                 Case ElementTypes.ElementKind.Button
-                    toolbar = ButtonPanel
+                    toolbar = ToolPanel2
                 Case ElementTypes.ElementKind.Social
-                    toolbar = SocialPanel
+                    toolbar = ToolPanel3
                 Case ElementTypes.ElementKind.Cell
-                    toolbar = CellPanel
+                    toolbar = ToolPanel4
                 Case ElementTypes.ElementKind.Block
                     toolbar = BlockPanel
                     UpdateBlockStyleVisibility()
             End Select
             If toolbar Is Nothing Then
                 If m_ePreheaderView = PreheaderView.Hidden Then
-                    PreheaderPanel.Parent = ToolbarLayout
+                    PreheaderPanel.Parent = TemplatePanelHost
                     PreheaderLabel.Margin = New Padding(3, labelMargin, 0, DpiScaler.Scale(1))
-                    ToolbarLayout.SetCellPosition(PreheaderPanel, New TableLayoutPanelCellPosition(0, 0))
+                    TemplatePanelHost.SetCellPosition(PreheaderPanel, New TableLayoutPanelCellPosition(0, 0))
                     PreheaderPanel.Padding = New Padding(0, DpiScaler.Scale(17), 0, 0)
                     PreheaderPanel.Visible = True
                 End If
             Else
-                toolbar.Parent = ToolbarLayout
+                toolbar.Parent = TemplatePanelHost
                 toolbar.Padding = New Padding(0, panelPadding, 0, 0)
                 If m_ePreheaderView = PreheaderView.Hidden Then
-                    ToolbarLayout.SetCellPosition(toolbar, New TableLayoutPanelCellPosition(0, 0))
+                    TemplatePanelHost.SetCellPosition(toolbar, New TableLayoutPanelCellPosition(0, 0))
                 Else
-                    ToolbarLayout.SetCellPosition(toolbar, New TableLayoutPanelCellPosition(0, 3))
+                    TemplatePanelHost.SetCellPosition(toolbar, New TableLayoutPanelCellPosition(0, 3))
                 End If
                 toolbar.Dock = DockStyle.Fill
                 toolbar.Visible = True
@@ -369,10 +371,10 @@ Partial Friend Class MelroliaExportForm
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 59694), "", False)
             TextPanel.Visible = False
-            ImagePanel.Visible = False
-            ButtonPanel.Visible = False
-            SocialPanel.Visible = False
-            CellPanel.Visible = False
+            ToolPanel1.Visible = False
+            ToolPanel2.Visible = False
+            ToolPanel3.Visible = False
+            ToolPanel4.Visible = False
             BlockPanel.Visible = False
         End Try
     End Sub

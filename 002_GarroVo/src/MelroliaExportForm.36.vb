@@ -1,6 +1,10 @@
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bMouseIsDown As Boolean
+    Private m_bIsSelectionExtension As Boolean
+    Private m_sImageRectErrMsg As String = String.Empty
+    Private Const WM_PAINT As Integer = &HF
 
     Private Property CurrentEditMode As StyleModel.EditAction
 
@@ -198,7 +202,7 @@ Partial Friend Class MelroliaExportForm
             If bIsLoading Then
                 m_iLoadingProgressCurrent = m.x_iCurrentProgressStep
                 m_iLoadingProgressTotal = m.x_iTotalProgressSteps
-                lblLightboxWait.Refresh()
+                LoadingIndicator.Refresh()
             End If
         Catch ex As Exception
             AppUtilities.LogError(ex, , "", False)
@@ -207,8 +211,8 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub OnLoadingStarted(ByVal e As Object, ByVal m As System.EventArgs)
 
-        lblLightboxWait.Text = StringFormatter.Format("LIGHTBOX_waiting")
-        lblLightboxWait.Visible = True
+        LoadingIndicator.Text = StringFormatter.Format("LIGHTBOX_waiting")
+        LoadingIndicator.Visible = True
         m_iLoadingProgressTotal = 0
 
         SetLightboxVisible(True, False, 0UI)

@@ -1,6 +1,10 @@
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_sLastResizedImage As String = String.Empty
+    Private m_sLastResizedColumn As String = String.Empty
+    Private m_tImageRectInfo As StyleModel.ImageRectState
+    Private m_eLastResizedImageType As StyleModel.CompositeMode
 
     Private Sub ShowProgressMessage(sender As Object, m As StyleModel.ProgressEventArgs)
         Static bMessageShown As Boolean = False
@@ -8,7 +12,7 @@ Partial Friend Class MelroliaExportForm
             If m.kwy > 0 AndAlso AppUtilities.GetSetting(StringTable.htk("", 57927), False) = False Then
                 m_iLoadingProgressCurrent = 0
                 m_iLoadingProgressTotal = 0
-                ixr.Refresh()
+                LoadingIndicator.Refresh()
                 Dim sText As String = String.Empty
                 If m.kwy = 1 Then
                     sText = StringFormatter.Format(StringTable.htk("", 62555)) & StringTable.htk("", 63510)

@@ -3,6 +3,12 @@ Imports mshtml
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bFormClosing As Boolean
+    Private m_sLastResizedRow As String = String.Empty
+    Private m_sContextRow As String = String.Empty
+    Private m_oDragMoveImage As Image
+    Private m_ulSelectionLastClickTime As ULong
+    Private Const SELECTIONCYCLEMAXTIME As ULong = 500
 
     Private Sub HandleElementMouseDown(ByVal tMousePosition As System.Drawing.Point, _
                     ByVal eElement As HtmlElement, ByVal bExtend As Boolean, _

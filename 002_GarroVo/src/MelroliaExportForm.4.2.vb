@@ -1,4 +1,5 @@
 Partial Friend Class MelroliaExportForm
+    Private m_bMenuOnQuickAction As Boolean
 
     Private WithEvents MenuOpenTimer As Timer
 

@@ -1,5 +1,9 @@
 Partial Class MelroliaExportForm
 	Inherits System.Windows.Forms.Form
+    Private Const DESIGN_MENU_BORDER As Integer = 10
+    Private Const DESIGN_MENU_SIZE_HEIGHT As Integer = 79
+    Private Const DESIGN_MENU_LABEL_HEIGHT As Integer = 22
+    Private Const WM_CONTEXTMENU As Integer = &H7B
 
 	Private components As System.ComponentModel.IContainer
 
@@ -26,7 +30,7 @@ Partial Class MelroliaExportForm
 	Friend WithEvents BackgroundWorker7 As System.ComponentModel.BackgroundWorker
 	Friend WithEvents BackgroundWorker8 As System.ComponentModel.BackgroundWorker
 	Friend WithEvents pnlLightbox As MenuPanel
-	Friend WithEvents LightboxLabel As Label
+	Friend WithEvents LoadingIndicator As Label
 	Friend WithEvents tlpMain As FocusScrollTableLayoutPanel
 	Friend WithEvents StylesHeaderLayout As TableLayoutPanel
 	Friend WithEvents StylesTitleLabel As Label
@@ -46,7 +50,7 @@ Partial Class MelroliaExportForm
 	Friend WithEvents tlpLibraries As TableLayoutPanel
 	Friend WithEvents LibrariesInfoLabel As Label
 	Friend WithEvents LibrariesElements As ElementTypes
-	Friend WithEvents EditorLayout As FocusScrollTableLayoutPanel
+	Friend WithEvents TemplatePanelHost As FocusScrollTableLayoutPanel
 	Friend WithEvents tlpTPFields As FocusScrollTableLayoutPanel
 	Friend WithEvents lblTPTitle As Label
 	Friend WithEvents lblTPPreheder As Label
@@ -123,7 +127,7 @@ Partial Class MelroliaExportForm
 	Friend WithEvents SavePagePicture As PictureBox
 	Friend WithEvents DeletePagePicture As PictureBox
 	Friend WithEvents StyleExtraPicture As PictureBox
-	Friend WithEvents StylesComboBox As BlockComboBox
+	Friend WithEvents cboStyles As BlockComboBox
 	Friend WithEvents StylesSidePanel As MenuPanel
 	Friend WithEvents ToolPanel1 As CustomToolStrip
 	Friend WithEvents ToolPanel1Button1 As ToolStripButton
@@ -250,7 +254,7 @@ Partial Class MelroliaExportForm
 		Me.BackgroundWorker7 = New System.ComponentModel.BackgroundWorker()
 		Me.BackgroundWorker8 = New System.ComponentModel.BackgroundWorker()
 		Me.pnlLightbox = New MenuPanel()
-		Me.LightboxLabel = New System.Windows.Forms.Label()
+		Me.LoadingIndicator = New System.Windows.Forms.Label()
 		Me.tlpMain = New FocusScrollTableLayoutPanel()
 		Me.StylesHeaderLayout = New System.Windows.Forms.TableLayoutPanel()
 		Me.StylesTitleLabel = New System.Windows.Forms.Label()
@@ -270,7 +274,7 @@ Partial Class MelroliaExportForm
 		Me.tlpLibraries = New System.Windows.Forms.TableLayoutPanel()
 		Me.LibrariesInfoLabel = New System.Windows.Forms.Label()
 		Me.LibrariesElements = New ElementTypes()
-		Me.EditorLayout = New FocusScrollTableLayoutPanel()
+		Me.TemplatePanelHost = New FocusScrollTableLayoutPanel()
 		Me.tlpTPFields = New FocusScrollTableLayoutPanel()
 		Me.lblTPTitle = New System.Windows.Forms.Label()
 		Me.lblTPPreheder = New System.Windows.Forms.Label()
@@ -347,7 +351,7 @@ Partial Class MelroliaExportForm
 		Me.SavePagePicture = New System.Windows.Forms.PictureBox()
 		Me.DeletePagePicture = New System.Windows.Forms.PictureBox()
 		Me.StyleExtraPicture = New System.Windows.Forms.PictureBox()
-		Me.StylesComboBox = New BlockComboBox()
+		Me.cboStyles = New BlockComboBox()
 		Me.StylesSidePanel = New MenuPanel()
 		Me.ToolPanel1 = New CustomToolStrip()
 		Me.ToolPanel1Button1 = New System.Windows.Forms.ToolStripButton()
@@ -474,7 +478,7 @@ Partial Class MelroliaExportForm
 		Me.LogoPanel.SuspendLayout()
 		CType(Me.LogoPicture, System.ComponentModel.ISupportInitialize).BeginInit()
 		Me.tlpLibraries.SuspendLayout()
-		Me.EditorLayout.SuspendLayout()
+		Me.TemplatePanelHost.SuspendLayout()
 		Me.tlpTPFields.SuspendLayout()
 		Me.FieldButtonsLayout.SuspendLayout()
 		CType(Me.FieldUpPicture, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -691,7 +695,7 @@ Partial Class MelroliaExportForm
 		'pnlLightbox
 		'
 		Me.pnlLightbox.BackgroundImageLayout = ImageLayout.None
-		Me.pnlLightbox.Controls.Add(Me.LightboxLabel)
+		Me.pnlLightbox.Controls.Add(Me.LoadingIndicator)
 		Me.pnlLightbox.Cursor = Cursors.Default
 		Me.pnlLightbox.Location = New System.Drawing.Point(0, 0)
 		Me.pnlLightbox.Margin = New System.Windows.Forms.Padding(0)
@@ -700,19 +704,19 @@ Partial Class MelroliaExportForm
 		Me.pnlLightbox.TabIndex = 1
 		Me.pnlLightbox.Visible = False
 		'
-		'LightboxLabel
+		'LoadingIndicator
 		'
-		Me.LightboxLabel.AutoEllipsis = True
-		Me.LightboxLabel.BackColor = Color.Transparent
-		Me.LightboxLabel.Cursor = Cursors.Default
-		Me.LightboxLabel.Dock = DockStyle.Fill
-		Me.LightboxLabel.ImageAlign = ContentAlignment.MiddleLeft
-		Me.LightboxLabel.Location = New System.Drawing.Point(0, 0)
-		Me.LightboxLabel.Name = StringTable.htk("", 59068)
-		Me.LightboxLabel.Size = New System.Drawing.Size(20, 20)
-		Me.LightboxLabel.TabIndex = 0
-		Me.LightboxLabel.TextAlign = ContentAlignment.MiddleCenter
-		Me.LightboxLabel.Visible = False
+		Me.LoadingIndicator.AutoEllipsis = True
+		Me.LoadingIndicator.BackColor = Color.Transparent
+		Me.LoadingIndicator.Cursor = Cursors.Default
+		Me.LoadingIndicator.Dock = DockStyle.Fill
+		Me.LoadingIndicator.ImageAlign = ContentAlignment.MiddleLeft
+		Me.LoadingIndicator.Location = New System.Drawing.Point(0, 0)
+		Me.LoadingIndicator.Name = StringTable.htk("", 59068)
+		Me.LoadingIndicator.Size = New System.Drawing.Size(20, 20)
+		Me.LoadingIndicator.TabIndex = 0
+		Me.LoadingIndicator.TextAlign = ContentAlignment.MiddleCenter
+		Me.LoadingIndicator.Visible = False
 		'
 		'tlpMain
 		'
@@ -723,7 +727,7 @@ Partial Class MelroliaExportForm
 		Me.tlpMain.Controls.Add(Me.StylesHeaderLayout, 2, 1)
 		Me.tlpMain.Controls.Add(Me.MenuLayout, 0, 0)
 		Me.tlpMain.Controls.Add(Me.tlpLibraries, 0, 2)
-		Me.tlpMain.Controls.Add(Me.EditorLayout, 1, 1)
+		Me.tlpMain.Controls.Add(Me.TemplatePanelHost, 1, 1)
 		Me.tlpMain.Controls.Add(Me.pnlLeft, 0, 3)
 		Me.tlpMain.Controls.Add(Me.LibrariesHeaderLayout, 0, 1)
 		Me.tlpMain.Controls.Add(Me.RightLayout, 2, 2)
@@ -1022,36 +1026,36 @@ Partial Class MelroliaExportForm
 		Me.LibrariesElements.kjb = ElementTypes.HeaderKind.Library
 		Me.LibrariesElements.TabIndex = 0
 		'
-		'EditorLayout
+		'TemplatePanelHost
 		'
-		Me.EditorLayout.BackColor = Color.FromArgb(63, 63, 63)
-		Me.EditorLayout.ColumnCount = 2
-		Me.EditorLayout.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100.0!))
-		Me.EditorLayout.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 124.0!))
-		Me.EditorLayout.Controls.Add(Me.tlpTPFields, 0, 1)
-		Me.EditorLayout.Controls.Add(Me.tspUndo, 1, 0)
-		Me.EditorLayout.Controls.Add(Me.MainBrowser, 0, 4)
-		Me.EditorLayout.Controls.Add(Me.SettingsLayout, 0, 2)
-		Me.EditorLayout.Dock = DockStyle.Fill
-		Me.EditorLayout.Location = New System.Drawing.Point(323, 80)
-		Me.EditorLayout.Margin = New System.Windows.Forms.Padding(3, 0, 3, 0)
-		Me.EditorLayout.Name = StringTable.htk("", 62049)
-		Me.EditorLayout.jus = False
-		Me.EditorLayout.RowCount = 5
-		Me.tlpMain.SetRowSpan(Me.EditorLayout, 3)
-		Me.EditorLayout.RowStyles.Add(New RowStyle(SizeType.Absolute, 54.0!))
-		Me.EditorLayout.RowStyles.Add(New RowStyle(SizeType.Absolute, 0.0!))
-		Me.EditorLayout.RowStyles.Add(New RowStyle(SizeType.Absolute, 0.0!))
-		Me.EditorLayout.RowStyles.Add(New RowStyle(SizeType.Absolute, 0.0!))
-		Me.EditorLayout.RowStyles.Add(New RowStyle(SizeType.Absolute, 0.0!))
-		Me.EditorLayout.Size = New System.Drawing.Size(612, 795)
-		Me.EditorLayout.TabIndex = 5
+		Me.TemplatePanelHost.BackColor = Color.FromArgb(63, 63, 63)
+		Me.TemplatePanelHost.ColumnCount = 2
+		Me.TemplatePanelHost.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100.0!))
+		Me.TemplatePanelHost.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 124.0!))
+		Me.TemplatePanelHost.Controls.Add(Me.tlpTPFields, 0, 1)
+		Me.TemplatePanelHost.Controls.Add(Me.tspUndo, 1, 0)
+		Me.TemplatePanelHost.Controls.Add(Me.MainBrowser, 0, 4)
+		Me.TemplatePanelHost.Controls.Add(Me.SettingsLayout, 0, 2)
+		Me.TemplatePanelHost.Dock = DockStyle.Fill
+		Me.TemplatePanelHost.Location = New System.Drawing.Point(323, 80)
+		Me.TemplatePanelHost.Margin = New System.Windows.Forms.Padding(3, 0, 3, 0)
+		Me.TemplatePanelHost.Name = StringTable.htk("", 62049)
+		Me.TemplatePanelHost.jus = False
+		Me.TemplatePanelHost.RowCount = 5
+		Me.tlpMain.SetRowSpan(Me.TemplatePanelHost, 3)
+		Me.TemplatePanelHost.RowStyles.Add(New RowStyle(SizeType.Absolute, 54.0!))
+		Me.TemplatePanelHost.RowStyles.Add(New RowStyle(SizeType.Absolute, 0.0!))
+		Me.TemplatePanelHost.RowStyles.Add(New RowStyle(SizeType.Absolute, 0.0!))
+		Me.TemplatePanelHost.RowStyles.Add(New RowStyle(SizeType.Absolute, 0.0!))
+		Me.TemplatePanelHost.RowStyles.Add(New RowStyle(SizeType.Absolute, 0.0!))
+		Me.TemplatePanelHost.Size = New System.Drawing.Size(612, 795)
+		Me.TemplatePanelHost.TabIndex = 5
 		'
 		'tlpTPFields
 		'
 		Me.tlpTPFields.BackColor = Color.FromArgb(102, 102, 102)
 		Me.tlpTPFields.ColumnCount = 4
-		Me.EditorLayout.SetColumnSpan(Me.tlpTPFields, 2)
+		Me.TemplatePanelHost.SetColumnSpan(Me.tlpTPFields, 2)
 		Me.tlpTPFields.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 104.0!))
 		Me.tlpTPFields.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100.0!))
 		Me.tlpTPFields.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 48.0!))
@@ -1253,7 +1257,7 @@ Partial Class MelroliaExportForm
 		'
 		Me.MainBrowser.AllowNavigation = False
 		Me.MainBrowser.AllowWebBrowserDrop = False
-		Me.EditorLayout.SetColumnSpan(Me.MainBrowser, 2)
+		Me.TemplatePanelHost.SetColumnSpan(Me.MainBrowser, 2)
 		Me.MainBrowser.Dock = DockStyle.Fill
 		Me.MainBrowser.IsWebBrowserContextMenuEnabled = False
 		Me.MainBrowser.Location = New System.Drawing.Point(3, 54)
@@ -1269,7 +1273,7 @@ Partial Class MelroliaExportForm
 		'
 		Me.SettingsLayout.BackColor = Color.FromArgb(102, 102, 102)
 		Me.SettingsLayout.ColumnCount = 2
-		Me.EditorLayout.SetColumnSpan(Me.SettingsLayout, 2)
+		Me.TemplatePanelHost.SetColumnSpan(Me.SettingsLayout, 2)
 		Me.SettingsLayout.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 104.0!))
 		Me.SettingsLayout.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100.0!))
 		Me.SettingsLayout.Controls.Add(Me.SettingsLabel1, 0, 0)
@@ -1976,7 +1980,7 @@ Partial Class MelroliaExportForm
 		Me.pnlStyles.Controls.Add(Me.PageBackColorCombo)
 		Me.pnlStyles.Controls.Add(Me.tlpStyles)
 		Me.pnlStyles.Controls.Add(Me.tlpStyleSave)
-		Me.pnlStyles.Controls.Add(Me.StylesComboBox)
+		Me.pnlStyles.Controls.Add(Me.cboStyles)
 		Me.pnlStyles.Location = New System.Drawing.Point(208, 0)
 		Me.pnlStyles.Margin = New System.Windows.Forms.Padding(0)
 		Me.pnlStyles.Name = StringTable.htk("", 63352)
@@ -2165,26 +2169,26 @@ Partial Class MelroliaExportForm
 		Me.StyleExtraPicture.TabIndex = 22
 		Me.StyleExtraPicture.TabStop = False
 		'
-		'StylesComboBox
+		'cboStyles
 		'
-		Me.StylesComboBox.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
-		CType(Me.StylesComboBox, ComboBox).BackColor = Color.FromArgb(102, 102, 102)
-		Me.StylesComboBox.koj = ""
-		Me.StylesComboBox.DrawMode = DrawMode.OwnerDrawVariable
-		Me.StylesComboBox.DropDownHeight = 506
-		Me.StylesComboBox.DropDownStyle = ComboBoxStyle.DropDownList
-		Me.StylesComboBox.DropDownWidth = 188
-		Me.StylesComboBox.FlatStyle = FlatStyle.Popup
-		Me.StylesComboBox.IntegralHeight = False
-		Me.StylesComboBox.kol = False
-		Me.StylesComboBox.ItemHeight = 19
-		Me.StylesComboBox.kon = 12
-		Me.StylesComboBox.Location = New System.Drawing.Point(DESIGN_MENU_BORDER, 4)
-		Me.StylesComboBox.Margin = New System.Windows.Forms.Padding(0)
-		Me.StylesComboBox.MaxDropDownItems = DESIGN_MENU_BORDER
-		Me.StylesComboBox.Name = StringTable.htk("", 59917)
-		Me.StylesComboBox.Size = New System.Drawing.Size(188, 25)
-		Me.StylesComboBox.TabIndex = 0
+		Me.cboStyles.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
+		CType(Me.cboStyles, ComboBox).BackColor = Color.FromArgb(102, 102, 102)
+		Me.cboStyles.koj = ""
+		Me.cboStyles.DrawMode = DrawMode.OwnerDrawVariable
+		Me.cboStyles.DropDownHeight = 506
+		Me.cboStyles.DropDownStyle = ComboBoxStyle.DropDownList
+		Me.cboStyles.DropDownWidth = 188
+		Me.cboStyles.FlatStyle = FlatStyle.Popup
+		Me.cboStyles.IntegralHeight = False
+		Me.cboStyles.kol = False
+		Me.cboStyles.ItemHeight = 19
+		Me.cboStyles.kon = 12
+		Me.cboStyles.Location = New System.Drawing.Point(DESIGN_MENU_BORDER, 4)
+		Me.cboStyles.Margin = New System.Windows.Forms.Padding(0)
+		Me.cboStyles.MaxDropDownItems = DESIGN_MENU_BORDER
+		Me.cboStyles.Name = StringTable.htk("", 59917)
+		Me.cboStyles.Size = New System.Drawing.Size(188, 25)
+		Me.cboStyles.TabIndex = 0
 		'
 		'StylesSidePanel
 		'
@@ -3448,7 +3452,7 @@ Partial Class MelroliaExportForm
 		CType(Me.LogoPicture, System.ComponentModel.ISupportInitialize).EndInit()
 		Me.tlpLibraries.ResumeLayout(False)
 		Me.tlpLibraries.PerformLayout()
-		Me.EditorLayout.ResumeLayout(False)
+		Me.TemplatePanelHost.ResumeLayout(False)
 		Me.tlpTPFields.ResumeLayout(False)
 		Me.tlpTPFields.PerformLayout()
 		Me.FieldButtonsLayout.ResumeLayout(False)

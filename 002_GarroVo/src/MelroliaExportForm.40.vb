@@ -10,6 +10,10 @@ Imports Newtonsoft.Json
 
 Partial Friend Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bDragMoveFormShown As Boolean
+    Private m_bTextDragStart As Boolean
+    Private m_sCurrentFile As String = String.Empty
+    Private m_fCellSize As frmBlockWidthQuery
 
 #Region "-- Identify HtmlElement"
     Private Function GetBlockElement(ByVal oElement As HtmlElement) As HtmlElement
@@ -299,13 +303,13 @@ Partial Friend Class MelroliaExportForm
             Dim lCurrentState As AppUtilities.MelroliaRegistrationStateEnum
             Select Case lRandomVal.Next(1, 4)
                 Case 1
-                    lCurrentState = My.Application.wg(False)
+                    lCurrentState = My.Application.VerifyRegistration(False)
                 Case 2
-                    lCurrentState = My.Application.wk(False)
+                    lCurrentState = My.Application.VerifyRegistration(False)
                 Case 3
-                    lCurrentState = My.Application.wm(False)
+                    lCurrentState = My.Application.VerifyRegistration(False)
                 Case 4
-                    lCurrentState = My.Application.wo(False)
+                    lCurrentState = My.Application.VerifyRegistration(False)
             End Select
 
             Using m_oSaveFileDialog As New Microsoft.WindowsAPICodePack.Dialogs.CommonSaveFileDialog(StringTable.htk("", 61842)) With {.Title = StringFormatter.Format(StringTable.htk("", 58340))}

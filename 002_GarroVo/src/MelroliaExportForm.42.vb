@@ -3,6 +3,8 @@ Imports msplugin
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_sNewProgressCaption As String = String.Empty
+    Private m_sNewProgressPluginName As String = String.Empty
 
 
     Private Sub RunRegistrationCheck(ByVal mbAddWatermark As Boolean)
@@ -11,13 +13,13 @@ Partial Friend Class MelroliaExportForm
 
             Select Case New Random().Next(1, 4)
                 Case 1
-                    lMsRegState = My.Application.wg(True)
+                    lMsRegState = My.Application.VerifyRegistration(True)
                 Case 2
-                    lMsRegState = My.Application.wk(True)
+                    lMsRegState = My.Application.VerifyRegistration(True)
                 Case 3
-                    lMsRegState = My.Application.wm(True)
+                    lMsRegState = My.Application.VerifyRegistration(True)
                 Case 4
-                    lMsRegState = My.Application.wo(True)
+                    lMsRegState = My.Application.VerifyRegistration(True)
             End Select
 
             Select Case CInt(AppUtilities.ScreenInfo.Tables(0).Rows(0)(StringTable.htk("9wo8P4PAqCEoBCDd4lkKvQ==", 59936)))
@@ -207,7 +209,7 @@ Partial Friend Class MelroliaExportForm
             ElseIf meStartNewMailingWhat = ExportKind.Plugin Then
                 Dim lbDefaultTemplateFileContent() As Byte = Nothing
                 Dim lMelroliaPlugin As clsMsPlugin.IMelroliaExportPlugin
-                For Each lMelroliaPlugin In My.Application.htz
+                For Each lMelroliaPlugin In My.Application.Plugins
                     If lMelroliaPlugin.PluginId = meMelroliaPlugin Then
                         lbDefaultTemplateFileContent = ExtractPayloadFromBytes(lMelroliaPlugin.DefaultFileXml2)
                         m_sNewProgressPluginName = lMelroliaPlugin.Name

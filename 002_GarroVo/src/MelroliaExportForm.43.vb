@@ -137,20 +137,20 @@ Partial Friend Class MelroliaExportForm
 				If dlgLibrary.ShowDialog(Me) = DialogResult.OK Then
 					m_iLoadingProgressTotal = 2
 					m_iLoadingProgressCurrent = 0
-					ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62353))
-					ProgressIndicator.Visible = True
-					ProgressIndicator.Refresh()
+					LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62353))
+					LoadingIndicator.Visible = True
+					LoadingIndicator.Refresh()
 					Application.DoEvents()
 
 					SetLibraryView(MelroliaLibraryViewEnum.Blocks)
 					PopulateLibraryCombo(dlgLibrary.LibraryName, True)
 					m_iLoadingProgressCurrent += 1
-					ProgressIndicator.Refresh()
+					LoadingIndicator.Refresh()
 
 					iNewId = dlgLibrary.ItemId
 					HandleWindowRefresh(dlgLibrary.ItemId, True)
 					m_iLoadingProgressCurrent += 1
-					ProgressIndicator.Refresh()
+					LoadingIndicator.Refresh()
 
 					ResetBlockNavigation()
 				End If
@@ -175,7 +175,7 @@ Partial Friend Class MelroliaExportForm
 			If oElement.OuterHtml.Trim() = String.Empty Then Return
 
 			Dim sLibraryName As String = String.Empty
-			Dim oItem As StyleItem = TryCast(TextsComboBox.SelectedItem, StyleItem)
+			Dim oItem As StyleItem = TryCast(ContentComboBox1.SelectedItem, StyleItem)
 			If oItem IsNot Nothing AndAlso Not oItem.IsPlaceholder Then
 				sLibraryName = oItem.ToString()
 			End If
@@ -187,15 +187,15 @@ Partial Friend Class MelroliaExportForm
 					Dim sName As String = dlgLibrary.LibraryName
 					iNewId = dlgLibrary.ItemId
 					SetLibraryView(MelroliaLibraryViewEnum.Texts)
-					PopulateLibraryCombo(AppUtilities.glb_TextData, TextsComboBox, sName, False)
+					PopulateLibraryCombo(AppUtilities.glb_TextData, ContentComboBox1, sName, False)
 					RefreshOnDataChange(AppUtilities.glb_TextData, iNewId, True)
 				End If
 				SetLightboxVisible(False, True, 0UI)
 			End Using
 
 			If iNewId <> 0 Then
-				TextsPanel.Refresh()
-				FlashHighlight(iNewId, TextsPanel, m_oTextHighLight, StringTable.GetString("", 61566))
+				ContentPanel1.Refresh()
+				FlashHighlight(iNewId, ContentPanel1, m_oTextHighLight, StringTable.GetString("", 61566))
 			End If
 		Catch ex As Exception
 			AppUtilities.LogError(ex, StringTable.GetString("", 59198), "", False)
@@ -215,7 +215,7 @@ Partial Friend Class MelroliaExportForm
 			If oButton Is Nothing Then Return
 
 			Dim sLibraryName As String = String.Empty
-			Dim oItem As StyleItem = TryCast(ButtonsComboBox.SelectedItem, StyleItem)
+			Dim oItem As StyleItem = TryCast(ContentComboBox2.SelectedItem, StyleItem)
 			If oItem IsNot Nothing AndAlso Not oItem.IsPlaceholder Then
 				sLibraryName = oItem.ToString()
 			End If
@@ -227,15 +227,15 @@ Partial Friend Class MelroliaExportForm
 					Dim sName As String = dlgLibrary.LibraryName
 					iNewId = dlgLibrary.ItemId
 					SetLibraryView(MelroliaLibraryViewEnum.Buttons)
-					PopulateLibraryCombo(AppUtilities.glb_ButtonData, ButtonsComboBox, sName, False)
+					PopulateLibraryCombo(AppUtilities.glb_ButtonData, ContentComboBox2, sName, False)
 					RefreshOnDataChange(AppUtilities.glb_ButtonData, iNewId, True)
 				End If
 				SetLightboxVisible(False, True, 0UI)
 			End Using
 
 			If iNewId <> 0 Then
-				ButtonsPanel.Refresh()
-				FlashHighlight(iNewId, ButtonsPanel, m_oButtonHighLight, StringTable.GetString("", 62259))
+				ContentPanel2.Refresh()
+				FlashHighlight(iNewId, ContentPanel2, m_oButtonHighLight, StringTable.GetString("", 62259))
 			End If
 		Catch ex As Exception
 			AppUtilities.LogError(ex, StringTable.GetString("", 61750), "", False)
@@ -255,7 +255,7 @@ Partial Friend Class MelroliaExportForm
 			If oSocial Is Nothing Then Return
 
 			Dim sLibraryName As String = String.Empty
-			Dim oItem As StyleItem = TryCast(SocialsComboBox.SelectedItem, StyleItem)
+			Dim oItem As StyleItem = TryCast(ContentComboBox4.SelectedItem, StyleItem)
 			If oItem IsNot Nothing AndAlso Not oItem.IsPlaceholder Then
 				sLibraryName = oItem.ToString()
 			End If
@@ -267,15 +267,15 @@ Partial Friend Class MelroliaExportForm
 					Dim sName As String = dlgLibrary.LibraryName
 					iNewId = dlgLibrary.ItemId
 					SetLibraryView(MelroliaLibraryViewEnum.Socials)
-					PopulateLibraryCombo(AppUtilities.glb_SocialData, SocialsComboBox, sName, False)
+					PopulateLibraryCombo(AppUtilities.glb_SocialData, ContentComboBox4, sName, False)
 					RefreshOnDataChange(AppUtilities.glb_SocialData, iNewId, True)
 				End If
 				SetLightboxVisible(False, True, 0UI)
 			End Using
 
 			If iNewId <> 0 Then
-				SocialsPanel.Refresh()
-				FlashHighlight(iNewId, SocialsPanel, m_oSocialHighLight, StringTable.GetString("", 60451))
+				ContentPanel4.Refresh()
+				FlashHighlight(iNewId, ContentPanel4, m_oSocialHighLight, StringTable.GetString("", 60451))
 			End If
 		Catch ex As Exception
 			AppUtilities.LogError(ex, StringTable.GetString("", 62547), "", False)
@@ -313,7 +313,7 @@ Partial Friend Class MelroliaExportForm
 			End If
 
 			Dim sLibraryName As String = String.Empty
-			Dim oItem As StyleItem = TryCast(ImagesComboBox.SelectedItem, StyleItem)
+			Dim oItem As StyleItem = TryCast(ContentComboBox3.SelectedItem, StyleItem)
 			If oItem IsNot Nothing AndAlso Not oItem.IsPlaceholder AndAlso Not oItem.IsBuiltIn Then
 				sLibraryName = oItem.ToString()
 			End If
@@ -325,15 +325,15 @@ Partial Friend Class MelroliaExportForm
 					Dim sName As String = dlgLibrary.LibraryName
 					iNewId = dlgLibrary.ItemId
 					SetLibraryView(MelroliaLibraryViewEnum.Images)
-					PopulateLibraryCombo(AppUtilities.glb_ImageData, ImagesComboBox, sName, False)
+					PopulateLibraryCombo(AppUtilities.glb_ImageData, ContentComboBox3, sName, False)
 					RefreshOnDataChange(AppUtilities.glb_ImageData, iNewId, True)
 				End If
 				SetLightboxVisible(False, True, 0UI)
 			End Using
 
 			If iNewId <> 0 Then
-				ImagesPanel.Refresh()
-				FlashHighlight(iNewId, ImagesPanel, m_oImageHighLight, StringTable.GetString("", 59996))
+				ContentPanel3.Refresh()
+				FlashHighlight(iNewId, ContentPanel3, m_oImageHighLight, StringTable.GetString("", 59996))
 			End If
 		Catch ex As Exception
 			AppUtilities.LogError(ex, StringTable.GetString("", 59344), "", False)
@@ -418,13 +418,13 @@ Partial Friend Class MelroliaExportForm
 				Case sender Is BlocksPanel
 					oHighlight = m_oBlockHighLight
 					eColor = Document.BlockSelectionColor
-				Case sender Is TextsPanel
+				Case sender Is ContentPanel1
 					oHighlight = m_oTextHighLight
-				Case sender Is ImagesPanel
+				Case sender Is ContentPanel3
 					oHighlight = m_oImageHighLight
-				Case sender Is ButtonsPanel
+				Case sender Is ContentPanel2
 					oHighlight = m_oButtonHighLight
-				Case sender Is SocialsPanel
+				Case sender Is ContentPanel4
 					oHighlight = m_oSocialHighLight
 			End Select
 

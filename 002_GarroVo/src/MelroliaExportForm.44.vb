@@ -4,6 +4,7 @@ Imports System.Security.Permissions
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private WithEvents Document As StyleModel
 
     Private Sub ApplyBlockLockState(ByVal useSidesToggle As Boolean, ByVal includeChildren As Boolean)
 
@@ -35,7 +36,7 @@ Partial Friend Class MelroliaExportForm
                     ApplyStyle(StringTable.Localize("Toggle block borders lock", 60092), ContentEvents.ChangeKind.BlockLock, useSidesToggle, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
                 End If
             Else
-                UndoRedo.Redo()
+                UndoRedo.CancelPendingStep()
             End If
 
             If includeChildren Then Document.DoRefreshToolBorders(blockData.Id)
@@ -45,7 +46,7 @@ Partial Friend Class MelroliaExportForm
             UpdateTableMenuState()
 
         Catch ex As Exception
-            UndoRedo.Redo()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.Localize("Error:", 58654), "", False)
         Finally
             Me.Cursor = Cursors.Default
@@ -79,7 +80,7 @@ Partial Friend Class MelroliaExportForm
             AddBlocksWithWidthCheck(images)
 
         Catch ex As Exception
-            UndoRedo.Redo()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.Localize("Error:", 63186), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
@@ -113,11 +114,11 @@ Partial Friend Class MelroliaExportForm
 
                 AddBlocksWithWidthCheck(images)
             Else
-                UndoRedo.Redo()
+                UndoRedo.CancelPendingStep()
             End If
 
         Catch ex As Exception
-            UndoRedo.Redo()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.Localize("Error:", 59538), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
@@ -142,11 +143,11 @@ Partial Friend Class MelroliaExportForm
                 Document.DoRefreshToolBorders(id)
                 Document.FinishAction()
             Else
-                UndoRedo.Redo()
+                UndoRedo.CancelPendingStep()
             End If
 
         Catch ex As Exception
-            UndoRedo.Redo()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.Localize("Error:", 59959), "", False)
         End Try
 
@@ -178,11 +179,11 @@ Partial Friend Class MelroliaExportForm
                 Document.DoRefreshToolBorders(id)
                 Document.FinishAction()
             Else
-                UndoRedo.Redo()
+                UndoRedo.CancelPendingStep()
             End If
 
         Catch ex As Exception
-            UndoRedo.Redo()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.Localize("Error:", 61177), "", False)
         End Try
 
@@ -208,11 +209,11 @@ Partial Friend Class MelroliaExportForm
 
                 AddBlocksWithWidthCheck(images)
             Else
-                UndoRedo.Redo()
+                UndoRedo.CancelPendingStep()
             End If
 
         Catch ex As Exception
-            UndoRedo.Redo()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.Localize("Error:", 62787), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
@@ -246,11 +247,11 @@ Partial Friend Class MelroliaExportForm
                 Document.DoRefreshToolBorders(id)
                 Document.FinishAction()
             Else
-                UndoRedo.Redo()
+                UndoRedo.CancelPendingStep()
             End If
 
         Catch ex As Exception
-            UndoRedo.Redo()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.Localize("Error:", 60509), "", False)
         End Try
 
@@ -303,7 +304,7 @@ Partial Friend Class MelroliaExportForm
                 AddBlocksWithWidthCheck(images)
 
             Else
-                UndoRedo.Redo()
+                UndoRedo.CancelPendingStep()
             End If
 
             Dim resEl As HtmlElement = MainBrowser.Document.All(id)
@@ -312,7 +313,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
         Catch ex As Exception
-            UndoRedo.Redo()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.Localize("Error:", 62897), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
@@ -343,11 +344,11 @@ Partial Friend Class MelroliaExportForm
 
                 AddBlocksWithWidthCheck(images)
             Else
-                UndoRedo.Redo()
+                UndoRedo.CancelPendingStep()
             End If
 
         Catch ex As Exception
-            UndoRedo.Redo()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.Localize("Error:", 62202), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
@@ -390,11 +391,11 @@ Partial Friend Class MelroliaExportForm
 
                 AddBlocksWithWidthCheck(images)
             Else
-                UndoRedo.Redo()
+                UndoRedo.CancelPendingStep()
             End If
 
         Catch ex As Exception
-            UndoRedo.Redo()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.Localize("Error:", 58948), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)
@@ -440,11 +441,11 @@ Partial Friend Class MelroliaExportForm
                 UpdateMenuState()
                 AddBlocksWithWidthCheck(images)
             Else
-                UndoRedo.Redo()
+                UndoRedo.CancelPendingStep()
             End If
 
         Catch ex As Exception
-            UndoRedo.Redo()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.Localize("Error:", 63137), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)

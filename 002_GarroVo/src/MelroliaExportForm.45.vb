@@ -1,6 +1,7 @@
 Partial Friend Class MelroliaExportForm
 	Inherits Form
 	Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bMapHoldOverlay As Boolean
 
 	Private Sub ProcessSelectedPage()
 

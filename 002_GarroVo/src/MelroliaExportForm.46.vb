@@ -7,8 +7,10 @@ Imports System.Security.Permissions
 
 Partial Friend Class MelroliaExportForm
     Inherits Form
-
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bLibraryScrollingTo As Boolean
+    Private m_iLibraryDragInit As Integer
+
 
 
 #Region "Element Actions"
@@ -211,20 +213,20 @@ Partial Friend Class MelroliaExportForm
             Dim v As Panel = Nothing
 
             Select Case True
-                Case c Is BlocksLibraryPanel OrElse (TypeOf c Is PictureBox AndAlso c.Name.StartsWith(StringTable.GetString("", 60816)))
-                    v = BlocksLibraryPanel
+                Case c Is BlocksScrollPanel OrElse (TypeOf c Is PictureBox AndAlso c.Name.StartsWith(StringTable.GetString("", 60816)))
+                    v = BlocksScrollPanel
 
-                Case c Is ImagesLibraryPanel OrElse (TypeOf c Is PictureBox AndAlso c.Name.StartsWith(StringTable.GetString("", 61811)))
-                    v = ImagesLibraryPanel
+                Case c Is ContentScrollPanel3 OrElse (TypeOf c Is PictureBox AndAlso c.Name.StartsWith(StringTable.GetString("", 61811)))
+                    v = ContentScrollPanel3
 
-                Case c Is ButtonsLibraryPanel OrElse (TypeOf c Is PictureBox AndAlso c.Name.StartsWith(StringTable.GetString("", 63679)))
-                    v = ButtonsLibraryPanel
+                Case c Is ContentScrollPanel2 OrElse (TypeOf c Is PictureBox AndAlso c.Name.StartsWith(StringTable.GetString("", 63679)))
+                    v = ContentScrollPanel2
 
-                Case c Is TextsLibraryPanel OrElse (TypeOf c Is PictureBox AndAlso c.Name.StartsWith(StringTable.GetString("", 58250)))
-                    v = TextsLibraryPanel
+                Case c Is ContentScrollPanel1 OrElse (TypeOf c Is PictureBox AndAlso c.Name.StartsWith(StringTable.GetString("", 58250)))
+                    v = ContentScrollPanel1
 
-                Case c Is SocialsLibraryPanel OrElse (TypeOf c Is PictureBox AndAlso c.Name.StartsWith(StringTable.GetString("", 58778)))
-                    v = SocialsLibraryPanel
+                Case c Is ContentScrollPanel4 OrElse (TypeOf c Is PictureBox AndAlso c.Name.StartsWith(StringTable.GetString("", 58778)))
+                    v = ContentScrollPanel4
             End Select
 
             If v Is Nothing Then Exit Sub
@@ -255,27 +257,27 @@ Partial Friend Class MelroliaExportForm
             Dim clrSelection As Color = Color.Empty
 
             Select Case True
-                Case sender Is BlocksLibraryPanel
+                Case sender Is BlocksScrollPanel
                     eView = MelroliaLibraryViewEnum.Blocks
                     eOperation = LibraryOperation.BlockLibrary
                     clrSelection = Color.FromArgb(CInt(Document.BlockSelectionColor))
 
-                Case sender Is ImagesLibraryPanel
+                Case sender Is ContentScrollPanel3
                     eView = MelroliaLibraryViewEnum.Images
                     eOperation = LibraryOperation.Image
                     clrSelection = Color.FromArgb(CInt(Document.ElementSelectionColor))
 
-                Case sender Is ButtonsLibraryPanel
+                Case sender Is ContentScrollPanel2
                     eView = MelroliaLibraryViewEnum.Buttons
                     eOperation = LibraryOperation.Button
                     clrSelection = Color.FromArgb(CInt(Document.ElementSelectionColor))
 
-                Case sender Is TextsLibraryPanel
+                Case sender Is ContentScrollPanel1
                     eView = MelroliaLibraryViewEnum.Texts
                     eOperation = LibraryOperation.Text
                     clrSelection = Color.FromArgb(CInt(Document.ElementSelectionColor))
 
-                Case sender Is SocialsLibraryPanel
+                Case sender Is ContentScrollPanel4
                     eView = MelroliaLibraryViewEnum.Socials
                     eOperation = LibraryOperation.Social
                     clrSelection = Color.FromArgb(CInt(Document.ElementSelectionColor))
@@ -457,20 +459,20 @@ Partial Friend Class MelroliaExportForm
             Dim pan As Panel = Nothing
 
             Select Case True
-                Case sender Is BlocksScrollUpButton
-                    pan = BlocksLibraryPanel
+                Case sender Is BlocksUpArrow
+                    pan = BlocksScrollPanel
 
-                Case sender Is ImagesScrollUpButton
-                    pan = ImagesLibraryPanel
+                Case sender Is ContentUpArrow3
+                    pan = ContentScrollPanel3
 
-                Case sender Is ButtonsScrollUpButton
-                    pan = ButtonsLibraryPanel
+                Case sender Is ContentUpArrow2
+                    pan = ContentScrollPanel2
 
-                Case sender Is TextsScrollUpButton
-                    pan = TextsLibraryPanel
+                Case sender Is ContentUpArrow1
+                    pan = ContentScrollPanel1
 
-                Case sender Is SocialsScrollUpButton
-                    pan = SocialsLibraryPanel
+                Case sender Is ContentUpArrow4
+                    pan = ContentScrollPanel4
             End Select
 
             If pan Is Nothing Then Exit Sub
@@ -492,20 +494,20 @@ Partial Friend Class MelroliaExportForm
             Dim pan As Panel = Nothing
 
             Select Case True
-                Case sender Is BlocksScrollDownButton
-                    pan = BlocksLibraryPanel
+                Case sender Is BlocksDownArrow
+                    pan = BlocksScrollPanel
 
-                Case sender Is ImagesScrollDownButton
-                    pan = ImagesLibraryPanel
+                Case sender Is ContentDownArrow3
+                    pan = ContentScrollPanel3
 
-                Case sender Is ButtonsScrollDownButton
-                    pan = ButtonsLibraryPanel
+                Case sender Is ContentDownArrow2
+                    pan = ContentScrollPanel2
 
-                Case sender Is TextsScrollDownButton
-                    pan = TextsLibraryPanel
+                Case sender Is ContentDownArrow1
+                    pan = ContentScrollPanel1
 
-                Case sender Is SocialsScrollDownButton
-                    pan = SocialsLibraryPanel
+                Case sender Is ContentDownArrow4
+                    pan = ContentScrollPanel4
             End Select
 
             If pan Is Nothing Then Exit Sub

@@ -5,6 +5,8 @@ Imports System.Security.Permissions
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bAbortAsyncWait As Boolean
+    Private m_oAsyncSave As AsyncSaveJob
 
     Private Sub FilterLibraryPreview(ByVal p_iId As Integer)
         Try
@@ -209,20 +211,20 @@ Partial Friend Class MelroliaExportForm
                         Case BlockAddOutcome.AdaptNewsletterAndImages 'save and adapt newsletter
                             m_iLoadingProgressCurrent = 0
                             m_iLoadingProgressTotal = 0
-                            ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62758))
-                            ProgressIndicator.Visible = True
-                            ProgressIndicator.Refresh()
+                            LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62758))
+                            LoadingIndicator.Visible = True
+                            LoadingIndicator.Refresh()
 
                             abPayload = DocumentBytes
 
                             If Not laContinouosScrollAdaptLayer Is Nothing AndAlso laContinouosScrollAdaptLayer.Count > 0 Then
                                 m_iLoadingProgressTotal = laContinouosScrollAdaptLayer.Count * 2 + 2
-                                ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 60413))
-                                ProgressIndicator.Visible = True
-                                ProgressIndicator.Refresh()
+                                LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 60413))
+                                LoadingIndicator.Visible = True
+                                LoadingIndicator.Refresh()
                                 For Each sImageId As String In laContinouosScrollAdaptLayer
                                     m_iLoadingProgressCurrent += 1
-                                    ProgressIndicator.Refresh()
+                                    LoadingIndicator.Refresh()
                                     Dim ni As StyleModel.BlockImage = Document.GetImage(sImageId)
                                     If ni.IsFilled Then laContinouosScrollAdaptLayerImage.Add(ni)
                                 Next
@@ -230,22 +232,22 @@ Partial Friend Class MelroliaExportForm
                         Case BlockAddOutcome.AdaptNewsletterOnly 'save and adapt newsletter only
                             m_iLoadingProgressCurrent = 0
                             m_iLoadingProgressTotal = 2
-                            ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62758))
-                            ProgressIndicator.Visible = True
-                            ProgressIndicator.Refresh()
+                            LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62758))
+                            LoadingIndicator.Visible = True
+                            LoadingIndicator.Refresh()
                             abPayload = DocumentBytes
                     End Select
 
                     m_iLoadingProgressCurrent += 1
-                    ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62077))
-                    ProgressIndicator.Refresh()
+                    LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62077))
+                    LoadingIndicator.Refresh()
 
                     Document.Blocks.Add(elBlock, p_sInstanceId, p_sNextBlockId)
                     If m_oAsyncSave.Kind = AsyncSaveJob.JobType.CustomBlockAdd AndAlso m_oAsyncSave.CustomBlock.HasComposite Then
                         SetLightboxVisible(True, True, 0UI)
-                        ProgressIndicator.Visible = True
-                        ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 57853))
-                        ProgressIndicator.Refresh()
+                        LoadingIndicator.Visible = True
+                        LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 57853))
+                        LoadingIndicator.Refresh()
 
                         Dim crc As New CompositeInfo
                         crc.Data = m_oAsyncSave.CustomBlock.CompositeData
@@ -263,9 +265,9 @@ Partial Friend Class MelroliaExportForm
                         Case AsyncSaveJob.JobType.CustomBlockAdd
                             If elBlock.ModelVersion <> Document.ModelVersion Then
                                 SetLightboxVisible(True, True, 1000UI)
-                                ProgressIndicator.Visible = True
-                                ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62454))
-                                ProgressIndicator.Refresh()
+                                LoadingIndicator.Visible = True
+                                LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62454))
+                                LoadingIndicator.Refresh()
                             End If
 
                             Document.UpdateBlock(elBlock.Id, elBlock.ModelVersion <> Document.ModelVersion)
@@ -284,11 +286,11 @@ Partial Friend Class MelroliaExportForm
                     End Select
 
                     If bAdaptNewsletter Then
-                        ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 57431))
-                        ProgressIndicator.Refresh()
+                        LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 57431))
+                        LoadingIndicator.Refresh()
                         For Each newImage As StyleModel.BlockImage In laContinouosScrollAdaptLayerImage
                             m_iLoadingProgressCurrent += 1
-                            ProgressIndicator.Refresh()
+                            LoadingIndicator.Refresh()
                             Document.SaveImage(newImage)
                         Next
                     End If
@@ -307,8 +309,8 @@ Partial Friend Class MelroliaExportForm
                     RunRegistrationCheck(True)
 
                     m_iLoadingProgressCurrent += 1
-                    ProgressIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62758))
-                    ProgressIndicator.Refresh()
+                    LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62758))
+                    LoadingIndicator.Refresh()
 
                     If m_oAsyncSave.Kind = AsyncSaveJob.JobType.FactoryBlockAdd Then Document.LoadImages(m_oAsyncSave.FactoryBlock.ImageIds)      'im not sure but the poster script loads images via the image manager, didnt want to tamper with it
 

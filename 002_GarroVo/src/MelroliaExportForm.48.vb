@@ -3,6 +3,9 @@ Option Explicit On
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_iLoadingProgressCurrent As Integer
+    Private m_iHighlightPenSize As Integer
+    Private m_oBlockHighLight As HighlightState
 
 #Region "Block Width Check"
 
@@ -173,7 +176,7 @@ Partial Friend Class MelroliaExportForm
                     DpiScaler.Scale(m_iHighlightPenSize), DpiScaler.Scale(m_iHighlightPenSize))
                 .Alpha = 255
             End With
-            LibraryPanel.Refresh()
+            BlocksPanel.Refresh()
 
             'damit beim laden nicht reingehupft werden kann!
             'this happens when a document is opened while the mouse is moved over the newsletter selcetion list
@@ -194,9 +197,9 @@ Partial Friend Class MelroliaExportForm
                         m_iLoadingProgressTotal = 3
 
                         'show banner
-                        LoadingBanner.Text = StringFormatter.Format(StringTable.GetString("", 62353))
-                        LoadingBanner.Visible = True
-                        LoadingBanner.Refresh()
+                        LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62353))
+                        LoadingIndicator.Visible = True
+                        LoadingIndicator.Refresh()
 
                         'make sure UI is drawn (not blocked)
                         System.Windows.Forms.Application.DoEvents()
@@ -206,17 +209,17 @@ Partial Friend Class MelroliaExportForm
 
                         'get next progress domain
                         m_iLoadingProgressCurrent = m_iLoadingProgressCurrent + 1
-                        LoadingBanner.Refresh()
+                        LoadingIndicator.Refresh()
 
                         SetLibraryView(MelroliaLibraryViewEnum.Blocks)
 
                         'get next progress domain
                         HandleWindowRefresh(iId, True)
                         m_iLoadingProgressCurrent = m_iLoadingProgressCurrent + 1
-                        LoadingBanner.Refresh()
+                        LoadingIndicator.Refresh()
 
                         m_iLoadingProgressCurrent = m_iLoadingProgressCurrent + 1
-                        LoadingBanner.Refresh()
+                        LoadingIndicator.Refresh()
 
                         bViewModelsChanged = True
 
@@ -232,7 +235,7 @@ Partial Friend Class MelroliaExportForm
 
             If bViewModelsChanged Then
                 'update and redraw visible view elements 
-                FlashHighlight(iId, LibraryPanel, m_oBlockHighLight, StringTable.GetString("", 59273))
+                FlashHighlight(iId, BlocksPanel, m_oBlockHighLight, StringTable.GetString("", 59273))
             End If
 
         Catch ex As Exception
@@ -248,7 +251,7 @@ Partial Friend Class MelroliaExportForm
                 .Rect = Rectangle.Empty
                 .Alpha = 0
             End With
-            LibraryPanel.Refresh()
+            BlocksPanel.Refresh()
         End Try
     End Sub
 
@@ -273,7 +276,7 @@ Partial Friend Class MelroliaExportForm
                     DpiScaler.Scale(m_iHighlightPenSize), DpiScaler.Scale(m_iHighlightPenSize))
                 .Alpha = 255
             End With
-            LibraryPanel.Refresh()
+            BlocksPanel.Refresh()
 
             'ask for confirmation
             Dim bContinue As Boolean = True
@@ -295,9 +298,9 @@ Partial Friend Class MelroliaExportForm
             'show banner
             m_iLoadingProgressTotal = 2
             m_iLoadingProgressCurrent = 0
-            LoadingBanner.Text = StringFormatter.Format(StringTable.GetString("", 59501))
-            LoadingBanner.Visible = True
-            LoadingBanner.Refresh()
+            LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 59501))
+            LoadingIndicator.Visible = True
+            LoadingIndicator.Refresh()
             System.Windows.Forms.Application.DoEvents()
 
             Dim sNewsletterName As String = BlocksComboBox.SelectedItem.ToString
@@ -318,7 +321,7 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.SaveBlockData()
 
             m_iLoadingProgressCurrent = m_iLoadingProgressCurrent + 1
-            LoadingBanner.Refresh()
+            LoadingIndicator.Refresh()
 
             'delete newsletter dir
             Dim sNewsletterDir As String = IO.Path.Combine(AppUtilities.BlockLibraryPath, NewsletterID)
@@ -334,9 +337,9 @@ Partial Friend Class MelroliaExportForm
             PopulateLibraryCombo(sNewsletterName, True)
             HandleWindowRefresh(0, True)
             m_iLoadingProgressCurrent = m_iLoadingProgressCurrent + 1
-            LoadingBanner.Refresh()
+            LoadingIndicator.Refresh()
             m_iLoadingProgressCurrent = m_iLoadingProgressCurrent + 1
-            LoadingBanner.Refresh()
+            LoadingIndicator.Refresh()
 
             'delete newsletter thumbnail
             If NewsletterID.Length > 0 Then
@@ -367,7 +370,7 @@ Partial Friend Class MelroliaExportForm
                 .Rect = Rectangle.Empty
                 .Alpha = 0
             End With
-            LibraryPanel.Refresh()
+            BlocksPanel.Refresh()
         End Try
     End Sub
 

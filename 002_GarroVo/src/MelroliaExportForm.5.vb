@@ -96,11 +96,11 @@ Partial Friend Class MelroliaExportForm
                 Case 1000
                     Document.AddLink(m_tLastTextContextMousePos, tsi.Text)
                 Case 1001
-                    My.Application.SpellChecker.AddWord(m_sLastTextContextWord)
+                    My.Application.hua.AddWord(m_sLastTextContextWord)
                 Case 1002
-                    My.Application.SpellChecker.IgnoreWord(m_sLastTextContextWord)
+                    My.Application.hua.IgnoreWord(m_sLastTextContextWord)
                 Case 1100 To 1199
-                    My.Application.SpellChecker.LanguageTag = tsi.Text
+                    My.Application.hua.LanguageTag = tsi.Text
                 Case 1200 To 1299
                     Dim kind As Choices.ChoiceKind = CType(tsi.Tag - 1200, Choices.ChoiceKind)
                     Select Case kind

@@ -6,6 +6,18 @@ Imports System.Runtime.InteropServices
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bImageGalleryDragging As Boolean
+    Private m_bTextDragInit As Boolean
+    Private m_bLibraryDropPositionOk As Boolean
+    Private m_bSocialDragInit As Boolean
+    Private m_bImageDragInit As Boolean
+    Private m_iInsertLibraryId As Integer
+    Private m_sBlkDragInsertBefore As String = String.Empty
+    Private m_sBlkDragInsertAfter As String = String.Empty
+    Private m_sSelectionBeforeDrag As String = String.Empty
+    Private m_iBlockMoveSourceIndex As Integer
+    Private m_picLastDragItemClicked As PictureBox
+    Private m_oBlockCopy As HtmlBlock
 
 
 #Region "COPY & PASTE & DELETE"
@@ -63,13 +75,13 @@ Partial Friend Class MelroliaExportForm
                         Dim eState As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
                         Select Case New Random().Next(1, 4)
                             Case 1
-                                eState = My.Application.CheckRegistration(False)
+                                eState = My.Application.VerifyRegistration(False)
                             Case 2
                                 eState = My.Application.VerifyRegistration(False)
                             Case 3
-                                eState = My.Application.ValidateRegistration(False)
+                                eState = My.Application.VerifyRegistration(False)
                             Case 4
-                                eState = My.Application.QueryRegistration(False)
+                                eState = My.Application.VerifyRegistration(False)
                         End Select
                         Dim bDontShowAgain As Boolean = False
                         Dim sTitle As String = StringFormatter.Format(StringTable.GetString("", 60558), New String() {})

@@ -1,6 +1,7 @@
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_oTextHighLight As HighlightState
 
 
 #Region "Texts/Buttons"
@@ -89,7 +90,7 @@ Partial Friend Class MelroliaExportForm
 
 
             If oAddedLibItem Is Nothing Then
-                UndoRedo.HideToolTip()
+                UndoRedo.CancelPendingStep()
                 Exit Sub
             End If
 
@@ -108,7 +109,7 @@ Partial Friend Class MelroliaExportForm
             ApplyStyle(sDialogText, ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
 
         Catch ex As Exception
-            UndoRedo.HideToolTip()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, StringTable.GetString("", 58020), "", False)
             Me.Cursor = Cursors.Default
             If AppUtilities.SilentMode = False Then
@@ -294,7 +295,7 @@ Partial Friend Class MelroliaExportForm
             m_oTextHighLight.Alpha = 255
             m_oTextHighLight.Rect.Width += DpiScaler.Scale(1)
             m_oTextHighLight.Rect.Height += DpiScaler.Scale(1)
-            pnlTextView.Refresh()
+            ContentPanel1.Refresh()
 
             Dim bModificationSuccess = False
 
@@ -318,7 +319,7 @@ Partial Friend Class MelroliaExportForm
 
             If bModificationSuccess = False Then Exit Sub
 
-            FlashHighlight(nPreselect, pnlTextView, m_oTextHighLight, StringTable.GetString("", 61566))
+            FlashHighlight(nPreselect, ContentPanel1, m_oTextHighLight, StringTable.GetString("", 61566))
 
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 62095), "", False)
@@ -329,7 +330,7 @@ Partial Friend Class MelroliaExportForm
         Finally
             m_oTextHighLight.Rect = Rectangle.Empty
             m_oTextHighLight.Alpha = 0
-            pnlTextView.Refresh()
+            ContentPanel1.Refresh()
         End Try
 
     End Sub
@@ -347,7 +348,7 @@ Partial Friend Class MelroliaExportForm
 
             m_oTextHighLight.Rect.Inflate(DpiScaler.Scale(m_iHighlightPenSize), DpiScaler.Scale(m_iHighlightPenSize))
             m_oTextHighLight.Alpha = 255
-            pnlTextView.Refresh()
+            ContentPanel1.Refresh()
 
             If bModified Then
                 Dim sMods As String = StringFormatter.Format(StringTable.GetString("", 58552), New String() {})
@@ -386,7 +387,7 @@ Partial Friend Class MelroliaExportForm
         Finally
             m_oTextHighLight.Rect = Rectangle.Empty
             m_oTextHighLight.Alpha = 0
-            pnlTextView.Refresh()
+            ContentPanel1.Refresh()
         End Try
     End Sub
 

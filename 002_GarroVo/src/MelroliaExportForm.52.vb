@@ -1,5 +1,9 @@
 Partial Friend Class MelroliaExportForm
   Inherits Form
+    Private m_bEscapePressed As Boolean
+    Private m_bButtonDragInit As Boolean
+    Private m_oButtonHighLight As HighlightState
+    Private m_picSpacerSnippet As PictureBox
 
 #Region " Picturebox Events Buttons & HTML Tags "
 
@@ -172,7 +176,7 @@ Partial Friend Class MelroliaExportForm
       m_oButtonHighLight.Alpha = 255
       m_oButtonHighLight.Rect.Width += DpiScaler.Scale(1)
       m_oButtonHighLight.Rect.Height += DpiScaler.Scale(1)
-      picOverlay.Refresh()
+      ContentPanel2.Refresh()
 
       Dim bChanges As Boolean
 
@@ -194,7 +198,7 @@ Partial Friend Class MelroliaExportForm
       End Using
 
       If bChanges Then
-        FlashHighlight(ID, picOverlay, m_oButtonHighLight, StringTable.GetString("", 62259))
+        FlashHighlight(ID, ContentPanel2, m_oButtonHighLight, StringTable.GetString("", 62259))
       End If
 
     Catch ex As Exception
@@ -204,7 +208,7 @@ Partial Friend Class MelroliaExportForm
     Finally
       m_oButtonHighLight.Rect = Rectangle.Empty
       m_oButtonHighLight.Alpha = 0
-      picOverlay.Refresh()
+      ContentPanel2.Refresh()
 
     End Try
   End Sub
@@ -225,7 +229,7 @@ Partial Friend Class MelroliaExportForm
       m_oButtonHighLight.Rect = AtomarPictureBounds
       m_oButtonHighLight.Rect.Inflate(DpiScaler.Scale(m_iHighlightPenSize), DpiScaler.Scale(m_iHighlightPenSize))
       m_oButtonHighLight.Alpha = 255
-      picOverlay.Refresh()
+      ContentPanel2.Refresh()
 
       If bReplace Then
         Dim sReplaceWarning As String = StringFormatter.Format(StringTable.GetString("", 57442), New String() {})
@@ -267,7 +271,7 @@ Partial Friend Class MelroliaExportForm
     Finally
       m_oButtonHighLight.Rect = Rectangle.Empty
       m_oButtonHighLight.Alpha = 0
-      picOverlay.Refresh()
+      ContentPanel2.Refresh()
 
     End Try
   End Sub
@@ -321,11 +325,11 @@ Partial Friend Class MelroliaExportForm
 
         AddBlocksWithWidthCheck(dnc)
       Else
-        UndoRedo.RefreshInserButtonSnippetsFromDBSnippets()
+        UndoRedo.CancelPendingStep()
       End If
 
     Catch ex As Exception
-      UndoRedo.RefreshInserButtonSnippetsFromDBSnippets()
+      UndoRedo.CancelPendingStep()
       AppUtilities.LogError(ex, StringTable.GetString("", 61092), "", False)
     Finally
       SetLightboxVisible(False, True, 0UI)

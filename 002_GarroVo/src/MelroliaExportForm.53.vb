@@ -8,6 +8,7 @@ Imports System.ComponentModel
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_oImageHighLight As HighlightState
 
 
 #Region " Methods "
@@ -156,7 +157,7 @@ Partial Friend Class MelroliaExportForm
                 .Alpha = 255
                 .Rect.Width += DpiScaler.Scale(1)
                 .Rect.Height += DpiScaler.Scale(1)
-                Me.jav.Refresh()
+                Me.ContentPanel3.Refresh()
             End With
 
             Dim blnInsertSuccessful As Boolean = False
@@ -180,7 +181,7 @@ Partial Friend Class MelroliaExportForm
             End Using
 
             If (blnInsertSuccessful) Then
-                FlashHighlight(e, jav, m_oImageHighLight, StringTable.htk("", 59996))
+                FlashHighlight(e, ContentPanel3, m_oImageHighLight, StringTable.htk("", 59996))
             End If
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 57355), "", False)
@@ -191,7 +192,7 @@ Partial Friend Class MelroliaExportForm
             With (m_oImageHighLight)
                 .Rect = Rectangle.Empty
                 .Alpha = 0
-                Me.jav.Refresh()
+                Me.ContentPanel3.Refresh()
             End With
         End Try
     End Sub
@@ -209,7 +210,7 @@ Partial Friend Class MelroliaExportForm
                 .Rect = m
                 .Rect.Inflate(DpiScaler.Scale(m_iHighlightPenSize), DpiScaler.Scale(m_iHighlightPenSize))
                 .Alpha = 255
-                Me.jav.Refresh()
+                Me.ContentPanel3.Refresh()
             End With
 
             If (confirm) Then
@@ -248,7 +249,7 @@ Partial Friend Class MelroliaExportForm
             With (m_oImageHighLight)
                 .Rect = Rectangle.Empty
                 .Alpha = 0
-                Me.jav.Refresh()
+                Me.ContentPanel3.Refresh()
             End With
         End Try
     End Sub

@@ -10,6 +10,12 @@ Imports System.Runtime.InteropServices
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bMapShowWhenLarge As Boolean
+    Private m_bMapCanEnlarge As Boolean
+    Private m_oSocialHighLight As HighlightState
+    Private m_eMapStyleView As MapStyleView
+    Private m_oMapCloseMenuIconNormal As Image
+    Private m_oMapCloseMenuIconHot As Image
 
 #Region "context menus"
 
@@ -51,7 +57,7 @@ Partial Friend Class MelroliaExportForm
             deleteItem.BackColor = tbContext
             deleteItem.ForeColor = Color.White
             AddHandler deleteItem.Click, AddressOf OnContextMenuItemClick5
-            Dim deleteCategoryItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.MsgText("", 63739), New String() {DirectCast(SocialsComboBox, ComboBox).Text})), ToolStripMenuItem)
+            Dim deleteCategoryItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.MsgText("", 63739), New String() {DirectCast(ContentComboBox4, ComboBox).Text})), ToolStripMenuItem)
             deleteCategoryItem.Image = GetTransParentImage(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
             deleteCategoryItem.Tag = 3
             deleteCategoryItem.BackColor = tbContext
@@ -155,7 +161,7 @@ Partial Friend Class MelroliaExportForm
             m_oSocialHighLight.Alpha = 255
             m_oSocialHighLight.Rect.Width += DpiScaler.Scale(1)
             m_oSocialHighLight.Rect.Height += DpiScaler.Scale(1)
-            SocialsPanel.Refresh()
+            ContentPanel4.Refresh()
 
             Dim bImageDataChanged As Boolean = False
 
@@ -164,7 +170,7 @@ Partial Friend Class MelroliaExportForm
                 Dim answer As Windows.Forms.DialogResult = oAddNewSocialImage.ShowDialog(Me)
                 If answer = Windows.Forms.DialogResult.OK Then
                     Dim fname As String = oAddNewSocialImage.NewImageName2
-                    PopulateLibraryCombo(glb_SocialData, SocialsComboBox, fname, False)
+                    PopulateLibraryCombo(glb_SocialData, ContentComboBox4, fname, False)
                     SetLibraryView(MelroliaLibraryViewEnum.Socials)
                     RefreshOnDataChange(glb_SocialData, e, True)
                     bImageDataChanged = True
@@ -175,7 +181,7 @@ Partial Friend Class MelroliaExportForm
             End Using
 
             If bImageDataChanged Then
-                FlashHighlight(e, SocialsPanel, m_oSocialHighLight, StringTable.MsgText("", 60451))
+                FlashHighlight(e, ContentPanel4, m_oSocialHighLight, StringTable.MsgText("", 60451))
             End If
             Exit Sub
 
@@ -186,7 +192,7 @@ Partial Friend Class MelroliaExportForm
 
             m_oSocialHighLight.Rect = Rectangle.Empty
             m_oSocialHighLight.Alpha = 0
-            SocialsPanel.Refresh()
+            ContentPanel4.Refresh()
 
         End Try
 
@@ -207,7 +213,7 @@ Partial Friend Class MelroliaExportForm
             m_oSocialHighLight.Rect.Inflate(DpiScaler.Scale(m_iHighlightPenSize), DpiScaler.Scale(m_iHighlightPenSize))
 
             m_oSocialHighLight.Alpha = 255
-            SocialsPanel.Refresh()
+            ContentPanel4.Refresh()
 
             If o Then
                 'lets be sure 
@@ -217,7 +223,7 @@ Partial Friend Class MelroliaExportForm
 
             End If
 
-            Dim selectedCategory As String = SocialsComboBox.SelectedItem.ToString
+            Dim selectedCategory As String = ContentComboBox4.SelectedItem.ToString
             Dim templateBaseName As String = String.Empty
 
             'remove the item from the data table
@@ -243,7 +249,7 @@ Partial Friend Class MelroliaExportForm
                 End Try
             End If
 
-            PopulateLibraryCombo(glb_SocialData, SocialsComboBox, selectedCategory, False)
+            PopulateLibraryCombo(glb_SocialData, ContentComboBox4, selectedCategory, False)
             RefreshOnDataChange(glb_SocialData, 0, True)
 
         Catch ex As Exception
@@ -253,7 +259,7 @@ Partial Friend Class MelroliaExportForm
         Finally
             m_oSocialHighLight.Rect = Rectangle.Empty
             m_oSocialHighLight.Alpha = 0
-            SocialsPanel.Refresh()
+            ContentPanel4.Refresh()
         End Try
 
     End Sub
@@ -327,7 +333,7 @@ Partial Friend Class MelroliaExportForm
 
                 'refresh all controls
                 System.Windows.Forms.Application.DoEvents()
-                LibraryPanel.Refresh()
+                BlocksPanel.Refresh()
                 BlocksComboBox.Refresh()
                 BlocksButton.Refresh()
 
@@ -344,7 +350,7 @@ Partial Friend Class MelroliaExportForm
                 TextsCategoryButton.Refresh()
                 TextsViewPicture.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Texts, imageWidth)
                 TextsViewPicture.Refresh()
-                SocialsComboBox.Refresh()
+                ContentComboBox4.Refresh()
                 SocialsViewPicture.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Socials, imageWidth)
                 SocialsViewPicture.Refresh()
 

@@ -98,20 +98,20 @@ Partial Friend Class MelroliaExportForm
 
             Dim _btn As FocusScrollTableLayoutPanel = Nothing, _cbo As BlockComboBox = Nothing
 
-            If pnl Is SocialsPanel Then
-                _btn = SocialsLinkHost
-                _cbo = SocialsComboBox
-            ElseIf pnl Is ButtonsPanel Then
-                _btn = ButtonsLinkHost
-                _cbo = ButtonsComboBox
-            ElseIf pnl Is ImagesPanel Then
-                _btn = ImagesLinkHost
-                _cbo = ImagesComboBox
-            ElseIf pnl Is TextsPanel Then
-                _btn = TextsLinkHost
-                _cbo = TextsComboBox
+            If pnl Is ContentPanel4 Then
+                _btn = ContentLayout4
+                _cbo = ContentComboBox4
+            ElseIf pnl Is ContentPanel2 Then
+                _btn = ContentLayout2
+                _cbo = ContentComboBox2
+            ElseIf pnl Is ContentPanel3 Then
+                _btn = ContentLayout3
+                _cbo = ContentComboBox3
+            ElseIf pnl Is ContentPanel1 Then
+                _btn = ContentLayout1
+                _cbo = ContentComboBox1
             ElseIf pnl Is BlocksPanel Then
-                _btn = BlocksLinkHost
+                _btn = BlocksLayout
                 _cbo = BlocksComboBox
             End If
             If _btn Is Nothing Then Exit Sub
@@ -169,22 +169,22 @@ Partial Friend Class MelroliaExportForm
                     sPath = AppUtilities.BlockLibraryPath
                     _SearchType = LibraryOperation.BlockLibrary
                 Case MelroliaLibraryViewEnum.Images
-                    _cbo = ImagesComboBox
+                    _cbo = ContentComboBox3
                     _data = AppUtilities.glb_ImageData
                     sPath = AppUtilities.ImageLibraryPath
                     _SearchType = LibraryOperation.Image
                 Case MelroliaLibraryViewEnum.Buttons
-                    _cbo = ButtonsComboBox
+                    _cbo = ContentComboBox2
                     _data = AppUtilities.glb_ButtonData
                     sPath = AppUtilities.ButtonLibraryPath
                     _SearchType = LibraryOperation.Button
                 Case MelroliaLibraryViewEnum.Texts
-                    _cbo = TextsComboBox
+                    _cbo = ContentComboBox1
                     _data = AppUtilities.glb_TextData
                     sPath = AppUtilities.TextLibraryPath
                     _SearchType = LibraryOperation.Text
                 Case MelroliaLibraryViewEnum.Socials
-                    _cbo = SocialsComboBox
+                    _cbo = ContentComboBox4
                     _data = AppUtilities.glb_SocialData
                     sPath = AppUtilities.SocialLibraryPath
                     _SearchType = LibraryOperation.Social
@@ -217,15 +217,15 @@ Partial Friend Class MelroliaExportForm
             m_iLoadingProgressTotal = _rows.Length
             m_iLoadingProgressCurrent = 0
 
-            LoadingStatusLabel.Text = StringFormatter.Format("Loading: {0} (Category: {1})", New String() {0.ToString("0%"), e})
-            LoadingStatusLabel.Visible = True
+            LoadingIndicator.Text = StringFormatter.Format("Loading: {0} (Category: {1})", New String() {0.ToString("0%"), e})
+            LoadingIndicator.Visible = True
 
             For _i As Integer = _rows.Length - 1 To 0 Step -1
                 Dim _dr As DataRow = _rows(_i)
 
                 m_iLoadingProgressCurrent += 1
-                LoadingStatusLabel.Text = StringFormatter.Format("Loading: {0} (Category: {1})", New String() {(m_iLoadingProgressCurrent / m_iLoadingProgressTotal).ToString("0%"), e})
-                LoadingStatusLabel.Refresh()
+                LoadingIndicator.Text = StringFormatter.Format("Loading: {0} (Category: {1})", New String() {(m_iLoadingProgressCurrent / m_iLoadingProgressTotal).ToString("0%"), e})
+                LoadingIndicator.Refresh()
 
                 Dim sDir As String = System.IO.Path.Combine(sPath, CStr(_dr(LocaleSettings.CategoryColumn)))
 
@@ -257,7 +257,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
             SetLightboxVisible(False, True, 0UI)
-            LoadingStatusLabel.Text = String.Empty
+            LoadingIndicator.Text = String.Empty
 
         Catch ex As Exception
             AppUtilities.LogError(ex, "", "", False)

@@ -4,6 +4,32 @@ Imports System.IO.Path
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_btnTextsEdit As ScrollArrowButton
+    Private m_btnTextsDelete As ScrollArrowButton
+    Private m_btnSocialsEdit As ScrollArrowButton
+    Private m_btnSocialsDelete As ScrollArrowButton
+    Private m_btnImagesEdit As ScrollArrowButton
+    Private m_btnImagesDelete As ScrollArrowButton
+    Private m_btnButtonsEdit As ScrollArrowButton
+    Private m_btnButtonsDelete As ScrollArrowButton
+    Private m_iPreviewListOffset As Integer
+    Private m_pnlTextsPreview As Panel
+    Private m_pnlSocialsPreview As Panel
+    Private m_pnlImagesPreview As Panel
+    Private m_pnlButtonsPreview As Panel
+    Private m_pnlBlocksPreview As Panel
+    Private m_plTextsForMelrolia As Panel
+    Private m_plSocialForMelrolia As Panel
+    Private m_plImagesForMelrolia As Panel
+    Private m_plButtonsForMelrolia As Panel
+    Private m_oTextsPreviewHost As FocusScrollTableLayoutPanel
+    Private m_oSocialsPreviewHost As FocusScrollTableLayoutPanel
+    Private m_oImagesPreviewHost As FocusScrollTableLayoutPanel
+    Private m_oButtonsPreviewHost As FocusScrollTableLayoutPanel
+    Private m_cmbTextPurposeFilter As ComboBox
+    Private m_cmbSocialPurposeFilter As ComboBox
+    Private m_cmbImagePurposeFilter As ComboBox
+    Private m_cmbButtonPurposeFilter As ComboBox
 
     Private Sub LayoutLibraryPreviews(ByVal oDataSet As DataSet, ByVal nSelectedId As Integer)
         Try

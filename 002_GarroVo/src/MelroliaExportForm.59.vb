@@ -12,6 +12,9 @@ Imports System.Runtime.InteropServices
 #End Region
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
+    Private m_atContinouosScrollPreviewData As PreviewState()
+    Private m_imgPreviewMultiFrameOverlay As Image
+    Private Const COLOR_OFF_ALPHA As Byte = 100
 
     Private Sub HandlePreviewMouseDown(ByVal e As Object, ByVal m As MouseEventArgs)
         Try
@@ -20,7 +23,7 @@ Partial Friend Class MelroliaExportForm
             Select Case True
                 Case e Is jbf
                     ip = MelroliaLibraryViewEnum.Blocks
-                Case e Is jav
+                Case e Is ContentPanel3
                     ip = MelroliaLibraryViewEnum.Images
                 Case e Is jaq
                     ip = MelroliaLibraryViewEnum.Buttons
@@ -227,7 +230,7 @@ Partial Friend Class MelroliaExportForm
                     atPanel = jbf
                     tlp = jbd
                 Case MelroliaLibraryViewEnum.Images
-                    atPanel = jav
+                    atPanel = ContentPanel3
                     tlp = jat
                 Case MelroliaLibraryViewEnum.Buttons
                     atPanel = jaq

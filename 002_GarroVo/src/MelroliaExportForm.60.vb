@@ -8,6 +8,14 @@ Imports System.Threading
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_eLibraryOperation As LibraryOperation
+    Private m_oElmDragMove As HtmlElement
+    Private m_tLibraryDragInfo As LibraryDragInfo
+    Private Structure LibraryDragInfo
+        Dim CellId As String
+        Dim ElementId As String
+        Dim Position As StyleModel.DragElement.DropPosition
+    End Structure
 
     Private WithEvents LibraryTimer As System.Windows.Forms.Timer
 

@@ -8,6 +8,7 @@ Partial Friend Class MelroliaExportForm
     Implements IMelroliaExportPluginHost
     Implements IEditorHost
     Implements IDocumentHost
+    Private m_bIsNewsletterStyle As Boolean
 #Region "Methods"
     ''' <summary>
     ''' Checks for a  block width mismatch of incoming block.

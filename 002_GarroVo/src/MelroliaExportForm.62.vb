@@ -1,6 +1,7 @@
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_eTextStyleFormTab As StyleModel.DocumentPart
 
 #Region "Callbacks from dialog boxes"
 

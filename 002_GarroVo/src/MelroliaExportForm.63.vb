@@ -11,7 +11,7 @@ Partial Friend Class MelroliaExportForm
             m_iLoadingProgressTotal = 0
             Dim isFactoryStyle As Boolean = False
             If Not AppUtilities.IsFactoryMode Then
-                Dim currentText As String = CType(StyleComboBox, ComboBox).Text.Trim
+                Dim currentText As String = CType(cboStyles, ComboBox).Text.Trim
                 If currentText.StartsWith(StringTable.GetString("", 62920)) Then currentText = currentText.Substring(2)
                 For Each styleRow As DataRow In m_oDtsPageStyles.Tables(0).Rows
                     Dim rowName As String = CType(styleRow(StringTable.GetString("", 63114)), String)
@@ -23,9 +23,9 @@ Partial Friend Class MelroliaExportForm
                 Next
             End If
             Dim selectedName As String = String.Empty
-            Dim selectedItem As StyleItem = CType(StyleComboBox.SelectedItem, StyleItem)
+            Dim selectedItem As StyleItem = CType(cboStyles.SelectedItem, StyleItem)
             If selectedItem IsNot Nothing AndAlso Not CBool(selectedItem.IsHeader) Then selectedName = selectedItem.StyleName
-            Dim styleName As String = CType(StyleComboBox, ComboBox).Text
+            Dim styleName As String = CType(cboStyles, ComboBox).Text
             If styleName.StartsWith(StringTable.GetString("", 62920)) Then styleName = styleName.Substring(2)
             Dim prompt As String = String.Empty
             If styleName.Length() = 0 OrElse isFactoryStyle Then
@@ -177,7 +177,7 @@ get_name:
                 Dim styleItem As StyleItem = Nothing
                 Dim customNames As New List(Of String)
 
-                For Each listItem As StyleItem In StyleComboBox.Items
+                For Each listItem As StyleItem In cboStyles.Items
                     If listItem.IsCustom = True Then
                         customNames.Add(listItem.StyleName.Trim)
                         If listItem.StyleName.Trim = styleName Then
@@ -191,7 +191,7 @@ get_name:
                 If styleItem Is Nothing Then
                     Dim insertIndex As Integer = 0
                     If customNames.Count = 0 Then
-                        StyleComboBox.Items.Insert(0, New StyleItem(StringTable.GetString("", 62511), True, False, StringTable.GetString("", 59902), CType(0, clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum)))
+                        cboStyles.Items.Insert(0, New StyleItem(StringTable.GetString("", 62511), True, False, StringTable.GetString("", 59902), CType(0, clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum)))
                     Else
                         customNames.Add(styleName)
                         customNames.Sort()
@@ -203,23 +203,23 @@ get_name:
                     If styleItem.Data IsNot Nothing Then
                         styleItem.Data.Icon = Document.GetStyleImage()
                     End If
-                    StyleComboBox.Items.Insert(insertIndex + 1, styleItem)
-                    StyleComboBox.SelectedItem = styleItem
-                    m_oLastValidStyle = CType(StyleComboBox.SelectedItem, StyleItem)
+                    cboStyles.Items.Insert(insertIndex + 1, styleItem)
+                    cboStyles.SelectedItem = styleItem
+                    m_oLastValidStyle = CType(cboStyles.SelectedItem, StyleItem)
                 Else
                     ApplyDefaultColors(styleItem, CStr(styleName))
                     If styleItem.Data IsNot Nothing Then
                         styleItem.Data.Icon = Document.GetStyleImage()
                     End If
-                    StyleComboBox.SelectedItem = styleItem
-                    m_oLastValidStyle = CType(StyleComboBox.SelectedItem, StyleItem)
+                    cboStyles.SelectedItem = styleItem
+                    m_oLastValidStyle = CType(cboStyles.SelectedItem, StyleItem)
                 End If
             End If
 
             If Document IsNot Nothing Then
                 Document.CurrentStyle = Nothing
 
-                Dim currentItem As StyleItem = TryCast(StyleComboBox.SelectedItem, StyleItem)
+                Dim currentItem As StyleItem = TryCast(cboStyles.SelectedItem, StyleItem)
                 If currentItem IsNot Nothing Then
                     If Document.CurrentStyle Is Nothing Then
                         Document.CurrentStyle = New StyleItem.PageStyle2

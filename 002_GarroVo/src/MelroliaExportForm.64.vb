@@ -1,6 +1,7 @@
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_oDtsPageStyles As DataSet
 
     Private Function LoadPageStyles(ByVal sSelectedStyle As String, ByVal bReload As Boolean) As String
         Dim sResult As String = String.Empty
@@ -44,12 +45,12 @@ Partial Friend Class MelroliaExportForm
                 SaveStyleDataSets()
             End If
 
-            cboPageStyle.Items.Clear()
-            If lblLoadingStatus.Visible Then
+            cboStyles.Items.Clear()
+            If LoadingIndicator.Visible Then
                 If bReload Then
-                    lblLoadingStatus.Text = StringFormatter.Format(StringTable.GetString("", 58014), New String() {})
+                    LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 58014), New String() {})
                 Else
-                    lblLoadingStatus.Text = StringFormatter.Format(StringTable.GetString("", 58690), New String() {})
+                    LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 58690), New String() {})
                 End If
             End If
 
@@ -68,11 +69,11 @@ Partial Friend Class MelroliaExportForm
             oRows = m_oDtsPageStyles.Tables(0).Select(StringTable.GetString("", 62269), StringTable.GetString("", 59386))
             AddStyleItems(oRows, sCustomCaption, False)
 
-            For i As Integer = 0 To cboPageStyle.Items.Count - 1
-                Dim oItem As StyleItem = CType(cboPageStyle.Items(i), StyleItem)
+            For i As Integer = 0 To cboStyles.Items.Count - 1
+                Dim oItem As StyleItem = CType(cboStyles.Items(i), StyleItem)
                 If StringFormatter.Normalize(oItem.StyleName) = StringFormatter.Normalize(sSelectedStyle) Then
-                    cboPageStyle.SelectedItem = oItem
-                    m_oLastValidStyle = CType(cboPageStyle.SelectedItem, StyleItem)
+                    cboStyles.SelectedItem = oItem
+                    m_oLastValidStyle = CType(cboStyles.SelectedItem, StyleItem)
                     Exit For
                 End If
             Next
@@ -86,15 +87,15 @@ Partial Friend Class MelroliaExportForm
     Private Sub AddStyleItems(ByVal oRows As DataRow(), ByVal sCaption As String, ByVal bFactory As Boolean)
         If oRows.Length <> 0 Then
             If bFactory Then
-                cboPageStyle.Items.Add(New StyleItem(sCaption, True, False, StringTable.GetString("", 59902), Nothing))
+                cboStyles.Items.Add(New StyleItem(sCaption, True, False, StringTable.GetString("", 59902), Nothing))
             Else
-                cboPageStyle.Items.Add(New StyleItem(sCaption, True))
+                cboStyles.Items.Add(New StyleItem(sCaption, True))
             End If
 
             For Each oRow As DataRow In oRows
-                If lblLoadingStatus.Visible Then
+                If LoadingIndicator.Visible Then
                     m_iLoadingProgressCurrent += 1
-                    lblLoadingStatus.Refresh()
+                    LoadingIndicator.Refresh()
                 End If
 
                 Dim oData As New StyleItem.PageStyle2()
@@ -118,14 +119,14 @@ Partial Friend Class MelroliaExportForm
                     oItem = New StyleItem(oData.Name)
                 End If
                 oItem.Data = oData
-                cboPageStyle.Items.Add(oItem)
+                cboStyles.Items.Add(oItem)
             Next
         End If
     End Sub
 
     Private Sub SyncStyleNames()
         Try
-            For Each oEntry As StyleItem In cboPageStyle.Items
+            For Each oEntry As StyleItem In cboStyles.Items
                 Dim oItem As StyleItem = oEntry
                 If Not CBool(oItem.IsHeader) Then
                     Dim oData As StyleItem.PageStyle2 = oItem.Data
@@ -136,7 +137,7 @@ Partial Friend Class MelroliaExportForm
                     End If
                 End If
             Next
-            cboPageStyle.Refresh()
+            cboStyles.Refresh()
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 58053), "", False)
         End Try

@@ -171,11 +171,11 @@ Partial Friend Class MelroliaExportForm
 
                 FocusBrowserDocument()
             Else
-                UndoRedo.Revert()
+                UndoRedo.CancelPendingStep()
             End If
 
         Catch ex As Exception
-            UndoRedo.Revert()
+            UndoRedo.CancelPendingStep()
             AppUtilities.LogError(ex, "Completing table record conversion.", "", False)
 
         Finally

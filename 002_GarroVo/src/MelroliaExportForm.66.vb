@@ -1,6 +1,7 @@
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_oLastValidStyle As StyleItem
 
     Private Function ApplySelectedStyle(e as Boolean) as Boolean
         try
@@ -206,15 +207,15 @@ Partial Friend Class MelroliaExportForm
             m_iLoadingProgressCurrent = m.Current
             m_iLoadingProgressTotal = m.Total
 
-            If LoadingOverlay.Visible = False Then LoadingOverlay.Visible = True
+            If LoadingIndicator.Visible = False Then LoadingIndicator.Visible = True
 
             if m.IsReload = true then
-                LoadingOverlay.Text = StringFormatter.Format(StringTable.GetString("", 61505), ((m.Current/m.Total)).ToString(StringTable.GetString("", 57842)))
+                LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 61505), ((m.Current/m.Total)).ToString(StringTable.GetString("", 57842)))
             Else
-                LoadingOverlay.Text = StringFormatter.Format(StringTable.GetString("", 61113), ((m.Current/m.Total)).ToString(StringTable.GetString("", 57842)))
+                LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 61113), ((m.Current/m.Total)).ToString(StringTable.GetString("", 57842)))
             end if
 
-            LoadingOverlay.Refresh()
+            LoadingIndicator.Refresh()
 
         Catch ex As System.Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 60709), "", False)
@@ -376,8 +377,8 @@ Partial Friend Class MelroliaExportForm
             m_iLoadingProgressCurrent = 0
             m_iLoadingProgressTotal = 0
 
-            LoadingOverlay.Text = StringFormatter.Format(StringTable.GetString("", 62758))
-            LoadingOverlay.Visible = True
+            LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62758))
+            LoadingIndicator.Visible = True
             Me.Refresh()
 
             ' Previous template has changed, so store this change so that we can

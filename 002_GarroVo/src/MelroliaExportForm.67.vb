@@ -4,6 +4,22 @@ Imports msplugin
 
 Partial Class MelroliaExportForm
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bIsStyleOpen As Boolean
+    Private m_bHoldSelectionUpdate As Boolean
+    Private m_btAlphaBlend As Byte
+    Private m_iStyleAniHeight As Integer
+    Private m_iStyleMaxHeight As Integer
+    Private m_oStyleAniImage As Image
+    Private m_eLastSelectedObjectType As StyleModel.ElementKind
+    'Id prefixes of the page's elements, as the Document makes them (prefix and a guid)
+        Private Const EMS_UNIQ_SUFFIX As String = ""
+        Private Const EMS_BLOCK_ROW_ID As String = "blk"
+        Private Const EMS_BLOCK_CELL_ID As String = "cell"
+        Private Const EMS_IMAGE_ID As String = "image"
+        Private Const EMS_BUTTON_ID As String = "btn"
+        Private Const EMS_SOCIAL_ROW_ID As String = "bar"
+    Private Const SCROLL_BOX_TAG As String = "body"
+    Private Const ALT_TEXT_ATTRIBUTE As String = "alt"
 
 
     Private Function CopyMatchingStyleRows(ByVal bOfficeVersion As Boolean) As DataSet

@@ -10,6 +10,16 @@ Imports System.Security.Permissions
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bSocialFormViewURL As Boolean
+    Private m_bMailHTMLViewerHooked As Boolean
+    Private m_sNextTabSelection As String = String.Empty
+    Private Const CS_ELEMENT_ID_BACKGROUND As String = "mle_bg_"
+    Private Const CS_ELEMENT_ID_BACKGROUND_IMAGE As String = "mle_bgimg_"
+    Private Const CS_ELEMENT_ID_FOR_HOP As String = "mle_hop_"
+    Private Const CS_ELEMENT_ID_SOCIAL As String = "bar"
+    Private Const CS_REVERSE_LOOKUP_BACKGROUND As String = "Background"
+    Private Const CS_REVERSE_LOOKUP_BACKGROUND_IMAGE As String = "Background image"
+    Private Const CS_DEFAULT_UNDO_CAPTION_BUTTON As String = "Button"
 
     Private Sub HandleElementAction(ByVal e As Object, ByVal m As ElementTypes.AreaEventArgs)
         Try

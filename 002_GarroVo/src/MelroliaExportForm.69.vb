@@ -4,6 +4,15 @@ Imports System.ComponentModel
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_iLastEditedBlock As Integer
+    Private m_sIdOfClickedElement As String = String.Empty
+    Private m_ptrBrowserTooltipHwnd As IntPtr
+    Private Const WM_USER As Integer = &H400
+    Private Const WM_POSTPAINT As Integer = WM_USER + 1
+    Private Const WM_AFTERLMOUSEDOWN As Integer = WM_USER + 2
+    Private Const WM_NOTIFY As Integer = &H4E
+    Private Const WM_L_BUTTON_DOWN As Integer = &H201
+    Private Const TTN_SHOW As Integer = -521
 
     ''' <summary>
     ''' Windows proc, für containing browser oder editorbrowser.
@@ -205,10 +214,10 @@ Partial Friend Class MelroliaExportForm
         Dim lStandard As New Random
 
         Select Case lStandard.Next(1, 4)
-            Case 1 : lRegState = My.Application.wg(True)
-            Case 2 : lRegState = My.Application.wk(True)
-            Case 3 : lRegState = My.Application.wm(True)
-            Case 4 : lRegState = My.Application.wo(True)
+            Case 1 : lRegState = My.Application.VerifyRegistration(True)
+            Case 2 : lRegState = My.Application.VerifyRegistration(True)
+            Case 3 : lRegState = My.Application.VerifyRegistration(True)
+            Case 4 : lRegState = My.Application.VerifyRegistration(True)
         End Select
 
         Select Case lRegState
@@ -241,10 +250,10 @@ Partial Friend Class MelroliaExportForm
             Dim li = lRandom.Next(1, 4)
             Dim lre As AppUtilities.RegistrationData = Nothing
             Select Case li
-                Case 1 : ldmayaReg = My.Application.wg(False) : lre = My.Application.huc
-                Case 2 : ldmayaReg = My.Application.wk(False) : lre = My.Application.hud
-                Case 3 : ldmayaReg = My.Application.wm(False) : lre = My.Application.hue
-                Case 4 : ldmayaReg = My.Application.wo(False) : lre = My.Application.huf
+                Case 1 : ldmayaReg = My.Application.VerifyRegistration(False) : lre = My.Application.ProductCode
+                Case 2 : ldmayaReg = My.Application.VerifyRegistration(False) : lre = My.Application.ProductCode
+                Case 3 : ldmayaReg = My.Application.VerifyRegistration(False) : lre = My.Application.ProductCode
+                Case 4 : ldmayaReg = My.Application.VerifyRegistration(False) : lre = My.Application.ProductCode
             End Select
 
             If ldmayaReg = AppUtilities.MelroliaRegistrationStateEnum.Unset Then Return
@@ -280,7 +289,7 @@ Partial Friend Class MelroliaExportForm
                     m.Result = New RegistrationResult(lRsa, AppUtilities.MelroliaRegistrationStateEnum.Demo)
 
                 Case StringTable.htk("", 59654)
-                    My.Application.huc = lre
+                    My.Application.ProductCode = lre
                     m.Result = New RegistrationResult(lRsa, lenma)
 
                 Case Else

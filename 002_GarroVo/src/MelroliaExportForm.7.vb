@@ -3,6 +3,10 @@ Partial Friend Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
     Implements IEditorHost
     Implements IDocumentHost
+    Private m_SocialSizeRightAlign As ToolStripItem
+    Private m_SocialSizeLeftAlign As ToolStripItem
+    Private m_SocialSizeCenterAlign As ToolStripItem
+    Private m_SocialSize As ToolStripItem
 
 
     Private Sub ToggleButtonStyle()

@@ -17,6 +17,9 @@ Partial Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
     Implements IEditorHost
     Implements IDocumentHost
+    Private m_bCodeRechecking As Boolean
+    Private m_bLibraryUpgrade As Boolean
+    Private m_eDownloadImageLibrary As DownloadImageSource
 
     Private Sub OnRegistrationChecked(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
         Try
@@ -24,13 +27,13 @@ Partial Class MelroliaExportForm
             Dim iRetry As Int32 = New Random().Next(1, 4)
             Select Case iRetry
                 Case 1
-                    oResult = My.Application.CheckRegistrationA(False)
+                    oResult = My.Application.VerifyRegistration(False)
                 Case 2
-                    oResult = My.Application.CheckRegistrationB(False)
+                    oResult = My.Application.VerifyRegistration(False)
                 Case 3
-                    oResult = My.Application.CheckRegistrationC(False)
+                    oResult = My.Application.VerifyRegistration(False)
                 Case 4
-                    oResult = My.Application.CheckRegistrationD(False)
+                    oResult = My.Application.VerifyRegistration(False)
             End Select
             If m_eStateBeforeCheck <> oResult Then
                 Exit Sub
@@ -121,13 +124,13 @@ Partial Class MelroliaExportForm
             Dim iRetry As Int32 = New Random().Next(1, 4)
             Select Case iRetry
                 Case 1
-                    oResult = My.Application.CheckRegistrationA(False)
+                    oResult = My.Application.VerifyRegistration(False)
                 Case 2
-                    oResult = My.Application.CheckRegistrationB(False)
+                    oResult = My.Application.VerifyRegistration(False)
                 Case 3
-                    oResult = My.Application.CheckRegistrationC(False)
+                    oResult = My.Application.VerifyRegistration(False)
                 Case 4
-                    oResult = My.Application.CheckRegistrationD(False)
+                    oResult = My.Application.VerifyRegistration(False)
             End Select
             If oResult >= AppUtilities.MelroliaRegistrationStateEnum.Demo Then
                 Exit Sub
@@ -212,11 +215,11 @@ Partial Class MelroliaExportForm
             Dim bSkipAsIncompatible As Boolean = False
             Select Case oMode
                 Case DownloadImageSource.Demo
-                    If lLibraryContentCount < 2048 AndAlso AppUtilities.ScreenInfo.Tables(0).Rows.Count = My.Application.LibraryTableCount Then
+                    If lLibraryContentCount < 2048 AndAlso AppUtilities.ScreenInfo.Tables(0).Rows.Count = My.Application.DefaultLayoutCount Then
                         bSkipAsIncompatible = True
                     End If
                 Case DownloadImageSource.Advanced
-                    If lLibraryContentCount > 800 AndAlso AppUtilities.ScreenInfo.Tables(0).Rows.Count = My.Application.LibraryTableCount Then
+                    If lLibraryContentCount > 800 AndAlso AppUtilities.ScreenInfo.Tables(0).Rows.Count = My.Application.DefaultLayoutCount Then
                         bSkipAsIncompatible = True
                     End If
             End Select

@@ -2,6 +2,11 @@ Imports System.Net
 Imports System.ComponentModel
 
 Partial Class MelroliaExportForm
+    Private m_bDLComplete As Boolean
+    Private m_iDLProgress As Integer
+    Private m_iDLBytesReceived As Long
+    Private m_iDLTotBytes As Long
+    Private Const MENU_MIN_WAIT As ULong = 300
 
 
 #Region "Code Exclusives by version"
@@ -321,15 +326,15 @@ Partial Class MelroliaExportForm
                     Dim alpha As Byte = 230
                     pnlLightbox.BackgroundImage = CaptureBackgroundBitmap(alpha)
                     pnlLightbox.Visible = True
-                    ixr.Cursor = Cursors.WaitCursor
+                    LoadingIndicator.Cursor = Cursors.WaitCursor
                     pnlLightbox.Cursor = Cursors.WaitCursor
                     Me.Cursor = Cursors.WaitCursor
                     CType(Me, msplugin.clsMsPlugin.IMelroliaExportPluginHost).Win7TaskBarInit()
                 Case False
                     LightboxTimer.Enabled = False
                     pnlLightbox.Visible = False
-                    ixr.Visible = False
-                    ixr.Cursor = Cursors.Default
+                    LoadingIndicator.Visible = False
+                    LoadingIndicator.Cursor = Cursors.Default
                     pnlLightbox.Cursor = Cursors.Default
                     With pnlLightbox
                         Dim bi As System.IDisposable = .BackgroundImage
@@ -342,8 +347,8 @@ Partial Class MelroliaExportForm
         Catch ex As Exception
             AppUtilities.LogError(ex, "Error locking or unlocking the interface.", "Show: " & show, False)
             pnlLightbox.Visible = False
-            ixr.Visible = False
-            ixr.Cursor = Cursors.Default
+            LoadingIndicator.Visible = False
+            LoadingIndicator.Cursor = Cursors.Default
             pnlLightbox.Cursor = Cursors.Default
             Me.Cursor = Cursors.Default
             CType(Me, msplugin.clsMsPlugin.IMelroliaExportPluginHost).Win7TaskBarReset()

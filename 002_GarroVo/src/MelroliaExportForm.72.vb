@@ -3,6 +3,25 @@ Imports System.Runtime.InteropServices
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bAutoSaveRtl As Boolean
+    Private m_bWin7OrMore As Boolean
+    Private m_bWelcomeInitRtl As Boolean
+    Private m_bBlockNavigation As Boolean
+    Private m_iPtrNextClipBoardViewerHWnd As IntPtr
+    Private m_sDebugFile As String = String.Empty
+    Private m_iTextZoom As Integer
+    Private m_iFontListItemHgt As Integer
+    Private m_iFilerIndexExport As Integer
+    Private m_iCurrentMonitor As Integer
+    Private m_snLastDpi As Single = 96.0F
+    Private m_imgTPHtmlMobileV As Image
+    Private m_imgTPHtmlMobileH As Image
+    Private m_imgTPHtmlDesktop As Image
+    Private m_eWelcomeInitLang As msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum
+    Private Const AUTOSAVE_STDDELAY As Integer = 60000
+    Private Const WM_DRAWCLIPBOARD As Integer = &H308
+    Private Const WM_CHANGECBCHAIN As Integer = &H30D
+    Private Const WM_DISPLAYCHANGE As Integer = &H7E
 
     Private Event ClipboardChanged As ClipboardChangedHandler
 
@@ -194,7 +213,7 @@ Partial Friend Class MelroliaExportForm
         m_iSetupBytesReceived = 0
         m_iSetupTotBytes = 0
         m_bSetupComplete = False
-        LibraryPanel = New FocusScrollTableLayoutPanel()
+        BlocksPanel = New FocusScrollTableLayoutPanel()
         m_eRunMode = msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.Mailer
         m_sDebugFile = String.Empty
         m_bActivated = False
@@ -405,13 +424,13 @@ Partial Friend Class MelroliaExportForm
 
             Select Case New Random().Next(1, 4)
                 Case 1
-                    eState = My.Application.CheckRegistrationA(True)
+                    eState = My.Application.VerifyRegistration(True)
                 Case 2
-                    eState = My.Application.CheckRegistrationB(True)
+                    eState = My.Application.VerifyRegistration(True)
                 Case 3
-                    eState = My.Application.CheckRegistrationC(True)
+                    eState = My.Application.VerifyRegistration(True)
                 Case 4
-                    eState = My.Application.CheckRegistrationD(True)
+                    eState = My.Application.VerifyRegistration(True)
             End Select
 
             Dim bShowWatermark As Boolean = True

@@ -6,6 +6,7 @@ Imports msplugin.clsMsPlugin
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_oWin7Taskbar As Microsoft.WindowsAPICodePack.Taskbar.TaskbarManager
 
     'Implement IMelroliaExportPluginHost
     Friend Sub ExportPluginHost_Win7TaskBarReset() Implements IMelroliaExportPluginHost.Win7TaskBarReset
@@ -56,13 +57,13 @@ Partial Friend Class MelroliaExportForm
             Dim iRand As Integer = oRand.Next(1, 4)
             Select Case iRand
                 Case 1
-                    oState = My.Application.AliveEvent(True)
+                    oState = My.Application.VerifyRegistration(True)
                 Case 2
-                    oState = My.Application.CheckEvent(True)
+                    oState = My.Application.VerifyRegistration(True)
                 Case 3
-                    oState = My.Application.WarcryEvent(True)
+                    oState = My.Application.VerifyRegistration(True)
                 Case 4
-                    oState = My.Application.Check2Event(True)
+                    oState = My.Application.VerifyRegistration(True)
             End Select
             Select Case oState
                 Case Is >= 1

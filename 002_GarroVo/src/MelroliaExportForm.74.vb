@@ -6,6 +6,11 @@ Imports System.Security.Permissions
 ''' </summary>
 ''' <remarks></remarks>
 Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_iLoadingProgressTotal As Integer
+    Private m_sSendEmailButtonCaption As String = String.Empty
+    Private m_lstAutoSaveComposits As New List(Of String)
+    Private m_ulTimedProgressStartTime As ULong
+    Private Const TIMEDPROGRESSMSTHRESHOLD As ULong = 500
 
 #Region " Constants "
 
@@ -32,7 +37,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     Friend Sub UpdateProgress(ByVal current As Integer, ByVal total As Integer)
         Try
             If m_bIsLoadTemplate Then
-                My.Application.SetStatusText(StringFormatter.Format(StringTable.GetString("", 60670), New String() {}) & StringTable.GetString("", 59433) & CStr(current) & StringTable.GetString("", 59051) & CStr(total), False)
+                My.Application.SetLoadingStatus(StringFormatter.Format(StringTable.GetString("", 60670), New String() {}) & StringTable.GetString("", 59433) & CStr(current) & StringTable.GetString("", 59051) & CStr(total), False)
             End If
 
             m_iLoadingProgressCurrent = current
@@ -70,7 +75,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     Friend Sub UpdateProgressWithCaption(ByVal caption As String, ByVal current As Integer, ByVal total As Integer)
         Try
             If m_bIsLoadTemplate Then
-                My.Application.SetStatusText(StringFormatter.Format(StringTable.GetString("", 60670), New String() {}) & StringTable.GetString("", 59433) & CStr(current) & StringTable.GetString("", 59051) & CStr(total), False)
+                My.Application.SetLoadingStatus(StringFormatter.Format(StringTable.GetString("", 60670), New String() {}) & StringTable.GetString("", 59433) & CStr(current) & StringTable.GetString("", 59051) & CStr(total), False)
             End If
 
             m_iLoadingProgressCurrent = current

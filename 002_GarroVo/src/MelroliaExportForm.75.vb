@@ -7,6 +7,12 @@ Partial Friend Class MelroliaExportForm
     Implements clsMsPlugin.IMelroliaExportPluginHost
     Implements IEditorHost
     Implements IDocumentHost
+    Private m_bAutoSaveError As Boolean
+    Private m_bFontListBuilt As Boolean
+    Private m_oMapThread As Threading.Thread
+    Private m_oMapSyncLock As New Object
+    Private m_imgMapBase As Image
+    Private m_eMapProcessStatus As MapProcessStatus2
 
 #Region "auto-save"
     ''' <summary>

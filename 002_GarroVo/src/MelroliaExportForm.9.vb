@@ -2,6 +2,7 @@ Imports msplugin.clsMsPlugin
 
 Partial Friend Class MelroliaExportForm
     Implements IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_bHoldComboEvents As Boolean
     Private Sub OnToolItemClicked(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             Dim o As ToolStripItem = TryCast(sender, ToolStripItem)

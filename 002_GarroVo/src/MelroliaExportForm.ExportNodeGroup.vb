@@ -5,6 +5,14 @@ Imports System.Security.Permissions
 Partial Class MelroliaExportForm
    Inherits Form
    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IDocumentHost, IEditorHost
+    Private m_tTextUndo As TextUndoInfo
+    Private Structure TextUndoInfo
+        Dim Id As String
+        Dim Html As String
+        Dim ParentCellId As String
+        Dim ParentCellHtml As String
+        Dim UseCellData As Boolean
+    End Structure
 
    ''' <summary>
    ''' Stores the pending text edit in the undo storage.
@@ -82,7 +90,7 @@ Partial Class MelroliaExportForm
    End Sub
 
 
-   Private Sub OnCommandReceived(ByVal e As Object, ByVal m As ExportJob.StepEventArgs)
+   Private Sub OnCommandReceived(ByVal e As Object, ByVal m As ExportJob.StepEventArgs) Handles UndoRedo.StepChanged
       '-------------------------------------------------------------------------------
       ' Purpose: this function processes the undo/redo request from the undo function
       '          which retrieved data from the database
@@ -125,7 +133,7 @@ Partial Class MelroliaExportForm
                UpdateElementMarkup(m.Entry)
 
             Case ContentEvents.ChangeKind.ImageAllLock
-               SetAllElementsLocked(m.Entry.Flag <> 0, True)
+               SetAllElementsLocked(m.Entry.Position <> 0, True)
 
             Case ContentEvents.ChangeKind.CellEdit
                'recreate the text from the stored html
@@ -530,7 +538,7 @@ lReset:
          Dim mBlock As HtmlBlock = Document.FindBlock(e.Header)
          If mBlock Is Nothing Then Return
 
-         mBlock.Locked = (e.Flag <> 0)
+         mBlock.Locked = (e.Position <> 0)
 
       Catch ex As Exception
          AppUtilities.LogError(ex, StringTable.GetString("", 59114), "", False)
@@ -910,7 +918,7 @@ lReset:
          Dim hCell As HtmlElement = MainBrowser.Document.GetElementById(e.Header)
 
          'fall back to the cell id
-         If hCell Is Nothing Then hCell = MainBrowser.Document.GetElementById(e.CellId)
+         If hCell Is Nothing Then hCell = MainBrowser.Document.GetElementById(e.SelectedCellId)
 
          If hCell Is Nothing Then Return
 

@@ -4,6 +4,7 @@
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private m_oContextMenuElm As HtmlElement
 
     Private Sub OnMainMenuItemClick(ByVal e As System.Object, ByVal m As System.EventArgs)
         Try

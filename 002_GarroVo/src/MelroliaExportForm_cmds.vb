@@ -4,6 +4,8 @@ Imports System.Web
 Partial Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements IEditorHost
+    Private Const KEYS_LEFT_CTRL As Integer = Keys.LControlKey
+    Private Const KEYS_RIGHT_CTRL As Integer = Keys.RControlKey
 
     '''********************************************************************************************************************
     ''' <summary>Handles preview window key down event.</summary>

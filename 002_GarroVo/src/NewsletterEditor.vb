@@ -558,6 +558,12 @@ Partial Friend Class NewsletterEditor
     Friend Class SelectionEventArgs
         Inherits System.EventArgs
         Private m_sSelectionId As String
+        ''' <summary>The id of the element now selected; empty when nothing is.</summary>
+        Public ReadOnly Property kwo() As String
+            Get
+                Return If(m_sSelectionId, String.Empty)
+            End Get
+        End Property
     End Class
 
     Public Delegate Sub SelectionChangedHandler(ByVal sender As Object, ByVal e As SelectionEventArgs)
@@ -696,6 +702,23 @@ Partial Friend Class NewsletterEditor
         Public VAlign As VerticalAlign
         Public DontStackCells As Boolean
         Private m_eResponsiveView As ResponsiveViewMode
+
+        ''' <summary>The style as the text that New CellFormat(text) reads back (an undo step keeps it).</summary>
+        Public ReadOnly Property ID() As String
+            Get
+                Return StyleText
+            End Get
+        End Property
+
+        ''' <summary>A format where CSS text is wanted (an element's style) gives its StyleText.</summary>
+        Public Shared Widening Operator CType(ByVal oFormat As CellFormat) As String
+            Return If(oFormat Is Nothing, String.Empty, oFormat.StyleText)
+        End Operator
+
+        ''' <summary>CSS text where a format is wanted is read as one.</summary>
+        Public Shared Narrowing Operator CType(ByVal sStyleText As String) As CellFormat
+            Return New CellFormat(sStyleText)
+        End Operator
 
         ''' <summary>
         ''' Top is 0, so a new CellFormat aligns to the top. AlwaysShow is likewise the default view
@@ -1471,6 +1494,31 @@ Partial Friend Class NewsletterEditor
                 Return m_eInsertPosition
             End Get
         End Property
+        ''' <summary>The element the drop lands at (kyb is the same id).</summary>
+        Public ReadOnly Property Id() As String
+            Get
+                Return If(m_sInsertElementId, String.Empty)
+            End Get
+        End Property
+        Public ReadOnly Property kyb() As String
+            Get
+                Return Id
+            End Get
+        End Property
+        Public ReadOnly Property kyc() As String
+            Get
+                Return m_sInsertCell
+            End Get
+        End Property
+        Public ReadOnly Property kyd() As DropPosition
+            Get
+                Return m_eInsertPosition
+            End Get
+        End Property
+        ''' <summary>
+        ''' Set by a handler, as Cancel: the drop target is where the dragged element already is.
+        ''' </summary>
+        Public Property IsOwnPosition As Boolean
         ''' <summary>
         ''' None is 0, so a field of this type, such as m_eLastLibraryInsertionPosition, stays None
         ''' until it is assigned.
@@ -1539,6 +1587,24 @@ Partial Friend Class NewsletterEditor
                 Return m_iCurrent
             End Get
         End Property
+        ''' <summary>The steps in all (the number of images to resize); as Total.</summary>
+        Public ReadOnly Property kwy() As Integer
+            Get
+                Return m_iTot
+            End Get
+        End Property
+        Public ReadOnly Property x_iTotalProgressSteps() As Integer
+            Get
+                Return m_iTot
+            End Get
+        End Property
+        Public ReadOnly Property x_iCurrentProgressStep() As Integer
+            Get
+                Return m_iCurrent
+            End Get
+        End Property
+        ''' <summary>Set by the one that raises the event: the steps reload a document already shown.</summary>
+        Public Property IsReload As Boolean
     End Class
 
     ''' <summary>

@@ -384,6 +384,20 @@ Partial Friend NotInheritable Class OsVersion
         End Get
     End Property
 
+    ''' <summary>The Windows version this runs on (as Version).</summary>
+    Public Shared ReadOnly Property CurrentLevel As WindowsVersion
+        Get
+            Return Version
+        End Get
+    End Property
+
+    ''' <summary>The number of the Windows version; from 20 (Windows 8.1) on, windows can follow each monitor's DPI.</summary>
+    Public Shared ReadOnly Property RuntimeLevel As Integer
+        Get
+            Return CInt(Version)
+        End Get
+    End Property
+
     Public Shared ReadOnly Property Name As String
         Get
             ' The cache test is on empty, so an empty VersionString would be derived again on

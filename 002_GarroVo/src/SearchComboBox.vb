@@ -22,9 +22,74 @@ Friend Class BlockComboBox
 	Public Event SelectionChangeCommittedAfterClose As SelectionChangeCommittedAfterCloseHandler
 	Private WithEvents m_oTmrCloseDown As Timer
 
+	''' <summary>The grey text shown while the box is empty.</summary>
+	Public Property koj As String
+		Get
+			Return m_sCueBanner
+		End Get
+		Set(ByVal value As String)
+			m_sCueBanner = value
+			Me.Invalidate()
+		End Set
+	End Property
+
+	''' <summary>The box searches images (its list holds image categories).</summary>
+	Public Property kol As Boolean
+		Get
+			Return m_bIsImageSearch
+		End Get
+		Set(ByVal value As Boolean)
+			m_bIsImageSearch = value
+		End Set
+	End Property
+
+	Private m_iItemHeight As Integer = 12
+
+	''' <summary>The height of an item of the owner-drawn drop list.</summary>
+	Public Property kon As Integer
+		Get
+			Return m_iItemHeight
+		End Get
+		Set(ByVal value As Integer)
+			m_iItemHeight = value
+			RefreshDropDown()
+		End Set
+	End Property
+
+	Protected Overrides Sub OnMeasureItem(ByVal e As MeasureItemEventArgs)
+		e.ItemHeight = m_iItemHeight
+		MyBase.OnMeasureItem(e)
+	End Sub
+
 #Region " GOOD LOOKING DROP LIST "
 
     Private m_iItemIndent As Integer
+
+	''' <summary>How far (pixels) the items under a group heading are drawn in from the left.</summary>
+	Public Property ItemIndent As Integer
+		Get
+			Return m_iItemIndent
+		End Get
+		Set(ByVal value As Integer)
+			m_iItemIndent = value
+			RecalculateLayout()
+		End Set
+	End Property
+
+	''' <summary>Makes the drop list wide enough for its widest item with the indent.</summary>
+	Public Sub RecalculateLayout()
+		Dim iWidth As Integer = Me.Width
+		For Each oItem As Object In Me.Items
+			iWidth = Math.Max(iWidth, TextRenderer.MeasureText(Me.GetItemText(oItem), Me.Font).Width + m_iItemIndent + SystemInformation.VerticalScrollBarWidth)
+		Next
+		Me.DropDownWidth = iWidth
+	End Sub
+
+	''' <summary>Measures and draws the items of the drop list anew.</summary>
+	Public Sub RefreshDropDown()
+		Me.RefreshItems()
+		Me.Invalidate()
+	End Sub
 
 	''' <summary>
 	''' Message and key codes below are decimal: WM_VSCROLL 277 is &amp;H115 and CB_GETCOMBOBOXINFO

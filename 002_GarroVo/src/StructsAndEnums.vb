@@ -176,6 +176,78 @@ Friend Class LinkData
         _Link = If(lstQuery.Count = 0, sLink, sLink & "?" & String.Join("&", lstQuery))
     End Sub
 
+    Public Property Style() As LinkStyle
+        Get
+            If _Style Is Nothing Then _Style = New LinkStyle
+            Return _Style
+        End Get
+        Set(ByVal value As LinkStyle)
+            _Style = value
+        End Set
+    End Property
+
+    Public Property Id() As String
+        Get
+            Return _ID
+        End Get
+        Set(ByVal value As String)
+            _ID = value
+        End Set
+    End Property
+
+    Public Property Title() As String
+        Get
+            Return _Title
+        End Get
+        Set(ByVal value As String)
+            _Title = value
+        End Set
+    End Property
+
+    ''' <summary>The address the link goes to, empty for none (LinkStructure and laj give the same).</summary>
+    Public ReadOnly Property Url() As String
+        Get
+            Return If(_Link, String.Empty)
+        End Get
+    End Property
+
+    Public ReadOnly Property LinkStructure() As String
+        Get
+            Return Url
+        End Get
+    End Property
+
+    Public ReadOnly Property laj() As String
+        Get
+            Return Url
+        End Get
+    End Property
+
+    ''' <summary>The link as an A element: its id, address, title, target and the colours and font of its style.</summary>
+    Public ReadOnly Property Html() As String
+        Get
+            Dim sb As New System.Text.StringBuilder("<a")
+            If Not String.IsNullOrEmpty(_ID) Then sb.AppendFormat(" id=""{0}""", Net.WebUtility.HtmlEncode(_ID))
+            sb.AppendFormat(" href=""{0}""", Net.WebUtility.HtmlEncode(Url))
+            If Not String.IsNullOrEmpty(_Title) Then sb.AppendFormat(" title=""{0}""", Net.WebUtility.HtmlEncode(_Title))
+            If _TargetBlank Then sb.Append(" target=""_blank""")
+            Dim sCss As String = String.Empty
+            If _Style IsNot Nothing Then
+                With _Style
+                    If Not .TextColor.IsEmpty Then sCss &= "color:" & ColorTranslator.ToHtml(.TextColor) & ";"
+                    If .BackColor.A > 0 Then sCss &= "background-color:" & ColorTranslator.ToHtml(.BackColor) & ";"
+                    If .UnderLineStyle = LinkStyle.UnderlineMode.Underline Then sCss &= "text-decoration:underline;"
+                    If .UnderLineStyle = LinkStyle.UnderlineMode.None Then sCss &= "text-decoration:none;"
+                    If (.FontStyle And FontStyle.Bold) <> 0 Then sCss &= "font-weight:bold;"
+                    If (.FontStyle And FontStyle.Italic) <> 0 Then sCss &= "font-style:italic;"
+                End With
+            End If
+            If sCss <> String.Empty Then sb.AppendFormat(" style=""{0}""", sCss)
+            sb.Append(">").Append(Net.WebUtility.HtmlEncode(If(_Text, String.Empty))).Append("</a>")
+            Return sb.ToString
+        End Get
+    End Property
+
 End Class
 
 Friend Class BrowserBlock

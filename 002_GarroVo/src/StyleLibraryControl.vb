@@ -212,14 +212,21 @@ Friend Class ElementTypes
 #End Region 'Control Coords
 
 #Region "Public Properties"
-    Public Property ActivePanel As HeaderKind
+    Public Property kjb As HeaderKind
 
     ''' <summary>
     ''' Auto-property; starts as Newsletter until assigned.
     ''' </summary>
-    Public Property CurrentHit As ElementKind
+    Public Property kjc As ElementKind
 
-    Public Property HighlightEnabled As Boolean
+    Public Property kjd As Boolean
+
+    ''' <summary>Shows the tab of the library of kind eKind as the selected one.</summary>
+    Public Sub ShowTabFromType(ByVal eKind As ElementKind)
+        If m_eSelection = eKind Then Return
+        m_eSelection = eKind
+        Me.Invalidate()
+    End Sub
 #End Region 'Public Properties
 
 End Class

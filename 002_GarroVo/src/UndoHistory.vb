@@ -65,6 +65,11 @@ Friend Class ExportJob
         ''' </summary>
         Private m_oData As ContentEvents
 
+        Public Sub New(ByVal eDir As StepDirection, ByVal oData As ContentEvents)
+            m_eDir = eDir
+            m_oData = oData
+        End Sub
+
         Public ReadOnly Property Result As StepDirection
             Get
                 Return m_eDir
@@ -101,5 +106,212 @@ Friend Class ExportJob
     Public Event StepSaved As StepSavedHandler
 
 #End Region 'Member Events
+
+#Region "Construction"
+
+    ''' <summary> The object that raises the events (the form) </summary>
+    '''
+    Private ReadOnly m_oOwner As Object
+
+    ''' <summary> Starts an empty history of at most byMaxLevels steps, owned by oOwner. </summary>
+    Public Sub New(ByVal oOwner As Object, Optional ByVal byMaxLevels As Byte = Byte.MaxValue)
+        m_oOwner = oOwner
+        m_byMaxLevels = byMaxLevels
+        m_lstStates = New List(Of UndoEntry)
+        Clear()
+    End Sub
+
+#End Region ' Construction
+
+#Region "Recording"
+
+    ''' <summary>
+    ''' Records the state before a change (bAddToUndoStack False: the step waits for its commit) or
+    ''' after it (True: the waiting step gets its redo state and joins the history, which drops the
+    ''' steps that were undone and, past the level limit, the oldest step).
+    ''' </summary>
+    Public Sub AddState(ByVal oData As Object, ByVal iBodyWidth As Integer, ByVal eKind As ContentEvents.ChangeKind, ByVal sDescription As String, ByVal sElementId As String, ByVal sSecondaryId As String, ByVal iScrollLeft As Integer, ByVal iScrollTop As Integer, ByVal iZoom As Integer, ByVal sSelectedCellId As String, ByVal sSelectedElementId As String, ByVal sStyleName As String, ByVal bStyleIsMasterButton As Boolean, ByVal abComposite As Byte(), ByVal bAddToUndoStack As Boolean, ByVal abContainer As Byte())
+        If bAddToUndoStack AndAlso Not m_bWaitingCommit Then Exit Sub ' no state before the change: nothing to undo to
+
+        Dim oState As New ContentEvents(oData, iBodyWidth, eKind, sDescription, sElementId, sSecondaryId, iScrollLeft, iScrollTop, iZoom, sSelectedCellId, sSelectedElementId, sStyleName, bStyleIsMasterButton, abComposite, bAddToUndoStack, abContainer)
+
+        If Not bAddToUndoStack Then
+            CancelPendingStep()
+            m_lstStates.Insert(m_iUndoCurr, New UndoEntry With {.UndoState = oState})
+            m_bWaitingCommit = True
+            Exit Sub
+        End If
+
+        m_lstStates(m_iUndoCurr).RedoState = oState
+        m_bWaitingCommit = False
+        m_iUndoCurr += 1
+        RemoveEntries(m_iUndoCurr, m_lstStates.Count - m_iUndoCurr)
+        If m_lstStates.Count > m_byMaxLevels Then
+            RemoveEntries(0, m_lstStates.Count - m_byMaxLevels)
+            m_iUndoCurr = m_lstStates.Count
+        End If
+        m_bFileSaved = False
+        RaiseEvent StepSaved(m_oOwner, EventArgs.Empty)
+    End Sub
+
+    ''' <summary> Drops the step waiting for its commit (the change failed or was not made). </summary>
+    Public Sub CancelPendingStep()
+        If Not m_bWaitingCommit Then Exit Sub
+        RemoveEntries(m_iUndoCurr, 1)
+        m_bWaitingCommit = False
+    End Sub
+
+    ''' <summary> Empties the history (a new or newly loaded document); nothing is left to save. </summary>
+    Public Sub Clear()
+        RemoveEntries(0, m_lstStates.Count)
+        m_iUndoCurr = 0
+        m_bWaitingCommit = False
+        m_bFileSaved = True
+    End Sub
+
+    ''' <summary> The document was saved: HasChanges is False until the next step. </summary>
+    Public Sub hcj()
+        m_bFileSaved = True
+    End Sub
+
+    Private Sub RemoveEntries(ByVal iIndex As Integer, ByVal iCount As Integer)
+        For Each oEntry As UndoEntry In m_lstStates.GetRange(iIndex, iCount)
+            oEntry.UndoState.DeleteFiles()
+            If oEntry.RedoState IsNot Nothing Then oEntry.RedoState.DeleteFiles()
+        Next
+        m_lstStates.RemoveRange(iIndex, iCount)
+    End Sub
+
+#End Region ' Recording
+
+#Region "Moving"
+
+    ''' <summary> Steps back: raises StepChanged with the state before the last step. </summary>
+    Public Sub Undo()
+        CancelPendingStep()
+        If m_iUndoCurr = 0 Then Exit Sub
+        m_iUndoCurr -= 1
+        m_bFileSaved = False
+        RaiseEvent StepChanged(m_oOwner, New StepEventArgs(StepEventArgs.StepDirection.Undo, m_lstStates(m_iUndoCurr).UndoState))
+    End Sub
+
+    ''' <summary> Steps forward again: raises StepChanged with the state after the undone step. </summary>
+    Public Sub Redo()
+        CancelPendingStep()
+        If m_iUndoCurr = m_lstStates.Count Then Exit Sub
+        m_iUndoCurr += 1
+        m_bFileSaved = False
+        RaiseEvent StepChanged(m_oOwner, New StepEventArgs(StepEventArgs.StepDirection.Redo, m_lstStates(m_iUndoCurr - 1).RedoState))
+    End Sub
+
+    ''' <summary> Where the steps that can be redone start (after a step waiting for its commit) </summary>
+    Private ReadOnly Property RedoIndex As Integer
+        Get
+            Return m_iUndoCurr + If(m_bWaitingCommit, 1, 0)
+        End Get
+    End Property
+
+    Public ReadOnly Property UndoCount As Integer
+        Get
+            Return m_iUndoCurr
+        End Get
+    End Property
+
+    Public ReadOnly Property RedoCount As Integer
+        Get
+            Return m_lstStates.Count - RedoIndex
+        End Get
+    End Property
+
+    Public ReadOnly Property UndoDescription As String
+        Get
+            If m_iUndoCurr = 0 Then Return String.Empty
+            Return m_lstStates(m_iUndoCurr - 1).UndoState.Description
+        End Get
+    End Property
+
+    Public ReadOnly Property RedoDescription As String
+        Get
+            If RedoCount = 0 Then Return String.Empty
+            Return m_lstStates(RedoIndex).RedoState.Description
+        End Get
+    End Property
+
+    ''' <summary> The undo reloads the whole document (the form shows its progress) </summary>
+    Public ReadOnly Property UndoIsSlow As Boolean
+        Get
+            Return m_iUndoCurr > 0 AndAlso m_lstStates(m_iUndoCurr - 1).UndoState.Kind = ContentEvents.ChangeKind.ContentsChange
+        End Get
+    End Property
+
+    ''' <summary> The redo reloads the whole document (the form shows its progress) </summary>
+    Public ReadOnly Property RedoIsSlow As Boolean
+        Get
+            Return RedoCount > 0 AndAlso m_lstStates(RedoIndex).RedoState.Kind = ContentEvents.ChangeKind.ContentsChange
+        End Get
+    End Property
+
+    ''' <summary> Steps were made, undone or redone since the history was cleared or the document saved </summary>
+    Public ReadOnly Property HasChanges As Boolean
+        Get
+            Return Not m_bFileSaved
+        End Get
+    End Property
+
+    ''' <summary> The content width before the last step (0 with no step) </summary>
+    Public Function GetContentWidth() As Integer
+        If m_iUndoCurr = 0 Then Return 0
+        Return m_lstStates(m_iUndoCurr - 1).UndoState.BodyWidth
+    End Function
+
+#End Region ' Moving
+
+#Region "Other names"
+
+    ' The form's pieces call CancelPendingStep under these names too.
+
+    Public Sub hdb()
+        CancelPendingStep()
+    End Sub
+
+    Public Sub Refresh()
+        CancelPendingStep()
+    End Sub
+
+    Public Sub CancelEditContent()
+        CancelPendingStep()
+    End Sub
+
+    Public Sub ClearPending()
+        CancelPendingStep()
+    End Sub
+
+    Public Sub DiscardPending()
+        CancelPendingStep()
+    End Sub
+
+    Public Sub CancelStep()
+        CancelPendingStep()
+    End Sub
+
+    Public Sub Rollback()
+        CancelPendingStep()
+    End Sub
+
+    Public Sub UndoRecent()
+        CancelPendingStep()
+    End Sub
+
+    Public Sub DiscardLast()
+        CancelPendingStep()
+    End Sub
+
+    ' ... and Clear as hdd.
+
+    Public Sub hdd()
+        Clear()
+    End Sub
+
+#End Region ' Other names
 
 End Class

@@ -1,0 +1,17 @@
+Namespace My
+
+    ' The application's settings, as the designer keeps them; OnCreateMainForm (the main form,
+    ' MelroliaExportForm) stands in MelroliaExportForm.MyApplication.vb beside the form's pieces.
+    Partial Friend Class MyApplication
+
+        <Global.System.Diagnostics.DebuggerStepThroughAttribute()>
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Me.IsSingleInstance = True
+            Me.EnableVisualStyles = True
+            Me.SaveMySettingsOnExit = True
+            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+        End Sub
+
+    End Class
+End Namespace
