@@ -1719,11 +1719,11 @@ Friend Module AppUtilities
   End Function
 
   ''' <summary>
-  ''' True while an expiry date (text) lies today or later; text that is no date is expired.
+  ''' True while an expiry date (yyyyMMdd, as the licence keeps it) lies today or later; text that is no such date is expired.
   ''' </summary>
   Public Function hot(ByVal sExpirationDate As String) As Boolean
     Dim dExpiry As Date
-    If Not Date.TryParse(sExpirationDate, CultureInfo.InvariantCulture, DateTimeStyles.None, dExpiry) Then Return False
+    If Not Date.TryParseExact(sExpirationDate, "yyyyMMdd", CultureInfo.InvariantCulture, DateTimeStyles.None, dExpiry) Then Return False
     Return dExpiry.Date >= Date.Today
   End Function
 

@@ -557,6 +557,70 @@ Partial Friend Class HtmlBlock : Implements IDisposable
 
 #End Region
 
+#Region "Columns"
+
+    ''' <summary>
+    ''' The widths of the block's cells as text, which ColumnWidths reads back: each row's cell
+    ''' widths (their width attribute) joined by ",", the rows joined by ";".
+    ''' </summary>
+    Public ReadOnly Property kso() As String
+        Get
+            If Grid() Is Nothing Then Return String.Empty
+            Dim lstRows As New List(Of String)
+            For Each oRow As HtmlTableRow In m_oTable.Rows
+                Dim lstCells As New List(Of String)
+                For Each oCell As HtmlTableCell In oRow.Cells
+                    lstCells.Add(String.Empty & oCell.Attributes("width"))
+                Next
+                lstRows.Add(String.Join(",", lstCells))
+            Next
+            Return String.Join(";", lstRows)
+        End Get
+    End Property
+
+    ''' <summary>Gives the block's cells the widths that kso gave (cells beyond the text keep theirs).</summary>
+    Public WriteOnly Property ColumnWidths() As String
+        Set(ByVal value As String)
+            If Grid() Is Nothing OrElse String.IsNullOrEmpty(value) Then Return
+            Dim asRows As String() = value.Split(";"c)
+            For r As Integer = 0 To Math.Min(asRows.Length, m_oTable.Rows.Count) - 1
+                Dim asWidths As String() = asRows(r).Split(","c)
+                Dim oCells As HtmlTableCellCollection = m_oTable.Rows(r).Cells
+                For c As Integer = 0 To Math.Min(asWidths.Length, oCells.Count) - 1
+                    If asWidths(c) = String.Empty Then oCells(c).Attributes.Remove("width") Else oCells(c).Attributes("width") = asWidths(c)
+                Next
+            Next
+            Store()
+        End Set
+    End Property
+
+#End Region
+
+#Region "Library"
+
+    ''' <summary>The library entry the block came from (as LibraryGuid).</summary>
+    Public ReadOnly Property Guid() As String
+        Get
+            Return m_sLibraryGuid
+        End Get
+    End Property
+
+    ''' <summary>The version of the block model the block was made with (as Version).</summary>
+    Public ReadOnly Property ModelVersion() As Integer
+        Get
+            Return m_iVersion
+        End Get
+    End Property
+
+    ''' <summary>The block as XML to keep in the library (the snapshot that ContentData gives).</summary>
+    Public ReadOnly Property XmlByte() As Byte()
+        Get
+            Return ContentData
+        End Get
+    End Property
+
+#End Region
+
 #Region "Undo snapshot"
 
     Private m_oHost As IEditorHost

@@ -82,6 +82,13 @@ Friend Class IconSettings
         CopyFrom(oSource)
     End Sub
 
+    ''' <summary>The settings as text to keep (as Html gives).</summary>
+    Public ReadOnly Property SocialText() As String
+        Get
+            Return Html
+        End Get
+    End Property
+
     ''' <summary>
     ''' The settings as one line of text, which SocialList reads back: roundness, size, colour
     ''' scheme, overlay colour (ARGB), spacing and the four outer margins, separated by ";".

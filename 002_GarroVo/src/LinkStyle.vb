@@ -90,6 +90,52 @@ Friend Class LinkStyle
         End Get
     End Property
 
+
+    ''' <summary>
+    ''' The style as one line of text, which LinkStyle reads back: the four-character code that
+    ''' FontName reads (underline, italic, bold, strikeout), then the text and back colours as
+    ''' ARGB, separated by ";". Two styles with the same settings have the same Name.
+    ''' </summary>
+    Public ReadOnly Property LinkMode() As String
+        Get
+            Dim sCode As String = If(UnderLineStyle = UnderlineMode.Underline, "+", If(UnderLineStyle = UnderlineMode.None, "-", "=")) &
+                If((FontStyle And Drawing.FontStyle.Italic) <> 0, "+", "-") &
+                If((FontStyle And Drawing.FontStyle.Bold) <> 0, "+", "-") &
+                If((FontStyle And Drawing.FontStyle.Strikeout) <> 0, "+", "-")
+            Return sCode & ";" & CStr(TextColor.ToArgb) & ";" & CStr(BackColor.ToArgb)
+        End Get
+    End Property
+
+    Public ReadOnly Property Name() As String
+        Get
+            Return LinkMode
+        End Get
+    End Property
+
+    ''' <summary>Takes the settings from text that LinkMode gave; text of another form leaves them as they are.</summary>
+    Public WriteOnly Property LinkStyle() As String
+        Set(ByVal value As String)
+            Dim asPart As String() = If(value, String.Empty).Split(";"c)
+            If asPart.Length <> 3 OrElse asPart(0).Length <> 4 Then Exit Property
+            FontName = asPart(0)
+            TextColor = Color.FromArgb(CInt(asPart(1)))
+            BackColor = Color.FromArgb(CInt(asPart(2)))
+        End Set
+    End Property
+
+    ''' <summary>Takes every setting of oSource (gxw does the same).</summary>
+    Public Sub CopyFrom(ByVal oSource As LinkStyle)
+        If oSource Is Nothing Then Return
+        BackColor = oSource.BackColor
+        TextColor = oSource.TextColor
+        UnderLineStyle = oSource.UnderLineStyle
+        FontStyle = oSource.FontStyle
+    End Sub
+
+    Public Sub gxw(ByVal oSource As LinkStyle)
+        CopyFrom(oSource)
+    End Sub
+
 #End Region 'Properties
 
 End Class

@@ -163,10 +163,10 @@ Partial Friend Class MelroliaExportForm
                 ' Show the context menu
                 Dim pnt As System.Drawing.Point = Nothing
                 If LocaleSettings.IsRightToLeft Then
-                    pnt = DisplayScreen.PointToScreen(New System.Drawing.Point((MenuNewPanel.Left - (PageContextMenu.Width - MenuNewPanel.Width)) + 2, MenuNewPanel.Top + MenuNewPanel.Height))
+                    pnt = MenuLayout.PointToScreen(New System.Drawing.Point((MenuNewPanel.Left - (PageContextMenu.Width - MenuNewPanel.Width)) + 2, MenuNewPanel.Top + MenuNewPanel.Height))
                     PageContextMenu.RightToLeft = RightToLeft.Yes
                 Else
-                    pnt = DisplayScreen.PointToScreen(New System.Drawing.Point(MenuNewPanel.Left - 2, MenuNewPanel.Top + MenuNewPanel.Height))
+                    pnt = MenuLayout.PointToScreen(New System.Drawing.Point(MenuNewPanel.Left - 2, MenuNewPanel.Top + MenuNewPanel.Height))
                     PageContextMenu.RightToLeft = RightToLeft.No
                 End If
 

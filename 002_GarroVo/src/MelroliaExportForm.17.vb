@@ -108,10 +108,10 @@ Partial Class MelroliaExportForm
             Dim senderPanel As Panel = CType(sender, Panel)
             Dim menuLocation As Point = Point.Empty
             If LocaleSettings.IsRightToLeft Then
-               menuLocation = ToolbarPanel.PointToScreen(New Point(senderPanel.Left - (PageContextMenu.Width - senderPanel.Width) + 2, senderPanel.Top + senderPanel.Height))
+               menuLocation = MenuLayout.PointToScreen(New Point(senderPanel.Left - (PageContextMenu.Width - senderPanel.Width) + 2, senderPanel.Top + senderPanel.Height))
                CType(PageContextMenu, ToolStripDropDown).RightToLeft = RightToLeft.Yes
             Else
-               menuLocation = ToolbarPanel.PointToScreen(New Point(senderPanel.Left - 2, senderPanel.Top + senderPanel.Height))
+               menuLocation = MenuLayout.PointToScreen(New Point(senderPanel.Left - 2, senderPanel.Top + senderPanel.Height))
                CType(PageContextMenu, ToolStripDropDown).RightToLeft = RightToLeft.No
             End If
 

@@ -96,10 +96,10 @@ Partial Friend Class MelroliaExportForm
             Dim t As Panel = DirectCast(e, Panel)
             Dim iTgt As New Point
             If LocaleSettings.IsRightToLeft Then
-                iTgt = MenuBarPanel.PointToScreen(New Point(t.Left - 2, t.Top + t.Height))
+                iTgt = MenuLayout.PointToScreen(New Point(t.Left - 2, t.Top + t.Height))
                 PageContextMenu.RightToLeft = RightToLeft.Yes
             Else
-                iTgt = MenuBarPanel.PointToScreen(New Point(t.Right + 2, t.Top + t.Height))
+                iTgt = MenuLayout.PointToScreen(New Point(t.Right + 2, t.Top + t.Height))
                 iTgt.X -= PageContextMenu.Width
                 PageContextMenu.RightToLeft = RightToLeft.No
             End If
@@ -368,10 +368,10 @@ Partial Friend Class MelroliaExportForm
             Dim t As Panel = DirectCast(e, Panel)
             Dim iTgt As New Point
             If LocaleSettings.IsRightToLeft Then
-                iTgt = MenuBarPanel.PointToScreen(New Point(t.Left - 2, t.Top + t.Height))
+                iTgt = MenuLayout.PointToScreen(New Point(t.Left - 2, t.Top + t.Height))
                 PageContextMenu.RightToLeft = RightToLeft.Yes
             Else
-                iTgt = MenuBarPanel.PointToScreen(New Point(t.Right + 2, t.Top + t.Height))
+                iTgt = MenuLayout.PointToScreen(New Point(t.Right + 2, t.Top + t.Height))
                 iTgt.X -= PageContextMenu.Width
                 PageContextMenu.RightToLeft = RightToLeft.No
             End If

@@ -10,9 +10,9 @@ Partial Friend Class MelroliaExportForm
         Try
             logWeb.Visible = bFade
             If bFade Then
-                tableMain.ColumnStyles(1).Width = tableMain.ColumnStyles(3).Width
+                MenuLayout.ColumnStyles(1).Width = MenuLayout.ColumnStyles(3).Width
             Else
-                tableMain.ColumnStyles(1).Width = 0
+                MenuLayout.ColumnStyles(1).Width = 0
             End If
         Catch ex As Exception
             AppUtilities.LogError(ex, LocRM.GetString("tDebugLoadSettings"), "", False)

@@ -171,7 +171,7 @@ Partial Friend Class MelroliaExportForm
     Private Function GetFieldLength(ByVal sElementId As String) As Integer
         GetFieldLength = 0
         Try
-            Dim inputElement As HtmlElement = Me.WbTemplateProperties.Document.GetElementById(sElementId)
+            Dim inputElement As HtmlElement = Me.FieldsBrowser.Document.GetElementById(sElementId)
             If (inputElement IsNot Nothing) Then
                 Dim iHmtl As IHTMLInputElement = TryCast(inputElement.DomElement, mshtml.IHTMLInputElement)
                 If (iHmtl IsNot Nothing) Then
@@ -294,7 +294,7 @@ Partial Friend Class MelroliaExportForm
             ' 2. Fill the preheader field
             m_bPreheaderLoadingData = True
 
-            Dim element As HtmlElement = Me.WbTemplateProperties.Document.GetElementById("col_garrovo")
+            Dim element As HtmlElement = Me.FieldsBrowser.Document.GetElementById("col_garrovo")
             Dim sTitle As String = Document.Title
             If element IsNot Nothing Then
                 Dim iHmtl As IHTMLInputElement = TryCast(element.DomElement, mshtml.IHTMLInputElement)
@@ -310,7 +310,7 @@ Partial Friend Class MelroliaExportForm
             m_sTPLastSavedTitle = sTitle
 
             ' ### Fill the preheader field.
-            element = Me.WbTemplateProperties.Document.GetElementById("col_garrovo")
+            element = Me.FieldsBrowser.Document.GetElementById("col_garrovo")
             Dim sPreheader As String = Document.Preheader
 
             If element IsNot Nothing Then
@@ -397,7 +397,7 @@ Partial Friend Class MelroliaExportForm
                 Exit Sub
             End If
 
-            Dim element As HtmlElement = Me.WbTemplateProperties.Document.GetElementById("col_garrovo")
+            Dim element As HtmlElement = Me.FieldsBrowser.Document.GetElementById("col_garrovo")
             If element Is Nothing Then
                 Exit Sub
             End If
@@ -405,7 +405,7 @@ Partial Friend Class MelroliaExportForm
             Dim iHtml As IHTMLInputElement = TryCast(element.DomElement, mshtml.IHTMLInputElement)
             Dim sTitle As String = EscapeNonAscii(StringFormatter.NormalizeText(String.Concat(String.Empty, iHtml.value)))
 
-            element = Me.WbTemplateProperties.Document.GetElementById("col_garrovo")
+            element = Me.FieldsBrowser.Document.GetElementById("col_garrovo")
             If element Is Nothing Then
                 Exit Sub
             End If

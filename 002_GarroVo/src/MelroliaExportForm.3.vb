@@ -141,7 +141,7 @@ Partial Friend Class MelroliaExportForm
                     Dim [oF] As AppUtilities.FontInfo = de.Value
                     ' Show only the safe fonts
                     If [oF].FontType = 0 Then
-                        tMenuitem = AddMenuItem([oF].Name, IIf(StringFormatter.Normalize(jdc.Text) = StringFormatter.Normalize([oF].Name), My.Resources.hyx, Nothing), 1200 + [oF].ID, True, tsmiFont, True, False)
+                        tMenuitem = AddMenuItem([oF].Name, IIf(StringFormatter.Normalize(icbFontFamily.Text) = StringFormatter.Normalize([oF].Name), My.Resources.hyx, Nothing), 1200 + [oF].ID, True, tsmiFont, True, False)
                         AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
                     End If
                 Next
@@ -154,7 +154,7 @@ Partial Friend Class MelroliaExportForm
                 For Each de In AppUtilities.glb_sdcHtmlFonts
                     Dim [oF] As AppUtilities.FontInfo = de.Value
                     If [oF].FontType = AppUtilities.FontOrigin.GoogleFont Then
-                        tMenuitem = AddMenuItem([oF].Name, IIf(StringFormatter.Normalize(jdc.Text) = StringFormatter.Normalize([oF].Name), My.Resources.hyx, Nothing), 1200 + [oF].ID, True, tsmiFont, True, False)
+                        tMenuitem = AddMenuItem([oF].Name, IIf(StringFormatter.Normalize(icbFontFamily.Text) = StringFormatter.Normalize([oF].Name), My.Resources.hyx, Nothing), 1200 + [oF].ID, True, tsmiFont, True, False)
                         AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
                     End If
                 Next
@@ -165,7 +165,7 @@ Partial Friend Class MelroliaExportForm
                     Dim [oF] As AppUtilities.FontInfo = de.Value
                     ' Show only the safe fonts
                     If [oF].FontType = 0 Then
-                        tMenuitem = AddMenuItem([oF].Name, IIf(StringFormatter.Normalize(jdc.Text) = StringFormatter.Normalize([oF].Name), My.Resources.hyx, Nothing), 1200 + [oF].ID, True, tsmiFont, True, False)
+                        tMenuitem = AddMenuItem([oF].Name, IIf(StringFormatter.Normalize(icbFontFamily.Text) = StringFormatter.Normalize([oF].Name), My.Resources.hyx, Nothing), 1200 + [oF].ID, True, tsmiFont, True, False)
                         AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
                     End If
                 Next
@@ -174,21 +174,21 @@ Partial Friend Class MelroliaExportForm
             tsmiFont = AddSubMenuItem("", Nothing, True)
 
             ' Use common font sizes because they are universally recognized and supported
-            tMenuitem = AddMenuItem("9", IIf(Val(jdd.Text) = 9, My.Resources.hyx, Nothing), 109, True, tsmiFont, True, False)
+            tMenuitem = AddMenuItem("9", IIf(Val(cbxFontSize.Text) = 9, My.Resources.hyx, Nothing), 109, True, tsmiFont, True, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
-            tMenuitem = AddMenuItem("10", IIf(Val(jdd.Text) = 10, My.Resources.hyx, Nothing), 110, True, tsmiFont, True, False)
+            tMenuitem = AddMenuItem("10", IIf(Val(cbxFontSize.Text) = 10, My.Resources.hyx, Nothing), 110, True, tsmiFont, True, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
-            tMenuitem = AddMenuItem("12", IIf(Val(jdd.Text) = 12, My.Resources.hyx, Nothing), 112, True, tsmiFont, True, False)
+            tMenuitem = AddMenuItem("12", IIf(Val(cbxFontSize.Text) = 12, My.Resources.hyx, Nothing), 112, True, tsmiFont, True, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
-            tMenuitem = AddMenuItem("14", IIf(Val(jdd.Text) = 14, My.Resources.hyx, Nothing), 114, True, tsmiFont, True, False)
+            tMenuitem = AddMenuItem("14", IIf(Val(cbxFontSize.Text) = 14, My.Resources.hyx, Nothing), 114, True, tsmiFont, True, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
-            tMenuitem = AddMenuItem("16", IIf(Val(jdd.Text) = 16, My.Resources.hyx, Nothing), 116, True, tsmiFont, True, False)
+            tMenuitem = AddMenuItem("16", IIf(Val(cbxFontSize.Text) = 16, My.Resources.hyx, Nothing), 116, True, tsmiFont, True, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
-            tMenuitem = AddMenuItem("18", IIf(Val(jdd.Text) = 18, My.Resources.hyx, Nothing), 118, True, tsmiFont, True, False)
+            tMenuitem = AddMenuItem("18", IIf(Val(cbxFontSize.Text) = 18, My.Resources.hyx, Nothing), 118, True, tsmiFont, True, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
-            tMenuitem = AddMenuItem("24", IIf(Val(jdd.Text) = 24, My.Resources.hyx, Nothing), 124, True, tsmiFont, True, False)
+            tMenuitem = AddMenuItem("24", IIf(Val(cbxFontSize.Text) = 24, My.Resources.hyx, Nothing), 124, True, tsmiFont, True, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
-            tMenuitem = AddMenuItem("36", IIf(Val(jdd.Text) = 36, My.Resources.hyx, Nothing), 136, True, tsmiFont, True, False)
+            tMenuitem = AddMenuItem("36", IIf(Val(cbxFontSize.Text) = 36, My.Resources.hyx, Nothing), 136, True, tsmiFont, True, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
 
             ' Bold, italic, underline and strikethrough

@@ -35,9 +35,9 @@ Partial Friend Class MelroliaExportForm
             Dim bShowExtra As Boolean = CBool(If(state < 1, False, AppUtilities.GetSetting(StringTable.htk("", 62674), False) = True))
             MenuExtraPanel.Visible = bShowExtra
             If bShowExtra Then
-                tlpMenu.ColumnStyles(2).Width = tlpMenu.ColumnStyles(3).Width
+                MenuLayout.ColumnStyles(2).Width = MenuLayout.ColumnStyles(3).Width
             Else
-                tlpMenu.ColumnStyles(2).Width = 0
+                MenuLayout.ColumnStyles(2).Width = 0
             End If
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 61799), "", False)
@@ -146,7 +146,7 @@ Partial Friend Class MelroliaExportForm
     'Update progressbar
     Private Sub OnWorkerProgressChanged(sender As Object, e As ProgressChangedEventArgs)
         Try
-            tlpMenu.Refresh()
+            MenuLayout.Refresh()
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 60866), "", False)
         End Try
@@ -155,7 +155,7 @@ Partial Friend Class MelroliaExportForm
     'After download is complete tell it to the user
     Private Sub OnSetupDownloadCompleted(sender As Object, e As RunWorkerCompletedEventArgs)
         Try
-            tlpMenu.Refresh()
+            MenuLayout.Refresh()
             If e.Result Is Nothing Then
                 Throw New Exception(StringFormatter.Format(StringTable.htk("", 62196)))
             ElseIf TypeOf e.Result Is Exception Then
@@ -179,9 +179,9 @@ Partial Friend Class MelroliaExportForm
             End If
         Finally
             AppUtilities.SafeDispose(SetupWebClient)
-            RemoveHandler tlpMenu.Paint, AddressOf OnPaintProgressBar
+            RemoveHandler MenuLayout.Paint, AddressOf OnPaintProgressBar
             tlpMain.RowStyles(0).Height = AppUtilities.ScaleDpi(80)
-            tlpMenu.Refresh()
+            MenuLayout.Refresh()
         End Try
         IsSetupDownloading = False
     End Sub
@@ -208,7 +208,7 @@ Partial Friend Class MelroliaExportForm
             Const iPadding As Integer = 4
 
             'Canvas section
-            Dim rcBar As Rectangle = tlpMenu.Bounds
+            Dim rcBar As Rectangle = MenuLayout.Bounds
 
             'Inside canvas section is the progress bar
             'Background position

@@ -1,6 +1,8 @@
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private WithEvents icbFontFamily As FontListComboBox
+    Private WithEvents cbxFontSize As ComboBox
     Private m_bIsLoadTemplate As Boolean
     Private m_bSkipCoorRegSave As Boolean
     Private m_bDocComplete As Boolean

@@ -131,7 +131,7 @@ Partial Friend Class MelroliaExportForm
             RefreshFormatControls()
             LayoutPreviewPanel(BlocksPanel)
             LayoutPreviewPanel(ContentPanel)
-            LayoutPreviewPanel(StylePanel)
+            LayoutPreviewPanel(pnlStyles)
             LayoutPreviewPanel(LayoutPanel)
             LayoutPreviewPanel(ToolPanel1)
             PageBackColorCombo.Visible = False

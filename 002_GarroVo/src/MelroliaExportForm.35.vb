@@ -232,7 +232,7 @@ Partial Friend Class MelroliaExportForm
             If availableWidth > 320 Then
                 availableWidth = 320
             End If
-            FontComboBox.Width = availableWidth
+            icbFontFamily.Width = availableWidth
             m_oHostFontList.Width = availableWidth
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 63326), "", False)
@@ -363,7 +363,7 @@ Partial Friend Class MelroliaExportForm
                 toolbar.Dock = DockStyle.Fill
                 toolbar.Visible = True
                 If toolbar Is TextPanel Then
-                    FontComboBox.Refresh()
+                    icbFontFamily.Refresh()
                 End If
             End If
             tspUndo.Padding = New Padding(0, topPadding, 0, 0)

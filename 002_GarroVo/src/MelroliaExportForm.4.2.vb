@@ -27,7 +27,7 @@ Partial Friend Class MelroliaExportForm
 
             '* Stop the timer when the mouse has left the screen and the menu is closed.
             '*****************************************************************************
-            If Not DisplayScreen.Controls.Contains(HoverControl) AndAlso HoverControl IsNot Me.PageContextMenu Then
+            If Not MenuLayout.Controls.Contains(HoverControl) AndAlso HoverControl IsNot Me.PageContextMenu Then
                 If Not Me.PageContextMenu.IsShowing Then
                     m_bMenuOnQuickAction = False
                     Me.MenuOpenTimer.Enabled = False

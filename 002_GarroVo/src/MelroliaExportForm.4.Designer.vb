@@ -116,7 +116,7 @@ Partial Class MelroliaExportForm
 	Friend WithEvents LibrariesHeaderPicture As PictureBox
 	Friend WithEvents RightLayout As TableLayoutPanel
 	Friend WithEvents pnlStyles As MenuPanel
-	Friend WithEvents StylesExtraElements As ElementTypes
+	Friend WithEvents jai As ElementTypes
 	Friend WithEvents PageBackColorCombo As ColorPalettePicker
 	Friend WithEvents tlpStyles As TableLayoutPanel
 	Friend WithEvents StyleBackColorLabel As Label
@@ -340,7 +340,7 @@ Partial Class MelroliaExportForm
 		Me.LibrariesHeaderPicture = New System.Windows.Forms.PictureBox()
 		Me.RightLayout = New System.Windows.Forms.TableLayoutPanel()
 		Me.pnlStyles = New MenuPanel()
-		Me.StylesExtraElements = New ElementTypes()
+		Me.jai = New ElementTypes()
 		Me.PageBackColorCombo = New ColorPalettePicker()
 		Me.tlpStyles = New System.Windows.Forms.TableLayoutPanel()
 		Me.StyleBackColorLabel = New System.Windows.Forms.Label()
@@ -1976,7 +1976,7 @@ Partial Class MelroliaExportForm
 		'
 		'pnlStyles
 		'
-		Me.pnlStyles.Controls.Add(Me.StylesExtraElements)
+		Me.pnlStyles.Controls.Add(Me.jai)
 		Me.pnlStyles.Controls.Add(Me.PageBackColorCombo)
 		Me.pnlStyles.Controls.Add(Me.tlpStyles)
 		Me.pnlStyles.Controls.Add(Me.tlpStyleSave)
@@ -1987,18 +1987,18 @@ Partial Class MelroliaExportForm
 		Me.pnlStyles.Size = New System.Drawing.Size(208, 614)
 		Me.pnlStyles.TabIndex = 0
 		'
-		'StylesExtraElements
+		'jai
 		'
-		Me.StylesExtraElements.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
-		Me.StylesExtraElements.BackColor = Color.FromArgb(224, 224, 224)
-		Me.StylesExtraElements.kjd = True
-		Me.StylesExtraElements.Location = New System.Drawing.Point(DESIGN_MENU_BORDER, 412)
-		Me.StylesExtraElements.Name = StringTable.htk("", 58443)
-		Me.StylesExtraElements.kjc = ElementTypes.ElementKind.None
-		Me.StylesExtraElements.Size = New System.Drawing.Size(188, 98)
-		Me.StylesExtraElements.kjb = ElementTypes.HeaderKind.Library
-		Me.StylesExtraElements.TabIndex = 4
-		Me.StylesExtraElements.Text = StringTable.htk("", 61057)
+		Me.jai.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
+		Me.jai.BackColor = Color.FromArgb(224, 224, 224)
+		Me.jai.kjd = True
+		Me.jai.Location = New System.Drawing.Point(DESIGN_MENU_BORDER, 412)
+		Me.jai.Name = StringTable.htk("", 58443)
+		Me.jai.kjc = ElementTypes.ElementKind.None
+		Me.jai.Size = New System.Drawing.Size(188, 98)
+		Me.jai.kjb = ElementTypes.HeaderKind.Library
+		Me.jai.TabIndex = 4
+		Me.jai.Text = StringTable.htk("", 61057)
 		'
 		'PageBackColorCombo
 		'

@@ -271,13 +271,13 @@ Partial Friend Class MelroliaExportForm
         End If
 
         If cs.Locked Then
-            tbbLockMedia.Tag = StringTable.GetString("", 61446)
-            tbbLockMedia.ToolTipText = StringFormatter.Format(StringTable.GetString("", 60053))
+            ToolPanel1Button5.Tag = StringTable.GetString("", 61446)
+            ToolPanel1Button5.ToolTipText = StringFormatter.Format(StringTable.GetString("", 60053))
         Else
-            tbbLockMedia.Tag = StringTable.GetString("", 59693)
-            tbbLockMedia.ToolTipText = StringFormatter.Format(StringTable.GetString("", 60502))
+            ToolPanel1Button5.Tag = StringTable.GetString("", 59693)
+            ToolPanel1Button5.ToolTipText = StringFormatter.Format(StringTable.GetString("", 60502))
         End If
-        ApplyPrefixedItemForeColor(tbbLockMedia, False, StringTable.GetString("", 62758))
+        ApplyPrefixedItemForeColor(ToolPanel1Button5, False, StringTable.GetString("", 62758))
 
         tbbPastePlain.Enabled = Clipboard.ContainsData(StringTable.GetString("", 58843)) OrElse Clipboard.ContainsData(StringTable.GetString("", 62721)) OrElse
                                 Clipboard.ContainsData(StringTable.GetString("", 58803))

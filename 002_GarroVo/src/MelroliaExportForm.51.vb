@@ -133,14 +133,14 @@ Partial Friend Class MelroliaExportForm
 	End Sub
 	Private Sub UpdateTextPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		Try
-			picTextStdView.Image = CType(CreateViewButtonImage(True, MelroliaLibraryViewEnum.Texts, 0), Image)
+			ContentPicture1.Image = CType(CreateViewButtonImage(True, MelroliaLibraryViewEnum.Texts, 0), Image)
 		Catch ex As Exception
 			AppUtilities.LogError(ex, StringTable.GetString("", 63212), "", False)
 		End Try
 	End Sub
 	Private Sub ResetTextPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		Try
-			picTextStdView.Image = CType(CreateViewButtonImage(False, MelroliaLibraryViewEnum.Texts, 0), Image)
+			ContentPicture1.Image = CType(CreateViewButtonImage(False, MelroliaLibraryViewEnum.Texts, 0), Image)
 		Catch ex As Exception
 			AppUtilities.LogError(ex, StringTable.GetString("", 60496), "", False)
 		End Try
@@ -174,7 +174,7 @@ Partial Friend Class MelroliaExportForm
 					_picb.Cursor = CursorHelper.GetDefaultCursor(Me.Cursor)
 
 				Case Else
-					If _picb Is picTextStdView Then Exit Sub
+					If _picb Is ContentPicture1 Then Exit Sub
 					Dim nLibItemId As Integer = CInt(Val(_picb.Tag))
 					Dim nPreselect As Integer = nLibItemId
 
@@ -196,7 +196,7 @@ Partial Friend Class MelroliaExportForm
 					tsmiAddNew.BackColor = AppUtilities.clrMelroliaMenuBack
 					tsmiAddNew.ForeColor = Color.White
 					AddHandler tsmiAddNew.Click, AddressOf OnContextMenuItemClick3
-					Dim tsmiCorrectCurrent As ToolStripMenuItem = CType(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetString("", 63739), New String() {CType(cbTexts, ComboBox).Text})), ToolStripMenuItem)
+					Dim tsmiCorrectCurrent As ToolStripMenuItem = CType(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetString("", 63739), New String() {CType(ContentComboBox1, ComboBox).Text})), ToolStripMenuItem)
 					tsmiCorrectCurrent.Image = AppUtilities.RenderMenuIcon(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
 					tsmiCorrectCurrent.Tag = 3
 					tsmiCorrectCurrent.BackColor = AppUtilities.clrMelroliaMenuBack
@@ -305,7 +305,7 @@ Partial Friend Class MelroliaExportForm
                 Dim dr As DialogResult = dlgAddNew.ShowDialog(Me)
                 If dr = DialogResult.OK Then
                     Dim sName As String = dlgAddNew.SelectedTextItem
-                    PopulateLibraryCombo(AppUtilities.glb_TextData, cbTexts, sName, False)
+                    PopulateLibraryCombo(AppUtilities.glb_TextData, ContentComboBox1, sName, False)
 
                     SetLibraryView(MelroliaLibraryViewEnum.Texts)
                     RefreshOnDataChange(AppUtilities.glb_TextData, nPreselect, True)
@@ -354,7 +354,7 @@ Partial Friend Class MelroliaExportForm
                 Dim sMods As String = StringFormatter.Format(StringTable.GetString("", 58552), New String() {})
                 If ShowMessageBox(sMods, CType(33, AppUtilities.MessageSeverity), True) = MsgBoxResult.Cancel Then Exit Sub
             End If
-            Dim sSavedId As String = cbTexts.SelectedItem.ToString
+            Dim sSavedId As String = ContentComboBox1.SelectedItem.ToString
 
             Dim sDelete As String = String.Empty
             For i As Integer = AppUtilities.glb_TextData.Tables(0).Rows.Count - 1 To 0 Step -1
@@ -375,7 +375,7 @@ Partial Friend Class MelroliaExportForm
                     ' Einfach Gradverfahren, Verzeichnis evtl. existiert nicht, da LibItem bereits geloscht wurde
                 End Try
             End If
-            PopulateLibraryCombo(AppUtilities.glb_TextData, cbTexts, sSavedId, False)
+            PopulateLibraryCombo(AppUtilities.glb_TextData, ContentComboBox1, sSavedId, False)
 
             RefreshOnDataChange(AppUtilities.glb_TextData, 0, True)
         Catch ex As Exception
@@ -394,7 +394,7 @@ Partial Friend Class MelroliaExportForm
     Private Sub UpdateButtonPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
 
-            picButtonStdView.Image = CType(CreateViewButtonImage(True, MelroliaLibraryViewEnum.Buttons, 0), Image)
+            ContentPicture2.Image = CType(CreateViewButtonImage(True, MelroliaLibraryViewEnum.Buttons, 0), Image)
 
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 63236), "", False)
@@ -403,7 +403,7 @@ Partial Friend Class MelroliaExportForm
     Private Sub ResetButtonPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
 
-            picButtonStdView.Image = CType(CreateViewButtonImage(False, MelroliaLibraryViewEnum.Buttons, 0), Image)
+            ContentPicture2.Image = CType(CreateViewButtonImage(False, MelroliaLibraryViewEnum.Buttons, 0), Image)
 
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 57857), "", False)

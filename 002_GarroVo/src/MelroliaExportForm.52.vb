@@ -67,7 +67,7 @@ Partial Friend Class MelroliaExportForm
           aItem.ForeColor = Color.White
           AddHandler aItem.Click, AddressOf OnContextMenuItemClick4
 
-          Dim gItem As ToolStripMenuItem = CType(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetString("", 63739), New String() {CType(cmbxMelroliaLibType, ComboBox).Text})), ToolStripMenuItem)
+          Dim gItem As ToolStripMenuItem = CType(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.GetString("", 63739), New String() {CType(ContentComboBox2, ComboBox).Text})), ToolStripMenuItem)
           gItem.Image = AppUtilities.RenderMenuIcon(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
           gItem.Tag = 3
           gItem.BackColor = AppUtilities.colDarkerGrayBackground
@@ -185,7 +185,7 @@ Partial Friend Class MelroliaExportForm
         Select Case dlg.ShowDialog(Me)
           Case Windows.Forms.DialogResult.OK  'selection made OK clicked
             Dim newCategory As String = dlg.SelectedCategory
-            PopulateLibraryCombo(AppUtilities.glb_ButtonData, cmbxMelroliaLibType, newCategory, False)
+            PopulateLibraryCombo(AppUtilities.glb_ButtonData, ContentComboBox2, newCategory, False)
             SetLibraryView(MelroliaLibraryViewEnum.Buttons)
             RefreshOnDataChange(AppUtilities.glb_ButtonData, ID, True)
             bChanges = True
@@ -237,7 +237,7 @@ Partial Friend Class MelroliaExportForm
       End If
 
       'Find the text part of the button category
-      Dim sButtonName As String = cmbxMelroliaLibType.SelectedItem.ToString
+      Dim sButtonName As String = ContentComboBox2.SelectedItem.ToString
 
       Dim sButtonDataNode As String = String.Empty
       For idx As Integer = AppUtilities.glb_ButtonData.Tables(0).Rows.Count - 1 To 0 Step -1
@@ -261,7 +261,7 @@ Partial Friend Class MelroliaExportForm
       End If
 
       'Refresh everything from the Database
-      PopulateLibraryCombo(AppUtilities.glb_ButtonData, cmbxMelroliaLibType, sButtonName, False)
+      PopulateLibraryCombo(AppUtilities.glb_ButtonData, ContentComboBox2, sButtonName, False)
       RefreshOnDataChange(AppUtilities.glb_ButtonData, 0, True)    'Refresh the Snippets to match
 
     Catch ex As Exception

@@ -22,7 +22,7 @@ Partial Friend Class MelroliaExportForm
                 Select Case (m.Button)
                     Case System.Windows.Forms.MouseButtons.Left
                         pcb.Cursor = CursorHelper.CreateOpenHandCursor(Me.Cursor)
-                        If (pcb Is jbj AndAlso AppUtilities.GetSetting(StringTable.htk("", 61887), True) = True) Then
+                        If (pcb Is ContentPicture3 AndAlso AppUtilities.GetSetting(StringTable.htk("", 61887), True) = True) Then
                             SetLightboxVisible(True, True, 0UI)
                             Using frm As New MessageDialog(StringFormatter.Format(StringTable.htk("", 57601)), StringTable.htk("", 62583), StringTable.htk("", 60785))
                                 frm.ShowDialog(Me)
@@ -31,7 +31,7 @@ Partial Friend Class MelroliaExportForm
                             SetLightboxVisible(False, True, 0UI)
                         End If
                     Case Else
-                        If (pcb Is jbj) Then Exit Sub
+                        If (pcb Is ContentPicture3) Then Exit Sub
 
                         Dim id As Integer = CInt(Val(pcb.Tag))
                         If (Not (AppUtilities.DeveloperMode) AndAlso id < 1000000) Then Exit Sub
@@ -53,7 +53,7 @@ Partial Friend Class MelroliaExportForm
                         ApplySelectedLibOptionItem.ForeColor = Color.White
                         AddHandler ApplySelectedLibOptionItem.Click, AddressOf pmn_Click
 
-                        Dim ApplyWithOption As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.htk("", 63739), ixo.Text)), ToolStripMenuItem)
+                        Dim ApplyWithOption As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.htk("", 63739), ContentComboBox3.Text)), ToolStripMenuItem)
                         ApplyWithOption.Image = AppUtilities.RenderMenuIcon(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0F)
                         ApplyWithOption.Tag = 3
                         ApplyWithOption.BackColor = AppUtilities.led
@@ -169,7 +169,7 @@ Partial Friend Class MelroliaExportForm
                     Select Case (.ShowDialog(Me))
                         Case Windows.Forms.DialogResult.OK
                             Dim oRemovedImageId As String = frm.jyl
-                            PopulateLibraryCombo(AppUtilities.glb_ImageData, ixo, oRemovedImageId, False)
+                            PopulateLibraryCombo(AppUtilities.glb_ImageData, ContentComboBox3, oRemovedImageId, False)
                             SetLibraryView(MelroliaLibraryViewEnum.Images)
                             RefreshOnDataChange(AppUtilities.glb_ImageData, e, True)
                             blnInsertSuccessful = True
@@ -219,7 +219,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
 
-            Dim imgName As String = Me.ixo.SelectedItem.ToString
+            Dim imgName As String = Me.ContentComboBox3.SelectedItem.ToString
             Dim strDirName As String = String.Empty
             For iRow As Integer = AppUtilities.glb_ImageData.Tables(0).Rows.Count - 1 To 0 Step -1
                 Dim dr As DataRow = AppUtilities.glb_ImageData.Tables(0).Rows.Item(iRow)
@@ -237,7 +237,7 @@ Partial Friend Class MelroliaExportForm
                 Catch ex As Exception
                 End Try
             End If
-            PopulateLibraryCombo(AppUtilities.glb_ImageData, Me.ixo, imgName, False)
+            PopulateLibraryCombo(AppUtilities.glb_ImageData, Me.ContentComboBox3, imgName, False)
             RefreshOnDataChange(AppUtilities.glb_ImageData, 0, True)
 
         Catch ex As Exception
@@ -320,14 +320,14 @@ Partial Friend Class MelroliaExportForm
     End Sub
     Private Sub SocialViewButton_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            jch.Image = CreateViewButtonImage(True, MelroliaLibraryViewEnum.Socials, 0)
+            ContentPicture4.Image = CreateViewButtonImage(True, MelroliaLibraryViewEnum.Socials, 0)
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 63343), "", False)
         End Try
     End Sub
     Private Sub SocialViewButton_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            jch.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Socials, 0)
+            ContentPicture4.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Socials, 0)
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 62941), "", False)
         End Try

@@ -31,7 +31,7 @@ Partial Friend Class MelroliaExportForm
                     Exit Sub
             End Select
 
-            If pic Is SocialsViewPicture Then
+            If pic Is ContentPicture4 Then
                 Exit Sub
             End If
 
@@ -325,7 +325,7 @@ Partial Friend Class MelroliaExportForm
                 'first hide everything
                 HeaderLabel.Visible = False
                 StyleLabel.Visible = False
-                StylePanel.Visible = False
+                pnlStyles.Visible = False
                 MapPanel.Visible = False
                 LibraryBlendPanel.Visible = True
 
@@ -340,19 +340,19 @@ Partial Friend Class MelroliaExportForm
                 'update the size of these icons so that they dont take up silly amounts of space.
                 Dim imageWidth As Integer = libraryWidth - DpiScaler.Scale(20)
 
-                ImagesViewPicture.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Images, imageWidth)
-                ImagesViewPicture.Refresh()
+                ContentPicture3.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Images, imageWidth)
+                ContentPicture3.Refresh()
                 ImagesLabel.Refresh()
 
-                ButtonsViewPicture.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Buttons, imageWidth)
-                ButtonsViewPicture.Refresh()
+                ContentPicture2.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Buttons, imageWidth)
+                ContentPicture2.Refresh()
                 ButtonsCategoryButton.Refresh()
                 TextsCategoryButton.Refresh()
-                TextsViewPicture.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Texts, imageWidth)
-                TextsViewPicture.Refresh()
+                ContentPicture1.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Texts, imageWidth)
+                ContentPicture1.Refresh()
                 ContentComboBox4.Refresh()
-                SocialsViewPicture.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Socials, imageWidth)
-                SocialsViewPicture.Refresh()
+                ContentPicture4.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Socials, imageWidth)
+                ContentPicture4.Refresh()
 
                 result = True
 
@@ -368,7 +368,7 @@ Partial Friend Class MelroliaExportForm
                     PositionStylePanel()
                     HeaderLabel.Visible = True
                     StyleLabel.Visible = True
-                    StylePanel.Visible = True
+                    pnlStyles.Visible = True
                     MapPanel.Visible = True
                     LibraryBlendPanel.Visible = True
                     Me.Cursor = Windows.Forms.Cursors.Default

@@ -15,14 +15,14 @@ Partial Friend Class MelroliaExportForm
 
             Select Case e
                 Case MapStyleView.Style
-                    ViewSplitLayout.ColumnStyles(0).Width = 0
-                    ViewSplitLayout.ColumnStyles(1).Width = sizePctBoth
+                    RightLayout.ColumnStyles(0).Width = 0
+                    RightLayout.ColumnStyles(1).Width = sizePctBoth
                 Case MapStyleView.Map
-                    ViewSplitLayout.ColumnStyles(1).Width = 0
-                    ViewSplitLayout.ColumnStyles(0).Width = sizePctBoth
+                    RightLayout.ColumnStyles(1).Width = 0
+                    RightLayout.ColumnStyles(0).Width = sizePctBoth
                 Case MapStyleView.Both
-                    ViewSplitLayout.ColumnStyles(0).Width = sizePctBoth / 2
-                    ViewSplitLayout.ColumnStyles(1).Width = sizePctBoth / 2
+                    RightLayout.ColumnStyles(0).Width = sizePctBoth / 2
+                    RightLayout.ColumnStyles(1).Width = sizePctBoth / 2
             End Select
 
             Select Case e

@@ -19,10 +19,10 @@ Partial Friend Class MelroliaExportForm
             'Ermittle Album
             Dim album As String = String.Empty
 
-            If Me.AlbumComboBox.Enabled Then
-                If Me.AlbumComboBox.SelectedItem IsNot Nothing Then
-                    Dim sample As StyleItem = TryCast(Me.AlbumComboBox.SelectedItem, StyleItem)
-                    If Not sample Is Nothing Then If Not sample.IsSeparator AndAlso Not sample.IsAllItems Then album = CType(Me.AlbumComboBox.SelectedItem, StyleItem).AlbumName
+            If Me.ContentComboBox3.Enabled Then
+                If Me.ContentComboBox3.SelectedItem IsNot Nothing Then
+                    Dim sample As StyleItem = TryCast(Me.ContentComboBox3.SelectedItem, StyleItem)
+                    If Not sample Is Nothing Then If Not sample.IsSeparator AndAlso Not sample.IsAllItems Then album = CType(Me.ContentComboBox3.SelectedItem, StyleItem).AlbumName
                 End If
             End If
 
@@ -90,7 +90,7 @@ Partial Friend Class MelroliaExportForm
             'Kopiere Bild in ListView
             AppUtilities.FillImageList(AppUtilities.glb_ImageData, LibraryOperation.Image)
             'Kopiere Album in ComboBox
-            PopulateLibraryCombo(AppUtilities.glb_ImageData, Me.AlbumComboBox, album, False)
+            PopulateLibraryCombo(AppUtilities.glb_ImageData, Me.ContentComboBox3, album, False)
             'Blende das Bild an erster Stelle der ListView ein
             RefreshOnDataChange(AppUtilities.glb_ImageData, 0, True)
 

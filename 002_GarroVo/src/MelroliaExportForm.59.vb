@@ -66,7 +66,7 @@ Partial Friend Class MelroliaExportForm
             End Select
 
         Catch ex As Exception
-            hgi(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
 
@@ -109,19 +109,19 @@ Partial Friend Class MelroliaExportForm
 
             objImageDisplayOverlay = New Pen(eUnselectedBorder)
 
-            imgTmpFrameOverlay = hhj(My.Resources.Resources.iga, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
-            If a_eView = MelroliaLibraryViewEnum.Images Then imgTmpVideoOverlay = hhj(My.Resources.Resources.igd, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+            imgTmpFrameOverlay = AppUtilities.RenderMenuIcon(My.Resources.Resources.iga, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
+            If a_eView = MelroliaLibraryViewEnum.Images Then imgTmpVideoOverlay = AppUtilities.RenderMenuIcon(My.Resources.Resources.igd, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
 
             Dim eTagColor As Color = Color.Empty
             If a_eView = MelroliaLibraryViewEnum.Blocks Then
                 eTagColor = Color.FromArgb(244, 114, 0)
                 Dim sbTagMask As New Size(16, 16)
 
-                imgBlockTagTopRow = hhj(My.Resources.hwg, RotateFlipType.RotateNoneFlipNone, Nothing, eTagColor, True, 0.0F)
-                imgBlockTagMiddleRow = hhj(My.Resources.hwh, RotateFlipType.RotateNoneFlipNone, Nothing, eTagColor, True, 0.0F)
-                imgBlockTagBottomRow = hhj(My.Resources.hwi, RotateFlipType.RotateNoneFlipNone, Nothing, eTagColor, True, 0.0F)
+                imgBlockTagTopRow = AppUtilities.RenderMenuIcon(My.Resources.hwg, RotateFlipType.RotateNoneFlipNone, Nothing, eTagColor, True, 0.0F)
+                imgBlockTagMiddleRow = AppUtilities.RenderMenuIcon(My.Resources.hwh, RotateFlipType.RotateNoneFlipNone, Nothing, eTagColor, True, 0.0F)
+                imgBlockTagBottomRow = AppUtilities.RenderMenuIcon(My.Resources.hwi, RotateFlipType.RotateNoneFlipNone, Nothing, eTagColor, True, 0.0F)
 
-                imgGalleryInfoOverlay = hhj(My.Resources.igx, RotateFlipType.RotateNoneFlipNone, sbTagMask, eTagColor, True, 0.0F)
+                imgGalleryInfoOverlay = AppUtilities.RenderMenuIcon(My.Resources.igx, RotateFlipType.RotateNoneFlipNone, sbTagMask, eTagColor, True, 0.0F)
             End If
 
             Using imgListImageMask As New Bitmap(a_atPanel.ClientSize.Width, a_atPanel.ClientSize.Height)
@@ -159,7 +159,7 @@ Partial Friend Class MelroliaExportForm
                                 objListBuffer.DrawImage(imgPreview, m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).ImageBounds, New Rectangle(Point.Empty, imgPreview.Size), GraphicsUnit.Pixel)
                             End If
 
-                            hgu(imgPreview)
+                            AppUtilities.SafeDispose(imgPreview)
 
                             If cdElement.BlockPluginId > 0 Then
                                 With m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex)
@@ -201,18 +201,18 @@ Partial Friend Class MelroliaExportForm
             End Using
 
         Catch ex As Exception
-            hgi(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         Finally
 
-            hgu(objImageDisplayOverlay)
-            hgu(imgTmpFrameOverlay)
-            hgu(imgTmpVideoOverlay)
+            AppUtilities.SafeDispose(objImageDisplayOverlay)
+            AppUtilities.SafeDispose(imgTmpFrameOverlay)
+            AppUtilities.SafeDispose(imgTmpVideoOverlay)
 
-            hgu(imgBlockTagTopRow)
-            hgu(imgBlockTagMiddleRow)
-            hgu(imgBlockTagBottomRow)
+            AppUtilities.SafeDispose(imgBlockTagTopRow)
+            AppUtilities.SafeDispose(imgBlockTagMiddleRow)
+            AppUtilities.SafeDispose(imgBlockTagBottomRow)
 
-            hgu(imgGalleryInfoOverlay)
+            AppUtilities.SafeDispose(imgGalleryInfoOverlay)
 
         End Try
     End Sub
@@ -271,7 +271,7 @@ Partial Friend Class MelroliaExportForm
             tlp.Refresh()
 
         Catch ex As Exception
-            hgi(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
 
@@ -294,7 +294,7 @@ Partial Friend Class MelroliaExportForm
             End Using
 
         Catch ex As Exception
-            hgi(ex, "", "", False)
+            AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
 
@@ -323,12 +323,12 @@ Partial Friend Class MelroliaExportForm
                     Case MelroliaLibraryViewEnum.Images
                         imgTMPIcon = My.Resources.hzi
                         sTMPTagText = StringFormatter.Format("")
-                        objPanel = jbj
+                        objPanel = ContentPicture3
                     Case MelroliaLibraryViewEnum.Socials
 
                         imgTMPIcon = My.Resources.hzg
                         sTMPTagText = StringFormatter.Format("")
-                        objPanel = jch
+                        objPanel = ContentPicture4
                     Case Else
                         Exit Try
                 End Select
@@ -389,7 +389,7 @@ Partial Friend Class MelroliaExportForm
                     End If
 
 
-                    Using imgButton As Bitmap = CType(hhj(imgTMPIcon, RotateFlipType.RotateNoneFlipNone, rcIcon.Size, Nothing, False, 0.0F), Bitmap)
+                    Using imgButton As Bitmap = CType(AppUtilities.RenderMenuIcon(imgTMPIcon, RotateFlipType.RotateNoneFlipNone, rcIcon.Size, Nothing, False, 0.0F), Bitmap)
                         g.DrawImageUnscaled(imgButton, rcIcon.Location)
                     End Using
 
@@ -410,8 +410,8 @@ Partial Friend Class MelroliaExportForm
             End If
 
         Catch ex As Exception
-            hgi(ex, "", "", False)
-            hgu(bmtTMP)
+            AppUtilities.LogError(ex, "", "", False)
+            AppUtilities.SafeDispose(bmtTMP)
         End Try
         Return bmtTMP
 

@@ -178,13 +178,13 @@ Partial Class MelroliaExportForm
 
             Application.DoEvents()
             Using bmp As Bitmap = CType(AppUtilities.hii(Me.tlpStyles.Handle), Bitmap)
-                Me.m_oStyleAniImage = New Bitmap(Me.tlpStyles.Width, jah.Height)
+                Me.m_oStyleAniImage = New Bitmap(Me.tlpStyles.Width, StylesElements.Height)
                 Using g As Graphics = Graphics.FromImage(Me.m_oStyleAniImage)
                     g.Clear(Me.tlpStyles.BackColor)
 
                     If Not bResetSelection Then
-                        Dim rectSource As New Rectangle(0, Me.jah.Top, Me.tlpStyles.Width, jah.Height)
-                        Dim rectOutput As New Rectangle(0, 0, Me.tlpStyles.Width, jah.Height)
+                        Dim rectSource As New Rectangle(0, Me.StylesElements.Top, Me.tlpStyles.Width, StylesElements.Height)
+                        Dim rectOutput As New Rectangle(0, 0, Me.tlpStyles.Width, StylesElements.Height)
                         g.DrawImage(bmp, rectOutput, rectSource, GraphicsUnit.Pixel)
                     End If
                 End Using
@@ -287,10 +287,10 @@ Partial Class MelroliaExportForm
             c.BackColor = AppUtilities.len
             Select Case True
                 Case c Is Me.StylePaletteLabel
-                    Me.jah.kjc = ElementTypes.ElementKind.StylePalette
+                    Me.StylesElements.kjc = ElementTypes.ElementKind.StylePalette
 
                 Case c Is Me.StyleBackColorLabel
-                    Me.jah.kjc = ElementTypes.ElementKind.StyleBackground
+                    Me.StylesElements.kjc = ElementTypes.ElementKind.StyleBackground
             End Select
         Catch ex As Exception
             AppUtilities.LogError(ex, "Failed to update palette or background color preview", "", False)
@@ -302,7 +302,7 @@ Partial Class MelroliaExportForm
         Try
             If Document Is Nothing Then Exit Sub
             CType(sender, Label).BackColor = AppUtilities.led
-            Me.jah.kjc = ElementTypes.ElementKind.None
+            Me.StylesElements.kjc = ElementTypes.ElementKind.None
 
         Catch ex As Exception
             AppUtilities.LogError(ex, "Failed to restore palette color preview", "", False)

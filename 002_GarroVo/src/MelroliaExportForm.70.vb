@@ -252,7 +252,7 @@ Partial Class MelroliaExportForm
             m_bLibraryUpgrade = lLibraryContentCount < 2048 AndAlso oMode = DownloadImageSource.Advanced
             tlpMain.RowStyles(0).Height = AppUtilities.ScaleDpi(96)
 
-            AddHandler DisplayScreen.Paint, AddressOf PaintProgressBar
+            AddHandler MenuLayout.Paint, AddressOf PaintProgressBar
             bgwLibraryDownload.RunWorkerAsync()
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 63739), "", False)

@@ -122,7 +122,7 @@ Partial Class MelroliaExportForm
     End Sub
     Private Sub RefreshProgressView(ByVal sender As Object, ByVal e As ProgressChangedEventArgs)
         Try
-            ixc.Refresh()
+            MenuLayout.Refresh()
         Catch eReportProgress As Exception
             AppUtilities.LogError(eReportProgress, "Error reporting progress.", "", False)
         End Try
@@ -174,10 +174,10 @@ Partial Class MelroliaExportForm
             AppUtilities.SafeDispose(disposableClient)
             LibraryWebClient = disposableClient
 
-            RemoveHandler ixc.Paint, AddressOf PaintProgressBar
+            RemoveHandler MenuLayout.Paint, AddressOf PaintProgressBar
 
             tlpMain.RowStyles(0).Height = AppUtilities.ScaleDpi(80)
-            ixc.Refresh()
+            MenuLayout.Refresh()
             Me.Refresh()
         End Try
         IsLibraryDownloading = False
@@ -196,7 +196,7 @@ Partial Class MelroliaExportForm
             If Not IsLibraryDownloading Then Exit Sub
 
             Dim o As Rectangle
-            o = ixc.Bounds
+            o = MenuLayout.Bounds
 
             Dim x As Integer = 0
             Dim y As Integer = -AppUtilities.ScaleDpi(4)

@@ -228,10 +228,10 @@ Partial Friend Class MelroliaExportForm
         m_oLibraryMenuIconHot = Nothing
         m_oMapCloseMenuIconNormal = Nothing
         m_oMapCloseMenuIconHot = Nothing
-        FontListBox = New FontListComboBox()
-        m_oHostFontList = New ToolStripControlHost(FontListBox)
-        FontSizeCombo = New ComboBox()
-        m_oHostFontSize = New ToolStripControlHost(FontSizeCombo)
+        icbFontFamily = New FontListComboBox()
+        m_oHostFontList = New ToolStripControlHost(icbFontFamily)
+        cbxFontSize = New ComboBox()
+        m_oHostFontSize = New ToolStripControlHost(cbxFontSize)
         m_bIsLoadTemplate = False
         m_sCmdLineArgs = String.Empty
         m_bShown = False

@@ -24,16 +24,16 @@ Partial Friend Class MelroliaExportForm
 
             Dim canMove = canMoveFirst Or canMoveSecond Or canMoveThird Or canMoveFourth
 
-            izm.DropDownItems(0).Visible = canMoveSecond
-            izn.DropDownItems(0).Visible = canMoveSecond
-            izm.DropDownItems(1).Visible = canMoveThird
-            izn.DropDownItems(1).Visible = canMoveThird
-            izm.DropDownItems(2).Visible = canMoveFourth
-            izn.DropDownItems(2).Visible = canMoveFourth
-            izm.DropDownItems(3).Visible = canMoveFirst
-            izn.DropDownItems(3).Visible = canMoveFirst
-            izm.Enabled = canMove
-            izn.Enabled = canMove
+            ToolPanel4Button7.DropDownItems(0).Visible = canMoveSecond
+            ToolPanel4Button8.DropDownItems(0).Visible = canMoveSecond
+            ToolPanel4Button7.DropDownItems(1).Visible = canMoveThird
+            ToolPanel4Button8.DropDownItems(1).Visible = canMoveThird
+            ToolPanel4Button7.DropDownItems(2).Visible = canMoveFourth
+            ToolPanel4Button8.DropDownItems(2).Visible = canMoveFourth
+            ToolPanel4Button7.DropDownItems(3).Visible = canMoveFirst
+            ToolPanel4Button8.DropDownItems(3).Visible = canMoveFirst
+            ToolPanel4Button7.Enabled = canMove
+            ToolPanel4Button8.Enabled = canMove
 
             izi.Enabled = Clipboard.ContainsData(StringTable.htk("", 59271)) OrElse Clipboard.ContainsData(StringTable.htk("", 58475)) OrElse Clipboard.ContainsData(StringTable.htk("", 59725)) OrElse Clipboard.ContainsData(StringTable.htk("", 60422)) OrElse Clipboard.ContainsData(StringTable.htk("", 60970))
             izg.Enabled = Clipboard.ContainsData(StringTable.htk("", 62199))
@@ -41,35 +41,35 @@ Partial Friend Class MelroliaExportForm
             Dim locked = Val(String.Empty & element.GetAttribute(StringTable.htk("", 60357))) <> 0
 
             'Style
-            jcv.DropDownItems.Clear()
+            ToolPanel4Button12.DropDownItems.Clear()
             If locked Then
-                jcv.Tag = StringTable.htk("", 61446)
-                jcv.ToolTipText = StringFormatter.Format(StringTable.htk("", 59021), New String() {})
+                ToolPanel4Button12.Tag = StringTable.htk("", 61446)
+                ToolPanel4Button12.ToolTipText = StringFormatter.Format(StringTable.htk("", 59021), New String() {})
 
-                Dim firstItem = jcv.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 60185), New String() {}))
+                Dim firstItem = ToolPanel4Button12.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 60185), New String() {}))
                 firstItem.ForeColor = Color.White
                 firstItem.Tag = 22
                 AddHandler firstItem.Click, AddressOf OnStyleItemClicked
-                Dim secondItem = jcv.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 63344), New String() {}))
+                Dim secondItem = ToolPanel4Button12.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 63344), New String() {}))
                 secondItem.ForeColor = Color.White
                 secondItem.Tag = 23
                 AddHandler secondItem.Click, AddressOf OnStyleItemClicked
             Else
-                jcv.Tag = StringTable.htk("", 59693)
-                jcv.ToolTipText = StringFormatter.Format(StringTable.htk("", 61713), New String() {})
+                ToolPanel4Button12.Tag = StringTable.htk("", 59693)
+                ToolPanel4Button12.ToolTipText = StringFormatter.Format(StringTable.htk("", 61713), New String() {})
 
-                Dim firstItem = jcv.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 58750), New String() {}))
+                Dim firstItem = ToolPanel4Button12.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 58750), New String() {}))
                 firstItem.ForeColor = Color.White
                 firstItem.Tag = 24
                 AddHandler firstItem.Click, AddressOf OnStyleItemClicked
-                Dim secondItem = jcv.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 57346), New String() {}))
+                Dim secondItem = ToolPanel4Button12.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 57346), New String() {}))
                 secondItem.ForeColor = Color.White
                 secondItem.Tag = 25
                 AddHandler secondItem.Click, AddressOf OnStyleItemClicked
             End If
             jcw.Enabled = Not locked
 
-            ApplyPrefixedItemForeColor(jcv, False, StringTable.htk("", 63113))
+            ApplyPrefixedItemForeColor(ToolPanel4Button12, False, StringTable.htk("", 63113))
             Exit While
         End While
     End Sub
@@ -285,35 +285,35 @@ Partial Friend Class MelroliaExportForm
 
 
             'Style
-            jcx.DropDownItems.Clear()
+            BlockPanelButton7.DropDownItems.Clear()
             If block.krx Then
-                jcx.Tag = StringTable.htk("", 61446)
-                jcx.ToolTipText = StringFormatter.Format(StringTable.htk("", 59021), New String() {})
+                BlockPanelButton7.Tag = StringTable.htk("", 61446)
+                BlockPanelButton7.ToolTipText = StringFormatter.Format(StringTable.htk("", 59021), New String() {})
 
-                Dim firstItem = jcx.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 58579), New String() {}))
+                Dim firstItem = BlockPanelButton7.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 58579), New String() {}))
                 firstItem.ForeColor = Color.White
                 firstItem.Tag = 22
                 AddHandler firstItem.Click, AddressOf OnDesignMenuClicked
-                Dim secondItem = jcx.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 61006), New String() {}))
+                Dim secondItem = BlockPanelButton7.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 61006), New String() {}))
                 secondItem.ForeColor = Color.White
                 secondItem.Tag = 23
                 AddHandler secondItem.Click, AddressOf OnDesignMenuClicked
             Else
-                jcx.Tag = StringTable.htk("", 59693)
-                jcx.ToolTipText = StringFormatter.Format(StringTable.htk("", 61713), New String() {})
+                BlockPanelButton7.Tag = StringTable.htk("", 59693)
+                BlockPanelButton7.ToolTipText = StringFormatter.Format(StringTable.htk("", 61713), New String() {})
 
-                Dim firstItem = jcx.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 62804), New String() {}))
+                Dim firstItem = BlockPanelButton7.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 62804), New String() {}))
                 firstItem.ForeColor = Color.White
                 firstItem.Tag = 24
                 AddHandler firstItem.Click, AddressOf OnDesignMenuClicked
-                Dim secondItem = jcx.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 58858), New String() {}))
+                Dim secondItem = BlockPanelButton7.DropDownItems.Add(StringFormatter.Format(StringTable.htk("", 58858), New String() {}))
                 secondItem.ForeColor = Color.White
                 secondItem.Tag = 25
                 AddHandler secondItem.Click, AddressOf OnDesignMenuClicked
             End If
             jcy.Enabled = Not block.krx
 
-            ApplyPrefixedItemForeColor(jcx, False, StringTable.htk("", 63113))
+            ApplyPrefixedItemForeColor(BlockPanelButton7, False, StringTable.htk("", 63113))
             Exit While
         End While
     End Sub

@@ -111,8 +111,8 @@ Partial Friend Class MelroliaExportForm
         Try
             Dim sFontName As String = String.Empty
             Dim eConfig As Choices.ChoiceKind = Choices.ChoiceKind.Configuration_000
-            With FontNameCombo
-                Dim item As FontListItem = TryCast(.Items(CType(FontNameCombo, ComboBox).SelectedIndex), FontListItem)
+            With icbFontFamily
+                Dim item As FontListItem = TryCast(.Items(CType(icbFontFamily, ComboBox).SelectedIndex), FontListItem)
                 If item Is Nothing Then
                     Exit Sub
                 End If
@@ -184,7 +184,7 @@ Partial Friend Class MelroliaExportForm
         If m_bLoaded = False Then Exit Sub
         If m_bHoldComboEvents = True Then Exit Sub
         Try
-            Dim iValue As Integer = Val(FontSizeCombo.Text)
+            Dim iValue As Integer = Val(cbxFontSize.Text)
             If iValue < 1 Then Exit Try
             m_bHoldComboEvents = True
             ApplySizeChange(iValue)

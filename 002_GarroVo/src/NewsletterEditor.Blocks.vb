@@ -1041,7 +1041,7 @@ Partial Friend Class HtmlBlock
                 For Each oAttr As HtmlAgilityPack.HtmlAttribute In oTd.Attributes
                     If oAttr.Name = "id" Then oCell.ID = oAttr.Value Else oCell.Attributes(oAttr.Name) = oAttr.Value
                 Next
-                If String.IsNullOrEmpty(oCell.ID) Then oCell.ID = "cell" & Guid.NewGuid.ToString()
+                If String.IsNullOrEmpty(oCell.ID) Then oCell.ID = "cell" & System.Guid.NewGuid.ToString()
                 oCell.Attributes(NewsletterEditor.ATTR_KIND) = NewsletterEditor.KIND_CELL
                 oCell.InnerHtml = oTd.InnerHtml
                 oRow.Cells.Add(oCell)

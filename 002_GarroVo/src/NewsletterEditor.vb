@@ -703,8 +703,14 @@ Partial Friend Class NewsletterEditor
         Public DontStackCells As Boolean
         Private m_eResponsiveView As ResponsiveViewMode
 
-        ''' <summary>The style as the text that New CellFormat(text) reads back (an undo step keeps it).</summary>
+        ''' <summary>The style as the text that New CellFormat(text) reads back (an undo step keeps it; kwx is the same).</summary>
         Public ReadOnly Property ID() As String
+            Get
+                Return StyleText
+            End Get
+        End Property
+
+        Public ReadOnly Property kwx() As String
             Get
                 Return StyleText
             End Get

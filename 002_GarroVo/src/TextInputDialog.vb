@@ -15,6 +15,20 @@ Partial Friend Class TextInputDialog
 
 #End Region
 
+#Region "CONSTRUCTOR"
+
+  ''' <summary>
+  ''' Asks for a text: the title, the description above the box and the text it starts with.
+  ''' </summary>
+  Public Sub New(ByVal sTitle As String, ByVal sDescription As String, ByVal sInitText As String)
+    InitializeComponent()
+    m_sTitleText = sTitle
+    m_sDescription = sDescription
+    m_sInitText = sInitText
+  End Sub
+
+#End Region
+
 #Region "EVENTS"
 
 #Region "FORM"
@@ -26,6 +40,7 @@ Partial Friend Class TextInputDialog
     Me.SuspendLayout()
     Me.lblTitle.Text = m_sTitleText
     Me.lblDescription.Text = m_sDescription
+    Me.TextBox1.Text = m_sInitText
 
     ' Start from the 96 dpi design baseline while layout is suspended; the real DeviceDpi replaces
     ' it after ResumeLayout.
@@ -45,7 +60,8 @@ Partial Friend Class TextInputDialog
 
 #Region "BUTTONS"
 
-  Private Sub lblEsc_MouseDown(sender As Object, e As MouseEventArgs)
+  Private Sub lblEsc_MouseDown(sender As Object, e As MouseEventArgs) _
+      Handles lblEsc.MouseDown, picTitleClose.MouseDown
 
     ' DialogResult is set before Close so ShowDialog returns Cancel to the caller.
     Me.DialogResult = DialogResult.Cancel
@@ -73,7 +89,7 @@ Partial Friend Class TextInputDialog
   ''' </summary>
   ''' <param name="sender"></param>
   ''' <param name="e"></param>
-  Private Sub tlpTop_MouseDown(sender As Object, e As MouseEventArgs)
+  Private Sub tlpTop_MouseDown(sender As Object, e As MouseEventArgs) Handles tlpTop.MouseDown, lblTitle.MouseDown
 
     If e.Button = Windows.Forms.MouseButtons.Left Then
       bDrag = True
@@ -90,7 +106,7 @@ Partial Friend Class TextInputDialog
   ''' </summary>
   ''' <param name="sender"></param>
   ''' <param name="e"></param>
-  Private Sub tlpTop_MouseUp(sender As Object, e As MouseEventArgs)
+  Private Sub tlpTop_MouseUp(sender As Object, e As MouseEventArgs) Handles tlpTop.MouseUp, lblTitle.MouseUp
 
     ' Only a left button release ends a drag, matching the left button press that started it.
     If Me.bDrag AndAlso e.Button = Windows.Forms.MouseButtons.Left Then
@@ -105,7 +121,7 @@ Partial Friend Class TextInputDialog
   ''' </summary>
   ''' <param name="sender"></param>
   ''' <param name="e"></param>
-  Private Sub tlpTop_MouseMove(sender As Object, e As MouseEventArgs)
+  Private Sub tlpTop_MouseMove(sender As Object, e As MouseEventArgs) Handles tlpTop.MouseMove, lblTitle.MouseMove
 
     If bDrag Then
 

@@ -34,8 +34,8 @@ Public Class HelperModuleTests
 
     <Fact>
     Public Sub AnExpiryDateInThePastIsExpired()
-        Assert.False(AppUtilities.hot(Date.Today.AddDays(-1).ToString("yyyy-MM-dd")))
-        Assert.True(AppUtilities.hot(Date.Today.ToString("yyyy-MM-dd")))
+        Assert.False(AppUtilities.hot(Date.Today.AddDays(-1).ToString("yyyyMMdd")))
+        Assert.True(AppUtilities.hot(Date.Today.ToString("yyyyMMdd")))
         Assert.False(AppUtilities.hot("no date"))
     End Sub
 

@@ -17,3 +17,4 @@ int IsWindow(HWND hwnd) { return 0; }
 HWND GetDesktopWindow(void) { return 0; }
 int SetForegroundWindow(HWND hwnd) { return 0; }
 intptr_t SetWindowLongA(HWND hwnd, int index, intptr_t value) { return 0; }
+int BringWindowToTop(HWND hwnd) { return 0; }

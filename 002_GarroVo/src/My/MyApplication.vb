@@ -135,7 +135,7 @@ Namespace My
         End Property
 
         ''' <summary>
-        ''' The work left from the start, done once when the window is shown: the spell checker
+        ''' The work left from the start, done once when the main form has loaded: the spell checker
         ''' (007's cWinSpellCheck behind the host's SpellChecker). Without a dictionary there is none.
         ''' </summary>
         Public Sub EnsureInitialized()
