@@ -218,16 +218,9 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ResetEditorState(sender As Object, e As EventArgs)
-        If Document IsNot Nothing Then
-            Document.gbg()
-            cin()
-        End If
-    End Sub
-
     Private Sub SuppressDefaultSelection(sender As Object, e As EventArgs)
         Try
-            CType(MainBrowser.Document.Window.DomWindow, mshtml.IHTMLWindow2).@event.returnValue = Not Document.kva And Not m_bIsSelectionExtension
+            CType(MainBrowser.Document.Window.DomWindow, mshtml.IHTMLWindow2).[event].returnValue = Not Document.kva And Not m_bIsSelectionExtension
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 62376), "", False)
         End Try
@@ -241,11 +234,11 @@ Partial Friend Class MelroliaExportForm
     Private Sub OnDocumentDragOver(sender As Object, e As EventArgs)
         Try
             Dim tIHTMLWindow2 As mshtml.IHTMLWindow2 = CType(MainBrowser.Document.Window.DomWindow, mshtml.IHTMLWindow2)
-            Dim t_IHTMLEventObj2 As mshtml.IHTMLEventObj2 = TryCast(tIHTMLWindow2.@event, mshtml.IHTMLEventObj2)
+            Dim t_IHTMLEventObj2 As mshtml.IHTMLEventObj2 = TryCast(tIHTMLWindow2.[event], mshtml.IHTMLEventObj2)
             If t_IHTMLEventObj2 IsNot Nothing Then
                 t_IHTMLEventObj2.dataTransfer.dropEffect = StringTable.htk("", 58858)
             End If
-            tIHTMLWindow2.@event.returnValue = False
+            tIHTMLWindow2.[event].returnValue = False
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 60800), "", False)
         End Try
@@ -260,8 +253,8 @@ Partial Friend Class MelroliaExportForm
         Try
             If My.Computer.Keyboard.CtrlKeyDown Then
                 With CType(MainBrowser.Document.Window.DomWindow, mshtml.IHTMLWindow2)
-                    .@event.returnValue = False
-                    Dim iMouseInc As Integer = CInt(TryCast(.@event, mshtml.IHTMLEventObj4).wheelDelta / 120)
+                    .[event].returnValue = False
+                    Dim iMouseInc As Integer = CInt(TryCast(.[event], mshtml.IHTMLEventObj4).wheelDelta / 120)
                     If Document.kuw = 25 And iMouseInc < 0 Then Return
                     If Document.kuw = 500 And iMouseInc > 0 Then Return
                     ChangeZoomLevel(iMouseInc > 0, Math.Abs(iMouseInc))

@@ -194,34 +194,6 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Function
 
-    Private Sub UpdateLoadingProgress(ByVal e As Object, ByVal m As StyleModel.ProgressEventArgs)
-        Try
-            If pnlLightbox.Visible = False Then Exit Sub
-
-            ' start
-            If m.Current = 0 Then Exit Sub
-
-            If m.Total = 0 Then Exit Sub
-
-            ' proceeding
-            m_iLoadingProgressCurrent = m.Current
-            m_iLoadingProgressTotal = m.Total
-
-            If LoadingIndicator.Visible = False Then LoadingIndicator.Visible = True
-
-            if m.IsReload = true then
-                LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 61505), ((m.Current/m.Total)).ToString(StringTable.GetString("", 57842)))
-            Else
-                LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 61113), ((m.Current/m.Total)).ToString(StringTable.GetString("", 57842)))
-            end if
-
-            LoadingIndicator.Refresh()
-
-        Catch ex As System.Exception
-            AppUtilities.LogError(ex, StringTable.GetString("", 60709), "", False)
-        End Try
-    End Sub
-
     Private Sub EditStyles(ByVal e As Object, ByVal m As System.EventArgs)
 
         Try

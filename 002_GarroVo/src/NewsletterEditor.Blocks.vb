@@ -1670,7 +1670,7 @@ Partial Friend Class NewsletterEditor
         Return eBest
     End Function
 
-    Private Shared Function ButtonCss(ByVal oStyle As BlockStyle, ByVal eParts As TemplatePart) As String
+    Friend Shared Function ButtonCss(ByVal oStyle As BlockStyle, ByVal eParts As TemplatePart) As String
         Dim sb As New System.Text.StringBuilder
         If (eParts And TemplatePart.Borders) <> 0 AndAlso oStyle.BorderStyle IsNot Nothing Then
             With oStyle.BorderStyle

@@ -25,7 +25,7 @@ Partial Class PageColorDialog
     Friend ccbPagecolor As ColorPalettePicker
     Friend WithEvents PaletteBox As ComboBoxExtended
     Friend WithEvents GroupAdvancedLabel As Label
-    Friend cboSplitMode As SplitModeComboBox
+    Friend cboSplitMode As PageColorDialog.SplitModeComboBox
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.tlpMain = New System.Windows.Forms.TableLayoutPanel()
@@ -48,7 +48,7 @@ Partial Class PageColorDialog
         Me.ccbPagecolor = New ColorPalettePicker()
         Me.PaletteBox = New ComboBoxExtended()
         Me.GroupAdvancedLabel = New System.Windows.Forms.Label()
-        Me.cboSplitMode = New SplitModeComboBox()
+        Me.cboSplitMode = New PageColorDialog.SplitModeComboBox()
         Me.tlpMain.SuspendLayout()
         Me.tlpTop.SuspendLayout()
         Me.tlpBottom.SuspendLayout()
@@ -111,6 +111,8 @@ Partial Class PageColorDialog
         '
         Me.nudBodyWidth.Name = "nudBodyWidth"
         Me.nudBodyWidth.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.nudBodyWidth.Minimum = New Decimal(New Integer() {200, 0, 0, 0})
+        Me.nudBodyWidth.Maximum = New Decimal(New Integer() {2000, 0, 0, 0})
         '
         'lblBodyWidth
         '
@@ -126,6 +128,8 @@ Partial Class PageColorDialog
         '
         Me.cboRtl.Name = "cboRtl"
         Me.cboRtl.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cboRtl.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboRtl.Items.AddRange(New Object() {"Left to right", "Right to left"})
         '
         'picWatermark
         '
@@ -161,6 +165,7 @@ Partial Class PageColorDialog
         '
         Me.cboSplitMode.Name = "cboSplitMode"
         Me.cboSplitMode.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cboSplitMode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         '
         'tlpMain
         '

@@ -75,6 +75,242 @@ Friend Class ElementContent
     Private m_sSourceFile As String
     Private m_tLastEmbeddedResourceData As ImageData
 
+#Region "Read from the page"
+
+    Private m_oImage As HtmlElement
+    Private m_oStyleElement As HtmlElement
+    Private m_oInnerElement As HtmlElement
+    Private m_sImagePath As String
+    Private m_bAspectLocked As Boolean
+    Private m_bBordered As Boolean
+    Private m_oContainer As HtmlElement
+    Private m_oContainerFormat As NewsletterEditor.CellFormat
+    Private m_oLinkElement As HtmlElement
+
+    ''' <summary>Set on an image whose width and height change together.</summary>
+    Private Const ATTR_ASPECTLOCK As String = "data-aspectlock"
+
+    ''' <summary>
+    ''' The image oImage as the page shows it: oStyleElement is the element around it that is
+    ''' written anew (its link), oInnerElement the one inside that, sImagePath the folder of the
+    ''' document's images.
+    ''' </summary>
+    Public Sub New(ByVal oImage As HtmlElement, ByVal oStyleElement As HtmlElement, ByVal oInnerElement As HtmlElement, ByVal sImagePath As String)
+        m_oImage = oImage
+        m_oStyleElement = oStyleElement
+        m_oInnerElement = oInnerElement
+        m_sImagePath = sImagePath
+        If oImage Is Nothing Then Return
+        _ID = oImage.Id
+        m_sImgFile = String.Empty & oImage.GetAttribute("src")
+        _Alt = String.Empty & oImage.GetAttribute("alt")
+        _Title = String.Empty & oImage.GetAttribute("title")
+        m_tSize = New Size(CInt(Val(String.Empty & oImage.GetAttribute("width"))), CInt(Val(String.Empty & oImage.GetAttribute("height"))))
+        Locked = (oImage.GetAttribute(NewsletterEditor.ATTR_LOCKED) = "1")
+        _StyleLock = (oImage.GetAttribute(NewsletterEditor.ATTR_STYLELOCK) = "1")
+        m_bAspectLocked = (oImage.GetAttribute(ATTR_ASPECTLOCK) = "1")
+        _Alignment = AlignmentOf(String.Empty & oImage.GetAttribute("align"), oImage.Style)
+        Dim sBorderCss As String = NewsletterEditor.CssValue(oImage.Style, "border")
+        m_bBordered = Val(String.Empty & oImage.GetAttribute("border")) > 0 OrElse (sBorderCss <> String.Empty AndAlso Not sBorderCss.StartsWith("none") AndAlso Val(sBorderCss) > 0)
+        Dim oAnchor As HtmlElement = If(oImage.Parent IsNot Nothing AndAlso oImage.Parent.TagName.Equals("A", StringComparison.OrdinalIgnoreCase), oImage.Parent, Nothing)
+        If oAnchor IsNot Nothing Then
+            _Link = String.Empty & oAnchor.GetAttribute("href")
+            _TargetBlank = (oAnchor.GetAttribute("target") = "_blank")
+        End If
+    End Sub
+
+    ''' <summary>The alignment an image's align attribute and CSS give it: float, else centred or right by its margins, else left.</summary>
+    Friend Shared Function AlignmentOf(ByVal sAlign As String, ByVal sCss As String) As NewsletterEditor.Alignment
+        Dim sFloat As String = NewsletterEditor.CssValue(sCss, "float").ToLowerInvariant
+        If sFloat = "left" Then Return NewsletterEditor.Alignment.FloatLeft
+        If sFloat = "right" Then Return NewsletterEditor.Alignment.FloatRight
+        Dim bAutoLeft As Boolean = NewsletterEditor.CssValue(sCss, "margin-left") = "auto"
+        Dim bAutoRight As Boolean = NewsletterEditor.CssValue(sCss, "margin-right") = "auto"
+        If (bAutoLeft AndAlso bAutoRight) OrElse sAlign.Equals("center", StringComparison.OrdinalIgnoreCase) Then Return NewsletterEditor.Alignment.Center
+        If bAutoLeft OrElse sAlign.Equals("right", StringComparison.OrdinalIgnoreCase) Then Return NewsletterEditor.Alignment.Right
+        Return NewsletterEditor.Alignment.Left
+    End Function
+
+    ''' <summary>The CSS of an image aligned eAlign (read back by AlignmentOf).</summary>
+    Friend Shared Function AlignmentCss(ByVal eAlign As NewsletterEditor.Alignment) As String
+        Select Case eAlign
+            Case NewsletterEditor.Alignment.FloatLeft : Return "float:left;"
+            Case NewsletterEditor.Alignment.FloatRight : Return "float:right;"
+            Case NewsletterEditor.Alignment.Center : Return "display:block;margin-left:auto;margin-right:auto;"
+            Case NewsletterEditor.Alignment.Right : Return "display:block;margin-left:auto;margin-right:0;"
+            Case Else : Return "display:block;margin-left:0;margin-right:auto;"
+        End Select
+    End Function
+
+    ''' <summary>sCss without the declarations of the properties asNames, then sAdd.</summary>
+    Friend Shared Function ReplaceCss(ByVal sCss As String, ByVal asNames As String(), ByVal sAdd As String) As String
+        Dim lstKeep As New List(Of String)
+        For Each sDecl As String In If(sCss, String.Empty).Split(";"c)
+            Dim i As Integer = sDecl.IndexOf(":"c)
+            If i > 0 AndAlso Not asNames.Contains(sDecl.Substring(0, i).Trim.ToLowerInvariant) Then lstKeep.Add(sDecl.Trim)
+        Next
+        Return String.Concat(lstKeep.Select(Function(s) s & ";")) & sAdd
+    End Function
+
+#End Region
+
+#Region "Settings"
+
+    Public ReadOnly Property ElementId() As String
+        Get
+            Return If(_ID, String.Empty)
+        End Get
+    End Property
+
+    Public ReadOnly Property kzc() As String
+        Get
+            Return ElementId
+        End Get
+    End Property
+
+    Public ReadOnly Property CurrentID() As String
+        Get
+            Return ElementId
+        End Get
+    End Property
+
+    ''' <summary>How the image stands in its paragraph (ParagraphAlignment reads the same).</summary>
+    Public Property kzk() As NewsletterEditor.Alignment
+        Get
+            Return _Alignment
+        End Get
+        Set(ByVal value As NewsletterEditor.Alignment)
+            _Alignment = value
+            _HasChanged = True
+        End Set
+    End Property
+
+    Public ReadOnly Property ParagraphAlignment() As NewsletterEditor.Alignment
+        Get
+            Return _Alignment
+        End Get
+    End Property
+
+    ''' <summary>The image's style is locked against the style templates.</summary>
+    Public ReadOnly Property kzo() As Boolean
+        Get
+            Return _StyleLock
+        End Get
+    End Property
+
+    Public Property AspectLocked() As Boolean
+        Get
+            Return m_bAspectLocked
+        End Get
+        Set(ByVal value As Boolean)
+            m_bAspectLocked = value
+            _HasChanged = True
+        End Set
+    End Property
+
+    ''' <summary>The image has a border of at least one pixel.</summary>
+    Public ReadOnly Property Bordered() As Boolean
+        Get
+            Return m_bBordered
+        End Get
+    End Property
+
+    Public WriteOnly Property Title() As String
+        Set(ByVal value As String)
+            _Title = value
+            _HasChanged = True
+        End Set
+    End Property
+
+    ''' <summary>The address the image links to; empty for none.</summary>
+    Public WriteOnly Property LinkStructure() As String
+        Set(ByVal value As String)
+            _Link = value
+            _HasChanged = True
+        End Set
+    End Property
+
+    ''' <summary>The link opens in a new window.</summary>
+    Public WriteOnly Property CurrentModifyLink() As Boolean
+        Set(ByVal value As Boolean)
+            _TargetBlank = value
+            _HasChanged = True
+        End Set
+    End Property
+
+    ''' <summary>The cell around the image, its format and the image's link element, for keeping the image in the library.</summary>
+    Public Sub AttachContainer(ByVal oContainer As HtmlElement, ByVal oFormat As NewsletterEditor.CellFormat, ByVal oLinkElement As HtmlElement)
+        m_oContainer = oContainer
+        m_oContainerFormat = oFormat
+        m_oLinkElement = oLinkElement
+    End Sub
+
+    ''' <summary>
+    ''' The file an image element shows: its src as a local path (a file:// address, a full path,
+    ''' or a path relative to the template folder sTemplateFolder).
+    ''' </summary>
+    Public Shared Function GetImageFilePath(ByVal oImage As HtmlElement, ByVal sTemplateFolder As String) As String
+        Dim sSrc As String = If(oImage Is Nothing, String.Empty, String.Empty & oImage.GetAttribute("src"))
+        If sSrc.StartsWith("file:", StringComparison.OrdinalIgnoreCase) Then Return New Uri(sSrc).LocalPath
+        If sSrc = String.Empty OrElse IO.Path.IsPathRooted(sSrc) OrElse String.IsNullOrEmpty(sTemplateFolder) Then Return sSrc
+        Return IO.Path.Combine(sTemplateFolder, sSrc.Replace("/"c, IO.Path.DirectorySeparatorChar))
+    End Function
+
+#End Region
+
+#Region "Written back"
+
+    ''' <summary>
+    ''' The HTML of the element around the image (else of the image) with the image's settings
+    ''' written in: alignment, title, locks and its link. kzt and ModifyDOMHtml give the same.
+    ''' </summary>
+    Public ReadOnly Property Html() As String
+        Get
+            Dim oSource As HtmlElement = If(m_oStyleElement, m_oImage)
+            If oSource Is Nothing Then Return String.Empty
+            Dim oDoc As New HtmlAgilityPack.HtmlDocument
+            oDoc.LoadHtml(oSource.OuterHtml)
+            Dim oImg As HtmlAgilityPack.HtmlNode = If(oDoc.DocumentNode.SelectSingleNode("//img[@id='" & ElementId & "']"), oDoc.DocumentNode.SelectSingleNode("//img"))
+            If oImg Is Nothing Then Return oSource.OuterHtml
+            oImg.SetAttributeValue("style", ReplaceCss(oImg.GetAttributeValue("style", String.Empty), {"float", "display", "margin-left", "margin-right"}, AlignmentCss(_Alignment)))
+            oImg.Attributes.Remove("align")
+            oImg.SetAttributeValue("title", If(_Title, String.Empty))
+            oImg.SetAttributeValue(NewsletterEditor.ATTR_LOCKED, If(Locked, "1", "0"))
+            oImg.SetAttributeValue(NewsletterEditor.ATTR_STYLELOCK, If(_StyleLock, "1", "0"))
+            oImg.SetAttributeValue(ATTR_ASPECTLOCK, If(m_bAspectLocked, "1", "0"))
+            Dim oAnchor As HtmlAgilityPack.HtmlNode = oImg.ParentNode
+            If oAnchor IsNot Nothing AndAlso oAnchor.Name = "a" Then
+                If String.IsNullOrEmpty(_Link) Then
+                    oAnchor.Attributes.Remove("href")
+                Else
+                    oAnchor.SetAttributeValue("href", _Link)
+                End If
+                If _TargetBlank Then oAnchor.SetAttributeValue("target", "_blank") Else oAnchor.Attributes.Remove("target")
+            ElseIf Not String.IsNullOrEmpty(_Link) Then
+                Dim oNew As HtmlAgilityPack.HtmlNode = oDoc.CreateElement("a")
+                oNew.SetAttributeValue("href", _Link)
+                If _TargetBlank Then oNew.SetAttributeValue("target", "_blank")
+                oImg.ParentNode.ReplaceChild(oNew, oImg)
+                oNew.AppendChild(oImg)
+            End If
+            Return oDoc.DocumentNode.OuterHtml
+        End Get
+    End Property
+
+    Public ReadOnly Property kzt() As String
+        Get
+            Return Html
+        End Get
+    End Property
+
+    Public ReadOnly Property ModifyDOMHtml() As String
+        Get
+            Return Html
+        End Get
+    End Property
+
+#End Region
+
     ''' <summary>
     ''' Html is 0, so a new item defaults to Html.
     ''' </summary>
