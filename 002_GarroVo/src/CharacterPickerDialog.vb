@@ -98,6 +98,96 @@ Partial Class CharacterPickerDialog
         SpecialCharacters = 1
     End Enum
 
+    ''' <summary>The text handed back on OK: the text given with the characters clicked after it.</summary>
+    Friend m_sText As String
+
+    ''' <summary>
+    ''' Shows the emoji or the special characters (eMode); a click on one adds it to sInitText.
+    ''' </summary>
+    Public Sub New(ByVal eMode As ViewMode, ByVal sInitText As String)
+        InitializeComponent()
+        m_eViewMode = eMode
+        m_sInitText = If(sInitText, String.Empty)
+        m_sText = m_sInitText
+    End Sub
+
+    Public ReadOnly Property SelectedText As String
+        Get
+            Return If(m_sText, String.Empty)
+        End Get
+    End Property
+
+    ''' <summary>The code points the dialog offers in eMode.</summary>
+    Friend Shared Function CharacterSet(ByVal eMode As ViewMode) As List(Of String)
+        Dim aRanges As Integer(,)
+        If eMode = ViewMode.Emoji Then
+            aRanges = {{&H1F600, &H1F64F}, {&H1F44D, &H1F44F}, {&H2600, &H2606}, {&H2764, &H2764}}
+        Else
+            aRanges = {{&HA1, &HBF}, {&HD7, &HD7}, {&HF7, &HF7}, {&H2013, &H2014}, {&H2018, &H2026}, {&H20AC, &H20AC}, {&H2122, &H2122}, {&H2190, &H2193}, {&H2605, &H2606}, {&H2660, &H2667}, {&H2713, &H2714}}
+        End If
+        Dim lst As New List(Of String)
+        For r As Integer = 0 To aRanges.GetLength(0) - 1
+            For c As Integer = aRanges(r, 0) To aRanges(r, 1)
+                lst.Add(Char.ConvertFromUtf32(c))
+            Next
+        Next
+        Return lst
+    End Function
+
+    Private Sub CharacterPickerDialog_Load(sender As Object, e As EventArgs) Handles Me.Load
+        m_snLastDpi = Me.DeviceDpi
+        Dim sb As New System.Text.StringBuilder("<html><body style=""font-size:20px"">")
+        For Each sChar As String In CharacterSet(m_eViewMode)
+            sb.Append("<span style=""cursor:pointer;padding:4px"">").Append(System.Net.WebUtility.HtmlEncode(sChar)).Append("</span> ")
+        Next
+        sb.Append("</body></html>")
+        Try
+            Me.EmojiBrowser.DocumentText = sb.ToString
+        Catch ex As Exception
+            AppUtilities.LogError(ex, "CharacterPickerDialog_Load", "", False)
+        End Try
+        ShowText()
+    End Sub
+
+    Private Sub EmojiBrowser_DocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs) Handles EmojiBrowser.DocumentCompleted
+        If m_bDocLoaded OrElse Me.EmojiBrowser.Document Is Nothing Then Return
+        m_bDocLoaded = True
+        AddHandler Me.EmojiBrowser.Document.Click, AddressOf EmojiDocument_Click
+    End Sub
+
+    ''' <summary>A click on a character adds it to the text.</summary>
+    Private Sub EmojiDocument_Click(sender As Object, e As HtmlElementEventArgs)
+        Dim oElm As HtmlElement = Me.EmojiBrowser.Document.GetElementFromPoint(e.ClientMousePosition)
+        If oElm IsNot Nothing AndAlso String.Equals(oElm.TagName, "span", StringComparison.OrdinalIgnoreCase) Then
+            AddCharacter(oElm.InnerText)
+        End If
+    End Sub
+
+    Friend Sub AddCharacter(ByVal sChar As String)
+        If String.IsNullOrEmpty(sChar) Then Return
+        m_sText &= sChar
+        ShowText()
+    End Sub
+
+    Private Sub ShowText()
+        Try
+            Me.TextBrowser.DocumentText = "<html><body style=""font-size:20px"">" & System.Net.WebUtility.HtmlEncode(m_sText) & "</body></html>"
+        Catch ex As Exception
+            AppUtilities.LogError(ex, "CharacterPickerDialog.ShowText", "", False)
+        End Try
+    End Sub
+
+    Private Sub OkLabel_MouseDown(sender As Object, e As MouseEventArgs) Handles OkLabel.MouseDown
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub lblEsc_MouseDown(sender As Object, e As MouseEventArgs) Handles lblEsc.MouseDown, picTitleClose.MouseDown
+        m_sText = m_sInitText
+        Me.DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
+
     Friend Class WindowSubclass
         Inherits System.Windows.Forms.NativeWindow
 

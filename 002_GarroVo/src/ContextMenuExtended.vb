@@ -23,6 +23,15 @@ Friend Class CustomContextMenu
 
 #End Region 'Class instance
 
+    Public Sub New()
+        MyBase.New()
+    End Sub
+
+    ''' <summary>A menu that its container (the form's components) disposes with itself.</summary>
+    Public Sub New(ByVal container As System.ComponentModel.IContainer)
+        MyBase.New(container)
+    End Sub
+
 #Region " Class Attributes "
 
     Private WithEvents m_oOverFlow As ToolStripDropDown

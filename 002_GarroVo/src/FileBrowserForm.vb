@@ -57,7 +57,7 @@ Partial Class FileBrowserForm
     End Class
 
     <Serializable()> _
-    Private Class JsonFileInfoData
+    Friend Class JsonFileInfoData
         Public url_file As String
         Public url_preview As String
         Public file_name As String

@@ -596,6 +596,25 @@ Partial Friend Class HtmlBlock : Implements IDisposable
 
 #End Region
 
+    ''' <summary>
+    ''' The height (pixels) of the cell sId of the block's grid, else of its row sId; the block's
+    ''' HTML is written anew.
+    ''' </summary>
+    Default Public WriteOnly Property Item(ByVal sId As String) As Integer
+        Set(ByVal value As Integer)
+            If Grid() Is Nothing Then Return
+            Dim oCell As HtmlTableCell = FindCell(sId)
+            If oCell IsNot Nothing Then
+                oCell.Attributes("height") = CStr(value)
+            Else
+                Dim oRow As HtmlTableRow = m_oTable.Rows.Cast(Of HtmlTableRow).FirstOrDefault(Function(r) r.ID = sId)
+                If oRow Is Nothing Then Return
+                oRow.Attributes("height") = CStr(value)
+            End If
+            Store()
+        End Set
+    End Property
+
 #Region "Library"
 
     ''' <summary>The library entry the block came from (as LibraryGuid).</summary>

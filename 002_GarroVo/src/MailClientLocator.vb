@@ -65,7 +65,7 @@ Friend Module MailClientLocator
 
     ''' <summary>
     ''' Puts the message file sFile (an Internet message: headers, an empty line, the body) into
-    ''' oMessage: its subject and its HTML body. sHeaders gets the file's headers, or on failure
+    ''' oMessage: its subject, its HTML body and its inline images. sHeaders gets the file's headers, or on failure
     ''' why it failed. False when the file holds no headers or the message cannot take them.
     ''' </summary>
     Friend Function GetInternetHeadersFromFile(ByVal oMessage As Object, ByVal sFile As String, ByRef sHeaders As String) As Boolean
@@ -77,13 +77,80 @@ Friend Module MailClientLocator
             For Each sLine As String In sHeaders.Replace(vbLf & " ", " ").Replace(vbLf & vbTab, " ").Split(CChar(vbLf))
                 If sLine.StartsWith("Subject:", StringComparison.OrdinalIgnoreCase) Then oMessage.Subject = sLine.Substring(8).Trim
             Next
-            Dim iHtml As Integer = sText.IndexOf("<html", iEnd, StringComparison.OrdinalIgnoreCase)
-            Dim iHtmlEnd As Integer = sText.LastIndexOf("</html>", StringComparison.OrdinalIgnoreCase)
-            If iHtml >= 0 AndAlso iHtmlEnd > iHtml Then oMessage.HTMLBody = sText.Substring(iHtml, iHtmlEnd + 7 - iHtml)
+            AddMimeBody(oMessage, sText)
             Return True
         Catch ex As Exception
             sHeaders = ex.Message
             Return False
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Gives the mail item the html body of the message text (headers, an empty line, the body;
+    ''' lines end in LF) and, as attachments under their content ids, the parts that the body
+    ''' shows inline (cid:).
+    ''' </summary>
+    Private Sub AddMimeBody(ByVal oMessage As Object, ByVal sText As String)
+        Dim sDir As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Dim sHtml As String = Nothing
+        For Each oPart As KeyValuePair(Of String, Byte()) In ReadMimeParts(sText)
+            If oPart.Key.StartsWith("text/html", StringComparison.OrdinalIgnoreCase) AndAlso sHtml Is Nothing Then
+                sHtml = System.Text.Encoding.UTF8.GetString(oPart.Value)
+            ElseIf oPart.Key.Contains(vbLf & "<") Then
+                Dim sId As String = oPart.Key.Substring(oPart.Key.IndexOf(vbLf & "<") + 2).TrimEnd(">"c)
+                IO.Directory.CreateDirectory(sDir)
+                Dim sPart As String = IO.Path.Combine(sDir, sId)
+                IO.File.WriteAllBytes(sPart, oPart.Value)
+                oMessage.Attachments.Add(sPart, 1, Type.Missing, sId).PropertyAccessor.SetProperty("http://schemas.microsoft.com/mapi/proptag/0x3712001F", sId)
+            End If
+        Next
+        If sHtml IsNot Nothing Then oMessage.HTMLBody = sHtml
+    End Sub
+
+    ''' <summary>
+    ''' The leaf parts of a MIME entity, decoded (base64, quoted-printable): each keyed by its
+    ''' content type, followed by a line with its content id in angle brackets where it has one.
+    ''' </summary>
+    Private Function ReadMimeParts(ByVal sEntity As String) As List(Of KeyValuePair(Of String, Byte()))
+        Dim lstParts As New List(Of KeyValuePair(Of String, Byte()))
+        Dim iEnd As Integer = sEntity.IndexOf(vbLf & vbLf)
+        If iEnd < 0 Then Return lstParts
+        Dim sHead As String = Text.RegularExpressions.Regex.Replace(sEntity.Substring(0, iEnd), "\n[ \t]+", " ")
+        Dim sBody As String = sEntity.Substring(iEnd + 2)
+        Dim HeaderOf = Function(sName As String) Text.RegularExpressions.Regex.Match(sHead, "^" & sName & ":\s*(.*)$", Text.RegularExpressions.RegexOptions.Multiline Or Text.RegularExpressions.RegexOptions.IgnoreCase).Groups(1).Value.Trim()
+        Dim sType As String = HeaderOf("Content-Type")
+        If sType.StartsWith("multipart/", StringComparison.OrdinalIgnoreCase) Then
+            Dim sBoundary As String = "--" & Text.RegularExpressions.Regex.Match(sType, "boundary=""?([^"";]+)""?", Text.RegularExpressions.RegexOptions.IgnoreCase).Groups(1).Value
+            Dim asSections As String() = sBody.Split({sBoundary}, StringSplitOptions.None)
+            For i As Integer = 1 To asSections.Length - 1
+                If asSections(i).StartsWith("--") Then Exit For
+                lstParts.AddRange(ReadMimeParts(asSections(i).TrimStart(ChrW(10))))
+            Next
+            Return lstParts
+        End If
+        Dim abData As Byte()
+        Select Case HeaderOf("Content-Transfer-Encoding").ToLowerInvariant()
+            Case "base64"
+                abData = Convert.FromBase64String(Text.RegularExpressions.Regex.Replace(sBody, "\s", String.Empty))
+            Case "quoted-printable"
+                Dim sDecoded As String = Text.RegularExpressions.Regex.Replace(sBody, "=\n", String.Empty)
+                Dim oBytes As New List(Of Byte)
+                Dim i As Integer = 0
+                While i < sDecoded.Length
+                    If sDecoded(i) = "="c AndAlso i + 2 < sDecoded.Length Then
+                        oBytes.Add(Convert.ToByte(sDecoded.Substring(i + 1, 2), 16))
+                        i += 3
+                    Else
+                        oBytes.Add(CByte(AscW(sDecoded(i)) And &HFF))
+                        i += 1
+                    End If
+                End While
+                abData = oBytes.ToArray()
+            Case Else
+                abData = System.Text.Encoding.UTF8.GetBytes(sBody)
+        End Select
+        Dim sId As String = HeaderOf("Content-ID")
+        lstParts.Add(New KeyValuePair(Of String, Byte())(sType & If(sId <> String.Empty, vbLf & sId, String.Empty), abData))
+        Return lstParts
     End Function
 End Module

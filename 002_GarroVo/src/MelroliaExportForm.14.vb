@@ -196,7 +196,7 @@ Partial Friend Class MelroliaExportForm
 
             Call SetLightboxVisible(bShow, bFade, CUInt(nOpacity))
 
-            m_frmTemplates = New TemplateSelectionForm(Me, Document, m_tTemplateBackground, ExportWorker.IsBusy)
+            m_frmTemplates = New TemplateSelectionForm(Me, Document, m_tTemplateBackground, BackgroundWorker1.IsBusy)
 
             m_frmTemplates.ShowDialog(Me)
             MenuNewPanel.Tag = New PanelItem("ButtonTooltipTemplates", My.Resources.bullet_add, Color.White, AppUtilities.TemplateButtonBack, AppUtilities.TemplateButtonColBack, AppUtilities.TemplateButtonIndicatorBack, False, False, True)

@@ -74,7 +74,7 @@ Partial Friend Class MelroliaExportForm
       Document.SyncFromEditor()
       If AppUtilities.IsLicensed Then
         Document.IsFactoryDefault = True
-        Dim selectedStyle As StyleItem = TryCast(cmbStyleList.SelectedItem, StyleItem)
+        Dim selectedStyle As StyleItem = TryCast(cboStyles.SelectedItem, StyleItem)
         If selectedStyle IsNot Nothing Then
           Document.StyleId = selectedStyle.Id
         End If

@@ -160,9 +160,9 @@ Partial Friend Class MelroliaExportForm
                     End If
                     If defaultChanged Then
                         Document.ApplyThemes()
-                        PreviewRenderer1.RefreshStyles()
-                        PreviewRenderer2.RefreshStyles()
-                        PreviewRenderer3.RefreshStyles()
+                        LibrariesElements.RefreshStyles()
+                        StylesElements.RefreshStyles()
+                        jai.RefreshStyles()
                     End If
                 Else
                     LocaleSettings.InstallFolder = plug
@@ -181,18 +181,18 @@ Partial Friend Class MelroliaExportForm
         UpdateToolbar(True)
         If b_forcedButtons Then
             LayoutPreviewPanel(BlocksPanel)
-            LayoutPreviewPanel(LayoutPanel1)
-            LayoutPreviewPanel(LayoutPanel2)
-            LayoutPreviewPanel(LayoutPanel3)
-            LayoutPreviewPanel(LayoutPanel4)
+            LayoutPreviewPanel(ContentPanel1)
+            LayoutPreviewPanel(ContentPanel2)
+            LayoutPreviewPanel(ContentPanel3)
+            LayoutPreviewPanel(ContentPanel4)
             HandleWindowRefresh(0, False)
             RefreshOnDataChange(AppUtilities.glb_TextData, 0, False)
             RefreshOnDataChange(AppUtilities.glb_ImageData, 0, False)
             RefreshOnDataChange(AppUtilities.glb_ButtonData, 0, False)
             RefreshOnDataChange(AppUtilities.glb_SocialData, 0, False)
-            PreviewRenderer1.UpdateLayout()
-            PreviewRenderer2.UpdateLayout()
-            PreviewRenderer3.UpdateLayout()
+            LibrariesElements.UpdateLayout()
+            StylesElements.UpdateLayout()
+            jai.UpdateLayout()
         End If
     End Sub
 

@@ -50,7 +50,7 @@ Partial Friend Class MelroliaExportForm
         Try
             If [Enum].IsDefined(GetType(MelroliaLibraryViewEnum), e) = False Then Exit Sub
             If m_eLibraryView = e Then Exit Sub
-            Dim oMgrLibrary As ElementTypes = LibraryManager
+            Dim oMgrLibrary As ElementTypes = LibrariesElements
             Dim iLibraryType As ElementTypes.ElementKind = MapLibraryViewToItemKind(e)
             oMgrLibrary.ShowTabFromType(iLibraryType)
             For Each ctl As Control In pnlLeft.Controls
@@ -168,7 +168,7 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.LogError(ex, StringTable.GetString("4tvb4Pvl1vPU3t_1-eHl0wqf", 59346), "", False) ' Caught error setting undo/redo progress bg image
         End Try
     End Sub
-    Private Sub UpdateLoadingProgress(ByVal sender As Object, ByVal e As StyleModel.CellProgressEventArgs)
+    Private Sub UpdateLoadingProgress(ByVal sender As Object, ByVal e As StyleModel.CellProgressEventArgs) Handles Document.StyleApplyProgress
         Try
             m_iLoadingProgressCurrent = e.ProgressStep
             m_iLoadingProgressTotal = e.ProgressStepMax

@@ -8,7 +8,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub SetPanelVisibility(ByVal bFade As Boolean)
         Try
-            logWeb.Visible = bFade
+            LogoPanel.Visible = bFade
             If bFade Then
                 MenuLayout.ColumnStyles(1).Width = MenuLayout.ColumnStyles(3).Width
             Else
@@ -83,7 +83,7 @@ Partial Friend Class MelroliaExportForm
         AppUtilities.OpenUrl(LocaleSettings.GetHelpUrl(String.Empty))
     End Sub
 
-    Private Sub OnFileDragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub OnFileDragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         Try
             Dim bDataPresent As Boolean = e.Data.GetDataPresent(DataFormats.FileDrop)
             If Not bDataPresent Then
@@ -110,7 +110,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnFileDragEnter(ByVal sender As Object, ByVal e As DragEventArgs)
+    Private Sub OnFileDragEnter(ByVal sender As Object, ByVal e As DragEventArgs) Handles Me.DragEnter
         Try
             Dim bDataPresent As Boolean = e.Data.GetDataPresent(DataFormats.FileDrop)
             If Not bDataPresent Then
@@ -151,7 +151,7 @@ Partial Friend Class MelroliaExportForm
             Dim sCaption As String = String.Empty
             Dim caption As String = sCaption
             Select Case True
-                Case p Is logWeb
+                Case p Is LogoPanel
                     caption = StringFormatter.Format(LocRM.GetString("tClickToEditSignatureUnderVariable"), New String() {My.Application.Info.Title})
                 Case p Is paneUnfiltered
                     caption = StringFormatter.Format(LocRM.GetString("tClickToToEditUnfilteredUnderVariables"), New String() {My.Application.Info.Title})

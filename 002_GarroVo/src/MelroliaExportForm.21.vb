@@ -269,7 +269,7 @@ Partial Class MelroliaExportForm
                 frmTemplates.Close()
             End Using
 
-            bgwTemplateCheck.RunWorkerAsync()
+            BackgroundWorker1.RunWorkerAsync()
         Catch ex As System.Exception
             AppUtilities.LogError(ex, "mUpdateBackgroundCount()", "", False)
         End Try
@@ -278,7 +278,7 @@ Partial Class MelroliaExportForm
     Private Sub CheckForTemplateUpdates(
                                         ByVal sender As Object,
                                         ByVal e As System.ComponentModel.DoWorkEventArgs
-                                        )
+                                        ) Handles BackgroundWorker1.DoWork
         Dim cacheLocation As String = AppUtilities.AssetCacheLocation
         Dim indexCacheLocation As String = Path.Combine(cacheLocation, StringTable.GetText("", 59632))
         Dim cacheExists As Boolean = File.Exists(indexCacheLocation)
@@ -332,7 +332,7 @@ Partial Class MelroliaExportForm
     Private Sub OnTemplateCheckCompleted(
                                        ByVal sender As Object,
                                        ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs
-                                       )
+                                       ) Handles BackgroundWorker1.RunWorkerCompleted
         Try
             If (Not m_frmTemplates Is Nothing) Then
                 With m_frmTemplates

@@ -353,7 +353,7 @@ Partial Friend Class MelroliaExportForm
             tlpTPFields.Visible = False
             PreheaderDivider.Visible = False
             TextPanel.Visible = False
-            InboxPreviewPanel.Visible = False
+            PreviewPanel.Visible = False
             SubjectPanel.Visible = False
             SubjectEditPanel.Visible = False
             PreheaderPanel.Visible = False

@@ -143,24 +143,24 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub PaintTitleCount(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
 
-        Dim rect As Rectangle = Me.LblPreheaderTitleChars.ClientRectangle
+        Dim rect As Rectangle = Me.lblTPTitle.ClientRectangle
 
         rect.Offset(0, DpiScaler.Scale(4))
 
         ' ### Get the number Of characters in the title entered in the TP body.
-        DrawCharCount(e.Graphics, GetFieldLength("col_garrovo"), 60, rect, Me.LblPreheaderTitleChars.Font)
+        DrawCharCount(e.Graphics, GetFieldLength("col_garrovo"), 60, rect, Me.lblTPTitle.Font)
 
     End Sub
 
     Private Sub PaintPreheaderCount(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
 
-        Dim rect As Rectangle = Me.LblPreheaderPreheaderChars.ClientRectangle
+        Dim rect As Rectangle = Me.lblTPPreheder.ClientRectangle
 
         rect.Offset(0, DpiScaler.Scale(4))
 
         ' ### Get the number Of characters in the preheader entered in the TP body.
 
-        DrawCharCount(e.Graphics, GetFieldLength("col_garrovo"), 80, rect, Me.LblPreheaderPreheaderChars.Font)
+        DrawCharCount(e.Graphics, GetFieldLength("col_garrovo"), 80, rect, Me.lblTPPreheder.Font)
 
     End Sub
 
@@ -248,9 +248,9 @@ Partial Friend Class MelroliaExportForm
 
             If (eField = EditField.Title) Then
                 ' ### Force the control to repaint if only the pseudo state has changed. 
-                Me.LblPreheaderTitleChars.Refresh()
+                Me.lblTPTitle.Refresh()
             ElseIf (eField = EditField.Preheader) Then
-                Me.LblPreheaderPreheaderChars.Refresh()
+                Me.lblTPPreheder.Refresh()
             End If
 
             If (OldPreheaderState <> m_ePreheaderState) Then

@@ -6,27 +6,27 @@ Partial Friend Class MelroliaExportForm
       With Me
         Select Case .m_ePreheaderPreviewMode
           Case PreviewMode.Desktop
-            .jbp.Image = .m_tPreheaderPreviewIcons.DesktopActive
-            .jbq.Image = .m_tPreheaderPreviewIcons.MobileInactive
-            .jbp.ForeColor = Color.White
-            .jbq.ForeColor = AppUtilities.lfc
+            .PbPreheaderDesktopPreview.Image = .m_tPreheaderPreviewIcons.DesktopActive
+            .PbPreheaderMobilePreview.Image = .m_tPreheaderPreviewIcons.MobileInactive
+            .PbPreheaderDesktopPreview.ForeColor = Color.White
+            .PbPreheaderMobilePreview.ForeColor = AppUtilities.lfc
           Case Else
-            .jbp.Image = .m_tPreheaderPreviewIcons.DesktopInactive
-            .jbp.ForeColor = AppUtilities.lfc
-            .jbq.ForeColor = Color.White
+            .PbPreheaderDesktopPreview.Image = .m_tPreheaderPreviewIcons.DesktopInactive
+            .PbPreheaderDesktopPreview.ForeColor = AppUtilities.lfc
+            .PbPreheaderMobilePreview.ForeColor = Color.White
             Select Case .m_ePreheaderPreviewMobile
               Case MobileOrientation.Horizontal
                 If m_eGroupIsVertical = True Then
-                  .jbq.Image = .m_tPreheaderPreviewIcons.MobileHorizontalActive
+                  .PbPreheaderMobilePreview.Image = .m_tPreheaderPreviewIcons.MobileHorizontalActive
                 Else
-                  .jbq.Image = .m_tPreheaderPreviewIcons.MobileHorizontalInactive
+                  .PbPreheaderMobilePreview.Image = .m_tPreheaderPreviewIcons.MobileHorizontalInactive
                 End If
 
               Case Else
                 If m_eGroupIsVertical = True Then
-                  .jbq.Image = .m_tPreheaderPreviewIcons.MobileVerticalActive
+                  .PbPreheaderMobilePreview.Image = .m_tPreheaderPreviewIcons.MobileVerticalActive
                 Else
-                  .jbq.Image = .m_tPreheaderPreviewIcons.MobileVerticalInactive
+                  .PbPreheaderMobilePreview.Image = .m_tPreheaderPreviewIcons.MobileVerticalInactive
                 End If
 
             End Select
@@ -47,7 +47,7 @@ Partial Friend Class MelroliaExportForm
       If Me.m_ePreheaderView = PreheaderView.None Then
         Return
       End If
-      Me.jbr.Refresh()
+      Me.PreviewPanel.Refresh()
     Catch ex As Exception
       AppUtilities.LogError(ex, StringTable.htk("", 57814), "", False)
     End Try
@@ -70,7 +70,7 @@ Partial Friend Class MelroliaExportForm
 
   Private Sub OnPreheaderLayoutChanged(ByVal sender As Object, ByVal e As EventArgs)
     DisposePreheaderImage()
-    Me.jbr.Refresh()
+    Me.PreviewPanel.Refresh()
   End Sub
 
   Private Sub DisposePreheaderImage()
@@ -103,7 +103,7 @@ Partial Friend Class MelroliaExportForm
     Dim iconTop As Integer
     Dim datePartIndex As Integer
     Dim partDate As String
-    initialWidth = jbr.ClientRectangle.Width - DpiScaler.Scale(64)
+    initialWidth = PreviewPanel.ClientRectangle.Width - DpiScaler.Scale(64)
     previewWidth = initialWidth
     If previewWidth < 1 Then
       Exit Sub
@@ -233,7 +233,7 @@ Partial Friend Class MelroliaExportForm
       tpImage = CType(DpiScaler.ScaleImage(m_imgPreheader), Bitmap)
     End If
     TransitionPreheaderImage(tpImage, previewArea)
-    canvas.Clear(jbr.BackColor)
+    canvas.Clear(PreviewPanel.BackColor)
     canvas.DrawImageUnscaled(m_imgPreheader, previewArea.Location)
     If Not tpImage Is Nothing Then
       AppUtilities.SafeDispose(Me.m_imgTPLastImage)

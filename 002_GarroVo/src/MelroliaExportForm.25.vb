@@ -168,7 +168,7 @@ Partial Friend Class MelroliaExportForm
                 sHtml = My.Resources.ild
             End If
 
-            Dim elemInput As HtmlElement = EditorBrowser.Document.GetElementById(StringTable.GetString("", 60640))
+            Dim elemInput As HtmlElement = FieldsBrowser.Document.GetElementById(StringTable.GetString("", 60640))
             If elemInput Is Nothing Then Exit Try
 
             Dim inputElement As mshtml.IHTMLInputElement = TryCast(elemInput.DomElement, mshtml.IHTMLInputElement)
@@ -177,7 +177,7 @@ Partial Friend Class MelroliaExportForm
                 sSubject = StringFormatter.Format(StringTable.GetString("", 60680))
             End If
 
-            elemInput = EditorBrowser.Document.GetElementById(StringTable.GetString("", 61887))
+            elemInput = FieldsBrowser.Document.GetElementById(StringTable.GetString("", 61887))
             If elemInput Is Nothing Then Exit Try
 
             inputElement = TryCast(elemInput.DomElement, mshtml.IHTMLInputElement)

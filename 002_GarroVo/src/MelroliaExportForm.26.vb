@@ -136,7 +136,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnDocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs)
+    Private Sub OnDocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs) Handles FieldsBrowser.DocumentCompleted
         m_bTPDocComplete = True
     End Sub
 
@@ -243,7 +243,7 @@ Partial Friend Class MelroliaExportForm
         DrawDefaultIcon()
     End Sub
 
-    Private Sub OnUndoClick(sender As Object, e As EventArgs)
+    Private Sub OnUndoClick(sender As Object, e As EventArgs) Handles UndoButton.Click
         PerformUndo()
     End Sub
 
@@ -280,7 +280,7 @@ Partial Friend Class MelroliaExportForm
         If bShowProgress Then RefreshUndoRedoButtonImage(RedoButton)
     End Sub
 
-    Private Sub OnRedoClick(sender As Object, e As EventArgs)
+    Private Sub OnRedoClick(sender As Object, e As EventArgs) Handles RedoButton.Click
         PerformRedo()
     End Sub
 

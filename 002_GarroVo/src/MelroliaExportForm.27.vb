@@ -238,7 +238,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
 
-            If UpdateCheckWorker.IsBusy AndAlso wait = False Then
+            If BackgroundWorker2.IsBusy AndAlso wait = False Then
                 ShowMessageBox(StringFormatter.Format(StringTable.GetString("", 60729)), AppUtilities.MessageSeverity.Exclamation, True)
 
                 Exit Sub
@@ -257,7 +257,7 @@ Partial Friend Class MelroliaExportForm
 
             m_bAsyncUpdateCheck = False
 
-            UpdateCheckWorker.RunWorkerAsync()
+            BackgroundWorker2.RunWorkerAsync()
         Catch Ex As Exception
             AppUtilities.LogError(Ex, StringTable.GetString("", 62713), "", False)
         End Try
@@ -265,8 +265,8 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub OnUpdateTimerTick(sender As Object, e As EventArgs)
         Try
-            If UpdateCheckWorker.IsBusy = False Then
-                UpdateCheckWorker.RunWorkerAsync()
+            If BackgroundWorker2.IsBusy = False Then
+                BackgroundWorker2.RunWorkerAsync()
             End If
             m_oTmrUpdates.Stop()
             RemoveHandler m_oTmrUpdates.Tick, AddressOf OnUpdateTimerTick

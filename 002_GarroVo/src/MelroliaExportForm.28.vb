@@ -7,7 +7,7 @@ Partial Friend Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
     Implements IEditorHost, IDocumentHost
 #Region "Update check"
-    Private Sub CheckForUpdates(ByVal sender As Object, ByVal e As DoWorkEventArgs)
+    Private Sub CheckForUpdates(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles BackgroundWorker2.DoWork
         Try
             Dim requestVersion As Integer = 1
             Dim response As String = String.Empty

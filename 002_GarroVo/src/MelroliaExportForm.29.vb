@@ -11,7 +11,7 @@ Partial Friend Class MelroliaExportForm
     Private m_bAsyncUpdateCheck As Boolean
     Private m_bShown As Boolean
 
-    Private Sub OnWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub OnWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker2.RunWorkerCompleted
         Try
             Dim ex As Exception
             If Not (e.Error Is Nothing) Then
@@ -103,7 +103,7 @@ Partial Friend Class MelroliaExportForm
                                     tlpMain.RowStyles.Item(0).Height = AppUtilities.ScaleDpi(96.0F)
                                     AddHandler plTipIcon.Paint, AddressOf OnPaintProgressBar
 
-                                    bwDownloadSetup.RunWorkerAsync()
+                                    BackgroundWorker3.RunWorkerAsync()
                                 End If
                                 SetLightboxVisible(False, True, 0UI)
 

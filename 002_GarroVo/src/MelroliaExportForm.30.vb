@@ -33,7 +33,7 @@ Partial Friend Class MelroliaExportForm
             End Select
 
             Dim bShowExtra As Boolean = CBool(If(state < 1, False, AppUtilities.GetSetting(StringTable.htk("", 62674), False) = True))
-            MenuExtraPanel.Visible = bShowExtra
+            MenuExtraPanel1.Visible = bShowExtra
             If bShowExtra Then
                 MenuLayout.ColumnStyles(2).Width = MenuLayout.ColumnStyles(3).Width
             Else
@@ -82,7 +82,7 @@ Partial Friend Class MelroliaExportForm
 #Region "Download setup"
 
     'Start up the downloader
-    Private Sub DownloadSetupWork(sender As Object, e As DoWorkEventArgs)
+    Private Sub DownloadSetupWork(sender As Object, e As DoWorkEventArgs) Handles BackgroundWorker3.DoWork
         Try
             If IsLibraryDownloading Then
                 Throw New Exception(StringFormatter.Format(StringTable.htk("", 57814)))
@@ -111,7 +111,7 @@ Partial Friend Class MelroliaExportForm
 
                     If iLastPercent <> m_iSetupBytesReceived Then
                         iLastPercent = m_iSetupBytesReceived
-                        backgroundDownloader.ReportProgress(0)
+                        BackgroundWorker3.ReportProgress(0)
                         iTooLongCounter = 0
                     Else
                         'Check if the process takes way too long so that we can throw an error
@@ -144,7 +144,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
     'Update progressbar
-    Private Sub OnWorkerProgressChanged(sender As Object, e As ProgressChangedEventArgs)
+    Private Sub OnWorkerProgressChanged(sender As Object, e As ProgressChangedEventArgs) Handles BackgroundWorker3.ProgressChanged
         Try
             MenuLayout.Refresh()
         Catch ex As Exception
@@ -153,7 +153,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
     'After download is complete tell it to the user
-    Private Sub OnSetupDownloadCompleted(sender As Object, e As RunWorkerCompletedEventArgs)
+    Private Sub OnSetupDownloadCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles BackgroundWorker3.RunWorkerCompleted
         Try
             MenuLayout.Refresh()
             If e.Result Is Nothing Then
@@ -187,12 +187,12 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
     'Download finished
-    Private Sub OnDownloadFinished(sender As Object, e As AsyncCompletedEventArgs)
+    Private Sub OnDownloadFinished(sender As Object, e As AsyncCompletedEventArgs) Handles SetupWebClient.DownloadFileCompleted
         m_bSetupComplete = True
     End Sub
 
     'Calculate the progress
-    Private Sub OnDownloadProgressChanged(sender As Object, e As DownloadProgressChangedEventArgs)
+    Private Sub OnDownloadProgressChanged(sender As Object, e As DownloadProgressChangedEventArgs) Handles SetupWebClient.DownloadProgressChanged
         m_iSetupProgress = e.ProgressPercentage
         m_iSetupBytesReceived = e.BytesReceived
         m_iSetupTotBytes = e.TotalBytesToReceive

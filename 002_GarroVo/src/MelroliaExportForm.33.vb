@@ -18,7 +18,7 @@ Partial Friend Class MelroliaExportForm
         Private Const SOCIALLIBRARY_ADDNEW As Integer = -3
         Private Const IMAGELIBRARY_DRAG_FROM_PC As Integer = -4
 
-    Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnFormLoad(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
 
         AppUtilities.RescaleForm(Me, m_snLastDpi, False)
 
@@ -66,7 +66,7 @@ Partial Friend Class MelroliaExportForm
 
         RestartLibraryTimer()
         LoadEditorTemplate()
-        TemplateBrowser.ObjectForScripting = m_ofsTPNotifications
+        FieldsBrowser.ObjectForScripting = m_ofsTPNotifications
 
         UndoRedo = New ExportJob(Me)
 
@@ -394,9 +394,9 @@ Partial Friend Class MelroliaExportForm
         End If
 
         MainToolTip.OwnerDraw = True
-        StyleEffectsContainer1.Kind = ElementTypes.HeaderKind.Library
-        StyleEffectsContainer2.Kind = ElementTypes.HeaderKind.Style
-        StyleEffectsContainer3.Kind = ElementTypes.HeaderKind.Selector
+        LibrariesElements.Kind = ElementTypes.HeaderKind.Library
+        StylesElements.Kind = ElementTypes.HeaderKind.Style
+        jai.Kind = ElementTypes.HeaderKind.Selector
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.templatewizardinterface,,", New String() {}), False)
 

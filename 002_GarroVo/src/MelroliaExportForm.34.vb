@@ -118,7 +118,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnStartupLoad(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnStartupLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         Dim regState As AppUtilities.MelroliaRegistrationStateEnum
 
@@ -130,10 +130,10 @@ Partial Friend Class MelroliaExportForm
             ApplyPreheaderPanelLayout()
             RefreshFormatControls()
             LayoutPreviewPanel(BlocksPanel)
-            LayoutPreviewPanel(ContentPanel)
-            LayoutPreviewPanel(pnlStyles)
-            LayoutPreviewPanel(LayoutPanel)
-            LayoutPreviewPanel(ToolPanel1)
+            LayoutPreviewPanel(ContentPanel1)
+            LayoutPreviewPanel(ContentPanel2)
+            LayoutPreviewPanel(ContentPanel3)
+            LayoutPreviewPanel(ContentPanel4)
             PageBackColorCombo.Visible = False
             AttachWindowHooks(Me.Handle)
             FocusBrowserDocument()
@@ -191,7 +191,7 @@ Partial Friend Class MelroliaExportForm
                     Me.m_eStateBeforeCheck = My.Application.VerifyRegistration(True)
             End Select
 
-            bgmSignatureValidation.RunWorkerAsync()
+            BackgroundWorker4.RunWorkerAsync()
 
             'Start up the automatic save timer
             intx = New System.Random().Next(AUTOSAVE_RPTDELAY, 60000)

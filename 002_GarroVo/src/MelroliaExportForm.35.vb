@@ -15,7 +15,7 @@ Partial Friend Class MelroliaExportForm
             If Document IsNot Nothing Then
                 Document.Close()
             End If
-            CurrentSelection.SelectedKind = ElementTypes.ElementKind.None
+            LibrariesElements.SelectedKind = ElementTypes.ElementKind.None
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 61192), "", False)
         End Try
@@ -67,7 +67,7 @@ Partial Friend Class MelroliaExportForm
         m_sLastFileTitle = title
     End Sub
 
-    Private Sub DrawTooltip(ByVal sender As Object, ByVal e As DrawToolTipEventArgs)
+    Private Sub DrawTooltip(ByVal sender As Object, ByVal e As DrawToolTipEventArgs) Handles MainToolTip.Draw
         Dim tooltipData As LibraryTooltipData
         tooltipData = Nothing
         Try
@@ -132,7 +132,7 @@ Partial Friend Class MelroliaExportForm
         Return result
     End Function
 
-    Private Sub ShowPopup(ByVal sender As Object, ByVal e As PopupEventArgs)
+    Private Sub ShowPopup(ByVal sender As Object, ByVal e As PopupEventArgs) Handles MainToolTip.Popup
         Dim tooltipData As LibraryTooltipData
         tooltipData = Nothing
         Try
@@ -176,7 +176,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnActivatedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnActivatedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Activated, Me.Deactivate
         If m_bActivated Then
             ResizeEndTimer.Stop()
             ResizeEndTimer.Start()
@@ -184,7 +184,7 @@ Partial Friend Class MelroliaExportForm
         End If
     End Sub
 
-    Private Sub OnScrollTimerTick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnScrollTimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles ScrollTimer.Tick
         ResizeEndTimer.Enabled = False
         If m_bActivated Then
             RefreshScrollState()
@@ -239,7 +239,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub HandleResize(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub HandleResize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
         UpdatePreheader(True)
     End Sub
 

@@ -194,7 +194,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnLoadingProgress(ByVal e As Object, ByVal m As StyleModel.ProgressEventArgs)
+    Private Sub OnLoadingProgress(ByVal e As Object, ByVal m As StyleModel.ProgressEventArgs) Handles Document.LibraryResize
 
         Try
             Dim bIsLoading As Boolean = pnlLightbox.Visible
@@ -209,7 +209,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnLoadingStarted(ByVal e As Object, ByVal m As System.EventArgs)
+    Private Sub OnLoadingStarted(ByVal e As Object, ByVal m As System.EventArgs) Handles Document.ResizeEndImagesStarted
 
         LoadingIndicator.Text = StringFormatter.Format("LIGHTBOX_waiting")
         LoadingIndicator.Visible = True

@@ -38,7 +38,7 @@ Partial Friend Class MelroliaExportForm
         SetLightboxVisible(False, True, 0UI)
     End Sub
 
-    Private Sub FinishImageRectEdit(sender As Object, e As EventArgs)
+    Private Sub FinishImageRectEdit(sender As Object, e As EventArgs) Handles Document.ImageRectMouseUp
         Try
             If m_tImageRectInfo.sImageRectId = String.Empty Then
                 Return

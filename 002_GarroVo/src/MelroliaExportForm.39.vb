@@ -146,7 +146,7 @@ Partial Friend Class MelroliaExportForm
                             Me.m_oElmDragMove = eTarget
                             Me.CurrentEditMode = StyleModel.EditAction.BlockDrag
 
-                            Me.m_eLibraryOperation = MelroliaExportForm.LibraryOperation.BlockMove
+                            Me.m_eLibraryOperation = LibraryOperation.BlockMove
                         End If
 
                     Case ElementHelper.GetElementId(eClicked).StartsWith(StringTable.GetString("", 61805), StringComparison.InvariantCultureIgnoreCase)
@@ -186,7 +186,7 @@ Partial Friend Class MelroliaExportForm
                             Me.m_oElmDragMove = eTarget
                             Me.CurrentEditMode = StyleModel.EditAction.ImageMove
 
-                            Me.m_eLibraryOperation = MelroliaExportForm.LibraryOperation.ImageMove
+                            Me.m_eLibraryOperation = LibraryOperation.ImageMove
                         End If
 
                     Case ElementHelper.GetElementId(eClicked).StartsWith(StringTable.GetString("", 63559), StringComparison.InvariantCultureIgnoreCase)
@@ -202,7 +202,7 @@ Partial Friend Class MelroliaExportForm
                             Me.m_oElmDragMove = eTarget
                             Me.CurrentEditMode = StyleModel.EditAction.ButtonMove
 
-                            Me.m_eLibraryOperation = MelroliaExportForm.LibraryOperation.ButtonMove
+                            Me.m_eLibraryOperation = LibraryOperation.ButtonMove
                         End If
 
                     Case ElementHelper.GetElementId(eClicked).StartsWith(StringTable.GetString("", 60006), StringComparison.InvariantCultureIgnoreCase)
@@ -226,7 +226,7 @@ Partial Friend Class MelroliaExportForm
                             Me.m_oElmDragMove = eTarget
                             Me.CurrentEditMode = StyleModel.EditAction.SocialMove
 
-                            Me.m_eLibraryOperation = MelroliaExportForm.LibraryOperation.SocialMove
+                            Me.m_eLibraryOperation = LibraryOperation.SocialMove
                         End If
 
                     Case ElementHelper.GetElementId(eClicked).StartsWith(StringTable.GetString("", 59761), StringComparison.InvariantCultureIgnoreCase)

@@ -17,7 +17,7 @@ Partial Class MelroliaExportForm
 	Friend WithEvents BlockEditorContextMenu As System.Windows.Forms.ContextMenuStrip
 	Friend WithEvents StyleAnimationTimer As System.Windows.Forms.Timer
 	Friend WithEvents BackgroundWorker1 As System.ComponentModel.BackgroundWorker
-	Friend WithEvents Timer1 As System.Windows.Forms.Timer
+	Friend WithEvents ScrollTimer As System.Windows.Forms.Timer
 	Friend WithEvents BackgroundWorker2 As System.ComponentModel.BackgroundWorker
 	Friend WithEvents BackgroundWorker3 As System.ComponentModel.BackgroundWorker
 	Friend WithEvents BackgroundWorker4 As System.ComponentModel.BackgroundWorker
@@ -225,10 +225,282 @@ Partial Class MelroliaExportForm
 	Friend WithEvents BlockPanelButton9 As ToolStripButton
 	Friend WithEvents BlockPanelButton10 As ToolStripButton
 	Friend WithEvents PageContextMenu As CustomContextMenu
+	Friend WithEvents PbPreheaderEditorToggleView As PictureBox
+	Friend WithEvents PbPreheaderDesktopPreview As PictureBox
+	Friend WithEvents PbPreheaderMobilePreview As PictureBox
+	Friend WithEvents TextAddNew As PictureBox
+	Friend WithEvents ButtonAddNew As PictureBox
+	Friend WithEvents ImageAddNew As PictureBox
+	Friend WithEvents SocialAddNew As PictureBox
+	Friend WithEvents MapCloseMenuIcon As PictureBox
+	Friend WithEvents pbBlocksFullView As PictureBox
+	Friend WithEvents pbTextsFullView As PictureBox
+	Friend WithEvents pbButtonsFullView As PictureBox
+	Friend WithEvents pbImagesFullView As PictureBox
+	Friend WithEvents pbSocialsFullView As PictureBox
+	Friend WithEvents pbBlocksSearch As PictureBox
+	Friend WithEvents pbTextsSearch As PictureBox
+	Friend WithEvents pbButtonsSearch As PictureBox
+	Friend WithEvents pbImagesSearch As PictureBox
+	Friend WithEvents pbSocialsSearch As PictureBox
+	Friend WithEvents BlocksSearchButton As PictureBox
+	Friend WithEvents TextsSearchButton As PictureBox
+	Friend WithEvents ButtonsSearchButton As PictureBox
+	Friend WithEvents ImagesSearchButton As PictureBox
+	Friend WithEvents SocialsSearchButton As PictureBox
+	Friend WithEvents TextsCategoryButton As PictureBox
+	Friend WithEvents ButtonsCategoryButton As PictureBox
+	Friend WithEvents BlocksButton As PictureBox
+	Friend WithEvents MelroliaTPAdvStyleButton As PictureBox
+	Friend WithEvents MelroliaTPAdvSelectorButton As PictureBox
+	Friend WithEvents MelroliaTPAdvLibButton As PictureBox
+	Friend WithEvents btnTempSaveAs As PictureBox
+	Friend WithEvents btnTempImportTemplate As PictureBox
+	Friend WithEvents AddPagePicture As PictureBox
+	Friend WithEvents PreviewPanel As PreviewPanel
+	Friend WithEvents SendEmailButton As Panel
+	Friend WithEvents PreheaderButton As Panel
+	Friend WithEvents PreheaderPanel As Panel
+	Friend WithEvents PreheaderDivider As Panel
+	Friend WithEvents PreheaderEditPanel As Panel
+	Friend WithEvents SubjectPanel As Panel
+	Friend WithEvents SubjectEditPanel As Panel
+	Friend WithEvents tbbChangeParagraph As Panel
+	Friend WithEvents tbbChangeLink As Panel
+	Friend WithEvents SplitDividerPanel As Panel
+	Friend WithEvents MapSectionPanel As Panel
+	Friend WithEvents IndicatorPanel As Panel
+	Friend WithEvents EditorPanel As Panel
+	Friend WithEvents MapPanel As Panel
+	Friend WithEvents LibraryBlendPanel As Panel
+	Friend WithEvents BrowserPanel As Panel
+	Friend WithEvents TopPanel As Panel
+	Friend WithEvents pnlStyleTools As Panel
+	Friend WithEvents pnlEditor As Panel
+	Friend WithEvents plTipIcon As Panel
+	Friend WithEvents templateBox As Panel
+	Friend WithEvents paneUnfiltered As Panel
+	Friend WithEvents BlocksHeaderPanel As Panel
+	Friend WithEvents TextsHeaderPanel As Panel
+	Friend WithEvents ButtonsHeaderPanel As Panel
+	Friend WithEvents ImagesHeaderPanel As Panel
+	Friend WithEvents SocialsHeaderPanel As Panel
+	Friend WithEvents BlocksLibraryHeader As Panel
+	Friend WithEvents TextLibraryHeader As Panel
+	Friend WithEvents ButtonLibraryHeader As Panel
+	Friend WithEvents ImageLibraryHeader As Panel
+	Friend WithEvents SocialLibraryHeader As Panel
+	Friend WithEvents ViewSwitchLabel As Label
+	Friend WithEvents PreheaderLabel As Label
+	Friend WithEvents lblLibraryLeft As Label
+	Friend WithEvents lblLibraryMenu As Label
+	Friend WithEvents StyleLabel As Label
+	Friend WithEvents HeaderLabel As Label
+	Friend WithEvents ImagesLabel As Label
+	Friend WithEvents BlocksSearchBox As TextBox
+	Friend WithEvents TextsSearchBox As TextBox
+	Friend WithEvents ButtonsSearchBox As TextBox
+	Friend WithEvents ImagesSearchBox As TextBox
+	Friend WithEvents SocialsSearchBox As TextBox
+	Friend WithEvents cbxTATextSizes As ComboBox
+	Friend WithEvents cbxDeviceWidthFreq As ComboBox
+	Friend WithEvents tbbTableInsert As ToolStripDropDownButton
+	Friend WithEvents tbDesignBorderCreate As ToolStripDropDownButton
+	Friend WithEvents tbbOptionsPopupMenu As ToolStripDropDownButton
+	Friend WithEvents tbdSources As ToolStripDropDownButton
+	Friend WithEvents ImageScaleMenu As ToolStripDropDownButton
+	Friend WithEvents tbbOnOffBorderLines As ToolStripButton
+	Friend WithEvents ButtonImageItem As ToolStripButton
+	Friend WithEvents InsertSymbolButton As ToolStripButton
+	Friend WithEvents InsertFieldButton As ToolStripButton
+	Friend WithEvents PasteButton As ToolStripButton
+	Friend WithEvents CopyButton As ToolStripButton
+	Friend WithEvents tsbBlockStyle As ToolStripButton
+	Friend WithEvents tsbBlockBorder As ToolStripButton
+	Friend WithEvents tsbBlockBackground As ToolStripButton
+	Friend WithEvents tsbBlockAdvanced As ToolStripButton
+	Friend WithEvents tbl_TransposeButton As ToolStripButton
+	Friend WithEvents tbbTblErase As ToolStripButton
+	Friend WithEvents tbbPastePlain As ToolStripButton
+	Friend WithEvents tbbFloatRight As ToolStripButton
+	Friend WithEvents tbbFloatLeft As ToolStripButton
+	Friend WithEvents tbbAlignRight As ToolStripButton
+	Friend WithEvents tbbAlignLeft As ToolStripButton
+	Friend WithEvents tbbAlignCenter As ToolStripButton
+	Friend WithEvents tsPaste As ToolStripButton
+	Friend WithEvents tbPageLayout As ToolStripButton
+	Friend WithEvents tbFooterTools As ToolStripButton
+	Friend WithEvents tbDesignBorders As ToolStripButton
+	Friend WithEvents tbBoxModelSpace As ToolStripButton
+	Friend WithEvents mi_Toolbar As ToolStripButton
+	Friend WithEvents izg As ToolStripButton
+	Friend WithEvents izi As ToolStripButton
+	Friend WithEvents izo As ToolStripButton
+	Friend WithEvents izs As ToolStripButton
+	Friend WithEvents izu As ToolStripButton
+	Friend WithEvents izj As ToolStripButton
+	Friend WithEvents izk As ToolStripButton
+	Friend WithEvents izl As ToolStripButton
+	Friend WithEvents izy As ToolStripButton
+	Friend WithEvents ixi As ToolStripButton
+	Friend WithEvents ixv As ToolStripButton
+	Friend WithEvents jcw As ToolStripButton
+	Friend WithEvents jcy As ToolStripButton
+	Friend WithEvents jda As ToolStripButton
+	Friend WithEvents sep_Align As ToolStripSeparator
+	Friend WithEvents tbdSep_LockMedia_Crop As ToolStripSeparator
+	Friend WithEvents tssBlockSeparator1 As ToolStripSeparator
+	Friend WithEvents tssBlockSeparator2 As ToolStripSeparator
+	Friend WithEvents RemoveButtonLinkItem As ToolStripMenuItem
+	Friend WithEvents ButtonPasteItem As ToolStripMenuItem
+	Friend WithEvents ButtonImageOptionsItem As ToolStripMenuItem
+	Friend WithEvents ButtonAlignRightItem As ToolStripMenuItem
+	Friend WithEvents ButtonAlignLeftItem As ToolStripMenuItem
+	Friend WithEvents ButtonAlignCenterItem As ToolStripMenuItem
+	Friend WithEvents PasteMenuItem As ToolStripMenuItem
+	Friend WithEvents SelectionStatusLabel As ToolStripLabel
+	Friend WithEvents tmrRecent As System.Windows.Forms.Timer
+	Friend WithEvents DropDelayTimer As System.Windows.Forms.Timer
 
 	<System.Diagnostics.DebuggerStepThrough()>
 	Private Sub InitializeComponent()
 		Me.components = New System.ComponentModel.Container()
+		Me.PbPreheaderEditorToggleView = New PictureBox()
+		Me.PbPreheaderDesktopPreview = New PictureBox()
+		Me.PbPreheaderMobilePreview = New PictureBox()
+		Me.TextAddNew = New PictureBox()
+		Me.ButtonAddNew = New PictureBox()
+		Me.ImageAddNew = New PictureBox()
+		Me.SocialAddNew = New PictureBox()
+		Me.MapCloseMenuIcon = New PictureBox()
+		Me.pbBlocksFullView = New PictureBox()
+		Me.pbTextsFullView = New PictureBox()
+		Me.pbButtonsFullView = New PictureBox()
+		Me.pbImagesFullView = New PictureBox()
+		Me.pbSocialsFullView = New PictureBox()
+		Me.pbBlocksSearch = New PictureBox()
+		Me.pbTextsSearch = New PictureBox()
+		Me.pbButtonsSearch = New PictureBox()
+		Me.pbImagesSearch = New PictureBox()
+		Me.pbSocialsSearch = New PictureBox()
+		Me.BlocksSearchButton = New PictureBox()
+		Me.TextsSearchButton = New PictureBox()
+		Me.ButtonsSearchButton = New PictureBox()
+		Me.ImagesSearchButton = New PictureBox()
+		Me.SocialsSearchButton = New PictureBox()
+		Me.TextsCategoryButton = New PictureBox()
+		Me.ButtonsCategoryButton = New PictureBox()
+		Me.BlocksButton = New PictureBox()
+		Me.MelroliaTPAdvStyleButton = New PictureBox()
+		Me.MelroliaTPAdvSelectorButton = New PictureBox()
+		Me.MelroliaTPAdvLibButton = New PictureBox()
+		Me.btnTempSaveAs = New PictureBox()
+		Me.btnTempImportTemplate = New PictureBox()
+		Me.AddPagePicture = New PictureBox()
+		Me.PreviewPanel = New PreviewPanel()
+		Me.SendEmailButton = New Panel()
+		Me.PreheaderButton = New Panel()
+		Me.PreheaderPanel = New Panel()
+		Me.PreheaderDivider = New Panel()
+		Me.PreheaderEditPanel = New Panel()
+		Me.SubjectPanel = New Panel()
+		Me.SubjectEditPanel = New Panel()
+		Me.tbbChangeParagraph = New Panel()
+		Me.tbbChangeLink = New Panel()
+		Me.SplitDividerPanel = New Panel()
+		Me.MapSectionPanel = New Panel()
+		Me.IndicatorPanel = New Panel()
+		Me.EditorPanel = New Panel()
+		Me.MapPanel = New Panel()
+		Me.LibraryBlendPanel = New Panel()
+		Me.BrowserPanel = New Panel()
+		Me.TopPanel = New Panel()
+		Me.pnlStyleTools = New Panel()
+		Me.pnlEditor = New Panel()
+		Me.plTipIcon = New Panel()
+		Me.templateBox = New Panel()
+		Me.paneUnfiltered = New Panel()
+		Me.BlocksHeaderPanel = New Panel()
+		Me.TextsHeaderPanel = New Panel()
+		Me.ButtonsHeaderPanel = New Panel()
+		Me.ImagesHeaderPanel = New Panel()
+		Me.SocialsHeaderPanel = New Panel()
+		Me.BlocksLibraryHeader = New Panel()
+		Me.TextLibraryHeader = New Panel()
+		Me.ButtonLibraryHeader = New Panel()
+		Me.ImageLibraryHeader = New Panel()
+		Me.SocialLibraryHeader = New Panel()
+		Me.ViewSwitchLabel = New Label()
+		Me.PreheaderLabel = New Label()
+		Me.lblLibraryLeft = New Label()
+		Me.lblLibraryMenu = New Label()
+		Me.StyleLabel = New Label()
+		Me.HeaderLabel = New Label()
+		Me.ImagesLabel = New Label()
+		Me.BlocksSearchBox = New TextBox()
+		Me.TextsSearchBox = New TextBox()
+		Me.ButtonsSearchBox = New TextBox()
+		Me.ImagesSearchBox = New TextBox()
+		Me.SocialsSearchBox = New TextBox()
+		Me.cbxTATextSizes = New ComboBox()
+		Me.cbxDeviceWidthFreq = New ComboBox()
+		Me.tbbTableInsert = New ToolStripDropDownButton()
+		Me.tbDesignBorderCreate = New ToolStripDropDownButton()
+		Me.tbbOptionsPopupMenu = New ToolStripDropDownButton()
+		Me.tbdSources = New ToolStripDropDownButton()
+		Me.ImageScaleMenu = New ToolStripDropDownButton()
+		Me.tbbOnOffBorderLines = New ToolStripButton()
+		Me.ButtonImageItem = New ToolStripButton()
+		Me.InsertSymbolButton = New ToolStripButton()
+		Me.InsertFieldButton = New ToolStripButton()
+		Me.PasteButton = New ToolStripButton()
+		Me.CopyButton = New ToolStripButton()
+		Me.tsbBlockStyle = New ToolStripButton()
+		Me.tsbBlockBorder = New ToolStripButton()
+		Me.tsbBlockBackground = New ToolStripButton()
+		Me.tsbBlockAdvanced = New ToolStripButton()
+		Me.tbl_TransposeButton = New ToolStripButton()
+		Me.tbbTblErase = New ToolStripButton()
+		Me.tbbPastePlain = New ToolStripButton()
+		Me.tbbFloatRight = New ToolStripButton()
+		Me.tbbFloatLeft = New ToolStripButton()
+		Me.tbbAlignRight = New ToolStripButton()
+		Me.tbbAlignLeft = New ToolStripButton()
+		Me.tbbAlignCenter = New ToolStripButton()
+		Me.tsPaste = New ToolStripButton()
+		Me.tbPageLayout = New ToolStripButton()
+		Me.tbFooterTools = New ToolStripButton()
+		Me.tbDesignBorders = New ToolStripButton()
+		Me.tbBoxModelSpace = New ToolStripButton()
+		Me.mi_Toolbar = New ToolStripButton()
+		Me.izg = New ToolStripButton()
+		Me.izi = New ToolStripButton()
+		Me.izo = New ToolStripButton()
+		Me.izs = New ToolStripButton()
+		Me.izu = New ToolStripButton()
+		Me.izj = New ToolStripButton()
+		Me.izk = New ToolStripButton()
+		Me.izl = New ToolStripButton()
+		Me.izy = New ToolStripButton()
+		Me.ixi = New ToolStripButton()
+		Me.ixv = New ToolStripButton()
+		Me.jcw = New ToolStripButton()
+		Me.jcy = New ToolStripButton()
+		Me.jda = New ToolStripButton()
+		Me.sep_Align = New ToolStripSeparator()
+		Me.tbdSep_LockMedia_Crop = New ToolStripSeparator()
+		Me.tssBlockSeparator1 = New ToolStripSeparator()
+		Me.tssBlockSeparator2 = New ToolStripSeparator()
+		Me.RemoveButtonLinkItem = New ToolStripMenuItem()
+		Me.ButtonPasteItem = New ToolStripMenuItem()
+		Me.ButtonImageOptionsItem = New ToolStripMenuItem()
+		Me.ButtonAlignRightItem = New ToolStripMenuItem()
+		Me.ButtonAlignLeftItem = New ToolStripMenuItem()
+		Me.ButtonAlignCenterItem = New ToolStripMenuItem()
+		Me.PasteMenuItem = New ToolStripMenuItem()
+		Me.SelectionStatusLabel = New ToolStripLabel()
+		Me.tmrRecent = New System.Windows.Forms.Timer(Me.components)
+		Me.DropDelayTimer = New System.Windows.Forms.Timer(Me.components)
 		Dim UndoSeparator, ToolPanel1Separator1, ToolPanel1Separator2, ToolPanel1Separator3, TextPanelSeparator1, TextPanelSeparator2, TextPanelSeparator3, TextPanelSeparator4, TextPanelSeparator5, TextPanelSeparator6, ToolPanel2Separator1, ToolPanel2Separator2, ToolPanel2Separator3, ToolPanel3Separator1, ToolPanel3Separator2, ToolPanel3Separator3, BlockPanelSeparator1, BlockPanelSeparator2 As System.Windows.Forms.ToolStripSeparator
 		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(MelroliaExportForm))
 		Me.MainToolTip = New System.Windows.Forms.ToolTip(Me.components)
@@ -241,7 +513,7 @@ Partial Class MelroliaExportForm
 		Me.BlockEditorContextMenu = New System.Windows.Forms.ContextMenuStrip(Me.components)
 		Me.StyleAnimationTimer = New System.Windows.Forms.Timer(Me.components)
 		Me.BackgroundWorker1 = New System.ComponentModel.BackgroundWorker()
-		Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
+		Me.ScrollTimer = New System.Windows.Forms.Timer(Me.components)
 		Me.BackgroundWorker2 = New System.ComponentModel.BackgroundWorker()
 		Me.BackgroundWorker3 = New System.ComponentModel.BackgroundWorker()
 		Me.BackgroundWorker4 = New System.ComponentModel.BackgroundWorker()
@@ -644,7 +916,7 @@ Partial Class MelroliaExportForm
 		Me.StyleAnimationTimer.Interval = DESIGN_MENU_BORDER
 		Me.BackgroundWorker1.WorkerReportsProgress = True
 		Me.BackgroundWorker1.WorkerSupportsCancellation = True
-		Me.Timer1.Interval = 50
+		Me.ScrollTimer.Interval = 50
 		Me.BackgroundWorker2.WorkerReportsProgress = True
 		Me.BackgroundWorker2.WorkerSupportsCancellation = True
 		Me.BackgroundWorker3.WorkerReportsProgress = True

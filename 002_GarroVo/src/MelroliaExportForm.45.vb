@@ -155,7 +155,7 @@ Partial Friend Class MelroliaExportForm
 
 	End Sub
 
-	Private Sub OnZoomButtonClick(sender As Object, e As EventArgs)
+	Private Sub OnZoomButtonClick(sender As Object, e As EventArgs) Handles ZoomInButton.Click, ZoomOutButton.Click
 		ChangeZoomLevel(sender Is ZoomInButton, 1)
 	End Sub
 	Private Sub ChangeZoomLevel(zoomIn As Boolean, steps As Integer)

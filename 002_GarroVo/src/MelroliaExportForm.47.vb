@@ -38,10 +38,10 @@ Partial Friend Class MelroliaExportForm
 
             '2. right pane
             '2.1 work out the width of the list
-            LibraryListPanel.Width = LibraryPane.Width - LibraryViewport.Margin.Left - LibraryViewport.Margin.Right + DpiScaler.Scale(SystemInformation.VerticalScrollBarWidth)
-            If LocaleSettings.IsRightToLeft Then LibraryListPanel.Dock = DockStyle.Right Else LibraryListPanel.Dock = DockStyle.Left
+            BlocksItemsPanel.Width = BlocksLayout.Width - BlocksScrollPanel.Margin.Left - BlocksScrollPanel.Margin.Right + DpiScaler.Scale(SystemInformation.VerticalScrollBarWidth)
+            If LocaleSettings.IsRightToLeft Then BlocksItemsPanel.Dock = DockStyle.Right Else BlocksItemsPanel.Dock = DockStyle.Left
             Dim iSpeh As Integer = m_iPreviewListOffset
-            Dim iItemCellWidth As Integer = LibraryListPanel.Width - DpiScaler.Scale(SystemInformation.VerticalScrollBarWidth) - m_iPreviewListOffset * 2
+            Dim iItemCellWidth As Integer = BlocksItemsPanel.Width - DpiScaler.Scale(SystemInformation.VerticalScrollBarWidth) - m_iPreviewListOffset * 2
             Dim iMinImageHeight As Integer = DpiScaler.Scale(20)
 
             Dim szInfoIcon As New Size
@@ -114,20 +114,20 @@ Partial Friend Class MelroliaExportForm
             factoryAddPending = False
 
             '3. set the pane height
-            LibraryListPanel.AutoScrollMinSize = New Size(0, iSpeh)
+            BlocksItemsPanel.AutoScrollMinSize = New Size(0, iSpeh)
 
             'enable the scroll buttons when the list overflows
             Dim bScrollerEnabled As Boolean = False
-            If iSpeh > LibraryViewport.Height Then bScrollerEnabled = True
-            ScrollUpButton.Enabled = bScrollerEnabled : ScrollDownButton.Enabled = bScrollerEnabled
+            If iSpeh > BlocksScrollPanel.Height Then bScrollerEnabled = True
+            BlocksUpArrow.Enabled = bScrollerEnabled : BlocksDownArrow.Enabled = bScrollerEnabled
 
             'show current selection
-            If bScrollerEnabled AndAlso iNewSelection >= LibraryListPanel.VerticalScroll.Minimum AndAlso iNewSelection <= LibraryListPanel.VerticalScroll.Maximum Then
-                LibraryListPanel.VerticalScroll.Value = iNewSelection
-                LibraryListPanel.PerformLayout()
+            If bScrollerEnabled AndAlso iNewSelection >= BlocksItemsPanel.VerticalScroll.Minimum AndAlso iNewSelection <= BlocksItemsPanel.VerticalScroll.Maximum Then
+                BlocksItemsPanel.VerticalScroll.Value = iNewSelection
+                BlocksItemsPanel.PerformLayout()
             End If
 
-            LibraryView.Refresh()
+            BlocksItemsPanel.Refresh()
 
         Catch ex As Exception
             'just in case

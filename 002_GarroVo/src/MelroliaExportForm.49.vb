@@ -76,7 +76,7 @@ Partial Friend Class MelroliaExportForm
 
             If Val(menuItem.Tag) = 3 Then
                 DeleteLibraryItems(
-                    MelroliaExportForm.MelroliaLibraryViewEnum.Blocks, BlocksComboBox.Text)
+                    MelroliaLibraryViewEnum.Blocks, BlocksComboBox.Text)
 
                 Exit Sub
 

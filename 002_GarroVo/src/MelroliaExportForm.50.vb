@@ -229,7 +229,7 @@ Partial Friend Class MelroliaExportForm
         m_eLibraryOperation = LibraryOperation.None
     End Sub
 
-    Private Sub UpdateDragMoveState(ByVal sender As Object, ByVal element As StyleModel.DragElement)
+    Private Sub UpdateDragMoveState(ByVal sender As Object, ByVal element As StyleModel.DragElement) Handles Document.LibraryDragInsert
         Try
             If m_oElmDragMove Is Nothing Then
                 Exit Sub

@@ -24,7 +24,7 @@ Partial Friend Class MelroliaExportForm
 		End If
 	End Sub
 
-	Private Sub SetDragInsertMarkers(ByVal sender As Object, ByVal e As StyleModel.InsertEventArgs)
+	Private Sub SetDragInsertMarkers(ByVal sender As Object, ByVal e As StyleModel.InsertEventArgs) Handles Document.BlockDragInsert
 
 		Try
 

@@ -351,7 +351,7 @@ Partial Friend Class MelroliaExportForm
 
   Private Sub LoadSelectedImage(ByVal sender As Object, ByVal e As EventArgs)
     Try
-      pbxImages.Image = CType(CreateViewButtonImage(True, MelroliaLibraryViewEnum.Images, 0), Image)
+      ContentPicture3.Image = CType(CreateViewButtonImage(True, MelroliaLibraryViewEnum.Images, 0), Image)
     Catch ex As Exception
       AppUtilities.LogError(ex, StringTable.GetString("", 61805), "", False)
     End Try
@@ -359,7 +359,7 @@ Partial Friend Class MelroliaExportForm
 
   Private Sub LoadSelectedButton(ByVal sender As Object, ByVal e As EventArgs)
     Try
-      pbxImages.Image = CType(CreateViewButtonImage(False, MelroliaLibraryViewEnum.Images, 0), Image)
+      ContentPicture3.Image = CType(CreateViewButtonImage(False, MelroliaLibraryViewEnum.Images, 0), Image)
     Catch ex As Exception
       AppUtilities.LogError(ex, StringTable.GetString("", 59554), "", False)
     End Try

@@ -108,7 +108,7 @@ Partial Friend Class MelroliaExportForm
                 sSelectString = "purpose LIKE '%," & StringFormatter.EscapeFilterValue(oSelectedPurpose.Purpose) & ",%'"
             End If
 
-            oPanel.Width = PreviewRenderer.Width - oContainerPanel.Margin.Left - oContainerPanel.Margin.Right + DpiScaler.Scale(SystemInformation.VerticalScrollBarWidth)
+            oPanel.Width = LibrariesElements.Width - oContainerPanel.Margin.Left - oContainerPanel.Margin.Right + DpiScaler.Scale(SystemInformation.VerticalScrollBarWidth)
 
             Dim nItemTop As Integer = m_iPreviewListOffset
             Dim nImageAreaWidth As Integer = oContainerPanel.Width - DpiScaler.Scale(SystemInformation.VerticalScrollBarWidth) - m_iPreviewListOffset * 2

@@ -21,15 +21,15 @@ Partial Friend Class MelroliaExportForm
 
             Dim ip As MelroliaLibraryViewEnum = CType(0, MelroliaLibraryViewEnum)
             Select Case True
-                Case e Is jbf
+                Case e Is BlocksPanel
                     ip = MelroliaLibraryViewEnum.Blocks
                 Case e Is ContentPanel3
                     ip = MelroliaLibraryViewEnum.Images
-                Case e Is jaq
+                Case e Is ContentPanel2
                     ip = MelroliaLibraryViewEnum.Buttons
-                Case e Is jal
+                Case e Is ContentPanel4
                     ip = MelroliaLibraryViewEnum.Socials
-                Case e Is jba
+                Case e Is ContentPanel1
                     ip = MelroliaLibraryViewEnum.Texts
             End Select
 
@@ -227,20 +227,20 @@ Partial Friend Class MelroliaExportForm
 
             Select Case eView
                 Case MelroliaLibraryViewEnum.Blocks
-                    atPanel = jbf
-                    tlp = jbd
+                    atPanel = BlocksPanel
+                    tlp = BlocksLayout
                 Case MelroliaLibraryViewEnum.Images
                     atPanel = ContentPanel3
-                    tlp = jat
+                    tlp = ContentLayout3
                 Case MelroliaLibraryViewEnum.Buttons
-                    atPanel = jaq
-                    tlp = jao
+                    atPanel = ContentPanel2
+                    tlp = ContentLayout2
                 Case MelroliaLibraryViewEnum.Texts
-                    atPanel = jba
-                    tlp = jay
+                    atPanel = ContentPanel1
+                    tlp = ContentLayout1
                 Case MelroliaLibraryViewEnum.Socials
-                    atPanel = jal
-                    tlp = jaj
+                    atPanel = ContentPanel4
+                    tlp = ContentLayout4
             End Select
 
             If Not atPanel.VerticalScroll.Visible Then Exit Sub
@@ -313,12 +313,12 @@ Partial Friend Class MelroliaExportForm
                     Case MelroliaLibraryViewEnum.Texts
                         imgTMPIcon = My.Resources.hzh
                         sTMPTagText = StringFormatter.Format("")
-                        objPanel = jcg
+                        objPanel = ContentPicture1
                     Case MelroliaLibraryViewEnum.Buttons
 
                         sTMPTagText = StringFormatter.Format("")
                         imgTMPIcon = My.Resources.hzf
-                        objPanel = jcf
+                        objPanel = ContentPicture2
 
                     Case MelroliaLibraryViewEnum.Images
                         imgTMPIcon = My.Resources.hzi
@@ -417,7 +417,7 @@ Partial Friend Class MelroliaExportForm
 
     End Function
 
-    Private Sub SetDragInfo(ByVal sender As Object, ByVal ps As StyleModel.DragElement)
+    Private Sub SetDragInfo(ByVal sender As Object, ByVal ps As StyleModel.DragElement) Handles Document.LibraryDragTest
         With m_tLibraryDragInfo
             .CellId = ps.kyc
             .ElementId = ps.kyb

@@ -518,7 +518,7 @@ Partial Friend Class MelroliaExportForm
         Try
             LibraryTimer.Stop()
             If Document Is Nothing Then Exit Sub
-            PreviewRenderer.CaretCursor_RefreshPosition(MapLibraryViewToItemKind(m_eLibraryView))
+            LibrariesElements.CaretCursor_RefreshPosition(MapLibraryViewToItemKind(m_eLibraryView))
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 62559), "", False)
         End Try

@@ -352,7 +352,7 @@ Partial Class MelroliaExportForm
         End Select
     End Sub
 
-    Private Sub SyncSelectionToDocument(ByVal sender As Object, ByVal ev As StyleModel.SelectionEventArgs)
+    Private Sub SyncSelectionToDocument(ByVal sender As Object, ByVal ev As StyleModel.SelectionEventArgs) Handles Document.SelectionChanged
         Try
             If m_bHoldSelectionUpdate = True Then Exit Sub
             Dim eSelectedType As StyleModel.ElementKind = Nothing

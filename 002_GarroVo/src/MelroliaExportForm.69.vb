@@ -240,7 +240,7 @@ Partial Friend Class MelroliaExportForm
     ''' <summary>
     ''' Assync registrierung holen.
     ''' </summary>
-    Private Sub ValidateRegistrationInBackground(ByVal e As Object, ByVal m As System.ComponentModel.DoWorkEventArgs)
+    Private Sub ValidateRegistrationInBackground(ByVal e As Object, ByVal m As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker4.DoWork
         Try
             With m
                 .Result = AppUtilities.MelroliaRegistrationStateEnum.Demo

@@ -21,7 +21,7 @@ Partial Class MelroliaExportForm
     Private m_bLibraryUpgrade As Boolean
     Private m_eDownloadImageLibrary As DownloadImageSource
 
-    Private Sub OnRegistrationChecked(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub OnRegistrationChecked(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker4.RunWorkerCompleted
         Try
             Dim oResult As AppUtilities.MelroliaRegistrationStateEnum = AppUtilities.MelroliaRegistrationStateEnum.Unset
             Dim iRetry As Int32 = New Random().Next(1, 4)
@@ -62,7 +62,7 @@ Partial Class MelroliaExportForm
                                 Case LicenseWarningForm.WarningChoice.Recheck
                                     'try again
                                     m_bCodeRechecking = True
-                                    bgwCodeCheck.RunWorkerAsync()
+                                    BackgroundWorker4.RunWorkerAsync()
                                     Exit Sub
                                 Case LicenseWarningForm.WarningChoice.Quit
                                     'quit app
@@ -113,12 +113,12 @@ Partial Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub StartRegistrationCheck(sender As Object, e As System.EventArgs)
-        tmrRegistration.Enabled = False
-        bgwRegistration.RunWorkerAsync()
+    Private Sub StartRegistrationCheck(sender As Object, e As System.EventArgs) Handles Timer2.Tick
+        Timer2.Enabled = False
+        BackgroundWorker5.RunWorkerAsync()
     End Sub
 
-    Private Sub RunRegistrationCheck(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub RunRegistrationCheck(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker5.DoWork
         Dim oResult As AppUtilities.MelroliaRegistrationStateEnum = Nothing
         Try
             Dim iRetry As Int32 = New Random().Next(1, 4)
@@ -164,7 +164,7 @@ Partial Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnRegistrationFailed(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub OnRegistrationFailed(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker5.RunWorkerCompleted
         Try
             Dim oError As Exception = e.Error
             If Not oError Is Nothing Then
@@ -175,7 +175,7 @@ Partial Class MelroliaExportForm
                     StringFormatter.Format(StringTable.GetString("", 57359), My.Application.Info.Title) & StringTable.GetString("", 63510) &
                     StringFormatter.Format(StringTable.GetString("", 57365), My.Application.Info.Title)
                 If ShowMessageBox(sTxt, CType(MsgBoxStyle.YesNo Or MsgBoxStyle.Question, AppUtilities.MessageSeverity), True) = MsgBoxResult.Yes Then
-                    bgwRegistration.RunWorkerAsync()
+                    BackgroundWorker5.RunWorkerAsync()
                 Else
                     Me.Close()
                 End If
@@ -231,7 +231,7 @@ Partial Class MelroliaExportForm
             End If
 
             Dim msg2 As String = StringFormatter.Format(StringTable.GetString("", 62964))
-            If bgwLibraryDownload.IsBusy Then
+            If BackgroundWorker6.IsBusy Then
                 Throw New Exception(msg2)
             End If
             If bAskUser Then
@@ -253,7 +253,7 @@ Partial Class MelroliaExportForm
             tlpMain.RowStyles(0).Height = AppUtilities.ScaleDpi(96)
 
             AddHandler MenuLayout.Paint, AddressOf PaintProgressBar
-            bgwLibraryDownload.RunWorkerAsync()
+            BackgroundWorker6.RunWorkerAsync()
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 63739), "", False)
             AppUtilities.ShowMessage(dlg, ex.Message, AppUtilities.MessageSeverity.Critical)

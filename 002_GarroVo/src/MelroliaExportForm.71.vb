@@ -14,7 +14,7 @@ Partial Class MelroliaExportForm
 
 #Region "Setup Download and Launch"
 
-    Private Sub DoDownloadWork(ByVal sender As Object, ByVal e As DoWorkEventArgs)
+    Private Sub DoDownloadWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles BackgroundWorker6.DoWork
         Try
             If IsSetupDownloading Then
                 Throw New Exception(StringFormatter.Format("Setup Download failed."))
@@ -63,7 +63,7 @@ Partial Class MelroliaExportForm
                     End If
                 Else
                     iPreviousProgress = m_iDLProgress
-                    ixe.ReportProgress(0)
+                    BackgroundWorker6.ReportProgress(0)
                     iWaitTimeLoopCount = 0
                 End If
 
@@ -76,7 +76,7 @@ Partial Class MelroliaExportForm
             If m_iDLTotBytes <> m_iDLBytesReceived Then Throw New Exception(StringFormatter.Format("Setup archive did not fully download."))
 
             m_iDLProgress = -1
-            ixe.ReportProgress(0)
+            BackgroundWorker6.ReportProgress(0)
 
             'copy the setup files
             Dim domShell As Shell32.Folder
@@ -120,14 +120,14 @@ Partial Class MelroliaExportForm
             End While
         End Try
     End Sub
-    Private Sub RefreshProgressView(ByVal sender As Object, ByVal e As ProgressChangedEventArgs)
+    Private Sub RefreshProgressView(ByVal sender As Object, ByVal e As ProgressChangedEventArgs) Handles BackgroundWorker6.ProgressChanged
         Try
             MenuLayout.Refresh()
         Catch eReportProgress As Exception
             AppUtilities.LogError(eReportProgress, "Error reporting progress.", "", False)
         End Try
     End Sub
-    Private Sub OnDownloadCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
+    Private Sub OnDownloadCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles BackgroundWorker6.RunWorkerCompleted
         Try
             Dim result As Object = e.Result
             If result Is Nothing Then Throw New Exception(StringFormatter.Format("Failed.  Associated function to m_oWorker.RunWorkerAsync(input as KeyValuePair(of string,SearchInitiationType) termporary variable should have returned a value, not nothing.  Generally, the function never gets called = program error when assuming it was checked. "))
@@ -182,10 +182,10 @@ Partial Class MelroliaExportForm
         End Try
         IsLibraryDownloading = False
     End Sub
-    Private Sub OnDownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
+    Private Sub OnDownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles LibraryWebClient.DownloadFileCompleted
         m_bDLComplete = True
     End Sub
-    Private Sub OnWebClientProgressChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs)
+    Private Sub OnWebClientProgressChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs) Handles LibraryWebClient.DownloadProgressChanged
         m_iDLProgress = e.ProgressPercentage
         m_iDLBytesReceived = e.BytesReceived
         m_iDLTotBytes = e.TotalBytesToReceive

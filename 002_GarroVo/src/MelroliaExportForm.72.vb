@@ -364,7 +364,7 @@ Partial Friend Class MelroliaExportForm
                         AppUtilities.RescaleForm(Me, m_snLastDpi, True)
                         ArrangeLayout(False)
                         AppUtilities.RefreshDpiResources()
-                        If Not TemplateWorker.IsBusy Then
+                        If Not BackgroundWorker1.IsBusy Then
                             If Not TypeOf Form.ActiveForm Is TemplateSelectionForm Then
                                 LoadTemplates()
                             End If

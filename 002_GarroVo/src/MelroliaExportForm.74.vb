@@ -393,7 +393,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
 
             m_bAutoSaveRtl = Document.BodyRtl
             m_bAutoSaveError = False
-            AutoSaveWorker.RunWorkerAsync()
+            BackgroundWorker7.RunWorkerAsync()
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 59666), "", False)
         End Try

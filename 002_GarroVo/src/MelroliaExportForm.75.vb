@@ -19,7 +19,7 @@ Partial Friend Class MelroliaExportForm
     ''' auto-save upon the end of a page-read after something had just happened vis-a-vis the content.
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub AutoSaveDoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub AutoSaveDoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker7.DoWork
         Try
             If (Me.Document Is Nothing) Then Return
             If (Me.Document.Blocks.Count = 0) Then Return
@@ -65,7 +65,7 @@ Partial Friend Class MelroliaExportForm
     ''' auto-save upon the end of a page-read after something had just happened vis-a-vis the content.
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub AutoSaveCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub AutoSaveCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker7.RunWorkerCompleted
         Try
             Dim ex As Exception = e.Error 'normal end => nothing
             Select Case True
@@ -125,13 +125,13 @@ Partial Friend Class MelroliaExportForm
         Try
             If (Me.m_bFontListBuilt) Then Exit Sub
             Me.m_bFontListBuilt = True 'nb. this has to be done FIRST else problems with shell firing before we start.
-            Me.jci.RunWorkerAsync()
+            Me.BackgroundWorker8.RunWorkerAsync()
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 59236), "", False)
         End Try
     End Sub
 
-    Private Sub LoadFontListWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub LoadFontListWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker8.DoWork
         Try
             Dim fonts As FontListItem() = AppUtilities.lgs
             e.Result = fonts
@@ -140,7 +140,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub FontListLoaded(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub FontListLoaded(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker8.RunWorkerCompleted
         Try
             Dim ex As Exception = e.Error 'normal end => nothing
             Select Case True
@@ -283,9 +283,9 @@ earlyExit:
             If (Me.m_bShown = False) Then Exit Try
             If (Me.Document Is Nothing) Then Exit Try
             Select Case True
-                Case (clearBackground = True) : Me.jcu.BackgroundImage = Nothing
+                Case (clearBackground = True) : Me.OverlayPanel.BackgroundImage = Nothing
             End Select
-            Me.jcu.Visible = False
+            Me.OverlayPanel.Visible = False
             Me.MapProcessTimer.Stop()
             Me.MapProcessTimer.Start()
         Catch ex As Exception

@@ -230,6 +230,13 @@ Friend Class ElementContent
         End Set
     End Property
 
+    ''' <summary>The image's link as it stands: its address, title and target (the link editor starts from it).</summary>
+    Public Function GetLink() As LinkData
+        Dim oLink As New LinkData(_Alt, _Link, _Title, Nothing, Nothing, _TargetBlank)
+        oLink.Id = _ID
+        Return oLink
+    End Function
+
     ''' <summary>The link opens in a new window.</summary>
     Public WriteOnly Property CurrentModifyLink() As Boolean
         Set(ByVal value As Boolean)
@@ -447,6 +454,20 @@ Friend Class LinkData
         End Get
     End Property
 
+    ''' <summary>The text the link stands on.</summary>
+    Public ReadOnly Property Text() As String
+        Get
+            Return If(_Text, String.Empty)
+        End Get
+    End Property
+
+    ''' <summary>The link opens in a new window.</summary>
+    Public ReadOnly Property TargetBlank() As Boolean
+        Get
+            Return _TargetBlank
+        End Get
+    End Property
+
     Public ReadOnly Property LinkStructure() As String
         Get
             Return Url
@@ -518,6 +539,53 @@ Friend Class BrowserBlock
         Text
     End Enum
 
+    ''' <summary>
+    ''' A link of the newsletter: sId names it (its block and its place there), eType what carries
+    ''' it, sUrl its address and sTitle its text.
+    ''' </summary>
+    Public Sub New(ByVal sId As String, ByVal eType As BlockType, ByVal sUrl As String, ByVal sTitle As String)
+        m_sId = sId
+        m_eType = eType
+        m_sInitUrl = sUrl
+        _Url = sUrl
+        m_sInitTitle = sTitle
+        _Title = sTitle
+    End Sub
+
+    Public ReadOnly Property Id As String
+        Get
+            Return m_sId
+        End Get
+    End Property
+
+    Public ReadOnly Property Kind As BlockType
+        Get
+            Return m_eType
+        End Get
+    End Property
+
+    Public ReadOnly Property Title As String
+        Get
+            Return _Title
+        End Get
+    End Property
+
+    ''' <summary>The address; IsChanged once it differs from the one the link was made with.</summary>
+    Public Property Url As String
+        Get
+            Return _Url
+        End Get
+        Set(ByVal value As String)
+            _Url = value
+        End Set
+    End Property
+
+    Public ReadOnly Property IsChanged As Boolean
+        Get
+            Return _Url <> m_sInitUrl
+        End Get
+    End Property
+
 End Class
 
 Friend Module FontCatalog
@@ -587,6 +655,164 @@ Friend Class ContentTransform
     Private Const BLEND_AT24 As Single = 0.1F
     Private m_asBlendPosition() As Single
     Private m_asBlendFactors() As Single
+
+#Region "Read from the page"
+
+    ''' <summary>The HTML of the bar as the page (or the library) gave it; Nothing for a new bar.</summary>
+    Private m_sPageHtml As String
+    Private m_bVertical As Boolean
+    Private m_bRecolouring As Boolean = True
+
+    ''' <summary>A new bar of social icons, in the default icon style.</summary>
+    Public Sub New()
+        Style = New IconSettings
+    End Sub
+
+    ''' <summary>The social bar oElement as the page shows it: alignment, direction, lock and the look of its icons.</summary>
+    Public Sub New(ByVal oElement As HtmlElement)
+        Me.New()
+        If oElement Is Nothing Then Return
+        ReadHtml(oElement.OuterHtml)
+    End Sub
+
+    ''' <summary>
+    ''' A social bar from the library's HTML sHtml; bRecolouring: its icons may take the icon
+    ''' style (else they keep their own look).
+    ''' </summary>
+    Public Sub New(ByVal sHtml As String, ByVal bRecolouring As Boolean)
+        Me.New()
+        m_bRecolouring = bRecolouring
+        ReadHtml(sHtml)
+    End Sub
+
+    Private Sub ReadHtml(ByVal sHtml As String)
+        m_sPageHtml = sHtml
+        Dim oDoc As New HtmlAgilityPack.HtmlDocument
+        oDoc.LoadHtml(If(sHtml, String.Empty))
+        Dim oRoot As HtmlAgilityPack.HtmlNode = oDoc.DocumentNode.FirstChild
+        If oRoot Is Nothing Then Return
+        m_sGuid = oRoot.GetAttributeValue(NewsletterEditor.ATTR_GUID, String.Empty)
+        _StyleLock = (oRoot.GetAttributeValue(NewsletterEditor.ATTR_STYLELOCK, String.Empty) = "1")
+        Dim sAlign As String = NewsletterEditor.CssValue(oRoot.GetAttributeValue("style", String.Empty), "text-align")
+        If sAlign = String.Empty Then sAlign = oRoot.GetAttributeValue("align", String.Empty)
+        _Alignment = If(sAlign.Equals("center", StringComparison.OrdinalIgnoreCase), NewsletterEditor.Alignment.Center,
+                        If(sAlign.Equals("right", StringComparison.OrdinalIgnoreCase), NewsletterEditor.Alignment.Right, NewsletterEditor.Alignment.Left))
+        Dim oImg As HtmlAgilityPack.HtmlNode = oRoot.SelectSingleNode(".//img")
+        If oImg Is Nothing Then Return
+        Dim sCss As String = oImg.GetAttributeValue("style", String.Empty)
+        m_bVertical = (NewsletterEditor.CssValue(sCss, "display") = "block")
+        Style.Size = NewsletterEditor.IconSizeOf(CInt(Val(oImg.GetAttributeValue("width", "0"))))
+        Style.Roundness = CInt(Val(NewsletterEditor.CssValue(sCss, "border-radius")))
+        Style.ColorScheme = If(NewsletterEditor.CssValue(sCss, "filter").Contains("grayscale"), IconSettings.IconColorScheme.Monochrome, IconSettings.IconColorScheme.Color)
+        Dim asMargin As String() = NewsletterEditor.CssValue(sCss, "margin").Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+        If asMargin.Length = 4 Then Style.Spacing = CInt(Val(If(m_bVertical, asMargin(2), asMargin(1))))
+    End Sub
+
+#End Region
+
+#Region "Settings"
+
+    ''' <summary>How the bar stands in its cell (Group_HorizAlign reads the same; lbn sets it).</summary>
+    Public ReadOnly Property Alignment() As NewsletterEditor.Alignment
+        Get
+            Return _Alignment
+        End Get
+    End Property
+
+    Public ReadOnly Property Group_HorizAlign() As NewsletterEditor.Alignment
+        Get
+            Return _Alignment
+        End Get
+    End Property
+
+    Public WriteOnly Property lbn() As NewsletterEditor.Alignment
+        Set(ByVal value As NewsletterEditor.Alignment)
+            _Alignment = value
+            _HasChanged = True
+        End Set
+    End Property
+
+    ''' <summary>The icons stand one under the other (else side by side).</summary>
+    Public Property Group_bVertical() As Boolean
+        Get
+            Return m_bVertical
+        End Get
+        Set(ByVal value As Boolean)
+            m_bVertical = value
+            _HasChanged = True
+        End Set
+    End Property
+
+    ''' <summary>The bar's style is locked against the style templates.</summary>
+    Public ReadOnly Property IsToggled() As Boolean
+        Get
+            Return _StyleLock
+        End Get
+    End Property
+
+#End Region
+
+#Region "Written back"
+
+    ''' <summary>
+    ''' The bar's HTML with its settings written in: its alignment and lock, and each icon sized,
+    ''' rounded, spaced and coloured as Style says, side by side or one under the other.
+    ''' lbt, HtmlCode and SocialOutput give the same; ListXhtml gives what is inside the bar.
+    ''' </summary>
+    Public ReadOnly Property Result() As String
+        Get
+            Return Render().OuterHtml
+        End Get
+    End Property
+
+    Public ReadOnly Property lbt() As String
+        Get
+            Return Result
+        End Get
+    End Property
+
+    Public ReadOnly Property HtmlCode() As String
+        Get
+            Return Result
+        End Get
+    End Property
+
+    Public ReadOnly Property SocialOutput() As String
+        Get
+            Return Result
+        End Get
+    End Property
+
+    Public ReadOnly Property ListXhtml() As String
+        Get
+            Return Render().InnerHtml
+        End Get
+    End Property
+
+    Private Function Render() As HtmlAgilityPack.HtmlNode
+        Dim oDoc As New HtmlAgilityPack.HtmlDocument
+        oDoc.LoadHtml(If(String.IsNullOrEmpty(m_sPageHtml), "<div></div>", m_sPageHtml))
+        Dim oRoot As HtmlAgilityPack.HtmlNode = oDoc.DocumentNode.FirstChild
+        oRoot.SetAttributeValue(NewsletterEditor.ATTR_KIND, NewsletterEditor.KIND_SOCIAL)
+        oRoot.SetAttributeValue(NewsletterEditor.ATTR_STYLELOCK, If(_StyleLock, "1", "0"))
+        oRoot.Attributes.Remove("align")
+        oRoot.SetAttributeValue("style", ElementContent.ReplaceCss(oRoot.GetAttributeValue("style", String.Empty), {"text-align"}, "text-align:" & If(_Alignment = NewsletterEditor.Alignment.Center, "center", If(_Alignment = NewsletterEditor.Alignment.Right, "right", "left")) & ";"))
+        Dim iPixels As Integer = NewsletterEditor.IconPixels(Style.Size)
+        For Each oImg As HtmlAgilityPack.HtmlNode In If(oRoot.SelectNodes(".//img"), Enumerable.Empty(Of HtmlAgilityPack.HtmlNode)())
+            Dim sCss As String = If(m_bVertical, String.Format("display:block;margin:0 0 {0}px 0;", Style.Spacing), String.Format("margin:0 {0}px 0 0;", Style.Spacing))
+            If m_bRecolouring Then
+                oImg.SetAttributeValue("width", CStr(iPixels))
+                oImg.SetAttributeValue("height", CStr(iPixels))
+                sCss = String.Format("border-radius:{0}%;", Style.Roundness) & sCss
+                If Style.ColorScheme = IconSettings.IconColorScheme.Monochrome Then sCss &= "filter:grayscale(100%);"
+            End If
+            Dim asReplaced As String() = If(m_bRecolouring, {"display", "margin", "border-radius", "filter"}, {"display", "margin"})
+            oImg.SetAttributeValue("style", ElementContent.ReplaceCss(oImg.GetAttributeValue("style", String.Empty), asReplaced, sCss))
+        Next
+        Return oRoot
+    End Function
+
+#End Region
 
     Private Class SocialEntry
         Private m_eSocial As SocialNetwork
