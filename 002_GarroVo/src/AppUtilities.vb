@@ -1365,6 +1365,53 @@ Friend Module AppUtilities
     Return CType(eResult, MsgBoxResult)
   End Function
 
+  ''' <summary>
+  ''' ShowMessage with a link: the parts are handed on as to ShowMessage (the first text is the
+  ''' title), and the last text among them, the link, is shown under the message. The box has no
+  ''' link to click, so a flag that would tell of a click is left as it is.
+  ''' </summary>
+  Public Function ShowMessageWithLink(ByVal oOwner As IWin32Window, ByVal sText As String, Optional ByVal eStyle As MessageSeverity = MessageSeverity.OkOnly, Optional ByRef oPart1 As Object = Nothing, Optional ByRef oPart2 As Object = Nothing, Optional ByRef oPart3 As Object = Nothing, Optional ByRef oPart4 As Object = Nothing) As MsgBoxResult
+    Dim lstTexts As List(Of String) = New Object() {oPart1, oPart2, oPart3, oPart4}.OfType(Of String)().Where(Function(t) t.Length > 0).ToList()
+    If lstTexts.Count > 1 Then sText &= vbNewLine & vbNewLine & lstTexts.Last()
+    Return ShowMessage(oOwner, sText, eStyle, oPart1, oPart2, oPart3, oPart4)
+  End Function
+
+  ''' <summary>
+  ''' True where the program can fetch its setup and run it: the setup is a Windows installer.
+  ''' </summary>
+  Public Function CanDownloadSetup() As Boolean
+    Return Environment.OSVersion.Platform = PlatformID.Win32NT
+  End Function
+
+  ''' <summary>
+  ''' The folder that a downloaded setup is unpacked into, made when missing.
+  ''' </summary>
+  Public ReadOnly Property lff As String
+    Get
+      Return EnsureFolder(IO.Path.Combine(UserTempPath, "setup"))
+    End Get
+  End Property
+
+  ''' <summary>
+  ''' The shell's folder of the path (a folder or a zip archive), whose items can be copied.
+  ''' </summary>
+  Public Function hps(ByVal sPath As String) As Shell32.Folder
+    Return New Shell32.Shell().NameSpace(sPath)
+  End Function
+
+  ''' <summary>
+  ''' Starts the setup unpacked into lff with the system's installer; the error's text, or ""
+  ''' when it started.
+  ''' </summary>
+  Public Function hmb() As String
+    Try
+      Process.Start(New ProcessStartInfo("msiexec.exe", "/i """ & IO.Path.Combine(lff, "GarroVo Setup.msi") & """") With {.UseShellExecute = True})
+      Return String.Empty
+    Catch ex As Exception When TypeOf ex Is ComponentModel.Win32Exception OrElse TypeOf ex Is IO.FileNotFoundException OrElse TypeOf ex Is InvalidOperationException
+      Return ex.Message
+    End Try
+  End Function
+
 #End Region
 
 #Region "Dpi"
@@ -1646,6 +1693,11 @@ Friend Module AppUtilities
         Return m_sCode
       End Get
     End Property
+
+    ''' <summary>
+    ''' The licence server's message to the user that came with the licence; empty when none.
+    ''' </summary>
+    Public Property Message As String = String.Empty
   End Class
 
   ''' <summary>
@@ -2094,6 +2146,20 @@ Friend Module AppUtilities
   End Sub
 
   ''' <summary>
+  ''' Shows the image picker (files, the library, stock photo services) over the owner. The one
+  ''' picker is kept, with its searches, from one call to the next. bAllowCrop offers its crop
+  ''' box; bCrop tells whether the user asked for the crop dialog. The caller reads the choice
+  ''' from the picker.
+  ''' </summary>
+  Public Function ShowImageSourceDialog(ByVal oOwner As IWin32Window, ByVal bAllowCrop As Boolean, ByRef bCrop As Boolean) As StockImagePickerForm
+    If m_frmImageSearch Is Nothing OrElse m_frmImageSearch.IsDisposed Then m_frmImageSearch = New StockImagePickerForm()
+    m_frmImageSearch.chkCrop.Visible = bAllowCrop
+    m_frmImageSearch.ShowDialog(oOwner)
+    bCrop = bAllowCrop AndAlso m_frmImageSearch.DialogResult = DialogResult.OK AndAlso m_frmImageSearch.chkCrop.Checked
+    Return m_frmImageSearch
+  End Function
+
+  ''' <summary>
   ''' The image files the user picks, starting in the folder (the last one used when empty); an
   ''' empty list when the user cancels.
   ''' </summary>
@@ -2158,6 +2224,225 @@ Friend Module AppUtilities
     Dim oRow As DataRow = FindLibraryImage(iId)
     Return If(oRow Is Nothing, String.Empty, CStr(oRow(StringTable.GetString("", 58765))))
   End Function
+
+#End Region
+
+#Region "Members the main form calls"
+
+  ''' <summary>
+  ''' The colour of the text of a preview switch that is not chosen.
+  ''' </summary>
+  Public ReadOnly lfc As Color = InactiveIconColor
+
+  ''' <summary>
+  ''' An icon drawn from a source as RenderMenuIcon draws it.
+  ''' </summary>
+  Public Function RenderIcon(ByVal oSource As Object, Optional ByVal eRotateFlip As RotateFlipType = RotateFlipType.RotateNoneFlipNone, Optional ByVal oSize As Size = Nothing, Optional ByVal clrColor As Color = Nothing, Optional ByVal bScaleToDpi As Boolean = True, Optional ByVal snOutline As Single = 0) As Image
+    Return RenderMenuIcon(oSource, eRotateFlip, oSize, clrColor, bScaleToDpi, snOutline)
+  End Function
+
+  ''' <summary>
+  ''' The icon of a source (as RenderMenuIcon draws it, at the size) in one colour, as a disabled
+  ''' button shows it: every pixel takes the colour and keeps its transparency. sName names the
+  ''' icon, as for ResizeImage.
+  ''' </summary>
+  Public Function RenderGrayIcon(ByVal oSource As Object, ByVal oSize As Size, ByVal clrColor As Color, ByVal sName As String) As Image
+    Using oImage As Image = RenderMenuIcon(oSource, RotateFlipType.RotateNoneFlipNone, oSize, Nothing, True, 0)
+      If oImage Is Nothing Then Return Nothing
+      Dim oResult As New Bitmap(oImage.Width, oImage.Height)
+      Dim oMatrix As New ColorMatrix(New Single()() {
+        New Single() {0, 0, 0, 0, 0}, New Single() {0, 0, 0, 0, 0}, New Single() {0, 0, 0, 0, 0}, New Single() {0, 0, 0, 1, 0},
+        New Single() {clrColor.R / 255.0F, clrColor.G / 255.0F, clrColor.B / 255.0F, 0, 1}})
+      Using g As Graphics = Graphics.FromImage(oResult), oAttributes As New ImageAttributes()
+        oAttributes.SetColorMatrix(oMatrix)
+        g.DrawImage(oImage, New Rectangle(0, 0, oImage.Width, oImage.Height), 0, 0, oImage.Width, oImage.Height, GraphicsUnit.Pixel, oAttributes)
+      End Using
+      Return oResult
+    End Using
+  End Function
+
+  Private ReadOnly m_oStartCounter As Stopwatch = Stopwatch.StartNew()
+
+  ''' <summary>
+  ''' Stops the counter that runs from the program's start and writes the time the start took to
+  ''' the journal; later calls do nothing.
+  ''' </summary>
+  Public Sub StopFrequencyCounter()
+    If Not m_oStartCounter.IsRunning Then Exit Sub
+    m_oStartCounter.Stop()
+    AddJournalEntry(CommandKind.Run, "start " & m_oStartCounter.ElapsedMilliseconds & " ms")
+  End Sub
+
+  ''' <summary>
+  ''' Fills glb_sdcHtmlFonts, the fonts that the font list offers, from FontCatalog.FontFamilyName:
+  ''' the web-safe fonts up to Lucida Console, then the Google fonts (EB Garamond on), each with
+  ''' its CSS font-family list and, for a Google font, its style sheet link.
+  ''' </summary>
+  Public Sub SetStyleTypes()
+    Dim asFont() As String = {"Arial|sans-serif", "Times New Roman|serif", "Courier New|monospace", "Georgia|serif", "Verdana|sans-serif", "Geneva|sans-serif",
+      "Palatino Linotype|serif", "Arial Black|sans-serif", "Impact|sans-serif", "Lucida Sans Unicode|sans-serif", "Tahoma|sans-serif", "Trebuchet MS|sans-serif",
+      "Lucida Console|monospace", "EB Garamond|serif", "Merriweather|serif", "Lora|serif", "Libre Baskerville|serif", "Roboto|sans-serif", "Open Sans|sans-serif",
+      "Noto Sans|sans-serif", "Lato|sans-serif", "Montserrat|sans-serif", "Lobster|cursive", "Permanent Marker|cursive", "Sofia|cursive", "Grand Hotel|cursive",
+      "Sevillana|cursive", "Titillium Web|sans-serif"}
+    glb_sdcHtmlFonts = New SortedDictionary(Of String, FontInfo)(StringComparer.OrdinalIgnoreCase)
+    For Each eFont As FontCatalog.FontFamilyName In [Enum].GetValues(GetType(FontCatalog.FontFamilyName))
+      Dim asPart() As String = asFont(CInt(eFont)).Split("|"c)
+      Dim bGoogle As Boolean = eFont >= FontCatalog.FontFamilyName.EBGaramond
+      glb_sdcHtmlFonts(asPart(0)) = New FontInfo(eFont, If(bGoogle, FontOrigin.GoogleFont, FontOrigin.WebSafeFont), asPart(0), "'" & asPart(0) & "', " & asPart(1),
+                                                 If(bGoogle, "https://fonts.googleapis.com/css?family=" & asPart(0).Replace(" ", "+"), String.Empty))
+    Next
+  End Sub
+
+  ''' <summary>
+  ''' Saves the libraries (blocks, texts, images, buttons, social icons) when the user's Windows
+  ''' session ends, so that nothing added to them is lost; set up once.
+  ''' </summary>
+  Public Sub SetupSessionBackupHandlerSystem()
+    RemoveHandler Microsoft.Win32.SystemEvents.SessionEnding, AddressOf OnSessionEnding
+    AddHandler Microsoft.Win32.SystemEvents.SessionEnding, AddressOf OnSessionEnding
+  End Sub
+
+  Private Sub OnSessionEnding(ByVal sender As Object, ByVal e As Microsoft.Win32.SessionEndingEventArgs)
+    Try
+      SaveBlockData()
+      SaveLibraryData(glb_TextData, LibraryOperation.Text)
+      SaveLibraryData(glb_ImageData, LibraryOperation.Image)
+      SaveLibraryData(glb_ButtonData, LibraryOperation.Button)
+      SaveLibraryData(glb_SocialData, LibraryOperation.Social)
+    Catch ex As Exception When TypeOf ex Is IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException
+      LogError(ex, "session backup", String.Empty, False)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' The picture of a library tooltip: its own image, else the picture file it names (kept in it
+  ''' once read); Nothing when it has neither.
+  ''' </summary>
+  Private Function LibraryTooltipImage(ByVal oData As LibraryTooltipData) As Image
+    If oData.TooltipImage Is Nothing AndAlso Not String.IsNullOrEmpty(oData.TooltipFile) AndAlso IO.File.Exists(oData.TooltipFile) Then
+      oData.TooltipImage = DpiScaler.ImageFromBytes(IO.File.ReadAllBytes(oData.TooltipFile))
+    End If
+    Return oData.TooltipImage
+  End Function
+
+  Private Function LibraryTooltipText(ByVal oData As LibraryTooltipData) As String
+    Return String.Join(Environment.NewLine, New String() {oData.Category, oData.Description}.Where(Function(t) Not String.IsNullOrEmpty(t)))
+  End Function
+
+  ''' <summary>
+  ''' Sizes the large tooltip of a library item: its picture over its category and description.
+  ''' </summary>
+  Public Sub ShowLibraryTooltip(ByVal sender As Object, ByVal e As PopupEventArgs, ByVal oData As LibraryTooltipData)
+    Dim iMargin As Integer = CInt(ScaleDpi(6))
+    Dim oImage As Image = LibraryTooltipImage(oData)
+    Dim oText As Size = TextRenderer.MeasureText(LibraryTooltipText(oData), SystemFonts.StatusFont)
+    Dim oPicture As Size = If(oImage Is Nothing, Size.Empty, oImage.Size)
+    e.ToolTipSize = New Size(Math.Max(oPicture.Width, oText.Width) + 2 * iMargin, oPicture.Height + oText.Height + 3 * iMargin)
+  End Sub
+
+  ''' <summary>
+  ''' Draws the large tooltip of a library item as ShowLibraryTooltip sized it.
+  ''' </summary>
+  Public Sub DrawLibraryTooltip(ByVal sender As Object, ByVal e As DrawToolTipEventArgs, ByVal oData As LibraryTooltipData)
+    Dim iMargin As Integer = CInt(ScaleDpi(6))
+    Dim oImage As Image = LibraryTooltipImage(oData)
+    Using oBrush As New SolidBrush(ToolTipDarkBack), oPen As New Pen(ToolTipDarkBorder)
+      e.Graphics.FillRectangle(oBrush, e.Bounds)
+      e.Graphics.DrawRectangle(oPen, New Rectangle(e.Bounds.X, e.Bounds.Y, e.Bounds.Width - 1, e.Bounds.Height - 1))
+    End Using
+    Dim iTop As Integer = e.Bounds.Top + iMargin
+    If oImage IsNot Nothing Then
+      e.Graphics.DrawImage(oImage, New Rectangle(e.Bounds.Left + iMargin, iTop, oImage.Width, oImage.Height))
+      iTop += oImage.Height + iMargin
+    End If
+    TextRenderer.DrawText(e.Graphics, LibraryTooltipText(oData), SystemFonts.StatusFont, New Point(e.Bounds.Left + iMargin, iTop), Color.White)
+  End Sub
+
+  ''' <summary>
+  ''' The palettes (one row a palette) and the id of the palette in use.
+  ''' </summary>
+  Public ReadOnly Property lfx As DataSet
+    Get
+      Return _glb_Palettes
+    End Get
+  End Property
+
+  Public ReadOnly Property lfy As Integer
+    Get
+      Return _glb_PaletteCurrentID
+    End Get
+  End Property
+
+  ''' <summary>
+  ''' True when two snapshots (of the composits) hold the same bytes: a change that left them as
+  ''' they were keeps none for its undo.
+  ''' </summary>
+  Public Function hhb(ByVal ab1() As Byte, ByVal ab2() As Byte) As Boolean
+    Return BytesEqual(ab1, ab2)
+  End Function
+
+  ''' <summary>
+  ''' The picture of a file, not kept open unless bKeepOpen (an animation needs its stream);
+  ''' bNormalize gives it at least 96 dpi. Nothing when the file is no picture that can be read:
+  ''' with bShowError the reason is shown over the owner, else it is only logged.
+  ''' </summary>
+  Public Function LoadImageFile(ByVal oOwner As IWin32Window, ByVal sFile As String, ByVal bShowError As Boolean, ByVal bKeepOpen As Boolean, ByVal bNormalize As Boolean) As Image
+    Dim oImage As Image = Nothing
+    Try
+      oImage = DpiScaler.ImageFromBytes(IO.File.ReadAllBytes(sFile), Not bKeepOpen)
+    Catch ex As Exception When TypeOf ex Is IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException OrElse TypeOf ex Is ArgumentException OrElse TypeOf ex Is NotSupportedException
+      LogError(ex, "LoadImageFile", sFile, False)
+      If bShowError Then ShowMessage(oOwner, ex.Message, MessageSeverity.Exclamation)
+      Return Nothing
+    End Try
+    If oImage Is Nothing Then
+      If bShowError Then ShowMessage(oOwner, sFile, MessageSeverity.Exclamation)
+      Return Nothing
+    End If
+    If bNormalize Then DpiScaler.NormalizeResolution(oImage)
+    Return oImage
+  End Function
+
+  Private Const LIBRARY_THUMB_SIZE As Integer = 256
+
+  ''' <summary>
+  ''' Gives each entry of an image library (oData, of the kind eKind) the picture that the library
+  ''' list shows, thumb.jpg in the entry's folder, where the folder has neither it nor a
+  ''' preview.jpg: the entry's picture made at most 256 pixels wide and high.
+  ''' </summary>
+  Public Sub FillImageList(ByVal oData As DataSet, ByVal eKind As [Enum])
+    If oData Is Nothing OrElse oData.Tables.Count = 0 OrElse Not oData.Tables(0).Columns.Contains("id_folder_name") Then Exit Sub
+    For Each oRow As DataRow In oData.Tables(0).Rows
+      Dim sFolder As String = IO.Path.Combine(GetLibraryPath(eKind), CStr(oRow("id_folder_name")))
+      If Not IO.Directory.Exists(sFolder) OrElse IO.File.Exists(IO.Path.Combine(sFolder, "preview.jpg")) OrElse IO.File.Exists(IO.Path.Combine(sFolder, "thumb.jpg")) Then Continue For
+      Using oPicture As Image = LoadImageFromFile(oRow)
+        If oPicture Is Nothing Then Continue For
+        Dim snScale As Single = Math.Min(1.0F, LIBRARY_THUMB_SIZE / CSng(Math.Max(oPicture.Width, oPicture.Height)))
+        Using oThumb As New Bitmap(oPicture, Math.Max(1, CInt(oPicture.Width * snScale)), Math.Max(1, CInt(oPicture.Height * snScale)))
+          oThumb.Save(IO.Path.Combine(sFolder, "thumb.jpg"), Drawing.Imaging.ImageFormat.Jpeg)
+        End Using
+      End Using
+    Next
+  End Sub
+
+  ''' <summary>
+  ''' The licence's figures, one row: FreeDaysLeft, the days from today to the expiry of the
+  ''' registration kept for the program (0 where none is kept or it has expired).
+  ''' </summary>
+  Public ReadOnly Property MyDs As DataSet
+    Get
+      Dim oDs As New DataSet()
+      Dim oTable As DataTable = oDs.Tables.Add("License")
+      oTable.Columns.Add("FreeDaysLeft", GetType(Integer))
+      Dim dExpiry As Date
+      Dim iDays As Integer = 0
+      If m_oRegData IsNot Nothing AndAlso Date.TryParseExact(m_oRegData.ExpirationDate, "yyyyMMdd", CultureInfo.InvariantCulture, DateTimeStyles.None, dExpiry) Then
+        iDays = Math.Max(0, CInt((dExpiry.Date - Date.Today).TotalDays))
+      End If
+      oTable.Rows.Add(iDays)
+      Return oDs
+    End Get
+  End Property
 
 #End Region
 

@@ -101,6 +101,103 @@ Friend Class BlockStyle
 
 #End Region
 
+#Region " Copy and text form "
+
+    ''' <summary>
+    ''' Takes every setting of oSource (fzz does the same); the border and the two fonts are
+    ''' copied, not shared.
+    ''' </summary>
+    Public Sub CopyFrom(ByVal oSource As BlockStyle)
+        If oSource Is Nothing Then Return
+        ButtonStyle = oSource.ButtonMode
+    End Sub
+
+    Public Sub fzz(ByVal oSource As BlockStyle)
+        CopyFrom(oSource)
+    End Sub
+
+    ''' <summary>
+    ''' The style as one line of text, which ButtonStyle reads back: the plain settings separated
+    ''' by ";", then "|" and the border, the title font (FontText), the subtitle font and the fixed
+    ''' styles. A border or font that is not set stands as an empty part.
+    ''' </summary>
+    Public ReadOnly Property ButtonMode() As String
+        Get
+            Dim oInv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+            Dim sPlain As String = String.Join(";", New String() {CStr(CInt(IconPosition)), CStr(IconColor.ToArgb), CStr(IconMargin), CStr(CInt(TextAlign)), CStr(CInt(Effect)),
+                CStr(CInt(AntiAliasTitle)), CStr(CInt(AntiAliasSubtitle)), CStr(ShadowColor.ToArgb), ShadowBlur.ToString(oInv), CStr(ShadowDistance), CStr(ShadowAlpha),
+                CStr(IconSize), CStr(TextSpacing), CStr(OuterMargins.Left), CStr(OuterMargins.Top), CStr(OuterMargins.Right), CStr(OuterMargins.Bottom)})
+            Dim sBorder As String = String.Empty
+            If BorderStyle IsNot Nothing Then
+                With BorderStyle
+                    sBorder = String.Join(";", New String() {CStr(.BorderColor.ToArgb), CStr(CInt(.BorderStyle)), CStr(.BorderSize), CStr(.Margin), CStr(.MarginHorizontal), CStr(.MarginVertical), CStr(.Roundness)})
+                End With
+            End If
+            Return String.Join("|", New String() {sPlain, sBorder, If(TitleStyle Is Nothing, String.Empty, TitleStyle.FontText), If(SubtitleStyle Is Nothing, String.Empty, SubtitleStyle.FontText), FixedStyles})
+        End Get
+    End Property
+
+    ''' <summary>Takes the settings from text that ButtonMode gave; text of another form leaves them as they are.</summary>
+    Public WriteOnly Property ButtonStyle() As String
+        Set(ByVal value As String)
+            Dim asPart As String() = If(value, String.Empty).Split(New Char() {"|"c}, 5)
+            If asPart.Length <> 5 Then Return
+            Dim asPlain As String() = asPart(0).Split(";"c)
+            Dim asBorder As String() = asPart(1).Split(";"c)
+            Dim aiPlain(16) As Integer, aiBorder(6) As Integer
+            Dim snBlur As Single
+            If asPlain.Length <> 17 OrElse Not Single.TryParse(asPlain(8), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, snBlur) Then Return
+            For i As Integer = 0 To 16
+                If i <> 8 AndAlso Not Integer.TryParse(asPlain(i), aiPlain(i)) Then Return
+            Next
+            If asPart(1) <> String.Empty Then
+                If asBorder.Length <> 7 Then Return
+                For i As Integer = 0 To 6
+                    If Not Integer.TryParse(asBorder(i), aiBorder(i)) Then Return
+                Next
+            End If
+            IconPosition = CType(aiPlain(0), IconSide)
+            IconColor = Color.FromArgb(aiPlain(1))
+            IconMargin = aiPlain(2)
+            TextAlign = CType(aiPlain(3), TextAlignment)
+            Effect = CType(aiPlain(4), TitleEffect)
+            AntiAliasTitle = CType(aiPlain(5), AntialiasMode)
+            AntiAliasSubtitle = CType(aiPlain(6), AntialiasMode)
+            ShadowColor = Color.FromArgb(aiPlain(7))
+            ShadowBlur = snBlur
+            ShadowDistance = aiPlain(9)
+            ShadowAlpha = CByte(aiPlain(10) And 255)
+            IconSize = aiPlain(11)
+            TextSpacing = aiPlain(12)
+            OuterMargins = New System.Windows.Forms.Padding(aiPlain(13), aiPlain(14), aiPlain(15), aiPlain(16))
+            BorderStyle = Nothing
+            If asPart(1) <> String.Empty Then
+                BorderStyle = New BorderSettings With {.BorderColor = Color.FromArgb(aiBorder(0)), .BorderStyle = CType(aiBorder(1), BorderSettings.BorderLineStyle), .BorderSize = aiBorder(2),
+                    .Margin = aiBorder(3), .MarginHorizontal = aiBorder(4), .MarginVertical = aiBorder(5), .Roundness = aiBorder(6)}
+            End If
+            TitleStyle = FontFromText(asPart(2))
+            SubtitleStyle = FontFromText(asPart(3))
+            FixedStyles = asPart(4)
+        End Set
+    End Property
+
+    ''' <summary>A style list names a style by its text (ButtonMode): takes the settings from it, as ButtonStyle.</summary>
+    Public WriteOnly Property StyleName() As String
+        Set(ByVal value As String)
+            ButtonStyle = value
+        End Set
+    End Property
+
+    ''' <summary>The font that text from FontText gives; Nothing for empty text, a new font for text of another form.</summary>
+    Private Shared Function FontFromText(ByVal sText As String) As FontSettings
+        If String.IsNullOrEmpty(sText) Then Return Nothing
+        Dim oFont As New FontSettings
+        oFont.FontStyle = sText
+        Return oFont
+    End Function
+
+#End Region
+
 #Region " Enumerations "
 
     Public Enum IconSide

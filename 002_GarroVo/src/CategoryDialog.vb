@@ -51,7 +51,7 @@ Partial Friend Class CategoryDialog
     ' Without a category given, the name of the source folder is offered.
     Me.CategoryCombo.Text = If(String.IsNullOrEmpty(m_sSelectedCat), m_sSourcePathName, m_sSelectedCat)
     Me.ResumeLayout(True)
-    Me.m_snLastDpi = Me.DeviceDpi
+    Me.m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
     Me.ActiveControl = Me.CategoryCombo
     m_bLoaded = True
   End Sub

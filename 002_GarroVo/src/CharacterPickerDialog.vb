@@ -135,7 +135,7 @@ Partial Class CharacterPickerDialog
     End Function
 
     Private Sub CharacterPickerDialog_Load(sender As Object, e As EventArgs) Handles Me.Load
-        m_snLastDpi = Me.DeviceDpi
+        m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
         Dim sb As New System.Text.StringBuilder("<html><body style=""font-size:20px"">")
         For Each sChar As String In CharacterSet(m_eViewMode)
             sb.Append("<span style=""cursor:pointer;padding:4px"">").Append(System.Net.WebUtility.HtmlEncode(sChar)).Append("</span> ")

@@ -24,6 +24,13 @@ Friend Class DragEffects
         Public Sub New(bWasCancelled As Boolean)
             m_bWasCancelled = bWasCancelled
         End Sub
+
+        ''' <summary>The drag ended without a drop (CancelDrag).</summary>
+        Public ReadOnly Property Cancel As Boolean
+            Get
+                Return m_bWasCancelled
+            End Get
+        End Property
     End Class
 
     ''' <summary>Where the drag image is held: the point of the image that sits at the mouse.</summary>

@@ -42,6 +42,7 @@ Partial Class ExportForm
         MainWorker = New System.ComponentModel.BackgroundWorker : ReportWorker = New System.ComponentModel.BackgroundWorker
         EmailWorker = New System.ComponentModel.BackgroundWorker : GmailWorker = New System.ComponentModel.BackgroundWorker
         SuspendLayout()
+        MainWorker.WorkerReportsProgress = True
         ' tlpMain: the left band; the title; one panel a step (file type, compression and report, e-mail, export); the bottom row
         tlpMain.Dock = DockStyle.Fill
         tlpMain.ColumnCount = 2

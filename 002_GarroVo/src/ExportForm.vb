@@ -256,6 +256,8 @@ Friend Class ExportForm
         AppUtilities.RescaleForm(Me, m_snLastDpi, False)
         JpgCompressionSlider.Value = m_iJpgCompression
         PngOptimizationCombo.SelectedIndex = CInt(m_ePngOptimize)
+        m_bInitReport = True
+        CompressionChanged(Me, EventArgs.Empty)
         UseImageFolderCheck.Checked = m_bUseImageFolder
         chkOpenFile.Checked = CBool(AppUtilities.GetSetting("ExportOpenFile", False))
         chkOpenFolder.Checked = CBool(AppUtilities.GetSetting("ExportOpenFolder", False))
@@ -279,7 +281,7 @@ Friend Class ExportForm
         m_ePosition = eStep
         tlpPositionLocalFile.Visible = eStep = ExportStep.Type
         tlpCompression.Visible = eStep = ExportStep.Compression
-        EmailContainerPanel.Visible = eStep = ExportStep.Compression AndAlso (m_eWorkingMode = WorkingMode.Email OrElse m_eWorkingMode = WorkingMode.Gmail)
+        EmailContainerPanel.Visible = eStep <> ExportStep.Type AndAlso (m_eWorkingMode = WorkingMode.Email OrElse m_eWorkingMode = WorkingMode.Gmail)
         EmailPanel.Visible = m_eWorkingMode = WorkingMode.Email
         GmailButtonPanel.Visible = m_eWorkingMode = WorkingMode.Gmail
         tlpPositionExport.Visible = eStep = ExportStep.Export
@@ -361,6 +363,8 @@ Friend Class ExportForm
 #Region " Report "
 
     Private Sub CompressionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles JpgCompressionSlider.ValueChanged, PngOptimizationCombo.SelectedIndexChanged
+        ' The controls report their first values as they are made; those are not the user's.
+        If Not m_bInitReport Then Exit Sub
         m_iJpgCompression = JpgCompressionSlider.Value
         If PngOptimizationCombo.SelectedIndex >= 0 Then m_ePngOptimize = CType(PngOptimizationCombo.SelectedIndex, AppUtilities.ImageFormat)
         lblJpegCompression.Text = "JPEG quality " & m_iJpgCompression & "%"
@@ -441,6 +445,7 @@ Friend Class ExportForm
                 If sfdSave.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
                 AppUtilities.SaveSetting("ExportFolder", IO.Path.GetDirectoryName(sfdSave.FileName))
                 ShowStep(ExportStep.Export)
+                ExportProgressLabel.Text = "Exporting..."
                 MainWorker.RunWorkerAsync(sfdSave.FileName)
             Case WorkingMode.Email
                 Dim oAddress As New MailAddress(EmailInput.Text.Trim())
@@ -452,12 +457,13 @@ Friend Class ExportForm
                 Dim sMessage As String = MailClientFile()
                 ExportToFile(sMessage)
                 AppUtilities.RegisterTempFile(sMessage)
-                m_oGmailData = New MailSendRequest With {.Subject = m_sInitTitle, .GMailMimeMessagePath = sMessage, .GMailPathToToken = IO.Path.Combine(AppUtilities.WorkFolder, "Gmail")}
+                m_oGmailData = New MailSendRequest With {.Subject = m_sInitTitle, .GMailMimeMessagePath = sMessage, .GMailPathToToken = GmailTokenFolder()}
                 ShowStep(ExportStep.Export)
                 ExportProgressLabel.Text = "Uploading to Gmail..."
                 GmailWorker.RunWorkerAsync()
             Case Else
                 ShowStep(ExportStep.Export)
+                ExportProgressLabel.Text = "Exporting..."
                 MainWorker.RunWorkerAsync(MailClientFile())
         End Select
     End Sub
@@ -473,6 +479,10 @@ Friend Class ExportForm
 
     Private Sub MainWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles MainWorker.DoWork
         ExportToFile(CStr(e.Argument))
+    End Sub
+
+    Private Sub MainWorker_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles MainWorker.ProgressChanged
+        ExportProgressLabel.Text = "Saving the images: " & e.ProgressPercentage & "%"
     End Sub
 
     Private Sub MainWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles MainWorker.RunWorkerCompleted
@@ -573,7 +583,12 @@ Friend Class ExportForm
         oMessage.From = New MailAddress(If(sAddress <> String.Empty, sAddress, CStr(AppUtilities.GetSetting("ExportEmailFrom", "newsletter@localhost"))))
         If sAddress <> String.Empty Then oMessage.To.Add(sAddress)
         oMessage.Subject = m_sInitTitle
-        oMessage.SubjectEncoding = System.Text.Encoding.UTF8
+        ' The text of the newsletter goes with it, for mail readers without html.
+        Dim oText As New HtmlAgilityPack.HtmlDocument()
+        oText.LoadHtml(sHtml)
+        Dim oBody As HtmlAgilityPack.HtmlNode = If(oText.DocumentNode.SelectSingleNode("//body"), oText.DocumentNode)
+        oMessage.Body = HtmlAgilityPack.HtmlEntity.DeEntitize(oBody.InnerText).Trim()
+        oMessage.BodyEncoding = System.Text.Encoding.UTF8
         Dim oView As AlternateView = AlternateView.CreateAlternateViewFromString(sHtml, System.Text.Encoding.UTF8, Net.Mime.MediaTypeNames.Text.Html)
         For Each oResource As LinkedResource In m_alstLinkResources
             oView.LinkedResources.Add(oResource)
@@ -620,6 +635,9 @@ Friend Class ExportForm
         m_tExportInfo.ImageBytesLocal += abImage.Length
         If sExtension = "jpg" Then m_tExportInfo.JpegImageCount += 1 Else m_tExportInfo.PngImageCount += 1
         If m_bMeasureOnly Then Exit Sub
+        m_tExportInfo.ProgressMax = e.TotImages - e.TotExternalImages
+        m_tExportInfo.ProgressCur += 1
+        If MainWorker.IsBusy Then MainWorker.ReportProgress(CInt(100 * m_tExportInfo.ProgressCur / Math.Max(1, m_tExportInfo.ProgressMax)))
 
         If m_eTarget = ExportTarget.Email Then
             Dim oResource As New LinkedResource(New IO.MemoryStream(abImage), New Net.Mime.ContentType(If(sExtension = "jpg", "image/jpeg", "image/" & sExtension)) With {.Name = e.UniqueImageName & "." & sExtension}) With {
@@ -644,6 +662,23 @@ Friend Class ExportForm
 #End Region
 
 
+    ''' <summary>
+    ''' The folder that keeps the Gmail sign-in (ZenmeMex's token store).
+    ''' </summary>
+    Private Shared Function GmailTokenFolder() As String
+        Return IO.Path.Combine(AppUtilities.WorkFolder, "Gmail")
+    End Function
+
+    Private Sub GmailLogoutLabel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GmailLogoutLabel.Click
+        If IO.Directory.Exists(GmailTokenFolder()) Then IO.Directory.Delete(GmailTokenFolder(), True)
+        GmailAccountLabel.Text = String.Empty
+    End Sub
+
+    Private Sub GmailCancelLabel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GmailCancelLabel.Click
+        m_bGMailLoginCancelled = True
+        CancelLabel_Click(sender, e)
+    End Sub
+
     Private Sub GmailWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles GmailWorker.DoWork
         'The uploader is late-bound from the program's folder
         If m_oGmailAssembly Is Nothing Then
@@ -659,6 +694,8 @@ Friend Class ExportForm
     End Sub
 
     Private Sub GmailWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles GmailWorker.RunWorkerCompleted
+        If e.Error IsNot Nothing Then m_oGmailData.ErrorDescription = e.Error.Message
+        ExportProgressLabel.Text = If(m_oGmailData.Response = ServerResultCode.Success, "The newsletter is in the drafts of " & m_oGmailData.GMailAccount & ".", "Gmail: the upload failed.")
         GmailAccountLabel.Text = m_oGmailData.GMailAccount
         GmailLogLabel.Text = m_oGmailData.ErrorDescription
     End Sub

@@ -813,3 +813,59 @@ Partial Friend Class HtmlBlock : Implements IDisposable
 End Class
 
 #End Region
+
+Partial Friend Class HtmlBlock
+
+    ''' <summary>The block is one of the program's own (factory) blocks, which a registered edition brings.</summary>
+    Public ReadOnly Property RequiresRegistration() As Boolean
+        Get
+            Return m_iFactoryID > 0
+        End Get
+    End Property
+
+    ''' <summary>The block's first image has no picture yet, so the image is edited once the block is dropped.</summary>
+    Public ReadOnly Property EditImageOnInsert() As Boolean
+        Get
+            Dim oDoc As New HtmlAgilityPack.HtmlDocument
+            oDoc.LoadHtml(If(m_sOuterHTML, String.Empty))
+            Dim oImage As HtmlAgilityPack.HtmlNode = oDoc.DocumentNode.Descendants.FirstOrDefault(Function(n) n.GetAttributeValue(NewsletterEditor.ATTR_KIND, String.Empty) = NewsletterEditor.KIND_IMAGE)
+            Return oImage IsNot Nothing AndAlso oImage.GetAttributeValue("src", String.Empty) = String.Empty
+        End Get
+    End Property
+
+    ''' <summary>Puts the composits saved with the block (oInfo.Data, as ElementRegistry.Data gives) into oComposits.</summary>
+    Public Sub ApplyComposite(ByVal oInfo As CompositeInfo, ByVal oComposits As ElementRegistry)
+        If oInfo Is Nothing OrElse oComposits Is Nothing Then Return
+        oComposits.AddFrom(oInfo.Data)
+    End Sub
+
+    ''' <summary>
+    ''' Gives the block's guids (a copy of a library block must not share them) and the keys of its
+    ''' composits new values; each composit of oSource moves to oTarget under its new key. Writes
+    ''' the block back to the page; True when anything was renewed.
+    ''' </summary>
+    Public Function RenewGuids(ByVal oSource As ElementRegistry, ByVal oTarget As ElementRegistry) As Boolean
+        PageGrid()
+        Dim oDoc As New HtmlAgilityPack.HtmlDocument
+        oDoc.LoadHtml(If(m_sOuterHTML, String.Empty))
+        Dim lstChanges As New List(Of GuidChange)
+        For Each oNode As HtmlAgilityPack.HtmlNode In oDoc.DocumentNode.Descendants.ToList
+            For Each sAttr As String In {NewsletterEditor.ATTR_GUID, NewsletterEditor.ATTR_COMPOSIT}
+                Dim tChange As New GuidChange With {.OldGuid = oNode.GetAttributeValue(sAttr, String.Empty), .NewGuid = System.Guid.NewGuid.ToString}
+                If tChange.OldGuid = String.Empty Then Continue For
+                oNode.SetAttributeValue(sAttr, tChange.NewGuid)
+                lstChanges.Add(tChange)
+                If sAttr = NewsletterEditor.ATTR_COMPOSIT AndAlso oSource IsNot Nothing AndAlso oTarget IsNot Nothing AndAlso oSource.Contains(tChange.OldGuid) Then
+                    oTarget.Add(tChange.NewGuid, oSource(tChange.OldGuid))
+                    If oSource Is oTarget Then oSource.Detach(tChange.OldGuid)
+                End If
+            Next
+        Next
+        If lstChanges.Count = 0 Then Return False
+        m_sOuterHTML = oDoc.DocumentNode.OuterHtml
+        Rebuild()
+        _HasChanged = True
+        Return True
+    End Function
+
+End Class

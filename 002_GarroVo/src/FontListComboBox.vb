@@ -28,7 +28,7 @@ Friend Class FontListComboBox
 	End Property
 
 	Private m_iFontListItemHgt As Integer
-	Private _Headers As Dictionary(Of Integer, FontListItem)
+	Private _Headers As New Dictionary(Of Integer, FontListItem)
 	''' <summary>
 	''' Both header colors start as Color.Empty until their properties are set.
 	''' </summary>
@@ -56,6 +56,10 @@ Friend Class FontListComboBox
 			Me._FontListStyle = value
 		End Set
 	End Property
+
+	''' <summary>The captions of the list's two parts: all fonts, and the fonts that the file uses.</summary>
+	Public Property AllItems As String
+	Public Property FontsUsedInFile As String
 
 #End Region
 

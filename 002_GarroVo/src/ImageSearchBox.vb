@@ -27,4 +27,24 @@ Public Class ImageSearchBox
             Return m_lstEnglish(m_lstGallery.IndexOf(Text))
         End Get
     End Property
+
+    Public Sub New()
+        InitializeComponent()
+        m_lstGallery = New List(Of String)
+        m_lstEnglish = New List(Of String)
+        m_imgNormal = New Bitmap(16, 16)
+        Picture.Image = m_imgNormal
+        m_ttp = New ToolTip(components)
+        m_ttp.SetToolTip(Picture, "Search")
+    End Sub
+
+    Private Sub OnPictureClick(sender As Object, e As EventArgs) Handles Picture.Click
+        RaiseEvent SearchButtonClick(Me, EventArgs.Empty)
+    End Sub
+
+    Private Sub OnSearchKeyDown(sender As Object, e As KeyEventArgs) Handles SearchCombo.KeyDown
+        If e.KeyCode <> Keys.Enter Then Exit Sub
+        e.SuppressKeyPress = True
+        RaiseEvent SearchButtonClick(Me, EventArgs.Empty)
+    End Sub
 End Class

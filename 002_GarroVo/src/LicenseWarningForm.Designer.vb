@@ -6,9 +6,9 @@ Partial Class LicenseWarningForm
 	Private components As System.ComponentModel.IContainer
 
 	Friend WithEvents _tlpMain As System.Windows.Forms.TableLayoutPanel
-	Friend tlpTop As System.Windows.Forms.TableLayoutPanel
-	Friend picHelp As System.Windows.Forms.PictureBox
-	Friend lblTitle As System.Windows.Forms.Label
+	Friend WithEvents tlpTop As System.Windows.Forms.TableLayoutPanel
+	Friend WithEvents picHelp As System.Windows.Forms.PictureBox
+	Friend WithEvents lblTitle As System.Windows.Forms.Label
 	Friend lblWarningTitle As System.Windows.Forms.Label
 	Friend lblWarning As System.Windows.Forms.Label
 	Friend pnlLeft As System.Windows.Forms.Panel
@@ -19,8 +19,137 @@ Partial Class LicenseWarningForm
 	Friend lblInfoRecheck As System.Windows.Forms.Label
 	Friend lblInfoQuit As System.Windows.Forms.Label
 	Friend lblInfoDemo As System.Windows.Forms.Label
-	Friend picIconRecheck As System.Windows.Forms.PictureBox
-	Friend picIconDemo As System.Windows.Forms.PictureBox
-	Friend picIconQuit As System.Windows.Forms.PictureBox
+	Friend WithEvents picIconRecheck As System.Windows.Forms.PictureBox
+	Friend WithEvents picIconDemo As System.Windows.Forms.PictureBox
+	Friend WithEvents picIconQuit As System.Windows.Forms.PictureBox
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me._tlpMain = New System.Windows.Forms.TableLayoutPanel()
+        Me.tlpTop = New System.Windows.Forms.TableLayoutPanel()
+        Me.picHelp = New System.Windows.Forms.PictureBox()
+        Me.lblTitle = New System.Windows.Forms.Label()
+        Me.lblWarningTitle = New System.Windows.Forms.Label()
+        Me.lblWarning = New System.Windows.Forms.Label()
+        Me.pnlLeft = New System.Windows.Forms.Panel()
+        Me.picWatermark = New System.Windows.Forms.PictureBox()
+        Me._lblBtnRecheck = New System.Windows.Forms.Label()
+        Me._lblBtnDemo = New System.Windows.Forms.Label()
+        Me._lblBtnQuit = New System.Windows.Forms.Label()
+        Me.lblInfoRecheck = New System.Windows.Forms.Label()
+        Me.lblInfoQuit = New System.Windows.Forms.Label()
+        Me.lblInfoDemo = New System.Windows.Forms.Label()
+        Me.picIconRecheck = New System.Windows.Forms.PictureBox()
+        Me.picIconDemo = New System.Windows.Forms.PictureBox()
+        Me.picIconQuit = New System.Windows.Forms.PictureBox()
+        Me.tlpTop.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'tlpTop
+        '
+        Me.tlpTop.ColumnCount = 2
+        Me.tlpTop.Dock = System.Windows.Forms.DockStyle.Top
+        Me.tlpTop.AutoSize = True
+        Me.tlpTop.Name = "tlpTop"
+        Me.tlpTop.Controls.Add(Me.picHelp, 0, 0)
+        Me.tlpTop.Controls.Add(Me.lblTitle, 1, 0)
+        '
+        'picHelp
+        '
+        Me.picHelp.Name = "picHelp"
+        Me.picHelp.Size = New System.Drawing.Size(16, 16)
+        '
+        'lblTitle
+        '
+        Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.AutoSize = True
+        '
+        'lblWarningTitle
+        '
+        Me.lblWarningTitle.Name = "lblWarningTitle"
+        Me.lblWarningTitle.AutoSize = True
+        '
+        'lblWarning
+        '
+        Me.lblWarning.Name = "lblWarning"
+        Me.lblWarning.AutoSize = True
+        '
+        'picWatermark
+        '
+        Me.picWatermark.Name = "picWatermark"
+        Me.picWatermark.Size = New System.Drawing.Size(16, 16)
+        '
+        '_lblBtnRecheck
+        '
+        Me._lblBtnRecheck.Name = "_lblBtnRecheck"
+        Me._lblBtnRecheck.AutoSize = True
+        '
+        '_lblBtnDemo
+        '
+        Me._lblBtnDemo.Name = "_lblBtnDemo"
+        Me._lblBtnDemo.AutoSize = True
+        '
+        '_lblBtnQuit
+        '
+        Me._lblBtnQuit.Name = "_lblBtnQuit"
+        Me._lblBtnQuit.AutoSize = True
+        '
+        'lblInfoRecheck
+        '
+        Me.lblInfoRecheck.Name = "lblInfoRecheck"
+        Me.lblInfoRecheck.AutoSize = True
+        '
+        'lblInfoQuit
+        '
+        Me.lblInfoQuit.Name = "lblInfoQuit"
+        Me.lblInfoQuit.AutoSize = True
+        '
+        'lblInfoDemo
+        '
+        Me.lblInfoDemo.Name = "lblInfoDemo"
+        Me.lblInfoDemo.AutoSize = True
+        '
+        'picIconRecheck
+        '
+        Me.picIconRecheck.Name = "picIconRecheck"
+        Me.picIconRecheck.Size = New System.Drawing.Size(16, 16)
+        '
+        'picIconDemo
+        '
+        Me.picIconDemo.Name = "picIconDemo"
+        Me.picIconDemo.Size = New System.Drawing.Size(16, 16)
+        '
+        'picIconQuit
+        '
+        Me.picIconQuit.Name = "picIconQuit"
+        Me.picIconQuit.Size = New System.Drawing.Size(16, 16)
+        '
+        'LicenseWarningForm
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
+        Me.KeyPreview = True
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Controls.Add(Me.lblWarningTitle)
+        Me.Controls.Add(Me.lblWarning)
+        Me.Controls.Add(Me.picWatermark)
+        Me.Controls.Add(Me._lblBtnRecheck)
+        Me.Controls.Add(Me._lblBtnDemo)
+        Me.Controls.Add(Me._lblBtnQuit)
+        Me.Controls.Add(Me.lblInfoRecheck)
+        Me.Controls.Add(Me.lblInfoQuit)
+        Me.Controls.Add(Me.lblInfoDemo)
+        Me.Controls.Add(Me.picIconRecheck)
+        Me.Controls.Add(Me.picIconDemo)
+        Me.Controls.Add(Me.picIconQuit)
+        Me.Controls.Add(Me.tlpTop)
+        Me.tlpTop.ResumeLayout(False)
+        Me.tlpTop.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
 
 End Class

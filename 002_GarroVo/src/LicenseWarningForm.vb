@@ -24,4 +24,38 @@ Partial Friend Class LicenseWarningForm
 	Private m_eChoice As WarningChoice
 #End Region
 
+	''' <summary>What the user chose: check again, go on as demo, or quit (Invalid when the dialog was closed otherwise).</summary>
+	Public ReadOnly Property SelectedAction As WarningChoice
+		Get
+			Return m_eChoice
+		End Get
+	End Property
+
+	Public Sub New()
+		InitializeComponent()
+	End Sub
+
+	Private Sub LicenseWarningForm_Load(sender As Object, e As EventArgs) Handles Me.Load
+		m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
+		m_eChoice = WarningChoice.Invalid
+	End Sub
+
+	Private Sub Choose(ByVal eChoice As WarningChoice)
+		m_eChoice = eChoice
+		Me.DialogResult = DialogResult.OK
+		Me.Close()
+	End Sub
+
+	Private Sub Recheck_Click(sender As Object, e As EventArgs) Handles _lblBtnRecheck.Click, picIconRecheck.Click
+		Choose(WarningChoice.Recheck)
+	End Sub
+
+	Private Sub Demo_Click(sender As Object, e As EventArgs) Handles _lblBtnDemo.Click, picIconDemo.Click
+		Choose(WarningChoice.RevertToDemo)
+	End Sub
+
+	Private Sub Quit_Click(sender As Object, e As EventArgs) Handles _lblBtnQuit.Click, picIconQuit.Click
+		Choose(WarningChoice.Quit)
+	End Sub
+
 End Class

@@ -267,7 +267,7 @@ Friend Class LinkEditorForm
         Me.LinkBox.Text = If(eKind = LinkKind.ViewOnCloud, String.Empty, sRest)
         Me.LastEntered(eKind) = Me.LinkBox.Text
         Me.ResumeLayout(True)
-        m_snLastDpi = Me.DeviceDpi
+        m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
         m_bLoaded = True
         Me.ActiveControl = Me.LinkBox
     End Sub

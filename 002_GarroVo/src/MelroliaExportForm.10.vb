@@ -247,7 +247,7 @@ SkipDoingAll:
             ApplyStyle(StringTable.htk("", 62414), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
 
             If Document.ApplyFormat(StyleModel.ColorMode.LineHeight, scale) = True Then
-                Document.gde() : Document.UpdateSelection() : element = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(element))
+                Document.CleanupContent() : Document.UpdateSelection() : element = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(element))
             Else
                 UndoRedo.hdb() : Exit Sub
             End If
@@ -269,7 +269,7 @@ SkipDoingAll:
             ApplyStyle(StringTable.htk("", 62925), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
 
             If Document.goi(part) = True Then
-                Document.gde() : Document.UpdateSelection() : element = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(element))
+                Document.CleanupContent() : Document.UpdateSelection() : element = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(element))
             Else
                 UndoRedo.hdb() : Exit Sub
             End If

@@ -232,4 +232,25 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
+
+    ''' <summary>
+    ''' An item of the New menu: 1 opens the templates, 4 the document defaults, and a template item
+    ''' (its LibraryTooltipData) opens a copy of that template.
+    ''' </summary>
+    Private Sub tsmTemplateItem_MouseDown(ByVal sender As Object, ByVal e As EventArgs)
+        Try
+            Dim oTag As Object = CType(sender, ToolStripItem).Tag
+            Dim oTemplate As LibraryTooltipData = TryCast(oTag, LibraryTooltipData)
+            If oTemplate IsNot Nothing Then
+                If Not PromptSaveChanges() Then Exit Sub
+                LoadDocument(oTemplate.TooltipFile, True, True, False, True, True, oTemplate.PluginTempate, True, False)
+            ElseIf CInt(Val(oTag)) = 1 Then
+                ShowTemplatesDialog()
+            ElseIf CInt(Val(oTag)) = 4 Then
+                EditDocumentBodyStyle(sender, e)
+            End If
+        Catch ex As Exception
+            AppUtilities.LogError(ex, "", "", False)
+        End Try
+    End Sub
 End Class

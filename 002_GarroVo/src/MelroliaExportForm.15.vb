@@ -335,4 +335,19 @@ Partial Class MelroliaExportForm
         End Try
     End Sub
 
+
+    ''' <summary>
+    ''' Asks for a user library file to open; String.Empty when none was chosen.
+    ''' </summary>
+    Private Function OpenNewFileAndShowDialog() As String
+        With ofdOpen
+            .FileName = String.Empty
+            .Filter = StringFormatter.Format("Melrolia User Library File (*.mnl)|*.mnl") & "|All Files (*.*)|*.*"
+            SetLightboxVisible(True, True, 0UI)
+            Dim eResult As DialogResult = .ShowDialog(Me)
+            SetLightboxVisible(False, True, 0UI)
+            If eResult <> DialogResult.OK Then Return String.Empty
+            Return .FileName
+        End With
+    End Function
 End Class

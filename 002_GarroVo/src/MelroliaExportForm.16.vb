@@ -211,4 +211,19 @@ Partial Friend Class MelroliaExportForm
     End Try
   End Sub
 
+
+    ''' <summary>
+    ''' Saves the document's data as a template file, by default into the user's templates folder.
+    ''' </summary>
+    Private Sub ExportTemplateData()
+        With sfdSave
+            .FileName = String.Empty
+            .InitialDirectory = AppUtilities.UserTemplatesFolder
+            SetLightboxVisible(True, True, 0UI)
+            Dim eResult As DialogResult = .ShowDialog(Me)
+            SetLightboxVisible(False, True, 0UI)
+            If eResult <> DialogResult.OK Then Exit Sub
+            IO.File.WriteAllBytes(.FileName, DocumentBytes)
+        End With
+    End Sub
 End Class

@@ -217,4 +217,11 @@ Partial Friend Class MelroliaExportForm
         Return bResult
     End Function
 
+
+    ''' <summary>
+    ''' Dims the editor behind a dialog of its own, and lights it again.
+    ''' </summary>
+    Private Sub SetDialogMode(ByVal bDialogOpen As Boolean)
+        SetLightboxVisible(bDialogOpen, True, 0UI)
+    End Sub
 End Class

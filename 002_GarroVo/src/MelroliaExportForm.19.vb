@@ -178,7 +178,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
     Friend Sub RefreshPanelState(ByVal b_forcedButtons As Boolean)
-        UpdateToolbar(True)
+        UpdatePreheader(True)
         If b_forcedButtons Then
             LayoutPreviewPanel(BlocksPanel)
             LayoutPreviewPanel(ContentPanel1)
@@ -429,4 +429,5 @@ Partial Friend Class MelroliaExportForm
         End If
         SetLightboxVisible(False, True, 0UI)
     End Sub
+
 End Class

@@ -45,4 +45,12 @@ Partial Class MelroliaExportForm
         End Try
     End Sub
 
+
+    ''' <summary>
+    ''' Shows the document as the undo history now stands: selection and toolbars.
+    ''' </summary>
+    Private Sub RefreshContentsAfterUndoStack()
+        Document.UpdateSelection()
+        RefreshFormatControls()
+    End Sub
 End Class

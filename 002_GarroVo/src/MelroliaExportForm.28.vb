@@ -16,6 +16,7 @@ Partial Friend Class MelroliaExportForm
             Using client As New WebClient
                 With client
                     .Proxy = AppUtilities.DefaultProxy
+                    .BaseAddress = AppUtilities.BackendBaseUrl
                     response = .DownloadString(StringTable.GetString("", 57387) & requestVersion & StringTable.GetString("", 62542) & versionKey)
                 End With
             End Using

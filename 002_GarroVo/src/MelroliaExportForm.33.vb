@@ -101,7 +101,7 @@ Partial Friend Class MelroliaExportForm
         If AppUtilities.glb_bFontUseGoogleFonts = True Then ' Sites 
             Dim sRootFont As AppUtilities.FontInfo
 
-            icbFontFamily.Sections.Add(0, New FontListItem("fonts.sites,,"))
+            icbFontFamily.Headers.Add(0, New FontListItem("fonts.sites,,"))
             icbFontFamily.Items.Add(StringTable.GetString("", 61008))
 
             For Each de As KeyValuePair(Of String, AppUtilities.FontInfo) In AppUtilities.glb_sdcHtmlFonts
@@ -114,7 +114,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             Next
 
-            icbFontFamily.Sections.Add(icbFontFamily.Items.Count, New FontListItem("fonts.google,,"))
+            icbFontFamily.Headers.Add(icbFontFamily.Items.Count, New FontListItem("fonts.google,,"))
             icbFontFamily.Items.Add(StringTable.GetString("", 61008))
 
             For Each de As KeyValuePair(Of String, AppUtilities.FontInfo) In AppUtilities.glb_sdcHtmlFonts
@@ -140,7 +140,7 @@ Partial Friend Class MelroliaExportForm
         End If
 
         icbFontFamily.DropDownWidth = DpiScaler.Scale(500)
-        icbFontFamily.Texting = FontListComboBox.FontListStyleType.MainForm
+        icbFontFamily.FontListStyle = FontListComboBox.FontListStyleType.MainForm
         icbFontFamily.AllItems = AppUtilities.AllFontsCaption
         icbFontFamily.FontsUsedInFile = AppUtilities.FontsUsedInFileCaption
 
@@ -340,8 +340,8 @@ Partial Friend Class MelroliaExportForm
         ImageAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
         ImageAddNew.Tag = IMAGELIBRARY_DRAG_FROM_PC
         AddHandler ImageAddNew.MouseMove, AddressOf OnImageMouseMove
-        AddHandler ImageAddNew.MouseUp, AddressOf OnImageMouseUp
-        AddHandler ImageAddNew.MouseDown, AddressOf OnImageMouseDown
+        AddHandler ImageAddNew.MouseUp, AddressOf pcbLibrary_MouseUp
+        AddHandler ImageAddNew.MouseDown, AddressOf pcbLibrary_MouseDown
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.registeringeasydropeventbutton,,", New String() {}), False)
 
@@ -362,7 +362,7 @@ Partial Friend Class MelroliaExportForm
         SocialAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
         SocialAddNew.Tag = SOCIALLIBRARY_ADDNEW
         SocialAddNew.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Socials, 0)
-        AddHandler SocialAddNew.MouseMove, AddressOf OnSocialMouseMove
+        AddHandler SocialAddNew.MouseMove, AddressOf Social_MouseMove
         AddHandler SocialAddNew.MouseUp, AddressOf ShowItemContextMenu2
         AddHandler SocialAddNew.MouseDown, AddressOf OnItemMouseDown
 

@@ -8,6 +8,7 @@ Partial Friend Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost,
                 IEditorHost,
                 IDocumentHost
+    Private m_frmWelcome As LanguageDialog
 
     Private m_bShowingWelcome As Boolean
     Private m_sCmdLineArgs As String = String.Empty
@@ -327,4 +328,25 @@ Partial Friend Class MelroliaExportForm
     End Sub
 #End Region
 
+
+    ''' <summary>
+    ''' Shows the welcome window (the language choice) beside the editor; m_bShowingWelcome stays True
+    ''' until it closes.
+    ''' </summary>
+    Private Sub ShowWelcome(ByVal bUserHasBeenHere As Boolean)
+        If m_frmWelcome IsNot Nothing AndAlso Not m_frmWelcome.IsDisposed Then
+            m_frmWelcome.Activate()
+            Return
+        End If
+        m_bWelcomeInitRtl = LocaleSettings.IsRightToLeft
+        m_frmWelcome = New LanguageDialog()
+        AddHandler m_frmWelcome.FormClosed, AddressOf OnWelcomeClosed
+        m_bShowingWelcome = True
+        m_frmWelcome.Show(Me)
+    End Sub
+
+    Private Sub OnWelcomeClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        m_bShowingWelcome = False
+        m_frmWelcome = Nothing
+    End Sub
 End Class

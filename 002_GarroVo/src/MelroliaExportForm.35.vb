@@ -140,7 +140,7 @@ Partial Friend Class MelroliaExportForm
                 e.Cancel = True
                 Return
             End If
-            If Document.IsDragging OrElse Document.IsEditing Then
+            If Document.IsDragging OrElse Document.IsTextEditing() Then
                 e.Cancel = True
                 Return
             End If

@@ -1,6 +1,46 @@
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private Const bt_BlockUnlockId As String = "bt_blockunlock_"
+    Private Const bt_SocialSaveId As String = "bt_socialsave_"
+    Private Const bt_SocialEditId As String = "bt_socialedit_"
+    Private Const bt_SocialDeleteId As String = "bt_socialdelete_"
+    Private Const bt_ImageUnlockId As String = "bt_imageunlock_"
+    Private Const bt_ImageSaveId As String = "bt_imagesave_"
+    Private Const bt_ImageLockId As String = "bt_imagelock_"
+    Private Const bt_CellTMoveId As String = "bt_celltmove_"
+    Private Const bt_CellTJoinId As String = "bt_celltjoin_"
+    Private Const bt_CellSplitId As String = "bt_cellsplit_"
+    Private Const bt_CellRMoveId As String = "bt_cellrmove_"
+    Private Const bt_CellRJoinId As String = "bt_cellrjoin_"
+    Private Const bt_CellLMoveId As String = "bt_celllmove_"
+    Private Const bt_CellLJoinId As String = "bt_cellljoin_"
+    Private Const bt_CellEditId As String = "bt_celledit_"
+    Private Const bt_CellColDelId As String = "bt_cellcoldel_"
+    Private Const bt_CellColAddId As String = "bt_cellcoladd_"
+    Private Const bt_CellBMoveId As String = "bt_cellbmove_"
+    Private Const bt_CellBJoinId As String = "bt_cellbjoin_"
+    Private Const bt_ButtonSaveId As String = "bt_buttonsave_"
+    Private Const bt_BlockWidthsId As String = "bt_blockwidths_"
+    Private Const bt_BlockSaveId As String = "bt_blocksave_"
+    Private Const bt_BlockRowDelId As String = "bt_blockrowdel_"
+    Private Const bt_BlockRowAddId As String = "bt_blockrowadd_"
+    Private Const bt_BlockEditId As String = "bt_blockedit_"
+    Private Const bt_BlockDeleteId As String = "bt_blockdelete_"
+    Private Const bt_PasteCellContentsId As String = "bt_pastecellcontents_"
+    Private Const bt_PasteCellContentsDisabledId As String = "bt_pastecellcontentsdisabled_"
+    Private Const bt_OptionsId As String = "bt_options_"
+    Private Const bt_ImageEditId As String = "bt_imageedit_"
+    Private Const bt_ImageDeleteId As String = "bt_imagedelete_"
+    Private Const bt_CopyCellContentsId As String = "bt_copycellcontents_"
+    Private Const bt_CopyCellContentsDisabledId As String = "bt_copycellcontentsdisabled_"
+    Private Const bt_ButtonEditId As String = "bt_buttonedit_"
+    Private Const bt_ButtonDeleteId As String = "bt_buttondelete_"
+    Private Const bt_BlockWidthsDisabledId As String = "bt_blockwidthsdisabled_"
+    Private Const bt_BlockPasteId As String = "bt_blockpaste_"
+    Private Const bt_BlockPasteDisabledId As String = "bt_blockpastedisabled_"
+    Private Const bt_BlockLockId As String = "bt_blocklock_"
+    Private Const bt_BlockCopyId As String = "bt_blockcopy_"
     Private m_bMouseIsDown As Boolean
     Private m_bIsSelectionExtension As Boolean
     Private m_sImageRectErrMsg As String = String.Empty
@@ -38,7 +78,7 @@ Partial Friend Class MelroliaExportForm
                         'let this one fall through. It just does nothing (maybe just close the context menu)
                     Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockWidthsId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.BlockWidths
-                        TableColumnWidths(oElement.Id.Replace(bt_BlockWidthsId, ""))
+                        EditTableCellSize(oElement.Id.Replace(bt_BlockWidthsId, ""))
                     Case ElementHelper.GetElementId(oElement).StartsWith(bt_BlockSaveId, StringComparison.InvariantCultureIgnoreCase) And _
                         CurrentEditMode = StyleModel.EditAction.BlockSave
                         EditBlockItem(oElement.Id.Replace(bt_BlockSaveId, ""))

@@ -197,7 +197,7 @@ Partial Friend Class MelroliaExportForm
                      ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 58589)),
                      ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 59312)),
                      ElementHelper.GetElementId(t_Element).StartsWith(StringTable.htk("", 57834))
-                    Dim tTaElement As HtmlElement = bwx(t_Element)
+                    Dim tTaElement As HtmlElement = GetBlockElement(t_Element)
                     If tTaElement Is Nothing Then
                         Exit Select
                     End If

@@ -799,4 +799,19 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
+
+    ''' <summary>
+    ''' The first element inside eParent that the editor selects: a cell, image, button or social bar.
+    ''' </summary>
+    Private Function FindSelectableChild(ByVal eParent As HtmlElement) As HtmlElement
+        If eParent Is Nothing Then Return Nothing
+        For Each eChild As HtmlElement In eParent.All
+            Dim sId As String = ElementHelper.GetElementId(eChild)
+            If sId.StartsWith(EMS_BLOCK_CELL_ID & EMS_UNIQ_SUFFIX) OrElse sId.StartsWith(EMS_IMAGE_ID & EMS_UNIQ_SUFFIX) OrElse
+               sId.StartsWith(EMS_BUTTON_ID & EMS_UNIQ_SUFFIX) OrElse sId.StartsWith(EMS_SOCIAL_ROW_ID & EMS_UNIQ_SUFFIX) Then
+                Return eChild
+            End If
+        Next
+        Return Nothing
+    End Function
 End Class

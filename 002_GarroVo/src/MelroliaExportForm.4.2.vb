@@ -132,4 +132,83 @@ Partial Friend Class MelroliaExportForm
         Call Me.CheckForUpdate()
     End Sub
 
+
+    ''' <summary>
+    ''' True when there is a recent file to offer in the open menu.
+    ''' </summary>
+    Private ReadOnly Property IsOpenMenuEnabled As Boolean
+        Get
+            Return RecentFiles().Count > 0
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The recent files that still exist, newest first (the settings that LoadDocument keeps).
+    ''' </summary>
+    Private Function RecentFiles() As List(Of String)
+        Dim lstFiles As New List(Of String)
+        For i As Integer = 1 To DESIGN_MENU_BORDER
+            Dim sFile As String = CStr(AppUtilities.GetSetting(StringTable.htk("", 57813) & i, String.Empty))
+            If sFile <> String.Empty AndAlso IO.File.Exists(sFile) AndAlso Not lstFiles.Contains(sFile) Then lstFiles.Add(sFile)
+        Next
+        Return lstFiles
+    End Function
+
+    ''' <summary>
+    ''' The menu under the Open button: Open... and the recent files.
+    ''' </summary>
+    Private Sub ShowOpenMenu(ByVal oPanel As Panel, ByVal e As MouseEventArgs)
+        PageContextMenu.Items.Clear()
+        Dim oItem As ToolStripItem = PageContextMenu.Items.Add(StringFormatter.Format("MenuOpenFile"))
+        oItem.Tag = String.Empty
+        AddHandler oItem.Click, AddressOf OnOpenMenuItemClick
+        For Each sFile As String In RecentFiles()
+            oItem = PageContextMenu.Items.Add(IO.Path.GetFileNameWithoutExtension(sFile))
+            oItem.ToolTipText = sFile
+            oItem.Tag = sFile
+            AddHandler oItem.Click, AddressOf OnOpenMenuItemClick
+        Next
+        ShowPanelMenu(oPanel)
+    End Sub
+
+    Private Sub OnOpenMenuItemClick(ByVal sender As Object, ByVal e As EventArgs)
+        Dim sFile As String = CStr(CType(sender, ToolStripItem).Tag)
+        If sFile <> String.Empty AndAlso Not PromptSaveChanges() Then Exit Sub
+        LoadDocument(sFile, False, True, True, True, True, Nothing, False, False)
+    End Sub
+
+    ''' <summary>
+    ''' The menu under the Save button: Save and Save As, handled as the tool menu handles them.
+    ''' </summary>
+    Private Sub ShowSaveMenu(ByVal oPanel As Panel, ByVal e As MouseEventArgs)
+        PageContextMenu.Items.Clear()
+        Dim oSave As ToolStripItem = PageContextMenu.Items.Add(StringFormatter.Format("MenuSave"))
+        oSave.Tag = 0
+        AddHandler oSave.Click, AddressOf HandleToolMenuClick
+        Dim oSaveAs As ToolStripItem = PageContextMenu.Items.Add(StringFormatter.Format("MenuSaveAs"))
+        oSaveAs.Tag = 1
+        AddHandler oSaveAs.Click, AddressOf HandleToolMenuClick
+        ShowPanelMenu(oPanel)
+    End Sub
+
+    ''' <summary>
+    ''' Shows PageContextMenu under a button of the menu bar, as the other menu bar menus do.
+    ''' </summary>
+    Private Sub ShowPanelMenu(ByVal oPanel As Panel)
+        For Each oItem As ToolStripItem In PageContextMenu.Items
+            oItem.BackColor = AppUtilities.MenuBackColor
+            oItem.ForeColor = Color.White
+        Next
+        Dim ptMenu As Point
+        If LocaleSettings.IsRightToLeft Then
+            ptMenu = MenuLayout.PointToScreen(New Point(oPanel.Left - (PageContextMenu.Width - oPanel.Width) + 2, oPanel.Top + oPanel.Height))
+            PageContextMenu.RightToLeft = RightToLeft.Yes
+        Else
+            ptMenu = MenuLayout.PointToScreen(New Point(oPanel.Left - 2, oPanel.Top + oPanel.Height))
+            PageContextMenu.RightToLeft = RightToLeft.No
+        End If
+        MenuOpenTimer.Tag = oPanel
+        MenuOpenTimer.Enabled = True
+        PageContextMenu.Show(ptMenu)
+    End Sub
 End Class

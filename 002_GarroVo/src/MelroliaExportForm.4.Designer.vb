@@ -225,6 +225,8 @@ Partial Class MelroliaExportForm
 	Friend WithEvents BlockPanelButton9 As ToolStripButton
 	Friend WithEvents BlockPanelButton10 As ToolStripButton
 	Friend WithEvents PageContextMenu As CustomContextMenu
+	Friend WithEvents EditImageAlternateButton As ToolStripButton
+	Friend WithEvents ApplyImageEditAlternateButton As ToolStripButton
 	Friend WithEvents PbPreheaderEditorToggleView As PictureBox
 	Friend WithEvents PbPreheaderDesktopPreview As PictureBox
 	Friend WithEvents PbPreheaderMobilePreview As PictureBox
@@ -365,6 +367,8 @@ Partial Class MelroliaExportForm
 	<System.Diagnostics.DebuggerStepThrough()>
 	Private Sub InitializeComponent()
 		Me.components = New System.ComponentModel.Container()
+		Me.EditImageAlternateButton = New ToolStripButton()
+		Me.ApplyImageEditAlternateButton = New ToolStripButton()
 		Me.PbPreheaderEditorToggleView = New PictureBox()
 		Me.PbPreheaderDesktopPreview = New PictureBox()
 		Me.PbPreheaderMobilePreview = New PictureBox()

@@ -31,7 +31,7 @@ Partial Friend Class MelroliaExportForm
                     End If
 
                     SetLightboxVisible(True, True, 0UI)
-                    Dim dialogResult As SaveDialogResult = bxf(fileName, Document.ktz)
+                    Dim dialogResult As SaveDialogResult = ShowSaveAsDialog(fileName, Document.ktz)
                     SetLightboxVisible(False, True, 0UI)
 
                     If dialogResult.Result <> CommonFileDialogResult.Ok Then Return False

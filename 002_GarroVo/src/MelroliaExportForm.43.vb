@@ -98,7 +98,7 @@ Partial Friend Class MelroliaExportForm
 			ApplyStyle(StringTable.GetString("", 61920), ContentEvents.ChangeKind.BlockStyle, oFormat.StyleText, False, sBlockId, Nothing, "", "", False, Nothing, 0)
 
 			Dim lstImages As List(Of StyleModel.BlockImage) = Document.GetImages(String.Empty)
-			If ShowStyleDialog(BorderSettingsForm.ViewMode.Block, oFormat, Document.DefaultStyleBlock, False, oBlock.Format.DontStackCells) Then
+			If ShowCellFormatDialog(BorderSettingsForm.ViewMode.Block, oFormat, Document.DefaultStyleBlock, False, oBlock.Format.DontStackCells) Then
 				oBlock.CachedHtml = String.Empty
 				oBlock.Format = oFormat
 				oBlock.IsModified = True

@@ -119,7 +119,7 @@ Partial Friend Class MelroliaExportForm
 					ApplyStyle(StringTable.GetText("", 58936), ContentEvents.ChangeKind.CellStyle, cellFormat.StyleText, False, cellId, Nothing, "", "", False, Nothing, 0)
 
 					Dim images As List(Of StyleModel.BlockImage) = Document.GetBlockImages(String.Empty)
-					If EditStyle(BorderSettingsForm.ViewMode.Column, cellFormat, Document.DefaultStyleCell, False, False) Then
+					If ShowCellFormatDialog(BorderSettingsForm.ViewMode.Column, cellFormat, Document.DefaultStyleCell, False, False) Then
 						Dim cellElement As HtmlElement = MainBrowser.Document.GetElementById(cellId)
 						Dim blIsWidthSet As Boolean = (Val(String.Concat(String.Empty, cellElement.GetAttribute(StringTable.GetText("", 60357)))) <> 0)
 						If Document.ApplyCellFormat(cellId, cellFormat, True, False, blIsWidthSet, True) Then
@@ -217,7 +217,7 @@ Partial Friend Class MelroliaExportForm
 
 				Document.ZoomLevel = zoom
 				m_bMapHoldOverlay = False
-				RepositionOverlay()
+				UpdateMapOverlay(False)
 				Document.NotifyDocumentChanged()
 			End If
 			m_oZoomUndoRenderer.ZoomLevel = Document.ZoomLevel

@@ -181,7 +181,7 @@ Partial Friend Class MelroliaExportForm
             If m_bActivated = False Then Exit Sub
 
             If bRefresh Then
-                Call ShowLibraryGroup(iGroup)
+                Call FilterLibraryPreview(iGroup)
             End If
 
         Catch ex As Exception

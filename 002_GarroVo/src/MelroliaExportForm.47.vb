@@ -5,6 +5,7 @@ Imports System.Security.Permissions
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private IsTimingEnabled As Boolean
     Private m_bAbortAsyncWait As Boolean
     Private m_oAsyncSave As AsyncSaveJob
 
@@ -56,7 +57,7 @@ Partial Friend Class MelroliaExportForm
                 Dim rdCurrent As DataRow = rds(i)
 
                 'get the folder containing the block stuff
-                Dim sFile As String = IO.Path.Combine(BlockFolder, CStr(rdCurrent(StringTable.GetString("", 60941))))
+                Dim sFile As String = IO.Path.Combine(AppUtilities.LibraryFolder, CStr(rdCurrent(StringTable.GetString("", 60941))))
                 If Not IO.Directory.Exists(sFile) Then Continue For
 
                 'get the preview file
@@ -366,4 +367,19 @@ cancel:
         Return elBlock
     End Function
 
+
+    ''' <summary>
+    ''' The size of the image in sFile, read from the file (Size.Empty where it cannot be read);
+    ''' bScaled gives it at the screen's scale.
+    ''' </summary>
+    Private Function GetImageSize(ByVal sFile As String, ByVal bScaled As Boolean) As Size
+        Try
+            Using oImage As Image = Image.FromFile(sFile)
+                If bScaled Then Return New Size(CInt(AppUtilities.ScaleDpi(oImage.Width)), CInt(AppUtilities.ScaleDpi(oImage.Height)))
+                Return oImage.Size
+            End Using
+        Catch ex As Exception
+            Return Size.Empty
+        End Try
+    End Function
 End Class

@@ -117,7 +117,7 @@ Partial Friend Class MelroliaExportForm
                 .m_eLibraryOperation = eLibraryOperation
             End With
 
-            PrepareBlockInsert(eLibraryOperation, iInsertLibraryId, e)
+            PrepareAsyncSave(eLibraryOperation, iInsertLibraryId, e)
             Document.BeginDragOperation(eLibraryOperation)
 
             Select Case eLibraryOperation

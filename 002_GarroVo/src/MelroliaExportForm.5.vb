@@ -331,4 +331,53 @@ Partial Friend Class MelroliaExportForm
 
 #End Region
 #End Region
+
+    ''' <summary>
+    ''' Runs a browser editing command (Bold, Italic, JustifyLeft, InsertOrderedList ...) on the selected
+    ''' text, with an undo step around it.
+    ''' </summary>
+    Private Sub ExecuteTextCommand(ByVal sCommand As String)
+        Try
+            Dim element As HtmlElement = Document.GetSelectedTextElement()
+            If element Is Nothing OrElse MainBrowser.Document Is Nothing Then Exit Sub
+            Dim sId As String = ElementHelper.GetElementId(element)
+            ApplyStyle(sCommand, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, sId, Nothing, "", "", False, Nothing, 0)
+            MainBrowser.Document.ExecCommand(sCommand, False, Nothing)
+            element = MainBrowser.Document.GetElementById(sId)
+            If element Is Nothing Then
+                UndoRedo.hdb()
+                Exit Sub
+            End If
+            ApplyStyle(sCommand, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, sId, Nothing, "", "", False, Nothing, 0)
+            RefreshFormatControls()
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.LogError(ex, sCommand, "", False)
+        End Try
+    End Sub
+
+    Private Sub ApplyStyleByName(ByVal sCommand As String)
+        ExecuteTextCommand(sCommand)
+    End Sub
+
+    Private Sub ApplyFormatCommand(ByVal eAlignment As StyleModel.Alignment)
+        Select Case eAlignment
+            Case StyleModel.Alignment.Center
+                ExecuteTextCommand("JustifyCenter")
+            Case StyleModel.Alignment.Right
+                ExecuteTextCommand("JustifyRight")
+            Case StyleModel.Alignment.Full
+                ExecuteTextCommand("JustifyFull")
+            Case Else
+                ExecuteTextCommand("JustifyLeft")
+        End Select
+    End Sub
+
+    Private Sub ApplyListType(ByVal bOrdered As Boolean)
+        ExecuteTextCommand(If(bOrdered, "InsertOrderedList", "InsertUnorderedList"))
+    End Sub
+
+    Private Sub ApplyListState(ByVal bOutdent As Boolean)
+        ExecuteTextCommand(If(bOutdent, "Outdent", "Indent"))
+    End Sub
 End Class

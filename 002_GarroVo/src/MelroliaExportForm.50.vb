@@ -55,7 +55,7 @@ Partial Friend Class MelroliaExportForm
                         If BlockDragHandler IsNot Nothing AndAlso BlockDragHandler.Visible Then
                             BlockDragHandler.Hide()
                         End If
-                        oBlock = InsertLibraryBlock(m_iInsertLibraryId, m_sBlkDragInsertBefore, m_sBlkDragInsertAfter)
+                        oBlock = AddLibraryBlock(m_iInsertLibraryId, m_sBlkDragInsertBefore, m_sBlkDragInsertAfter)
                         m_sSelectionBeforeDrag = String.Empty
                     End If
                     If oBlock Is Nothing Then

@@ -10,6 +10,10 @@ Imports System.Runtime.InteropServices
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private ReadOnly tbContext As Color = AppUtilities.GlobalDarkPanelBackColor
+    Private ReadOnly LabelForeColor As Color = AppUtilities.SPECIAL_GREY
+    Private SuppressErrorMessages As Boolean
+    Private AllowEditBuiltInItems As Boolean
     Private m_bMapShowWhenLarge As Boolean
     Private m_bMapCanEnlarge As Boolean
     Private m_oSocialHighLight As HighlightState
@@ -44,7 +48,7 @@ Partial Friend Class MelroliaExportForm
             'show menu
             PageContextMenu.Items.Clear()
             Dim editItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(String.Concat(StringFormatter.Format(StringTable.MsgText("", 58859), New String() {}), StringTable.MsgText("", 59775))), ToolStripMenuItem)
-            editItem.Image = GetTransParentImage(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+            editItem.Image = AppUtilities.RenderMenuIcon(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
             editItem.Tag = 1
             editItem.BackColor = tbContext
             editItem.ForeColor = Color.White
@@ -52,13 +56,13 @@ Partial Friend Class MelroliaExportForm
             Dim sepMenuOne As ToolStripSeparator = DirectCast(PageContextMenu.Items.Add(StringTable.MsgText("", 61008)), ToolStripSeparator)
             sepMenuOne.BackColor = tbContext
             Dim deleteItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(String.Concat(StringFormatter.Format(StringTable.MsgText("", 60671), New String() {}), StringTable.MsgText("", 59775))), ToolStripMenuItem)
-            deleteItem.Image = GetTransParentImage(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+            deleteItem.Image = AppUtilities.RenderMenuIcon(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
             deleteItem.Tag = 2
             deleteItem.BackColor = tbContext
             deleteItem.ForeColor = Color.White
             AddHandler deleteItem.Click, AddressOf OnContextMenuItemClick5
             Dim deleteCategoryItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.MsgText("", 63739), New String() {DirectCast(ContentComboBox4, ComboBox).Text})), ToolStripMenuItem)
-            deleteCategoryItem.Image = GetTransParentImage(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
+            deleteCategoryItem.Image = AppUtilities.RenderMenuIcon(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0.0F)
             deleteCategoryItem.Tag = 3
             deleteCategoryItem.BackColor = tbContext
             deleteCategoryItem.ForeColor = Color.White
@@ -240,7 +244,7 @@ Partial Friend Class MelroliaExportForm
 
             SaveLibraryData(glb_SocialData, LibraryOperation.Social)
 
-            Dim route As String = Path.Combine(LibraryFolderPath, templateBaseName)
+            Dim route As String = Path.Combine(AppUtilities.LibraryFolder, templateBaseName)
 
             If Not String.IsNullOrEmpty(templateBaseName) AndAlso Directory.Exists(route) Then
                 Try

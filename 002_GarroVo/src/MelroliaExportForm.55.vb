@@ -365,4 +365,13 @@ Partial Friend Class MelroliaExportForm
 
 #End Region
 
+
+    ''' <summary>
+    ''' Lays the right-hand side out anew after the map/style view changed.
+    ''' </summary>
+    Private Sub RefreshViewLayout()
+        RightLayout.PerformLayout()
+        PositionStylePanel()
+        UpdateMapOverlay(False)
+    End Sub
 End Class

@@ -212,16 +212,16 @@ Partial Friend Class MelroliaExportForm
             Dim DR_Import As StockImagePickerForm = AppUtilities.ShowImageSourceDialog(Me, True, BOL_DialogResult)
 
             If DR_Import.DialogResult = DialogResult.OK Then
-                [Type] = DR_Import.SourceKind
+                [Type] = DR_Import.CurrentImageSource
                 Select Case [Type]
                     Case ElementContent.SourceKind.File
-                        STR_Image_FilePath = DR_Import.FilePath
+                        STR_Image_FilePath = DR_Import.SearchFileName
                         Img_Image = Image.FromFile(STR_Image_FilePath)
                     Case ElementContent.SourceKind.Library
-                        Img_Image = AppUtilities.LoadLibraryImage(DR_Import.LibraryImageId)
-                        AppUtilities.LastLibraryImageName = AppUtilities.GetLibraryImageName(DR_Import.LibraryImageId)
-                        AppUtilities.LastLibraryImageId = DR_Import.LibraryImageId
-                        INT_Image_ID = DR_Import.LibraryImageId
+                        Img_Image = AppUtilities.LoadLibraryImage(DR_Import.LibraryId)
+                        AppUtilities.LastLibraryImageName = AppUtilities.GetLibraryImageName(DR_Import.LibraryId)
+                        AppUtilities.LastLibraryImageId = DR_Import.LibraryId
+                        INT_Image_ID = DR_Import.LibraryId
                     Case Else
                 End Select
             End If

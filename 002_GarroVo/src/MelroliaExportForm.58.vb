@@ -4,6 +4,12 @@ Imports System.IO.Path
 Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private glb_sImageGalleryPath As String = String.Empty
+    Private glb_sButtonGalleryPath As String = String.Empty
+    Private glb_sTextGalleryPath As String = String.Empty
+    Private glb_sSocialGalleryPath As String = String.Empty
+    Private glb_ImageGalleryData As DataSet
+    Private glb_bgbLemonTint As Color = Color.LemonChiffon
     Private m_btnTextsEdit As ScrollArrowButton
     Private m_btnTextsDelete As ScrollArrowButton
     Private m_btnSocialsEdit As ScrollArrowButton
@@ -151,7 +157,7 @@ Partial Friend Class MelroliaExportForm
                             End If
 
                             If File.Exists(sImagePath) Then
-                                Dim oImageSize As Size = GetImageFileSize(sImagePath, False)
+                                Dim oImageSize As Size = GetImageSize(sImagePath, False)
                                 If (Not oImageSize.IsEmpty) Then
 
                                     Dim nItemHeight As Integer = 0
@@ -523,4 +529,29 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
+
+    ''' <summary>
+    ''' The image library's item menu: 1 edits the image, 2 deletes it, 3 deletes its category.
+    ''' </summary>
+    Private Sub OnClickContextMenuImage(ByVal sender As Object, ByVal e As EventArgs)
+        Try
+            Dim mi As ToolStripMenuItem = TryCast(sender, ToolStripMenuItem)
+            If mi Is Nothing OrElse Not m_atContinouosScrollPreviewData(MelroliaLibraryViewEnum.Images).HasVisibleData Then Exit Sub
+            Dim iID As Integer = CInt(Val(PageContextMenu.Tag))
+            For Each oItem As PreviewItem In m_atContinouosScrollPreviewData(MelroliaLibraryViewEnum.Images).VisibleData
+                If oItem.Id <> iID Then Continue For
+                Select Case Val(mi.Tag)
+                    Case 1
+                        ShowImageOptions(oItem.Id, oItem.PreviewBounds)
+                    Case 2
+                        DeleteImageById(oItem.Id, oItem.PreviewBounds, True)
+                    Case 3
+                        DeleteLibraryItems(MelroliaLibraryViewEnum.Images, oItem.Category)
+                End Select
+                Exit For
+            Next
+        Catch ex As Exception
+            AppUtilities.LogError(ex, "", "", False)
+        End Try
+    End Sub
 End Class

@@ -56,7 +56,7 @@ Partial Friend Class MelroliaExportForm
                 Case MelroliaLibraryViewEnum.Blocks
                     ChooseLibraryBlock(iq, ir)
                 Case MelroliaLibraryViewEnum.Images
-                    cbh(iq, ir)
+                    ShowImageOptions(iq, ir)
                 Case MelroliaLibraryViewEnum.Buttons
                     EditButton(iq, ir)
                 Case MelroliaLibraryViewEnum.Texts
@@ -150,7 +150,7 @@ Partial Friend Class MelroliaExportForm
                             Dim imgPreview As Bitmap = Nothing
 
                             If m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).IsImageGallery Then
-                                imgPreview = CType(hmm(m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).Id), Bitmap)
+                                imgPreview = CType(AppUtilities.LoadLibraryImage(m_atContinouosScrollPreviewData(a_eView).VisibleData(iDrawIndex).Id), Bitmap)
                             ElseIf IO.File.Exists(cdElement.PreviewFile) Then
                                 imgPreview = CType(Image.FromFile(cdElement.PreviewFile), Bitmap)
                             End If
@@ -176,7 +176,7 @@ Partial Friend Class MelroliaExportForm
                                             imgTag = imgBlockTagBottomRow
                                     End Select
                                     If imgTag IsNot Nothing Then
-                                        objListBuffer.DrawImageUnscaled(imgTag, CInt(.PreviewBounds.Right - imgTag.Width - hhf(14.0F)), CInt(.PreviewBounds.Top + hhf(5.0F)))
+                                        objListBuffer.DrawImageUnscaled(imgTag, CInt(.PreviewBounds.Right - imgTag.Width - AppUtilities.ScaleDpi(14.0F)), CInt(.PreviewBounds.Top + AppUtilities.ScaleDpi(5.0F)))
                                     End If
                                 End With
                             End If

@@ -384,4 +384,9 @@ Partial Friend Class MelroliaExportForm
         ToggleButtonStyle()
     End Sub
 
+
+    Private Sub OpenImageEditor()
+        Dim oElement As HtmlElement = Document.GetSelectedElement()
+        If oElement IsNot Nothing Then EditImageElement(oElement, False)
+    End Sub
 End Class

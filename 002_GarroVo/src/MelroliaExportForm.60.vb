@@ -527,4 +527,31 @@ Partial Friend Class MelroliaExportForm
 #End Region
 
 
+
+    ''' <summary>
+    ''' Shows the wait cursor over the window hWnd while a library item is read; IntPtr.Zero ends the wait.
+    ''' </summary>
+    Private Sub CursorWaiting_Leave(ByVal hWnd As IntPtr)
+        If hWnd = IntPtr.Zero Then
+            Me.UseWaitCursor = False
+            Cursor.Current = Cursors.Default
+        Else
+            Dim oControl As Control = Control.FromHandle(hWnd)
+            If oControl IsNot Nothing Then oControl.Cursor = Cursors.WaitCursor
+            Me.UseWaitCursor = True
+            Cursor.Current = Cursors.WaitCursor
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The social bar that holds oElement (oElement itself when it is the bar).
+    ''' </summary>
+    Private Function ElementContainerBySocialId(ByVal oElement As HtmlElement) As HtmlElement
+        Dim oCurrent As HtmlElement = oElement
+        While oCurrent IsNot Nothing
+            If ElementHelper.GetElementId(oCurrent).StartsWith(EMS_SOCIAL_ROW_ID & EMS_UNIQ_SUFFIX) Then Return oCurrent
+            oCurrent = oCurrent.Parent
+        End While
+        Return Nothing
+    End Function
 End Class

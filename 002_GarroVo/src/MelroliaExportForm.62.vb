@@ -11,7 +11,7 @@ Partial Friend Class MelroliaExportForm
             'determine opening tab
             Dim opentab As BorderSettingsForm.ViewMode = BorderSettingsForm.ViewMode.Block
 
-            If Not Me.bwz(opentab, Document.DefaultStyleBlock, Document.DefaultStyleBlock, True, False) Then
+            If Not Me.ShowCellFormatDialog(opentab, Document.DefaultStyleBlock, Document.DefaultStyleBlock, True, False) Then
                 Exit Sub
             End If
 
@@ -63,7 +63,7 @@ Partial Friend Class MelroliaExportForm
             'determine opening tab
             Dim opentab As BorderSettingsForm.ViewMode = BorderSettingsForm.ViewMode.Column
 
-            If Not Me.bwz(opentab, Document.DefaultStyleCell, Document.DefaultStyleCell, True, False) Then
+            If Not Me.ShowCellFormatDialog(opentab, Document.DefaultStyleCell, Document.DefaultStyleCell, True, False) Then
                 Exit Sub
             End If
 
@@ -462,4 +462,12 @@ Partial Friend Class MelroliaExportForm
 
 #End Region
 
+
+    ''' <summary>
+    ''' Forgets where the keyboard navigation through the blocks stood, after the design area was rebuilt.
+    ''' </summary>
+    Private Sub ResetBlockNavigation()
+        m_bBlockNavigation = False
+        m_sNextTabSelection = String.Empty
+    End Sub
 End Class

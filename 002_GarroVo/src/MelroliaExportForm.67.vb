@@ -422,4 +422,6 @@ Partial Class MelroliaExportForm
         End Try
 
     End Sub
+
+    Private Declare Function cew Lib "user32" Alias "LockWindowUpdate" (ByVal hWndLock As IntPtr) As Boolean
 End Class

@@ -183,7 +183,7 @@ Partial Friend Class MelroliaExportForm
                     m_iLastEditedBlock = loDyn.jwi
                     Dim lb As Boolean = False
 
-                    biu(lb)
+                    LockInterface(lb)
 
                     PopulateLibraryCombo(loDyn.jvm.Text, False)
 
@@ -195,7 +195,7 @@ Partial Friend Class MelroliaExportForm
 
                     Me.m_oAsyncSave = New AsyncSaveJob(AsyncSaveJob.JobType.FactoryBlockAdd, Document.glv(m_iLastEditedBlock))
 
-                    bzj(m_iLastEditedBlock, String.Empty, String.Empty)
+                    AddLibraryBlock(m_iLastEditedBlock, String.Empty, String.Empty)
 
                     ResetBlockNavigation()
                 End If
@@ -311,4 +311,8 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
+
+    Private Declare Function cfh Lib "user32" Alias "PostMessageW" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Boolean
+    Private Declare Unicode Function cfl Lib "user32" Alias "GetWindowTextW" (ByVal hWnd As IntPtr, ByVal lpString As String, ByVal nMaxCount As Integer) As Integer
+    Private Declare Function cfk Lib "user32" Alias "GetWindowRect" (ByVal hWnd As IntPtr, ByRef lpRect As ScreenRect) As Integer
 End Class

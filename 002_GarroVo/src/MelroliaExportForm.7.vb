@@ -3,6 +3,14 @@ Partial Friend Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost
     Implements IEditorHost
     Implements IDocumentHost
+    Private Const k_strTagSS_SocialButtonStyle As String = "SocialButtonStyle"
+    Private Const k_strTagSS_SocialButton As String = "SocialButton"
+    Private Const k_strTagButtonFunction_Toggle As String = "Toggle"
+    Private Const k_strToolbarButtonRowType_Vertical As String = "Vertical"
+    Private Const k_strToolbarButtonRowType_Horizontal As String = "Horizontal"
+    Private Const k_strClipboardType_SocialButtonObj As String = "SocialButtonObj"
+    Private Const k_strClipboardType_SocialButtonImgObj As String = "SocialButtonImgObj"
+    Private Const k_strClipboardType_SocialButtonTextObj As String = "SocialButtonTextObj"
     Private m_SocialSizeRightAlign As ToolStripItem
     Private m_SocialSizeLeftAlign As ToolStripItem
     Private m_SocialSizeCenterAlign As ToolStripItem
@@ -45,7 +53,7 @@ Partial Friend Class MelroliaExportForm
 
                 ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.Button, str, True, ElementHelper.GetElementId(el), Nothing, "", "", False, Nothing, 0)
 
-                RefreshButtonToolbar()
+                RefreshToolbarState()
             Else
                 UndoRedo.CancelStep()
             End If

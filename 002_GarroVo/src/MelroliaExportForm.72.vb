@@ -3,6 +3,8 @@ Imports System.Runtime.InteropServices
 Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
+    Private WithEvents WindowMoveTimer As Timer
+    Private KeyboardHook As BackgroundLoader
     Private m_bAutoSaveRtl As Boolean
     Private m_bWin7OrMore As Boolean
     Private m_bWelcomeInitRtl As Boolean
@@ -61,7 +63,7 @@ Partial Friend Class MelroliaExportForm
             If Document.EndTextEdit(False) = StyleModel.StyleOption.Text Then
                 sHtml = Document.GetElementHtml(element.Id)
                 ApplyStyle(StringTable.GetString("", 63565), ContentEvents.ChangeKind.TextEdit, sHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
-                Document.RefreshEditor()
+                Document.UpdateSelection()
             Else
                 UndoRedo.DiscardLast()
             End If
@@ -97,7 +99,7 @@ Partial Friend Class MelroliaExportForm
             If Document.PasteFromClipboard() Then
                 sHtml = Document.GetElementHtml(element.Id)
                 ApplyStyle(StringTable.GetString("", 60595), ContentEvents.ChangeKind.TextEdit, sHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
-                Document.RefreshEditor()
+                Document.UpdateSelection()
             Else
                 UndoRedo.DiscardLast()
             End If
@@ -394,7 +396,7 @@ Partial Friend Class MelroliaExportForm
         Try
             If Document IsNot Nothing Then
                 If Document.PendingCopyCount > 0 AndAlso Document.PendingCopyHtml.StartsWith(StringTable.GetString("", 62052)) Then
-                    Document.RefreshEditor()
+                    Document.UpdateSelection()
                 End If
             End If
 
@@ -484,4 +486,16 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
+
+    Private Declare Function SendMessage Lib "user32" Alias "SendMessageW" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
+    Private Declare Function SetClipboardViewer Lib "user32" (ByVal hWndNewViewer As IntPtr) As IntPtr
+
+    ''' <summary>
+    ''' Lays the panels out anew, after the screen's scale changed.
+    ''' </summary>
+    Private Sub ArrangeLayout(ByVal bSkipIfUnchanged As Boolean)
+        UpdatePreheader(bSkipIfUnchanged)
+        PositionStylePanel()
+        RefreshPanelState(True)
+    End Sub
 End Class

@@ -349,7 +349,7 @@ earlyExit:
                 Case MapProcessStatus2.Finished
                     Me.MapWaitTimer.Stop() : Me.MapProcessStatus = MapProcessStatus2.Idle
                     Me.m_oMapThread = Nothing
-                    Me.cio()
+                    Me.ShowMapOverlay()
             End Select
         Catch ex As Exception
 
@@ -358,4 +358,13 @@ earlyExit:
 
     Private WithEvents MapOverlayTimer As Timer
 
+
+    ''' <summary>
+    ''' Shows the map of the page that the map thread has drawn (m_imgMapBase).
+    ''' </summary>
+    Private Sub ShowMapOverlay()
+        If m_imgMapBase Is Nothing Then Exit Sub
+        MapPanel.BackgroundImageLayout = ImageLayout.Zoom
+        MapPanel.BackgroundImage = m_imgMapBase
+    End Sub
 End Class

@@ -284,4 +284,21 @@ Partial Friend Class MelroliaExportForm
         Return foundElement
     End Function
     ' End table subfunction.
+
+    ''' <summary>
+    ''' Shows on the text toolbar whether the selection now carries a link.
+    ''' </summary>
+    Private Sub UpdateLinkState()
+        RefreshFormatControls()
+    End Sub
+
+    ''' <summary>
+    ''' Edits the link of the element sElementId: selects it, then opens the link editor.
+    ''' </summary>
+    Private Sub EditBlockLink(ByVal sElementId As String)
+        Dim oElement As HtmlElement = MainBrowser.Document.GetElementById(sElementId)
+        If oElement Is Nothing Then Exit Sub
+        If Document.SelectedElementId <> sElementId Then Document.SelectElement(oElement, False, False)
+        InsertOrEditLink()
+    End Sub
 End Class

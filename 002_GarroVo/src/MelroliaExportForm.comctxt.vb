@@ -178,7 +178,7 @@ Partial Friend Class MelroliaExportForm
                 Case 1
                     ApplyBlockStyle(m_oContextMenuElm.Id)
                 Case 4
-                    bxa(m_oContextMenuElm.Id)
+                    EditTableCellSize(m_oContextMenuElm.Id)
                 Case 2
                     ApplyBlockLockState(False, False)
                 Case 3

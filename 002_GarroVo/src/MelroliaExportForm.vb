@@ -289,4 +289,17 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
+
+    Private Sub ShowImageEditor()
+        If m_oContextMenuElm IsNot Nothing Then EditImageElement(m_oContextMenuElm, False)
+    End Sub
+
+    ''' <summary>
+    ''' Edits the style of the cell that holds the element the context menu was opened on.
+    ''' </summary>
+    Private Sub ShowCellEditor()
+        If m_oContextMenuElm Is Nothing Then Exit Sub
+        Dim oCell As HtmlElement = Document.FindParentCell(m_oContextMenuElm.Id)
+        If oCell IsNot Nothing Then ApplyCellStyle(oCell.Id)
+    End Sub
 End Class

@@ -67,4 +67,56 @@ Partial Friend Class MessageDialog
     ''' on success; a failed call shows no error here.
     ''' </summary>
     Private Declare Function MessageBeep Lib "user32.dll" (ByVal uType As Integer) As Integer
+
+    ''' <summary>
+    ''' A note with a check box under it (its text sChkText), and a help link when sHelpLink is set.
+    ''' </summary>
+    Public Sub New(ByVal sPrompt As String, ByVal sChkText As String, ByVal sHelpLink As String)
+        InitializeComponent()
+        m_sPrompt = sPrompt
+        m_sChkText = sChkText
+        m_sHelpLink = sHelpLink
+        m_eStyle = AppUtilities.MessageSeverity.Information
+    End Sub
+
+    ''' <summary>The check box under the note (the "don't show again" flag).</summary>
+    Friend ReadOnly Property jff As CheckBox
+        Get
+            Return Me.chkFlag
+        End Get
+    End Property
+
+    Private Sub MessageDialog_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Me.lblPrompt.Text = m_sPrompt
+        Me.chkFlag.Text = m_sChkText
+        Me.chkFlag.Visible = Not String.IsNullOrEmpty(m_sChkText)
+        Me.chkFlag.Checked = m_bCheckValue
+        Me.picHelp.Visible = Not String.IsNullOrEmpty(m_sHelpLink)
+        Me.LinkLabel.Visible = Not String.IsNullOrEmpty(m_sLinkLabel)
+        Me.LinkLabel.Text = m_sLinkLabel
+        Me.lblEsc.Visible = False
+        Me.AbortLabel.Visible = False
+        Me.tlpMCSpecialTags.Visible = False
+        m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
+    End Sub
+
+    Private Sub picHelp_Click(sender As Object, e As EventArgs) Handles picHelp.Click
+        AppUtilities.OpenUrl(m_sHelpLink)
+    End Sub
+
+    Private Sub LinkLabel_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel.LinkClicked
+        m_bLinkClicked = True
+        AppUtilities.OpenUrl(m_sLinkUrl)
+    End Sub
+
+    Private Sub lblOk_MouseDown(sender As Object, e As MouseEventArgs) Handles lblOk.MouseDown
+        m_bCheckValue = Me.chkFlag.Checked
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub lblEsc_MouseDown(sender As Object, e As MouseEventArgs) Handles lblEsc.MouseDown, picTitleClose.MouseDown
+        Me.DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
 End Class

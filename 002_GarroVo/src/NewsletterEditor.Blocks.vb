@@ -1292,7 +1292,7 @@ Partial Friend Class NewsletterEditor
     ''' The images of sId (or of the page) whose width follows their cell's (a percent width): after
     ''' a width change these are the ones to be fitted anew.
     ''' </summary>
-    Friend Function GetBlockImages(Optional ByVal sId As String = "") As List(Of BlockImage)
+    Friend Function GetBlockImages(ByVal sId As String) As List(Of BlockImage)
         Return GetImages(sId).Where(Function(t) t.WidthPercent > 0).ToList
     End Function
 
@@ -2106,7 +2106,10 @@ Partial Friend Class NewsletterEditor
         If oNew.Id = String.Empty OrElse (ElementById(oNew.Id) IsNot Nothing AndAlso Not IsMoveOperation(eOperation)) Then
             oNew.Id = NewElementId(If(KindOf(oNew) = String.Empty, "elm", KindOf(oNew)))
         End If
-        If abData IsNot Nothing AndAlso abData.Length > 0 Then oNew.SetAttribute(ATTR_COMPOSIT, oNew.Id)
+        If abData IsNot Nothing AndAlso abData.Length > 0 Then
+            oNew.SetAttribute(ATTR_COMPOSIT, oNew.Id)
+            m_dctCompositPictures(oNew.Id) = abData
+        End If
         Dim oTarget As HtmlElement = ElementById(sElementId)
         If oTarget IsNot Nothing AndAlso ePosition = DragElement.DropPosition.Before Then
             oTarget.InsertAdjacentElement(HtmlElementInsertionOrientation.BeforeBegin, oNew)

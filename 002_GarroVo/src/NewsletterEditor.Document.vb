@@ -423,6 +423,7 @@ Partial Friend Class NewsletterEditor
         Public Title As String
         Public Preheader As String
         Public PageColor As Color
+        Public ProjectStyleColor As Color
         Public BodyWidth As Integer
         Public Rtl As Boolean
         Public StyleId As String
@@ -494,7 +495,7 @@ Partial Friend Class NewsletterEditor
         Dim oFile As New DocumentFile With {
             .Format = FILE_FORMAT, .FormatVersion = FILE_FORMAT_VERSION, .EditorVersion = EditorVersion,
             .FileGuid = _FileGuid, .TemplateId = m_sTemplateId, .Title = m_sTitle, .Preheader = m_sPreHeader,
-            .PageColor = m_oPageColor, .BodyWidth = m_iBodyWidth, .Rtl = bRtl, .StyleId = m_sStyleId, .StyleName = _CurrentStyleName,
+            .PageColor = m_oPageColor, .ProjectStyleColor = m_oProjectStyleColor, .BodyWidth = m_iBodyWidth, .Rtl = bRtl, .StyleId = m_sStyleId, .StyleName = _CurrentStyleName,
             .StyleIsFactory = StyleIsFactory, .IsFactoryDefault = IsFactoryDefault,
             .FontHeader = DefaultFontHeader, .FontTitle = DefaultFontTitle, .FontBody = DefaultFontBody, .FontFooter = DefaultFontFooter,
             .LinkHeader = DefaultLinkHeader, .LinkTitle = DefaultLinkTitle, .LinkBody = DefaultLinkBody, .LinkFooter = DefaultLinkFooter,
@@ -552,6 +553,7 @@ Partial Friend Class NewsletterEditor
             .m_sTitle = If(oFile.Title, String.Empty)
             .m_sPreHeader = If(oFile.Preheader, String.Empty)
             .m_oPageColor = oFile.PageColor
+            .m_oProjectStyleColor = oFile.ProjectStyleColor
             .m_iBodyWidth = oFile.BodyWidth
             .m_bRtl = oFile.Rtl
             .m_sStyleId = If(oFile.StyleId, String.Empty)

@@ -405,7 +405,7 @@ Partial Friend Class NewsletterEditor
             sValue = "2px solid #" & CInt(eColor).ToString("X6")
         End If
         Dim oDom As mshtml.IHTMLElement2 = TryCast(oElm.DomElement, mshtml.IHTMLElement2)
-        If oDom IsNot Nothing Then oDom.runtimeStyle.cssText = SetCssProperty(oDom.runtimeStyle.cssText, "outline", sValue)
+        If oDom IsNot Nothing Then oDom.runtimeStyle.cssText = SetCssValue(oDom.runtimeStyle.cssText, "outline", sValue)
     End Sub
 
 #End Region
@@ -524,6 +524,22 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>
+    ''' Makes the cell of the selected element the place of the text edit, with the caret at its
+    ''' end; False where the selection is in no cell.
+    ''' </summary>
+    Public Function CommitCellEdit() As Boolean
+        Dim oCell As HtmlElement = ContainerOf(GetSelectedElement(), ElementKind.Cell)
+        If oCell Is Nothing Then Return False
+        ClearSelection(False, True)
+        m_sSelectedCellId = oCell.Id
+        m_sTextEditStartHtml = oCell.InnerHtml
+        oCell.Focus()
+        EnsureRangeSelected()
+        RaiseEvent SelectionChanged(Me, New SelectionEventArgs(oCell.Id))
+        Return True
+    End Function
+
+    ''' <summary>
     ''' Ends the text edit: Text where it changed the cell, else None. bKeepCaret leaves the caret
     ''' in the cell.
     ''' </summary>
@@ -569,7 +585,7 @@ Partial Friend Class NewsletterEditor
         If eFormat <> ColorMode.LineHeight AndAlso oRange IsNot Nothing AndAlso Not String.IsNullOrEmpty(oRange.text) Then
             oRange.pasteHTML("<span style=""" & tDecl.Key & ":" & tDecl.Value & """>" & oRange.htmlText & "</span>")
         Else
-            oElm.Style = SetCssProperty(oElm.Style, tDecl.Key, tDecl.Value)
+            oElm.Style = SetCssValue(oElm.Style, tDecl.Key, tDecl.Value)
         End If
         Return True
     End Function
@@ -598,12 +614,19 @@ Partial Friend Class NewsletterEditor
             If TypeOf oBack Is Integer Then oState.BackColor = ColorTranslator.FromWin32(CInt(oBack))
             Dim oElm As HtmlElement = GetSelectedTextElement()
             While oElm IsNot Nothing AndAlso oState.FontSize = 0
-                oState.FontSize = CInt(Val(CssProperty(oElm.Style, "font-size")))
+                oState.FontSize = CInt(Val(CssValue(oElm.Style, "font-size")))
                 oElm = oElm.Parent
             End While
             Return oState
         End Get
     End Property
+
+    ''' <summary>True where the text edit has formatting that RemoveFormat can take away.</summary>
+    Public Function gjv() As Boolean
+        If Not IsTextEditing() Then Return False
+        Dim oDoc As mshtml.IHTMLDocument2 = TryCast(Page.DomDocument, mshtml.IHTMLDocument2)
+        Return oDoc IsNot Nothing AndAlso oDoc.queryCommandEnabled("RemoveFormat")
+    End Function
 
     ''' <summary>In a text edit: Changed where the cell's html changed since the edit began, else Text; None outside one.</summary>
     Public Function GetEditState(ByVal bIncludeText As Boolean) As StyleOption
@@ -637,7 +660,7 @@ Partial Friend Class NewsletterEditor
     Public Function goc() As FontSettings.LineHeightStep
         Dim oElm As HtmlElement = GetSelectedTextElement()
         While oElm IsNot Nothing
-            Dim iPercent As Integer = CInt(Val(CssProperty(oElm.Style, "line-height")))
+            Dim iPercent As Integer = CInt(Val(CssValue(oElm.Style, "line-height")))
             If iPercent > 0 Then
                 For Each eStep As FontSettings.LineHeightStep In [Enum].GetValues(GetType(FontSettings.LineHeightStep))
                     If LineHeightPercent(eStep) = iPercent Then Return eStep
@@ -663,7 +686,7 @@ Partial Friend Class NewsletterEditor
         If oPara Is Nothing Then Return DocumentPart.Body
         For Each ePart As DocumentPart In {DocumentPart.Header, DocumentPart.Title, DocumentPart.Footer}
             Dim oFont As FontSettings = FontOf(ePart)
-            If oFont IsNot Nothing AndAlso CssProperty(oPara.Style, "font-family") = oFont.Family AndAlso CssProperty(oPara.Style, "font-size") = oFont.Size & "px" Then Return ePart
+            If oFont IsNot Nothing AndAlso CssValue(oPara.Style, "font-family") = oFont.Family AndAlso CssValue(oPara.Style, "font-size") = oFont.Size & "px" Then Return ePart
         Next
         Return DocumentPart.Body
     End Function
@@ -673,9 +696,9 @@ Partial Friend Class NewsletterEditor
         Dim oPara As HtmlElement = GetCurrentTextBlock()
         Dim oFont As FontSettings = FontOf(ePart)
         If oPara Is Nothing OrElse oFont Is Nothing Then Return False
-        Dim sStyle As String = SetCssProperty(oPara.Style, "font-family", oFont.Family)
-        sStyle = SetCssProperty(sStyle, "font-size", oFont.Size & "px")
-        sStyle = SetCssProperty(sStyle, "color", If(oFont.Forecolor.IsEmpty, String.Empty, ColorTranslator.ToHtml(oFont.Forecolor)))
+        Dim sStyle As String = SetCssValue(oPara.Style, "font-family", oFont.Family)
+        sStyle = SetCssValue(sStyle, "font-size", oFont.Size & "px")
+        sStyle = SetCssValue(sStyle, "color", If(oFont.Forecolor.IsEmpty, String.Empty, ColorTranslator.ToHtml(oFont.Forecolor)))
         oPara.Style = sStyle
         Return True
     End Function
@@ -821,14 +844,54 @@ Partial Friend Class NewsletterEditor
         Return oElm
     End Function
 
-    ''' <summary>The link at the caret (its text, address, title and window), Nothing outside links.</summary>
+    ''' <summary>The link at the caret (its id, text, address, title, window and style), Nothing outside links.</summary>
     Public ReadOnly Property CurrentLink() As LinkData
         Get
             Dim oAnchor As HtmlElement = CurrentAnchor()
             If oAnchor Is Nothing Then Return Nothing
-            Return New LinkData(If(oAnchor.InnerText, String.Empty), oAnchor.GetAttribute("href"), oAnchor.GetAttribute("title"), String.Empty, String.Empty, String.Equals(oAnchor.GetAttribute("target"), "_blank", StringComparison.OrdinalIgnoreCase))
+            Dim oLink As New LinkData(If(oAnchor.InnerText, String.Empty), oAnchor.GetAttribute("href"), oAnchor.GetAttribute("title"), String.Empty, String.Empty, String.Equals(oAnchor.GetAttribute("target"), "_blank", StringComparison.OrdinalIgnoreCase))
+            oLink.Id = oAnchor.Id
+            oLink.Style = CurrentLinkStyle
+            Return oLink
         End Get
     End Property
+
+    ''' <summary>
+    ''' Puts a new link at the caret of the text edit; without text of its own it stands on the
+    ''' selected text. False outside a text edit.
+    ''' </summary>
+    Public Function InsertLink(ByVal oLink As LinkData) As Boolean
+        If oLink Is Nothing OrElse Not IsTextEditing() Then Return False
+        Dim oRange As mshtml.IHTMLTxtRange = SelectedTextRange()
+        If oRange Is Nothing Then Return False
+        If String.IsNullOrEmpty(oLink.Id) Then oLink.Id = NewElementId("lnk")
+        Dim sHtml As String = oLink.Html
+        If oLink.Text = String.Empty AndAlso Not String.IsNullOrEmpty(oRange.text) Then sHtml = sHtml.Substring(0, sHtml.Length - "</a>".Length) & oRange.htmlText & "</a>"
+        oRange.pasteHTML(sHtml)
+        Return ElementById(oLink.Id) IsNot Nothing
+    End Function
+
+    ''' <summary>
+    ''' Ties the edited link to the link at the caret: gives it that link's id (which the link
+    ''' gets first where it has none). False outside links.
+    ''' </summary>
+    Public Function UpdateLink(ByVal oLink As LinkData) As Boolean
+        Dim oAnchor As HtmlElement = CurrentAnchor()
+        If oLink Is Nothing OrElse oAnchor Is Nothing Then Return False
+        If String.IsNullOrEmpty(oAnchor.Id) Then oAnchor.Id = NewElementId("lnk")
+        oLink.Id = oAnchor.Id
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Readies the link change of an image that oContent holds (its html is then written from
+    ''' oContent): False where the image is not on the page or is locked; bRemove takes its link away.
+    ''' </summary>
+    Public Function ModifyHyperlink(ByVal oImage As HtmlElement, ByVal oContent As ElementContent, ByVal bRemove As Boolean) As Boolean
+        If oImage Is Nothing OrElse oContent Is Nothing OrElse ElementById(oImage.Id) Is Nothing OrElse IsLockedElement(oImage) Then Return False
+        If bRemove Then oContent.LinkStructure = String.Empty
+        Return True
+    End Function
 
     ''' <summary>The link style at the caret: the body's, with the colour of the link there.</summary>
     Public ReadOnly Property CurrentLinkStyle() As LinkStyle
@@ -842,7 +905,7 @@ Partial Friend Class NewsletterEditor
             End If
             Dim oAnchor As HtmlElement = CurrentAnchor()
             If oAnchor IsNot Nothing Then
-                Dim sColor As String = CssProperty(oAnchor.Style, "color")
+                Dim sColor As String = CssValue(oAnchor.Style, "color")
                 If sColor <> String.Empty Then oStyle.TextColor = ColorTranslator.FromHtml(sColor)
             End If
             Return oStyle
@@ -997,7 +1060,7 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>Sets a css declaration in a style text ("" as value takes it out).</summary>
-    Friend Shared Function SetCssProperty(ByVal sCss As String, ByVal sName As String, ByVal sValue As String) As String
+    Friend Shared Function SetCssValue(ByVal sCss As String, ByVal sName As String, ByVal sValue As String) As String
         Dim lst As New Generic.List(Of String)
         For Each sDecl As String In If(sCss, String.Empty).Split(";"c)
             Dim iColon As Integer = sDecl.IndexOf(":"c)
@@ -1009,21 +1072,13 @@ Partial Friend Class NewsletterEditor
         Return String.Join("; ", lst)
     End Function
 
-    Friend Shared Function CssProperty(ByVal sCss As String, ByVal sName As String) As String
-        For Each sDecl As String In If(sCss, String.Empty).Split(";"c)
-            Dim iColon As Integer = sDecl.IndexOf(":"c)
-            If iColon > 0 AndAlso String.Equals(sDecl.Substring(0, iColon).Trim(), sName, StringComparison.OrdinalIgnoreCase) Then Return sDecl.Substring(iColon + 1).Trim()
-        Next
-        Return String.Empty
-    End Function
-
     ''' <summary>The target style with the declarations of the source style whose names start with a prefix (all with none).</summary>
     Friend Shared Function MergeCss(ByVal sTarget As String, ByVal sSource As String, ByVal aPrefixes As String()) As String
         Dim sResult As String = sTarget
         If aPrefixes IsNot Nothing Then
             For Each sDecl As String In If(sTarget, String.Empty).Split(";"c)
                 Dim sName As String = sDecl.Split(":"c)(0).Trim()
-                If aPrefixes.Any(Function(p) sName.StartsWith(p, StringComparison.OrdinalIgnoreCase)) Then sResult = SetCssProperty(sResult, sName, String.Empty)
+                If aPrefixes.Any(Function(p) sName.StartsWith(p, StringComparison.OrdinalIgnoreCase)) Then sResult = SetCssValue(sResult, sName, String.Empty)
             Next
         Else
             sResult = String.Empty
@@ -1033,7 +1088,7 @@ Partial Friend Class NewsletterEditor
             If iColon <= 0 Then Continue For
             Dim sName As String = sDecl.Substring(0, iColon).Trim()
             If aPrefixes Is Nothing OrElse aPrefixes.Any(Function(p) sName.StartsWith(p, StringComparison.OrdinalIgnoreCase)) Then
-                sResult = SetCssProperty(sResult, sName, sDecl.Substring(iColon + 1).Trim())
+                sResult = SetCssValue(sResult, sName, sDecl.Substring(iColon + 1).Trim())
             End If
         Next
         Return sResult

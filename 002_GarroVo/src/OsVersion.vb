@@ -283,6 +283,16 @@ Partial Friend NotInheritable Class OsVersion
     End Property
 
     ''' <summary>
+    ''' True where the free edition's reminder to upgrade may be shown after the update check; it
+    ''' is shown on every system.
+    ''' </summary>
+    Public Shared ReadOnly Property IsNagEnabled As Boolean
+        Get
+            Return True
+        End Get
+    End Property
+
+    ''' <summary>
     ''' Return true if executing with emulated Windows server 2008 R2
     ''' </summary>
     Public Shared ReadOnly Property IsServerEmulated As Boolean

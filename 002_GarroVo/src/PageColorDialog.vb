@@ -39,7 +39,7 @@ Partial Class PageColorDialog
         Me.ccbPagecolor.SelectedColor = m_oHtml.PageColor
         Me.cboSplitMode.SplitId = AppUtilities.DefaultSplit
         Me.ResumeLayout(True)
-        m_snLastDpi = Me.DeviceDpi
+        m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
     End Sub
 
     Private Sub lblOk_MouseDown(sender As Object, e As MouseEventArgs) Handles lblOk.MouseDown

@@ -25,4 +25,10 @@ Friend Structure PreviewItem
     Public BlockPluginId As Integer
     Public BlockPluginTag As Integer
     Public IsImageGallery As Boolean
+    ''' <summary>An image of the gallery that is a video gets the video icon at VideoIconLocation.</summary>
+    Public IsVideo As Boolean
+    Public VideoIconLocation As Point
+    ''' <summary>An animated (multi-frame) image gets the overlay at GifOverlayLocation.</summary>
+    Public IsMultiFrame As Boolean
+    Public GifOverlayLocation As Point
 End Structure

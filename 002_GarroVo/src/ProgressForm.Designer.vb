@@ -7,4 +7,35 @@ Partial Class ProgressForm
 
     Friend WithEvents InfoLabel As System.Windows.Forms.Label
     Friend WithEvents ProgressStatusLabel As System.Windows.Forms.Label
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.InfoLabel = New System.Windows.Forms.Label()
+        Me.ProgressStatusLabel = New System.Windows.Forms.Label()
+        Me.SuspendLayout()
+        '
+        'InfoLabel
+        '
+        Me.InfoLabel.Name = "InfoLabel"
+        Me.InfoLabel.Dock = System.Windows.Forms.DockStyle.Fill
+        '
+        'ProgressStatusLabel
+        '
+        Me.ProgressStatusLabel.Name = "ProgressStatusLabel"
+        Me.ProgressStatusLabel.Dock = System.Windows.Forms.DockStyle.Bottom
+        '
+        'ProgressForm
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
+        Me.KeyPreview = True
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Controls.Add(Me.InfoLabel)
+        Me.Controls.Add(Me.ProgressStatusLabel)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+
 End Class

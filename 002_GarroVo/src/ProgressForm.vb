@@ -17,4 +17,19 @@ Partial Friend NotInheritable Class ProgressForm
 
     Private Declare Ansi Function SetWindowPos Lib "user32.dll" (ByVal hWnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
 
+    ''' <summary>A progress window over oOwner.</summary>
+    Public Sub New(ByVal oOwner As Form)
+        InitializeComponent()
+        Me.Owner = oOwner
+    End Sub
+
+    ''' <summary>Shows step iProg of iTotCount with the text sInfo.</summary>
+    Public Sub SetProgress(ByVal iProg As Integer, ByVal iTotCount As Integer, ByVal sInfo As String)
+        m_iProg = iProg
+        m_iTotCount = iTotCount
+        Me.InfoLabel.Text = sInfo
+        Me.ProgressStatusLabel.Text = If(iTotCount > 0, CStr(iProg) & " / " & CStr(iTotCount), String.Empty)
+        Me.Refresh()
+    End Sub
+
 End Class

@@ -67,6 +67,7 @@ Partial Class StockImagePickerForm
         tlpMain.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 120F))
         tlpMain.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100F))
         tlpMain.Controls.Add(pnlLeft, 0, 0)
+        tlpMain.Controls.Add(tlpTop, 1, 0)
         tlpMain.Controls.Add(PreviewPanelControl, 1, 1)
         tlpMain.Controls.Add(GifPictureBox, 1, 0)
         tlpMain.Controls.Add(EnterSearchTermLabel, 1, 1)
@@ -429,7 +430,7 @@ Partial Class StockImagePickerForm
     Friend picWatermark As PictureBox
     Friend tlpTop As TableLayoutPanel
     Friend picHelp As PictureBox
-    Friend picTitleClose As PictureBox
+    Friend WithEvents picTitleClose As PictureBox
     Friend lblTitle As Label
     Friend WithEvents PreviewPanelControl As AutoScrollPanel
     Friend WithEvents EnterSearchTermLabel As Label
@@ -439,8 +440,8 @@ Partial Class StockImagePickerForm
     Friend WithEvents GarroVoButton As ToolStripButton
     Friend WithEvents UnsplashButton As ToolStripButton
     Friend WithEvents BottomLayoutPanel As TableLayoutPanel
-    Friend lblOk As Label
-    Friend lblEsc As Label
+    Friend WithEvents lblOk As Label
+    Friend WithEvents lblEsc As Label
     Friend WithEvents ToolstripPanel As Panel
     Friend WithEvents PixabayButton As ToolStripButton
     Friend WithEvents MainImageSearchBox As GarroVo.ImageSearchBox

@@ -357,7 +357,7 @@ Partial Class StockImagePickerForm
     ''' rectangles worked out for drawing and hit testing. It owns the preview bitmap and the
     ''' animated preview, which Dispose releases.
     ''' </summary>
-    Private Class ImageThumbnail : Implements IDisposable
+    Friend Class ImageThumbnail : Implements IDisposable
         ''' <summary>
         ''' The values are explicit, so reordering the members does not change their numbers.
         ''' </summary>
@@ -720,7 +720,7 @@ Partial Class StockImagePickerForm
     ''' One search against one source. It carries its own result list, paging, column bottoms and
     ''' scroll position, so sessions for different sources do not share layout state.
     ''' </summary>
-    Private Class SearchSession : Implements IDisposable
+    Friend Class SearchSession : Implements IDisposable
         Private _Source As ImageThumbnail.ThumbnailSource
         Private _Results As List(Of ImageThumbnail)
         Private _Screen As List(Of ImageThumbnail)

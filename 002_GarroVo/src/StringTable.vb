@@ -29,4 +29,37 @@ Friend Module StringTable
         Return sText
     End Function
 
+    ' Named entries of the table (hidden strings that the code reads by name alone): no payload
+    ' comes with them, so, like an id alone, each gives an empty string.
+
+    Public ReadOnly Property qtyImg As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
+    Public ReadOnly Property txtNone As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
+    Public ReadOnly Property catOnline As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
+    Public ReadOnly Property catImage As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
+    Public ReadOnly Property btnEnabled As String
+        Get
+            Return String.Empty
+        End Get
+    End Property
+
 End Module

@@ -16,6 +16,58 @@ Friend Class FontSettings
     Private m_sUnsupportedCss As String
 
     ''' <summary>
+    ''' The settings as one line of text, which FontStyle reads back: size, fore and back colour
+    ''' (ARGB), effect and line height as numbers, then the family, separated by ";". Two fonts
+    ''' with the same settings give the same text.
+    ''' </summary>
+    Public ReadOnly Property FontText() As String
+        Get
+            Return String.Join(";", New String() {CStr(Size), CStr(Forecolor.ToArgb), CStr(Backcolor.ToArgb), CStr(CInt(Effect)), CStr(CInt(LineHeight)), Family})
+        End Get
+    End Property
+
+    ''' <summary>Takes the settings from text that FontText gave; text of another form leaves them as they are.</summary>
+    Public WriteOnly Property FontStyle() As String
+        Set(ByVal value As String)
+            Dim asPart As String() = If(value, String.Empty).Split(New Char() {";"c}, 6)
+            Dim aiValue(4) As Integer
+            If asPart.Length <> 6 Then Return
+            For i As Integer = 0 To 4
+                If Not Integer.TryParse(asPart(i), aiValue(i)) Then Return
+            Next
+            Size = aiValue(0)
+            Forecolor = Color.FromArgb(aiValue(1))
+            Backcolor = Color.FromArgb(aiValue(2))
+            Effect = CType(aiValue(3), Drawing.FontStyle)
+            LineHeight = CType(aiValue(4), LineHeightStep)
+            Family = asPart(5)
+        End Set
+    End Property
+
+    ''' <summary>A style list names its layers by their text (FontText): takes the settings from it, as FontStyle.</summary>
+    Public WriteOnly Property LayerName() As String
+        Set(ByVal value As String)
+            FontStyle = value
+        End Set
+    End Property
+
+    ''' <summary>Takes every setting of oSource (guo does the same).</summary>
+    Public Sub CopyFrom(ByVal oSource As FontSettings)
+        If oSource Is Nothing Then Return
+        Size = oSource.Size
+        Family = oSource.Family
+        Forecolor = oSource.Forecolor
+        Backcolor = oSource.Backcolor
+        Effect = oSource.Effect
+        LineHeight = oSource.LineHeight
+        m_sUnsupportedCss = oSource.m_sUnsupportedCss
+    End Sub
+
+    Public Sub guo(ByVal oSource As FontSettings)
+        CopyFrom(oSource)
+    End Sub
+
+    ''' <summary>
     ''' Values count steps around Normal = 0 rather than percentages. Less25Percent is -2, not -25
     ''' or -20.
     ''' </summary>
@@ -318,6 +370,62 @@ Friend Class ElementContent
 
 #End Region
 
+#Region "Image, link and video"
+
+    ''' <summary>The file the image shows (its src); empty for an image without a picture.</summary>
+    Public ReadOnly Property kzd() As String
+        Get
+            Return If(m_sImgFile, String.Empty)
+        End Get
+    End Property
+
+    ''' <summary>The address the image links to; empty for none.</summary>
+    Public ReadOnly Property kzm() As String
+        Get
+            Return If(_Link, String.Empty)
+        End Get
+    End Property
+
+    ''' <summary>The video the image stands for (its data-video attribute); empty for none.</summary>
+    Public ReadOnly Property VideoKeyframes() As String
+        Get
+            Return If(m_oImage Is Nothing, String.Empty, String.Empty & m_oImage.GetAttribute("data-video"))
+        End Get
+    End Property
+
+    ''' <summary>Where the image stands: ImageLeftAlign puts it at the left (True) or the right side.</summary>
+    Public ReadOnly Property Layout() As ImageLayout
+        Get
+            Return New ImageLayout(Me)
+        End Get
+    End Property
+
+    ''' <summary>The HTML of the image with its settings written in (as Html), as it is dropped elsewhere.</summary>
+    Public ReadOnly Property ImageOutput() As String
+        Get
+            Return Html
+        End Get
+    End Property
+
+    Public Class ImageLayout
+        Private ReadOnly m_oOwner As ElementContent
+
+        Friend Sub New(ByVal oOwner As ElementContent)
+            m_oOwner = oOwner
+        End Sub
+
+        Public Property ImageLeftAlign() As Boolean
+            Get
+                Return m_oOwner.kzk <> NewsletterEditor.Alignment.Right AndAlso m_oOwner.kzk <> NewsletterEditor.Alignment.FloatRight
+            End Get
+            Set(ByVal value As Boolean)
+                m_oOwner.kzk = If(value, NewsletterEditor.Alignment.Left, NewsletterEditor.Alignment.Right)
+            End Set
+        End Property
+    End Class
+
+#End Region
+
     ''' <summary>
     ''' Html is 0, so a new item defaults to Html.
     ''' </summary>
@@ -387,6 +495,54 @@ Friend Class BorderSettings2
     Private _Width As String
     Public Margins As Padding
     Private m_sFixedStyles As String
+
+    Public Property BorderStyle() As BorderSettings.BorderLineStyle
+        Get
+            Return _BorderStyle
+        End Get
+        Set(ByVal value As BorderSettings.BorderLineStyle)
+            _BorderStyle = value
+        End Set
+    End Property
+
+    Public Property BorderColor() As Color
+        Get
+            Return _BorderColor
+        End Get
+        Set(ByVal value As Color)
+            _BorderColor = value
+        End Set
+    End Property
+
+    Public Property BorderSize() As Integer
+        Get
+            Return _BorderSize
+        End Get
+        Set(ByVal value As Integer)
+            _BorderSize = value
+        End Set
+    End Property
+
+    Public Property BackColor() As Color
+        Get
+            Return _BackColor
+        End Get
+        Set(ByVal value As Color)
+            _BackColor = value
+        End Set
+    End Property
+
+    ''' <summary>Takes every setting of oSource (the image style dialog works on a copy).</summary>
+    Public Sub CopyFrom(ByVal oSource As BorderSettings2)
+        If oSource Is Nothing Then Return
+        _BorderStyle = oSource._BorderStyle
+        _BorderColor = oSource._BorderColor
+        _BorderSize = oSource._BorderSize
+        _BackColor = oSource._BackColor
+        _Width = oSource._Width
+        Margins = oSource.Margins
+        m_sFixedStyles = oSource.m_sFixedStyles
+    End Sub
 
 End Class
 

@@ -34,4 +34,113 @@ Partial Class TemplateDetailsForm
     Friend cboVersion As System.Windows.Forms.ComboBox
     Friend WithEvents ChkHighlight As System.Windows.Forms.CheckBox
     Friend WithEvents BtnHighlightReset As System.Windows.Forms.Button
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.txtName = New System.Windows.Forms.TextBox()
+        Me.txtDescription = New System.Windows.Forms.TextBox()
+        Me.txtKeyWords = New System.Windows.Forms.TextBox()
+        Me.BtnSave = New System.Windows.Forms.Button()
+        Me.BtnEsc = New System.Windows.Forms.Button()
+        Me.cboCategory = New System.Windows.Forms.ComboBox()
+        Me.PicPreview = New System.Windows.Forms.PictureBox()
+        Me.ofdImage = New System.Windows.Forms.OpenFileDialog()
+        Me.nudSorting = New System.Windows.Forms.NumericUpDown()
+        Me.chkNew = New System.Windows.Forms.CheckBox()
+        Me.dtpDate = New System.Windows.Forms.DateTimePicker()
+        Me.cboVersion = New System.Windows.Forms.ComboBox()
+        Me.ChkHighlight = New System.Windows.Forms.CheckBox()
+        Me.BtnHighlightReset = New System.Windows.Forms.Button()
+        Me.SuspendLayout()
+        '
+        'txtName
+        '
+        Me.txtName.Name = "txtName"
+        Me.txtName.Dock = System.Windows.Forms.DockStyle.Fill
+        '
+        'txtDescription
+        '
+        Me.txtDescription.Name = "txtDescription"
+        Me.txtDescription.Dock = System.Windows.Forms.DockStyle.Fill
+        '
+        'txtKeyWords
+        '
+        Me.txtKeyWords.Name = "txtKeyWords"
+        Me.txtKeyWords.Dock = System.Windows.Forms.DockStyle.Fill
+        '
+        'BtnSave
+        '
+        Me.BtnSave.Name = "BtnSave"
+        Me.BtnSave.Dock = System.Windows.Forms.DockStyle.Fill
+        '
+        'BtnEsc
+        '
+        Me.BtnEsc.Name = "BtnEsc"
+        Me.BtnEsc.Dock = System.Windows.Forms.DockStyle.Fill
+        '
+        'cboCategory
+        '
+        Me.cboCategory.Name = "cboCategory"
+        Me.cboCategory.Dock = System.Windows.Forms.DockStyle.Fill
+        '
+        'PicPreview
+        '
+        Me.PicPreview.Name = "PicPreview"
+        Me.PicPreview.Size = New System.Drawing.Size(16, 16)
+        '
+        'nudSorting
+        '
+        Me.nudSorting.Name = "nudSorting"
+        Me.nudSorting.Dock = System.Windows.Forms.DockStyle.Fill
+        '
+        'chkNew
+        '
+        Me.chkNew.Name = "chkNew"
+        Me.chkNew.AutoSize = True
+        '
+        'dtpDate
+        '
+        Me.dtpDate.Name = "dtpDate"
+        Me.dtpDate.Dock = System.Windows.Forms.DockStyle.Fill
+        '
+        'cboVersion
+        '
+        Me.cboVersion.Name = "cboVersion"
+        Me.cboVersion.Dock = System.Windows.Forms.DockStyle.Fill
+        '
+        'ChkHighlight
+        '
+        Me.ChkHighlight.Name = "ChkHighlight"
+        Me.ChkHighlight.AutoSize = True
+        '
+        'BtnHighlightReset
+        '
+        Me.BtnHighlightReset.Name = "BtnHighlightReset"
+        Me.BtnHighlightReset.Dock = System.Windows.Forms.DockStyle.Fill
+        '
+        'TemplateDetailsForm
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
+        Me.KeyPreview = True
+        Me.ShowInTaskbar = False
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Controls.Add(Me.txtName)
+        Me.Controls.Add(Me.txtDescription)
+        Me.Controls.Add(Me.txtKeyWords)
+        Me.Controls.Add(Me.BtnSave)
+        Me.Controls.Add(Me.BtnEsc)
+        Me.Controls.Add(Me.cboCategory)
+        Me.Controls.Add(Me.PicPreview)
+        Me.Controls.Add(Me.nudSorting)
+        Me.Controls.Add(Me.chkNew)
+        Me.Controls.Add(Me.dtpDate)
+        Me.Controls.Add(Me.cboVersion)
+        Me.Controls.Add(Me.ChkHighlight)
+        Me.Controls.Add(Me.BtnHighlightReset)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+
 End Class

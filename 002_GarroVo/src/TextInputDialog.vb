@@ -42,14 +42,14 @@ Partial Friend Class TextInputDialog
     Me.lblDescription.Text = m_sDescription
     Me.TextBox1.Text = m_sInitText
 
-    ' Start from the 96 dpi design baseline while layout is suspended; the real DeviceDpi replaces
+    ' Start from the 96 dpi design baseline while layout is suspended; the screen's dpi (CurrentAutoScaleDimensions; Mono has no DeviceDpi) replaces
     ' it after ResumeLayout.
     Me.m_snLastDpi = 96
 
     Me.ResumeLayout(True)
 
     'sets a reference point to handle future screen dpi resolution changes
-    Me.m_snLastDpi = Me.DeviceDpi
+    Me.m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
 
     'set the focus to ok button
     Me.ActiveControl = Me.OkLabel

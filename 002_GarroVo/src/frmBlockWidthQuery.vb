@@ -78,7 +78,7 @@ Partial Friend Class frmBlockWidthQuery
     End Property
 
     Private Sub frmBlockWidthQuery_Load(sender As Object, e As EventArgs) Handles Me.Load
-        m_snLastDpi = Me.DeviceDpi
+        m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
         m_penOuter = New Pen(Color.DimGray)
         m_penOuterSel = New Pen(Color.RoyalBlue, 2)
         m_brSelected = New SolidBrush(Color.LightSteelBlue)

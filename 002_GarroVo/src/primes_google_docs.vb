@@ -140,7 +140,7 @@ Partial Class ElementRegistry
     ''' Each key maps to one ElementCollection, and Dictionary.Add throws if the key is already
     ''' present.
     ''' </summary>
-    Private m_lstKeyAndComposit As Dictionary(Of String, ElementCollection)
+    Private m_lstKeyAndComposit As New Dictionary(Of String, ElementCollection)
     Private m_sLoadingParentProgressMessage As String
     Private _LoadingParent As IJournalWriter
 
@@ -160,5 +160,153 @@ Partial Class ElementRegistry
         m_bDisposed = True
     End Sub
 #End Region
+
+End Class
+
+Partial Class PreviewImage
+
+    Friend Sub New(ByVal abStream As Byte())
+        m_abStream = abStream
+    End Sub
+
+    ''' <summary>The picture's file bytes.</summary>
+    Friend ReadOnly Property Stream() As Byte()
+        Get
+            Return m_abStream
+        End Get
+    End Property
+
+End Class
+
+Partial Class ElementCollection
+
+    Public Sub New()
+        m_oElements = New Collection
+    End Sub
+
+    ''' <summary>
+    ''' The composit as an XML element under key sKey: its size, zoom and the flat picture (its
+    ''' file bytes in base64). FromXml reads it back.
+    ''' </summary>
+    Friend Function ToXml(ByVal sKey As String) As XElement
+        Return New XElement("composit", New XAttribute("key", If(sKey, String.Empty)), New XAttribute("width", _Width), New XAttribute("height", _Height), New XAttribute("zoom", m_iZoom),
+                            If(m_oFlatImage Is Nothing OrElse m_oFlatImage.Stream Is Nothing, String.Empty, Convert.ToBase64String(m_oFlatImage.Stream)))
+    End Function
+
+    Friend Shared Function FromXml(ByVal oXml As XElement) As ElementCollection
+        Dim oComposit As New ElementCollection
+        oComposit._Width = CInt(oXml.Attribute("width"))
+        oComposit._Height = CInt(oXml.Attribute("height"))
+        oComposit.m_iZoom = CInt(oXml.Attribute("zoom"))
+        If oXml.Value <> String.Empty Then oComposit.m_oFlatImage = New PreviewImage(Convert.FromBase64String(oXml.Value))
+        Return oComposit
+    End Function
+
+    ''' <summary>The composit alone as XML bytes (UTF-8), as the registry keeps it.</summary>
+    Public ReadOnly Property JS_ImageDataBytes() As Byte()
+        Get
+            Return System.Text.Encoding.UTF8.GetBytes(ToXml(String.Empty).ToString(SaveOptions.DisableFormatting))
+        End Get
+    End Property
+
+End Class
+
+Partial Class ElementRegistry
+
+    ''' <summary>The composit kept under sKey; Nothing when there is none.</summary>
+    Default Public ReadOnly Property Item(ByVal sKey As String) As ElementCollection
+        Get
+            Dim oComposit As ElementCollection = Nothing
+            If sKey IsNot Nothing Then m_lstKeyAndComposit.TryGetValue(sKey, oComposit)
+            Return oComposit
+        End Get
+    End Property
+
+    Public Function Contains(ByVal sKey As String) As Boolean
+        Return sKey IsNot Nothing AndAlso m_lstKeyAndComposit.ContainsKey(sKey)
+    End Function
+
+    ''' <summary>Keeps oComposit under sKey, in place of the one kept there before.</summary>
+    Public Sub Add(ByVal sKey As String, ByVal oComposit As ElementCollection)
+        If String.IsNullOrEmpty(sKey) OrElse oComposit Is Nothing Then Return
+        If m_lstKeyAndComposit.ContainsKey(sKey) AndAlso m_lstKeyAndComposit(sKey) IsNot oComposit Then m_lstKeyAndComposit(sKey).Dispose()
+        m_lstKeyAndComposit(sKey) = oComposit
+    End Sub
+
+    ''' <summary>Takes the composit under sKey out of the registry without disposing it (it is kept elsewhere).</summary>
+    Public Sub Detach(ByVal sKey As String)
+        If sKey IsNot Nothing Then m_lstKeyAndComposit.Remove(sKey)
+    End Sub
+
+    ''' <summary>The border colour that the composits get for Outlook (mso) where a block merges its borders.</summary>
+    Public Property MergeMsoBorder As String = String.Empty
+
+    ''' <summary>
+    ''' The registry as XML bytes (UTF-8): every composit under its key, in the order of the keys,
+    ''' so that two registries that hold the same give the same bytes. Snapshot reads them back.
+    ''' </summary>
+    Public ReadOnly Property Data() As Byte()
+        Get
+            Dim oXml As New XElement("composits", New XAttribute("msoborder", If(MergeMsoBorder, String.Empty)))
+            For Each sKey As String In m_lstKeyAndComposit.Keys.OrderBy(Function(k) k, StringComparer.Ordinal)
+                oXml.Add(m_lstKeyAndComposit(sKey).ToXml(sKey))
+            Next
+            Return System.Text.Encoding.UTF8.GetBytes(oXml.ToString(SaveOptions.DisableFormatting))
+        End Get
+    End Property
+
+    ''' <summary>Puts the registry back as Data gave it (an undo step): the composits kept now are dropped.</summary>
+    Public WriteOnly Property Snapshot() As Byte()
+        Set(ByVal value As Byte())
+            For Each oComposit As ElementCollection In m_lstKeyAndComposit.Values
+                oComposit.Dispose()
+            Next
+            m_lstKeyAndComposit.Clear()
+            Dim oXml As XElement = AddFrom(value)
+            MergeMsoBorder = If(oXml Is Nothing, String.Empty, CStr(oXml.Attribute("msoborder")))
+        End Set
+    End Property
+
+    ''' <summary>Adds the composits of abData (as Data gives) to those kept; returns the XML read, Nothing for no data.</summary>
+    Public Function AddFrom(ByVal abData As Byte()) As XElement
+        If abData Is Nothing OrElse abData.Length = 0 Then Return Nothing
+        Dim oXml As XElement = XElement.Parse(System.Text.Encoding.UTF8.GetString(abData))
+        For Each oItem As XElement In oXml.Elements("composit")
+            Add(CStr(oItem.Attribute("key")), ElementCollection.FromXml(oItem))
+        Next
+        Return oXml
+    End Function
+
+    ' The callers read the same snapshot (Data) under these names.
+
+    Public ReadOnly Property iqu() As Byte()
+        Get
+            Return Data
+        End Get
+    End Property
+
+    Public ReadOnly Property baUndoSrcImage() As Byte()
+        Get
+            Return Data
+        End Get
+    End Property
+
+    Public ReadOnly Property ImageData() As Byte()
+        Get
+            Return Data
+        End Get
+    End Property
+
+    Public ReadOnly Property JS_ImageDataBytes() As Byte()
+        Get
+            Return Data
+        End Get
+    End Property
+
+    Public ReadOnly Property WorkingBuffer() As Byte()
+        Get
+            Return Data
+        End Get
+    End Property
 
 End Class

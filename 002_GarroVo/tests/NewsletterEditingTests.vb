@@ -37,10 +37,10 @@ Public Class NewsletterEditingTests
         Dim sTarget As String = "border-left: 1px solid red; padding: 4px; background-color: #fff"
         Dim sSource As String = "border-top: 2px dotted blue; padding: 9px"
         Dim sResult As String = NewsletterEditor.MergeCss(sTarget, sSource, NewsletterEditor.StylePartOf(NewsletterEditor.StyleOption.StyleBorders))
-        Assert.Equal("2px dotted blue", NewsletterEditor.CssProperty(sResult, "border-top"))
-        Assert.Equal(String.Empty, NewsletterEditor.CssProperty(sResult, "border-left"))
-        Assert.Equal("4px", NewsletterEditor.CssProperty(sResult, "padding"))
-        Assert.Equal("#fff", NewsletterEditor.CssProperty(sResult, "background-color"))
+        Assert.Equal("2px dotted blue", NewsletterEditor.CssValue(sResult, "border-top"))
+        Assert.Equal(String.Empty, NewsletterEditor.CssValue(sResult, "border-left"))
+        Assert.Equal("4px", NewsletterEditor.CssValue(sResult, "padding"))
+        Assert.Equal("#fff", NewsletterEditor.CssValue(sResult, "background-color"))
     End Sub
 
     <Fact>
