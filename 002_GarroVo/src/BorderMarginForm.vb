@@ -65,4 +65,75 @@ Friend Class BorderMarginForm
 #End Region 'Resources
 #End Region 'Event Handlers
 
+#Region "Constructor"
+    ''' <summary>Edits a copy of the image style oStyle: its border and margins. OK hands the copy back (kih).</summary>
+    Public Sub New(ByVal oStyle As BorderSettings2)
+        InitializeComponent()
+        m_oImgStyle = New BorderSettings2
+        m_oImgStyle.CopyFrom(oStyle)
+    End Sub
+
+    Private m_oResult As BorderSettings2
+
+    ''' <summary>The image style OK took; Nothing after Cancel.</summary>
+    Public ReadOnly Property kih() As BorderSettings2
+        Get
+            Return m_oResult
+        End Get
+    End Property
+#End Region 'Constructor
+
+#Region "Dialog"
+    Private Sub BorderMarginForm_Load(sender As Object, e As EventArgs) Handles Me.Load
+        m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
+        For Each eStyle As BorderSettings.BorderLineStyle In {BorderSettings.BorderLineStyle.Hidden, BorderSettings.BorderLineStyle.Solid, BorderSettings.BorderLineStyle.Dotted, BorderSettings.BorderLineStyle.Dashed}
+            Me.ImcBorderStyle.Items.Add(New FontListItem(eStyle.ToString) With {.Tag = eStyle})
+        Next
+        Me.ImcBorderStyle.DropDownStyle = ComboBoxStyle.DropDownList
+        For Each oNud As NumericUpDown In {Me.NudBorderSize, Me.NudMarginTop, Me.NudMarginLeft, Me.NudMarginBottom, Me.NudMarginRight}
+            oNud.Maximum = 100
+        Next
+        With m_oImgStyle
+            For Each oItem As FontListItem In Me.ImcBorderStyle.Items
+                If CType(oItem.Tag, BorderSettings.BorderLineStyle) = .BorderStyle Then Me.ImcBorderStyle.SelectedItem = oItem
+            Next
+            Me.BorderColorBox.SelectedColor = .BorderColor
+            Me.NudBorderSize.Value = Math.Min(100, Math.Max(0, .BorderSize))
+            Me.NudMarginTop.Value = Math.Min(100, Math.Max(0, .Margins.Top))
+            Me.NudMarginLeft.Value = Math.Min(100, Math.Max(0, .Margins.Left))
+            Me.NudMarginBottom.Value = Math.Min(100, Math.Max(0, .Margins.Bottom))
+            Me.NudMarginRight.Value = Math.Min(100, Math.Max(0, .Margins.Right))
+            ' One margin for all sides while they are equal.
+            Me.ChkMargin.Checked = (.Margins.All >= 0)
+        End With
+        m_bLoaded = True
+    End Sub
+
+    ''' <summary>With one margin for all sides, the top margin sets the others.</summary>
+    Private Sub NudMarginTop_ValueChanged(sender As Object, e As EventArgs) Handles NudMarginTop.ValueChanged, ChkMargin.CheckedChanged
+        If Not m_bLoaded OrElse Not Me.ChkMargin.Checked Then Return
+        Me.NudMarginLeft.Value = Me.NudMarginTop.Value
+        Me.NudMarginBottom.Value = Me.NudMarginTop.Value
+        Me.NudMarginRight.Value = Me.NudMarginTop.Value
+    End Sub
+
+    Private Sub lblOk_MouseDown(sender As Object, e As MouseEventArgs) Handles lblOk.MouseDown
+        With m_oImgStyle
+            Dim oItem As FontListItem = TryCast(Me.ImcBorderStyle.SelectedItem, FontListItem)
+            If oItem IsNot Nothing Then .BorderStyle = CType(oItem.Tag, BorderSettings.BorderLineStyle)
+            .BorderColor = Me.BorderColorBox.SelectedColor
+            .BorderSize = CInt(Me.NudBorderSize.Value)
+            .Margins = New Padding(CInt(Me.NudMarginLeft.Value), CInt(Me.NudMarginTop.Value), CInt(Me.NudMarginRight.Value), CInt(Me.NudMarginBottom.Value))
+        End With
+        m_oResult = m_oImgStyle
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub lblEsc_MouseDown(sender As Object, e As MouseEventArgs) Handles lblEsc.MouseDown, picTitleClose.MouseDown
+        Me.DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
+#End Region 'Dialog
+
 End Class

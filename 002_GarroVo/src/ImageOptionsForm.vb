@@ -32,5 +32,93 @@ Friend Class ImageOptionsForm
 		End Get
 	End Property
 
+	''' <summary>
+	''' Edits the social bar oSocial: the look of its icons. OK writes into oSocial; Cancel leaves it.
+	''' tPreviewBackcolor is the colour behind the bar; bViewURL: the links show as addresses, not as
+	''' the preview (the editor keeps that choice, jyb, for next time).
+	''' </summary>
+	Public Sub New(ByVal oSocial As ContentTransform, ByVal tPreviewBackcolor As Color, ByVal bViewURL As Boolean)
+		InitializeComponent()
+		m_oSocial = oSocial
+		m_tPreviewBackcolor = tPreviewBackcolor
+		m_bViewURL = bViewURL
+	End Sub
+
+	''' <summary>Whether the links showed as addresses when the dialog closed.</summary>
+	Public ReadOnly Property jyb As Boolean
+		Get
+			Return m_bViewURL
+		End Get
+	End Property
+
+	Private Sub ImageOptionsForm_Load(sender As Object, e As EventArgs) Handles Me.Load
+		m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
+		Me._cboSize.DropDownStyle = ComboBoxStyle.DropDownList
+		For Each eSize As IconSettings.IconSizeOption In [Enum].GetValues(GetType(IconSettings.IconSizeOption))
+			Me._cboSize.Items.Add(eSize)
+		Next
+		Me._cboScheme.DropDownStyle = ComboBoxStyle.DropDownList
+		For Each eScheme As IconSettings.IconColorScheme In [Enum].GetValues(GetType(IconSettings.IconColorScheme))
+			Me._cboScheme.Items.Add(eScheme)
+		Next
+		Me._tkbRoundness.Minimum = 0
+		Me._tkbRoundness.Maximum = 50
+		For Each oNud As NumericUpDown In {Me._nudGap, Me._nudMarginTop, Me._nudMarginLeft, Me._nudMarginBottom, Me._nudMarginRight}
+			oNud.Maximum = 200
+		Next
+		With m_oSocial.Style
+			Me._cboSize.SelectedItem = .Size
+			Me._cboScheme.SelectedItem = .ColorScheme
+			Me._ccbOverlay.SelectedColor = .ColorOverlay
+			Me._nudGap.Value = Math.Max(0, Math.Min(200, .Spacing))
+			Me._tkbRoundness.Value = Math.Max(0, Math.Min(50, .Roundness))
+			Me._nudMarginTop.Value = Math.Max(0, Math.Min(200, .OuterMargins.Top))
+			Me._nudMarginLeft.Value = Math.Max(0, Math.Min(200, .OuterMargins.Left))
+			Me._nudMarginBottom.Value = Math.Max(0, Math.Min(200, .OuterMargins.Bottom))
+			Me._nudMarginRight.Value = Math.Max(0, Math.Min(200, .OuterMargins.Right))
+			Me._chkMargin.Checked = (.OuterMargins.All >= 0)
+		End With
+		Me.pnlPreview.BackColor = m_tPreviewBackcolor
+		ShowLinkView()
+		m_bLoaded = True
+	End Sub
+
+	''' <summary>The links show as addresses (m_bViewURL) or as the preview.</summary>
+	Private Sub ShowLinkView()
+		Me._lblLinkUrl.Font = New Font(Me._lblLinkUrl.Font, If(m_bViewURL, FontStyle.Bold, FontStyle.Regular))
+		Me._lblLinkTitles.Font = New Font(Me._lblLinkTitles.Font, If(m_bViewURL, FontStyle.Regular, FontStyle.Bold))
+		Me.pnlPreview.Visible = Not m_bViewURL
+	End Sub
+
+	Private Sub LinkView_Click(sender As Object, e As EventArgs) Handles _lblLinkUrl.Click, _lblLinkTitles.Click
+		m_bViewURL = (sender Is Me._lblLinkUrl)
+		ShowLinkView()
+	End Sub
+
+	''' <summary>With one margin for all sides, the top margin sets the others.</summary>
+	Private Sub _nudMarginTop_ValueChanged(sender As Object, e As EventArgs) Handles _nudMarginTop.ValueChanged, _chkMargin.CheckedChanged
+		If Not m_bLoaded OrElse Not Me._chkMargin.Checked Then Return
+		Me._nudMarginLeft.Value = Me._nudMarginTop.Value
+		Me._nudMarginBottom.Value = Me._nudMarginTop.Value
+		Me._nudMarginRight.Value = Me._nudMarginTop.Value
+	End Sub
+
+	Private Sub lblOk_MouseDown(sender As Object, e As MouseEventArgs) Handles lblOk.MouseDown
+		With m_oSocial.Style
+			If Me._cboSize.SelectedItem IsNot Nothing Then .Size = CType(Me._cboSize.SelectedItem, IconSettings.IconSizeOption)
+			If Me._cboScheme.SelectedItem IsNot Nothing Then .ColorScheme = CType(Me._cboScheme.SelectedItem, IconSettings.IconColorScheme)
+			.ColorOverlay = Me._ccbOverlay.SelectedColor
+			.Spacing = CInt(Me._nudGap.Value)
+			.Roundness = Me._tkbRoundness.Value
+			.OuterMargins = New Padding(CInt(Me._nudMarginLeft.Value), CInt(Me._nudMarginTop.Value), CInt(Me._nudMarginRight.Value), CInt(Me._nudMarginBottom.Value))
+		End With
+		Me.DialogResult = DialogResult.OK
+		Me.Close()
+	End Sub
+
+	Private Sub lblEsc_MouseDown(sender As Object, e As MouseEventArgs) Handles lblEsc.MouseDown, picTitleClose.MouseDown
+		Me.DialogResult = DialogResult.Cancel
+		Me.Close()
+	End Sub
 
 End Class

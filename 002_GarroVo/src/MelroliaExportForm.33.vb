@@ -394,9 +394,9 @@ Partial Friend Class MelroliaExportForm
         End If
 
         MainToolTip.OwnerDraw = True
-        LibrariesElements.Kind = ElementTypes.HeaderKind.Library
-        StylesElements.Kind = ElementTypes.HeaderKind.Style
-        jai.Kind = ElementTypes.HeaderKind.Selector
+        LibrariesElements.kjb = ElementTypes.HeaderKind.Library
+        StylesElements.kjb = ElementTypes.HeaderKind.Style
+        jai.kjb = ElementTypes.HeaderKind.Selector
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.templatewizardinterface,,", New String() {}), False)
 

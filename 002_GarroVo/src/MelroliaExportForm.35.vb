@@ -15,7 +15,7 @@ Partial Friend Class MelroliaExportForm
             If Document IsNot Nothing Then
                 Document.Close()
             End If
-            LibrariesElements.SelectedKind = ElementTypes.ElementKind.None
+            LibrariesElements.kjc = ElementTypes.ElementKind.None
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 61192), "", False)
         End Try

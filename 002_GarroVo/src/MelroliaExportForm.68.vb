@@ -28,7 +28,7 @@ Partial Friend Class MelroliaExportForm
                 Document.kun = m_sNextTabSelection
             End If
 
-            Select Case m.kjn
+            Select Case m.Area
                 Case ElementTypes.ElementKind.Block
                     If m_sNextTabSelection.StartsWith(CS_ELEMENT_ID_BACKGROUND) Then
                         ApplyEditTarget(False)

@@ -216,7 +216,7 @@ Partial Friend Class MelroliaExportForm
                         tailText = tailText.Substring(ia)
                         Dim ignore As Integer = CInt(Val(tailText.Substring(marker.Length)))
                         If (ignore = 0) Then GoTo try_bytes
-                        payloadLen = fileLength - Len(tailText) - ignore - 1
+                        payloadLen = fileLength - tailText.Length - ignore - 1
                         ReDim m(payloadLen)
                         s.Position = 0 : s.Read(m, 0, payloadLen + 1)
                     End Using
@@ -250,7 +250,7 @@ earlyExit:
                     tailText = tailText.Substring(ia)
                     Dim ignore As Integer = CInt(Val(tailText.Substring(marker.Length)))
                     If (ignore = 0) Then GoTo try_bytes
-                    payloadLen = data.Length - Len(tailText) - ignore - 1
+                    payloadLen = data.Length - tailText.Length - ignore - 1
                     ReDim m(payloadLen)
                     s.Position = 0 : s.Read(m, 0, payloadLen + 1)
                 End Using

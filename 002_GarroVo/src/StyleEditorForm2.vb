@@ -21,4 +21,165 @@ Friend Class StyleEditorForm2
     Public ReadOnly Property InitialStyle As BlockStyle
 
     Private ReadOnly Property PreviewContent As ButtonElement
+
+    ''' <summary>The working copy that the controls edit; OK hands it back (khq).</summary>
+    Private m_oStyle As BlockStyle
+    Private m_oResult As BlockStyle
+
+    ''' <summary>Edits a copy of the button style oStyle; the style given stays as it is.</summary>
+    Public Sub New(ByVal oStyle As BlockStyle)
+        InitializeComponent()
+        InitialStyle = oStyle
+        m_oInitStyle = oStyle
+        m_oStyle = New BlockStyle
+        m_oStyle.CopyFrom(oStyle)
+        If m_oStyle.BorderStyle Is Nothing Then m_oStyle.BorderStyle = New BorderSettings
+        If m_oStyle.TitleStyle Is Nothing Then m_oStyle.TitleStyle = New FontSettings
+        If m_oStyle.SubtitleStyle Is Nothing Then m_oStyle.SubtitleStyle = New FontSettings
+    End Sub
+
+    ''' <summary>The button style OK took; Nothing after Cancel.</summary>
+    Public ReadOnly Property khq As BlockStyle
+        Get
+            Return m_oResult
+        End Get
+    End Property
+
+    Private Shared Sub Fill(ByVal oBox As ComboBox, ByVal oValues As IEnumerable)
+        oBox.DropDownStyle = ComboBoxStyle.DropDownList
+        For Each o As Object In oValues
+            oBox.Items.Add(o)
+        Next
+    End Sub
+
+    Private Shared Function Clamp(ByVal oNud As NumericUpDown, ByVal iValue As Integer) As Decimal
+        Return Math.Max(oNud.Minimum, Math.Min(oNud.Maximum, CDec(iValue)))
+    End Function
+
+    Private Shared Function EffectOf(ByVal oSel As FontStyleSelector) As FontStyle
+        Dim e As FontStyle = FontStyle.Regular
+        If oSel.Bold Then e = e Or FontStyle.Bold
+        If oSel.Italic Then e = e Or FontStyle.Italic
+        If oSel.Underline Then e = e Or FontStyle.Underline
+        If oSel.Strike Then e = e Or FontStyle.Strikeout
+        Return e
+    End Function
+
+    Private Shared Sub ShowEffect(ByVal oSel As FontStyleSelector, ByVal e As FontStyle)
+        oSel.Bold = (e And FontStyle.Bold) <> 0
+        oSel.Italic = (e And FontStyle.Italic) <> 0
+        oSel.Underline = (e And FontStyle.Underline) <> 0
+        oSel.Strike = (e And FontStyle.Strikeout) <> 0
+    End Sub
+
+    Private Sub StyleEditorForm2_Load(sender As Object, e As EventArgs) Handles Me.Load
+        m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
+        For Each oNud As NumericUpDown In {Me.BorderSizeBox, Me.RoundnessBox, Me.MarginTopBox, Me.MarginLeftBox, Me.MarginBottomBox, Me.MarginRightBox, Me.InnerMarginHBox, Me.InnerMarginVBox, Me.IconDistanceBox, Me.IconSizeBox, Me.TextSpacingBox}
+            oNud.Maximum = 200
+        Next
+        For Each eStyle As BorderSettings.BorderLineStyle In {BorderSettings.BorderLineStyle.Hidden, BorderSettings.BorderLineStyle.Solid, BorderSettings.BorderLineStyle.Dotted, BorderSettings.BorderLineStyle.Dashed}
+            Me.BorderStyleCombo.Items.Add(New FontListItem(eStyle.ToString) With {.Tag = eStyle})
+        Next
+        Me.BorderStyleCombo.DropDownStyle = ComboBoxStyle.DropDownList
+        Dim aiSizes As Integer() = Enumerable.Range(8, 41).ToArray
+        Fill(Me.TitleFontSizeBox, aiSizes) : Fill(Me.SubtitleFontSizeBox, aiSizes)
+        Fill(Me.EffectBox, [Enum].GetValues(GetType(BlockStyle.TitleEffect)))
+        Fill(Me.TitleAntiAliasBox, [Enum].GetValues(GetType(BlockStyle.AntialiasMode)))
+        Fill(Me.SubtitleAntiAliasBox, [Enum].GetValues(GetType(BlockStyle.AntialiasMode)))
+        Fill(Me.TextAlignBox, [Enum].GetValues(GetType(BlockStyle.TextAlignment)))
+        Fill(Me.IconPositionBox, [Enum].GetValues(GetType(BlockStyle.IconSide)))
+        For Each oFamily As FontFamily In FontFamily.Families
+            Me.TitleFontCombo.Items.Add(New FontListItem(oFamily.Name, True))
+            Me.SubtitleFontCombo.Items.Add(New FontListItem(oFamily.Name, True))
+        Next
+
+        With m_oStyle
+            For Each oItem As FontListItem In Me.BorderStyleCombo.Items
+                If CType(oItem.Tag, BorderSettings.BorderLineStyle) = .BorderStyle.BorderStyle Then Me.BorderStyleCombo.SelectedItem = oItem
+            Next
+            Me.BorderColorPicker.SelectedColor = .BorderStyle.BorderColor
+            Me.BorderSizeBox.Value = Clamp(Me.BorderSizeBox, .BorderStyle.BorderSize)
+            Me.RoundnessBox.Value = Clamp(Me.RoundnessBox, .BorderStyle.Roundness)
+            Me.InnerMarginHBox.Value = Clamp(Me.InnerMarginHBox, .BorderStyle.MarginHorizontal)
+            Me.InnerMarginVBox.Value = Clamp(Me.InnerMarginVBox, .BorderStyle.MarginVertical)
+            Me.MarginTopBox.Value = Clamp(Me.MarginTopBox, .OuterMargins.Top)
+            Me.MarginLeftBox.Value = Clamp(Me.MarginLeftBox, .OuterMargins.Left)
+            Me.MarginBottomBox.Value = Clamp(Me.MarginBottomBox, .OuterMargins.Bottom)
+            Me.MarginRightBox.Value = Clamp(Me.MarginRightBox, .OuterMargins.Right)
+            Me.TitleFontCombo.Text = If(.TitleStyle.Family, String.Empty)
+            Me.TitleFontSizeBox.SelectedItem = .TitleStyle.Size
+            Me.TitleColorPicker.SelectedColor = .TitleStyle.Forecolor
+            Me.BackColorPicker.SelectedColor = .TitleStyle.Backcolor
+            ShowEffect(Me.TitleFontStyleSelector, .TitleStyle.Effect)
+            Me.SubtitleFontCombo.Text = If(.SubtitleStyle.Family, String.Empty)
+            Me.SubtitleFontSizeBox.SelectedItem = .SubtitleStyle.Size
+            Me.SubtitleColorPicker.SelectedColor = .SubtitleStyle.Forecolor
+            ShowEffect(Me.SubtitleFontStyleSelector, .SubtitleStyle.Effect)
+            Me.EffectBox.SelectedItem = .Effect
+            Me.TitleAntiAliasBox.SelectedItem = .AntiAliasTitle
+            Me.SubtitleAntiAliasBox.SelectedItem = .AntiAliasSubtitle
+            Me.TextAlignBox.SelectedItem = .TextAlign
+            Me.IconPositionBox.SelectedItem = .IconPosition
+            Me.IconColorPicker.SelectedColor = .IconColor
+            Me.IconDistanceBox.Value = Clamp(Me.IconDistanceBox, .IconMargin)
+            Me.IconSizeBox.Value = Clamp(Me.IconSizeBox, .IconSize)
+            Me.TextSpacingBox.Value = Clamp(Me.TextSpacingBox, .TextSpacing)
+            Me.ShadowColorPicker.SelectedColor = .ShadowColor
+        End With
+        m_bLoaded = True
+    End Sub
+
+    Private Sub lblOk_MouseDown(sender As Object, e As MouseEventArgs) Handles lblOk.MouseDown
+        With m_oStyle
+            Dim oItem As FontListItem = TryCast(Me.BorderStyleCombo.SelectedItem, FontListItem)
+            If oItem IsNot Nothing Then .BorderStyle.BorderStyle = CType(oItem.Tag, BorderSettings.BorderLineStyle)
+            .BorderStyle.BorderColor = Me.BorderColorPicker.SelectedColor
+            .BorderStyle.BorderSize = CInt(Me.BorderSizeBox.Value)
+            .BorderStyle.Roundness = CInt(Me.RoundnessBox.Value)
+            .BorderStyle.MarginHorizontal = CInt(Me.InnerMarginHBox.Value)
+            .BorderStyle.MarginVertical = CInt(Me.InnerMarginVBox.Value)
+            .OuterMargins = New Padding(CInt(Me.MarginLeftBox.Value), CInt(Me.MarginTopBox.Value), CInt(Me.MarginRightBox.Value), CInt(Me.MarginBottomBox.Value))
+            If Me.TitleFontCombo.Text.Trim <> String.Empty Then .TitleStyle.Family = Me.TitleFontCombo.Text.Trim
+            If Me.TitleFontSizeBox.SelectedItem IsNot Nothing Then .TitleStyle.Size = CInt(Me.TitleFontSizeBox.SelectedItem)
+            .TitleStyle.Forecolor = Me.TitleColorPicker.SelectedColor
+            .TitleStyle.Backcolor = Me.BackColorPicker.SelectedColor
+            .TitleStyle.Effect = EffectOf(Me.TitleFontStyleSelector)
+            If Me.SubtitleFontCombo.Text.Trim <> String.Empty Then .SubtitleStyle.Family = Me.SubtitleFontCombo.Text.Trim
+            If Me.SubtitleFontSizeBox.SelectedItem IsNot Nothing Then .SubtitleStyle.Size = CInt(Me.SubtitleFontSizeBox.SelectedItem)
+            .SubtitleStyle.Forecolor = Me.SubtitleColorPicker.SelectedColor
+            .SubtitleStyle.Effect = EffectOf(Me.SubtitleFontStyleSelector)
+            If Me.EffectBox.SelectedItem IsNot Nothing Then .Effect = CType(Me.EffectBox.SelectedItem, BlockStyle.TitleEffect)
+            If Me.TitleAntiAliasBox.SelectedItem IsNot Nothing Then .AntiAliasTitle = CType(Me.TitleAntiAliasBox.SelectedItem, BlockStyle.AntialiasMode)
+            If Me.SubtitleAntiAliasBox.SelectedItem IsNot Nothing Then .AntiAliasSubtitle = CType(Me.SubtitleAntiAliasBox.SelectedItem, BlockStyle.AntialiasMode)
+            If Me.TextAlignBox.SelectedItem IsNot Nothing Then .TextAlign = CType(Me.TextAlignBox.SelectedItem, BlockStyle.TextAlignment)
+            If Me.IconPositionBox.SelectedItem IsNot Nothing Then .IconPosition = CType(Me.IconPositionBox.SelectedItem, BlockStyle.IconSide)
+            .IconColor = Me.IconColorPicker.SelectedColor
+            .IconMargin = CInt(Me.IconDistanceBox.Value)
+            .IconSize = CInt(Me.IconSizeBox.Value)
+            .TextSpacing = CInt(Me.TextSpacingBox.Value)
+            .ShadowColor = Me.ShadowColorPicker.SelectedColor
+        End With
+        m_oResult = m_oStyle
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub lblEsc_MouseDown(sender As Object, e As MouseEventArgs) Handles lblEsc.MouseDown, picTitleClose.MouseDown
+        Me.DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    Private Sub RoundnessTrackBar_Scroll(sender As Object, e As EventArgs) Handles RoundnessTrackBar.Scroll
+        If m_bRoundnessUpdating Then Return
+        m_bRoundnessUpdating = True
+        Me.RoundnessBox.Value = Clamp(Me.RoundnessBox, Me.RoundnessTrackBar.Value)
+        m_bRoundnessUpdating = False
+    End Sub
+
+    Private Sub RoundnessBox_ValueChanged(sender As Object, e As EventArgs) Handles RoundnessBox.ValueChanged
+        If m_bRoundnessUpdating OrElse Not m_bLoaded Then Return
+        m_bRoundnessUpdating = True
+        Me.RoundnessTrackBar.Value = Math.Max(Me.RoundnessTrackBar.Minimum, Math.Min(Me.RoundnessTrackBar.Maximum, CInt(Me.RoundnessBox.Value)))
+        m_bRoundnessUpdating = False
+    End Sub
 End Class

@@ -227,6 +227,23 @@ Friend Class ElementTypes
         m_eSelection = eKind
         Me.Invalidate()
     End Sub
+
+    ''' <summary>Moves the caret of the selected tab to the library of kind eKind.</summary>
+    Public Sub CaretCursor_RefreshPosition(ByVal eKind As ElementKind)
+        m_eSelection = eKind
+        Me.Invalidate()
+    End Sub
+
+    ''' <summary>Repaints the style palette after the themes changed.</summary>
+    Public Sub RefreshStyles()
+        Me.Invalidate()
+    End Sub
+
+    ''' <summary>Lays the control out again for its current size.</summary>
+    Public Sub UpdateLayout()
+        Me.PerformLayout()
+        Me.Invalidate()
+    End Sub
 #End Region 'Public Properties
 
 End Class

@@ -73,6 +73,9 @@ Public Class OnlineTests
                 oBmp.Save(Path.Combine(m_sFolder, "stock", sName & ".png"), System.Drawing.Imaging.ImageFormat.Png)
             End Using
         Next
+        ' The search's end comes back through the window's message loop, as in the program.
+        Dim oContext As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         Using oPicker As New StockImagePickerForm()
             oPicker.StartSearch("red")
             Dim dtEnd As Date = Date.Now.AddSeconds(20)
@@ -88,6 +91,7 @@ Public Class OnlineTests
             Assert.Equal(ElementContent.SourceKind.File, oPicker.CurrentImageSource)
             Assert.Equal(File.ReadAllBytes(Path.Combine(m_sFolder, "stock", "red car.png")), File.ReadAllBytes(oPicker.SearchFileName))
         End Using
+        Threading.SynchronizationContext.SetSynchronizationContext(oContext)
     End Sub
 
 End Class

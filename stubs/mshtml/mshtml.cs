@@ -77,6 +77,7 @@ namespace mshtml
     {
         IHTMLSelectionObject selection { get; }
         bool queryCommandState(string cmdID);
+        bool queryCommandEnabled(string cmdID);
         object queryCommandValue(string cmdID);
     }
 
