@@ -42,6 +42,7 @@ Partial Class LicenseWarningForm
         Me.picIconRecheck = New System.Windows.Forms.PictureBox()
         Me.picIconDemo = New System.Windows.Forms.PictureBox()
         Me.picIconQuit = New System.Windows.Forms.PictureBox()
+        Me._tlpMain.SuspendLayout()
         Me.tlpTop.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -124,6 +125,25 @@ Partial Class LicenseWarningForm
         Me.picIconQuit.Name = "picIconQuit"
         Me.picIconQuit.Size = New System.Drawing.Size(16, 16)
         '
+        '_tlpMain
+        '
+        Me._tlpMain.ColumnCount = 1
+        Me._tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
+        Me._tlpMain.AutoSize = True
+        Me._tlpMain.Name = "_tlpMain"
+        Me._tlpMain.Controls.Add(Me.lblWarningTitle, 0, 0)
+        Me._tlpMain.Controls.Add(Me.lblWarning, 0, 1)
+        Me._tlpMain.Controls.Add(Me.picWatermark, 0, 2)
+        Me._tlpMain.Controls.Add(Me._lblBtnRecheck, 0, 3)
+        Me._tlpMain.Controls.Add(Me._lblBtnDemo, 0, 4)
+        Me._tlpMain.Controls.Add(Me._lblBtnQuit, 0, 5)
+        Me._tlpMain.Controls.Add(Me.lblInfoRecheck, 0, 6)
+        Me._tlpMain.Controls.Add(Me.lblInfoQuit, 0, 7)
+        Me._tlpMain.Controls.Add(Me.lblInfoDemo, 0, 8)
+        Me._tlpMain.Controls.Add(Me.picIconRecheck, 0, 9)
+        Me._tlpMain.Controls.Add(Me.picIconDemo, 0, 10)
+        Me._tlpMain.Controls.Add(Me.picIconQuit, 0, 11)
+        '
         'LicenseWarningForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
@@ -133,19 +153,10 @@ Partial Class LicenseWarningForm
         Me.KeyPreview = True
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Controls.Add(Me.lblWarningTitle)
-        Me.Controls.Add(Me.lblWarning)
-        Me.Controls.Add(Me.picWatermark)
-        Me.Controls.Add(Me._lblBtnRecheck)
-        Me.Controls.Add(Me._lblBtnDemo)
-        Me.Controls.Add(Me._lblBtnQuit)
-        Me.Controls.Add(Me.lblInfoRecheck)
-        Me.Controls.Add(Me.lblInfoQuit)
-        Me.Controls.Add(Me.lblInfoDemo)
-        Me.Controls.Add(Me.picIconRecheck)
-        Me.Controls.Add(Me.picIconDemo)
-        Me.Controls.Add(Me.picIconQuit)
+        Me.Controls.Add(Me._tlpMain)
         Me.Controls.Add(Me.tlpTop)
+        Me._tlpMain.ResumeLayout(False)
+        Me._tlpMain.PerformLayout()
         Me.tlpTop.ResumeLayout(False)
         Me.tlpTop.PerformLayout()
         Me.ResumeLayout(False)

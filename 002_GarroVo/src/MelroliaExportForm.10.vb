@@ -283,4 +283,50 @@ SkipDoingAll:
         End Try
     End Sub
 
+    ''' <summary>Sets the paragraph at the caret back to the font of the document part it lies in (Document.goe), as one undo step.</summary>
+    Private Sub ApplyDocumentPart()
+        ApplyTextEditWithOptions(Document.goe())
+    End Sub
+
+    ''' <summary>
+    ''' "Decrease paragraph space" (menu item 310) on (bOn) or off for the paragraph at the caret: its
+    ''' top and bottom margins go to 0, or back to the style's; one undo step.
+    ''' </summary>
+    Private Sub ApplyFormatFlag(ByVal bOn As Boolean)
+        Try
+            Dim element As HtmlElement = Document.GetCurrentTextBlock()
+            If element Is Nothing Then Exit Sub
+            ApplyStyle(String.Empty, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            Dim sMargin As String = If(bOn, "0", String.Empty)
+            element.Style = StyleModel.SetCssValue(StyleModel.SetCssValue(element.Style, "margin-top", sMargin), "margin-bottom", sMargin)
+            Document.UpdateSelection()
+            ApplyStyle(String.Empty, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            RefreshFormatControls()
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.LogError(ex, String.Empty, "", False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Success/failure styling (menu item 34) on or off for the paragraph at the caret: the attribute
+    ''' SUCCESS_FAILURE_ATTRIBUTE is set to 1 when empty and emptied when set; one undo step.
+    ''' </summary>
+    Private Sub ToggleElementAttribute()
+        Try
+            Dim element As HtmlElement = Document.GetCurrentTextBlock()
+            If element Is Nothing Then Exit Sub
+            ApplyStyle(String.Empty, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            element.SetAttribute(SUCCESS_FAILURE_ATTRIBUTE, If(String.IsNullOrEmpty(element.GetAttribute(SUCCESS_FAILURE_ATTRIBUTE)), "1", String.Empty))
+            Document.UpdateSelection()
+            ApplyStyle(String.Empty, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            RefreshFormatControls()
+        Catch ex As Exception
+            UndoRedo.hdb()
+            AppUtilities.LogError(ex, String.Empty, "", False)
+        End Try
+    End Sub
+
+    Private Const SUCCESS_FAILURE_ATTRIBUTE As String = "data-successfailure"
+
 End Class

@@ -15,7 +15,7 @@ Partial Friend Class MelroliaExportForm
         If Me.m_bHoldSelectionUpdate OrElse Me.Document Is Nothing Then Exit Sub ' Exit Sub here, during a combobox operation, due to potential recursions
         Try
             Dim sCtrlText As String = Me.Document.SelectedElementId
-            If sCtrlText.StartsWith("IMG_STNS") Then bjq() : Return
+            If sCtrlText.StartsWith("IMG_STNS") Then UpdateButtonControls() : Return
             If sCtrlText.StartsWith("IMG_STCS") Then UpdateSelectedElementControls() : Return
             If sCtrlText.StartsWith("IMG_NEW__") Then RefreshToolbarState() : Return
             If sCtrlText.StartsWith("IMG_TMPL_") Then UpdateMenuState() : Return

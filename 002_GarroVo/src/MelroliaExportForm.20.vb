@@ -329,7 +329,7 @@ Partial Friend Class MelroliaExportForm
                         colorText = Color.White
                     End If
 
-                    If ut.txtData.mText > 0 Then
+                    If ut.txtData.Length > 0 Then
                         g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.ClearTypeGridFit
                         g.TextContrast = 12
                         sf.LineAlignment = StringAlignment.Center

@@ -111,7 +111,7 @@ Partial Class MelroliaExportForm
                         Dim previewPath As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString()) & extension
                         File.WriteAllText(previewPath, html)
                         AppUtilities.RegisterTempFile(previewPath)
-                        Dim arguments As String = Me.Handle.ToString() & StringTable.GetText("", 63665) & previewPath & StringTable.GetText("", 57412) & CInt(LocaleSettings.IsRightToLeft) & StringTable.GetText("", 62573) & Document.BodyWidth & StringTable.GetText("", 58755) & StringFormatter.Format(StringTable.GetText("", 58840), New String() {}) & StringTable.GetText("", 62805) & StringFormatter.Format(StringTable.GetText("", 60360), New String() {}) & StringTable.GetText("", 62805) & m_sLastFileTitle & StringTable.GetText("", 58613)
+                        Dim arguments As String = Me.Handle.ToString() & StringTable.GetText("", 63665) & previewPath & StringTable.GetText("", 57412)
                         Dim previewerProcess As Process = Process.Start(previewerPath, arguments)
                         Dim timeout As ULong = CULng(AppUtilities.GetTickCount() + 5000L)
                         Do While CInt(previewerProcess.MainWindowHandle) = 0 AndAlso AppUtilities.GetTickCount() <= timeout

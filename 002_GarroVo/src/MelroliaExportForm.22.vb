@@ -485,4 +485,27 @@ Partial Friend Class MelroliaExportForm
 
 #End Region
 
+    ''' <summary>
+    ''' Readies the title/preheader rows of the template panel. Keeps in m_aiTPPanelHeights the height
+    ''' each row has when shown (the header row's own, then the preferred height of the control in
+    ''' rows 1 to 3) for ApplyPreheaderPanelLayout and the show/hide animation; with bEnabled the
+    ''' rows start hidden and PreheaderButton shows, else the preheader view is off (None).
+    ''' </summary>
+    Private Sub SetupTemplateEditing(ByVal bEnabled As Boolean)
+        m_aiTPPanelHeights = New Integer(3) {}
+        m_aiTPPanelHeights(0) = CInt(TemplatePanelHost.RowStyles(0).Height)
+        For iRow As Integer = 1 To 3
+            Dim oRowControl As Control = TemplatePanelHost.GetControlFromPosition(0, iRow)
+            If oRowControl IsNot Nothing Then
+                m_aiTPPanelHeights(iRow) = oRowControl.GetPreferredSize(New Size(TemplatePanelHost.Width, 0)).Height + oRowControl.Margin.Vertical
+            End If
+        Next
+        If Not bEnabled Then
+            m_ePreheaderView = PreheaderView.None
+        ElseIf m_ePreheaderView = PreheaderView.None Then
+            m_ePreheaderView = PreheaderView.Hidden
+        End If
+        PreheaderButton.Visible = bEnabled
+    End Sub
+
 End Class

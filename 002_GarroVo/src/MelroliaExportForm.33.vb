@@ -467,4 +467,18 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
+    ''' <summary>Shows the time the start took (since the process started) in the window title; False leaves the title as it is.</summary>
+    Private Sub DisplayFrequencyCounter(ByVal bShow As Boolean)
+        If Not bShow Then Return
+        Text &= " [" & CLng((Now - Process.GetCurrentProcess().StartTime).TotalMilliseconds) & " ms]"
+    End Sub
+
+    ''' <summary>
+    ''' The Google fonts are offered (AppUtilities.glb_bFontUseGoogleFonts) in the advanced mode; using
+    ''' one still asks for the "Use Google Fonts" preference (ApplyStyleSelection).
+    ''' </summary>
+    Private Sub SetupUseAdvancedGoogle()
+        AppUtilities.glb_bFontUseGoogleFonts = AppUtilities.AdvancedMode
+    End Sub
+
 End Class

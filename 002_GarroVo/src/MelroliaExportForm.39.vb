@@ -814,4 +814,12 @@ Partial Friend Class MelroliaExportForm
         Next
         Return Nothing
     End Function
+
+    ''' <summary>Whether tPoint lies on an image's crop handle: the page element there has the crop handle's id.</summary>
+    Private Function IsOverCropHandle(ByVal tPoint As System.Drawing.Point) As Boolean
+        Dim eHandle As HtmlElement = Document.GetElementFromPoint(tPoint)
+        If eHandle Is Nothing OrElse eHandle.Id Is Nothing Then Return False
+        Return ElementHelper.GetElementId(eHandle).StartsWith(StringTable.GetString("", 60629), StringComparison.InvariantCultureIgnoreCase)
+    End Function
+
 End Class

@@ -350,7 +350,7 @@ Partial Friend Class MelroliaExportForm
 
         InitializeComponent()
 
-        m_iPtrNextClipBoardViewerHWnd = SetClipboardViewer(Me.Handle)
+        AttachWindowHooks(Me.Handle)
         AddHandler ClipboardChanged, AddressOf OnClipboardChanged
     End Sub
 
@@ -498,4 +498,17 @@ Partial Friend Class MelroliaExportForm
         PositionStylePanel()
         RefreshPanelState(True)
     End Sub
+
+    Private m_hClipboardViewerWnd As IntPtr
+
+    ''' <summary>
+    ''' Joins the window hWnd to the clipboard viewer chain, so that WndProc hears of clipboard changes
+    ''' (WM_DRAWCLIPBOARD); a window already joined is left as it is.
+    ''' </summary>
+    Private Sub AttachWindowHooks(ByVal hWnd As IntPtr)
+        If hWnd = m_hClipboardViewerWnd Then Return
+        m_hClipboardViewerWnd = hWnd
+        m_iPtrNextClipBoardViewerHWnd = SetClipboardViewer(hWnd)
+    End Sub
+
 End Class

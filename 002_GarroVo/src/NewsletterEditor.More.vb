@@ -477,19 +477,40 @@ Partial Friend Class NewsletterEditor
 
 #Region " Resizing the page's parts "
 
-    ''' <summary>The part of the page that a press on eClicked resizes: the top margin, the newsletter's width, a column or a row.</summary>
+    ''' <summary>
+    ''' The part of the page that a press on eClicked resizes: the top margin (a press on the body
+    ''' above the newsletter), the newsletter's width, a column or a row (the bands along a cell's
+    ''' right and bottom edges). A press on the top margin, a column or a row starts its resize,
+    ''' which geu applies at the mouse's place and gfu ends.
+    ''' </summary>
     Public Function GetElementKind(ByVal eClicked As HtmlElement) As ElementKind2
         If eClicked Is Nothing OrElse Page Is Nothing Then Return ElementKind2.None
+        Dim tPoint As Point = PagePointOfMouse()
+        Dim eKind As ElementKind2 = ElementKind2.None
+        Dim oTarget As HtmlElement = Nothing
         If eClicked.TagName.Equals("BODY", StringComparison.OrdinalIgnoreCase) Then
             Dim oNewsletter As HtmlElement = ElementById(NEWSLETTER_ID)
-            Dim tPoint As Point = PagePointOfMouse()
-            If oNewsletter IsNot Nothing AndAlso tPoint.Y < PageRectangle(oNewsletter).Top Then Return ElementKind2.TopMargin
-            Return ElementKind2.None
+            If oNewsletter IsNot Nothing AndAlso tPoint.Y < PageRectangle(oNewsletter).Top Then eKind = ElementKind2.TopMargin
+        ElseIf eClicked.Id = NEWSLETTER_ID Then
+            Return ElementKind2.NewsletterBody
+        Else
+            oTarget = ClosestOfKind(eClicked, KIND_CELL)
+            If oTarget Is Nothing OrElse IsLockedElement(ClosestOfKind(oTarget, KIND_BLOCK)) Then Return ElementKind2.None
+            eKind = ResizeEdgeOf(PageRectangle(oTarget), tPoint)
         End If
-        If eClicked.Id = NEWSLETTER_ID Then Return ElementKind2.NewsletterBody
-        Dim oCell As HtmlElement = ClosestOfKind(eClicked, KIND_CELL)
-        If oCell Is Nothing OrElse IsLockedElement(ClosestOfKind(oCell, KIND_BLOCK)) Then Return ElementKind2.None
-        Return ResizeEdgeOf(PageRectangle(oCell), PagePointOfMouse())
+        If eKind <> ElementKind2.None Then
+            With m_tResizeData
+                .eResizeOperation = eKind
+                .oResizeElement = oTarget
+                .oResizeBlock = If(oTarget Is Nothing, Nothing, GetBlockEntry(oTarget.Id))
+                .ptResizeStart = tPoint
+                .bResizing = True
+                .bHasResized = False
+                .CtrlKeyDown = (Control.ModifierKeys And Keys.Control) = Keys.Control
+            End With
+            SetDragKind(If(eKind = ElementKind2.Column, DragKind.ResizeE, DragKind.ResizeS))
+        End If
+        Return eKind
     End Function
 
     ''' <summary>The width in pixels of the band along a cell's edge that resizes it.</summary>
@@ -519,17 +540,45 @@ Partial Friend Class NewsletterEditor
         End Get
     End Property
 
-    ''' <summary>The part being resized.</summary>
+    ''' <summary>
+    ''' The mouse was let go: the part being resized takes the size the mouse dragged it to (a
+    ''' column's width, a row's height, the top margin's height); gives the part.
+    ''' </summary>
     Public Function geu() As ElementKind2
+        If Not m_tResizeData.bResizing OrElse m_tResizeData.bHasResized Then Return m_tResizeData.eResizeOperation
+        Dim tNow As Point = PagePointOfMouse()
+        Dim iDx As Integer = tNow.X - m_tResizeData.ptResizeStart.X
+        Dim iDy As Integer = tNow.Y - m_tResizeData.ptResizeStart.Y
+        Dim oCell As HtmlElement = m_tResizeData.oResizeElement
+        Select Case m_tResizeData.eResizeOperation
+            Case ElementKind2.TopMargin
+                If iDy <> 0 Then
+                    TopHeight = Math.Max(0, TopHeight + iDy)
+                    m_tResizeData.bHasResized = True
+                End If
+            Case ElementKind2.Column
+                If iDx <> 0 AndAlso oCell IsNot Nothing Then
+                    Dim iWidth As Integer = Math.Max(RESIZE_EDGE * 2, oCell.OffsetRectangle.Width + iDx)
+                    oCell.SetAttribute("width", CStr(iWidth))
+                    oCell.Style = ElementContent.ReplaceCss(oCell.Style, {"width"}, "width:" & iWidth & "px;")
+                    m_tResizeData.bHasResized = True
+                End If
+            Case ElementKind2.Row
+                If iDy <> 0 AndAlso oCell IsNot Nothing Then
+                    Dim iHeight As Integer = Math.Max(1, oCell.OffsetRectangle.Height + iDy)
+                    oCell.Style = ElementContent.ReplaceCss(oCell.Style, {"height"}, "height:" & iHeight & "px;")
+                    m_tResizeData.bHasResized = True
+                End If
+        End Select
+        If m_tResizeData.bHasResized AndAlso oCell IsNot Nothing Then UpdateCellArray(oCell.Id)
         Return m_tResizeData.eResizeOperation
     End Function
 
     ''' <summary>Ends the resize: the part that was resized, None when nothing changed.</summary>
     Public Function gfu() As ElementKind2
+        If m_tResizeData.bResizing AndAlso Not m_tResizeData.bHasResized Then geu()
         Dim eResult As ElementKind2 = If(m_tResizeData.bHasResized, m_tResizeData.eResizeOperation, ElementKind2.None)
-        m_tResizeData.bResizing = False
-        m_tResizeData.bHasResized = False
-        m_tResizeData.eResizeOperation = ElementKind2.None
+        m_tResizeData = New ResizeState
         SetDragKind(DragKind.Auto)
         If eResult <> ElementKind2.None Then NotifyDocumentChanged()
         Return eResult

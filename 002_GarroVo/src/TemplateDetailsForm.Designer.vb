@@ -126,19 +126,32 @@ Partial Class TemplateDetailsForm
         Me.KeyPreview = True
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Controls.Add(Me.txtName)
-        Me.Controls.Add(Me.txtDescription)
-        Me.Controls.Add(Me.txtKeyWords)
-        Me.Controls.Add(Me.BtnSave)
-        Me.Controls.Add(Me.BtnEsc)
-        Me.Controls.Add(Me.cboCategory)
-        Me.Controls.Add(Me.PicPreview)
-        Me.Controls.Add(Me.nudSorting)
-        Me.Controls.Add(Me.chkNew)
-        Me.Controls.Add(Me.dtpDate)
-        Me.Controls.Add(Me.cboVersion)
-        Me.Controls.Add(Me.ChkHighlight)
+        Me.BtnHighlightReset.Dock = System.Windows.Forms.DockStyle.Top
         Me.Controls.Add(Me.BtnHighlightReset)
+        Me.ChkHighlight.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Controls.Add(Me.ChkHighlight)
+        Me.cboVersion.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Controls.Add(Me.cboVersion)
+        Me.dtpDate.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Controls.Add(Me.dtpDate)
+        Me.chkNew.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Controls.Add(Me.chkNew)
+        Me.nudSorting.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Controls.Add(Me.nudSorting)
+        Me.PicPreview.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Controls.Add(Me.PicPreview)
+        Me.cboCategory.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Controls.Add(Me.cboCategory)
+        Me.BtnEsc.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Controls.Add(Me.BtnEsc)
+        Me.BtnSave.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Controls.Add(Me.BtnSave)
+        Me.txtKeyWords.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Controls.Add(Me.txtKeyWords)
+        Me.txtDescription.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Controls.Add(Me.txtDescription)
+        Me.txtName.Dock = System.Windows.Forms.DockStyle.Top
+        Me.Controls.Add(Me.txtName)
         Me.ResumeLayout(False)
         Me.PerformLayout()
     End Sub
