@@ -43,6 +43,23 @@ Friend Class ColorPalettePicker
     Public Event CurrentColorCommitted(sender As Object, e As ColorEventArgs)
     Public Event AboutToCommitColor(sender As Object, e As EventArgs)
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>A click on the swatch opens the colour dialog; the colour taken there is committed.</summary>
+    Private Sub Swatch_Click(sender As Object, e As EventArgs) Handles Swatch.Click
+        RaiseEvent DropDown(Me, EventArgs.Empty)
+        Using oDialog As New ColorPickerForm(Nothing, m_oCol)
+            If oDialog.ShowDialog(Me.FindForm()) = DialogResult.OK AndAlso oDialog.ColorHtml <> String.Empty Then
+                RaiseEvent AboutToCommitColor(Me, EventArgs.Empty)
+                SelectedColor = ColorTranslator.FromHtml(oDialog.ColorHtml)
+                RaiseEvent CurrentColorCommitted(Me, New ColorEventArgs(m_oCol))
+            End If
+        End Using
+        RaiseEvent DropDownClosed(Me, EventArgs.Empty)
+    End Sub
+
     ''' <summary>The colour showing in the swatch (kkh is the same colour, as the designer sets it).</summary>
     Public Property SelectedColor As Color
         Get
@@ -127,6 +144,10 @@ Friend Class ColorPalettePicker
         Inherits EventArgs
 
         Private m_oCol As Color
+
+        Public Sub New(ByVal oCol As Color)
+            m_oCol = oCol
+        End Sub
 
         Public ReadOnly Property SelectedColor As Color
             Get

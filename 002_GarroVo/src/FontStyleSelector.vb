@@ -171,6 +171,77 @@ Public Class FontStyleSelector
 
 #End Region 'Properties
 
+#Region "Drawing and clicks"
+
+    ''' <summary>The four toggles side by side: bold, italic, underline, strike.</summary>
+    Private Sub LayoutToggles()
+        m_iSpc = 2
+        Dim iSize As Integer = Math.Max(8, Math.Min(Me.ClientSize.Height - 2 * m_iBrd, (Me.ClientSize.Width - 5 * m_iSpc) \ 4))
+        ReDim m_aRcRects(3)
+        For i As Integer = 0 To 3
+            m_aRcRects(i) = New Rectangle(m_iSpc + i * (iSize + m_iSpc), (Me.ClientSize.Height - iSize) \ 2, iSize, iSize)
+        Next
+    End Sub
+
+    Private Function ToggleState(ByVal i As Integer) As Boolean
+        Select Case i
+            Case 0 : Return m_bBold
+            Case 1 : Return m_bItalic
+            Case 2 : Return m_bUnderline
+        End Select
+        Return m_bStrike
+    End Function
+
+    Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+        MyBase.OnPaint(e)
+        LayoutToggles()
+        Dim asText As String() = {"B", "I", "U", "S"}
+        Dim aeStyle As FontStyle() = {FontStyle.Bold, FontStyle.Italic, FontStyle.Underline, FontStyle.Strikeout}
+        For i As Integer = 0 To 3
+            Using oBrush As New SolidBrush(If(ToggleState(i), If(_SelectColor.IsEmpty, SystemColors.Highlight, _SelectColor), If(_UnselectColor.IsEmpty, Me.BackColor, _UnselectColor)))
+                e.Graphics.FillRectangle(oBrush, m_aRcRects(i))
+            End Using
+            Using oFont As New Font(Me.Font, aeStyle(i)), oText As New SolidBrush(If(_IconColor.IsEmpty, Me.ForeColor, _IconColor)),
+                  oFmt As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
+                e.Graphics.DrawString(asText(i), oFont, oText, m_aRcRects(i), oFmt)
+            End Using
+            If i = m_iHitTest - 1 Then e.Graphics.DrawRectangle(SystemPens.Highlight, m_aRcRects(i))
+        Next
+    End Sub
+
+    ''' <summary>The toggle (1 to 4) under tPt; 0 for none.</summary>
+    Private Function HitTest(ByVal tPt As Point) As Integer
+        If m_aRcRects Is Nothing Then LayoutToggles()
+        For i As Integer = 0 To 3
+            If m_aRcRects(i).Contains(tPt) Then Return i + 1
+        Next
+        Return 0
+    End Function
+
+    ''' <summary>A click on a toggle turns that style on or off.</summary>
+    Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+        MyBase.OnMouseDown(e)
+        If e.Button <> MouseButtons.Left Then Return
+        Select Case HitTest(e.Location)
+            Case 1 : Me.Bold = Not Me.Bold
+            Case 2 : Me.Italic = Not Me.Italic
+            Case 3 : Me.Underline = Not Me.Underline
+            Case 4 : Me.Strike = Not Me.Strike
+        End Select
+    End Sub
+
+    Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
+        MyBase.OnMouseMove(e)
+        Dim iHit As Integer = HitTest(e.Location)
+        If iHit = m_iHitTest Then Return
+        m_iHitTest = iHit
+        m_sToolTip = If(iHit = 0, String.Empty, {"Bold", "Italic", "Underline", "Strikeout"}(iHit - 1))
+        Me.OnToolTipChanged()
+        Me.Invalidate()
+    End Sub
+
+#End Region 'Drawing and clicks
+
 #Region "Protected Methods"
     ''' <summary>
     ''' Triggered on Switch change

@@ -23,6 +23,8 @@ Friend Module LocaleSettings
     Private m_lstInserted As List(Of String) = Nothing
     ''' <summary> Flag to not add a language </summary>
     Public glb_LanguageDontAdd As Boolean = False
+    ''' <summary> The document's dlgInLineTextEditRefreshBehaviour: no page refresh after an inline text edit </summary>
+    Public Const DoNotRefresh As Boolean = False
 
 #End Region 'Members
 

@@ -89,7 +89,7 @@ Partial Friend Class MelroliaExportForm
                 If TypeOf oIt Is ToolStripButton OrElse TypeOf oIt Is ToolStripDropDownButton Then
                     sImgId = oIt.Tag
                     If sImgId <> String.Empty Then
-                        Dim oImg As Image = AppUtilities.RenderMenuIcon(My.Resources.hvy.GetObject("TS_" & sImgId), RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0)
+                        Dim oImg As Image = AppUtilities.RenderMenuIcon(My.Resources.ResourceManager.GetObject("TS_" & sImgId), RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0)
                         If Not oImg Is Nothing Then
                             ' Add normal, highlighted, and selected versions of the image...
                             Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImage, oImg, Color.Transparent, 0), StringFormatter.Normalize(oIt.Tag.ToString) & "_UP")
@@ -131,7 +131,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
     Private Function TryAddResourceButtons(ByVal s_Id As String, ByVal s_ImgBaseKey As String) As Boolean
-        Dim oImgObj As Object = My.Resources.hvy.GetObject(s_Id)
+        Dim oImgObj As Object = My.Resources.ResourceManager.GetObject(s_Id)
         Dim oImg As Image = Nothing
         If Not TypeOf oImgObj Is Byte() Then oImg = TryCast(oImgObj, Image)
         If TypeOf oImgObj Is Byte() Then oImg = AppUtilities.RenderMenuIcon(oImgObj, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0)

@@ -46,7 +46,7 @@ Partial Friend Class MelroliaExportForm
     End Function
 
 
-    Private Sub UpdateDropDownChecks(sender As Object, e As EventArgs)
+    Private Sub UpdateDropDownChecks(sender As Object, e As EventArgs) Handles ImageScaleMenu.DropDownOpening
         Try
             Dim scale As FontSettings.LineHeightStep = Document.GetImageScale()
             For Each itm As ToolStripDropDownItem In ImageScaleMenu.DropDownItems
@@ -284,25 +284,25 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub FocusBackColorPicker(sender As Object, e As EventArgs)
+    Private Sub FocusBackColorPicker(sender As Object, e As EventArgs) Handles FontBackColorButton.DropDownOpened
         DropDownBackColorPicker.Focus()
         DropDownBackColorPicker.SelectedColor = m_oLastTextBackColor
     End Sub
 
 
-    Private Sub ResetBackColorPicker(sender As Object, e As EventArgs)
+    Private Sub ResetBackColorPicker(sender As Object, e As EventArgs) Handles FontBackColorButton.DropDownOpening
         DropDownBackColorPicker.DocumentColors = Document.GetDocumentColors()
         DropDownBackColorPicker.Reset(m_oLastTextBackColor)
     End Sub
 
 
-    Private Sub FocusForeColorPicker(sender As Object, e As EventArgs)
+    Private Sub FocusForeColorPicker(sender As Object, e As EventArgs) Handles FontForeColorButton.DropDownOpened
         DropDownForeColorPicker.Focus()
         DropDownForeColorPicker.SelectedColor = m_oLastTextForeColor
     End Sub
 
 
-    Private Sub ResetForeColorPicker(sender As Object, e As EventArgs)
+    Private Sub ResetForeColorPicker(sender As Object, e As EventArgs) Handles FontForeColorButton.DropDownOpening
         DropDownForeColorPicker.DocumentColors = Document.GetDocumentColors()
         DropDownForeColorPicker.Reset(m_oLastTextForeColor)
     End Sub

@@ -124,7 +124,7 @@ FinishLine:
     End Sub
 
     Private Sub OnInsertLinkClick(ByVal sender As Object, _
-                                  ByVal e As System.EventArgs)
+                                  ByVal e As System.EventArgs) Handles LinkButton.Click
         Try
 
             Call Me.InsertOrEditLink()

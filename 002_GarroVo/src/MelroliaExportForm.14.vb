@@ -6,7 +6,7 @@ Partial Friend Class MelroliaExportForm
     Implements IMelroliaExportPluginHost, IEditorHost, IDocumentHost
     Private m_frmTemplates As TemplateSelectionForm
 
-    Private Sub ShowExportMenu(sender As System.Object, e As MouseEventArgs)
+    Private Sub ShowExportMenu(sender As System.Object, e As MouseEventArgs) Handles MenuNewPanel.MouseDown
         Try
             Dim tpnButton As Panel = TryCast(MenuNewPanel.Tag, Panel)
             If tpnButton IsNot Nothing Then

@@ -3,7 +3,7 @@ Partial Class MelroliaExportForm
    Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
 
 #Region "Export"
-   Private Sub ShowExportMenu2(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+   Private Sub ShowExportMenu2(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles MenuExportPanel.MouseDown
       Try
          If m_eRunMode = msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaPluginEnum.MenuPopup AndAlso Not My.Computer.Keyboard.CtrlKeyDown Then
             RunExport(ExportForm.WorkingMode.SendBlaster4)
@@ -194,8 +194,8 @@ Partial Class MelroliaExportForm
 
                   SetLightboxVisible(True, True, 0UI)
                   If selectedPlugin.ShowExportForm(Me, Me, LocaleSettings.InstallFolder, MainBrowser.Document.Body.OuterHtml,
-                                                   exportHtml, Document.BodyWidth, Document.PageColor, Document.Title,
-                                                   AppUtilities.glb_CloudImageMode, m_snLastDpi, AppUtilities.WorkFolder) Then
+                                                   exportHtml, Document.Title, Document.Preheader, Document.BodyWidth,
+                                                   AppUtilities.glb_CloudImageMode, m_snLastDpi, 1.0F) Then
                      AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Export, selectedPlugin.Name)
                   End If
                   SetLightboxVisible(False, True, 0UI)

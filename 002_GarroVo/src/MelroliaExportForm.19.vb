@@ -9,7 +9,7 @@ Partial Friend Class MelroliaExportForm
     Private m_tEmailInfo As AppUtilities.FileTypeInfo
     Private m_tTxtInfo As AppUtilities.FileTypeInfo
 
-    Private Sub ShowSourceMenu(ByVal e As Object, ByVal m As MouseEventArgs)
+    Private Sub ShowSourceMenu(ByVal e As Object, ByVal m As MouseEventArgs) Handles MenuPreviewPanel.MouseDown
         Try
 
             Dim p As Panel = TryCast(MenuOpenTimer.Tag, Panel)
@@ -196,7 +196,7 @@ Partial Friend Class MelroliaExportForm
         End If
     End Sub
 
-    Private Sub ShowHelpMenu(ByVal e As Object, ByVal m As MouseEventArgs)
+    Private Sub ShowHelpMenu(ByVal e As Object, ByVal m As MouseEventArgs) Handles MenuHelpPanel.MouseDown
         Try
 
             Dim p As Panel = TryCast(MenuOpenTimer.Tag, Panel)

@@ -25,7 +25,7 @@ Partial Friend Class MelroliaExportForm
         End Try
         Return eReturn
     End Function
-    Private Sub SyncLibraryViewFromItem(ByVal sender As Object, ByVal e As ElementTypes.AreaEventArgs)
+    Private Sub SyncLibraryViewFromItem(ByVal sender As Object, ByVal e As ElementTypes.AreaEventArgs) Handles LibrariesElements.ButtonClick
         Try
             Dim oType As MelroliaLibraryViewEnum = Nothing
             Select Case e.Area
@@ -89,10 +89,10 @@ Partial Friend Class MelroliaExportForm
             End If
         End Try
     End Sub
-    Private Sub OnLibraryMenuIconHot(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnLibraryMenuIconHot(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblLibraryMenu.MouseEnter
         lblLibraryMenu.Image = m_oLibraryMenuIconHot
     End Sub
-    Private Sub OnLibraryMenuIconNormal(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnLibraryMenuIconNormal(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblLibraryMenu.MouseLeave
         lblLibraryMenu.Image = m_oLibraryMenuIconNormal
     End Sub
     Private Sub BeginUndoRedoProgress(ByVal e As System.Windows.Forms.ToolStripButton)

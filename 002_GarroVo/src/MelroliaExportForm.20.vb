@@ -139,7 +139,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnPanelMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub OnPanelMouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles LogoPanel.MouseMove, paneUnfiltered.MouseMove, MenuPreviewPanel.MouseMove, MenuNewPanel.MouseMove, MenuOpenPanel.MouseMove, MenuSavePanel.MouseMove, MenuExportPanel.MouseMove, MenuHelpPanel.MouseMove
         Try
             Dim p As Panel = TryCast(sender, Panel)
             If p Is Nothing Then
@@ -192,7 +192,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnPanelRefresh(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnPanelRefresh(ByVal sender As Object, ByVal e As System.EventArgs) Handles LogoPanel.MouseLeave, paneUnfiltered.MouseLeave, MenuPreviewPanel.MouseLeave, MenuNewPanel.MouseLeave, MenuOpenPanel.MouseLeave, MenuSavePanel.MouseLeave, MenuExportPanel.MouseLeave, MenuHelpPanel.MouseLeave
         Try
             If PageContextMenu.IsShowing Then
                 Exit Sub

@@ -12,13 +12,6 @@ Partial Friend Class MelroliaExportForm
     Private m_tTemplateBackground As TemplateBackgroundInfo
     Private m_imgTPAnimation As Bitmap
     Private m_aiTPPanelHeights As Integer()
-    Friend Structure TemplateBackgroundInfo
-        Dim iInClientWidth As Integer
-        Dim iInColNum As Integer
-        Dim iOutTotHeight As Integer
-        Dim tOutScrollMinSize As Size
-        Dim bOutNeedsSyncing As Boolean
-    End Structure
 
 #Region "Calculate Layout Dimensions"
     ''' <summary>
@@ -252,7 +245,7 @@ Partial Friend Class MelroliaExportForm
 #End Region
 
 #Region "Preheader 'show' button"
-    Private Sub HandlePreheaderLeftClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub HandlePreheaderLeftClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PbPreheaderEditorToggleView.MouseClick
 
         Select Case e.Button
 
@@ -476,7 +469,7 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub DisposeAnimationImages(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub DisposeAnimationImages(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
 
         'Dispose all images used in the painting process
         AppUtilities.SafeDispose(m_imgTPAnimation)

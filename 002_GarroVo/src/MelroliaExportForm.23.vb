@@ -29,7 +29,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region " Preheader Property Changes "
 
-    Private Sub PaintPreheaderButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub PaintPreheaderButton(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PbPreheaderEditorToggleView.Paint
         Try
             Dim BackColor As Color = Me.PbPreheaderEditorToggleView.BackColor
 
@@ -131,17 +131,17 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ShowPreheaderButton(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowPreheaderButton(ByVal sender As Object, ByVal e As System.EventArgs) Handles PbPreheaderEditorToggleView.MouseEnter
         Me.PbPreheaderEditorToggleView.Tag = 1
         Me.PbPreheaderEditorToggleView.Refresh()
     End Sub
 
-    Private Sub HidePreheaderButton(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HidePreheaderButton(ByVal sender As Object, ByVal e As System.EventArgs) Handles PbPreheaderEditorToggleView.MouseLeave
         Me.PbPreheaderEditorToggleView.Tag = 0
         Me.PbPreheaderEditorToggleView.Refresh()
     End Sub
 
-    Private Sub PaintTitleCount(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub PaintTitleCount(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles lblTPTitle.Paint
 
         Dim rect As Rectangle = Me.lblTPTitle.ClientRectangle
 
@@ -152,7 +152,7 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub PaintPreheaderCount(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub PaintPreheaderCount(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles lblTPPreheder.Paint
 
         Dim rect As Rectangle = Me.lblTPPreheder.ClientRectangle
 
@@ -379,7 +379,7 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub OnSaveTimerTick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnSaveTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreheaderFieldsTimer.Tick
         Me.PreheaderFieldsTimer.Enabled = False
         CommitFields(False)
     End Sub
@@ -471,7 +471,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region " Preview Mode "
 
-    Private Sub TogglePreviewMode(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub TogglePreviewMode(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PbPreheaderDesktopPreview.MouseClick
         Select Case e.Button
             Case MouseButtons.Left
                 Select Case m_ePreheaderPreviewMode
@@ -485,7 +485,7 @@ Partial Friend Class MelroliaExportForm
         End Select
     End Sub
 
-    Private Sub ToggleMobilePreview(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ToggleMobilePreview(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PbPreheaderMobilePreview.MouseClick
         Select Case e.Button
             Case MouseButtons.Left
 
@@ -511,7 +511,7 @@ Partial Friend Class MelroliaExportForm
         End Select
     End Sub
 
-    Private Sub ShowDesktopPreviewActive(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowDesktopPreviewActive(ByVal sender As Object, ByVal e As System.EventArgs) Handles PbPreheaderDesktopPreview.MouseEnter
         'Mouse Enter Active Image
         Try
             If (m_ePreheaderPreviewMode = PreviewMode.Desktop) Then Exit Sub
@@ -524,7 +524,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ShowDesktopPreviewInactive(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowDesktopPreviewInactive(ByVal sender As Object, ByVal e As System.EventArgs) Handles PbPreheaderDesktopPreview.MouseLeave
         'Mouse Leave -  Inactive Image
         Try
             If (m_ePreheaderPreviewMode = PreviewMode.Desktop) Then Exit Sub
@@ -537,7 +537,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ShowMobilePreviewActive(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowMobilePreviewActive(ByVal sender As Object, ByVal e As System.EventArgs) Handles PbPreheaderMobilePreview.MouseEnter
 
         ' Mouse Enter Active Image
         Try
@@ -562,7 +562,7 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub ShowMobilePreviewInactive(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowMobilePreviewInactive(ByVal sender As Object, ByVal e As System.EventArgs) Handles PbPreheaderMobilePreview.MouseLeave
         'Mouse Leave
         'StateInactive
         Try

@@ -53,7 +53,7 @@ Partial Friend Class MelroliaExportForm
     End Try
   End Sub
 
-  Private Sub OnPreheaderPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+  Private Sub OnPreheaderPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PreviewPanel.Paint
     Try
       If Me.m_ePreheaderView = PreheaderView.None Then
         Return
@@ -68,7 +68,7 @@ Partial Friend Class MelroliaExportForm
     End Try
   End Sub
 
-  Private Sub OnPreheaderLayoutChanged(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnPreheaderLayoutChanged(ByVal sender As Object, ByVal e As EventArgs) Handles PreviewPanel.SizeChanged
     DisposePreheaderImage()
     Me.PreviewPanel.Refresh()
   End Sub

@@ -35,11 +35,11 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnEditorMouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub OnEditorMouseDown(sender As Object, e As MouseEventArgs) Handles InsertSymbolButton.MouseDown, InsertFieldButton.MouseDown
         m_bTPHoldWindowBlur = True
     End Sub
 
-    Private Sub InsertPlaceholder(sender As Object, e As EventArgs)
+    Private Sub InsertPlaceholder(sender As Object, e As EventArgs) Handles InsertSymbolButton.Click, InsertFieldButton.Click
         Try
             If m_eTPLastField = EditField.None Then Exit Try
 

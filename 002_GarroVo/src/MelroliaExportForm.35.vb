@@ -210,7 +210,7 @@ Partial Friend Class MelroliaExportForm
         End If
     End Sub
 
-    Private Sub ResizeOverflowMenu(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ResizeOverflowMenu(ByVal sender As Object, ByVal e As EventArgs) Handles Me.SizeChanged
         Try
             If WindowState <> FormWindowState.Minimized Then
                 Me.m_eRestoreWinState = WindowState

@@ -157,7 +157,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region "Events"
 
-    Private Sub RefreshToolbarState(sender As Object, e As EventArgs)
+    Private Sub RefreshToolbarState(sender As Object, e As EventArgs) Handles ToolbarTimer.Tick
         RefreshFormatControls()
         ixv.Enabled = IsEditorModified
     End Sub
@@ -266,5 +266,33 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 #End Region
+
+    ''' <summary>
+    ''' The editor page is loaded (OnFormLoad waits for it): its mouse, click, selection, drag and
+    ''' wheel events go to the form's page handlers, once per page.
+    ''' </summary>
+    Private Sub OnMainDocumentCompleted(ByVal sender As Object, ByVal e As WebBrowserDocumentCompletedEventArgs) Handles MainBrowser.DocumentCompleted
+        m_bDocComplete = True
+        Dim oPage As HtmlDocument = MainBrowser.Document
+        If oPage Is Nothing Then Return
+        RemoveHandler oPage.MouseDown, AddressOf OnDocumentMouseDown
+        RemoveHandler oPage.MouseUp, AddressOf OnDocumentMouseDown2
+        RemoveHandler oPage.Click, AddressOf HandleDocumentClick
+        AddHandler oPage.MouseDown, AddressOf OnDocumentMouseDown
+        AddHandler oPage.MouseUp, AddressOf OnDocumentMouseDown2
+        AddHandler oPage.Click, AddressOf HandleDocumentClick
+        oPage.DetachEventHandler("onselectstart", AddressOf SuppressDefaultSelection)
+        oPage.DetachEventHandler("ondragover", AddressOf OnDocumentDragOver)
+        oPage.DetachEventHandler("onmousewheel", AddressOf HandleMouseWheelZoom)
+        oPage.AttachEventHandler("onselectstart", AddressOf SuppressDefaultSelection)
+        oPage.AttachEventHandler("ondragover", AddressOf OnDocumentDragOver)
+        oPage.AttachEventHandler("onmousewheel", AddressOf HandleMouseWheelZoom)
+    End Sub
+
+    ''' <summary>A mouse button goes down on the editor page: HandleElementMouseDown with the element under the pointer.</summary>
+    Private Sub OnDocumentMouseDown(ByVal sender As Object, ByVal e As HtmlElementEventArgs)
+        m_bMouseIsDown = True
+        HandleElementMouseDown(e.ClientMousePosition, Nothing, e.ShiftKeyPressed, e.MouseButtonsPressed)
+    End Sub
 
 End Class

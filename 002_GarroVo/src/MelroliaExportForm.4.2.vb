@@ -157,7 +157,7 @@ Partial Friend Class MelroliaExportForm
     ''' <summary>
     ''' The menu under the Open button: Open... and the recent files.
     ''' </summary>
-    Private Sub ShowOpenMenu(ByVal oPanel As Panel, ByVal e As MouseEventArgs)
+    Private Sub ShowOpenMenu(ByVal oPanel As Panel, ByVal e As MouseEventArgs) Handles MenuOpenPanel.MouseDown
         PageContextMenu.Items.Clear()
         Dim oItem As ToolStripItem = PageContextMenu.Items.Add(StringFormatter.Format("MenuOpenFile"))
         oItem.Tag = String.Empty
@@ -180,7 +180,7 @@ Partial Friend Class MelroliaExportForm
     ''' <summary>
     ''' The menu under the Save button: Save and Save As, handled as the tool menu handles them.
     ''' </summary>
-    Private Sub ShowSaveMenu(ByVal oPanel As Panel, ByVal e As MouseEventArgs)
+    Private Sub ShowSaveMenu(ByVal oPanel As Panel, ByVal e As MouseEventArgs) Handles MenuSavePanel.MouseDown
         PageContextMenu.Items.Clear()
         Dim oSave As ToolStripItem = PageContextMenu.Items.Add(StringFormatter.Format("MenuSave"))
         oSave.Tag = 0

@@ -312,7 +312,6 @@ Partial Class MelroliaExportForm
 	Friend WithEvents tbdSources As ToolStripDropDownButton
 	Friend WithEvents ImageScaleMenu As ToolStripDropDownButton
 	Friend WithEvents tbbOnOffBorderLines As ToolStripButton
-	Friend WithEvents ButtonImageItem As ToolStripButton
 	Friend WithEvents InsertSymbolButton As ToolStripButton
 	Friend WithEvents InsertFieldButton As ToolStripButton
 	Friend WithEvents PasteButton As ToolStripButton
@@ -324,11 +323,6 @@ Partial Class MelroliaExportForm
 	Friend WithEvents tbl_TransposeButton As ToolStripButton
 	Friend WithEvents tbbTblErase As ToolStripButton
 	Friend WithEvents tbbPastePlain As ToolStripButton
-	Friend WithEvents tbbFloatRight As ToolStripButton
-	Friend WithEvents tbbFloatLeft As ToolStripButton
-	Friend WithEvents tbbAlignRight As ToolStripButton
-	Friend WithEvents tbbAlignLeft As ToolStripButton
-	Friend WithEvents tbbAlignCenter As ToolStripButton
 	Friend WithEvents tsPaste As ToolStripButton
 	Friend WithEvents tbPageLayout As ToolStripButton
 	Friend WithEvents tbFooterTools As ToolStripButton
@@ -340,9 +334,6 @@ Partial Class MelroliaExportForm
 	Friend WithEvents izo As ToolStripButton
 	Friend WithEvents izs As ToolStripButton
 	Friend WithEvents izu As ToolStripButton
-	Friend WithEvents izj As ToolStripButton
-	Friend WithEvents izk As ToolStripButton
-	Friend WithEvents izl As ToolStripButton
 	Friend WithEvents izy As ToolStripButton
 	Friend WithEvents ixi As ToolStripButton
 	Friend WithEvents ixv As ToolStripButton
@@ -353,12 +344,8 @@ Partial Class MelroliaExportForm
 	Friend WithEvents tbdSep_LockMedia_Crop As ToolStripSeparator
 	Friend WithEvents tssBlockSeparator1 As ToolStripSeparator
 	Friend WithEvents tssBlockSeparator2 As ToolStripSeparator
-	Friend WithEvents RemoveButtonLinkItem As ToolStripMenuItem
 	Friend WithEvents ButtonPasteItem As ToolStripMenuItem
 	Friend WithEvents ButtonImageOptionsItem As ToolStripMenuItem
-	Friend WithEvents ButtonAlignRightItem As ToolStripMenuItem
-	Friend WithEvents ButtonAlignLeftItem As ToolStripMenuItem
-	Friend WithEvents ButtonAlignCenterItem As ToolStripMenuItem
 	Friend WithEvents PasteMenuItem As ToolStripMenuItem
 	Friend WithEvents SelectionStatusLabel As ToolStripLabel
 	Friend WithEvents tmrRecent As System.Windows.Forms.Timer
@@ -454,7 +441,6 @@ Partial Class MelroliaExportForm
 		Me.tbdSources = New ToolStripDropDownButton()
 		Me.ImageScaleMenu = New ToolStripDropDownButton()
 		Me.tbbOnOffBorderLines = New ToolStripButton()
-		Me.ButtonImageItem = New ToolStripButton()
 		Me.InsertSymbolButton = New ToolStripButton()
 		Me.InsertFieldButton = New ToolStripButton()
 		Me.PasteButton = New ToolStripButton()
@@ -466,11 +452,6 @@ Partial Class MelroliaExportForm
 		Me.tbl_TransposeButton = New ToolStripButton()
 		Me.tbbTblErase = New ToolStripButton()
 		Me.tbbPastePlain = New ToolStripButton()
-		Me.tbbFloatRight = New ToolStripButton()
-		Me.tbbFloatLeft = New ToolStripButton()
-		Me.tbbAlignRight = New ToolStripButton()
-		Me.tbbAlignLeft = New ToolStripButton()
-		Me.tbbAlignCenter = New ToolStripButton()
 		Me.tsPaste = New ToolStripButton()
 		Me.tbPageLayout = New ToolStripButton()
 		Me.tbFooterTools = New ToolStripButton()
@@ -482,9 +463,6 @@ Partial Class MelroliaExportForm
 		Me.izo = New ToolStripButton()
 		Me.izs = New ToolStripButton()
 		Me.izu = New ToolStripButton()
-		Me.izj = New ToolStripButton()
-		Me.izk = New ToolStripButton()
-		Me.izl = New ToolStripButton()
 		Me.izy = New ToolStripButton()
 		Me.ixi = New ToolStripButton()
 		Me.ixv = New ToolStripButton()
@@ -495,12 +473,8 @@ Partial Class MelroliaExportForm
 		Me.tbdSep_LockMedia_Crop = New ToolStripSeparator()
 		Me.tssBlockSeparator1 = New ToolStripSeparator()
 		Me.tssBlockSeparator2 = New ToolStripSeparator()
-		Me.RemoveButtonLinkItem = New ToolStripMenuItem()
 		Me.ButtonPasteItem = New ToolStripMenuItem()
 		Me.ButtonImageOptionsItem = New ToolStripMenuItem()
-		Me.ButtonAlignRightItem = New ToolStripMenuItem()
-		Me.ButtonAlignLeftItem = New ToolStripMenuItem()
-		Me.ButtonAlignCenterItem = New ToolStripMenuItem()
 		Me.PasteMenuItem = New ToolStripMenuItem()
 		Me.SelectionStatusLabel = New ToolStripLabel()
 		Me.tmrRecent = New System.Windows.Forms.Timer(Me.components)

@@ -407,7 +407,7 @@ Partial Friend Class MelroliaExportForm
 	End Sub
 
 	' Paint the highlight of a library panel
-	Private Sub PaintHighlight(sender As Object, e As PaintEventArgs)
+	Private Sub PaintHighlight(sender As Object, e As PaintEventArgs) Handles BlocksPanel.Paint, ContentPanel1.Paint, ContentPanel2.Paint, ContentPanel3.Paint, ContentPanel4.Paint
 		Try
 			If Document Is Nothing Then Return
 

@@ -232,7 +232,7 @@ Partial Friend Class MelroliaExportForm
 
 	End Sub
 
-	Private Sub OnColorPicked(sender As Object, e As ColorPalettePicker.ColorEventArgs)
+	Private Sub OnColorPicked(sender As Object, e As ColorPalettePicker.ColorEventArgs) Handles PageBackColorCombo.CurrentColorCommitted
 		If Not m_bLoaded Then Return
 		Try
 			ApplyPageColor(e.SelectedColor, True)
@@ -274,7 +274,7 @@ Partial Friend Class MelroliaExportForm
 		End Try
 	End Sub
 
-	Private Sub UpdateOverlayBounds(sender As Object, e As EventArgs)
+	Private Sub UpdateOverlayBounds(sender As Object, e As EventArgs) Handles tlpStyles.SizeChanged, tlpStyles.LocationChanged
 		PageBackColorCombo.Bounds = New Rectangle(tlpStyles.Left + StyleBackColorLabel.Left, tlpStyles.Top + StyleBackColorLabel.Height - PageBackColorCombo.Height, StyleBackColorLabel.Width, PageBackColorCombo.Height)
 		PageBackColorCombo.SelectedColor = Document.PageColor
 		PageBackColorCombo.RedrawSwatch()

@@ -57,7 +57,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region "Block Library"
 
-    Private Sub OnLibraryViewChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnLibraryViewChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlocksComboBox.SelectedIndexChanged
 
         Dim iGroup As Integer = 0
         Dim bRefresh As Boolean = True
@@ -203,7 +203,7 @@ Partial Friend Class MelroliaExportForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnLibraryMouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnLibraryMouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BlocksScrollPanel.MouseWheel, ContentScrollPanel1.MouseWheel, ContentScrollPanel2.MouseWheel, ContentScrollPanel3.MouseWheel, ContentScrollPanel4.MouseWheel
 
         Try
 
@@ -248,7 +248,7 @@ Partial Friend Class MelroliaExportForm
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnLibraryMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnLibraryMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BlocksScrollPanel.MouseMove, ContentScrollPanel1.MouseMove, ContentScrollPanel2.MouseMove, ContentScrollPanel3.MouseMove, ContentScrollPanel4.MouseMove
 
         Try
 
@@ -452,7 +452,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region "Scroll Buttons"
 
-    Private Sub OnScrollUpClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnScrollUpClick(ByVal sender As Object, ByVal e As EventArgs) Handles BlocksUpArrow.Click, ContentUpArrow1.Click, ContentUpArrow2.Click, ContentUpArrow3.Click, ContentUpArrow4.Click
 
         Try
 
@@ -487,7 +487,7 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub OnScrollDownClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnScrollDownClick(ByVal sender As Object, ByVal e As EventArgs) Handles BlocksDownArrow.Click, ContentDownArrow1.Click, ContentDownArrow2.Click, ContentDownArrow3.Click, ContentDownArrow4.Click
 
         Try
 

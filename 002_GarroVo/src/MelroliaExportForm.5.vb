@@ -281,11 +281,11 @@ Partial Friend Class MelroliaExportForm
 
         tbbPastePlain.Enabled = Clipboard.ContainsData(StringTable.GetString("", 58843)) OrElse Clipboard.ContainsData(StringTable.GetString("", 62721)) OrElse
                                 Clipboard.ContainsData(StringTable.GetString("", 58803))
-        ApplyPrefixedItemForeColor(tbbAlignLeft, cs.ParagraphAlignment = StyleModel.Alignment.Left, StringTable.GetString("", 62758))
-        ApplyPrefixedItemForeColor(tbbAlignCenter, cs.ParagraphAlignment = StyleModel.Alignment.Center, StringTable.GetString("", 62758))
-        ApplyPrefixedItemForeColor(tbbAlignRight, cs.ParagraphAlignment = StyleModel.Alignment.Right, StringTable.GetString("", 62758))
-        ApplyPrefixedItemForeColor(tbbFloatLeft, cs.ParagraphAlignment = StyleModel.Alignment.FloatLeft, StringTable.GetString("", 62758))
-        ApplyPrefixedItemForeColor(tbbFloatRight, cs.ParagraphAlignment = StyleModel.Alignment.FloatRight, StringTable.GetString("", 62758))
+        ApplyPrefixedItemForeColor(ToolPanel1Button6, cs.ParagraphAlignment = StyleModel.Alignment.Left, StringTable.GetString("", 62758))
+        ApplyPrefixedItemForeColor(ToolPanel1Button7, cs.ParagraphAlignment = StyleModel.Alignment.Center, StringTable.GetString("", 62758))
+        ApplyPrefixedItemForeColor(ToolPanel1Button8, cs.ParagraphAlignment = StyleModel.Alignment.Right, StringTable.GetString("", 62758))
+        ApplyPrefixedItemForeColor(ToolPanel1Button9, cs.ParagraphAlignment = StyleModel.Alignment.FloatLeft, StringTable.GetString("", 62758))
+        ApplyPrefixedItemForeColor(ToolPanel1Button10, cs.ParagraphAlignment = StyleModel.Alignment.FloatRight, StringTable.GetString("", 62758))
 
         If cs.Bordered Then
             tbbOnOffBorderLines.Tag = StringTable.GetString("", 61332)

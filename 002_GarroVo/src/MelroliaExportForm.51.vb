@@ -123,7 +123,7 @@ Partial Friend Class MelroliaExportForm
 
 	End Sub
 
-	Private Sub RefreshTextLibrary(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub RefreshTextLibrary(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ContentComboBox1.SelectedIndexChanged
 		Dim rs As DataSet = AppUtilities.glb_TextData
 		Dim iTable As Integer = 0
 		Dim bForce = True
@@ -131,14 +131,14 @@ Partial Friend Class MelroliaExportForm
 		ScrollToCategory(CType(sender, ComboBox), MelroliaLibraryViewEnum.Texts)
 		FocusBrowserDocument()
 	End Sub
-	Private Sub UpdateTextPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub UpdateTextPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ContentPicture1.MouseEnter
 		Try
 			ContentPicture1.Image = CType(CreateViewButtonImage(True, MelroliaLibraryViewEnum.Texts, 0), Image)
 		Catch ex As Exception
 			AppUtilities.LogError(ex, StringTable.GetString("", 63212), "", False)
 		End Try
 	End Sub
-	Private Sub ResetTextPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub ResetTextPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ContentPicture1.MouseLeave
 		Try
 			ContentPicture1.Image = CType(CreateViewButtonImage(False, MelroliaLibraryViewEnum.Texts, 0), Image)
 		Catch ex As Exception
@@ -391,7 +391,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub UpdateButtonPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UpdateButtonPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ContentPicture2.MouseEnter
         Try
 
             ContentPicture2.Image = CType(CreateViewButtonImage(True, MelroliaLibraryViewEnum.Buttons, 0), Image)
@@ -400,7 +400,7 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.LogError(ex, StringTable.GetString("", 63236), "", False)
         End Try
     End Sub
-    Private Sub ResetButtonPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ResetButtonPreviewImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ContentPicture2.MouseLeave
         Try
 
             ContentPicture2.Image = CType(CreateViewButtonImage(False, MelroliaLibraryViewEnum.Buttons, 0), Image)
@@ -409,7 +409,7 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.LogError(ex, StringTable.GetString("", 57857), "", False)
         End Try
     End Sub
-    Private Sub RefreshButtonLibrary(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RefreshButtonLibrary(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ContentComboBox2.SelectedIndexChanged
         Dim rs As DataSet = AppUtilities.glb_ButtonData
         Dim iTable As Integer = 0
         Dim bForce = True

@@ -343,13 +343,13 @@ Partial Friend Class MelroliaExportForm
   ''' <summary>
   ''' Images category changed
   ''' </summary>
-  Private Sub OnImagesComboChanged(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub OnImagesComboChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ContentComboBox3.SelectedIndexChanged
     RefreshOnDataChange(AppUtilities.glb_ImageData, 0, True)
     ScrollToCategory(DirectCast(sender, ComboBox), MelroliaLibraryViewEnum.Images)
     FocusBrowserDocument()
   End Sub
 
-  Private Sub LoadSelectedImage(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub LoadSelectedImage(ByVal sender As Object, ByVal e As EventArgs) Handles ContentPicture3.MouseEnter
     Try
       ContentPicture3.Image = CType(CreateViewButtonImage(True, MelroliaLibraryViewEnum.Images, 0), Image)
     Catch ex As Exception
@@ -357,7 +357,7 @@ Partial Friend Class MelroliaExportForm
     End Try
   End Sub
 
-  Private Sub LoadSelectedButton(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub LoadSelectedButton(ByVal sender As Object, ByVal e As EventArgs) Handles ContentPicture3.MouseLeave
     Try
       ContentPicture3.Image = CType(CreateViewButtonImage(False, MelroliaLibraryViewEnum.Images, 0), Image)
     Catch ex As Exception

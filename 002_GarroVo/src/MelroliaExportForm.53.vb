@@ -309,7 +309,7 @@ Partial Friend Class MelroliaExportForm
             SetLightboxVisible(False, True, 0UI)
         End Try
     End Sub
-    Private Sub SocialCategory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub SocialCategory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ContentComboBox4.SelectedIndexChanged
         Dim ds As DataSet = AppUtilities.glb_SocialData
         Dim iImgSel As Integer = 0
 
@@ -318,14 +318,14 @@ Partial Friend Class MelroliaExportForm
         FocusBrowserDocument()
 
     End Sub
-    Private Sub SocialViewButton_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub SocialViewButton_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles ContentPicture4.MouseEnter
         Try
             ContentPicture4.Image = CreateViewButtonImage(True, MelroliaLibraryViewEnum.Socials, 0)
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 63343), "", False)
         End Try
     End Sub
-    Private Sub SocialViewButton_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub SocialViewButton_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ContentPicture4.MouseLeave
         Try
             ContentPicture4.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Socials, 0)
         Catch ex As Exception

@@ -278,7 +278,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region "main form -- tbl layout -- dynamic resize"
 
-    Private Sub RestartPanelFitTimer(ByVal e As Object, ByVal m As System.EventArgs)
+    Private Sub RestartPanelFitTimer(ByVal e As Object, ByVal m As System.EventArgs) Handles Me.ClientSizeChanged
         Try
             PanelFitTimer.Stop()
             PanelFitTimer.Start()
@@ -405,7 +405,7 @@ Partial Friend Class MelroliaExportForm
         Return result
     End Function
 
-    Private Sub ToggleMapShowWhenLarge(ByVal e As Object, ByVal m As System.EventArgs)
+    Private Sub ToggleMapShowWhenLarge(ByVal e As Object, ByVal m As System.EventArgs) Handles MapCloseMenuIcon.Click
         Try
             'show map on new line
             m_bMapShowWhenLarge = Not m_bMapShowWhenLarge
@@ -418,11 +418,11 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub OnMapCloseMenuEnter(ByVal e As Object, ByVal m As System.EventArgs)
+    Private Sub OnMapCloseMenuEnter(ByVal e As Object, ByVal m As System.EventArgs) Handles MapCloseMenuIcon.MouseEnter
         MapCloseMenuIcon.Image = m_oMapCloseMenuIconHot
     End Sub
 
-    Private Sub OnMapCloseMenuLeave(ByVal e As Object, ByVal m As System.EventArgs)
+    Private Sub OnMapCloseMenuLeave(ByVal e As Object, ByVal m As System.EventArgs) Handles MapCloseMenuIcon.MouseLeave
         MapCloseMenuIcon.Image = m_oMapCloseMenuIconNormal
     End Sub
 

@@ -79,7 +79,7 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub OnPanelResized(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnPanelResized(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlocksPanel.Resize, ContentPanel1.Resize, ContentPanel2.Resize, ContentPanel3.Resize, ContentPanel4.Resize
         Try
             Dim l As Panel = TryCast(sender, Panel)
             If l Is Nothing Then Exit Sub
@@ -136,7 +136,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region " Resource Library "
 
-    Private Sub PaintIndicatorIcon(ByVal e As System.Object, ByVal m As System.Windows.Forms.PaintEventArgs)
+    Private Sub PaintIndicatorIcon(ByVal e As System.Object, ByVal m As System.Windows.Forms.PaintEventArgs) Handles IndicatorPanel.Paint
         Try
             Using bmp As Bitmap = CType(AppUtilities.RenderMenuIcon(My.Resources.eye, RotateFlipType.RotateNoneFlipNone _
                                          , New Size(DpiScaler.Scale(16), DpiScaler.Scale(16)), Nothing, True, 0.0F), Bitmap)

@@ -173,7 +173,7 @@ Partial Friend Class MelroliaExportForm
 	''' <param name="sender"></param>
 	''' <param name="e"></param>
 	''' <remarks></remarks>
-	Private Sub PaintScrollMarkers(sender As Object, e As System.Windows.Forms.PaintEventArgs)
+	Private Sub PaintScrollMarkers(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles BlocksLayout.Paint, ContentLayout1.Paint, ContentLayout2.Paint, ContentLayout3.Paint, ContentLayout4.Paint
 		Try
 
 			Dim target As FocusScrollTableLayoutPanel = TryCast(sender, FocusScrollTableLayoutPanel)

@@ -16,7 +16,7 @@ Partial Friend Class MelroliaExportForm
     Private m_imgPreviewMultiFrameOverlay As Image
     Private Const COLOR_OFF_ALPHA As Byte = 100
 
-    Private Sub HandlePreviewMouseDown(ByVal e As Object, ByVal m As MouseEventArgs)
+    Private Sub HandlePreviewMouseDown(ByVal e As Object, ByVal m As MouseEventArgs) Handles BlocksPanel.MouseDown, ContentPanel1.MouseDown, ContentPanel2.MouseDown, ContentPanel3.MouseDown, ContentPanel4.MouseDown
         Try
 
             Dim ip As MelroliaLibraryViewEnum = CType(0, MelroliaLibraryViewEnum)

@@ -34,23 +34,23 @@ Partial Friend Class MelroliaExportForm
 #Region "Image Alignment"
 
 
-    Private Sub ImageAlignLeft_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ImageAlignLeft_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button6.Click
         SetImageAlignment(StyleModel.Alignment.Left)
     End Sub
 
-    Private Sub ImageAlignCenter_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ImageAlignCenter_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button7.Click
         SetImageAlignment(StyleModel.Alignment.Center)
     End Sub
 
-    Private Sub ImageAlignRight_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ImageAlignRight_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button8.Click
         SetImageAlignment(StyleModel.Alignment.Right)
     End Sub
 
-    Private Sub ImageFloatLeft_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ImageFloatLeft_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button9.Click
         SetImageAlignment(StyleModel.Alignment.FloatLeft)
     End Sub
 
-    Private Sub ImageFloatRight_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ImageFloatRight_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button10.Click
         SetImageAlignment(StyleModel.Alignment.FloatRight)
     End Sub
 
@@ -67,7 +67,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 #End Region
 
-    Private Sub ImageCellEdit_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ImageCellEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button1.Click
         Try
             Dim l As String = Document.SelectedElementId
             If l.StartsWith(StringTable.GetString("ImageElementIDPrefix", 58975)) Then
@@ -81,7 +81,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ImageEdit_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ImageEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles EditImageAlternateButton.Click
         Try
             Dim l As String = Document.SelectedElementId
             If l.StartsWith(StringTable.GetString("ImageElementIDPrefix", 58975)) Then
@@ -96,7 +96,7 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub ImageToggleStyle_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ImageToggleStyle_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button12.Click
         Try
             Dim l As String = Document.SelectedElementId
             If (l.StartsWith(StringTable.GetString("ImageElementIDPrefix", 58975))) Then
@@ -113,7 +113,7 @@ Partial Friend Class MelroliaExportForm
 
 
 #Region "Aspect Lock"
-    Private Sub ImageApplyEdit_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ImageApplyEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles ApplyImageEditAlternateButton.Click
         Try
             Dim l As String = Document.SelectedElementId
             If l.StartsWith(StringTable.GetString("ImageElementIDPrefix", 58975)) Then
@@ -127,7 +127,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ImageLock_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ImageLock_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button5.Click
         Try
             Dim l As String = Document.SelectedElementId
             If l.StartsWith(StringTable.GetString("ImageElementIDPrefix", 58975)) Then
@@ -209,25 +209,25 @@ Partial Friend Class MelroliaExportForm
 
                 If kk Is Nothing Then Return
 
-                RemoveButtonLinkItem.Enabled = kk.Link.Length > 0
+                ToolPanel2Button3.Enabled = kk.Link.Length > 0
                 ButtonPasteItem.Enabled = System.Windows.Forms.Clipboard.ContainsData(StringTable.GetString("ClipboardHTML", 58843)) OrElse Clipboard.ContainsData(StringTable.GetString("ClipboardImage", 62721)) OrElse Clipboard.ContainsData(StringTable.GetString("ClipboardFiles", 58803)) OrElse Clipboard.ContainsData(StringTable.GetString("ClipboardOfflineClip", 59186)) OrElse Clipboard.ContainsData(StringTable.GetString("ClipboardImageHidden", 62828))
 
-                ApplyPrefixedItemForeColor(ButtonAlignLeftItem, kk.Alignment = StyleModel.Alignment.Left, StringTable.GetString("ButtonImageSelectedTag", 58427))
-                ApplyPrefixedItemForeColor(ButtonAlignCenterItem, kk.Alignment = StyleModel.Alignment.Center, StringTable.GetString("ButtonImageSelectedTag", 58427))
-                ApplyPrefixedItemForeColor(ButtonAlignRightItem, kk.Alignment = StyleModel.Alignment.Right, StringTable.GetString("ButtonImageSelectedTag", 58427))
+                ApplyPrefixedItemForeColor(ToolPanel2Button4, kk.Alignment = StyleModel.Alignment.Left, StringTable.GetString("ButtonImageSelectedTag", 58427))
+                ApplyPrefixedItemForeColor(ToolPanel2Button5, kk.Alignment = StyleModel.Alignment.Center, StringTable.GetString("ButtonImageSelectedTag", 58427))
+                ApplyPrefixedItemForeColor(ToolPanel2Button6, kk.Alignment = StyleModel.Alignment.Right, StringTable.GetString("ButtonImageSelectedTag", 58427))
 
                 If kk.HasImage Then
-                    ButtonImageItem.Tag = StringTable.GetString("StyleFlyOutCurrentItemTag", 61332)
-                    ButtonImageItem.ToolTipText = StringFormatter.Format(StringTable.GetString("ImageEditorRemoveImage", 59021))
+                    ToolPanel2Button9.Tag = StringTable.GetString("StyleFlyOutCurrentItemTag", 61332)
+                    ToolPanel2Button9.ToolTipText = StringFormatter.Format(StringTable.GetString("ImageEditorRemoveImage", 59021))
                 Else
-                    ButtonImageItem.Tag = StringTable.GetString("StyleFlyOutNoCurrentItemTag", 58519)
-                    ButtonImageItem.ToolTipText = StringFormatter.Format(StringTable.GetString("ImageSelectImage", 61713))
+                    ToolPanel2Button9.Tag = StringTable.GetString("StyleFlyOutNoCurrentItemTag", 58519)
+                    ToolPanel2Button9.ToolTipText = StringFormatter.Format(StringTable.GetString("ImageSelectImage", 61713))
                 End If
 
 
 
                 ButtonImageOptionsItem.Enabled = Not kk.HasImage
-                ApplyPrefixedItemForeColor(ButtonImageItem, False, StringTable.GetString("ButtonImageSelectedTag", 62758))
+                ApplyPrefixedItemForeColor(ToolPanel2Button9, False, StringTable.GetString("ButtonImageSelectedTag", 62758))
             End If
         End If
     End Sub
@@ -283,15 +283,15 @@ Partial Friend Class MelroliaExportForm
 #Region "Button Alignment"
 
 
-    Private Sub ButtonAlignLeft_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ButtonAlignLeft_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel2Button4.Click
         SetButtonAlignment(StyleModel.Alignment.Left)
     End Sub
 
-    Private Sub ButtonAlignCenter_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ButtonAlignCenter_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel2Button5.Click
         SetButtonAlignment(StyleModel.Alignment.Center)
     End Sub
 
-    Private Sub ButtonAlignRight_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ButtonAlignRight_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel2Button6.Click
         SetButtonAlignment(StyleModel.Alignment.Right)
     End Sub
 
@@ -310,7 +310,7 @@ Partial Friend Class MelroliaExportForm
 
 #End Region
 
-    Private Sub ButtonCellEdit_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ButtonCellEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel2Button1.Click
 
         Try
             Dim l As String = Document.SelectedElementId
@@ -340,14 +340,14 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub ButtonLink_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ButtonLink_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel2Button2.Click, ToolPanel2Button3.Click
 
         Try
             Dim l As String = Document.SelectedElementId
             If l.StartsWith(StringTable.GetString("ButtonElementIDPrefix", 58231)) Then
                 Dim k As HtmlElement = MainBrowser.Document.All(l)
                 If k IsNot Nothing Then
-                    EditHyperlink(k, e Is RemoveButtonLinkItem)
+                    EditHyperlink(k, e Is ToolPanel2Button3)
                 End If
             End If
         Catch ex As Exception
@@ -355,7 +355,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ButtonToggleStyle_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ButtonToggleStyle_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel2Button8.Click
 
         Try
             Dim l As String = Document.SelectedElementId

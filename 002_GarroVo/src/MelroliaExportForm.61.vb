@@ -245,7 +245,7 @@ Partial Friend Class MelroliaExportForm
     ''' <summary>
     ''' Opens the style editor that matches the element kind
     ''' </summary>
-    Private Sub DispatchElementAction(ByVal sender As Object, ByVal e As ElementTypes.AreaEventArgs)
+    Private Sub DispatchElementAction(ByVal sender As Object, ByVal e As ElementTypes.AreaEventArgs) Handles StylesElements.StyleClick
         Select Case e.Area
             Case ElementTypes.ElementKind.Newsletter
 
@@ -281,7 +281,7 @@ Partial Friend Class MelroliaExportForm
     ''' <summary>
     ''' Sets the translated caption of the element kind.
     ''' </summary>
-    Private Sub SetElementCaption(ByVal sender As Object, ByVal e As ElementTypes.LibraryEventArgs)
+    Private Sub SetElementCaption(ByVal sender As Object, ByVal e As ElementTypes.LibraryEventArgs) Handles StylesElements.StyleApplyTooltip
         Try
             Select Case e.Area
                 Case ElementTypes.ElementKind.Block

@@ -37,7 +37,7 @@ Partial Class MelroliaExportForm
         Return oDtsTmp
     End Function
 
-    Private Sub StartStyleAnimation(sender As Object, e As EventArgs)
+    Private Sub StartStyleAnimation(sender As Object, e As EventArgs) Handles StyleExpandLabel.Click
         Dim bOpen As Boolean = Not m_bIsStyleOpen
         Me.m_bIsStyleOpen = bOpen
 
@@ -67,7 +67,7 @@ Partial Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub AnimateStylePanel(sender As Object, e As EventArgs)
+    Private Sub AnimateStylePanel(sender As Object, e As EventArgs) Handles StyleAnimationTimer.Tick
         Try
             Dim lStepSwingOut = CInt(AppUtilities.ScaleDpi(30))
             Dim lStepSwingIn = CInt(AppUtilities.ScaleDpi(40))
@@ -281,7 +281,7 @@ Partial Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnSwatchSelected(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnSwatchSelected(ByVal sender As Object, ByVal e As EventArgs) Handles StylePaletteLabel.MouseEnter, StyleBackColorLabel.MouseEnter
         Try
             Dim c As Label = CType(sender, Label)
             c.BackColor = AppUtilities.len
@@ -298,7 +298,7 @@ Partial Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnSwatchReset(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnSwatchReset(ByVal sender As Object, ByVal e As EventArgs) Handles StylePaletteLabel.MouseLeave, StyleBackColorLabel.MouseLeave
         Try
             If Document Is Nothing Then Exit Sub
             CType(sender, Label).BackColor = AppUtilities.led

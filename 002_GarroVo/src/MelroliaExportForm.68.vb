@@ -21,7 +21,7 @@ Partial Friend Class MelroliaExportForm
     Private Const CS_REVERSE_LOOKUP_BACKGROUND_IMAGE As String = "Background image"
     Private Const CS_DEFAULT_UNDO_CAPTION_BUTTON As String = "Button"
 
-    Private Sub HandleElementAction(ByVal e As Object, ByVal m As ElementTypes.AreaEventArgs)
+    Private Sub HandleElementAction(ByVal e As Object, ByVal m As ElementTypes.AreaEventArgs) Handles jai.ButtonClick
         Try
             'do we need to change the current tab selection on the next screen?
             If m_sNextTabSelection <> String.Empty Then
@@ -494,7 +494,7 @@ Partial Friend Class MelroliaExportForm
     Private WithEvents TooltipSubClass As CharacterPickerDialog.WindowSubclass
 
     'hook the browser window so we can tweak its tooltips
-    Private Sub OnDocumentNavigated(ByVal e As Object, ByVal m As WebBrowserNavigatedEventArgs)
+    Private Sub OnDocumentNavigated(ByVal e As Object, ByVal m As WebBrowserNavigatedEventArgs) Handles MainBrowser.Navigated
 
         'do this once
         If m_bMailHTMLViewerHooked = False Then

@@ -11,9 +11,6 @@ Partial Friend Class MelroliaExportForm
     Private Const k_strClipboardType_SocialButtonObj As String = "SocialButtonObj"
     Private Const k_strClipboardType_SocialButtonImgObj As String = "SocialButtonImgObj"
     Private Const k_strClipboardType_SocialButtonTextObj As String = "SocialButtonTextObj"
-    Private m_SocialSizeRightAlign As ToolStripItem
-    Private m_SocialSizeLeftAlign As ToolStripItem
-    Private m_SocialSizeCenterAlign As ToolStripItem
     Private m_SocialSize As ToolStripItem
 
 
@@ -87,9 +84,9 @@ Partial Friend Class MelroliaExportForm
 
                 m_SocialSize.Enabled = Clipboard.ContainsData(k_strClipboardType_SocialButtonObj) OrElse Clipboard.ContainsData(k_strClipboardType_SocialButtonImgObj) OrElse Clipboard.ContainsData(k_strClipboardType_SocialButtonTextObj)
 
-                ApplyPrefixedItemForeColor(m_SocialSizeLeftAlign, SI.Group_HorizAlign = StyleModel.Alignment.Left, k_strTagButtonFunction_Toggle)
-                ApplyPrefixedItemForeColor(m_SocialSizeCenterAlign, SI.Group_HorizAlign = StyleModel.Alignment.Center, k_strTagButtonFunction_Toggle)
-                ApplyPrefixedItemForeColor(m_SocialSizeRightAlign, SI.Group_HorizAlign = StyleModel.Alignment.Right, k_strTagButtonFunction_Toggle)
+                ApplyPrefixedItemForeColor(ToolPanel3Button2, SI.Group_HorizAlign = StyleModel.Alignment.Left, k_strTagButtonFunction_Toggle)
+                ApplyPrefixedItemForeColor(ToolPanel3Button3, SI.Group_HorizAlign = StyleModel.Alignment.Center, k_strTagButtonFunction_Toggle)
+                ApplyPrefixedItemForeColor(ToolPanel3Button4, SI.Group_HorizAlign = StyleModel.Alignment.Right, k_strTagButtonFunction_Toggle)
 
                 If SI.Group_bVertical Then
                     sep_Align.Tag = k_strToolbarButtonRowType_Vertical
@@ -273,21 +270,21 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnAlignLeftClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnAlignLeftClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolPanel3Button2.Click
 
         ApplyAlignment(StyleModel.Alignment.Left)
 
     End Sub
 
 
-    Private Sub OnAlignCenterClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnAlignCenterClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolPanel3Button3.Click
 
         ApplyAlignment(StyleModel.Alignment.Center)
 
     End Sub
 
 
-    Private Sub OnAlignRightClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnAlignRightClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolPanel3Button4.Click
 
         ApplyAlignment(StyleModel.Alignment.Right)
 
@@ -317,7 +314,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnElementCommandClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnElementCommandClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolPanel3Button1.Click
 
         Dim el As HtmlElement
 

@@ -150,7 +150,7 @@ Partial Friend Class MelroliaExportForm
         End Get
     End Property
 
-    Private Sub OnPasteMenuClick(sender As Object, e As EventArgs)
+    Private Sub OnPasteMenuClick(sender As Object, e As EventArgs) Handles PasteMenuItem.Click
         PasteTextEdit()
     End Sub
 

@@ -146,7 +146,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     '''Draws the progress bar and updates the taskbar progress.
     '''</summary>
     '''<remarks></remarks>
-    Private Sub PaintProgressBar2(ByVal sender As Object, ByVal e As PaintEventArgs)
+    Private Sub PaintProgressBar2(ByVal sender As Object, ByVal e As PaintEventArgs) Handles LoadingIndicator.Paint
         Try
             Dim barWidth As Integer = CInt(AppUtilities.ScaleDpi(480.0F))
             Dim x As Integer = CInt((LoadingIndicator.Width - barWidth) / 2)
@@ -188,7 +188,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     '''Exports the document for sending by e-mail.
     '''</summary>
     '''<remarks></remarks>
-    Private Sub OnSendEmailClick(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub OnSendEmailClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles SendEmailButton.MouseClick
         RunExport(ExportForm.WorkingMode.Email)
     End Sub
 
@@ -196,7 +196,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     '''Marks the button as hovered.
     '''</summary>
     '''<remarks></remarks>
-    Private Sub OnSendEmailMouseEnter(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnSendEmailMouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles SendEmailButton.MouseEnter
         SendEmailButton.Tag = 1
         SendEmailButton.Refresh()
     End Sub
@@ -205,7 +205,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     '''Marks the button as not hovered.
     '''</summary>
     '''<remarks></remarks>
-    Private Sub OnSendEmailMouseLeave(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnSendEmailMouseLeave(ByVal sender As Object, ByVal e As EventArgs) Handles SendEmailButton.MouseLeave
         SendEmailButton.Tag = 0
         SendEmailButton.Refresh()
     End Sub
@@ -223,7 +223,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     '''Draws the icon and caption of the button.
     '''</summary>
     '''<remarks></remarks>
-    Private Sub PaintSendEmailButton(ByVal sender As Object, ByVal e As PaintEventArgs)
+    Private Sub PaintSendEmailButton(ByVal sender As Object, ByVal e As PaintEventArgs) Handles SendEmailButton.Paint
         Try
             Dim backColor As Color = SendEmailButton.BackColor
             Dim isHovered As Boolean = Not (Val(SendEmailButton.Tag) = 0)

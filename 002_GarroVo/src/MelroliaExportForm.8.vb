@@ -13,9 +13,9 @@ Partial Friend Class MelroliaExportForm
             Dim styleFormat = Document.glk(id)
             If styleFormat Is Nothing Then Exit While
 
-            ApplyPrefixedItemForeColor(izj, styleFormat.VAlign = StyleModel.CellFormat.VerticalAlign.Top, StringTable.htk("", 59777))
-            ApplyPrefixedItemForeColor(izk, styleFormat.VAlign = StyleModel.CellFormat.VerticalAlign.Middle, StringTable.htk("", 59777))
-            ApplyPrefixedItemForeColor(izl, styleFormat.VAlign = StyleModel.CellFormat.VerticalAlign.Bottom, StringTable.htk("", 59777))
+            ApplyPrefixedItemForeColor(ToolPanel4Button4, styleFormat.VAlign = StyleModel.CellFormat.VerticalAlign.Top, StringTable.htk("", 59777))
+            ApplyPrefixedItemForeColor(ToolPanel4Button5, styleFormat.VAlign = StyleModel.CellFormat.VerticalAlign.Middle, StringTable.htk("", 59777))
+            ApplyPrefixedItemForeColor(ToolPanel4Button6, styleFormat.VAlign = StyleModel.CellFormat.VerticalAlign.Bottom, StringTable.htk("", 59777))
 
             Dim canMoveFirst = Document.ghn(element.Id)
             Dim canMoveSecond = Document.ghp(element.Id)
@@ -156,13 +156,13 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnAlignTopClicked(e As Object, m As EventArgs)
+    Private Sub OnAlignTopClicked(e As Object, m As EventArgs) Handles ToolPanel4Button4.Click
         SetVerticalAlign(StyleModel.CellFormat.VerticalAlign.Top)
     End Sub
-    Private Sub OnAlignMiddleClicked(e As Object, m As EventArgs)
+    Private Sub OnAlignMiddleClicked(e As Object, m As EventArgs) Handles ToolPanel4Button5.Click
         SetVerticalAlign(StyleModel.CellFormat.VerticalAlign.Middle)
     End Sub
-    Private Sub OnAlignBottomClicked(e As Object, m As EventArgs)
+    Private Sub OnAlignBottomClicked(e As Object, m As EventArgs) Handles ToolPanel4Button6.Click
         SetVerticalAlign(StyleModel.CellFormat.VerticalAlign.Bottom)
     End Sub
 

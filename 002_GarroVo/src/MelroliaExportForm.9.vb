@@ -105,7 +105,7 @@ Partial Friend Class MelroliaExportForm
     Private Sub OnReloadClicked(ByVal sender As Object, ByVal e As System.EventArgs)
         FocusBrowserDocument()
     End Sub
-    Private Sub OnStyleSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnStyleSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles icbFontFamily.SelectedIndexChanged
         If m_bLoaded = False Then Exit Sub
         If m_bHoldComboEvents = True Then Exit Sub
         Try
@@ -172,7 +172,7 @@ Partial Friend Class MelroliaExportForm
             SetLightboxVisible(False, True, 0UI)
         End Try
     End Sub
-    Private Sub OnSizeKeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub OnSizeKeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cbxFontSize.KeyPress
         Select Case e.KeyChar
             Case "0"c, "1"c, "2"c, "3"c, "4"c, "5"c, "6"c, "7"c, "8"c, "9"c, ControlChars.Back
             Case Else
@@ -180,7 +180,7 @@ Partial Friend Class MelroliaExportForm
                 e.Handled = True
         End Select
     End Sub
-    Private Sub OnSizeTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnSizeTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbxFontSize.TextChanged
         If m_bLoaded = False Then Exit Sub
         If m_bHoldComboEvents = True Then Exit Sub
         Try

@@ -931,3 +931,115 @@ Partial Friend Class HtmlBlock
 End Class
 
 #End Region
+
+Partial Friend Class NewsletterEditor
+
+#Region " Preferences "
+
+    ''' <summary>The document's preferences (PreferencesForm): the colours that mark the selected block, cell and contents.</summary>
+    Friend Class EditorPreferences
+        Public BlockColor, CellColor, ContentsColor As ThemeColor
+    End Class
+
+    ''' <summary>A copy of the document's preferences; setting them paints the selection with the new colours.</summary>
+    Friend Property Preferences() As EditorPreferences
+        Get
+            Return New EditorPreferences With {.BlockColor = m_eSelectionBlockColor, .CellColor = m_eSelectionCellColor, .ContentsColor = m_eSelectionContentsColor}
+        End Get
+        Set(ByVal value As EditorPreferences)
+            If value Is Nothing Then Return
+            m_eSelectionBlockColor = value.BlockColor
+            m_eSelectionCellColor = value.CellColor
+            m_eSelectionContentsColor = value.ContentsColor
+            ApplyThemes()
+            RefreshSelection()
+        End Set
+    End Property
+
+#End Region
+
+#Region " Registration "
+
+    ''' <summary>
+    ''' Set on content that an unregistered copy puts in the newsletter (its demo logo); a registered
+    ''' edition takes it out (gnm). Export keeps the content and drops the attribute.
+    ''' </summary>
+    Friend Const ATTR_DEMOLOGO As String = "data-demologo"
+
+    ''' <summary>The document holds blocks that need registration (HtmlBlock.RequiresRegistration).</summary>
+    Public ReadOnly Property kvs() As Boolean
+        Get
+            For Each oBlock As HtmlBlock In Blocks
+                If oBlock.RequiresRegistration Then Return True
+            Next
+            Return False
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Takes the blocks that need registration out of the page and the document, locked ones too.
+    ''' True when any went; sError tells of a failure.
+    ''' </summary>
+    Public Function gnn(ByRef sError As String) As Boolean
+        Try
+            Dim lstIds As List(Of String) = Blocks.Cast(Of HtmlBlock).Where(Function(b) b.RequiresRegistration).Select(Function(b) b.Id).ToList
+            For Each sId As String In lstIds
+                Dim oElm As HtmlElement = ElementById(sId)
+                If oElm IsNot Nothing Then oElm.OuterHtml = String.Empty
+                Blocks.Remove(sId)
+            Next
+            If lstIds.Count > 0 Then NotifyDocumentChanged()
+            Return lstIds.Count > 0
+        Catch ex As Exception
+            sError = ex.Message
+            Return False
+        End Try
+    End Function
+
+    Private Shared Function DemoNodes(ByVal oDoc As HtmlAgilityPack.HtmlDocument) As List(Of HtmlAgilityPack.HtmlNode)
+        Return oDoc.DocumentNode.Descendants.Where(Function(n) n.Attributes.Contains(ATTR_DEMOLOGO)).ToList
+    End Function
+
+    ''' <summary>The document holds content of an unregistered copy (ATTR_DEMOLOGO) that a registered edition takes out.</summary>
+    Public ReadOnly Property kvr() As Boolean
+        Get
+            For Each oBlock As HtmlBlock In Blocks
+                oBlock.PageGrid()
+                Dim oDoc As New HtmlAgilityPack.HtmlDocument
+                oDoc.LoadHtml(If(oBlock.OuterHtml, String.Empty))
+                If DemoNodes(oDoc).Count > 0 Then Return True
+            Next
+            Return False
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Takes the content of an unregistered copy (ATTR_DEMOLOGO) out of every block, locked ones
+    ''' too, and writes the blocks back to the page. True when any went; sError tells of a failure.
+    ''' </summary>
+    Public Function gnm(ByRef sError As String) As Boolean
+        Try
+            Dim bChanged As Boolean = False
+            For Each oBlock As HtmlBlock In Blocks
+                oBlock.PageGrid()
+                Dim oDoc As New HtmlAgilityPack.HtmlDocument
+                oDoc.LoadHtml(If(oBlock.OuterHtml, String.Empty))
+                Dim lstNodes As List(Of HtmlAgilityPack.HtmlNode) = DemoNodes(oDoc)
+                If lstNodes.Count = 0 Then Continue For
+                lstNodes.ForEach(Sub(n) n.Remove())
+                oBlock.OuterHtml = oDoc.DocumentNode.OuterHtml
+                oBlock.Rebuild()
+                oBlock.HasChanged = True
+                bChanged = True
+            Next
+            If bChanged Then NotifyDocumentChanged()
+            Return bChanged
+        Catch ex As Exception
+            sError = ex.Message
+            Return False
+        End Try
+    End Function
+
+#End Region
+
+End Class

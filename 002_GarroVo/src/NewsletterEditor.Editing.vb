@@ -1168,4 +1168,76 @@ Partial Friend Class NewsletterEditor
 
 #End Region
 
+#Region "Part 2 leftovers the main form calls"
+
+    ''' <summary>The browser's cursor for a drag state (SetDragKind).</summary>
+    Public Sub SetCursor(ByVal eKind As DragKind)
+        SetDragKind(eKind)
+    End Sub
+
+    ''' <summary>The line height step of the paragraph at the caret, for the line-spacing menu (goc).</summary>
+    Public Function GetImageScale() As FontSettings.LineHeightStep
+        Return goc()
+    End Function
+
+    ''' <summary>Set on a paragraph that has success/failure styling (menu item 34 toggles it).</summary>
+    Friend Const ATTR_SUCCESSFAILURE As String = "data-successfailure"
+
+    ''' <summary>True where the paragraph at the caret has success/failure styling.</summary>
+    Public Function gjx() As Boolean
+        Dim oPara As HtmlElement = GetCurrentTextBlock()
+        Return oPara IsNot Nothing AndAlso Not String.IsNullOrEmpty(oPara.GetAttribute(ATTR_SUCCESSFAILURE))
+    End Function
+
+    ''' <summary>True where a style sets top and bottom margins to 0, as "Decrease paragraph space" does.</summary>
+    Friend Shared Function HasNoParagraphSpace(ByVal sCss As String) As Boolean
+        Return {"margin-top", "margin-bottom"}.All(Function(s) CssValue(sCss, s) <> String.Empty AndAlso Val(CssValue(sCss, s)) = 0)
+    End Function
+
+    ''' <summary>"Decrease paragraph space" is on for the paragraph at the caret.</summary>
+    Public Function gok() As Boolean
+        Dim oPara As HtmlElement = GetCurrentTextBlock()
+        Return oPara IsNot Nothing AndAlso HasNoParagraphSpace(oPara.Style)
+    End Function
+
+    ''' <summary>Whether the page is refreshed after an inline text edit (LocaleSettings.DoNotRefresh turns it off).</summary>
+    Public Property dlgInLineTextEditRefreshBehaviour As Boolean = True
+
+    ''' <summary>The page style changed: the blocks are rendered anew with it.</summary>
+    Public Sub ApplyPendingStyle()
+        RefreshBlockStyles()
+    End Sub
+
+    ''' <summary>Text moved away: its element sId leaves the page. False where it is missing or its block locked.</summary>
+    Public Function ContentBasedText_Delete(ByVal sId As String) As Boolean
+        Dim oElm As HtmlElement = ElementById(sId)
+        If oElm Is Nothing Then Return False
+        Dim oBlock As HtmlBlock = GetBlockEntry(sId)
+        If oBlock IsNot Nothing AndAlso oBlock.Locked Then Return False
+        oElm.OuterHtml = String.Empty
+        If oBlock IsNot Nothing Then oBlock.HasChanged = True
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Text moved in as element sId: its block takes the page's html (it is not rebuilt) and the
+    ''' moved range tRange (X the first character, Y the length) of the element is selected.
+    ''' </summary>
+    Public Sub ContentBasedText_OmitRebuildSrcBlock(ByVal sId As String, ByVal tRange As Point)
+        Dim oElm As HtmlElement = ElementById(sId)
+        If oElm Is Nothing Then Return
+        UpdateBlock(sId, False)
+        Dim oBody As mshtml.IHTMLBodyElement = TryCast(Page.Body.DomElement, mshtml.IHTMLBodyElement)
+        If oBody Is Nothing OrElse tRange.Y <= 0 Then Return
+        Dim oRange As mshtml.IHTMLTxtRange = oBody.createTextRange()
+        oRange.moveToElementText(TryCast(oElm.DomElement, mshtml.IHTMLElement))
+        oRange.moveStart("character", tRange.X)
+        Dim oEnd As mshtml.IHTMLTxtRange = oRange.duplicate()
+        oEnd.moveStart("character", tRange.Y)
+        oRange.setEndPoint("EndToStart", oEnd)
+        oRange.select()
+    End Sub
+
+#End Region
+
 End Class

@@ -77,24 +77,60 @@ Partial Class StockImagePickerForm
     ''' </summary>
     Private Sub OnSearchWork(sender As Object, e As DoWorkEventArgs) Handles m_bgwSearch.DoWork
         Dim oSession As SearchSession = DirectCast(e.Argument, SearchSession)
-        If oSession.Source <> ImageThumbnail.ThumbnailSource.Unsplash Then Throw New NotSupportedException(oSession.Source.ToString() & " cannot be searched in this build.")
-        Dim sUrl As String = AppUtilities.GetBackendUrl("stock/search/photos?query=" & Uri.EscapeDataString(oSession.LastTerm) & "&page=" & oSession.CurrentPage & "&per_page=" & PAGE_SIZE)
-        Dim sAnswer As String
-        Using oClient As New WebClient With {.Proxy = AppUtilities.DefaultProxy, .Encoding = System.Text.Encoding.UTF8}
-            sAnswer = oClient.DownloadString(sUrl)
-        End Using
-        Dim oResponse As UnsplashSearchResponse = JsonConvert.DeserializeObject(Of UnsplashSearchResponse)(sAnswer)
+        Dim sTerm As String = Uri.EscapeDataString(oSession.LastTerm)
         Dim lstFound As New List(Of ImageThumbnail)
-        For Each oPhoto As UnsplashPhoto In If(oResponse.Results, New List(Of UnsplashPhoto))
-            If oPhoto.width <= 0 OrElse oPhoto.height <= 0 Then Continue For
-            Dim sAvatar As String = If(oPhoto.user Is Nothing OrElse oPhoto.user.profile_image Is Nothing, String.Empty, oPhoto.user.profile_image.small)
-            Dim sAuthorUrl As String = If(oPhoto.user Is Nothing OrElse oPhoto.user.links Is Nothing, String.Empty, oPhoto.user.links.html)
-            lstFound.Add(New ImageThumbnail(ImageThumbnail.ThumbnailSource.Unsplash, oPhoto.LayoutSize, oPhoto.id, oPhoto.urls.regular, 0, If(oPhoto.user Is Nothing, String.Empty, oPhoto.user.name), sAuthorUrl, sAvatar, oPhoto.id, oPhoto.urls.thumb, String.Empty, 0))
-        Next
-        oSession.TotalImages = oResponse.total
-        oSession.TotalPages = Math.Max(1, oResponse.total_pages)
+        Select Case oSession.Source
+            Case ImageThumbnail.ThumbnailSource.Unsplash
+                Dim oResponse As UnsplashSearchResponse = JsonConvert.DeserializeObject(Of UnsplashSearchResponse)(Request("stock/search/photos?query=" & sTerm & "&page=" & oSession.CurrentPage & "&per_page=" & PAGE_SIZE))
+                For Each oPhoto As UnsplashPhoto In If(oResponse.Results, New List(Of UnsplashPhoto))
+                    If oPhoto.width <= 0 OrElse oPhoto.height <= 0 Then Continue For
+                    Dim sAvatar As String = If(oPhoto.user Is Nothing OrElse oPhoto.user.profile_image Is Nothing, String.Empty, oPhoto.user.profile_image.small)
+                    Dim sAuthorUrl As String = If(oPhoto.user Is Nothing OrElse oPhoto.user.links Is Nothing, String.Empty, oPhoto.user.links.html)
+                    lstFound.Add(New ImageThumbnail(ImageThumbnail.ThumbnailSource.Unsplash, oPhoto.LayoutSize, oPhoto.id, oPhoto.urls.regular, 0, If(oPhoto.user Is Nothing, String.Empty, oPhoto.user.name), sAuthorUrl, sAvatar, oPhoto.id, oPhoto.urls.thumb, String.Empty, 0))
+                Next
+                oSession.TotalImages = oResponse.total
+                oSession.TotalPages = Math.Max(1, oResponse.total_pages)
+            Case ImageThumbnail.ThumbnailSource.Pixabay
+                Dim oResponse As PixabaySearchResponse = JsonConvert.DeserializeObject(Of PixabaySearchResponse)(Request("stock/pixabay?q=" & sTerm & "&page=" & oSession.CurrentPage & "&per_page=" & PAGE_SIZE))
+                For Each oHit As PixabayHit In If(oResponse.Hits, New List(Of PixabayHit))
+                    If oHit.imageWidth <= 0 OrElse oHit.imageHeight <= 0 Then Continue For
+                    lstFound.Add(New ImageThumbnail(ImageThumbnail.ThumbnailSource.Pixabay, oHit.ImageSize, CStr(oHit.id), oHit.largeImageURL, 0, oHit.DisplayUser, oHit.pageURL, oHit.userImageURL, CStr(oHit.id), oHit.webformatURL, String.Empty, 0))
+                Next
+                oSession.TotalImages = oResponse.totalHits
+                oSession.TotalPages = Math.Max(1, CInt(Math.Ceiling(oResponse.totalHits / PAGE_SIZE)))
+            Case ImageThumbnail.ThumbnailSource.Pexels
+                Dim oResponse As PexelsSearchResponse = JsonConvert.DeserializeObject(Of PexelsSearchResponse)(Request("stock/pexels/search?query=" & sTerm & "&page=" & oSession.CurrentPage & "&per_page=" & PAGE_SIZE))
+                For Each oPhoto As PexelsPhoto In If(oResponse.photos, New List(Of PexelsPhoto))
+                    If oPhoto.width <= 0 OrElse oPhoto.height <= 0 OrElse oPhoto.src Is Nothing Then Continue For
+                    lstFound.Add(New ImageThumbnail(ImageThumbnail.ThumbnailSource.Pexels, oPhoto.PhotoSize, CStr(oPhoto.id), oPhoto.src.large2x, 0, oPhoto.photographer, oPhoto.photographer_url, String.Empty, CStr(oPhoto.id), oPhoto.src.medium, String.Empty, 0))
+                Next
+                oSession.TotalImages = oResponse.total_results
+                oSession.TotalPages = Math.Max(1, CInt(Math.Ceiling(oResponse.total_results / PAGE_SIZE)))
+            Case ImageThumbnail.ThumbnailSource.Giphy
+                Dim oResponse As GiphySearchResponse = JsonConvert.DeserializeObject(Of GiphySearchResponse)(Request("stock/giphy/search?q=" & sTerm & "&offset=" & (oSession.CurrentPage - 1) * PAGE_SIZE & "&limit=" & PAGE_SIZE))
+                For Each oGif As GiphyGif In If(oResponse.data, New List(Of GiphyGif))
+                    If oGif.images Is Nothing OrElse oGif.images.original Is Nothing OrElse oGif.images.original.width <= 0 OrElse oGif.images.original.height <= 0 Then Continue For
+                    Dim oOriginal As GiphyAnimatedImage = oGif.images.original
+                    Dim sStill As String = If(oGif.images.original_still Is Nothing, oOriginal.url, oGif.images.original_still.url)
+                    Dim oUser As GiphyUser = If(oGif.user, New GiphyUser())
+                    lstFound.Add(New ImageThumbnail(ImageThumbnail.ThumbnailSource.Giphy, New Size(oOriginal.width, oOriginal.height), oGif.id, oOriginal.url, 0, oUser.display_name, oUser.profile_url, oUser.avatar_url, oGif.id, sStill, oOriginal.url, oOriginal.frames))
+                Next
+                oSession.TotalImages = If(oResponse.pagination Is Nothing, lstFound.Count, oResponse.pagination.total_count)
+                oSession.TotalPages = Math.Max(1, CInt(Math.Ceiling(oSession.TotalImages / PAGE_SIZE)))
+            Case Else
+                Throw New NotSupportedException(oSession.Source.ToString() & " is not searched through the service.")
+        End Select
         e.Result = New Object() {oSession, lstFound}
     End Sub
+
+    ''' <summary>
+    ''' The service's answer to the request (a path with its query, after the base address).
+    ''' </summary>
+    Private Shared Function Request(ByVal sPathAndQuery As String) As String
+        Using oClient As New WebClient With {.Proxy = AppUtilities.DefaultProxy, .Encoding = System.Text.Encoding.UTF8}
+            Return oClient.DownloadString(AppUtilities.GetBackendUrl(sPathAndQuery))
+        End Using
+    End Function
 
     Private Sub OnSearchDone(sender As Object, e As RunWorkerCompletedEventArgs) Handles m_bgwSearch.RunWorkerCompleted
         picSpinner.Visible = False

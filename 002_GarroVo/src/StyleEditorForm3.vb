@@ -25,4 +25,26 @@ Partial Friend Class StyleEditorForm3
 
 #End Region
 
+	''' <summary>The body style dialog of the document oHtml.</summary>
+	Public Sub New(ByVal oHtml As NewsletterEditor)
+		InitializeComponent()
+		m_oHtml = oHtml
+		m_lstSuggested = New List(Of Integer)
+		m_lstShown = New List(Of Integer)
+	End Sub
+
+	Private Sub StyleEditorForm3_Load(sender As Object, e As EventArgs) Handles Me.Load
+		m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
+	End Sub
+
+	Private Sub lblOk_MouseDown(sender As Object, e As MouseEventArgs) Handles lblOk.MouseDown
+		Me.DialogResult = DialogResult.OK
+		Me.Close()
+	End Sub
+
+	Private Sub lblEsc_MouseDown(sender As Object, e As MouseEventArgs) Handles lblEsc.MouseDown
+		Me.DialogResult = DialogResult.Cancel
+		Me.Close()
+	End Sub
+
 End Class

@@ -5,6 +5,19 @@ Imports HtmlAgilityPack
 Imports System.Drawing.Drawing2D
 Imports System.Security.Cryptography
 
+''' <summary>
+''' The layout of the template gallery: the editor gives the client width and the column count
+''' (In), lays the thumbnails out (LayoutRegistry) and gives back the total height, the scroll
+''' size and whether the templates need syncing (Out).
+''' </summary>
+Friend Structure TemplateBackgroundInfo
+    Dim iInClientWidth As Integer
+    Dim iInColNum As Integer
+    Dim iOutTotHeight As Integer
+    Dim tOutScrollMinSize As Size
+    Dim bOutNeedsSyncing As Boolean
+End Structure
+
 Partial Friend Class TemplateSelectionForm
     Inherits Form
 
@@ -144,6 +157,145 @@ Partial Friend Class TemplateSelectionForm
         Public FileName As String
         Public Hash As String
     End Structure
+
+#End Region
+
+#Region " CONSTRUCTION AND RESULT "
+
+    ''' <summary>The template file chosen; empty until one is.</summary>
+    Private m_sTemplateFile As String = String.Empty
+    Private m_bConvertEpsResources As Boolean
+    Private m_tBackground As TemplateBackgroundInfo
+
+    ''' <summary>A gallery that only measures itself (zGetEmptyBackground).</summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' The template gallery of the editor oExportHost for the document oHtml: tBackground is the
+    ''' layout of the thumbnails (LayoutRegistry) and bBackgroundWorkerStillRunning tells that the
+    ''' editor is still checking for new templates (zReload brings them in).
+    ''' </summary>
+    Public Sub New(ByVal oExportHost As IMelroliaExportPluginHost, ByVal oHtml As NewsletterEditor, ByVal tBackground As TemplateBackgroundInfo, ByVal bBackgroundWorkerStillRunning As Boolean)
+        Me.New()
+        m_oExportHost = oExportHost
+        m_oHtml = oHtml
+        m_tBackground = tBackground
+        m_bBackgroundWorkerStillRunning = bBackgroundWorkerStillRunning
+    End Sub
+
+    Public ReadOnly Property Choice As TemplateChoice
+        Get
+            Return m_eResult
+        End Get
+    End Property
+
+    Public ReadOnly Property TemplateFile As String
+        Get
+            Return m_sTemplateFile
+        End Get
+    End Property
+
+    Public ReadOnly Property ConvertEpsResources As Boolean
+        Get
+            Return m_bConvertEpsResources
+        End Get
+    End Property
+
+    ''' <summary>The layout of the thumbnails as the gallery last had it.</summary>
+    Public ReadOnly Property TemplateBackground As TemplateBackgroundInfo
+        Get
+            Return m_tBackground
+        End Get
+    End Property
+
+    ''' <summary>The width and column count of the gallery's thumbnail area, for the editor to lay the thumbnails out.</summary>
+    Public Function zGetEmptyBackground() As TemplateBackgroundInfo
+        Return New TemplateBackgroundInfo With {.iInClientWidth = Me.PreviewPanel.ClientSize.Width, .iInColNum = COLNUM}
+    End Function
+
+    ''' <summary>Takes the thumbnails anew after the editor laid them out again (new templates came in).</summary>
+    Public Sub zReload(ByVal tBackground As TemplateBackgroundInfo)
+        m_tBackground = tBackground
+        m_bBackgroundWorkerStillRunning = False
+        ShowGallery()
+    End Sub
+
+#End Region
+
+#Region " GALLERY "
+
+    Private Sub TemplateSelectionForm_Load(sender As Object, e As EventArgs) Handles Me.Load
+        m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
+        m_oSelCol = Color.RoyalBlue
+        m_eRegState = AppUtilities.RegistrationState
+        ShowGallery()
+    End Sub
+
+    Private Sub ShowGallery()
+        Me.PreviewPanel.AutoScroll = True
+        Me.PreviewPanel.AutoScrollMinSize = m_tBackground.tOutScrollMinSize
+        Me.SyncLabel.Visible = m_bBackgroundWorkerStillRunning OrElse m_tBackground.bOutNeedsSyncing
+        Me.WaitPicture.Visible = m_bBackgroundWorkerStillRunning
+        Me.PreviewPanel.Invalidate()
+    End Sub
+
+    ''' <summary>The layout whose thumbnail lies under the panel point tPt.</summary>
+    Private Function LayoutAt(ByVal tPt As Point) As LayoutRegistry.LayoutTemplate
+        Dim tAt As New Point(tPt.X - Me.PreviewPanel.AutoScrollPosition.X, tPt.Y - Me.PreviewPanel.AutoScrollPosition.Y)
+        Return LayoutRegistry.glb_lstLayouts.FirstOrDefault(Function(l) l.RectBounds.Contains(tAt))
+    End Function
+
+    Private Sub PreviewPanel_Paint(sender As Object, e As PaintEventArgs) Handles PreviewPanel.Paint
+        e.Graphics.TranslateTransform(Me.PreviewPanel.AutoScrollPosition.X, Me.PreviewPanel.AutoScrollPosition.Y)
+        For Each oLayout As LayoutRegistry.LayoutTemplate In LayoutRegistry.glb_lstLayouts
+            If oLayout.Thumb IsNot Nothing Then
+                Dim tThumb As Rectangle = If(oLayout.ThumbBounds.IsEmpty, New Rectangle(oLayout.RectBounds.Location, oLayout.Thumb.Size), oLayout.ThumbBounds)
+                e.Graphics.DrawImage(oLayout.Thumb, tThumb)
+            End If
+            If oLayout.Selected Then
+                Using oPen As New Pen(m_oSelCol, 2)
+                    e.Graphics.DrawRectangle(oPen, oLayout.RectBounds)
+                End Using
+            End If
+        Next
+    End Sub
+
+    Private Sub PreviewPanel_MouseMove(sender As Object, e As MouseEventArgs) Handles PreviewPanel.MouseMove
+        Dim oAt As LayoutRegistry.LayoutTemplate = LayoutAt(e.Location)
+        Dim bChanged As Boolean = False
+        For Each oLayout As LayoutRegistry.LayoutTemplate In LayoutRegistry.glb_lstLayouts
+            If oLayout.Selected <> (oLayout Is oAt) Then oLayout.Selected = (oLayout Is oAt) : bChanged = True
+        Next
+        If bChanged Then Me.PreviewPanel.Invalidate()
+        If oAt IsNot Nothing Then Me.MainToolTip.SetToolTip(Me.PreviewPanel, oAt.Name) Else Me.MainToolTip.SetToolTip(Me.PreviewPanel, String.Empty)
+    End Sub
+
+    ''' <summary>A click on a thumbnail chooses that template.</summary>
+    Private Sub PreviewPanel_MouseClick(sender As Object, e As MouseEventArgs) Handles PreviewPanel.MouseClick
+        If e.Button <> MouseButtons.Left Then Return
+        Dim oLayout As LayoutRegistry.LayoutTemplate = LayoutAt(e.Location)
+        If oLayout IsNot Nothing Then ChooseTemplate(oLayout)
+    End Sub
+
+    ''' <summary>Takes oLayout: its file is the one in the template resources named by its guid.</summary>
+    Friend Sub ChooseTemplate(ByVal oLayout As LayoutRegistry.LayoutTemplate)
+        Dim sFile As String = Nothing
+        If IO.Directory.Exists(AppUtilities.TemplateResourcesPath) Then sFile = IO.Directory.GetFiles(AppUtilities.TemplateResourcesPath, oLayout.Guid & ".*").FirstOrDefault
+        If String.IsNullOrEmpty(sFile) Then Return
+        m_sGuid = oLayout.Guid
+        m_sTemplateFile = sFile
+        m_eResult = TemplateChoice.Template
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub lblEsc_MouseDown(sender As Object, e As MouseEventArgs) Handles lblEsc.MouseDown, picTitleClose.MouseDown
+        m_eResult = TemplateChoice.None
+        Me.DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
 
 #End Region
 

@@ -325,4 +325,83 @@ Partial Class frmImages
     ''' </summary>
     Private Declare Function LockWindowUpdate Lib "user32.dll" (ByVal hWndLock As IntPtr) As Integer
 
+#Region "Opening and result"
+
+    ''' <summary>The image as OK left it; Nothing after Cancel.</summary>
+    Private m_oResult As ElementContent
+    ''' <summary>What went wrong while the image was written back; empty when nothing did.</summary>
+    Private m_sError As String = String.Empty
+
+    ''' <summary>
+    ''' Edits the image oImage of the page element oElm: its link, title and new-window flag, with the
+    ''' image style oImgStyle; tPreviewBackcolor is the colour behind it, oComposits the document's
+    ''' composits and sFileGuid the document's guid (the folder of its images).
+    ''' </summary>
+    Public Sub New(ByVal oElm As HtmlElement, ByVal oImage As ElementContent, ByVal oImgStyle As BorderSettings2, ByVal tPreviewBackcolor As Color, ByVal oComposits As ElementRegistry, ByVal sFileGuid As String)
+        Me.New(oElm, oImage, oImgStyle, tPreviewBackcolor, oComposits, False, sFileGuid)
+    End Sub
+
+    ''' <summary>As above; bEditAsComposit opens the image as a composit (image with layers).</summary>
+    Public Sub New(ByVal oElm As HtmlElement, ByVal oImage As ElementContent, ByVal oImgStyle As BorderSettings2, ByVal tPreviewBackcolor As Color, ByVal oComposits As ElementRegistry, ByVal bEditAsComposit As Boolean, ByVal sFileGuid As String)
+        InitializeComponent()
+        m_oElm = oElm
+        m_oSrcHtmlImg = oImage
+        m_oImgStyle = oImgStyle
+        m_tPreviewBackcolor = tPreviewBackcolor
+        m_oComposits = oComposits
+        m_bEditAsComposit = bEditAsComposit
+        m_sFileGuid = sFileGuid
+    End Sub
+
+    ''' <summary>Shows the dialog over Owner (the editor's name for ShowDialog).</summary>
+    Public Function __nda994ae702706699db344975(ByVal Owner As Form) As DialogResult
+        Return ShowDialog(Owner)
+    End Function
+
+    Public ReadOnly Property iuh() As ElementContent
+        Get
+            Return m_oResult
+        End Get
+    End Property
+
+    Public ReadOnly Property iui() As String
+        Get
+            Return m_sError
+        End Get
+    End Property
+
+    Private Sub frmImages_Load(sender As Object, e As EventArgs) Handles Me.Load
+        m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
+        Dim oLink As LinkData = m_oSrcHtmlImg.GetLink()
+        Me.LinkTextField.LinkText = oLink.Url
+        Me.txtTitle.Text = If(oLink.Title, String.Empty)
+        Me.txtAlt.Text = oLink.Text
+        Me.chkNewWindow.Checked = oLink.TargetBlank
+        Me.chkEmbed.Checked = m_oSrcHtmlImg.Embed
+        Me.DestPanel.BackColor = m_tPreviewBackcolor
+        m_bLoaded = True
+    End Sub
+
+    Private Sub lblOk_MouseDown(sender As Object, e As MouseEventArgs) Handles lblOk.MouseDown
+        Try
+            m_oSrcHtmlImg.LinkStructure = If(Me.LinkTextField.LinkText, String.Empty).Trim
+            m_oSrcHtmlImg.Title = Me.txtTitle.Text
+            m_oSrcHtmlImg.CurrentModifyLink = Me.chkNewWindow.Checked
+            m_oSrcHtmlImg.Embed = Me.chkEmbed.Checked
+            m_oResult = m_oSrcHtmlImg
+        Catch ex As Exception
+            m_sError = ex.Message
+        End Try
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub lblEsc_MouseDown(sender As Object, e As MouseEventArgs) Handles lblEsc.MouseDown, picTitleClose.MouseDown
+        m_bEscWasPressed = True
+        Me.DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+#End Region
+
 End Class

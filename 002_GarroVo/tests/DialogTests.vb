@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
@@ -26,8 +27,8 @@ Public Class DialogTests
     End Function
 
     ''' <summary>A click on one of the dialog's label buttons (OK, Esc).</summary>
-    Private Shared Sub Press(ByVal c As Control)
-        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+    Private Shared Sub Press(ByVal c As Control, Optional ByVal x As Integer = 1, Optional ByVal y As Integer = 1)
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
     Private Shared Function NewDocument() As NewsletterEditor
@@ -157,6 +158,177 @@ Public Class DialogTests
                          Press(frm.lblEsc)
                      End Sub)
             Assert.Equal("Hi", frm.m_sText)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RegistrationEndsAtTheLicenceServersRefusal()
+        Using frm As New RegistrationForm(Nothing, RegistrationForm.RegistrationViewMode.Standard)
+            Dim sShown As String = Nothing
+            Dim eResult As DialogResult = Run(frm, Sub()
+                                                       frm.CodeTextBox.Text = "ABCD-1234"
+                                                       frm.EmailTextBox.Text = "ann@example.com"
+                                                       Press(frm.OkLabel)
+                                                       Dim dEnd As Date = Date.Now.AddSeconds(10)
+                                                       While frm.ProgressLabel.Text = "..." AndAlso Date.Now < dEnd
+                                                           Application.DoEvents()
+                                                       End While
+                                                       sShown = frm.ProgressLabel.Text
+                                                   End Sub)
+            Assert.NotEqual(DialogResult.OK, eResult)
+            Assert.Contains("refused", sShown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BlockAddConfirmHandsBackTheOptionClicked()
+        Using frm As New frmBlockAddConfirm("Wider block", "Keep", "Resize", "Undo")
+            Run(frm, Sub() frm.ResizeTitle.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.ResizeTitle, {EventArgs.Empty}))
+            Assert.Equal(frmBlockAddConfirm.MelroliaBlockWidthCheckResult.AddWithResize, frm.Result)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StyleDeleteListsUserStylesAndHandsBackTheDeletedOnesOnlyOnOk()
+        Dim oData As New DataSet()
+        With oData.Tables.Add()
+            .Columns.Add("Name", GetType(String)) : .Columns.Add("Factory", GetType(Boolean))
+            .Rows.Add("Classic", True) : .Rows.Add("Mine", False) : .Rows.Add("Other", False)
+        End With
+        Using frm As New StyleDeleteForm(oData)
+            Dim sListed As String = Nothing
+            Run(frm, Sub()
+                         sListed = String.Join(",", frm.lsbStyles.Items.Cast(Of String)())
+                         frm.lsbStyles.SelectedIndex = 0
+                         frm.DeleteButton.PerformClick()
+                         Press(frm.lblOk)
+                     End Sub)
+            Assert.Equal("Mine,Other", sListed)
+            Assert.Equal({"Mine"}, frm.lstDeletedStyles.ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ColorPickerShowsTheColourAndHandsBackTheOneTyped()
+        Using frm As New ColorPickerForm(Nothing, Color.Red)
+            Dim sShown As String = Nothing
+            Run(frm, Sub()
+                         sShown = frm.RedTextBox.Text & "," & frm.HtmlTextBox.Text
+                         frm.GreenTextBox.Text = "128"
+                         Press(frm.lblOk)
+                     End Sub)
+            Assert.Equal("255,#FF0000", sShown)
+            Assert.Equal("#FF8000", frm.ColorHtml)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LibraryImportAddsTheChosenKindsKeepingBothOnATakenId()
+        Dim oOwn As New DataSet()
+        oOwn.Tables.Add().Columns.Add("ID", GetType(Integer))
+        oOwn.Tables(0).Columns.Add("Category", GetType(String))
+        oOwn.Tables(0).Rows.Add(1000001, "Mine")
+        AppUtilities.glb_ImageData = oOwn
+        Dim oLib As New MelroliaUserLibrary With {.ImageData = oOwn.Clone(), .ImageCount = 1, .TextCount = 1, .TextData = oOwn.Clone()}
+        oLib.ImageData.Tables(0).Rows.Add(1000001, "Imported")
+        oLib.TextData.Tables(0).Rows.Add(5, "Texts")
+        Using frm As New LibraryImportDialog(Nothing, True, oLib)
+            Run(frm, Sub()
+                         frm.chkTexts.Checked = False
+                         Press(frm.lblOk)
+                     End Sub)
+            Assert.Equal(LibraryImportDialog.ImportOptions.ImportImages, frm.ImportLibs)
+            Assert.Equal("Imported", frm.cImportImages)
+            Assert.Equal(1000002, frm.cImportImagesUsed)
+            Assert.Equal(2, AppUtilities.glb_ImageData.Tables(0).Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BlockPropertiesSavesTheBlockToTheLibraryAndEditsItsCategory()
+        AppUtilities.glb_BlockData = Nothing
+        Dim oBlock As New HtmlBlock("b1", "<table id=""b1""><tr><td>Hi</td></tr></table>")
+        Dim iId As Integer
+        Using frm As New BlockPropertiesForm(oBlock, Nothing, NewDocument(), "Headers")
+            Run(frm, Sub() Press(frm.lblOk))
+            iId = frm.ItemId
+            Assert.Equal("Headers", frm.LibraryName)
+        End Using
+        Using frm As New BlockPropertiesForm(iId, LibraryOperation.BlockLibrary)
+            Dim sShown As String = Nothing
+            Run(frm, Sub()
+                         sShown = frm._cboCategory.Text
+                         frm._cboCategory.Text = "Footers"
+                         Press(frm.lblOk)
+                     End Sub)
+            Assert.Equal("Headers", sShown)
+        End Using
+        Dim oRow As DataRow = AppUtilities.glb_BlockData.Tables(0).Rows(0)
+        Assert.Equal({CObj(iId), "Footers"}, {oRow("ID"), oRow("Category")})
+        Assert.Contains("Hi", CStr(oRow("Html")))
+    End Sub
+
+    <Fact>
+    Public Sub FontSettingsHandBackEditedCopiesAndCancelTheStylesGiven()
+        Dim oDoc As NewsletterEditor = NewDocument()
+        oDoc.DefaultFontBody.Size = 14
+        For Each bOk As Boolean In {True, False}
+            Using frm As New FontSettingsForm(oDoc.DefaultFontHeader, oDoc.DefaultLinkHeader, oDoc.DefaultFontTitle, oDoc.DefaultLinkTitle, oDoc.DefaultFontBody, oDoc.DefaultLinkBody, oDoc.DefaultFontFooter, oDoc.DefaultLinkFooter, NewsletterEditor.DocumentPart.Body)
+                Run(frm, Sub()
+                             frm.FontSizeComboBox.SelectedItem = 20
+                             Press(frm.TextSelector, 5, frm.TextSelector.ClientSize.Height \ 2)
+                             Press(If(bOk, frm.lblOk, frm.lblEsc))
+                         End Sub)
+                Assert.Equal(If(bOk, 20, 14), frm.kmy.Size)
+                Assert.Equal(bOk, (frm.kmy.Effect And FontStyle.Bold) <> 0)
+            End Using
+        Next
+        Assert.Equal(14, oDoc.DefaultFontBody.Size)
+    End Sub
+
+    <Fact>
+    Public Sub SocialStyleDialogWritesIntoTheStyleOnOkOnly()
+        Dim oStyle As New IconSettings With {.Spacing = 4}
+        For Each bOk As Boolean In {False, True}
+            Using frm As New LayoutSettingsForm(oStyle)
+                Run(frm, Sub()
+                             frm.GapUpDown.Value = 12
+                             frm.SchemeCombo.SelectedItem = IconSettings.IconColorScheme.Monochrome
+                             Press(If(bOk, frm.lblOk, frm.lblEsc))
+                         End Sub)
+            End Using
+            Assert.Equal(If(bOk, 12, 4), oStyle.Spacing)
+        Next
+        Assert.Equal(IconSettings.IconColorScheme.Monochrome, oStyle.ColorScheme)
+    End Sub
+
+    <Fact>
+    Public Sub CellFormatDialogWritesTheBordersIntoTheFormat()
+        Dim oFormat As New NewsletterEditor.CellFormat()
+        Dim oOriginal As NewsletterEditor.CellFormat = oFormat.Clone()
+        Dim bAll As Boolean = True
+        Using frm As New BorderSettingsForm(BorderSettingsForm.ViewMode.Block, oFormat, oOriginal, False, bAll)
+            Dim bShown As Boolean
+            Dim eResult As DialogResult = Run(frm, Sub()
+                                                       bShown = frm.kmc.Checked
+                                                       frm.SizeCheckBox.Checked = True
+                                                       frm.SizeTopNud.Value = 3
+                                                       Press(frm.lblOk)
+                                                   End Sub)
+            Assert.Equal(DialogResult.OK, eResult)
+            Assert.True(bShown)
+            frm.fcy()
+        End Using
+        Assert.Equal({3, 3, 3, 3}, {oFormat.Left.BorderSize, oFormat.Top.BorderSize, oFormat.Right.BorderSize, oFormat.Bottom.BorderSize})
+    End Sub
+
+    <Fact>
+    Public Sub CropDialogHandsBackTheChosenPartOfTheImage()
+        Using oBmp As New Bitmap(100, 50), frm As New frmImageCrop(oBmp, ElementContent.CropMode.Crop, New Rectangle(10, 10, 40, 20))
+            Run(frm, Sub() Press(frm.lblOk))
+            Dim r As Rectangle = frm.CropRectangle
+            Assert.Equal(New Rectangle(10, 10, 40, 20), New Rectangle(CInt(r.X / frm.ScaleFactor), CInt(r.Y / frm.ScaleFactor), CInt(r.Width / frm.ScaleFactor), CInt(r.Height / frm.ScaleFactor)))
+            Assert.InRange(frm.Canvas.Image.Width, 39, 41)
         End Using
     End Sub
 
