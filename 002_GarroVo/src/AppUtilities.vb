@@ -2160,6 +2160,20 @@ Friend Module AppUtilities
   End Function
 
   ''' <summary>
+  ''' Shows the crop dialog (eMode) over the image chosen in the image source dialog: the file
+  ''' sPath (eSource File) or the library image iId; tInitRect is the part chosen before. bCropped
+  ''' tells whether the user confirmed the crop; the caller reads the dialog and disposes it.
+  ''' Nothing when the image cannot be loaded.
+  ''' </summary>
+  Public Function ShowCropDialog(ByVal oOwner As IWin32Window, ByVal eSource As ElementContent.SourceKind, ByVal sPath As String, ByVal iId As Integer, ByVal tInitRect As Rectangle, ByVal eMode As ElementContent.CropMode, ByRef bCropped As Boolean) As frmImageCrop
+    Dim oImage As Image = If(eSource = ElementContent.SourceKind.File, LoadImageFile(oOwner, sPath, False, False, True), LoadLibraryImage(iId))
+    If oImage Is Nothing Then Return Nothing
+    Dim oDialog As New frmImageCrop(oImage, eMode, tInitRect)
+    bCropped = oDialog.ShowDialog(oOwner) = DialogResult.OK
+    Return oDialog
+  End Function
+
+  ''' <summary>
   ''' The image files the user picks, starting in the folder (the last one used when empty); an
   ''' empty list when the user cancels.
   ''' </summary>

@@ -188,7 +188,7 @@ SkipDoingAll:
         End Try
     End Sub
 
-    Private Sub OnAlignButtonClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnAlignButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles FontJustifyLeftButton.Click, FontJustifyCenterButton.Click, FontJustifyRightButton.Click, TextPanelButton4.Click
         If m_bLoaded = False Then Exit Sub
 
         Try
@@ -310,14 +310,14 @@ SkipDoingAll:
 
     ''' <summary>
     ''' Success/failure styling (menu item 34) on or off for the paragraph at the caret: the attribute
-    ''' SUCCESS_FAILURE_ATTRIBUTE is set to 1 when empty and emptied when set; one undo step.
+    ''' StyleModel.ATTR_SUCCESSFAILURE is set to 1 when empty and emptied when set; one undo step.
     ''' </summary>
     Private Sub ToggleElementAttribute()
         Try
             Dim element As HtmlElement = Document.GetCurrentTextBlock()
             If element Is Nothing Then Exit Sub
             ApplyStyle(String.Empty, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
-            element.SetAttribute(SUCCESS_FAILURE_ATTRIBUTE, If(String.IsNullOrEmpty(element.GetAttribute(SUCCESS_FAILURE_ATTRIBUTE)), "1", String.Empty))
+            element.SetAttribute(StyleModel.ATTR_SUCCESSFAILURE, If(String.IsNullOrEmpty(element.GetAttribute(StyleModel.ATTR_SUCCESSFAILURE)), "1", String.Empty))
             Document.UpdateSelection()
             ApplyStyle(String.Empty, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
             RefreshFormatControls()
@@ -326,7 +326,5 @@ SkipDoingAll:
             AppUtilities.LogError(ex, String.Empty, "", False)
         End Try
     End Sub
-
-    Private Const SUCCESS_FAILURE_ATTRIBUTE As String = "data-successfailure"
 
 End Class

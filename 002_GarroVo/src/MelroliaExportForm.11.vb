@@ -3,10 +3,7 @@ Partial Friend Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
     Private m_oOnOffBtnColl As New Collection
     Private m_oAcgTemplate As ToolStripItem
-    Private m_oCboFont As ComboBox
     Private m_oAcgListSave As ToolStripItem
-    Private m_oCboSize As ComboBox
-    Private m_oBtnJustify As ToolStripItem
     Private m_oAcgListApply As ToolStripItem
 #Region " General Form Related Code "
     Private Sub RefreshFormatControls()
@@ -27,7 +24,7 @@ Partial Friend Class MelroliaExportForm
             Me.ApplyItemForeColor(Me.FontItalicButton, oTps.Italic)
             Me.ApplyItemForeColor(Me.FontUnderlineButton, oTps.UnderLine)
             Me.ApplyItemForeColor(Me.FontStrikeThroughButton, oTps.StrikeThrough)
-            Me.ApplyItemForeColor(Me.m_oBtnJustify, oTps.AlignFull)
+            Me.ApplyItemForeColor(Me.TextPanelButton4, oTps.AlignFull)
             Me.ApplyItemForeColor(Me.FontJustifyLeftButton, oTps.AlignLeft)
             Me.ApplyItemForeColor(Me.FontJustifyCenterButton, oTps.AlignCenter)
             Me.ApplyItemForeColor(Me.FontJustifyRightButton, oTps.AlignRight)
@@ -36,8 +33,8 @@ Partial Friend Class MelroliaExportForm
             Me.ApplyItemForeColor(Me.FontUnorderListButton, oTps.Bullets)
 
             Dim oStyle As Choices.ChoiceKind
-            For i As Integer = 0 To Me.m_oCboFont.Items.Count - 1
-                Dim oIt As FontListItem = TryCast(Me.m_oCboFont.Items(i), FontListItem)
+            For i As Integer = 0 To Me.icbFontFamily.Items.Count - 1
+                Dim oIt As FontListItem = TryCast(Me.icbFontFamily.Items(i), FontListItem)
                 If oIt Is Nothing Then Continue For
                 Dim sFont As String = StringFormatter.Normalize(oIt.kpt)
                 oStyle = CType(-1, Choices.ChoiceKind)
@@ -47,13 +44,13 @@ Partial Friend Class MelroliaExportForm
                 Dim sSelFont As String = StringFormatter.Normalize(oTps.FontFamily.Replace(StringTable.htk("", 58613), String.Empty).Replace(StringTable.htk("", 60837), String.Empty))
                 If sSelFont = sFont Then
                     Me.m_bHoldComboEvents = True
-                    Me.m_oCboFont.SelectedIndex = i
+                    Me.icbFontFamily.SelectedIndex = i
                     Me.m_bHoldComboEvents = False
                     Exit For
                 End If
             Next
 
-            Me.SelectComboItem(Me.m_oCboSize, oTps.FontSize)
+            Me.SelectComboItem(Me.cbxFontSize, oTps.FontSize)
             Me.m_oLastTextForeColor = oTps.ForeColor
             Me.m_oLastTextBackColor = oTps.BackColor
             Me.FontEraseButton.Enabled = Me.Document.gjv

@@ -63,7 +63,7 @@ Partial Friend Class MelroliaExportForm
 
     ''' <summary>Applies the current enable-status of the sender to its image, based on the sender's Tag property.</summary>
     ''' <remarks>The menus and buttons that are handled by this method should have a tag that hints at the images that are associated with their state.</remarks>
-    Private Sub RefreshToolItemState(sender As Object, e As EventArgs)
+    Private Sub RefreshToolItemState(sender As Object, e As EventArgs) Handles FontBoldButton.EnabledChanged, FontItalicButton.EnabledChanged, FontUnderlineButton.EnabledChanged, FontStrikeThroughButton.EnabledChanged, FontForeColorButton.EnabledChanged, FontBackColorButton.EnabledChanged, TextPanelButton1.EnabledChanged, TextPanelButton2.EnabledChanged, LinkButton.EnabledChanged, TextPanelButton3.EnabledChanged, TextPanelButton4.EnabledChanged, FontJustifyLeftButton.EnabledChanged, FontJustifyCenterButton.EnabledChanged, FontJustifyRightButton.EnabledChanged, FontIndentButton.EnabledChanged, FontOutdentButton.EnabledChanged, FontOrderListButton.EnabledChanged, FontUnorderListButton.EnabledChanged, TextPanelButton5.EnabledChanged, FontEraseButton.EnabledChanged, TextPanelButton6.EnabledChanged, TextPanelButton7.EnabledChanged, TextPanelButton8.EnabledChanged, TextPanelButton9.EnabledChanged
         Try
             Dim itm As ToolStripItem = TryCast(sender, ToolStripItem)
             If itm Is Nothing Then Exit Sub
@@ -91,7 +91,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnItemEnabledChanged(sender As Object, e As EventArgs)
+    Private Sub OnItemEnabledChanged(sender As Object, e As EventArgs) Handles UndoButton.EnabledChanged, RedoButton.EnabledChanged, ZoomOutButton.EnabledChanged, ZoomInButton.EnabledChanged
         Try
             Dim itm As ToolStripItem = TryCast(sender, ToolStripItem)
             If itm Is Nothing Then Exit Sub

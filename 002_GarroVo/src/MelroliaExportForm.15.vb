@@ -3,10 +3,6 @@ Partial Class MelroliaExportForm
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
     Private m_sCloudFileName As String = String.Empty
     Private m_iStreamReadPercent As Integer
-    Private m_lstTextsCurrentImages As BlockComboBox
-    Private m_lstSocialsCurrentImages As BlockComboBox
-    Private m_lstImagesCurrentImages As BlockComboBox
-    Private m_lstButtonsCurrentImages As BlockComboBox
 
     ''' <summary>
     ''' Called when a menu item from the 'Load Library from Melrolia' drop down is pressed.
@@ -264,7 +260,7 @@ Partial Class MelroliaExportForm
                         Application.DoEvents()
 
                         SetLibraryView(MelroliaLibraryViewEnum.Images)
-                        PopulateLibraryCombo(AppUtilities.glb_ImageData, m_lstImagesCurrentImages, dlg.cImportImages, False)
+                        PopulateLibraryCombo(AppUtilities.glb_ImageData, ContentComboBox3, dlg.cImportImages, False)
                         RefreshOnDataChange(AppUtilities.glb_ImageData, dlg.cImportImagesUsed, True)
                         If (lastMelroliaUserLibraryView = Nothing) Then lastMelroliaUserLibraryView = MelroliaLibraryViewEnum.Images
                     End If
@@ -277,7 +273,7 @@ Partial Class MelroliaExportForm
                         Application.DoEvents()
 
                         SetLibraryView(MelroliaLibraryViewEnum.Buttons)
-                        PopulateLibraryCombo(AppUtilities.glb_ButtonData, m_lstButtonsCurrentImages, dlg.cImportButtons, False)
+                        PopulateLibraryCombo(AppUtilities.glb_ButtonData, ContentComboBox2, dlg.cImportButtons, False)
                         RefreshOnDataChange(AppUtilities.glb_ButtonData, dlg.cImportButtonsUsed, True)
                         If (lastMelroliaUserLibraryView = Nothing) Then lastMelroliaUserLibraryView = MelroliaLibraryViewEnum.Buttons
                     End If
@@ -290,7 +286,7 @@ Partial Class MelroliaExportForm
                         Application.DoEvents()
 
                         SetLibraryView(MelroliaLibraryViewEnum.Texts)
-                        PopulateLibraryCombo(AppUtilities.glb_TextData, m_lstTextsCurrentImages, dlg.cImportTexts, False)
+                        PopulateLibraryCombo(AppUtilities.glb_TextData, ContentComboBox1, dlg.cImportTexts, False)
                         RefreshOnDataChange(AppUtilities.glb_TextData, dlg.cImportTextsUsed, True)
                         If (lastMelroliaUserLibraryView = Nothing) Then lastMelroliaUserLibraryView = MelroliaLibraryViewEnum.Texts
                     End If
@@ -303,7 +299,7 @@ Partial Class MelroliaExportForm
                         Application.DoEvents()
 
                         SetLibraryView(MelroliaLibraryViewEnum.Socials)
-                        PopulateLibraryCombo(AppUtilities.glb_SocialData, m_lstSocialsCurrentImages, dlg.cImportSocial, False)
+                        PopulateLibraryCombo(AppUtilities.glb_SocialData, ContentComboBox4, dlg.cImportSocial, False)
                         RefreshOnDataChange(AppUtilities.glb_SocialData, dlg.cImportSocialsUsed, True)
                         If (lastMelroliaUserLibraryView = Nothing) Then lastMelroliaUserLibraryView = MelroliaLibraryViewEnum.Socials
                     End If

@@ -249,7 +249,7 @@ Partial Friend Class MelroliaExportForm
             ' Alignment
             AddMenuSeparator(Nothing)
             tsmiFont = AddSubMenuItem("", Nothing, True)
-            tMenuitem = AddMenuItem("", IIf(ixi.ForeColor = Color.White, GetOnOffButtonImage(""), GetOnOffButtonImage("")), 14, True, tsmiFont, False, False)
+            tMenuitem = AddMenuItem("", IIf(TextPanelButton4.ForeColor = Color.White, GetOnOffButtonImage(""), GetOnOffButtonImage("")), 14, True, tsmiFont, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
             tMenuitem = AddMenuItem("", IIf(FontJustifyLeftButton.ForeColor = Color.White, GetOnOffButtonImage(""), GetOnOffButtonImage("")), 10, True, tsmiFont, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3

@@ -335,7 +335,6 @@ Partial Class MelroliaExportForm
 	Friend WithEvents izs As ToolStripButton
 	Friend WithEvents izu As ToolStripButton
 	Friend WithEvents izy As ToolStripButton
-	Friend WithEvents ixi As ToolStripButton
 	Friend WithEvents ixv As ToolStripButton
 	Friend WithEvents jcw As ToolStripButton
 	Friend WithEvents jcy As ToolStripButton
@@ -464,7 +463,6 @@ Partial Class MelroliaExportForm
 		Me.izs = New ToolStripButton()
 		Me.izu = New ToolStripButton()
 		Me.izy = New ToolStripButton()
-		Me.ixi = New ToolStripButton()
 		Me.ixv = New ToolStripButton()
 		Me.jcw = New ToolStripButton()
 		Me.jcy = New ToolStripButton()

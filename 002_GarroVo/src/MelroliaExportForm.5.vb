@@ -302,7 +302,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region "UpdateGui"
 
-    Private Sub OnToolItemClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnToolItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles ToolPanel1Button1.EnabledChanged, ToolPanel1Button2.EnabledChanged, ToolPanel1Button3.EnabledChanged, ToolPanel1Button4.EnabledChanged, ToolPanel1Button5.EnabledChanged, ToolPanel1Button6.EnabledChanged, ToolPanel1Button7.EnabledChanged, ToolPanel1Button8.EnabledChanged, ToolPanel1Button9.EnabledChanged, ToolPanel1Button10.EnabledChanged, ToolPanel1Button11.EnabledChanged, ToolPanel1Button12.EnabledChanged, ToolPanel1Button13.EnabledChanged, ToolPanel1Button14.EnabledChanged, ToolPanel1Button15.EnabledChanged, ToolPanel1Button16.EnabledChanged
         Try
             Dim cTsi As ToolStripItem = TryCast(sender, ToolStripItem)
             If cTsi Is Nothing OrElse cTsi.Tag Is Nothing OrElse cTsi.Tag.ToString = String.Empty Then

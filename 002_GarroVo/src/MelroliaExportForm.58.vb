@@ -10,32 +10,7 @@ Partial Friend Class MelroliaExportForm
     Private glb_sSocialGalleryPath As String = String.Empty
     Private glb_ImageGalleryData As DataSet
     Private glb_bgbLemonTint As Color = Color.LemonChiffon
-    Private m_btnTextsEdit As ScrollArrowButton
-    Private m_btnTextsDelete As ScrollArrowButton
-    Private m_btnSocialsEdit As ScrollArrowButton
-    Private m_btnSocialsDelete As ScrollArrowButton
-    Private m_btnImagesEdit As ScrollArrowButton
-    Private m_btnImagesDelete As ScrollArrowButton
-    Private m_btnButtonsEdit As ScrollArrowButton
-    Private m_btnButtonsDelete As ScrollArrowButton
     Private m_iPreviewListOffset As Integer
-    Private m_pnlTextsPreview As Panel
-    Private m_pnlSocialsPreview As Panel
-    Private m_pnlImagesPreview As Panel
-    Private m_pnlButtonsPreview As Panel
-    Private m_pnlBlocksPreview As Panel
-    Private m_plTextsForMelrolia As Panel
-    Private m_plSocialForMelrolia As Panel
-    Private m_plImagesForMelrolia As Panel
-    Private m_plButtonsForMelrolia As Panel
-    Private m_oTextsPreviewHost As FocusScrollTableLayoutPanel
-    Private m_oSocialsPreviewHost As FocusScrollTableLayoutPanel
-    Private m_oImagesPreviewHost As FocusScrollTableLayoutPanel
-    Private m_oButtonsPreviewHost As FocusScrollTableLayoutPanel
-    Private m_cmbTextPurposeFilter As ComboBox
-    Private m_cmbSocialPurposeFilter As ComboBox
-    Private m_cmbImagePurposeFilter As ComboBox
-    Private m_cmbButtonPurposeFilter As ComboBox
 
     Private Sub LayoutLibraryPreviews(ByVal oDataSet As DataSet, ByVal nSelectedId As Integer)
         Try
@@ -49,40 +24,40 @@ Partial Friend Class MelroliaExportForm
             Dim cmbPurpose As ComboBox = Nothing
             If oDataSet Is glb_ImageData Then
                 eView = MelroliaLibraryViewEnum.Images
-                oPanel = m_pnlImagesPreview
-                oContainerPanel = m_plImagesForMelrolia
+                oPanel = ContentItemsPanel3
+                oContainerPanel = ContentScrollPanel3
                 sColumnPath = glb_sImageGalleryPath
-                pnlPreview = m_oImagesPreviewHost
-                btnDelete = m_btnImagesDelete
-                btnEdit = m_btnImagesEdit
-                cmbPurpose = m_cmbImagePurposeFilter
+                pnlPreview = ContentLayout3
+                btnDelete = ContentUpArrow3
+                btnEdit = ContentDownArrow3
+                cmbPurpose = ContentComboBox3
             ElseIf oDataSet Is glb_ButtonData Then
                 eView = MelroliaLibraryViewEnum.Buttons
-                oPanel = m_pnlButtonsPreview
-                oContainerPanel = m_plButtonsForMelrolia
+                oPanel = ContentItemsPanel2
+                oContainerPanel = ContentScrollPanel2
                 sColumnPath = glb_sButtonGalleryPath
-                pnlPreview = m_oButtonsPreviewHost
-                btnDelete = m_btnButtonsDelete
-                btnEdit = m_btnButtonsEdit
-                cmbPurpose = m_cmbButtonPurposeFilter
+                pnlPreview = ContentLayout2
+                btnDelete = ContentUpArrow2
+                btnEdit = ContentDownArrow2
+                cmbPurpose = ContentComboBox2
             ElseIf oDataSet Is glb_TextData Then
                 eView = MelroliaLibraryViewEnum.Texts
-                oPanel = m_pnlTextsPreview
-                oContainerPanel = m_plTextsForMelrolia
+                oPanel = ContentItemsPanel1
+                oContainerPanel = ContentScrollPanel1
                 sColumnPath = glb_sTextGalleryPath
-                pnlPreview = m_oTextsPreviewHost
-                btnDelete = m_btnTextsDelete
-                btnEdit = m_btnTextsEdit
-                cmbPurpose = m_cmbTextPurposeFilter
+                pnlPreview = ContentLayout1
+                btnDelete = ContentUpArrow1
+                btnEdit = ContentDownArrow1
+                cmbPurpose = ContentComboBox1
             ElseIf oDataSet Is glb_SocialData Then
                 eView = MelroliaLibraryViewEnum.Socials
-                oPanel = m_pnlSocialsPreview
-                oContainerPanel = m_plSocialForMelrolia
+                oPanel = ContentItemsPanel4
+                oContainerPanel = ContentScrollPanel4
                 sColumnPath = glb_sSocialGalleryPath
-                pnlPreview = m_oSocialsPreviewHost
-                btnDelete = m_btnSocialsDelete
-                btnEdit = m_btnSocialsEdit
-                cmbPurpose = m_cmbSocialPurposeFilter
+                pnlPreview = ContentLayout4
+                btnDelete = ContentUpArrow4
+                btnEdit = ContentDownArrow4
+                cmbPurpose = ContentComboBox4
             Else
                 Exit Sub
             End If
@@ -352,7 +327,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub PaintHighlight2(ByVal sender As Object, ByVal e As PaintEventArgs)
+    Private Sub PaintHighlight2(ByVal sender As Object, ByVal e As PaintEventArgs) Handles BlocksItemsPanel.Paint, ContentItemsPanel1.Paint, ContentItemsPanel2.Paint, ContentItemsPanel3.Paint, ContentItemsPanel4.Paint
 
         Try
             If Document Is Nothing Then
@@ -361,19 +336,19 @@ Partial Friend Class MelroliaExportForm
 
             Dim oShapeToHighlight As HighlightState = Nothing
             Dim eView As MelroliaLibraryViewEnum = Nothing
-            If sender Is m_pnlBlocksPreview Then
+            If sender Is BlocksItemsPanel Then
                 oShapeToHighlight = m_oBlockHighLight
                 eView = MelroliaLibraryViewEnum.Blocks
-            ElseIf sender Is m_pnlTextsPreview Then
+            ElseIf sender Is ContentItemsPanel1 Then
                 oShapeToHighlight = m_oTextHighLight
                 eView = MelroliaLibraryViewEnum.Texts
-            ElseIf sender Is m_pnlImagesPreview Then
+            ElseIf sender Is ContentItemsPanel3 Then
                 oShapeToHighlight = m_oImageHighLight
                 eView = MelroliaLibraryViewEnum.Images
-            ElseIf sender Is m_pnlButtonsPreview Then
+            ElseIf sender Is ContentItemsPanel2 Then
                 oShapeToHighlight = m_oButtonHighLight
                 eView = MelroliaLibraryViewEnum.Buttons
-            ElseIf sender Is m_pnlSocialsPreview Then
+            ElseIf sender Is ContentItemsPanel4 Then
                 oShapeToHighlight = m_oSocialHighLight
                 eView = MelroliaLibraryViewEnum.Socials
             End If
@@ -389,20 +364,20 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub BeginLibraryDrag(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub BeginLibraryDrag(ByVal sender As Object, ByVal e As MouseEventArgs) Handles BlocksItemsPanel.MouseDown, ContentItemsPanel1.MouseDown, ContentItemsPanel2.MouseDown, ContentItemsPanel3.MouseDown, ContentItemsPanel4.MouseDown
         Try
             If e.Button <> MouseButtons.Left Then Exit Sub
 
             Dim eView As MelroliaLibraryViewEnum = Nothing
-            If sender Is m_pnlBlocksPreview Then
+            If sender Is BlocksItemsPanel Then
                 eView = MelroliaLibraryViewEnum.Blocks
-            ElseIf sender Is m_pnlImagesPreview Then
+            ElseIf sender Is ContentItemsPanel3 Then
                 eView = MelroliaLibraryViewEnum.Images
-            ElseIf sender Is m_pnlButtonsPreview Then
+            ElseIf sender Is ContentItemsPanel2 Then
                 eView = MelroliaLibraryViewEnum.Buttons
-            ElseIf sender Is m_pnlSocialsPreview Then
+            ElseIf sender Is ContentItemsPanel4 Then
                 eView = MelroliaLibraryViewEnum.Socials
-            ElseIf sender Is m_pnlTextsPreview Then
+            ElseIf sender Is ContentItemsPanel1 Then
                 eView = MelroliaLibraryViewEnum.Texts
             End If
 
@@ -428,7 +403,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ShowItemContextMenu3(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub ShowItemContextMenu3(ByVal sender As Object, ByVal e As MouseEventArgs) Handles BlocksItemsPanel.MouseUp, ContentItemsPanel1.MouseUp, ContentItemsPanel2.MouseUp, ContentItemsPanel3.MouseUp, ContentItemsPanel4.MouseUp
         Try
             Select Case e.Button
                 Case MouseButtons.Left
@@ -439,23 +414,23 @@ Partial Friend Class MelroliaExportForm
                     Dim sImageCategoryProperty As String = String.Empty
                     Dim eView As MelroliaLibraryViewEnum = Nothing
 
-                    If sender Is m_pnlBlocksPreview Then
+                    If sender Is BlocksItemsPanel Then
                         eView = MelroliaLibraryViewEnum.Blocks
                         sThumbTitle = StringFormatter.Format("BlocksContextMenuThumb", New String() {}) & ChrW(10)
                         sInfoTitle = StringFormatter.Format("BlocksContextMenuInfo", New String() {}) & ChrW(10)
-                    ElseIf sender Is m_pnlImagesPreview Then
+                    ElseIf sender Is ContentItemsPanel3 Then
                         eView = MelroliaLibraryViewEnum.Images
                         sThumbTitle = StringFormatter.Format("ImagesContextMenuThumb", New String() {}) & ChrW(10)
                         sInfoTitle = StringFormatter.Format("ImagesContextMenuInfo", New String() {}) & ChrW(10)
-                    ElseIf sender Is m_pnlButtonsPreview Then
+                    ElseIf sender Is ContentItemsPanel2 Then
                         eView = MelroliaLibraryViewEnum.Buttons
                         sThumbTitle = StringFormatter.Format("ButtonsContextMenuThumb", New String() {}) & ChrW(10)
                         sInfoTitle = StringFormatter.Format("ButtonsContextMenuInfo", New String() {}) & ChrW(10)
-                    ElseIf sender Is m_pnlSocialsPreview Then
+                    ElseIf sender Is ContentItemsPanel4 Then
                         eView = MelroliaLibraryViewEnum.Socials
                         sThumbTitle = StringFormatter.Format("SocialsContextMenuThumb", New String() {}) & ChrW(10)
                         sInfoTitle = StringFormatter.Format("SocialsContextMenuInfo", New String() {}) & ChrW(10)
-                    ElseIf sender Is m_pnlTextsPreview Then
+                    ElseIf sender Is ContentItemsPanel1 Then
                         eView = MelroliaLibraryViewEnum.Texts
                         sThumbTitle = StringFormatter.Format("TextsContextMenuThumb", New String() {}) & ChrW(10)
                         sInfoTitle = StringFormatter.Format("TextsContextMenuInfo", New String() {}) & ChrW(10)

@@ -235,7 +235,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region "Style Mode Select"
 
-    Private Sub ButtonStyleModeItem_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ButtonStyleModeItem_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel2Button1.EnabledChanged, ToolPanel2Button2.EnabledChanged, ToolPanel2Button3.EnabledChanged, ToolPanel2Button4.EnabledChanged, ToolPanel2Button5.EnabledChanged, ToolPanel2Button6.EnabledChanged, ToolPanel2Button7.EnabledChanged, ToolPanel2Button8.EnabledChanged, ToolPanel2Button9.EnabledChanged, ToolPanel2Button10.EnabledChanged, ToolPanel2Button11.EnabledChanged, ToolPanel2Button12.EnabledChanged
         Try
             Dim k As ToolStripItem = TryCast(e, ToolStripItem)
             If k Is Nothing Then Return

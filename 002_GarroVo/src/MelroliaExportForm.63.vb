@@ -5,7 +5,7 @@ Partial Friend Class MelroliaExportForm
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
 
 #Region "Save Style"
-    Private Sub OnApplyStyleClick(sender As Object, e As EventArgs)
+    Private Sub OnApplyStyleClick(sender As Object, e As EventArgs) Handles SavePagePicture.Click
         Try
             m_iLoadingProgressCurrent = 0
             m_iLoadingProgressTotal = 0

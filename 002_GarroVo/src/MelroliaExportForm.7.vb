@@ -107,7 +107,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnToolItemClick2(sender As Object, e As EventArgs)
+    Private Sub OnToolItemClick2(sender As Object, e As EventArgs) Handles ToolPanel3Button1.EnabledChanged, ToolPanel3Button2.EnabledChanged, ToolPanel3Button3.EnabledChanged, ToolPanel3Button4.EnabledChanged, ToolPanel3Button5.EnabledChanged, ToolPanel3Button6.EnabledChanged, ToolPanel3Button7.EnabledChanged, ToolPanel3Button8.EnabledChanged, ToolPanel3Button9.EnabledChanged, ToolPanel3Button10.EnabledChanged
 
         Try
 

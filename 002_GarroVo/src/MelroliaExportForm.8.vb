@@ -90,7 +90,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnMenuItemTagClicked(e As Object, m As EventArgs)
+    Private Sub OnMenuItemTagClicked(e As Object, m As EventArgs) Handles ToolPanel4Button1.EnabledChanged, ToolPanel4Button2.EnabledChanged, ToolPanel4Button3.EnabledChanged, ToolPanel4Button4.EnabledChanged, ToolPanel4Button5.EnabledChanged, ToolPanel4Button6.EnabledChanged, ToolPanel4Button7.EnabledChanged, ToolPanel4Button8.EnabledChanged, ToolPanel4Button9.EnabledChanged, ToolPanel4Button10.EnabledChanged, ToolPanel4Button11.EnabledChanged, ToolPanel4Button12.EnabledChanged, ToolPanel4Button13.EnabledChanged
         Try
             Dim item = TryCast(e, ToolStripItem)
             If item Is Nothing Then Return

@@ -3,7 +3,7 @@ Imports msplugin.clsMsPlugin
 Partial Friend Class MelroliaExportForm
     Implements IMelroliaExportPluginHost, IEditorHost, IDocumentHost
     Private m_bHoldComboEvents As Boolean
-    Private Sub OnToolItemClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnToolItemClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlockPanelButton1.EnabledChanged, BlockPanelButton2.EnabledChanged, BlockPanelButton3.EnabledChanged, BlockPanelButton4.EnabledChanged, BlockPanelButton5.EnabledChanged, BlockPanelButton6.EnabledChanged, BlockPanelButton7.EnabledChanged, BlockPanelButton8.EnabledChanged, BlockPanelButton9.EnabledChanged, BlockPanelButton10.EnabledChanged
         Try
             Dim o As ToolStripItem = TryCast(sender, ToolStripItem)
             If o Is Nothing Then Exit Sub

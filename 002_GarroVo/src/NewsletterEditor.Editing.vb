@@ -1200,7 +1200,7 @@ Partial Friend Class NewsletterEditor
         Return oPara IsNot Nothing AndAlso HasNoParagraphSpace(oPara.Style)
     End Function
 
-    ''' <summary>Whether the page is refreshed after an inline text edit (LocaleSettings.DoNotRefresh turns it off).</summary>
+    ''' <summary>The form's setting for the page refresh after an inline text edit (LocaleSettings.DoNotRefresh); kept as set, nothing in the document reads it yet.</summary>
     Public Property dlgInLineTextEditRefreshBehaviour As Boolean = True
 
     ''' <summary>The page style changed: the blocks are rendered anew with it.</summary>

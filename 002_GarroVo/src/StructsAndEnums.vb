@@ -544,6 +544,20 @@ Friend Class BorderSettings2
         m_sFixedStyles = oSource.m_sFixedStyles
     End Sub
 
+
+    ''' <summary>The image style (borders, margins, background) as text, as the style tables keep it.</summary>
+    Public ReadOnly Property ImageText() As String
+        Get
+            Return ToCss(NewsletterEditor.TemplatePart.Borders Or NewsletterEditor.TemplatePart.Margins Or NewsletterEditor.TemplatePart.Background)
+        End Get
+    End Property
+
+    ''' <summary>Takes the image style from text that ImageText gave.</summary>
+    Public WriteOnly Property ImageStyle() As String
+        Set(ByVal value As String)
+            ReadCss(If(value, String.Empty), NewsletterEditor.TemplatePart.Borders Or NewsletterEditor.TemplatePart.Margins Or NewsletterEditor.TemplatePart.Background)
+        End Set
+    End Property
 End Class
 
 Friend Class LinkData

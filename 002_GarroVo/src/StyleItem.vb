@@ -235,6 +235,16 @@ Partial Friend Class StyleItem
 		End Get
 	End Property
 
+	''' <summary>The style is the current master (button) style; the undo history keeps it with each step.</summary>
+	Public Property IsMasterButton() As Boolean
+		Get
+			Return _StyleCurrent
+		End Get
+		Set(ByVal value As Boolean)
+			_StyleCurrent = value
+		End Set
+	End Property
+
 	''' <summary>The style is in the list of recently used styles.</summary>
 	Public Property IsRecent() As Boolean
 		Get
