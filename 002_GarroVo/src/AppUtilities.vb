@@ -2125,6 +2125,27 @@ Friend Module AppUtilities
   End Sub
 
   ''' <summary>
+  ''' Reads the libraries (blocks, texts, images, buttons, socials and the templates) from the
+  ''' library.xml in each one's folder, as SaveLibraryData writes it; one not yet saved starts empty.
+  ''' </summary>
+  Public Sub LoadLibraries()
+    glb_BlockData = ReadLibraryData(BlockLibraryPath)
+    glb_TextData = ReadLibraryData(TextLibraryPath)
+    glb_ImageData = ReadLibraryData(ImageLibraryPath)
+    glb_ButtonData = ReadLibraryData(ButtonLibraryPath)
+    glb_SocialData = ReadLibraryData(SocialLibraryPath)
+    glb_TemplateLibrary = ReadLibraryData(TemplateResourcesPath)
+  End Sub
+
+  Private Function ReadLibraryData(ByVal sFolder As String) As DataSet
+    Dim oData As New DataSet
+    Dim sFile As String = IO.Path.Combine(sFolder, "library.xml")
+    If IO.File.Exists(sFile) Then oData.ReadXml(sFile, XmlReadMode.ReadSchema)
+    If oData.Tables.Count = 0 Then oData.Tables.Add()
+    Return oData
+  End Function
+
+  ''' <summary>
   ''' Writes the block library's data to library.xml in the block folder.
   ''' </summary>
   Public Sub SaveBlockData()

@@ -149,6 +149,7 @@ Partial Class BlockEditorForm
         'WrapTextCheckBox
         '
         Me.WrapTextCheckBox.Name = "WrapTextCheckBox"
+        Me.WrapTextCheckBox.Text = "Wrap text"
         Me.WrapTextCheckBox.AutoSize = True
         '
         'CellDownButton
@@ -169,11 +170,13 @@ Partial Class BlockEditorForm
         'CellPseudoHtmlLabel
         '
         Me.CellPseudoHtmlLabel.Name = "CellPseudoHtmlLabel"
+        Me.CellPseudoHtmlLabel.Text = "Cell pseudo html"
         Me.CellPseudoHtmlLabel.AutoSize = True
         '
         'CellDataFixedLabel
         '
         Me.CellDataFixedLabel.Name = "CellDataFixedLabel"
+        Me.CellDataFixedLabel.Text = "Cell data fixed"
         Me.CellDataFixedLabel.AutoSize = True
         '
         'ImageLibraryButton
@@ -239,11 +242,13 @@ Partial Class BlockEditorForm
         'RowSpanLabel
         '
         Me.RowSpanLabel.Name = "RowSpanLabel"
+        Me.RowSpanLabel.Text = "Row span"
         Me.RowSpanLabel.AutoSize = True
         '
         'ColSpanLabel
         '
         Me.ColSpanLabel.Name = "ColSpanLabel"
+        Me.ColSpanLabel.Text = "Col span"
         Me.ColSpanLabel.AutoSize = True
         '
         'ColSpanUpDown
@@ -259,13 +264,14 @@ Partial Class BlockEditorForm
         'HeightLabel
         '
         Me.HeightLabel.Name = "HeightLabel"
+        Me.HeightLabel.Text = "Height"
         Me.HeightLabel.AutoSize = True
         '
         'BlockEditorForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 720)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -85,6 +85,7 @@ Partial Class BlockPropertiesForm
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -109,11 +110,13 @@ Partial Class BlockPropertiesForm
         'lblCategory
         '
         Me.lblCategory.Name = "lblCategory"
+        Me.lblCategory.Text = "Category"
         Me.lblCategory.AutoSize = True
         '
         'lblDescription
         '
         Me.lblDescription.Name = "lblDescription"
+        Me.lblDescription.Text = "Description"
         Me.lblDescription.AutoSize = True
         '
         '_cboCategory
@@ -124,6 +127,7 @@ Partial Class BlockPropertiesForm
         'lblGroupProps
         '
         Me.lblGroupProps.Name = "lblGroupProps"
+        Me.lblGroupProps.Text = "Props"
         Me.lblGroupProps.AutoSize = True
         '
         'picPreview
@@ -134,6 +138,7 @@ Partial Class BlockPropertiesForm
         'lblGroupPreview
         '
         Me.lblGroupPreview.Name = "lblGroupPreview"
+        Me.lblGroupPreview.Text = "Preview"
         Me.lblGroupPreview.AutoSize = True
         '
         '_txtDescription
@@ -144,6 +149,7 @@ Partial Class BlockPropertiesForm
         '_llbDelete
         '
         Me._llbDelete.Name = "_llbDelete"
+        Me._llbDelete.Text = "Delete"
         Me._llbDelete.AutoSize = True
         '
         '_picAdd
@@ -157,14 +163,15 @@ Partial Class BlockPropertiesForm
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.picWatermark, 0, 0)
         Me.tlpMain.Controls.Add(Me.lblCategory, 0, 1)
-        Me.tlpMain.Controls.Add(Me.lblDescription, 0, 2)
-        Me.tlpMain.Controls.Add(Me._cboCategory, 0, 3)
-        Me.tlpMain.Controls.Add(Me.lblGroupProps, 0, 4)
-        Me.tlpMain.Controls.Add(Me.picPreview, 0, 5)
+        Me.tlpMain.Controls.Add(Me._cboCategory, 0, 2)
+        Me.tlpMain.Controls.Add(Me.lblDescription, 0, 3)
+        Me.tlpMain.Controls.Add(Me._txtDescription, 0, 4)
+        Me.tlpMain.Controls.Add(Me.lblGroupProps, 0, 5)
         Me.tlpMain.Controls.Add(Me.lblGroupPreview, 0, 6)
-        Me.tlpMain.Controls.Add(Me._txtDescription, 0, 7)
+        Me.tlpMain.Controls.Add(Me.picPreview, 0, 7)
         Me.tlpMain.Controls.Add(Me._llbDelete, 0, 8)
         Me.tlpMain.Controls.Add(Me._picAdd, 0, 9)
         '
@@ -172,7 +179,7 @@ Partial Class BlockPropertiesForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 390)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -133,6 +133,7 @@ Partial Class BorderMarginForm
         'ChkMargin
         '
         Me.ChkMargin.Name = "ChkMargin"
+        Me.ChkMargin.Text = "Margin"
         Me.ChkMargin.AutoSize = True
         '
         'NudMarginRight
@@ -153,11 +154,13 @@ Partial Class BorderMarginForm
         'lblBorderStyle
         '
         Me.lblBorderStyle.Name = "lblBorderStyle"
+        Me.lblBorderStyle.Text = "Border style"
         Me.lblBorderStyle.AutoSize = True
         '
         'lblBorderColor
         '
         Me.lblBorderColor.Name = "lblBorderColor"
+        Me.lblBorderColor.Text = "Border color"
         Me.lblBorderColor.AutoSize = True
         '
         'BorderColorBox
@@ -168,6 +171,7 @@ Partial Class BorderMarginForm
         'lblBorderSize
         '
         Me.lblBorderSize.Name = "lblBorderSize"
+        Me.lblBorderSize.Text = "Border size"
         Me.lblBorderSize.AutoSize = True
         '
         'NudBorderSize
@@ -178,21 +182,25 @@ Partial Class BorderMarginForm
         'lblGroupBorders
         '
         Me.lblGroupBorders.Name = "lblGroupBorders"
+        Me.lblGroupBorders.Text = "Borders"
         Me.lblGroupBorders.AutoSize = True
         '
         'lblGroupMargins
         '
         Me.lblGroupMargins.Name = "lblGroupMargins"
+        Me.lblGroupMargins.Text = "Margins"
         Me.lblGroupMargins.AutoSize = True
         '
         'LblTitle
         '
         Me.LblTitle.Name = "LblTitle"
+        Me.LblTitle.Text = "Title"
         Me.LblTitle.AutoSize = True
         '
         'LblGroupPreview
         '
         Me.LblGroupPreview.Name = "LblGroupPreview"
+        Me.LblGroupPreview.Text = "Preview"
         Me.LblGroupPreview.AutoSize = True
         '
         'PicPreview
@@ -221,30 +229,31 @@ Partial Class BorderMarginForm
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.NudMarginBottom, 0, 0)
-        Me.tlpMain.Controls.Add(Me.ChkMargin, 0, 1)
-        Me.tlpMain.Controls.Add(Me.NudMarginRight, 0, 2)
-        Me.tlpMain.Controls.Add(Me.NudMarginTop, 0, 3)
-        Me.tlpMain.Controls.Add(Me.NudMarginLeft, 0, 4)
-        Me.tlpMain.Controls.Add(Me.lblBorderStyle, 0, 5)
-        Me.tlpMain.Controls.Add(Me.lblBorderColor, 0, 6)
-        Me.tlpMain.Controls.Add(Me.BorderColorBox, 0, 7)
-        Me.tlpMain.Controls.Add(Me.lblBorderSize, 0, 8)
-        Me.tlpMain.Controls.Add(Me.NudBorderSize, 0, 9)
-        Me.tlpMain.Controls.Add(Me.lblGroupBorders, 0, 10)
-        Me.tlpMain.Controls.Add(Me.lblGroupMargins, 0, 11)
-        Me.tlpMain.Controls.Add(Me.LblTitle, 0, 12)
-        Me.tlpMain.Controls.Add(Me.LblGroupPreview, 0, 13)
-        Me.tlpMain.Controls.Add(Me.PicPreview, 0, 14)
-        Me.tlpMain.Controls.Add(Me.picWatermark, 0, 15)
-        Me.tlpMain.Controls.Add(Me.ImcBorderStyle, 0, 16)
+        Me.tlpMain.Controls.Add(Me.lblGroupMargins, 0, 1)
+        Me.tlpMain.Controls.Add(Me.ChkMargin, 0, 2)
+        Me.tlpMain.Controls.Add(Me.NudMarginRight, 0, 3)
+        Me.tlpMain.Controls.Add(Me.NudMarginTop, 0, 4)
+        Me.tlpMain.Controls.Add(Me.NudMarginLeft, 0, 5)
+        Me.tlpMain.Controls.Add(Me.lblBorderStyle, 0, 6)
+        Me.tlpMain.Controls.Add(Me.ImcBorderStyle, 0, 7)
+        Me.tlpMain.Controls.Add(Me.lblBorderColor, 0, 8)
+        Me.tlpMain.Controls.Add(Me.BorderColorBox, 0, 9)
+        Me.tlpMain.Controls.Add(Me.lblBorderSize, 0, 10)
+        Me.tlpMain.Controls.Add(Me.NudBorderSize, 0, 11)
+        Me.tlpMain.Controls.Add(Me.lblGroupBorders, 0, 12)
+        Me.tlpMain.Controls.Add(Me.LblTitle, 0, 13)
+        Me.tlpMain.Controls.Add(Me.LblGroupPreview, 0, 14)
+        Me.tlpMain.Controls.Add(Me.PicPreview, 0, 15)
+        Me.tlpMain.Controls.Add(Me.picWatermark, 0, 16)
         Me.tlpMain.Controls.Add(Me.PicBorderWarning, 0, 17)
         '
         'BorderMarginForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 630)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -157,6 +157,7 @@ Partial Class BorderSettingsForm
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -176,16 +177,19 @@ Partial Class BorderSettingsForm
         'StyleCheckBox
         '
         Me.StyleCheckBox.Name = "StyleCheckBox"
+        Me.StyleCheckBox.Text = "Style"
         Me.StyleCheckBox.AutoSize = True
         '
         'ColorCheckBox
         '
         Me.ColorCheckBox.Name = "ColorCheckBox"
+        Me.ColorCheckBox.Text = "Color"
         Me.ColorCheckBox.AutoSize = True
         '
         'SizeCheckBox
         '
         Me.SizeCheckBox.Name = "SizeCheckBox"
+        Me.SizeCheckBox.Text = "Size"
         Me.SizeCheckBox.AutoSize = True
         '
         'SizeBottomNud
@@ -231,11 +235,13 @@ Partial Class BorderSettingsForm
         'MarginCheckBox
         '
         Me.MarginCheckBox.Name = "MarginCheckBox"
+        Me.MarginCheckBox.Text = "Margin"
         Me.MarginCheckBox.AutoSize = True
         '
         'lblVAlign
         '
         Me.lblVAlign.Name = "lblVAlign"
+        Me.lblVAlign.Text = "Valign"
         Me.lblVAlign.AutoSize = True
         '
         'VAlignComboBox
@@ -271,31 +277,37 @@ Partial Class BorderSettingsForm
         'lblGroupSize
         '
         Me.lblGroupSize.Name = "lblGroupSize"
+        Me.lblGroupSize.Text = "Size"
         Me.lblGroupSize.AutoSize = True
         '
         'lblGroupColor
         '
         Me.lblGroupColor.Name = "lblGroupColor"
+        Me.lblGroupColor.Text = "Color"
         Me.lblGroupColor.AutoSize = True
         '
         'lblGroupStyle
         '
         Me.lblGroupStyle.Name = "lblGroupStyle"
+        Me.lblGroupStyle.Text = "Style"
         Me.lblGroupStyle.AutoSize = True
         '
         'lblGroupMargin
         '
         Me.lblGroupMargin.Name = "lblGroupMargin"
+        Me.lblGroupMargin.Text = "Margin"
         Me.lblGroupMargin.AutoSize = True
         '
         'lblGroupBackcolor
         '
         Me.lblGroupBackcolor.Name = "lblGroupBackcolor"
+        Me.lblGroupBackcolor.Text = "Backcolor"
         Me.lblGroupBackcolor.AutoSize = True
         '
         'lblGroupPreview
         '
         Me.lblGroupPreview.Name = "lblGroupPreview"
+        Me.lblGroupPreview.Text = "Preview"
         Me.lblGroupPreview.AutoSize = True
         '
         'picPreview
@@ -336,6 +348,7 @@ Partial Class BorderSettingsForm
         'lblReponsiveView
         '
         Me.lblReponsiveView.Name = "lblReponsiveView"
+        Me.lblReponsiveView.Text = "Reponsive view"
         Me.lblReponsiveView.AutoSize = True
         '
         'imcResponsiveView
@@ -346,16 +359,19 @@ Partial Class BorderSettingsForm
         'DontStackCellsCheckBox
         '
         Me.DontStackCellsCheckBox.Name = "DontStackCellsCheckBox"
+        Me.DontStackCellsCheckBox.Text = "Dont stack cells"
         Me.DontStackCellsCheckBox.AutoSize = True
         '
         'kmc
         '
         Me.kmc.Name = "kmc"
+        Me.kmc.Text = "Kmc"
         Me.kmc.AutoSize = True
         '
         'LayoutGroupLabel
         '
         Me.LayoutGroupLabel.Name = "LayoutGroupLabel"
+        Me.LayoutGroupLabel.Text = "Layout group"
         Me.LayoutGroupLabel.AutoSize = True
         '
         'tlpMain
@@ -364,30 +380,31 @@ Partial Class BorderSettingsForm
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
-        Me.tlpMain.Controls.Add(Me.StyleCheckBox, 0, 0)
-        Me.tlpMain.Controls.Add(Me.ColorCheckBox, 0, 1)
-        Me.tlpMain.Controls.Add(Me.SizeCheckBox, 0, 2)
-        Me.tlpMain.Controls.Add(Me.SizeBottomNud, 0, 3)
-        Me.tlpMain.Controls.Add(Me.SizeRightNud, 0, 4)
-        Me.tlpMain.Controls.Add(Me.SizeTopNud, 0, 5)
-        Me.tlpMain.Controls.Add(Me.SizeLeftNud, 0, 6)
-        Me.tlpMain.Controls.Add(Me.MarginBottomNud, 0, 7)
-        Me.tlpMain.Controls.Add(Me.MarginRightNud, 0, 8)
-        Me.tlpMain.Controls.Add(Me.MarginTopNud, 0, 9)
-        Me.tlpMain.Controls.Add(Me.MarginLeftNud, 0, 10)
-        Me.tlpMain.Controls.Add(Me.MarginCheckBox, 0, 11)
-        Me.tlpMain.Controls.Add(Me.lblVAlign, 0, 12)
-        Me.tlpMain.Controls.Add(Me.VAlignComboBox, 0, 13)
-        Me.tlpMain.Controls.Add(Me.BackcolorCcb, 0, 14)
-        Me.tlpMain.Controls.Add(Me.BottomCcb, 0, 15)
-        Me.tlpMain.Controls.Add(Me.TopCcb, 0, 16)
-        Me.tlpMain.Controls.Add(Me.LeftCcb, 0, 17)
-        Me.tlpMain.Controls.Add(Me.RightCcb, 0, 18)
-        Me.tlpMain.Controls.Add(Me.lblGroupSize, 0, 19)
-        Me.tlpMain.Controls.Add(Me.lblGroupColor, 0, 20)
-        Me.tlpMain.Controls.Add(Me.lblGroupStyle, 0, 21)
-        Me.tlpMain.Controls.Add(Me.lblGroupMargin, 0, 22)
-        Me.tlpMain.Controls.Add(Me.lblGroupBackcolor, 0, 23)
+        Me.tlpMain.AutoScroll = True
+        Me.tlpMain.Controls.Add(Me.lblGroupStyle, 0, 0)
+        Me.tlpMain.Controls.Add(Me.StyleCheckBox, 0, 1)
+        Me.tlpMain.Controls.Add(Me.lblGroupColor, 0, 2)
+        Me.tlpMain.Controls.Add(Me.ColorCheckBox, 0, 3)
+        Me.tlpMain.Controls.Add(Me.lblGroupSize, 0, 4)
+        Me.tlpMain.Controls.Add(Me.SizeCheckBox, 0, 5)
+        Me.tlpMain.Controls.Add(Me.SizeBottomNud, 0, 6)
+        Me.tlpMain.Controls.Add(Me.SizeRightNud, 0, 7)
+        Me.tlpMain.Controls.Add(Me.SizeTopNud, 0, 8)
+        Me.tlpMain.Controls.Add(Me.SizeLeftNud, 0, 9)
+        Me.tlpMain.Controls.Add(Me.MarginBottomNud, 0, 10)
+        Me.tlpMain.Controls.Add(Me.MarginRightNud, 0, 11)
+        Me.tlpMain.Controls.Add(Me.MarginTopNud, 0, 12)
+        Me.tlpMain.Controls.Add(Me.MarginLeftNud, 0, 13)
+        Me.tlpMain.Controls.Add(Me.lblGroupMargin, 0, 14)
+        Me.tlpMain.Controls.Add(Me.MarginCheckBox, 0, 15)
+        Me.tlpMain.Controls.Add(Me.lblVAlign, 0, 16)
+        Me.tlpMain.Controls.Add(Me.VAlignComboBox, 0, 17)
+        Me.tlpMain.Controls.Add(Me.lblGroupBackcolor, 0, 18)
+        Me.tlpMain.Controls.Add(Me.BackcolorCcb, 0, 19)
+        Me.tlpMain.Controls.Add(Me.BottomCcb, 0, 20)
+        Me.tlpMain.Controls.Add(Me.TopCcb, 0, 21)
+        Me.tlpMain.Controls.Add(Me.LeftCcb, 0, 22)
+        Me.tlpMain.Controls.Add(Me.RightCcb, 0, 23)
         Me.tlpMain.Controls.Add(Me.lblGroupPreview, 0, 24)
         Me.tlpMain.Controls.Add(Me.picPreview, 0, 25)
         Me.tlpMain.Controls.Add(Me.StyleLeftImc, 0, 26)
@@ -406,7 +423,7 @@ Partial Class BorderSettingsForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 720)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

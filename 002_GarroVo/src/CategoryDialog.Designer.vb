@@ -63,6 +63,7 @@
         'TitleLabel
         '
         Me.TitleLabel.Name = "TitleLabel"
+        Me.TitleLabel.Text = "Title"
         Me.TitleLabel.AutoSize = True
         '
         'OkLabel
@@ -82,6 +83,7 @@
         'lblCategory
         '
         Me.lblCategory.Name = "lblCategory"
+        Me.lblCategory.Text = "Category"
         Me.lblCategory.AutoSize = True
         '
         'CategoryCombo
@@ -95,6 +97,7 @@
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.lblCategory, 0, 0)
         Me.tlpMain.Controls.Add(Me.CategoryCombo, 0, 1)
         '
@@ -102,7 +105,7 @@
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 200)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

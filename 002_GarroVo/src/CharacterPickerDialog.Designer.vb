@@ -68,6 +68,7 @@ Partial Class CharacterPickerDialog
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblEsc
@@ -105,6 +106,7 @@ Partial Class CharacterPickerDialog
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.WatermarkPicture, 0, 0)
         Me.tlpMain.Controls.Add(Me.EmojiBrowser, 0, 1)
         Me.tlpMain.Controls.Add(Me.TextBrowser, 0, 2)
@@ -113,7 +115,7 @@ Partial Class CharacterPickerDialog
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 200)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -102,6 +102,7 @@ Partial Class ColorPickerForm
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -131,36 +132,43 @@ Partial Class ColorPickerForm
         'OriginalLabel
         '
         Me.OriginalLabel.Name = "OriginalLabel"
+        Me.OriginalLabel.Text = "Original"
         Me.OriginalLabel.AutoSize = True
         '
         'lblSelected
         '
         Me.lblSelected.Name = "lblSelected"
+        Me.lblSelected.Text = "Selected"
         Me.lblSelected.AutoSize = True
         '
         'lblGroupHSB
         '
         Me.lblGroupHSB.Name = "lblGroupHSB"
+        Me.lblGroupHSB.Text = "Hsb"
         Me.lblGroupHSB.AutoSize = True
         '
         'lblGroupRGB
         '
         Me.lblGroupRGB.Name = "lblGroupRGB"
+        Me.lblGroupRGB.Text = "Rgb"
         Me.lblGroupRGB.AutoSize = True
         '
         'HueRadio
         '
         Me.HueRadio.Name = "HueRadio"
+        Me.HueRadio.Text = "Hue radio"
         Me.HueRadio.AutoSize = True
         '
         'SaturationRadio
         '
         Me.SaturationRadio.Name = "SaturationRadio"
+        Me.SaturationRadio.Text = "Saturation radio"
         Me.SaturationRadio.AutoSize = True
         '
         'BrightnessRadio
         '
         Me.BrightnessRadio.Name = "BrightnessRadio"
+        Me.BrightnessRadio.Text = "Brightness radio"
         Me.BrightnessRadio.AutoSize = True
         '
         'HueTextBox
@@ -181,16 +189,19 @@ Partial Class ColorPickerForm
         'RedRadio
         '
         Me.RedRadio.Name = "RedRadio"
+        Me.RedRadio.Text = "Red radio"
         Me.RedRadio.AutoSize = True
         '
         'GreenRadio
         '
         Me.GreenRadio.Name = "GreenRadio"
+        Me.GreenRadio.Text = "Green radio"
         Me.GreenRadio.AutoSize = True
         '
         'BlueRadio
         '
         Me.BlueRadio.Name = "BlueRadio"
+        Me.BlueRadio.Text = "Blue radio"
         Me.BlueRadio.AutoSize = True
         '
         'RedTextBox
@@ -211,6 +222,7 @@ Partial Class ColorPickerForm
         'lblGroupHtml
         '
         Me.lblGroupHtml.Name = "lblGroupHtml"
+        Me.lblGroupHtml.Text = "Html"
         Me.lblGroupHtml.AutoSize = True
         '
         'HtmlTextBox
@@ -224,6 +236,7 @@ Partial Class ColorPickerForm
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.ColorBox, 0, 0)
         Me.tlpMain.Controls.Add(Me.ColorSlider, 0, 1)
         Me.tlpMain.Controls.Add(Me.OriginalLabel, 0, 2)
@@ -249,7 +262,7 @@ Partial Class ColorPickerForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 690)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -136,6 +136,7 @@ Partial Class FontSettingsForm
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -155,11 +156,13 @@ Partial Class FontSettingsForm
         'lblFontFamily
         '
         Me.lblFontFamily.Name = "lblFontFamily"
+        Me.lblFontFamily.Text = "Font family"
         Me.lblFontFamily.AutoSize = True
         '
         'lblSize
         '
         Me.lblSize.Name = "lblSize"
+        Me.lblSize.Text = "Size"
         Me.lblSize.AutoSize = True
         '
         'FontSizeComboBox
@@ -170,16 +173,19 @@ Partial Class FontSettingsForm
         'lblTextColor
         '
         Me.lblTextColor.Name = "lblTextColor"
+        Me.lblTextColor.Text = "Text color"
         Me.lblTextColor.AutoSize = True
         '
         'lblBackground
         '
         Me.lblBackground.Name = "lblBackground"
+        Me.lblBackground.Text = "Background"
         Me.lblBackground.AutoSize = True
         '
         'TextPreviewLabel
         '
         Me.TextPreviewLabel.Name = "TextPreviewLabel"
+        Me.TextPreviewLabel.Text = "Text preview"
         Me.TextPreviewLabel.AutoSize = True
         '
         'TextColorCcb
@@ -195,26 +201,31 @@ Partial Class FontSettingsForm
         'lblGroupTextPreview
         '
         Me.lblGroupTextPreview.Name = "lblGroupTextPreview"
+        Me.lblGroupTextPreview.Text = "Text preview"
         Me.lblGroupTextPreview.AutoSize = True
         '
         'lblGroupTextEffects
         '
         Me.lblGroupTextEffects.Name = "lblGroupTextEffects"
+        Me.lblGroupTextEffects.Text = "Text effects"
         Me.lblGroupTextEffects.AutoSize = True
         '
         'lblGroupFamily
         '
         Me.lblGroupFamily.Name = "lblGroupFamily"
+        Me.lblGroupFamily.Text = "Family"
         Me.lblGroupFamily.AutoSize = True
         '
         'lblLinkColor
         '
         Me.lblLinkColor.Name = "lblLinkColor"
+        Me.lblLinkColor.Text = "Link color"
         Me.lblLinkColor.AutoSize = True
         '
         'lblLinkBackcolor
         '
         Me.lblLinkBackcolor.Name = "lblLinkBackcolor"
+        Me.lblLinkBackcolor.Text = "Link backcolor"
         Me.lblLinkBackcolor.AutoSize = True
         '
         'LinkBackCcb
@@ -230,11 +241,13 @@ Partial Class FontSettingsForm
         'lblGroupLinkEffects
         '
         Me.lblGroupLinkEffects.Name = "lblGroupLinkEffects"
+        Me.lblGroupLinkEffects.Text = "Link effects"
         Me.lblGroupLinkEffects.AutoSize = True
         '
         'lblLinkPreview
         '
         Me.lblLinkPreview.Name = "lblLinkPreview"
+        Me.lblLinkPreview.Text = "Link preview"
         Me.lblLinkPreview.AutoSize = True
         '
         'FontFamilyImc
@@ -245,6 +258,7 @@ Partial Class FontSettingsForm
         'lblLineHeight
         '
         Me.lblLineHeight.Name = "lblLineHeight"
+        Me.lblLineHeight.Text = "Line height"
         Me.lblLineHeight.AutoSize = True
         '
         'LineHeightComboBox
@@ -260,21 +274,25 @@ Partial Class FontSettingsForm
         'TabHeaderLabel
         '
         Me.TabHeaderLabel.Name = "TabHeaderLabel"
+        Me.TabHeaderLabel.Text = "Header"
         Me.TabHeaderLabel.AutoSize = True
         '
         'TabTitleLabel
         '
         Me.TabTitleLabel.Name = "TabTitleLabel"
+        Me.TabTitleLabel.Text = "Title"
         Me.TabTitleLabel.AutoSize = True
         '
         'TabBodyLabel
         '
         Me.TabBodyLabel.Name = "TabBodyLabel"
+        Me.TabBodyLabel.Text = "Body"
         Me.TabBodyLabel.AutoSize = True
         '
         'TabFooterLabel
         '
         Me.TabFooterLabel.Name = "TabFooterLabel"
+        Me.TabFooterLabel.Text = "Footer"
         Me.TabFooterLabel.AutoSize = True
         '
         'TextSelector
@@ -290,11 +308,13 @@ Partial Class FontSettingsForm
         'lblTextStyle
         '
         Me.lblTextStyle.Name = "lblTextStyle"
+        Me.lblTextStyle.Text = "Text style"
         Me.lblTextStyle.AutoSize = True
         '
         'lblLinkStyle
         '
         Me.lblLinkStyle.Name = "lblLinkStyle"
+        Me.lblLinkStyle.Text = "Link style"
         Me.lblLinkStyle.AutoSize = True
         '
         'tlpMain
@@ -303,33 +323,34 @@ Partial Class FontSettingsForm
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.lblFontFamily, 0, 0)
-        Me.tlpMain.Controls.Add(Me.lblSize, 0, 1)
-        Me.tlpMain.Controls.Add(Me.FontSizeComboBox, 0, 2)
-        Me.tlpMain.Controls.Add(Me.lblTextColor, 0, 3)
-        Me.tlpMain.Controls.Add(Me.lblBackground, 0, 4)
-        Me.tlpMain.Controls.Add(Me.TextPreviewLabel, 0, 5)
-        Me.tlpMain.Controls.Add(Me.TextColorCcb, 0, 6)
-        Me.tlpMain.Controls.Add(Me.BackColorCcb, 0, 7)
-        Me.tlpMain.Controls.Add(Me.lblGroupTextPreview, 0, 8)
-        Me.tlpMain.Controls.Add(Me.lblGroupTextEffects, 0, 9)
-        Me.tlpMain.Controls.Add(Me.lblGroupFamily, 0, 10)
-        Me.tlpMain.Controls.Add(Me.lblLinkColor, 0, 11)
-        Me.tlpMain.Controls.Add(Me.lblLinkBackcolor, 0, 12)
-        Me.tlpMain.Controls.Add(Me.LinkBackCcb, 0, 13)
-        Me.tlpMain.Controls.Add(Me.LinkTextCcb, 0, 14)
-        Me.tlpMain.Controls.Add(Me.lblGroupLinkEffects, 0, 15)
-        Me.tlpMain.Controls.Add(Me.lblLinkPreview, 0, 16)
-        Me.tlpMain.Controls.Add(Me.FontFamilyImc, 0, 17)
-        Me.tlpMain.Controls.Add(Me.lblLineHeight, 0, 18)
-        Me.tlpMain.Controls.Add(Me.LineHeightComboBox, 0, 19)
-        Me.tlpMain.Controls.Add(Me.picWatermark, 0, 20)
-        Me.tlpMain.Controls.Add(Me.TabHeaderLabel, 0, 21)
-        Me.tlpMain.Controls.Add(Me.TabTitleLabel, 0, 22)
-        Me.tlpMain.Controls.Add(Me.TabBodyLabel, 0, 23)
-        Me.tlpMain.Controls.Add(Me.TabFooterLabel, 0, 24)
-        Me.tlpMain.Controls.Add(Me.TextSelector, 0, 25)
-        Me.tlpMain.Controls.Add(Me.LinkSelector, 0, 26)
+        Me.tlpMain.Controls.Add(Me.FontFamilyImc, 0, 1)
+        Me.tlpMain.Controls.Add(Me.lblSize, 0, 2)
+        Me.tlpMain.Controls.Add(Me.FontSizeComboBox, 0, 3)
+        Me.tlpMain.Controls.Add(Me.lblTextColor, 0, 4)
+        Me.tlpMain.Controls.Add(Me.TextColorCcb, 0, 5)
+        Me.tlpMain.Controls.Add(Me.lblBackground, 0, 6)
+        Me.tlpMain.Controls.Add(Me.TextPreviewLabel, 0, 7)
+        Me.tlpMain.Controls.Add(Me.TextSelector, 0, 8)
+        Me.tlpMain.Controls.Add(Me.lblLinkBackcolor, 0, 9)
+        Me.tlpMain.Controls.Add(Me.BackColorCcb, 0, 10)
+        Me.tlpMain.Controls.Add(Me.lblGroupTextPreview, 0, 11)
+        Me.tlpMain.Controls.Add(Me.lblGroupTextEffects, 0, 12)
+        Me.tlpMain.Controls.Add(Me.lblGroupFamily, 0, 13)
+        Me.tlpMain.Controls.Add(Me.lblLinkColor, 0, 14)
+        Me.tlpMain.Controls.Add(Me.LinkSelector, 0, 15)
+        Me.tlpMain.Controls.Add(Me.LinkBackCcb, 0, 16)
+        Me.tlpMain.Controls.Add(Me.LinkTextCcb, 0, 17)
+        Me.tlpMain.Controls.Add(Me.lblGroupLinkEffects, 0, 18)
+        Me.tlpMain.Controls.Add(Me.lblLinkPreview, 0, 19)
+        Me.tlpMain.Controls.Add(Me.lblLineHeight, 0, 20)
+        Me.tlpMain.Controls.Add(Me.LineHeightComboBox, 0, 21)
+        Me.tlpMain.Controls.Add(Me.picWatermark, 0, 22)
+        Me.tlpMain.Controls.Add(Me.TabHeaderLabel, 0, 23)
+        Me.tlpMain.Controls.Add(Me.TabTitleLabel, 0, 24)
+        Me.tlpMain.Controls.Add(Me.TabBodyLabel, 0, 25)
+        Me.tlpMain.Controls.Add(Me.TabFooterLabel, 0, 26)
         Me.tlpMain.Controls.Add(Me.lblTextStyle, 0, 27)
         Me.tlpMain.Controls.Add(Me.lblLinkStyle, 0, 28)
         '
@@ -337,7 +358,7 @@ Partial Class FontSettingsForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 720)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

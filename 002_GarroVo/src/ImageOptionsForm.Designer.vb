@@ -125,6 +125,7 @@ Partial Class ImageOptionsForm
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -154,31 +155,37 @@ Partial Class ImageOptionsForm
         'lblGroupPreview
         '
         Me.lblGroupPreview.Name = "lblGroupPreview"
+        Me.lblGroupPreview.Text = "Preview"
         Me.lblGroupPreview.AutoSize = True
         '
         'lblGroupSettings
         '
         Me.lblGroupSettings.Name = "lblGroupSettings"
+        Me.lblGroupSettings.Text = "Settings"
         Me.lblGroupSettings.AutoSize = True
         '
         'lblGroupLinks
         '
         Me.lblGroupLinks.Name = "lblGroupLinks"
+        Me.lblGroupLinks.Text = "Links"
         Me.lblGroupLinks.AutoSize = True
         '
         'lblSize
         '
         Me.lblSize.Name = "lblSize"
+        Me.lblSize.Text = "Size"
         Me.lblSize.AutoSize = True
         '
         'lblGap
         '
         Me.lblGap.Name = "lblGap"
+        Me.lblGap.Text = "Gap"
         Me.lblGap.AutoSize = True
         '
         'lblScheme
         '
         Me.lblScheme.Name = "lblScheme"
+        Me.lblScheme.Text = "Scheme"
         Me.lblScheme.AutoSize = True
         '
         '_cboSize
@@ -194,11 +201,13 @@ Partial Class ImageOptionsForm
         'lblGroupMargins
         '
         Me.lblGroupMargins.Name = "lblGroupMargins"
+        Me.lblGroupMargins.Text = "Margins"
         Me.lblGroupMargins.AutoSize = True
         '
         '_chkMargin
         '
         Me._chkMargin.Name = "_chkMargin"
+        Me._chkMargin.Text = "Margin"
         Me._chkMargin.AutoSize = True
         '
         '_nudMarginTop
@@ -224,11 +233,13 @@ Partial Class ImageOptionsForm
         '_lblLinkTitles
         '
         Me._lblLinkTitles.Name = "_lblLinkTitles"
+        Me._lblLinkTitles.Text = "Link titles"
         Me._lblLinkTitles.AutoSize = True
         '
         '_lblLinkUrl
         '
         Me._lblLinkUrl.Name = "_lblLinkUrl"
+        Me._lblLinkUrl.Text = "Link url"
         Me._lblLinkUrl.AutoSize = True
         '
         'picWatermark
@@ -249,6 +260,7 @@ Partial Class ImageOptionsForm
         'lblRoundness
         '
         Me.lblRoundness.Name = "lblRoundness"
+        Me.lblRoundness.Text = "Roundness"
         Me.lblRoundness.AutoSize = True
         '
         '_tkbRoundness
@@ -259,16 +271,19 @@ Partial Class ImageOptionsForm
         '_chkNewWindow
         '
         Me._chkNewWindow.Name = "_chkNewWindow"
+        Me._chkNewWindow.Text = "New window"
         Me._chkNewWindow.AutoSize = True
         '
         'lblGroupAdvanced
         '
         Me.lblGroupAdvanced.Name = "lblGroupAdvanced"
+        Me.lblGroupAdvanced.Text = "Advanced"
         Me.lblGroupAdvanced.AutoSize = True
         '
         '_chkEmbed
         '
         Me._chkEmbed.Name = "_chkEmbed"
+        Me._chkEmbed.Text = "Embed"
         Me._chkEmbed.AutoSize = True
         '
         'tlpMain
@@ -277,27 +292,28 @@ Partial Class ImageOptionsForm
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.pnlPreview, 0, 0)
-        Me.tlpMain.Controls.Add(Me.picPreview, 0, 1)
-        Me.tlpMain.Controls.Add(Me.lblGroupPreview, 0, 2)
+        Me.tlpMain.Controls.Add(Me.lblGroupPreview, 0, 1)
+        Me.tlpMain.Controls.Add(Me.picPreview, 0, 2)
         Me.tlpMain.Controls.Add(Me.lblGroupSettings, 0, 3)
         Me.tlpMain.Controls.Add(Me.lblGroupLinks, 0, 4)
         Me.tlpMain.Controls.Add(Me.lblSize, 0, 5)
-        Me.tlpMain.Controls.Add(Me.lblGap, 0, 6)
-        Me.tlpMain.Controls.Add(Me.lblScheme, 0, 7)
-        Me.tlpMain.Controls.Add(Me._cboSize, 0, 8)
-        Me.tlpMain.Controls.Add(Me._cboScheme, 0, 9)
-        Me.tlpMain.Controls.Add(Me.lblGroupMargins, 0, 10)
-        Me.tlpMain.Controls.Add(Me._chkMargin, 0, 11)
-        Me.tlpMain.Controls.Add(Me._nudMarginTop, 0, 12)
-        Me.tlpMain.Controls.Add(Me._nudMarginLeft, 0, 13)
-        Me.tlpMain.Controls.Add(Me._nudMarginBottom, 0, 14)
-        Me.tlpMain.Controls.Add(Me._nudMarginRight, 0, 15)
-        Me.tlpMain.Controls.Add(Me._lblLinkTitles, 0, 16)
-        Me.tlpMain.Controls.Add(Me._lblLinkUrl, 0, 17)
-        Me.tlpMain.Controls.Add(Me.picWatermark, 0, 18)
-        Me.tlpMain.Controls.Add(Me._ccbOverlay, 0, 19)
-        Me.tlpMain.Controls.Add(Me._nudGap, 0, 20)
+        Me.tlpMain.Controls.Add(Me._cboSize, 0, 6)
+        Me.tlpMain.Controls.Add(Me.lblGap, 0, 7)
+        Me.tlpMain.Controls.Add(Me._nudGap, 0, 8)
+        Me.tlpMain.Controls.Add(Me.lblScheme, 0, 9)
+        Me.tlpMain.Controls.Add(Me._cboScheme, 0, 10)
+        Me.tlpMain.Controls.Add(Me.lblGroupMargins, 0, 11)
+        Me.tlpMain.Controls.Add(Me._chkMargin, 0, 12)
+        Me.tlpMain.Controls.Add(Me._nudMarginTop, 0, 13)
+        Me.tlpMain.Controls.Add(Me._nudMarginLeft, 0, 14)
+        Me.tlpMain.Controls.Add(Me._nudMarginBottom, 0, 15)
+        Me.tlpMain.Controls.Add(Me._nudMarginRight, 0, 16)
+        Me.tlpMain.Controls.Add(Me._lblLinkTitles, 0, 17)
+        Me.tlpMain.Controls.Add(Me._lblLinkUrl, 0, 18)
+        Me.tlpMain.Controls.Add(Me.picWatermark, 0, 19)
+        Me.tlpMain.Controls.Add(Me._ccbOverlay, 0, 20)
         Me.tlpMain.Controls.Add(Me.lblRoundness, 0, 21)
         Me.tlpMain.Controls.Add(Me._tkbRoundness, 0, 22)
         Me.tlpMain.Controls.Add(Me._chkNewWindow, 0, 23)
@@ -308,7 +324,7 @@ Partial Class ImageOptionsForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 720)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -106,6 +106,7 @@ Partial Class LayoutSettingsForm
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -135,21 +136,25 @@ Partial Class LayoutSettingsForm
         'lblGroupSettings
         '
         Me.lblGroupSettings.Name = "lblGroupSettings"
+        Me.lblGroupSettings.Text = "Settings"
         Me.lblGroupSettings.AutoSize = True
         '
         'lblSize
         '
         Me.lblSize.Name = "lblSize"
+        Me.lblSize.Text = "Size"
         Me.lblSize.AutoSize = True
         '
         'lblGap
         '
         Me.lblGap.Name = "lblGap"
+        Me.lblGap.Text = "Gap"
         Me.lblGap.AutoSize = True
         '
         'lblScheme
         '
         Me.lblScheme.Name = "lblScheme"
+        Me.lblScheme.Text = "Scheme"
         Me.lblScheme.AutoSize = True
         '
         'SizeCombo
@@ -165,11 +170,13 @@ Partial Class LayoutSettingsForm
         'lblGroupMargins
         '
         Me.lblGroupMargins.Name = "lblGroupMargins"
+        Me.lblGroupMargins.Text = "Margins"
         Me.lblGroupMargins.AutoSize = True
         '
         'MarginCheck
         '
         Me.MarginCheck.Name = "MarginCheck"
+        Me.MarginCheck.Text = "Margin"
         Me.MarginCheck.AutoSize = True
         '
         'MarginTopUpDown
@@ -210,6 +217,7 @@ Partial Class LayoutSettingsForm
         'lblRoundness
         '
         Me.lblRoundness.Name = "lblRoundness"
+        Me.lblRoundness.Text = "Roundness"
         Me.lblRoundness.AutoSize = True
         '
         'RoundnessTrackBar
@@ -220,6 +228,7 @@ Partial Class LayoutSettingsForm
         'lblGroupPreview
         '
         Me.lblGroupPreview.Name = "lblGroupPreview"
+        Me.lblGroupPreview.Text = "Preview"
         Me.lblGroupPreview.AutoSize = True
         '
         'tlpMain
@@ -228,32 +237,33 @@ Partial Class LayoutSettingsForm
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.pnlPreview, 0, 0)
-        Me.tlpMain.Controls.Add(Me.picPreview, 0, 1)
-        Me.tlpMain.Controls.Add(Me.lblGroupSettings, 0, 2)
-        Me.tlpMain.Controls.Add(Me.lblSize, 0, 3)
-        Me.tlpMain.Controls.Add(Me.lblGap, 0, 4)
-        Me.tlpMain.Controls.Add(Me.lblScheme, 0, 5)
-        Me.tlpMain.Controls.Add(Me.SizeCombo, 0, 6)
-        Me.tlpMain.Controls.Add(Me.SchemeCombo, 0, 7)
-        Me.tlpMain.Controls.Add(Me.lblGroupMargins, 0, 8)
-        Me.tlpMain.Controls.Add(Me.MarginCheck, 0, 9)
-        Me.tlpMain.Controls.Add(Me.MarginTopUpDown, 0, 10)
-        Me.tlpMain.Controls.Add(Me.MarginLeftUpDown, 0, 11)
-        Me.tlpMain.Controls.Add(Me.MarginBottomUpDown, 0, 12)
-        Me.tlpMain.Controls.Add(Me.MarginRightUpDown, 0, 13)
-        Me.tlpMain.Controls.Add(Me.picWatermark, 0, 14)
-        Me.tlpMain.Controls.Add(Me.OverlayColorPicker, 0, 15)
-        Me.tlpMain.Controls.Add(Me.GapUpDown, 0, 16)
-        Me.tlpMain.Controls.Add(Me.lblRoundness, 0, 17)
-        Me.tlpMain.Controls.Add(Me.RoundnessTrackBar, 0, 18)
-        Me.tlpMain.Controls.Add(Me.lblGroupPreview, 0, 19)
+        Me.tlpMain.Controls.Add(Me.lblGroupPreview, 0, 1)
+        Me.tlpMain.Controls.Add(Me.picPreview, 0, 2)
+        Me.tlpMain.Controls.Add(Me.lblGroupSettings, 0, 3)
+        Me.tlpMain.Controls.Add(Me.lblSize, 0, 4)
+        Me.tlpMain.Controls.Add(Me.SizeCombo, 0, 5)
+        Me.tlpMain.Controls.Add(Me.lblGap, 0, 6)
+        Me.tlpMain.Controls.Add(Me.GapUpDown, 0, 7)
+        Me.tlpMain.Controls.Add(Me.lblScheme, 0, 8)
+        Me.tlpMain.Controls.Add(Me.SchemeCombo, 0, 9)
+        Me.tlpMain.Controls.Add(Me.lblGroupMargins, 0, 10)
+        Me.tlpMain.Controls.Add(Me.MarginCheck, 0, 11)
+        Me.tlpMain.Controls.Add(Me.MarginTopUpDown, 0, 12)
+        Me.tlpMain.Controls.Add(Me.MarginLeftUpDown, 0, 13)
+        Me.tlpMain.Controls.Add(Me.MarginBottomUpDown, 0, 14)
+        Me.tlpMain.Controls.Add(Me.MarginRightUpDown, 0, 15)
+        Me.tlpMain.Controls.Add(Me.picWatermark, 0, 16)
+        Me.tlpMain.Controls.Add(Me.OverlayColorPicker, 0, 17)
+        Me.tlpMain.Controls.Add(Me.lblRoundness, 0, 18)
+        Me.tlpMain.Controls.Add(Me.RoundnessTrackBar, 0, 19)
         '
         'LayoutSettingsForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 690)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -111,6 +111,7 @@
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -135,31 +136,37 @@
         'lblGroupLibraries
         '
         Me.lblGroupLibraries.Name = "lblGroupLibraries"
+        Me.lblGroupLibraries.Text = "Libraries"
         Me.lblGroupLibraries.AutoSize = True
         '
         'chkBlocks
         '
         Me.chkBlocks.Name = "chkBlocks"
+        Me.chkBlocks.Text = "Blocks"
         Me.chkBlocks.AutoSize = True
         '
         'chkImages
         '
         Me.chkImages.Name = "chkImages"
+        Me.chkImages.Text = "Images"
         Me.chkImages.AutoSize = True
         '
         'chkButtons
         '
         Me.chkButtons.Name = "chkButtons"
+        Me.chkButtons.Text = "Buttons"
         Me.chkButtons.AutoSize = True
         '
         'chkTexts
         '
         Me.chkTexts.Name = "chkTexts"
+        Me.chkTexts.Text = "Texts"
         Me.chkTexts.AutoSize = True
         '
         'chkSocials
         '
         Me.chkSocials.Name = "chkSocials"
+        Me.chkSocials.Text = "Socials"
         Me.chkSocials.AutoSize = True
         '
         'picSocials
@@ -195,6 +202,7 @@
         'lblDuplicates
         '
         Me.lblDuplicates.Name = "lblDuplicates"
+        Me.lblDuplicates.Text = "Duplicates"
         Me.lblDuplicates.AutoSize = True
         '
         'picLogo
@@ -205,41 +213,49 @@
         'lblLogo
         '
         Me.lblLogo.Name = "lblLogo"
+        Me.lblLogo.Text = "Logo"
         Me.lblLogo.AutoSize = True
         '
         'lblCountBlocks
         '
         Me.lblCountBlocks.Name = "lblCountBlocks"
+        Me.lblCountBlocks.Text = "Count blocks"
         Me.lblCountBlocks.AutoSize = True
         '
         'lblCountImages
         '
         Me.lblCountImages.Name = "lblCountImages"
+        Me.lblCountImages.Text = "Count images"
         Me.lblCountImages.AutoSize = True
         '
         'lblCountButtons
         '
         Me.lblCountButtons.Name = "lblCountButtons"
+        Me.lblCountButtons.Text = "Count buttons"
         Me.lblCountButtons.AutoSize = True
         '
         'lblCountTexts
         '
         Me.lblCountTexts.Name = "lblCountTexts"
+        Me.lblCountTexts.Text = "Count texts"
         Me.lblCountTexts.AutoSize = True
         '
         'lblCountSocials
         '
         Me.lblCountSocials.Name = "lblCountSocials"
+        Me.lblCountSocials.Text = "Count socials"
         Me.lblCountSocials.AutoSize = True
         '
         'lblProgress
         '
         Me.lblProgress.Name = "lblProgress"
+        Me.lblProgress.Text = "Progress"
         Me.lblProgress.AutoSize = True
         '
         'lblProgressDraw
         '
         Me.lblProgressDraw.Name = "lblProgressDraw"
+        Me.lblProgressDraw.Text = "Progress draw"
         Me.lblProgressDraw.AutoSize = True
         '
         'tlpMain
@@ -248,27 +264,28 @@
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.picWatermark, 0, 0)
         Me.tlpMain.Controls.Add(Me.lblGroupLibraries, 0, 1)
-        Me.tlpMain.Controls.Add(Me.chkBlocks, 0, 2)
-        Me.tlpMain.Controls.Add(Me.chkImages, 0, 3)
-        Me.tlpMain.Controls.Add(Me.chkButtons, 0, 4)
-        Me.tlpMain.Controls.Add(Me.chkTexts, 0, 5)
-        Me.tlpMain.Controls.Add(Me.chkSocials, 0, 6)
-        Me.tlpMain.Controls.Add(Me.picSocials, 0, 7)
-        Me.tlpMain.Controls.Add(Me.picTexts, 0, 8)
-        Me.tlpMain.Controls.Add(Me.picButtons, 0, 9)
-        Me.tlpMain.Controls.Add(Me.picImages, 0, 10)
-        Me.tlpMain.Controls.Add(Me.picBlocks, 0, 11)
-        Me.tlpMain.Controls.Add(Me.cboDuplicates, 0, 12)
-        Me.tlpMain.Controls.Add(Me.lblDuplicates, 0, 13)
-        Me.tlpMain.Controls.Add(Me.picLogo, 0, 14)
-        Me.tlpMain.Controls.Add(Me.lblLogo, 0, 15)
-        Me.tlpMain.Controls.Add(Me.lblCountBlocks, 0, 16)
-        Me.tlpMain.Controls.Add(Me.lblCountImages, 0, 17)
-        Me.tlpMain.Controls.Add(Me.lblCountButtons, 0, 18)
-        Me.tlpMain.Controls.Add(Me.lblCountTexts, 0, 19)
-        Me.tlpMain.Controls.Add(Me.lblCountSocials, 0, 20)
+        Me.tlpMain.Controls.Add(Me.lblCountBlocks, 0, 2)
+        Me.tlpMain.Controls.Add(Me.chkBlocks, 0, 3)
+        Me.tlpMain.Controls.Add(Me.lblCountImages, 0, 4)
+        Me.tlpMain.Controls.Add(Me.chkImages, 0, 5)
+        Me.tlpMain.Controls.Add(Me.lblCountButtons, 0, 6)
+        Me.tlpMain.Controls.Add(Me.chkButtons, 0, 7)
+        Me.tlpMain.Controls.Add(Me.lblCountTexts, 0, 8)
+        Me.tlpMain.Controls.Add(Me.chkTexts, 0, 9)
+        Me.tlpMain.Controls.Add(Me.lblCountSocials, 0, 10)
+        Me.tlpMain.Controls.Add(Me.chkSocials, 0, 11)
+        Me.tlpMain.Controls.Add(Me.picSocials, 0, 12)
+        Me.tlpMain.Controls.Add(Me.picTexts, 0, 13)
+        Me.tlpMain.Controls.Add(Me.picButtons, 0, 14)
+        Me.tlpMain.Controls.Add(Me.picImages, 0, 15)
+        Me.tlpMain.Controls.Add(Me.picBlocks, 0, 16)
+        Me.tlpMain.Controls.Add(Me.lblDuplicates, 0, 17)
+        Me.tlpMain.Controls.Add(Me.cboDuplicates, 0, 18)
+        Me.tlpMain.Controls.Add(Me.lblLogo, 0, 19)
+        Me.tlpMain.Controls.Add(Me.picLogo, 0, 20)
         Me.tlpMain.Controls.Add(Me.lblProgress, 0, 21)
         Me.tlpMain.Controls.Add(Me.lblProgressDraw, 0, 22)
         '
@@ -276,7 +293,7 @@
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 720)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -63,16 +63,19 @@ Partial Class LicenseWarningForm
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblWarningTitle
         '
         Me.lblWarningTitle.Name = "lblWarningTitle"
+        Me.lblWarningTitle.Text = "Warning title"
         Me.lblWarningTitle.AutoSize = True
         '
         'lblWarning
         '
         Me.lblWarning.Name = "lblWarning"
+        Me.lblWarning.Text = "Warning"
         Me.lblWarning.AutoSize = True
         '
         'picWatermark
@@ -83,31 +86,37 @@ Partial Class LicenseWarningForm
         '_lblBtnRecheck
         '
         Me._lblBtnRecheck.Name = "_lblBtnRecheck"
+        Me._lblBtnRecheck.Text = "Btn recheck"
         Me._lblBtnRecheck.AutoSize = True
         '
         '_lblBtnDemo
         '
         Me._lblBtnDemo.Name = "_lblBtnDemo"
+        Me._lblBtnDemo.Text = "Btn demo"
         Me._lblBtnDemo.AutoSize = True
         '
         '_lblBtnQuit
         '
         Me._lblBtnQuit.Name = "_lblBtnQuit"
+        Me._lblBtnQuit.Text = "Btn quit"
         Me._lblBtnQuit.AutoSize = True
         '
         'lblInfoRecheck
         '
         Me.lblInfoRecheck.Name = "lblInfoRecheck"
+        Me.lblInfoRecheck.Text = "Info recheck"
         Me.lblInfoRecheck.AutoSize = True
         '
         'lblInfoQuit
         '
         Me.lblInfoQuit.Name = "lblInfoQuit"
+        Me.lblInfoQuit.Text = "Info quit"
         Me.lblInfoQuit.AutoSize = True
         '
         'lblInfoDemo
         '
         Me.lblInfoDemo.Name = "lblInfoDemo"
+        Me.lblInfoDemo.Text = "Info demo"
         Me.lblInfoDemo.AutoSize = True
         '
         'picIconRecheck
@@ -131,6 +140,7 @@ Partial Class LicenseWarningForm
         Me._tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me._tlpMain.AutoSize = True
         Me._tlpMain.Name = "_tlpMain"
+        Me._tlpMain.AutoScroll = True
         Me._tlpMain.Controls.Add(Me.lblWarningTitle, 0, 0)
         Me._tlpMain.Controls.Add(Me.lblWarning, 0, 1)
         Me._tlpMain.Controls.Add(Me.picWatermark, 0, 2)
@@ -148,7 +158,7 @@ Partial Class LicenseWarningForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 450)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -121,6 +121,7 @@ Partial Class LinkEditorForm
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -145,6 +146,7 @@ Partial Class LinkEditorForm
         'lblHtmlTitle
         '
         Me.lblHtmlTitle.Name = "lblHtmlTitle"
+        Me.lblHtmlTitle.Text = "Html title"
         Me.lblHtmlTitle.AutoSize = True
         '
         'LinkBox
@@ -155,6 +157,7 @@ Partial Class LinkEditorForm
         'lblLink
         '
         Me.lblLink.Name = "lblLink"
+        Me.lblLink.Text = "Link"
         Me.lblLink.AutoSize = True
         '
         'txtText
@@ -165,26 +168,31 @@ Partial Class LinkEditorForm
         'lblText
         '
         Me.lblText.Name = "lblText"
+        Me.lblText.Text = "Text"
         Me.lblText.AutoSize = True
         '
         'chkNewWindow
         '
         Me.chkNewWindow.Name = "chkNewWindow"
+        Me.chkNewWindow.Text = "New window"
         Me.chkNewWindow.AutoSize = True
         '
         'lblLinkType
         '
         Me.lblLinkType.Name = "lblLinkType"
+        Me.lblLinkType.Text = "Link type"
         Me.lblLinkType.AutoSize = True
         '
         'lblMsgSubject
         '
         Me.lblMsgSubject.Name = "lblMsgSubject"
+        Me.lblMsgSubject.Text = "Msg subject"
         Me.lblMsgSubject.AutoSize = True
         '
         'lblMsgBody
         '
         Me.lblMsgBody.Name = "lblMsgBody"
+        Me.lblMsgBody.Text = "Msg body"
         Me.lblMsgBody.AutoSize = True
         '
         'txtMsgBody
@@ -201,11 +209,13 @@ Partial Class LinkEditorForm
         'lblGroupLink
         '
         Me.lblGroupLink.Name = "lblGroupLink"
+        Me.lblGroupLink.Text = "Link"
         Me.lblGroupLink.AutoSize = True
         '
         'lblGroupAdvanced
         '
         Me.lblGroupAdvanced.Name = "lblGroupAdvanced"
+        Me.lblGroupAdvanced.Text = "Advanced"
         Me.lblGroupAdvanced.AutoSize = True
         '
         'LinkTypeImages
@@ -224,6 +234,7 @@ Partial Class LinkEditorForm
         'SkypeActionLabel
         '
         Me.SkypeActionLabel.Name = "SkypeActionLabel"
+        Me.SkypeActionLabel.Text = "Skype action"
         Me.SkypeActionLabel.AutoSize = True
         '
         'SkypeActionCombo
@@ -236,16 +247,19 @@ Partial Class LinkEditorForm
         'TryLabel
         '
         Me.TryLabel.Name = "TryLabel"
+        Me.TryLabel.Text = "Try"
         Me.TryLabel.AutoSize = True
         '
         'ViewOnlineLabel
         '
         Me.ViewOnlineLabel.Name = "ViewOnlineLabel"
+        Me.ViewOnlineLabel.Text = "View online"
         Me.ViewOnlineLabel.AutoSize = True
         '
         'ViewOnlineLink
         '
         Me.ViewOnlineLink.Name = "ViewOnlineLink"
+        Me.ViewOnlineLink.Text = "View online"
         Me.ViewOnlineLink.AutoSize = True
         '
         'tlpMain
@@ -254,21 +268,22 @@ Partial Class LinkEditorForm
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
-        Me.tlpMain.Controls.Add(Me.txtTitle, 0, 0)
-        Me.tlpMain.Controls.Add(Me.lblHtmlTitle, 0, 1)
-        Me.tlpMain.Controls.Add(Me.LinkBox, 0, 2)
-        Me.tlpMain.Controls.Add(Me.lblLink, 0, 3)
-        Me.tlpMain.Controls.Add(Me.txtText, 0, 4)
-        Me.tlpMain.Controls.Add(Me.lblText, 0, 5)
+        Me.tlpMain.AutoScroll = True
+        Me.tlpMain.Controls.Add(Me.lblHtmlTitle, 0, 0)
+        Me.tlpMain.Controls.Add(Me.txtTitle, 0, 1)
+        Me.tlpMain.Controls.Add(Me.lblLink, 0, 2)
+        Me.tlpMain.Controls.Add(Me.LinkBox, 0, 3)
+        Me.tlpMain.Controls.Add(Me.lblText, 0, 4)
+        Me.tlpMain.Controls.Add(Me.txtText, 0, 5)
         Me.tlpMain.Controls.Add(Me.chkNewWindow, 0, 6)
         Me.tlpMain.Controls.Add(Me.lblLinkType, 0, 7)
-        Me.tlpMain.Controls.Add(Me.lblMsgSubject, 0, 8)
-        Me.tlpMain.Controls.Add(Me.lblMsgBody, 0, 9)
-        Me.tlpMain.Controls.Add(Me.txtMsgBody, 0, 10)
-        Me.tlpMain.Controls.Add(Me.txtMsgSubject, 0, 11)
-        Me.tlpMain.Controls.Add(Me.lblGroupLink, 0, 12)
-        Me.tlpMain.Controls.Add(Me.lblGroupAdvanced, 0, 13)
-        Me.tlpMain.Controls.Add(Me.LinkTypeImages, 0, 14)
+        Me.tlpMain.Controls.Add(Me.LinkTypeImages, 0, 8)
+        Me.tlpMain.Controls.Add(Me.lblMsgSubject, 0, 9)
+        Me.tlpMain.Controls.Add(Me.txtMsgSubject, 0, 10)
+        Me.tlpMain.Controls.Add(Me.lblMsgBody, 0, 11)
+        Me.tlpMain.Controls.Add(Me.txtMsgBody, 0, 12)
+        Me.tlpMain.Controls.Add(Me.lblGroupLink, 0, 13)
+        Me.tlpMain.Controls.Add(Me.lblGroupAdvanced, 0, 14)
         Me.tlpMain.Controls.Add(Me.ProtocolBox, 0, 15)
         Me.tlpMain.Controls.Add(Me.SkypeActionLabel, 0, 16)
         Me.tlpMain.Controls.Add(Me.SkypeActionCombo, 0, 17)
@@ -280,7 +295,7 @@ Partial Class LinkEditorForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 720)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -287,6 +287,12 @@ Friend Class LinkEditorForm
         Me.LinkBox.Text = sRest
     End Sub
 
+    ''' <summary>Try opens the link as it stands.</summary>
+    Private Sub TryLabel_Click(sender As Object, e As EventArgs) Handles TryLabel.Click
+        If Me.SelectedLinkKind = LinkKind.None OrElse Me.SelectedLinkKind = LinkKind.ViewOnCloud OrElse Me.LinkBox.Text.Trim = String.Empty Then Return
+        AppUtilities.OpenUrl(BuildLink())
+    End Sub
+
     Private Sub chkNewWindow_CheckedChanged(sender As Object, e As EventArgs) Handles chkNewWindow.CheckedChanged
         m_bTargetBlank = Me.chkNewWindow.Checked
     End Sub

@@ -9,6 +9,19 @@ Public Class LinkTextBox
     Public Event LinkChanged(sender As Object, e As System.EventArgs)
     Private m_bSettingText As Boolean
 
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub Input_TextChanged(sender As Object, e As EventArgs) Handles Input.TextChanged
+        If Not m_bSettingText Then RaiseEvent LinkChanged(Me, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>The button beside the box (it opens the link dialog where the caller handles it).</summary>
+    Private Sub Picture_Click(sender As Object, e As EventArgs) Handles Picture.Click
+        RaiseEvent LinkButtonClick(Me, EventArgs.Empty)
+    End Sub
+
     ''' <summary>
     ''' Passes through to the inner text box, so only the entry field is coloured, not the
     ''' surrounding control.
@@ -35,7 +48,10 @@ Public Class LinkTextBox
     ''' </summary>
     Public Property LinkText As String
         Set(value As String)
+            ' Set by code, not typed: LinkChanged stays quiet.
+            m_bSettingText = True
             Input.Text = value
+            m_bSettingText = False
         End Set
         Get
             Return Input.Text

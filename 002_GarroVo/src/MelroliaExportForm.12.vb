@@ -46,10 +46,10 @@ Partial Friend Class MelroliaExportForm
     End Function
 
 
-    Private Sub UpdateDropDownChecks(sender As Object, e As EventArgs) Handles ImageScaleMenu.DropDownOpening
+    Private Sub UpdateDropDownChecks(sender As Object, e As EventArgs) Handles TextPanelButton5.DropDownOpening
         Try
             Dim scale As FontSettings.LineHeightStep = Document.GetImageScale()
-            For Each itm As ToolStripDropDownItem In ImageScaleMenu.DropDownItems
+            For Each itm As ToolStripDropDownItem In TextPanelButton5.DropDownItems
                 Dim mnu As ToolStripMenuItem = TryCast(itm, ToolStripMenuItem)
                 If mnu IsNot Nothing Then
                     mnu.Checked = Val(mnu.Tag) = scale

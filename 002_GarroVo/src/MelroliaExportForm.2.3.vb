@@ -1,7 +1,7 @@
 Partial Friend Class MelroliaExportForm
 
     Private Sub OnEditTextClick(ByVal sender As Object, _
-                                ByVal e As System.EventArgs)
+                                ByVal e As System.EventArgs) Handles TextPanelButton3.Click
         Me.ApplyTextEdit()
     End Sub
 
@@ -68,7 +68,7 @@ FinishLine:
     End Sub
 
     Private Sub OnCellEditClick(ByVal sender As Object, _
-                                ByVal e As System.EventArgs)
+                                ByVal e As System.EventArgs) Handles TextPanelButton9.Click
         Me.ApplyCellEdit()
     End Sub
 

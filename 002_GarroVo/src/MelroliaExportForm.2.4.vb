@@ -58,11 +58,11 @@ Partial Friend Class MelroliaExportForm
                 If pnl Is Nothing Then Continue For
                 pnl.Visible = CInt(e) = Val(pnl.Tag)
             Next
-            lblLibraryLeft.Text = StringFormatter.Format(e.ToString).ToUpper
+            LibrariesTitleLabel.Text = StringFormatter.Format(e.ToString).ToUpper
             If e = MelroliaLibraryViewEnum.Blocks Then
-                lblLibraryLeft.TextAlign = ContentAlignment.MiddleLeft
+                LibrariesTitleLabel.TextAlign = ContentAlignment.MiddleLeft
             Else
-                lblLibraryLeft.TextAlign = ContentAlignment.MiddleRight
+                LibrariesTitleLabel.TextAlign = ContentAlignment.MiddleRight
             End If
             Select Case e
                 Case MelroliaLibraryViewEnum.Blocks
@@ -89,11 +89,11 @@ Partial Friend Class MelroliaExportForm
             End If
         End Try
     End Sub
-    Private Sub OnLibraryMenuIconHot(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblLibraryMenu.MouseEnter
-        lblLibraryMenu.Image = m_oLibraryMenuIconHot
+    Private Sub OnLibraryMenuIconHot(ByVal sender As Object, ByVal e As System.EventArgs) Handles LibrariesHeaderPicture.MouseEnter
+        LibrariesHeaderPicture.Image = m_oLibraryMenuIconHot
     End Sub
-    Private Sub OnLibraryMenuIconNormal(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblLibraryMenu.MouseLeave
-        lblLibraryMenu.Image = m_oLibraryMenuIconNormal
+    Private Sub OnLibraryMenuIconNormal(ByVal sender As Object, ByVal e As System.EventArgs) Handles LibrariesHeaderPicture.MouseLeave
+        LibrariesHeaderPicture.Image = m_oLibraryMenuIconNormal
     End Sub
     Private Sub BeginUndoRedoProgress(ByVal e As System.Windows.Forms.ToolStripButton)
         Try

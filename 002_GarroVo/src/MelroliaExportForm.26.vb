@@ -19,32 +19,32 @@ Partial Friend Class MelroliaExportForm
             Dim oIconSize As New System.Drawing.Size(iButtonSize, iButtonSize)
             Select Case m_eTPLastField
                 Case EditField.Title, EditField.Preheader
-                    InsertFieldButton.Image = AppUtilities.RenderIcon(My.Resources.hyz, RotateFlipType.RotateNoneFlipNone, oIconSize, Nothing, True, 0.0F)
-                    InsertSymbolButton.Image = AppUtilities.RenderIcon(My.Resources.hza, RotateFlipType.RotateNoneFlipNone, oIconSize, Nothing, True, 0.0F)
+                    TextPanelButton1.Image = AppUtilities.RenderIcon(My.Resources.hyz, RotateFlipType.RotateNoneFlipNone, oIconSize, Nothing, True, 0.0F)
+                    TextPanelButton2.Image = AppUtilities.RenderIcon(My.Resources.hza, RotateFlipType.RotateNoneFlipNone, oIconSize, Nothing, True, 0.0F)
 
-                    InsertFieldButton.Enabled = True
-                    InsertSymbolButton.Enabled = True
+                    TextPanelButton1.Enabled = True
+                    TextPanelButton2.Enabled = True
                 Case Else
-                    InsertFieldButton.Image = AppUtilities.RenderGrayIcon(My.Resources.hyz, oIconSize, AppUtilities.DisabledIconColor, StringTable.GetString("", 59675))
-                    InsertSymbolButton.Image = AppUtilities.RenderGrayIcon(My.Resources.hza, oIconSize, AppUtilities.DisabledIconColor, StringTable.GetString("", 59675))
-                    InsertFieldButton.Enabled = False
-                    InsertSymbolButton.Enabled = False
+                    TextPanelButton1.Image = AppUtilities.RenderGrayIcon(My.Resources.hyz, oIconSize, AppUtilities.DisabledIconColor, StringTable.GetString("", 59675))
+                    TextPanelButton2.Image = AppUtilities.RenderGrayIcon(My.Resources.hza, oIconSize, AppUtilities.DisabledIconColor, StringTable.GetString("", 59675))
+                    TextPanelButton1.Enabled = False
+                    TextPanelButton2.Enabled = False
             End Select
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 61255), "", False)
         End Try
     End Sub
 
-    Private Sub OnEditorMouseDown(sender As Object, e As MouseEventArgs) Handles InsertSymbolButton.MouseDown, InsertFieldButton.MouseDown
+    Private Sub OnEditorMouseDown(sender As Object, e As MouseEventArgs) Handles TextPanelButton2.MouseDown, TextPanelButton1.MouseDown
         m_bTPHoldWindowBlur = True
     End Sub
 
-    Private Sub InsertPlaceholder(sender As Object, e As EventArgs) Handles InsertSymbolButton.Click, InsertFieldButton.Click
+    Private Sub InsertPlaceholder(sender As Object, e As EventArgs) Handles TextPanelButton2.Click, TextPanelButton1.Click
         Try
             If m_eTPLastField = EditField.None Then Exit Try
 
             Dim eCharacterSet As CharacterPickerDialog.ViewMode = CharacterPickerDialog.ViewMode.Emoji
-            If sender Is InsertSymbolButton Then eCharacterSet = CharacterPickerDialog.ViewMode.SpecialCharacters
+            If sender Is TextPanelButton2 Then eCharacterSet = CharacterPickerDialog.ViewMode.SpecialCharacters
 
             Dim sFieldId As String = String.Empty
             Select Case m_eTPLastField
@@ -367,7 +367,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnStyleChanged(sender As Object, e As EventArgs)
+    Private Sub OnStyleChanged(sender As Object, e As EventArgs) Handles TextEditTimer.Tick
         Try
             Select Case True
                 Case Not Document Is Nothing

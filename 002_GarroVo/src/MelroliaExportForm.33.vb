@@ -41,6 +41,7 @@ Partial Friend Class MelroliaExportForm
         RefreshRegistrationState()
 
         Icon = My.Resources.ifj
+        ApplyFonts()
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.configurationservice,,", New String() {}), False)
 
         AppUtilities.StopFrequencyCounter()
@@ -63,6 +64,8 @@ Partial Friend Class MelroliaExportForm
                                   CType(AppUtilities.GetSetting("CANVAS_SIZE_HEIGHT", StyleModel.GetDefaultCanvasHeight()), StyleModel.ThemeColor),
                                   CType(AppUtilities.GetSetting("CANVAS_SIZE_VARIANCE", StyleModel.GetDefaultCanvasVariance()), StyleModel.ThemeColor), True)
         MainBrowser.DocumentText = Document.sDefaultBrowserHtml
+        AddHandler tlpStyles.SizeChanged, AddressOf UpdateOverlayBounds
+        AddHandler tlpStyles.LocationChanged, AddressOf UpdateOverlayBounds
 
         RestartLibraryTimer()
         LoadEditorTemplate()
@@ -160,6 +163,10 @@ Partial Friend Class MelroliaExportForm
         TextPanel.Items.Insert(1, m_oHostFontSize)
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.menuinterface,,", New String() {}), False)
+        LoadToolbarImages()
+        SetupUndoRedoButtons()
+        AddFormatButtons()
+        BuildDropDownMenu()
 
         HostColorPickerInDropDown(FontForeColorButton, DropDownForeColorPicker)
         HostColorPickerInDropDown(FontBackColorButton, DropDownBackColorPicker)
@@ -247,15 +254,15 @@ Partial Friend Class MelroliaExportForm
 
         cbxTATextSizes.ForeColor = Color.White
 
-        SocialsSearchBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ContentComboBox4.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
         SocialsSearchButton.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
-        ButtonsSearchBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ContentComboBox2.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
         ButtonsSearchButton.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
-        ImagesSearchBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ContentComboBox3.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
         ImagesSearchButton.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
-        BlocksSearchBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        BlocksComboBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
         BlocksSearchButton.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
-        TextsSearchBox.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        ContentComboBox1.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
         TextsSearchButton.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
 
         BlocksHeaderPanel.BackColor = BlocksPanel.BackColor
@@ -324,47 +331,47 @@ Partial Friend Class MelroliaExportForm
         ContentComboBox1.AutoCompleteSource = AutoCompleteSource.ListItems
         ContentComboBox1.AutoCompleteMode = AutoCompleteMode.SuggestAppend
 
-        TextAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
-        TextAddNew.Tag = TEXTLIBRARY_ADDNEW
-        TextAddNew.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Texts, 0)
-        AddHandler TextAddNew.MouseMove, AddressOf OnLibraryItemMouseDown
-        AddHandler TextAddNew.MouseUp, AddressOf ShowItemContextMenu
-        AddHandler TextAddNew.MouseDown, AddressOf OnItemDragStart
+        ContentPicture1.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
+        ContentPicture1.Tag = TEXTLIBRARY_ADDNEW
+        ContentPicture1.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Texts, 0)
+        AddHandler ContentPicture1.MouseMove, AddressOf OnLibraryItemMouseDown
+        AddHandler ContentPicture1.MouseUp, AddressOf ShowItemContextMenu
+        AddHandler ContentPicture1.MouseDown, AddressOf OnItemDragStart
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.registeringeasydropeventsocial,,", New String() {}), False)
 
         ContentComboBox3.AutoCompleteSource = AutoCompleteSource.ListItems
         ContentComboBox3.AutoCompleteMode = AutoCompleteMode.SuggestAppend
 
-        ImageAddNew.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Images, 0)
-        ImageAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
-        ImageAddNew.Tag = IMAGELIBRARY_DRAG_FROM_PC
-        AddHandler ImageAddNew.MouseMove, AddressOf OnImageMouseMove
-        AddHandler ImageAddNew.MouseUp, AddressOf pcbLibrary_MouseUp
-        AddHandler ImageAddNew.MouseDown, AddressOf pcbLibrary_MouseDown
+        ContentPicture3.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Images, 0)
+        ContentPicture3.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
+        ContentPicture3.Tag = IMAGELIBRARY_DRAG_FROM_PC
+        AddHandler ContentPicture3.MouseMove, AddressOf OnImageMouseMove
+        AddHandler ContentPicture3.MouseUp, AddressOf pcbLibrary_MouseUp
+        AddHandler ContentPicture3.MouseDown, AddressOf pcbLibrary_MouseDown
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.registeringeasydropeventbutton,,", New String() {}), False)
 
         ContentComboBox2.AutoCompleteSource = AutoCompleteSource.ListItems
         ContentComboBox2.AutoCompleteMode = AutoCompleteMode.SuggestAppend
-        ButtonAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
-        ButtonAddNew.Tag = BUTTONLIBRARY_ADDNEW
-        ButtonAddNew.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Buttons, 0)
-        AddHandler ButtonAddNew.MouseMove, AddressOf OnButtonMouseMove
-        AddHandler ButtonAddNew.MouseUp, AddressOf ShowButtonContextMenu
-        AddHandler ButtonAddNew.MouseDown, AddressOf OnButtonMouseDown
+        ContentPicture2.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
+        ContentPicture2.Tag = BUTTONLIBRARY_ADDNEW
+        ContentPicture2.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Buttons, 0)
+        AddHandler ContentPicture2.MouseMove, AddressOf OnButtonMouseMove
+        AddHandler ContentPicture2.MouseUp, AddressOf ShowButtonContextMenu
+        AddHandler ContentPicture2.MouseDown, AddressOf OnButtonMouseDown
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.registeringeasydropeventforms,,", New String() {}), False)
 
         ContentComboBox4.AutoCompleteSource = AutoCompleteSource.ListItems
         ContentComboBox4.AutoCompleteMode = AutoCompleteMode.SuggestAppend
 
-        SocialAddNew.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
-        SocialAddNew.Tag = SOCIALLIBRARY_ADDNEW
-        SocialAddNew.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Socials, 0)
-        AddHandler SocialAddNew.MouseMove, AddressOf Social_MouseMove
-        AddHandler SocialAddNew.MouseUp, AddressOf ShowItemContextMenu2
-        AddHandler SocialAddNew.MouseDown, AddressOf OnItemMouseDown
+        ContentPicture4.Cursor = CursorHelper.GetHandCursor(Me.Cursor)
+        ContentPicture4.Tag = SOCIALLIBRARY_ADDNEW
+        ContentPicture4.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Socials, 0)
+        AddHandler ContentPicture4.MouseMove, AddressOf Social_MouseMove
+        AddHandler ContentPicture4.MouseUp, AddressOf ShowItemContextMenu2
+        AddHandler ContentPicture4.MouseDown, AddressOf OnItemMouseDown
 
         SetLibraryView(MelroliaLibraryViewEnum.Blocks)
         cbxDeviceWidthFreq.ForeColor = AppUtilities.SPECIAL_GREY
@@ -385,6 +392,7 @@ Partial Friend Class MelroliaExportForm
                 bIsLoadLastSession = False
         End Select
 
+        ApplyButtonTags()
         m_bIsLoadTemplate = (eDefaultSession = ExportKind.FactoryDefault)
         If bIsLoadLastSession Then LoadDocument(eDefaultSession, True, m_eRunMode, "", False)
         m_bIsLoadTemplate = False
@@ -400,6 +408,7 @@ Partial Friend Class MelroliaExportForm
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.templatewizardinterface,,", New String() {}), False)
 
+        LoadPreviewIcons()
         SetupTemplateEditing(True)
         UndoButton.Enabled = False
         RedoButton.Enabled = False

@@ -204,12 +204,12 @@ Partial Friend Class MelroliaExportForm
 
             Dim cArg As String = StringFormatter.GetCommand(m_sCmdLineArgs)
             Select Case cArg
+                Case StringTable.GetText("", 62043), StringTable.GetText("", 61602), String.Empty
+                    'do nothing
                 Case StringTable.GetText("", 59050), StringTable.GetText("", 58232), StringTable.GetText("", 62445), StringTable.GetText("", 57837), StringTable.GetText("", 57880)
                     HandleCommandLine(m_sCmdLineArgs, False)
                     'Now we want to delete the cmdlineargs as we only run this once.
                     m_sCmdLineArgs = String.Empty
-                Case StringTable.GetText("", 62043), StringTable.GetText("", 61602), String.Empty
-                    'do nothing
                 Case Else
                     LoadDocument(m_sCmdLineArgs, False, True, True, True, False, Nothing, False, False)
             End Select

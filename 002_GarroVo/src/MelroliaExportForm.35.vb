@@ -184,7 +184,7 @@ Partial Friend Class MelroliaExportForm
         End If
     End Sub
 
-    Private Sub OnScrollTimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles ScrollTimer.Tick
+    Private Sub OnScrollTimerTick(ByVal sender As Object, ByVal e As EventArgs) Handles ResizeEndTimer.Tick
         ResizeEndTimer.Enabled = False
         If m_bActivated Then
             RefreshScrollState()

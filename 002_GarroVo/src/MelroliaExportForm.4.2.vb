@@ -4,17 +4,17 @@ Partial Friend Class MelroliaExportForm
     Private WithEvents MenuOpenTimer As Timer
 
     Private Sub OnRefreshClick(ByVal sender As Object, _
-                               ByVal e As System.EventArgs)
+                               ByVal e As System.EventArgs) Handles TextPanelButton8.Click
         Call Me.EditTextItem()
     End Sub
 
     Private Sub OnSymbolClick(ByVal sender As Object, _
-                              ByVal e As System.EventArgs)
+                              ByVal e As System.EventArgs) Handles TextPanelButton6.Click
         Call Me.ToggleElementAttribute()
     End Sub
 
     Private Sub OnPreviewClick(ByVal sender As Object, _
-                               ByVal e As System.EventArgs)
+                               ByVal e As System.EventArgs) Handles TextPanelButton7.Click
         Call Me.ApplyDocumentPart()
     End Sub
 

@@ -225,15 +225,9 @@ Partial Class MelroliaExportForm
 	Friend WithEvents BlockPanelButton9 As ToolStripButton
 	Friend WithEvents BlockPanelButton10 As ToolStripButton
 	Friend WithEvents PageContextMenu As CustomContextMenu
-	Friend WithEvents EditImageAlternateButton As ToolStripButton
-	Friend WithEvents ApplyImageEditAlternateButton As ToolStripButton
 	Friend WithEvents PbPreheaderEditorToggleView As PictureBox
 	Friend WithEvents PbPreheaderDesktopPreview As PictureBox
 	Friend WithEvents PbPreheaderMobilePreview As PictureBox
-	Friend WithEvents TextAddNew As PictureBox
-	Friend WithEvents ButtonAddNew As PictureBox
-	Friend WithEvents ImageAddNew As PictureBox
-	Friend WithEvents SocialAddNew As PictureBox
 	Friend WithEvents MapCloseMenuIcon As PictureBox
 	Friend WithEvents pbBlocksFullView As PictureBox
 	Friend WithEvents pbTextsFullView As PictureBox
@@ -267,10 +261,7 @@ Partial Class MelroliaExportForm
 	Friend WithEvents PreheaderEditPanel As Panel
 	Friend WithEvents SubjectPanel As Panel
 	Friend WithEvents SubjectEditPanel As Panel
-	Friend WithEvents tbbChangeParagraph As Panel
-	Friend WithEvents tbbChangeLink As Panel
 	Friend WithEvents SplitDividerPanel As Panel
-	Friend WithEvents MapSectionPanel As Panel
 	Friend WithEvents IndicatorPanel As Panel
 	Friend WithEvents EditorPanel As Panel
 	Friend WithEvents MapPanel As Panel
@@ -292,28 +283,12 @@ Partial Class MelroliaExportForm
 	Friend WithEvents ButtonLibraryHeader As Panel
 	Friend WithEvents ImageLibraryHeader As Panel
 	Friend WithEvents SocialLibraryHeader As Panel
-	Friend WithEvents ViewSwitchLabel As Label
 	Friend WithEvents PreheaderLabel As Label
-	Friend WithEvents lblLibraryLeft As Label
-	Friend WithEvents lblLibraryMenu As Label
-	Friend WithEvents StyleLabel As Label
-	Friend WithEvents HeaderLabel As Label
 	Friend WithEvents ImagesLabel As Label
-	Friend WithEvents BlocksSearchBox As TextBox
-	Friend WithEvents TextsSearchBox As TextBox
-	Friend WithEvents ButtonsSearchBox As TextBox
-	Friend WithEvents ImagesSearchBox As TextBox
-	Friend WithEvents SocialsSearchBox As TextBox
 	Friend WithEvents cbxTATextSizes As ComboBox
 	Friend WithEvents cbxDeviceWidthFreq As ComboBox
-	Friend WithEvents tbbTableInsert As ToolStripDropDownButton
-	Friend WithEvents tbDesignBorderCreate As ToolStripDropDownButton
 	Friend WithEvents tbbOptionsPopupMenu As ToolStripDropDownButton
 	Friend WithEvents tbdSources As ToolStripDropDownButton
-	Friend WithEvents ImageScaleMenu As ToolStripDropDownButton
-	Friend WithEvents tbbOnOffBorderLines As ToolStripButton
-	Friend WithEvents InsertSymbolButton As ToolStripButton
-	Friend WithEvents InsertFieldButton As ToolStripButton
 	Friend WithEvents PasteButton As ToolStripButton
 	Friend WithEvents CopyButton As ToolStripButton
 	Friend WithEvents tsbBlockStyle As ToolStripButton
@@ -321,31 +296,13 @@ Partial Class MelroliaExportForm
 	Friend WithEvents tsbBlockBackground As ToolStripButton
 	Friend WithEvents tsbBlockAdvanced As ToolStripButton
 	Friend WithEvents tbl_TransposeButton As ToolStripButton
-	Friend WithEvents tbbTblErase As ToolStripButton
-	Friend WithEvents tbbPastePlain As ToolStripButton
-	Friend WithEvents tsPaste As ToolStripButton
-	Friend WithEvents tbPageLayout As ToolStripButton
-	Friend WithEvents tbFooterTools As ToolStripButton
-	Friend WithEvents tbDesignBorders As ToolStripButton
-	Friend WithEvents tbBoxModelSpace As ToolStripButton
-	Friend WithEvents mi_Toolbar As ToolStripButton
-	Friend WithEvents izg As ToolStripButton
-	Friend WithEvents izi As ToolStripButton
-	Friend WithEvents izo As ToolStripButton
-	Friend WithEvents izs As ToolStripButton
-	Friend WithEvents izu As ToolStripButton
 	Friend WithEvents izy As ToolStripButton
 	Friend WithEvents ixv As ToolStripButton
-	Friend WithEvents jcw As ToolStripButton
-	Friend WithEvents jcy As ToolStripButton
 	Friend WithEvents jda As ToolStripButton
 	Friend WithEvents sep_Align As ToolStripSeparator
 	Friend WithEvents tbdSep_LockMedia_Crop As ToolStripSeparator
 	Friend WithEvents tssBlockSeparator1 As ToolStripSeparator
 	Friend WithEvents tssBlockSeparator2 As ToolStripSeparator
-	Friend WithEvents ButtonPasteItem As ToolStripMenuItem
-	Friend WithEvents ButtonImageOptionsItem As ToolStripMenuItem
-	Friend WithEvents PasteMenuItem As ToolStripMenuItem
 	Friend WithEvents SelectionStatusLabel As ToolStripLabel
 	Friend WithEvents tmrRecent As System.Windows.Forms.Timer
 	Friend WithEvents DropDelayTimer As System.Windows.Forms.Timer
@@ -353,15 +310,9 @@ Partial Class MelroliaExportForm
 	<System.Diagnostics.DebuggerStepThrough()>
 	Private Sub InitializeComponent()
 		Me.components = New System.ComponentModel.Container()
-		Me.EditImageAlternateButton = New ToolStripButton()
-		Me.ApplyImageEditAlternateButton = New ToolStripButton()
 		Me.PbPreheaderEditorToggleView = New PictureBox()
 		Me.PbPreheaderDesktopPreview = New PictureBox()
 		Me.PbPreheaderMobilePreview = New PictureBox()
-		Me.TextAddNew = New PictureBox()
-		Me.ButtonAddNew = New PictureBox()
-		Me.ImageAddNew = New PictureBox()
-		Me.SocialAddNew = New PictureBox()
 		Me.MapCloseMenuIcon = New PictureBox()
 		Me.pbBlocksFullView = New PictureBox()
 		Me.pbTextsFullView = New PictureBox()
@@ -395,10 +346,7 @@ Partial Class MelroliaExportForm
 		Me.PreheaderEditPanel = New Panel()
 		Me.SubjectPanel = New Panel()
 		Me.SubjectEditPanel = New Panel()
-		Me.tbbChangeParagraph = New Panel()
-		Me.tbbChangeLink = New Panel()
 		Me.SplitDividerPanel = New Panel()
-		Me.MapSectionPanel = New Panel()
 		Me.IndicatorPanel = New Panel()
 		Me.EditorPanel = New Panel()
 		Me.MapPanel = New Panel()
@@ -420,28 +368,12 @@ Partial Class MelroliaExportForm
 		Me.ButtonLibraryHeader = New Panel()
 		Me.ImageLibraryHeader = New Panel()
 		Me.SocialLibraryHeader = New Panel()
-		Me.ViewSwitchLabel = New Label()
 		Me.PreheaderLabel = New Label()
-		Me.lblLibraryLeft = New Label()
-		Me.lblLibraryMenu = New Label()
-		Me.StyleLabel = New Label()
-		Me.HeaderLabel = New Label()
 		Me.ImagesLabel = New Label()
-		Me.BlocksSearchBox = New TextBox()
-		Me.TextsSearchBox = New TextBox()
-		Me.ButtonsSearchBox = New TextBox()
-		Me.ImagesSearchBox = New TextBox()
-		Me.SocialsSearchBox = New TextBox()
 		Me.cbxTATextSizes = New ComboBox()
 		Me.cbxDeviceWidthFreq = New ComboBox()
-		Me.tbbTableInsert = New ToolStripDropDownButton()
-		Me.tbDesignBorderCreate = New ToolStripDropDownButton()
 		Me.tbbOptionsPopupMenu = New ToolStripDropDownButton()
 		Me.tbdSources = New ToolStripDropDownButton()
-		Me.ImageScaleMenu = New ToolStripDropDownButton()
-		Me.tbbOnOffBorderLines = New ToolStripButton()
-		Me.InsertSymbolButton = New ToolStripButton()
-		Me.InsertFieldButton = New ToolStripButton()
 		Me.PasteButton = New ToolStripButton()
 		Me.CopyButton = New ToolStripButton()
 		Me.tsbBlockStyle = New ToolStripButton()
@@ -449,31 +381,13 @@ Partial Class MelroliaExportForm
 		Me.tsbBlockBackground = New ToolStripButton()
 		Me.tsbBlockAdvanced = New ToolStripButton()
 		Me.tbl_TransposeButton = New ToolStripButton()
-		Me.tbbTblErase = New ToolStripButton()
-		Me.tbbPastePlain = New ToolStripButton()
-		Me.tsPaste = New ToolStripButton()
-		Me.tbPageLayout = New ToolStripButton()
-		Me.tbFooterTools = New ToolStripButton()
-		Me.tbDesignBorders = New ToolStripButton()
-		Me.tbBoxModelSpace = New ToolStripButton()
-		Me.mi_Toolbar = New ToolStripButton()
-		Me.izg = New ToolStripButton()
-		Me.izi = New ToolStripButton()
-		Me.izo = New ToolStripButton()
-		Me.izs = New ToolStripButton()
-		Me.izu = New ToolStripButton()
 		Me.izy = New ToolStripButton()
 		Me.ixv = New ToolStripButton()
-		Me.jcw = New ToolStripButton()
-		Me.jcy = New ToolStripButton()
 		Me.jda = New ToolStripButton()
 		Me.sep_Align = New ToolStripSeparator()
 		Me.tbdSep_LockMedia_Crop = New ToolStripSeparator()
 		Me.tssBlockSeparator1 = New ToolStripSeparator()
 		Me.tssBlockSeparator2 = New ToolStripSeparator()
-		Me.ButtonPasteItem = New ToolStripMenuItem()
-		Me.ButtonImageOptionsItem = New ToolStripMenuItem()
-		Me.PasteMenuItem = New ToolStripMenuItem()
 		Me.SelectionStatusLabel = New ToolStripLabel()
 		Me.tmrRecent = New System.Windows.Forms.Timer(Me.components)
 		Me.DropDelayTimer = New System.Windows.Forms.Timer(Me.components)
@@ -1443,6 +1357,7 @@ Partial Class MelroliaExportForm
 		Me.tspUndo.GripStyle = ToolStripGripStyle.Hidden
 		Me.tspUndo.ImageScalingSize = New System.Drawing.Size(24, 24)
 		Me.tspUndo.Items.AddRange(New ToolStripItem() {Me.UndoButton, Me.RedoButton, UndoSeparator, Me.ZoomOutButton, Me.ZoomInButton})
+		Me.tspUndo.Items.AddRange(New ToolStripItem() {Me.CopyButton, Me.PasteButton})
 		Me.tspUndo.Location = New System.Drawing.Point(488, 0)
 		Me.tspUndo.Name = StringTable.htk("", 61396)
 		Me.tspUndo.Padding = New System.Windows.Forms.Padding(0, 16, 0, 0)
@@ -2212,6 +2127,7 @@ Partial Class MelroliaExportForm
 		Me.RightLayout.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 50.0!))
 		Me.RightLayout.Controls.Add(Me.pnlStyles, 1, 0)
 		Me.RightLayout.Controls.Add(Me.StylesSidePanel, 0, 0)
+		Me.StylesSidePanel.Controls.Add(Me.MapPanel)
 		Me.RightLayout.Dock = DockStyle.Fill
 		Me.RightLayout.Location = New System.Drawing.Point(938, 130)
 		Me.RightLayout.Margin = New System.Windows.Forms.Padding(0)
@@ -2459,6 +2375,7 @@ Partial Class MelroliaExportForm
 		Me.ToolPanel1.GripStyle = ToolStripGripStyle.Hidden
 		Me.ToolPanel1.ImageScalingSize = New System.Drawing.Size(24, 24)
 		Me.ToolPanel1.Items.AddRange(New ToolStripItem() {Me.ToolPanel1Button1, Me.ToolPanel1Button2, Me.ToolPanel1Button3, Me.ToolPanel1Button4, Me.ToolPanel1Button5, ToolPanel1Separator1, Me.ToolPanel1Button6, Me.ToolPanel1Button7, Me.ToolPanel1Button8, Me.ToolPanel1Button9, Me.ToolPanel1Button10, ToolPanel1Separator2, Me.ToolPanel1Button11, Me.ToolPanel1Button12, Me.ToolPanel1Button13, Me.ToolPanel1Button14, ToolPanel1Separator3, Me.ToolPanel1Button15, Me.ToolPanel1Button16})
+		Me.ToolPanel1.Items.AddRange(New ToolStripItem() {Me.tbdSep_LockMedia_Crop, Me.tbdSources, Me.tbbOptionsPopupMenu})
 		Me.ToolPanel1.Location = New System.Drawing.Point(400, 150)
 		Me.ToolPanel1.Name = StringTable.htk("", 60819)
 		Me.ToolPanel1.Padding = New System.Windows.Forms.Padding(0)
@@ -2603,6 +2520,9 @@ Partial Class MelroliaExportForm
 		Me.ToolPanel1Button11.Name = StringTable.htk("", 62670)
 		Me.ToolPanel1Button11.Size = New System.Drawing.Size(50, 34)
 		Me.ToolPanel1Button11.Tag = StringTable.htk("", 57380)
+		Me.ToolPanel1Button11.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format("_2409_BB_Ourlines_"), Nothing, AddressOf ImageStyleMenuItem_Click) With {.Tag = 101})
+		Me.ToolPanel1Button11.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format("_1420_S_Qjoy_Qdqrfn_DQ_Qdum_DT_Gkid_Pj_GK_AJ_XTM_FP_Qj"), Nothing, AddressOf ImageStyleMenuItem_Click) With {.Tag = 102})
+		Me.ToolPanel1Button11.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format("_3004_N_Pas_Yam_HX_Qjoy_Ql_Pia_Ynnel_Gkid_Pj_GK_AJ_XTM_FP_"), Nothing, AddressOf ImageStyleMenuItem_Click) With {.Tag = 103})
 		'
 		'ToolPanel1Button12
 		'
@@ -2925,6 +2845,14 @@ Partial Class MelroliaExportForm
 		Me.TextPanelButton5.Name = StringTable.htk("", 61040)
 		Me.TextPanelButton5.Size = New System.Drawing.Size(50, 34)
 		Me.TextPanelButton5.Tag = StringTable.htk("", 59993)
+		Me.TextPanelButton5.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format("ctxDesignLineSpacing1"), Nothing, AddressOf OnDropDownItemClicked) With {.Tag = CInt(FontSettings.LineHeightStep.Less25Percent)})
+		Me.TextPanelButton5.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format("ctxDesignLineSpacing1.75"), Nothing, AddressOf OnDropDownItemClicked) With {.Tag = CInt(FontSettings.LineHeightStep.Less10Percent)})
+		Me.TextPanelButton5.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format("ctxDesignLineSpacing2"), Nothing, AddressOf OnDropDownItemClicked) With {.Tag = CInt(FontSettings.LineHeightStep.Normal)})
+		Me.TextPanelButton5.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format("ctxDesignLineSpacing10*"), Nothing, AddressOf OnDropDownItemClicked) With {.Tag = CInt(FontSettings.LineHeightStep.Add10Percent)})
+		Me.TextPanelButton5.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format("ctxDesignLineSpacing20*"), Nothing, AddressOf OnDropDownItemClicked) With {.Tag = CInt(FontSettings.LineHeightStep.Add20Percent)})
+		Me.TextPanelButton5.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format("ctxDesignLineSpacing30*"), Nothing, AddressOf OnDropDownItemClicked) With {.Tag = CInt(FontSettings.LineHeightStep.Add30Percent)})
+		Me.TextPanelButton5.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format("ctxDesignLineSpacing40*"), Nothing, AddressOf OnDropDownItemClicked) With {.Tag = CInt(FontSettings.LineHeightStep.Add40Percent)})
+		Me.TextPanelButton5.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format("ctxDesignLineSpacing50*"), Nothing, AddressOf OnDropDownItemClicked) With {.Tag = CInt(FontSettings.LineHeightStep.Add50Percent)})
 		'
 		'FontEraseButton
 		'
@@ -3094,6 +3022,11 @@ Partial Class MelroliaExportForm
 		Me.ToolPanel2Button7.Name = StringTable.htk("", 60775)
 		Me.ToolPanel2Button7.Size = New System.Drawing.Size(50, 34)
 		Me.ToolPanel2Button7.Tag = StringTable.htk("", 57380)
+		Me.ToolPanel2Button7.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format(StringTable.GetString("", 59794)), Nothing, AddressOf ButtonStyleMenuItem_Click) With {.Tag = 101})
+		Me.ToolPanel2Button7.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format(StringTable.GetString("", 58890)), Nothing, AddressOf ButtonStyleMenuItem_Click) With {.Tag = 102})
+		Me.ToolPanel2Button7.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format(StringTable.GetString("", 63346)), Nothing, AddressOf ButtonStyleMenuItem_Click) With {.Tag = 103})
+		Me.ToolPanel2Button7.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format(StringTable.GetString("", 60878)), Nothing, AddressOf ButtonStyleMenuItem_Click) With {.Tag = 104})
+		Me.ToolPanel2Button7.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format(StringTable.GetString("", 61368)), Nothing, AddressOf ButtonStyleMenuItem_Click) With {.Tag = 105})
 		'
 		'ToolPanel2Button8
 		'
@@ -3167,6 +3100,8 @@ Partial Class MelroliaExportForm
 		Me.ToolPanel3.GripStyle = ToolStripGripStyle.Hidden
 		Me.ToolPanel3.ImageScalingSize = New System.Drawing.Size(24, 24)
 		Me.ToolPanel3.Items.AddRange(New ToolStripItem() {Me.ToolPanel3Button1, ToolPanel3Separator1, Me.ToolPanel3Button2, Me.ToolPanel3Button3, Me.ToolPanel3Button4, ToolPanel3Separator2, Me.ToolPanel3Button5, Me.ToolPanel3Button6, Me.ToolPanel3Button7, Me.ToolPanel3Button8, ToolPanel3Separator3, Me.ToolPanel3Button9, Me.ToolPanel3Button10})
+		Me.ToolPanel3.Items.Insert(5, Me.sep_Align)
+		Me.ToolPanel3.Items.Insert(6, Me.tbl_TransposeButton)
 		Me.ToolPanel3.Location = New System.Drawing.Point(400, 450)
 		Me.ToolPanel3.Name = StringTable.htk("", 58101)
 		Me.ToolPanel3.Padding = New System.Windows.Forms.Padding(0)
@@ -3238,6 +3173,9 @@ Partial Class MelroliaExportForm
 		Me.ToolPanel3Button5.Name = StringTable.htk("", 59166)
 		Me.ToolPanel3Button5.Size = New System.Drawing.Size(50, 34)
 		Me.ToolPanel3Button5.Tag = StringTable.htk("", 57380)
+		Me.ToolPanel3Button5.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format(StringTable.GetString("", 59794)), Nothing, AddressOf OnSocialStyleMenuClick) With {.Tag = 101})
+		Me.ToolPanel3Button5.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format(StringTable.GetString("", 59751)), Nothing, AddressOf OnSocialStyleMenuClick) With {.Tag = 102})
+		Me.ToolPanel3Button5.DropDownItems.Add(New ToolStripMenuItem(StringFormatter.Format(StringTable.GetString("", 63346)), Nothing, AddressOf OnSocialStyleMenuClick) With {.Tag = 103})
 		'
 		'ToolPanel3Button6
 		'
@@ -3512,6 +3450,7 @@ Partial Class MelroliaExportForm
 		Me.BlockPanel.GripStyle = ToolStripGripStyle.Hidden
 		Me.BlockPanel.ImageScalingSize = New System.Drawing.Size(24, 24)
 		Me.BlockPanel.Items.AddRange(New ToolStripItem() {Me.BlockPanelButton1, Me.BlockPanelButton2, BlockPanelSeparator1, Me.BlockPanelButton3, Me.BlockPanelButton4, Me.tssBlockStyle, Me.BlockPanelButton5, Me.BlockPanelButton6, Me.BlockPanelButton7, Me.BlockPanelButton8, BlockPanelSeparator2, Me.BlockPanelButton9, Me.BlockPanelButton10})
+		Me.BlockPanel.Items.AddRange(New ToolStripItem() {Me.tsbBlockStyle, Me.tsbBlockAdvanced, Me.tssBlockSeparator1, Me.tsbBlockBackground, Me.tsbBlockBorder, Me.tssBlockSeparator2, Me.jda})
 		Me.BlockPanel.Location = New System.Drawing.Point(403, 650)
 		Me.BlockPanel.Name = StringTable.htk("", 57735)
 		Me.BlockPanel.Padding = New System.Windows.Forms.Padding(0)

@@ -274,7 +274,7 @@ Partial Friend Class MelroliaExportForm
 		End Try
 	End Sub
 
-	Private Sub UpdateOverlayBounds(sender As Object, e As EventArgs) Handles tlpStyles.SizeChanged, tlpStyles.LocationChanged
+	Private Sub UpdateOverlayBounds(sender As Object, e As EventArgs)
 		PageBackColorCombo.Bounds = New Rectangle(tlpStyles.Left + StyleBackColorLabel.Left, tlpStyles.Top + StyleBackColorLabel.Height - PageBackColorCombo.Height, StyleBackColorLabel.Width, PageBackColorCombo.Height)
 		PageBackColorCombo.SelectedColor = Document.PageColor
 		PageBackColorCombo.RedrawSwatch()

@@ -108,7 +108,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnLibraryDragOver(ByVal sender As Object, ByVal e As DragEffects.DragOverEventArgs)
+    Private Sub OnLibraryDragOver(ByVal sender As Object, ByVal e As DragEffects.DragOverEventArgs) Handles BlockDragHandler.DragOverY
         Dim panelOffset As Point
 
         Try
@@ -193,7 +193,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnPreviewScrollTick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnPreviewScrollTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScrollTimer.Tick
         Try
 
             If m_eLibraryOperation = LibraryOperation.None Then

@@ -128,9 +128,9 @@ Partial Friend Class MelroliaExportForm
     '''     initializes the tags of the menu panels
     ''' </summary>
     Private Sub ApplyButtonTags()
-        tbbChangeParagraph.Tag = New PanelItem(StringTable.GetString("", 62922), My.Resources.igk, AppUtilities.ToolTipDarkBack, AppUtilities.ToolTipDarkBack,
+        MenuExtraPanel2.Tag = New PanelItem(StringTable.GetString("", 62922), My.Resources.igk, AppUtilities.ToolTipDarkBack, AppUtilities.ToolTipDarkBack,
                                 AppUtilities.ToolTipDarkBorder, Color.White, True, True, True)
-        tbbChangeLink.Tag = New PanelItem(StringTable.GetString("", 60506), My.Resources.igk, AppUtilities.ToolTipDarkBack, AppUtilities.ToolTipDarkBack,
+        MenuExtraPanel1.Tag = New PanelItem(StringTable.GetString("", 60506), My.Resources.igk, AppUtilities.ToolTipDarkBack, AppUtilities.ToolTipDarkBack,
                                 AppUtilities.ToolTipDarkBorder, Color.White, True, True, True)
         MenuOpenPanel.Tag = New PanelItem(StringTable.GetString("", 60461), My.Resources.igs, Color.White, AppUtilities.ToolTip3dFgDisabled, AppUtilities.ToolTip3dBottomLight, AppUtilities.ToolTip3dTopDark, False, False, True)
         MenuSavePanel.Tag = New PanelItem(StringTable.GetString("", 60971), My.Resources.igv, Color.White, AppUtilities.ToolTip3dFgDisabled, AppUtilities.ToolTip3dBottomLight, AppUtilities.ToolTip3dTopDark, False, False, True)
@@ -143,8 +143,8 @@ Partial Friend Class MelroliaExportForm
                 MenuExportPanel.Tag = New PanelItem(StringTable.GetString("", 63393), My.Resources.ign, Color.White, AppUtilities.ToolTip3dFgDisabled, AppUtilities.ToolTip3dBottomLight, AppUtilities.ToolTip3dTopDark, False, False, True)
         End Select
         ApplyTemplateTag(TemplateRowIndex)
-        PaintPanel(tbbChangeParagraph, False, True)
-        PaintPanel(tbbChangeLink, False, True)
+        PaintPanel(MenuExtraPanel2, False, True)
+        PaintPanel(MenuExtraPanel1, False, True)
         PaintPanel(MenuOpenPanel, False, True)
         PaintPanel(MenuSavePanel, False, True)
         PaintPanel(MenuExportPanel, False, True)
@@ -166,73 +166,73 @@ Partial Friend Class MelroliaExportForm
         LibrariesTitleLabel.Font = fontXx1
         StylesTitleLabel.Font = fontXx1
         StyleExpandLabel.Font = fontXx2
-        mi_Toolbar.Font = Font
+        ToolPanel1.Font = Font
         TextPanel.Font = Font
-        tbBoxModelSpace.Font = Font
-        tsPaste.Font = Font
-        tbDesignBorders.Font = Font
-        tbPageLayout.Font = Font
-        tbFooterTools.Font = Font
+        ToolPanel2.Font = Font
+        tspUndo.Font = Font
+        ToolPanel3.Font = Font
+        ToolPanel4.Font = Font
+        BlockPanel.Font = Font
     End Sub
 
     ''' <summary>
     ''' builds the drop-down menus
     ''' </summary>
     Private Sub BuildDropDownMenu()
-        With tbbTableInsert.DropDownItems
+        With ToolPanel4Button7.DropDownItems
             .Clear()
         End With
 
-        tbbTableInsert.ShowDropDownArrow = False
-        tbbTableInsert.DropDown.BackColor = AppUtilities.BackColor4d2Side
+        ToolPanel4Button7.ShowDropDownArrow = False
+        ToolPanel4Button7.DropDown.BackColor = AppUtilities.BackColor4d2Side
 
-        Dim tsiTable50 As ToolStripItem = tbbTableInsert.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 59726)))
+        Dim tsiTable50 As ToolStripItem = ToolPanel4Button7.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 59726)))
         tsiTable50.ForeColor = Color.White
         tsiTable50.Tag = 5
         tsiTable50.Image = AppUtilities.RenderMenuIcon(My.Resources.imr, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiTable50.Click, AddressOf OnStyleItemClicked
 
-        Dim tsiTable200 As ToolStripItem = tbbTableInsert.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 61257)))
+        Dim tsiTable200 As ToolStripItem = ToolPanel4Button7.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 61257)))
         tsiTable200.ForeColor = Color.White
         tsiTable200.Tag = 6
         tsiTable200.Image = AppUtilities.RenderMenuIcon(My.Resources.imq, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiTable200.Click, AddressOf OnStyleItemClicked
 
-        Dim tsiFrame50 As ToolStripItem = tbbTableInsert.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 60763)))
+        Dim tsiFrame50 As ToolStripItem = ToolPanel4Button7.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 60763)))
         tsiFrame50.ForeColor = Color.White
         tsiFrame50.Tag = 7
         tsiFrame50.Image = AppUtilities.RenderMenuIcon(My.Resources.imo, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiFrame50.Click, AddressOf OnStyleItemClicked
 
-        Dim tsiPlainText As ToolStripItem = tbbTableInsert.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 58591)))
+        Dim tsiPlainText As ToolStripItem = ToolPanel4Button7.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 58591)))
         tsiPlainText.ForeColor = Color.White
         tsiPlainText.Tag = 4
         tsiPlainText.Image = AppUtilities.RenderMenuIcon(My.Resources.imp, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiPlainText.Click, AddressOf OnStyleItemClicked
 
-        tbDesignBorderCreate.DropDownItems.Clear()
-        tbDesignBorderCreate.ShowDropDownArrow = False
-        tbDesignBorderCreate.DropDown.BackColor = AppUtilities.BackColor4d2Side
+        ToolPanel4Button8.DropDownItems.Clear()
+        ToolPanel4Button8.ShowDropDownArrow = False
+        ToolPanel4Button8.DropDown.BackColor = AppUtilities.BackColor4d2Side
 
-        Dim tsiAlignLeft As ToolStripItem = tbDesignBorderCreate.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 62561)))
+        Dim tsiAlignLeft As ToolStripItem = ToolPanel4Button8.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 62561)))
         tsiAlignLeft.ForeColor = Color.White
         tsiAlignLeft.Tag = DESIGN_MENU_BORDER
         tsiAlignLeft.Image = AppUtilities.RenderMenuIcon(My.Resources.imm, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiAlignLeft.Click, AddressOf OnStyleItemClicked
 
-        Dim tsiAlignCenter As ToolStripItem = tbDesignBorderCreate.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 61345)))
+        Dim tsiAlignCenter As ToolStripItem = ToolPanel4Button8.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 61345)))
         tsiAlignCenter.ForeColor = Color.White
         tsiAlignCenter.Tag = 11
         tsiAlignCenter.Image = AppUtilities.RenderMenuIcon(My.Resources.iml, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiAlignCenter.Click, AddressOf OnStyleItemClicked
 
-        Dim tsiAlignRight As ToolStripItem = tbDesignBorderCreate.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 57430)))
+        Dim tsiAlignRight As ToolStripItem = ToolPanel4Button8.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 57430)))
         tsiAlignRight.ForeColor = Color.White
         tsiAlignRight.Tag = 12
         tsiAlignRight.Image = AppUtilities.RenderMenuIcon(My.Resources.imj, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         AddHandler tsiAlignRight.Click, AddressOf OnStyleItemClicked
 
-        Dim tsiListState As ToolStripItem = tbDesignBorderCreate.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 59184)))
+        Dim tsiListState As ToolStripItem = ToolPanel4Button8.DropDownItems.Add(StringFormatter.Format(StringTable.GetString("", 59184)))
         tsiListState.ForeColor = Color.White
         tsiListState.Tag = 9
         tsiListState.Image = AppUtilities.RenderMenuIcon(My.Resources.imk, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
@@ -279,7 +279,7 @@ Partial Friend Class MelroliaExportForm
         End If
         ApplyPrefixedItemForeColor(ToolPanel1Button5, False, StringTable.GetString("", 62758))
 
-        tbbPastePlain.Enabled = Clipboard.ContainsData(StringTable.GetString("", 58843)) OrElse Clipboard.ContainsData(StringTable.GetString("", 62721)) OrElse
+        ToolPanel1Button12.Enabled = Clipboard.ContainsData(StringTable.GetString("", 58843)) OrElse Clipboard.ContainsData(StringTable.GetString("", 62721)) OrElse
                                 Clipboard.ContainsData(StringTable.GetString("", 58803))
         ApplyPrefixedItemForeColor(ToolPanel1Button6, cs.ParagraphAlignment = StyleModel.Alignment.Left, StringTable.GetString("", 62758))
         ApplyPrefixedItemForeColor(ToolPanel1Button7, cs.ParagraphAlignment = StyleModel.Alignment.Center, StringTable.GetString("", 62758))
@@ -288,14 +288,14 @@ Partial Friend Class MelroliaExportForm
         ApplyPrefixedItemForeColor(ToolPanel1Button10, cs.ParagraphAlignment = StyleModel.Alignment.FloatRight, StringTable.GetString("", 62758))
 
         If cs.Bordered Then
-            tbbOnOffBorderLines.Tag = StringTable.GetString("", 61332)
-            tbbOnOffBorderLines.ToolTipText = StringFormatter.Format(StringTable.GetString("", 59021))
+            ToolPanel1Button13.Tag = StringTable.GetString("", 61332)
+            ToolPanel1Button13.ToolTipText = StringFormatter.Format(StringTable.GetString("", 59021))
         Else
-            tbbOnOffBorderLines.Tag = StringTable.GetString("", 58519)
-            tbbOnOffBorderLines.ToolTipText = StringFormatter.Format(StringTable.GetString("", 61713))
+            ToolPanel1Button13.Tag = StringTable.GetString("", 58519)
+            ToolPanel1Button13.ToolTipText = StringFormatter.Format(StringTable.GetString("", 61713))
         End If
-        tbbTblErase.Enabled = Not cs.Bordered
-        ApplyPrefixedItemForeColor(tbbOnOffBorderLines, False, StringTable.GetString("", 62758))
+        ToolPanel1Button14.Enabled = Not cs.Bordered
+        ApplyPrefixedItemForeColor(ToolPanel1Button13, False, StringTable.GetString("", 62758))
     End Sub
 
 #End Region

@@ -327,8 +327,8 @@ Partial Friend Class MelroliaExportForm
             If Not tlpMain.ColumnStyles(0).Width = libraryWidth Then
                 Me.Cursor = Windows.Forms.Cursors.WaitCursor
                 'first hide everything
-                HeaderLabel.Visible = False
-                StyleLabel.Visible = False
+                StylesHeaderLabel.Visible = False
+                StylesTitleLabel.Visible = False
                 pnlStyles.Visible = False
                 MapPanel.Visible = False
                 LibraryBlendPanel.Visible = True
@@ -370,8 +370,8 @@ Partial Friend Class MelroliaExportForm
                     RefreshOnDataChange(glb_ButtonData, 0, True)
                     RefreshOnDataChange(glb_SocialData, 0, True)
                     PositionStylePanel()
-                    HeaderLabel.Visible = True
-                    StyleLabel.Visible = True
+                    StylesHeaderLabel.Visible = True
+                    StylesTitleLabel.Visible = True
                     pnlStyles.Visible = True
                     MapPanel.Visible = True
                     LibraryBlendPanel.Visible = True
@@ -426,7 +426,7 @@ Partial Friend Class MelroliaExportForm
         MapCloseMenuIcon.Image = m_oMapCloseMenuIconNormal
     End Sub
 
-    Private Sub OnMapStyleLabelClick(ByVal e As Object, ByVal m As System.EventArgs)
+    Private Sub OnMapStyleLabelClick(ByVal e As Object, ByVal m As System.EventArgs) Handles StylesTitleLabel.Click, StylesHeaderLabel.Click
         Try
             Dim lbl As Label = TryCast(e, Label)
             If lbl Is Nothing Then Exit Sub
@@ -457,7 +457,7 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub OnLabelMouseEnter(ByVal e As Object, ByVal m As System.EventArgs)
+    Private Sub OnLabelMouseEnter(ByVal e As Object, ByVal m As System.EventArgs) Handles StylesTitleLabel.MouseEnter, StylesHeaderLabel.MouseEnter
 
         Try
             Dim lbl As Label = TryCast(e, Label)
@@ -471,7 +471,7 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub OnLabelMouseLeave(ByVal e As Object, ByVal m As System.EventArgs)
+    Private Sub OnLabelMouseLeave(ByVal e As Object, ByVal m As System.EventArgs) Handles StylesTitleLabel.MouseLeave, StylesHeaderLabel.MouseLeave
 
         Try
             Dim lbl As Label = TryCast(e, Label)

@@ -28,42 +28,42 @@ Partial Friend Class MelroliaExportForm
             Select Case e
 
                 Case MapStyleView.Both
-                    ViewSwitchLabel.Cursor = Cursors.Hand
+                    StylesHeaderLabel.Cursor = Cursors.Hand
                     StylesTitleLabel.Cursor = Cursors.Default
-                    ViewSwitchLabel.ForeColor = Color.White
+                    StylesHeaderLabel.ForeColor = Color.White
                     StylesTitleLabel.ForeColor = Color.White
-                    MainToolTip.SetToolTip(ViewSwitchLabel, StringFormatter.Format("|Jay's Style Manager"))
+                    MainToolTip.SetToolTip(StylesHeaderLabel, StringFormatter.Format("|Jay's Style Manager"))
                     MainToolTip.SetToolTip(StylesTitleLabel, String.Empty)
-                    MapSectionPanel.Visible = True
+                    StylesSidePanel.Visible = True
                     AppUtilities.SaveSetting(LocaleSettings.ShowMapViewKey, True)
-                    ViewSwitchLabel.BackColor = Color.Transparent
+                    StylesHeaderLabel.BackColor = Color.Transparent
                     SplitDividerPanel.Visible = True
 
                 Case MapStyleView.Map
-                    ViewSwitchLabel.Cursor = Cursors.Default
+                    StylesHeaderLabel.Cursor = Cursors.Default
                     StylesTitleLabel.Cursor = Cursors.Hand
-                    ViewSwitchLabel.ForeColor = Color.White
+                    StylesHeaderLabel.ForeColor = Color.White
                     StylesTitleLabel.ForeColor = AppUtilities.AccentColor
-                    MainToolTip.SetToolTip(ViewSwitchLabel, String.Empty)
+                    MainToolTip.SetToolTip(StylesHeaderLabel, String.Empty)
                     MainToolTip.SetToolTip(StylesTitleLabel, StringFormatter.Format("|Jay's Map Manager"))
-                    MapSectionPanel.Visible = True
+                    StylesSidePanel.Visible = True
                     AppUtilities.SaveSetting(LocaleSettings.ShowMapViewKey, True)
-                    ViewSwitchLabel.BackColor = Color.Transparent
+                    StylesHeaderLabel.BackColor = Color.Transparent
                     SplitDividerPanel.Visible = False
 
                 Case MapStyleView.Style
-                    ViewSwitchLabel.Cursor = Cursors.Hand
+                    StylesHeaderLabel.Cursor = Cursors.Hand
                     StylesTitleLabel.Cursor = Cursors.Default
                     StylesTitleLabel.ForeColor = Color.White
                     If AppUtilities.GetSetting(LocaleSettings.ShowMapViewKey, False) = False Then
-                        ViewSwitchLabel.BackColor = AppUtilities.HighlightColor
+                        StylesHeaderLabel.BackColor = AppUtilities.HighlightColor
                     Else
-                        ViewSwitchLabel.BackColor = Color.Transparent
+                        StylesHeaderLabel.BackColor = Color.Transparent
                     End If
-                    ViewSwitchLabel.ForeColor = AppUtilities.AccentColor
-                    MainToolTip.SetToolTip(ViewSwitchLabel, StringFormatter.Format("|Jay's Style Manager"))
+                    StylesHeaderLabel.ForeColor = AppUtilities.AccentColor
+                    MainToolTip.SetToolTip(StylesHeaderLabel, StringFormatter.Format("|Jay's Style Manager"))
                     MainToolTip.SetToolTip(StylesTitleLabel, String.Empty)
-                    MapSectionPanel.Visible = False
+                    StylesSidePanel.Visible = False
 
                     SplitDividerPanel.Visible = False
 

@@ -5,7 +5,7 @@ Partial Friend Class MelroliaExportForm
     Implements IDocumentHost
 
 
-    Private Sub ImportImagesOnClick(ByVal e As Object, ByVal m As System.Windows.Forms.MouseEventArgs) Handles ImageAddNew.MouseClick
+    Private Sub ImportImagesOnClick(ByVal e As Object, ByVal m As System.Windows.Forms.MouseEventArgs) Handles ContentPicture3.MouseClick
         Try
             If m.Button <> Windows.Forms.MouseButtons.Left Then Exit Sub
 

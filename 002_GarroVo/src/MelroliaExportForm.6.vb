@@ -67,7 +67,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 #End Region
 
-    Private Sub ImageCellEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button1.Click
+    Private Sub ImageCellEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button16.Click
         Try
             Dim l As String = Document.SelectedElementId
             If l.StartsWith(StringTable.GetString("ImageElementIDPrefix", 58975)) Then
@@ -81,13 +81,13 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ImageEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles EditImageAlternateButton.Click
+    Private Sub ImageEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button2.Click, ToolPanel1Button1.Click
         Try
             Dim l As String = Document.SelectedElementId
             If l.StartsWith(StringTable.GetString("ImageElementIDPrefix", 58975)) Then
                 Dim k As HtmlElement = MainBrowser.Document.All(l)
                 If k IsNot Nothing Then
-                    EditImageElement(k, e Is EditImageAlternateButton)
+                    EditImageElement(k, e Is ToolPanel1Button2)
                 End If
             End If
         Catch ex As Exception
@@ -107,19 +107,19 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ImageEditor_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ImageEditor_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button13.Click
         OpenImageEditor()
     End Sub
 
 
 #Region "Aspect Lock"
-    Private Sub ImageApplyEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles ApplyImageEditAlternateButton.Click
+    Private Sub ImageApplyEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button4.Click, ToolPanel1Button3.Click
         Try
             Dim l As String = Document.SelectedElementId
             If l.StartsWith(StringTable.GetString("ImageElementIDPrefix", 58975)) Then
                 Dim k As HtmlElement = MainBrowser.Document.All(l)
                 If k IsNot Nothing Then
-                    ApplyImageEdit(k, e Is ApplyImageEditAlternateButton)
+                    ApplyImageEdit(k, e Is ToolPanel1Button4)
                 End If
             End If
         Catch ex As Exception
@@ -149,7 +149,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 #End Region
 
-    Private Sub ImageAspectLock_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ImageAspectLock_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button14.Click
         ToggleImageAspectLock()
     End Sub
 
@@ -189,7 +189,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region "Button..."
 
-    Private Sub EditImage_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub EditImage_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel1Button15.Click
         EditImageItem(Document.SelectedElementId)
     End Sub
 
@@ -210,7 +210,7 @@ Partial Friend Class MelroliaExportForm
                 If kk Is Nothing Then Return
 
                 ToolPanel2Button3.Enabled = kk.Link.Length > 0
-                ButtonPasteItem.Enabled = System.Windows.Forms.Clipboard.ContainsData(StringTable.GetString("ClipboardHTML", 58843)) OrElse Clipboard.ContainsData(StringTable.GetString("ClipboardImage", 62721)) OrElse Clipboard.ContainsData(StringTable.GetString("ClipboardFiles", 58803)) OrElse Clipboard.ContainsData(StringTable.GetString("ClipboardOfflineClip", 59186)) OrElse Clipboard.ContainsData(StringTable.GetString("ClipboardImageHidden", 62828))
+                ToolPanel2Button8.Enabled = System.Windows.Forms.Clipboard.ContainsData(StringTable.GetString("ClipboardHTML", 58843)) OrElse Clipboard.ContainsData(StringTable.GetString("ClipboardImage", 62721)) OrElse Clipboard.ContainsData(StringTable.GetString("ClipboardFiles", 58803)) OrElse Clipboard.ContainsData(StringTable.GetString("ClipboardOfflineClip", 59186)) OrElse Clipboard.ContainsData(StringTable.GetString("ClipboardImageHidden", 62828))
 
                 ApplyPrefixedItemForeColor(ToolPanel2Button4, kk.Alignment = StyleModel.Alignment.Left, StringTable.GetString("ButtonImageSelectedTag", 58427))
                 ApplyPrefixedItemForeColor(ToolPanel2Button5, kk.Alignment = StyleModel.Alignment.Center, StringTable.GetString("ButtonImageSelectedTag", 58427))
@@ -226,7 +226,7 @@ Partial Friend Class MelroliaExportForm
 
 
 
-                ButtonImageOptionsItem.Enabled = Not kk.HasImage
+                ToolPanel2Button10.Enabled = Not kk.HasImage
                 ApplyPrefixedItemForeColor(ToolPanel2Button9, False, StringTable.GetString("ButtonImageSelectedTag", 62758))
             End If
         End If
@@ -310,7 +310,7 @@ Partial Friend Class MelroliaExportForm
 
 #End Region
 
-    Private Sub ButtonCellEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel2Button1.Click
+    Private Sub ButtonCellEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel2Button12.Click
 
         Try
             Dim l As String = Document.SelectedElementId
@@ -325,7 +325,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ButtonEdit_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ButtonEdit_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel2Button1.Click
         Try
             Dim l As String = Document.SelectedElementId
             If l.StartsWith(StringTable.GetString("ButtonElementIDPrefix", 58231)) Then
@@ -368,7 +368,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub ButtonEditItem_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ButtonEditItem_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel2Button11.Click
 
         Try
             Dim l As String = Document.SelectedElementId
@@ -380,7 +380,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub ButtonStyleToggle_Click(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub ButtonStyleToggle_Click(ByVal e As Object, ByVal m As EventArgs) Handles ToolPanel2Button9.Click
         ToggleButtonStyle()
     End Sub
 

@@ -314,7 +314,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnElementCommandClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolPanel3Button1.Click
+    Private Sub OnElementCommandClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolPanel3Button10.Click
 
         Dim el As HtmlElement
 
@@ -340,7 +340,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnElementAltCommandClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnElementAltCommandClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolPanel3Button1.Click
 
         Dim el As HtmlElement
 
@@ -366,7 +366,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnApplySocialStyleClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnApplySocialStyleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolPanel3Button6.Click
 
         Dim el As HtmlElement
 
@@ -391,7 +391,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnOpenElementClick(sender As Object, e As EventArgs)
+    Private Sub OnOpenElementClick(sender As Object, e As EventArgs) Handles ToolPanel3Button9.Click
 
         Try
 
@@ -410,14 +410,14 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnToggleSocialClick(sender As Object, e As EventArgs)
+    Private Sub OnToggleSocialClick(sender As Object, e As EventArgs) Handles ToolPanel3Button7.Click
 
         ToggleSocialElement()
 
     End Sub
 
 
-    Private Sub OnRestoreSocialClick(sender As Object, e As EventArgs)
+    Private Sub OnRestoreSocialClick(sender As Object, e As EventArgs) Handles ToolPanel3Button8.Click
 
         RestoreSocialElement()
 

@@ -150,7 +150,7 @@ Partial Friend Class MelroliaExportForm
         End Get
     End Property
 
-    Private Sub OnPasteMenuClick(sender As Object, e As EventArgs) Handles PasteMenuItem.Click
+    Private Sub OnPasteMenuClick(sender As Object, e As EventArgs) Handles PasteButton.Click
         PasteTextEdit()
     End Sub
 
@@ -400,7 +400,7 @@ Partial Friend Class MelroliaExportForm
                 End If
             End If
 
-            PasteMenuItem.Enabled = CanPasteFromClipboard
+            PasteButton.Enabled = CanPasteFromClipboard
 
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 57637), "", False)

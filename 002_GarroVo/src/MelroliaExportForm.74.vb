@@ -359,7 +359,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     '''Enables the auto save timer again.
     '''</summary>
     '''<remarks></remarks>
-    Private Sub ResumeAutoSave(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ResumeAutoSave(ByVal sender As Object, ByVal e As EventArgs) Handles tmrRecent.Tick
         Try
             If Not AutoSaveTimer.Enabled Then
                 AutoSaveTimer.Enabled = True

@@ -35,9 +35,9 @@ Partial Friend Class MelroliaExportForm
             ToolPanel4Button7.Enabled = canMove
             ToolPanel4Button8.Enabled = canMove
 
-            izi.Enabled = Clipboard.ContainsData(StringTable.htk("", 59271)) OrElse Clipboard.ContainsData(StringTable.htk("", 58475)) OrElse Clipboard.ContainsData(StringTable.htk("", 59725)) OrElse Clipboard.ContainsData(StringTable.htk("", 60422)) OrElse Clipboard.ContainsData(StringTable.htk("", 60970))
-            izg.Enabled = Clipboard.ContainsData(StringTable.htk("", 62199))
-            izo.Enabled = Document.ghr(element.Id)
+            ToolPanel4Button11.Enabled = Clipboard.ContainsData(StringTable.htk("", 59271)) OrElse Clipboard.ContainsData(StringTable.htk("", 58475)) OrElse Clipboard.ContainsData(StringTable.htk("", 59725)) OrElse Clipboard.ContainsData(StringTable.htk("", 60422)) OrElse Clipboard.ContainsData(StringTable.htk("", 60970))
+            ToolPanel4Button3.Enabled = Clipboard.ContainsData(StringTable.htk("", 62199))
+            ToolPanel4Button9.Enabled = Document.ghr(element.Id)
             Dim locked = Val(String.Empty & element.GetAttribute(StringTable.htk("", 60357))) <> 0
 
             'Style
@@ -67,20 +67,20 @@ Partial Friend Class MelroliaExportForm
                 secondItem.Tag = 25
                 AddHandler secondItem.Click, AddressOf OnStyleItemClicked
             End If
-            jcw.Enabled = Not locked
+            ToolPanel4Button13.Enabled = Not locked
 
             ApplyPrefixedItemForeColor(ToolPanel4Button12, False, StringTable.htk("", 63113))
             Exit While
         End While
     End Sub
 
-    Private Sub OnRefreshClicked(e As Object, m As EventArgs)
+    Private Sub OnRefreshClicked(e As Object, m As EventArgs) Handles ToolPanel4Button9.Click
 
         RefreshCompositeBlocks()
 
     End Sub
 
-    Private Sub OnOpenLinkClicked(e As Object, m As EventArgs)
+    Private Sub OnOpenLinkClicked(e As Object, m As EventArgs) Handles ToolPanel4Button11.Click
         Try
             Dim id = Document.SelectedElementId
             If Not id.StartsWith(StringTable.htk("", 60292)) Then Return
@@ -198,7 +198,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnLayoutItemClicked(e As Object, m As EventArgs)
+    Private Sub OnLayoutItemClicked(e As Object, m As EventArgs) Handles ToolPanel4Button1.Click
         Try
             Dim id = Document.SelectedElementId
             If Not id.StartsWith(StringTable.htk("", 60292)) Then Return
@@ -208,7 +208,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnClearItemClicked(e As Object, m As EventArgs)
+    Private Sub OnClearItemClicked(e As Object, m As EventArgs) Handles ToolPanel4Button3.Click
         Try
             If Not Document.SelectedElementId.StartsWith(StringTable.htk("", 60292)) Then Return
             PasteContent(False)
@@ -217,7 +217,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnContentsClicked(e As Object, m As EventArgs)
+    Private Sub OnContentsClicked(e As Object, m As EventArgs) Handles ToolPanel4Button2.Click
         Document.CopySelection(False, False, StyleModel.StyleOption.CellContents)
         UpdateMenuState()
     End Sub
@@ -280,8 +280,8 @@ Partial Friend Class MelroliaExportForm
 
             If Document.gll(id) Is Nothing Then Exit While
 
-            izu.Enabled = Clipboard.ContainsData(StringTable.htk("", 63137)) OrElse Clipboard.ContainsData(StringTable.htk("", 58475)) OrElse Clipboard.ContainsData(StringTable.htk("", 59725)) OrElse Clipboard.ContainsData(StringTable.htk("", 60422)) OrElse Clipboard.ContainsData(StringTable.htk("", 60149))
-            izs.Enabled = Clipboard.ContainsData(StringTable.htk("", 61118))
+            BlockPanelButton6.Enabled = Clipboard.ContainsData(StringTable.htk("", 63137)) OrElse Clipboard.ContainsData(StringTable.htk("", 58475)) OrElse Clipboard.ContainsData(StringTable.htk("", 59725)) OrElse Clipboard.ContainsData(StringTable.htk("", 60422)) OrElse Clipboard.ContainsData(StringTable.htk("", 60149))
+            BlockPanelButton4.Enabled = Clipboard.ContainsData(StringTable.htk("", 61118))
 
 
             'Style
@@ -311,14 +311,14 @@ Partial Friend Class MelroliaExportForm
                 secondItem.Tag = 25
                 AddHandler secondItem.Click, AddressOf OnDesignMenuClicked
             End If
-            jcy.Enabled = Not block.krx
+            BlockPanelButton8.Enabled = Not block.krx
 
             ApplyPrefixedItemForeColor(BlockPanelButton7, False, StringTable.htk("", 63113))
             Exit While
         End While
     End Sub
 
-    Private Sub OnTableToggleClicked(e As Object, m As EventArgs)
+    Private Sub OnTableToggleClicked(e As Object, m As EventArgs) Handles BlockPanelButton4.Click
         PasteContent(True)
     End Sub
 

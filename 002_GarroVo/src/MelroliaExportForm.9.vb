@@ -50,7 +50,7 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
-    Private Sub OnPreviewLinkClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnPreviewLinkClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlockPanelButton1.Click
         Try
             Dim sElementId As String = Document.SelectedElementId
             If Not sElementId.StartsWith("") Then Exit Sub
@@ -59,7 +59,7 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
-    Private Sub OnEditLinkClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnEditLinkClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlockPanelButton2.Click
         Try
             Dim sElementId As String = Document.SelectedElementId
             If Not sElementId.StartsWith("") Then Exit Sub
@@ -68,7 +68,7 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
-    Private Sub OnRefreshClicked2(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnRefreshClicked2(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlockPanelButton6.Click
         Try
             If Not Document.SelectedElementId.StartsWith("") Then Exit Sub
             PasteContent(False)
@@ -76,11 +76,11 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.LogError(ex, "", "", False)
         End Try
     End Sub
-    Private Sub OnResetClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnResetClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlockPanelButton3.Click
         Document.ShowStylePanel(True, False, StyleModel.StyleOption.None)
         UpdateTableMenuState()
     End Sub
-    Private Sub OnOpenClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnOpenClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlockPanelButton10.Click
         Try
             Dim sElementId As String = Document.SelectedElementId
             If Not sElementId.StartsWith("") Then Exit Sub
@@ -93,7 +93,7 @@ Partial Friend Class MelroliaExportForm
         ApplyHtmlStyleChange()
     End Sub
 #Region " Font "
-    Private Sub OnSaveClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnSaveClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlockPanelButton9.Click
         Try
             Dim sElementId As String = Document.SelectedElementId
             If Not sElementId.StartsWith("") Then Exit Sub

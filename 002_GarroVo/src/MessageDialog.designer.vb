@@ -81,6 +81,7 @@ Partial Class MessageDialog
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -100,6 +101,7 @@ Partial Class MessageDialog
         'chkFlag
         '
         Me.chkFlag.Name = "chkFlag"
+        Me.chkFlag.Text = "Flag"
         Me.chkFlag.AutoSize = True
         '
         'picIcon
@@ -110,6 +112,7 @@ Partial Class MessageDialog
         'LinkLabel
         '
         Me.LinkLabel.Name = "LinkLabel"
+        Me.LinkLabel.Text = "Link"
         Me.LinkLabel.AutoSize = True
         '
         'picMCUnsubscribe
@@ -120,16 +123,19 @@ Partial Class MessageDialog
         'lblMCCanSpam
         '
         Me.lblMCCanSpam.Name = "lblMCCanSpam"
+        Me.lblMCCanSpam.Text = "Mccan spam"
         Me.lblMCCanSpam.AutoSize = True
         '
         'lblMCUnsubscribe
         '
         Me.lblMCUnsubscribe.Name = "lblMCUnsubscribe"
+        Me.lblMCUnsubscribe.Text = "Mcunsubscribe"
         Me.lblMCUnsubscribe.AutoSize = True
         '
         'lblMCBottom
         '
         Me.lblMCBottom.Name = "lblMCBottom"
+        Me.lblMCBottom.Text = "Mcbottom"
         Me.lblMCBottom.AutoSize = True
         '
         'picMCCanSpam
@@ -140,11 +146,13 @@ Partial Class MessageDialog
         'lblPrompt
         '
         Me.lblPrompt.Name = "lblPrompt"
+        Me.lblPrompt.Text = "Prompt"
         Me.lblPrompt.AutoSize = True
         '
         'AbortLabel
         '
         Me.AbortLabel.Name = "AbortLabel"
+        Me.AbortLabel.Text = "Abort"
         Me.AbortLabel.AutoSize = True
         '
         'tlpMain
@@ -153,14 +161,15 @@ Partial Class MessageDialog
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.chkFlag, 0, 0)
         Me.tlpMain.Controls.Add(Me.picIcon, 0, 1)
         Me.tlpMain.Controls.Add(Me.LinkLabel, 0, 2)
-        Me.tlpMain.Controls.Add(Me.picMCUnsubscribe, 0, 3)
-        Me.tlpMain.Controls.Add(Me.lblMCCanSpam, 0, 4)
-        Me.tlpMain.Controls.Add(Me.lblMCUnsubscribe, 0, 5)
-        Me.tlpMain.Controls.Add(Me.lblMCBottom, 0, 6)
-        Me.tlpMain.Controls.Add(Me.picMCCanSpam, 0, 7)
+        Me.tlpMain.Controls.Add(Me.lblMCUnsubscribe, 0, 3)
+        Me.tlpMain.Controls.Add(Me.picMCUnsubscribe, 0, 4)
+        Me.tlpMain.Controls.Add(Me.lblMCCanSpam, 0, 5)
+        Me.tlpMain.Controls.Add(Me.picMCCanSpam, 0, 6)
+        Me.tlpMain.Controls.Add(Me.lblMCBottom, 0, 7)
         Me.tlpMain.Controls.Add(Me.lblPrompt, 0, 8)
         Me.tlpMain.Controls.Add(Me.AbortLabel, 0, 9)
         '
@@ -168,7 +177,7 @@ Partial Class MessageDialog
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 390)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

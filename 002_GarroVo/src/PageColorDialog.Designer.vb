@@ -86,6 +86,7 @@ Partial Class PageColorDialog
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -105,6 +106,7 @@ Partial Class PageColorDialog
         'lblGroupProps
         '
         Me.lblGroupProps.Name = "lblGroupProps"
+        Me.lblGroupProps.Text = "Props"
         Me.lblGroupProps.AutoSize = True
         '
         'nudBodyWidth
@@ -117,11 +119,13 @@ Partial Class PageColorDialog
         'lblBodyWidth
         '
         Me.lblBodyWidth.Name = "lblBodyWidth"
+        Me.lblBodyWidth.Text = "Body width"
         Me.lblBodyWidth.AutoSize = True
         '
         'lblRtl
         '
         Me.lblRtl.Name = "lblRtl"
+        Me.lblRtl.Text = "Rtl"
         Me.lblRtl.AutoSize = True
         '
         'cboRtl
@@ -139,11 +143,13 @@ Partial Class PageColorDialog
         'lblBackground
         '
         Me.lblBackground.Name = "lblBackground"
+        Me.lblBackground.Text = "Background"
         Me.lblBackground.AutoSize = True
         '
         'lblPalette
         '
         Me.lblPalette.Name = "lblPalette"
+        Me.lblPalette.Text = "Palette"
         Me.lblPalette.AutoSize = True
         '
         'ccbPagecolor
@@ -159,6 +165,7 @@ Partial Class PageColorDialog
         'GroupAdvancedLabel
         '
         Me.GroupAdvancedLabel.Name = "GroupAdvancedLabel"
+        Me.GroupAdvancedLabel.Text = "Advanced"
         Me.GroupAdvancedLabel.AutoSize = True
         '
         'cboSplitMode
@@ -173,16 +180,17 @@ Partial Class PageColorDialog
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.lblGroupProps, 0, 0)
-        Me.tlpMain.Controls.Add(Me.nudBodyWidth, 0, 1)
-        Me.tlpMain.Controls.Add(Me.lblBodyWidth, 0, 2)
+        Me.tlpMain.Controls.Add(Me.lblBodyWidth, 0, 1)
+        Me.tlpMain.Controls.Add(Me.nudBodyWidth, 0, 2)
         Me.tlpMain.Controls.Add(Me.lblRtl, 0, 3)
         Me.tlpMain.Controls.Add(Me.cboRtl, 0, 4)
         Me.tlpMain.Controls.Add(Me.picWatermark, 0, 5)
         Me.tlpMain.Controls.Add(Me.lblBackground, 0, 6)
         Me.tlpMain.Controls.Add(Me.lblPalette, 0, 7)
-        Me.tlpMain.Controls.Add(Me.ccbPagecolor, 0, 8)
-        Me.tlpMain.Controls.Add(Me.PaletteBox, 0, 9)
+        Me.tlpMain.Controls.Add(Me.PaletteBox, 0, 8)
+        Me.tlpMain.Controls.Add(Me.ccbPagecolor, 0, 9)
         Me.tlpMain.Controls.Add(Me.GroupAdvancedLabel, 0, 10)
         Me.tlpMain.Controls.Add(Me.cboSplitMode, 0, 11)
         '
@@ -190,7 +198,7 @@ Partial Class PageColorDialog
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 450)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

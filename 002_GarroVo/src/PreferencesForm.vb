@@ -10,9 +10,60 @@ Partial Class PreferencesForm
 
     ''' <summary>The dialog edits oPrefs (the document's preferences); NewPrefs gives them as it leaves them.</summary>
     Public Sub New(Optional ByVal oPrefs As NewsletterEditor.EditorPreferences = Nothing)
-        NewPrefs = If(oPrefs, New NewsletterEditor.EditorPreferences)
+        InitializeComponent()
+        ' A copy: Cancel leaves the preferences given as they were.
+        Dim oFrom As NewsletterEditor.EditorPreferences = If(oPrefs, New NewsletterEditor.EditorPreferences)
+        NewPrefs = New NewsletterEditor.EditorPreferences With {.BlockColor = oFrom.BlockColor, .CellColor = oFrom.CellColor, .ContentsColor = oFrom.ContentsColor}
     End Sub
 
     Friend Property NewPrefs As NewsletterEditor.EditorPreferences
+
+    ''' <summary>The picture whose colour the colours menu is choosing.</summary>
+    Private m_oColorTarget As PictureBox
+
+    Private Shared Function ColorOf(ByVal eTheme As NewsletterEditor.ThemeColor) As Color
+        Return Color.FromArgb(255, Color.FromArgb(CInt(eTheme)))
+    End Function
+
+    Private Sub PreferencesForm_Load(sender As Object, e As EventArgs) Handles Me.Load
+        m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
+        For Each eTheme As NewsletterEditor.ThemeColor In [Enum].GetValues(GetType(NewsletterEditor.ThemeColor))
+            Dim oItem As New ToolStripMenuItem(eTheme.ToString) With {.Tag = eTheme, .BackColor = ColorOf(eTheme)}
+            AddHandler oItem.Click, AddressOf ColorItem_Click
+            Me.ColorsMenu.Items.Add(oItem)
+        Next
+        Me.SelectedBlockPicture.BackColor = ColorOf(NewPrefs.BlockColor)
+        Me.SelectedCellPicture.BackColor = ColorOf(NewPrefs.CellColor)
+        Me.SelectedContentsPicture.BackColor = ColorOf(NewPrefs.ContentsColor)
+    End Sub
+
+    ''' <summary>A click on a colour opens the colours to choose from.</summary>
+    Private Sub Picture_Click(sender As Object, e As EventArgs) Handles SelectedBlockPicture.Click, SelectedCellPicture.Click, SelectedContentsPicture.Click
+        m_oColorTarget = DirectCast(sender, PictureBox)
+        Me.ColorsMenu.Show(m_oColorTarget, New Point(0, m_oColorTarget.Height))
+    End Sub
+
+    Private Sub ColorItem_Click(sender As Object, e As EventArgs)
+        Dim eTheme As NewsletterEditor.ThemeColor = CType(DirectCast(sender, ToolStripMenuItem).Tag, NewsletterEditor.ThemeColor)
+        SetColor(m_oColorTarget, eTheme)
+    End Sub
+
+    ''' <summary>oTarget (block, cell or contents) takes the colour eTheme.</summary>
+    Friend Sub SetColor(ByVal oTarget As PictureBox, ByVal eTheme As NewsletterEditor.ThemeColor)
+        If oTarget Is Me.SelectedBlockPicture Then NewPrefs.BlockColor = eTheme
+        If oTarget Is Me.SelectedCellPicture Then NewPrefs.CellColor = eTheme
+        If oTarget Is Me.SelectedContentsPicture Then NewPrefs.ContentsColor = eTheme
+        If oTarget IsNot Nothing Then oTarget.BackColor = ColorOf(eTheme)
+    End Sub
+
+    Private Sub lblOk_MouseDown(sender As Object, e As MouseEventArgs) Handles lblOk.MouseDown
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub lblEsc_MouseDown(sender As Object, e As MouseEventArgs) Handles lblEsc.MouseDown, picTitleClose.MouseDown
+        Me.DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
 
 End Class

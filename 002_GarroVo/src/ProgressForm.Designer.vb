@@ -16,18 +16,20 @@ Partial Class ProgressForm
         'InfoLabel
         '
         Me.InfoLabel.Name = "InfoLabel"
+        Me.InfoLabel.Text = "Info"
         Me.InfoLabel.Dock = System.Windows.Forms.DockStyle.Fill
         '
         'ProgressStatusLabel
         '
         Me.ProgressStatusLabel.Name = "ProgressStatusLabel"
+        Me.ProgressStatusLabel.Text = "Progress status"
         Me.ProgressStatusLabel.Dock = System.Windows.Forms.DockStyle.Bottom
         '
         'ProgressForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 200)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

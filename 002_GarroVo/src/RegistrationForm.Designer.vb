@@ -130,6 +130,7 @@ Partial Class RegistrationForm
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'OkLabel
@@ -154,11 +155,13 @@ Partial Class RegistrationForm
         'ProgLabel
         '
         Me.ProgLabel.Name = "ProgLabel"
+        Me.ProgLabel.Text = "Prog"
         Me.ProgLabel.AutoSize = True
         '
         'ProgressLabel
         '
         Me.ProgressLabel.Name = "ProgressLabel"
+        Me.ProgressLabel.Text = "Progress"
         Me.ProgressLabel.AutoSize = True
         '
         'CodeTextBox
@@ -169,6 +172,7 @@ Partial Class RegistrationForm
         'lblCode
         '
         Me.lblCode.Name = "lblCode"
+        Me.lblCode.Text = "Code"
         Me.lblCode.AutoSize = True
         '
         'EmailTextBox
@@ -179,16 +183,19 @@ Partial Class RegistrationForm
         'lblEmail
         '
         Me.lblEmail.Name = "lblEmail"
+        Me.lblEmail.Text = "Email"
         Me.lblEmail.AutoSize = True
         '
         'lblInstructions
         '
         Me.lblInstructions.Name = "lblInstructions"
+        Me.lblInstructions.Text = "Instructions"
         Me.lblInstructions.AutoSize = True
         '
         'lblRegInstructions
         '
         Me.lblRegInstructions.Name = "lblRegInstructions"
+        Me.lblRegInstructions.Text = "Reg instructions"
         Me.lblRegInstructions.AutoSize = True
         '
         'picIconReg
@@ -199,6 +206,7 @@ Partial Class RegistrationForm
         'lblRegSep1
         '
         Me.lblRegSep1.Name = "lblRegSep1"
+        Me.lblRegSep1.Text = "Reg sep1"
         Me.lblRegSep1.AutoSize = True
         '
         'picRegUpgrade
@@ -209,11 +217,13 @@ Partial Class RegistrationForm
         'lblRegUpdagradeTitle
         '
         Me.lblRegUpdagradeTitle.Name = "lblRegUpdagradeTitle"
+        Me.lblRegUpdagradeTitle.Text = "Reg updagrade title"
         Me.lblRegUpdagradeTitle.AutoSize = True
         '
         'lblRegUpgradeInfo
         '
         Me.lblRegUpgradeInfo.Name = "lblRegUpgradeInfo"
+        Me.lblRegUpgradeInfo.Text = "Reg upgrade info"
         Me.lblRegUpgradeInfo.AutoSize = True
         '
         'RegUpgradeTextBox
@@ -224,11 +234,13 @@ Partial Class RegistrationForm
         'RegUpgradeLink
         '
         Me.RegUpgradeLink.Name = "RegUpgradeLink"
+        Me.RegUpgradeLink.Text = "Reg upgrade"
         Me.RegUpgradeLink.AutoSize = True
         '
         'RegUpgradeLabel
         '
         Me.RegUpgradeLabel.Name = "RegUpgradeLabel"
+        Me.RegUpgradeLabel.Text = "Reg upgrade"
         Me.RegUpgradeLabel.AutoSize = True
         '
         'picRegDeactivate
@@ -239,6 +251,7 @@ Partial Class RegistrationForm
         'lblRegSep2
         '
         Me.lblRegSep2.Name = "lblRegSep2"
+        Me.lblRegSep2.Text = "Reg sep2"
         Me.lblRegSep2.AutoSize = True
         '
         'picWatermark
@@ -249,16 +262,19 @@ Partial Class RegistrationForm
         'DeactivateLink
         '
         Me.DeactivateLink.Name = "DeactivateLink"
+        Me.DeactivateLink.Text = "Deactivate"
         Me.DeactivateLink.AutoSize = True
         '
         'lblRegDeactivateTitle
         '
         Me.lblRegDeactivateTitle.Name = "lblRegDeactivateTitle"
+        Me.lblRegDeactivateTitle.Text = "Reg deactivate title"
         Me.lblRegDeactivateTitle.AutoSize = True
         '
         'lblRegDeactivateInfo
         '
         Me.lblRegDeactivateInfo.Name = "lblRegDeactivateInfo"
+        Me.lblRegDeactivateInfo.Text = "Reg deactivate info"
         Me.lblRegDeactivateInfo.AutoSize = True
         '
         'tlpMain
@@ -267,35 +283,36 @@ Partial Class RegistrationForm
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.picIcon, 0, 0)
         Me.tlpMain.Controls.Add(Me.ProgLabel, 0, 1)
         Me.tlpMain.Controls.Add(Me.ProgressLabel, 0, 2)
-        Me.tlpMain.Controls.Add(Me.CodeTextBox, 0, 3)
-        Me.tlpMain.Controls.Add(Me.lblCode, 0, 4)
-        Me.tlpMain.Controls.Add(Me.EmailTextBox, 0, 5)
-        Me.tlpMain.Controls.Add(Me.lblEmail, 0, 6)
+        Me.tlpMain.Controls.Add(Me.lblCode, 0, 3)
+        Me.tlpMain.Controls.Add(Me.CodeTextBox, 0, 4)
+        Me.tlpMain.Controls.Add(Me.lblEmail, 0, 5)
+        Me.tlpMain.Controls.Add(Me.EmailTextBox, 0, 6)
         Me.tlpMain.Controls.Add(Me.lblInstructions, 0, 7)
         Me.tlpMain.Controls.Add(Me.lblRegInstructions, 0, 8)
         Me.tlpMain.Controls.Add(Me.picIconReg, 0, 9)
         Me.tlpMain.Controls.Add(Me.lblRegSep1, 0, 10)
-        Me.tlpMain.Controls.Add(Me.picRegUpgrade, 0, 11)
-        Me.tlpMain.Controls.Add(Me.lblRegUpdagradeTitle, 0, 12)
-        Me.tlpMain.Controls.Add(Me.lblRegUpgradeInfo, 0, 13)
-        Me.tlpMain.Controls.Add(Me.RegUpgradeTextBox, 0, 14)
-        Me.tlpMain.Controls.Add(Me.RegUpgradeLink, 0, 15)
-        Me.tlpMain.Controls.Add(Me.RegUpgradeLabel, 0, 16)
-        Me.tlpMain.Controls.Add(Me.picRegDeactivate, 0, 17)
-        Me.tlpMain.Controls.Add(Me.lblRegSep2, 0, 18)
-        Me.tlpMain.Controls.Add(Me.picWatermark, 0, 19)
-        Me.tlpMain.Controls.Add(Me.DeactivateLink, 0, 20)
-        Me.tlpMain.Controls.Add(Me.lblRegDeactivateTitle, 0, 21)
+        Me.tlpMain.Controls.Add(Me.lblRegUpgradeInfo, 0, 11)
+        Me.tlpMain.Controls.Add(Me.picRegUpgrade, 0, 12)
+        Me.tlpMain.Controls.Add(Me.lblRegUpdagradeTitle, 0, 13)
+        Me.tlpMain.Controls.Add(Me.RegUpgradeLabel, 0, 14)
+        Me.tlpMain.Controls.Add(Me.RegUpgradeTextBox, 0, 15)
+        Me.tlpMain.Controls.Add(Me.RegUpgradeLink, 0, 16)
+        Me.tlpMain.Controls.Add(Me.lblRegDeactivateTitle, 0, 17)
+        Me.tlpMain.Controls.Add(Me.picRegDeactivate, 0, 18)
+        Me.tlpMain.Controls.Add(Me.lblRegSep2, 0, 19)
+        Me.tlpMain.Controls.Add(Me.picWatermark, 0, 20)
+        Me.tlpMain.Controls.Add(Me.DeactivateLink, 0, 21)
         Me.tlpMain.Controls.Add(Me.lblRegDeactivateInfo, 0, 22)
         '
         'RegistrationForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 720)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

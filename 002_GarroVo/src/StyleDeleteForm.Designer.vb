@@ -65,6 +65,7 @@ Partial Class StyleDeleteForm
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -97,6 +98,7 @@ Partial Class StyleDeleteForm
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.lsbStyles, 0, 0)
         Me.tlpMain.Controls.Add(Me.DeleteButton, 0, 1)
         '
@@ -104,7 +106,7 @@ Partial Class StyleDeleteForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 200)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -241,6 +241,7 @@ Partial Class StyleEditorForm
         'TitleLabel
         '
         Me.TitleLabel.Name = "TitleLabel"
+        Me.TitleLabel.Text = "Title"
         Me.TitleLabel.AutoSize = True
         '
         'OkLabel
@@ -260,16 +261,19 @@ Partial Class StyleEditorForm
         'lblGroupBorders
         '
         Me.lblGroupBorders.Name = "lblGroupBorders"
+        Me.lblGroupBorders.Text = "Borders"
         Me.lblGroupBorders.AutoSize = True
         '
         'lblBorderStyle
         '
         Me.lblBorderStyle.Name = "lblBorderStyle"
+        Me.lblBorderStyle.Text = "Border style"
         Me.lblBorderStyle.AutoSize = True
         '
         'lblBorderColor
         '
         Me.lblBorderColor.Name = "lblBorderColor"
+        Me.lblBorderColor.Text = "Border color"
         Me.lblBorderColor.AutoSize = True
         '
         'BorderColorPicker
@@ -280,6 +284,7 @@ Partial Class StyleEditorForm
         'lblBorderSize
         '
         Me.lblBorderSize.Name = "lblBorderSize"
+        Me.lblBorderSize.Text = "Border size"
         Me.lblBorderSize.AutoSize = True
         '
         'BorderSizeInput
@@ -290,6 +295,7 @@ Partial Class StyleEditorForm
         'lblBorderMargin
         '
         Me.lblBorderMargin.Name = "lblBorderMargin"
+        Me.lblBorderMargin.Text = "Border margin"
         Me.lblBorderMargin.AutoSize = True
         '
         'RoundnessSlider
@@ -300,6 +306,7 @@ Partial Class StyleEditorForm
         'lblRoundness
         '
         Me.lblRoundness.Name = "lblRoundness"
+        Me.lblRoundness.Text = "Roundness"
         Me.lblRoundness.AutoSize = True
         '
         'MarginBottomInput
@@ -310,11 +317,13 @@ Partial Class StyleEditorForm
         'lblGroupMargins
         '
         Me.lblGroupMargins.Name = "lblGroupMargins"
+        Me.lblGroupMargins.Text = "Margins"
         Me.lblGroupMargins.AutoSize = True
         '
         'MarginCheckBox
         '
         Me.MarginCheckBox.Name = "MarginCheckBox"
+        Me.MarginCheckBox.Text = "Margin"
         Me.MarginCheckBox.AutoSize = True
         '
         'MarginRightInput
@@ -335,6 +344,7 @@ Partial Class StyleEditorForm
         'lblFontFamily
         '
         Me.lblFontFamily.Name = "lblFontFamily"
+        Me.lblFontFamily.Text = "Font family"
         Me.lblFontFamily.AutoSize = True
         '
         'TitleSizeCombo
@@ -345,11 +355,13 @@ Partial Class StyleEditorForm
         'lblFontSize
         '
         Me.lblFontSize.Name = "lblFontSize"
+        Me.lblFontSize.Text = "Font size"
         Me.lblFontSize.AutoSize = True
         '
         'lblForecolor
         '
         Me.lblForecolor.Name = "lblForecolor"
+        Me.lblForecolor.Text = "Forecolor"
         Me.lblForecolor.AutoSize = True
         '
         'TitleColorPicker
@@ -360,6 +372,7 @@ Partial Class StyleEditorForm
         'lblBackcolor
         '
         Me.lblBackcolor.Name = "lblBackcolor"
+        Me.lblBackcolor.Text = "Backcolor"
         Me.lblBackcolor.AutoSize = True
         '
         'BackColorPicker
@@ -370,11 +383,13 @@ Partial Class StyleEditorForm
         'lblGroupText
         '
         Me.lblGroupText.Name = "lblGroupText"
+        Me.lblGroupText.Text = "Text"
         Me.lblGroupText.AutoSize = True
         '
         'lblText
         '
         Me.lblText.Name = "lblText"
+        Me.lblText.Text = "Text"
         Me.lblText.AutoSize = True
         '
         'TitleTextEditor
@@ -390,6 +405,7 @@ Partial Class StyleEditorForm
         'lblLink
         '
         Me.lblLink.Name = "lblLink"
+        Me.lblLink.Text = "Link"
         Me.lblLink.AutoSize = True
         '
         'HtmlTitleInput
@@ -400,11 +416,13 @@ Partial Class StyleEditorForm
         'lblHtmlTitle
         '
         Me.lblHtmlTitle.Name = "lblHtmlTitle"
+        Me.lblHtmlTitle.Text = "Html title"
         Me.lblHtmlTitle.AutoSize = True
         '
         'lblGroupTextPreview
         '
         Me.lblGroupTextPreview.Name = "lblGroupTextPreview"
+        Me.lblGroupTextPreview.Text = "Text preview"
         Me.lblGroupTextPreview.AutoSize = True
         '
         'picPreview
@@ -415,6 +433,7 @@ Partial Class StyleEditorForm
         'lblGroupAdvanced
         '
         Me.lblGroupAdvanced.Name = "lblGroupAdvanced"
+        Me.lblGroupAdvanced.Text = "Advanced"
         Me.lblGroupAdvanced.AutoSize = True
         '
         'TitleFontPicker
@@ -430,11 +449,13 @@ Partial Class StyleEditorForm
         'lblEffect
         '
         Me.lblEffect.Name = "lblEffect"
+        Me.lblEffect.Text = "Effect"
         Me.lblEffect.AutoSize = True
         '
         'lblShadow
         '
         Me.lblShadow.Name = "lblShadow"
+        Me.lblShadow.Text = "Shadow"
         Me.lblShadow.AutoSize = True
         '
         'BorderStylePicker
@@ -445,16 +466,19 @@ Partial Class StyleEditorForm
         'chkEmbed
         '
         Me.chkEmbed.Name = "chkEmbed"
+        Me.chkEmbed.Text = "Embed"
         Me.chkEmbed.AutoSize = True
         '
         'chkNewWindow
         '
         Me.chkNewWindow.Name = "chkNewWindow"
+        Me.chkNewWindow.Text = "New window"
         Me.chkNewWindow.AutoSize = True
         '
         'lblAntiAlias
         '
         Me.lblAntiAlias.Name = "lblAntiAlias"
+        Me.lblAntiAlias.Text = "Anti alias"
         Me.lblAntiAlias.AutoSize = True
         '
         'TitleAntiAliasCombo
@@ -465,6 +489,7 @@ Partial Class StyleEditorForm
         'lblGroupLink
         '
         Me.lblGroupLink.Name = "lblGroupLink"
+        Me.lblGroupLink.Text = "Link"
         Me.lblGroupLink.AutoSize = True
         '
         'InnerMarginHorizontalInput
@@ -475,6 +500,7 @@ Partial Class StyleEditorForm
         'lblInnerMarginH
         '
         Me.lblInnerMarginH.Name = "lblInnerMarginH"
+        Me.lblInnerMarginH.Text = "Inner margin h"
         Me.lblInnerMarginH.AutoSize = True
         '
         'InnerMarginVerticalInput
@@ -485,26 +511,31 @@ Partial Class StyleEditorForm
         'lblInnerMarginV
         '
         Me.lblInnerMarginV.Name = "lblInnerMarginV"
+        Me.lblInnerMarginV.Text = "Inner margin v"
         Me.lblInnerMarginV.AutoSize = True
         '
         'TextTabLabel
         '
         Me.TextTabLabel.Name = "TextTabLabel"
+        Me.TextTabLabel.Text = "Text tab"
         Me.TextTabLabel.AutoSize = True
         '
         'GeneralTabLabel
         '
         Me.GeneralTabLabel.Name = "GeneralTabLabel"
+        Me.GeneralTabLabel.Text = "General tab"
         Me.GeneralTabLabel.AutoSize = True
         '
         'lblGroupEffects
         '
         Me.lblGroupEffects.Name = "lblGroupEffects"
+        Me.lblGroupEffects.Text = "Effects"
         Me.lblGroupEffects.AutoSize = True
         '
         'lblGroupSubtitle
         '
         Me.lblGroupSubtitle.Name = "lblGroupSubtitle"
+        Me.lblGroupSubtitle.Text = "Subtitle"
         Me.lblGroupSubtitle.AutoSize = True
         '
         'SubtitleTextEditor
@@ -545,6 +576,7 @@ Partial Class StyleEditorForm
         'lblStyle
         '
         Me.lblStyle.Name = "lblStyle"
+        Me.lblStyle.Text = "Style"
         Me.lblStyle.AutoSize = True
         '
         'SubtitleStyleSelector
@@ -555,11 +587,13 @@ Partial Class StyleEditorForm
         'lblIconColor
         '
         Me.lblIconColor.Name = "lblIconColor"
+        Me.lblIconColor.Text = "Icon color"
         Me.lblIconColor.AutoSize = True
         '
         'lblIconSpacing
         '
         Me.lblIconSpacing.Name = "lblIconSpacing"
+        Me.lblIconSpacing.Text = "Icon spacing"
         Me.lblIconSpacing.AutoSize = True
         '
         'IconColorPicker
@@ -575,6 +609,7 @@ Partial Class StyleEditorForm
         'lblIconPosition
         '
         Me.lblIconPosition.Name = "lblIconPosition"
+        Me.lblIconPosition.Text = "Icon position"
         Me.lblIconPosition.AutoSize = True
         '
         'IconPositionCombo
@@ -585,11 +620,13 @@ Partial Class StyleEditorForm
         'lblTextAlign
         '
         Me.lblTextAlign.Name = "lblTextAlign"
+        Me.lblTextAlign.Text = "Text align"
         Me.lblTextAlign.AutoSize = True
         '
         'lblSizeMode
         '
         Me.lblSizeMode.Name = "lblSizeMode"
+        Me.lblSizeMode.Text = "Size mode"
         Me.lblSizeMode.AutoSize = True
         '
         'TextAlignCombo
@@ -600,6 +637,7 @@ Partial Class StyleEditorForm
         'lblFixedWidth
         '
         Me.lblFixedWidth.Name = "lblFixedWidth"
+        Me.lblFixedWidth.Text = "Fixed width"
         Me.lblFixedWidth.AutoSize = True
         '
         'SizeModeCombo
@@ -615,11 +653,13 @@ Partial Class StyleEditorForm
         'IconSelectLabel
         '
         Me.IconSelectLabel.Name = "IconSelectLabel"
+        Me.IconSelectLabel.Text = "Icon select"
         Me.IconSelectLabel.AutoSize = True
         '
         'lblIconSize
         '
         Me.lblIconSize.Name = "lblIconSize"
+        Me.lblIconSize.Text = "Icon size"
         Me.lblIconSize.AutoSize = True
         '
         'IconSizeInput
@@ -635,6 +675,7 @@ Partial Class StyleEditorForm
         'IconGroupLabel
         '
         Me.IconGroupLabel.Name = "IconGroupLabel"
+        Me.IconGroupLabel.Text = "Icon group"
         Me.IconGroupLabel.AutoSize = True
         '
         'IconRemovePicture
@@ -645,6 +686,7 @@ Partial Class StyleEditorForm
         'PreviewInfoLabel
         '
         Me.PreviewInfoLabel.Name = "PreviewInfoLabel"
+        Me.PreviewInfoLabel.Text = "Preview info"
         Me.PreviewInfoLabel.AutoSize = True
         '
         'ShadowColorPicker
@@ -655,6 +697,7 @@ Partial Class StyleEditorForm
         'TextSpacingLabel
         '
         Me.TextSpacingLabel.Name = "TextSpacingLabel"
+        Me.TextSpacingLabel.Text = "Text spacing"
         Me.TextSpacingLabel.AutoSize = True
         '
         'TextSpacingInput
@@ -668,85 +711,86 @@ Partial Class StyleEditorForm
         Me.MainLayoutPanel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.MainLayoutPanel.AutoSize = True
         Me.MainLayoutPanel.Name = "MainLayoutPanel"
+        Me.MainLayoutPanel.AutoScroll = True
         Me.MainLayoutPanel.Controls.Add(Me.lblGroupBorders, 0, 0)
         Me.MainLayoutPanel.Controls.Add(Me.lblBorderStyle, 0, 1)
-        Me.MainLayoutPanel.Controls.Add(Me.lblBorderColor, 0, 2)
-        Me.MainLayoutPanel.Controls.Add(Me.BorderColorPicker, 0, 3)
-        Me.MainLayoutPanel.Controls.Add(Me.lblBorderSize, 0, 4)
-        Me.MainLayoutPanel.Controls.Add(Me.BorderSizeInput, 0, 5)
-        Me.MainLayoutPanel.Controls.Add(Me.lblBorderMargin, 0, 6)
-        Me.MainLayoutPanel.Controls.Add(Me.RoundnessSlider, 0, 7)
-        Me.MainLayoutPanel.Controls.Add(Me.lblRoundness, 0, 8)
-        Me.MainLayoutPanel.Controls.Add(Me.MarginBottomInput, 0, 9)
-        Me.MainLayoutPanel.Controls.Add(Me.lblGroupMargins, 0, 10)
-        Me.MainLayoutPanel.Controls.Add(Me.MarginCheckBox, 0, 11)
-        Me.MainLayoutPanel.Controls.Add(Me.MarginRightInput, 0, 12)
-        Me.MainLayoutPanel.Controls.Add(Me.MarginTopInput, 0, 13)
-        Me.MainLayoutPanel.Controls.Add(Me.MarginLeftInput, 0, 14)
-        Me.MainLayoutPanel.Controls.Add(Me.lblFontFamily, 0, 15)
-        Me.MainLayoutPanel.Controls.Add(Me.TitleSizeCombo, 0, 16)
-        Me.MainLayoutPanel.Controls.Add(Me.lblFontSize, 0, 17)
-        Me.MainLayoutPanel.Controls.Add(Me.lblForecolor, 0, 18)
-        Me.MainLayoutPanel.Controls.Add(Me.TitleColorPicker, 0, 19)
-        Me.MainLayoutPanel.Controls.Add(Me.lblBackcolor, 0, 20)
-        Me.MainLayoutPanel.Controls.Add(Me.BackColorPicker, 0, 21)
-        Me.MainLayoutPanel.Controls.Add(Me.lblGroupText, 0, 22)
-        Me.MainLayoutPanel.Controls.Add(Me.lblText, 0, 23)
-        Me.MainLayoutPanel.Controls.Add(Me.TitleTextEditor, 0, 24)
-        Me.MainLayoutPanel.Controls.Add(Me.LinkInput, 0, 25)
+        Me.MainLayoutPanel.Controls.Add(Me.BorderStylePicker, 0, 2)
+        Me.MainLayoutPanel.Controls.Add(Me.lblBorderColor, 0, 3)
+        Me.MainLayoutPanel.Controls.Add(Me.BorderColorPicker, 0, 4)
+        Me.MainLayoutPanel.Controls.Add(Me.lblBorderSize, 0, 5)
+        Me.MainLayoutPanel.Controls.Add(Me.BorderSizeInput, 0, 6)
+        Me.MainLayoutPanel.Controls.Add(Me.lblBorderMargin, 0, 7)
+        Me.MainLayoutPanel.Controls.Add(Me.MarginCheckBox, 0, 8)
+        Me.MainLayoutPanel.Controls.Add(Me.lblRoundness, 0, 9)
+        Me.MainLayoutPanel.Controls.Add(Me.RoundnessSlider, 0, 10)
+        Me.MainLayoutPanel.Controls.Add(Me.MarginBottomInput, 0, 11)
+        Me.MainLayoutPanel.Controls.Add(Me.lblGroupMargins, 0, 12)
+        Me.MainLayoutPanel.Controls.Add(Me.MarginRightInput, 0, 13)
+        Me.MainLayoutPanel.Controls.Add(Me.MarginTopInput, 0, 14)
+        Me.MainLayoutPanel.Controls.Add(Me.MarginLeftInput, 0, 15)
+        Me.MainLayoutPanel.Controls.Add(Me.lblFontFamily, 0, 16)
+        Me.MainLayoutPanel.Controls.Add(Me.TitleSizeCombo, 0, 17)
+        Me.MainLayoutPanel.Controls.Add(Me.lblFontSize, 0, 18)
+        Me.MainLayoutPanel.Controls.Add(Me.lblForecolor, 0, 19)
+        Me.MainLayoutPanel.Controls.Add(Me.TitleColorPicker, 0, 20)
+        Me.MainLayoutPanel.Controls.Add(Me.lblBackcolor, 0, 21)
+        Me.MainLayoutPanel.Controls.Add(Me.BackColorPicker, 0, 22)
+        Me.MainLayoutPanel.Controls.Add(Me.lblGroupText, 0, 23)
+        Me.MainLayoutPanel.Controls.Add(Me.lblText, 0, 24)
+        Me.MainLayoutPanel.Controls.Add(Me.TitleTextEditor, 0, 25)
         Me.MainLayoutPanel.Controls.Add(Me.lblLink, 0, 26)
-        Me.MainLayoutPanel.Controls.Add(Me.HtmlTitleInput, 0, 27)
+        Me.MainLayoutPanel.Controls.Add(Me.LinkInput, 0, 27)
         Me.MainLayoutPanel.Controls.Add(Me.lblHtmlTitle, 0, 28)
-        Me.MainLayoutPanel.Controls.Add(Me.lblGroupTextPreview, 0, 29)
-        Me.MainLayoutPanel.Controls.Add(Me.picPreview, 0, 30)
-        Me.MainLayoutPanel.Controls.Add(Me.lblGroupAdvanced, 0, 31)
-        Me.MainLayoutPanel.Controls.Add(Me.TitleFontPicker, 0, 32)
-        Me.MainLayoutPanel.Controls.Add(Me.EffectCombo, 0, 33)
+        Me.MainLayoutPanel.Controls.Add(Me.HtmlTitleInput, 0, 29)
+        Me.MainLayoutPanel.Controls.Add(Me.lblGroupTextPreview, 0, 30)
+        Me.MainLayoutPanel.Controls.Add(Me.picPreview, 0, 31)
+        Me.MainLayoutPanel.Controls.Add(Me.lblGroupAdvanced, 0, 32)
+        Me.MainLayoutPanel.Controls.Add(Me.TitleFontPicker, 0, 33)
         Me.MainLayoutPanel.Controls.Add(Me.lblEffect, 0, 34)
-        Me.MainLayoutPanel.Controls.Add(Me.lblShadow, 0, 35)
-        Me.MainLayoutPanel.Controls.Add(Me.BorderStylePicker, 0, 36)
-        Me.MainLayoutPanel.Controls.Add(Me.chkEmbed, 0, 37)
-        Me.MainLayoutPanel.Controls.Add(Me.chkNewWindow, 0, 38)
-        Me.MainLayoutPanel.Controls.Add(Me.lblAntiAlias, 0, 39)
-        Me.MainLayoutPanel.Controls.Add(Me.TitleAntiAliasCombo, 0, 40)
-        Me.MainLayoutPanel.Controls.Add(Me.lblGroupLink, 0, 41)
-        Me.MainLayoutPanel.Controls.Add(Me.InnerMarginHorizontalInput, 0, 42)
+        Me.MainLayoutPanel.Controls.Add(Me.EffectCombo, 0, 35)
+        Me.MainLayoutPanel.Controls.Add(Me.lblShadow, 0, 36)
+        Me.MainLayoutPanel.Controls.Add(Me.ShadowColorPicker, 0, 37)
+        Me.MainLayoutPanel.Controls.Add(Me.chkEmbed, 0, 38)
+        Me.MainLayoutPanel.Controls.Add(Me.chkNewWindow, 0, 39)
+        Me.MainLayoutPanel.Controls.Add(Me.lblAntiAlias, 0, 40)
+        Me.MainLayoutPanel.Controls.Add(Me.TitleAntiAliasCombo, 0, 41)
+        Me.MainLayoutPanel.Controls.Add(Me.lblGroupLink, 0, 42)
         Me.MainLayoutPanel.Controls.Add(Me.lblInnerMarginH, 0, 43)
-        Me.MainLayoutPanel.Controls.Add(Me.InnerMarginVerticalInput, 0, 44)
+        Me.MainLayoutPanel.Controls.Add(Me.InnerMarginHorizontalInput, 0, 44)
         Me.MainLayoutPanel.Controls.Add(Me.lblInnerMarginV, 0, 45)
-        Me.MainLayoutPanel.Controls.Add(Me.TextTabLabel, 0, 46)
-        Me.MainLayoutPanel.Controls.Add(Me.GeneralTabLabel, 0, 47)
-        Me.MainLayoutPanel.Controls.Add(Me.lblGroupEffects, 0, 48)
-        Me.MainLayoutPanel.Controls.Add(Me.lblGroupSubtitle, 0, 49)
-        Me.MainLayoutPanel.Controls.Add(Me.SubtitleTextEditor, 0, 50)
-        Me.MainLayoutPanel.Controls.Add(Me.SubtitleFontPicker, 0, 51)
-        Me.MainLayoutPanel.Controls.Add(Me.SubtitleSizeCombo, 0, 52)
-        Me.MainLayoutPanel.Controls.Add(Me.SubtitleColorPicker, 0, 53)
-        Me.MainLayoutPanel.Controls.Add(Me.SubtitleAntiAliasCombo, 0, 54)
-        Me.MainLayoutPanel.Controls.Add(Me.RoundnessInput, 0, 55)
-        Me.MainLayoutPanel.Controls.Add(Me.TitleStyleSelector, 0, 56)
+        Me.MainLayoutPanel.Controls.Add(Me.InnerMarginVerticalInput, 0, 46)
+        Me.MainLayoutPanel.Controls.Add(Me.TextTabLabel, 0, 47)
+        Me.MainLayoutPanel.Controls.Add(Me.GeneralTabLabel, 0, 48)
+        Me.MainLayoutPanel.Controls.Add(Me.lblGroupEffects, 0, 49)
+        Me.MainLayoutPanel.Controls.Add(Me.lblGroupSubtitle, 0, 50)
+        Me.MainLayoutPanel.Controls.Add(Me.SubtitleTextEditor, 0, 51)
+        Me.MainLayoutPanel.Controls.Add(Me.SubtitleFontPicker, 0, 52)
+        Me.MainLayoutPanel.Controls.Add(Me.SubtitleSizeCombo, 0, 53)
+        Me.MainLayoutPanel.Controls.Add(Me.SubtitleColorPicker, 0, 54)
+        Me.MainLayoutPanel.Controls.Add(Me.SubtitleAntiAliasCombo, 0, 55)
+        Me.MainLayoutPanel.Controls.Add(Me.RoundnessInput, 0, 56)
         Me.MainLayoutPanel.Controls.Add(Me.lblStyle, 0, 57)
-        Me.MainLayoutPanel.Controls.Add(Me.SubtitleStyleSelector, 0, 58)
-        Me.MainLayoutPanel.Controls.Add(Me.lblIconColor, 0, 59)
-        Me.MainLayoutPanel.Controls.Add(Me.lblIconSpacing, 0, 60)
+        Me.MainLayoutPanel.Controls.Add(Me.TitleStyleSelector, 0, 58)
+        Me.MainLayoutPanel.Controls.Add(Me.SubtitleStyleSelector, 0, 59)
+        Me.MainLayoutPanel.Controls.Add(Me.lblIconColor, 0, 60)
         Me.MainLayoutPanel.Controls.Add(Me.IconColorPicker, 0, 61)
-        Me.MainLayoutPanel.Controls.Add(Me.IconMarginInput, 0, 62)
-        Me.MainLayoutPanel.Controls.Add(Me.lblIconPosition, 0, 63)
-        Me.MainLayoutPanel.Controls.Add(Me.IconPositionCombo, 0, 64)
-        Me.MainLayoutPanel.Controls.Add(Me.lblTextAlign, 0, 65)
-        Me.MainLayoutPanel.Controls.Add(Me.lblSizeMode, 0, 66)
+        Me.MainLayoutPanel.Controls.Add(Me.lblIconSpacing, 0, 62)
+        Me.MainLayoutPanel.Controls.Add(Me.IconMarginInput, 0, 63)
+        Me.MainLayoutPanel.Controls.Add(Me.lblIconPosition, 0, 64)
+        Me.MainLayoutPanel.Controls.Add(Me.IconPositionCombo, 0, 65)
+        Me.MainLayoutPanel.Controls.Add(Me.lblTextAlign, 0, 66)
         Me.MainLayoutPanel.Controls.Add(Me.TextAlignCombo, 0, 67)
-        Me.MainLayoutPanel.Controls.Add(Me.lblFixedWidth, 0, 68)
+        Me.MainLayoutPanel.Controls.Add(Me.lblSizeMode, 0, 68)
         Me.MainLayoutPanel.Controls.Add(Me.SizeModeCombo, 0, 69)
-        Me.MainLayoutPanel.Controls.Add(Me.FixedWidthInput, 0, 70)
-        Me.MainLayoutPanel.Controls.Add(Me.IconSelectLabel, 0, 71)
-        Me.MainLayoutPanel.Controls.Add(Me.lblIconSize, 0, 72)
-        Me.MainLayoutPanel.Controls.Add(Me.IconSizeInput, 0, 73)
-        Me.MainLayoutPanel.Controls.Add(Me.WatermarkPicture, 0, 74)
-        Me.MainLayoutPanel.Controls.Add(Me.IconGroupLabel, 0, 75)
-        Me.MainLayoutPanel.Controls.Add(Me.IconRemovePicture, 0, 76)
-        Me.MainLayoutPanel.Controls.Add(Me.PreviewInfoLabel, 0, 77)
-        Me.MainLayoutPanel.Controls.Add(Me.ShadowColorPicker, 0, 78)
+        Me.MainLayoutPanel.Controls.Add(Me.lblFixedWidth, 0, 70)
+        Me.MainLayoutPanel.Controls.Add(Me.FixedWidthInput, 0, 71)
+        Me.MainLayoutPanel.Controls.Add(Me.IconSelectLabel, 0, 72)
+        Me.MainLayoutPanel.Controls.Add(Me.lblIconSize, 0, 73)
+        Me.MainLayoutPanel.Controls.Add(Me.IconSizeInput, 0, 74)
+        Me.MainLayoutPanel.Controls.Add(Me.WatermarkPicture, 0, 75)
+        Me.MainLayoutPanel.Controls.Add(Me.IconGroupLabel, 0, 76)
+        Me.MainLayoutPanel.Controls.Add(Me.IconRemovePicture, 0, 77)
+        Me.MainLayoutPanel.Controls.Add(Me.PreviewInfoLabel, 0, 78)
         Me.MainLayoutPanel.Controls.Add(Me.TextSpacingLabel, 0, 79)
         Me.MainLayoutPanel.Controls.Add(Me.TextSpacingInput, 0, 80)
         '
@@ -754,7 +798,7 @@ Partial Class StyleEditorForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 720)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

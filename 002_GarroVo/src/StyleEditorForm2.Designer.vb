@@ -204,6 +204,7 @@ Partial Class StyleEditorForm2
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -223,16 +224,19 @@ Partial Class StyleEditorForm2
         'lblGroupBorders
         '
         Me.lblGroupBorders.Name = "lblGroupBorders"
+        Me.lblGroupBorders.Text = "Borders"
         Me.lblGroupBorders.AutoSize = True
         '
         'lblBorderStyle
         '
         Me.lblBorderStyle.Name = "lblBorderStyle"
+        Me.lblBorderStyle.Text = "Border style"
         Me.lblBorderStyle.AutoSize = True
         '
         'lblBorderColor
         '
         Me.lblBorderColor.Name = "lblBorderColor"
+        Me.lblBorderColor.Text = "Border color"
         Me.lblBorderColor.AutoSize = True
         '
         'BorderColorPicker
@@ -243,6 +247,7 @@ Partial Class StyleEditorForm2
         'lblBorderSize
         '
         Me.lblBorderSize.Name = "lblBorderSize"
+        Me.lblBorderSize.Text = "Border size"
         Me.lblBorderSize.AutoSize = True
         '
         'BorderSizeBox
@@ -253,11 +258,13 @@ Partial Class StyleEditorForm2
         'lblBorderMargin
         '
         Me.lblBorderMargin.Name = "lblBorderMargin"
+        Me.lblBorderMargin.Text = "Border margin"
         Me.lblBorderMargin.AutoSize = True
         '
         'lblRoundness
         '
         Me.lblRoundness.Name = "lblRoundness"
+        Me.lblRoundness.Text = "Roundness"
         Me.lblRoundness.AutoSize = True
         '
         'MarginBottomBox
@@ -268,11 +275,13 @@ Partial Class StyleEditorForm2
         'lblGroupMargins
         '
         Me.lblGroupMargins.Name = "lblGroupMargins"
+        Me.lblGroupMargins.Text = "Margins"
         Me.lblGroupMargins.AutoSize = True
         '
         'MarginCheck
         '
         Me.MarginCheck.Name = "MarginCheck"
+        Me.MarginCheck.Text = "Margin"
         Me.MarginCheck.AutoSize = True
         '
         'MarginRightBox
@@ -293,11 +302,13 @@ Partial Class StyleEditorForm2
         'lblGroupTitle
         '
         Me.lblGroupTitle.Name = "lblGroupTitle"
+        Me.lblGroupTitle.Text = "Title"
         Me.lblGroupTitle.AutoSize = True
         '
         'lblFontFamily
         '
         Me.lblFontFamily.Name = "lblFontFamily"
+        Me.lblFontFamily.Text = "Font family"
         Me.lblFontFamily.AutoSize = True
         '
         'TitleFontSizeBox
@@ -308,11 +319,13 @@ Partial Class StyleEditorForm2
         'lblFontSize
         '
         Me.lblFontSize.Name = "lblFontSize"
+        Me.lblFontSize.Text = "Font size"
         Me.lblFontSize.AutoSize = True
         '
         'lblForecolor
         '
         Me.lblForecolor.Name = "lblForecolor"
+        Me.lblForecolor.Text = "Forecolor"
         Me.lblForecolor.AutoSize = True
         '
         'TitleColorPicker
@@ -323,6 +336,7 @@ Partial Class StyleEditorForm2
         'lblBackcolor
         '
         Me.lblBackcolor.Name = "lblBackcolor"
+        Me.lblBackcolor.Text = "Backcolor"
         Me.lblBackcolor.AutoSize = True
         '
         'BackColorPicker
@@ -338,6 +352,7 @@ Partial Class StyleEditorForm2
         'PreviewGroupLabel
         '
         Me.PreviewGroupLabel.Name = "PreviewGroupLabel"
+        Me.PreviewGroupLabel.Text = "Preview group"
         Me.PreviewGroupLabel.AutoSize = True
         '
         'TitleFontCombo
@@ -353,11 +368,13 @@ Partial Class StyleEditorForm2
         'lblEffect
         '
         Me.lblEffect.Name = "lblEffect"
+        Me.lblEffect.Text = "Effect"
         Me.lblEffect.AutoSize = True
         '
         'lblShadow
         '
         Me.lblShadow.Name = "lblShadow"
+        Me.lblShadow.Text = "Shadow"
         Me.lblShadow.AutoSize = True
         '
         'picWatermark
@@ -378,6 +395,7 @@ Partial Class StyleEditorForm2
         'lblInnerMarginH
         '
         Me.lblInnerMarginH.Name = "lblInnerMarginH"
+        Me.lblInnerMarginH.Text = "Inner margin h"
         Me.lblInnerMarginH.AutoSize = True
         '
         'InnerMarginVBox
@@ -388,6 +406,7 @@ Partial Class StyleEditorForm2
         'lblInnerMarginV
         '
         Me.lblInnerMarginV.Name = "lblInnerMarginV"
+        Me.lblInnerMarginV.Text = "Inner margin v"
         Me.lblInnerMarginV.AutoSize = True
         '
         'TitleFontStyleSelector
@@ -398,6 +417,7 @@ Partial Class StyleEditorForm2
         'lblStyle
         '
         Me.lblStyle.Name = "lblStyle"
+        Me.lblStyle.Text = "Style"
         Me.lblStyle.AutoSize = True
         '
         'ShadowColorPicker
@@ -408,6 +428,7 @@ Partial Class StyleEditorForm2
         'lblAntiAlias
         '
         Me.lblAntiAlias.Name = "lblAntiAlias"
+        Me.lblAntiAlias.Text = "Anti alias"
         Me.lblAntiAlias.AutoSize = True
         '
         'TitleAntiAliasBox
@@ -443,6 +464,7 @@ Partial Class StyleEditorForm2
         'lblGroupSubtitle
         '
         Me.lblGroupSubtitle.Name = "lblGroupSubtitle"
+        Me.lblGroupSubtitle.Text = "Subtitle"
         Me.lblGroupSubtitle.AutoSize = True
         '
         'RoundnessTrackBar
@@ -458,6 +480,7 @@ Partial Class StyleEditorForm2
         'lblGroupEffects
         '
         Me.lblGroupEffects.Name = "lblGroupEffects"
+        Me.lblGroupEffects.Text = "Effects"
         Me.lblGroupEffects.AutoSize = True
         '
         'TextAlignBox
@@ -468,21 +491,25 @@ Partial Class StyleEditorForm2
         'lblGroupIcon
         '
         Me.lblGroupIcon.Name = "lblGroupIcon"
+        Me.lblGroupIcon.Text = "Icon"
         Me.lblGroupIcon.AutoSize = True
         '
         'lblIconColor
         '
         Me.lblIconColor.Name = "lblIconColor"
+        Me.lblIconColor.Text = "Icon color"
         Me.lblIconColor.AutoSize = True
         '
         'lblIconSpacing
         '
         Me.lblIconSpacing.Name = "lblIconSpacing"
+        Me.lblIconSpacing.Text = "Icon spacing"
         Me.lblIconSpacing.AutoSize = True
         '
         'lblIconPosition
         '
         Me.lblIconPosition.Name = "lblIconPosition"
+        Me.lblIconPosition.Text = "Icon position"
         Me.lblIconPosition.AutoSize = True
         '
         'IconColorPicker
@@ -503,6 +530,7 @@ Partial Class StyleEditorForm2
         'lblTextAlign
         '
         Me.lblTextAlign.Name = "lblTextAlign"
+        Me.lblTextAlign.Text = "Text align"
         Me.lblTextAlign.AutoSize = True
         '
         'IconSizeBox
@@ -513,6 +541,7 @@ Partial Class StyleEditorForm2
         'IconSizeLabel
         '
         Me.IconSizeLabel.Name = "IconSizeLabel"
+        Me.IconSizeLabel.Text = "Icon size"
         Me.IconSizeLabel.AutoSize = True
         '
         'TextSpacingBox
@@ -523,6 +552,7 @@ Partial Class StyleEditorForm2
         'TextSpacingLabel
         '
         Me.TextSpacingLabel.Name = "TextSpacingLabel"
+        Me.TextSpacingLabel.Text = "Text spacing"
         Me.TextSpacingLabel.AutoSize = True
         '
         'tlpMain
@@ -531,73 +561,74 @@ Partial Class StyleEditorForm2
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.lblGroupBorders, 0, 0)
         Me.tlpMain.Controls.Add(Me.lblBorderStyle, 0, 1)
-        Me.tlpMain.Controls.Add(Me.lblBorderColor, 0, 2)
-        Me.tlpMain.Controls.Add(Me.BorderColorPicker, 0, 3)
-        Me.tlpMain.Controls.Add(Me.lblBorderSize, 0, 4)
-        Me.tlpMain.Controls.Add(Me.BorderSizeBox, 0, 5)
-        Me.tlpMain.Controls.Add(Me.lblBorderMargin, 0, 6)
-        Me.tlpMain.Controls.Add(Me.lblRoundness, 0, 7)
-        Me.tlpMain.Controls.Add(Me.MarginBottomBox, 0, 8)
-        Me.tlpMain.Controls.Add(Me.lblGroupMargins, 0, 9)
-        Me.tlpMain.Controls.Add(Me.MarginCheck, 0, 10)
-        Me.tlpMain.Controls.Add(Me.MarginRightBox, 0, 11)
-        Me.tlpMain.Controls.Add(Me.MarginTopBox, 0, 12)
-        Me.tlpMain.Controls.Add(Me.MarginLeftBox, 0, 13)
-        Me.tlpMain.Controls.Add(Me.lblGroupTitle, 0, 14)
-        Me.tlpMain.Controls.Add(Me.lblFontFamily, 0, 15)
-        Me.tlpMain.Controls.Add(Me.TitleFontSizeBox, 0, 16)
-        Me.tlpMain.Controls.Add(Me.lblFontSize, 0, 17)
-        Me.tlpMain.Controls.Add(Me.lblForecolor, 0, 18)
-        Me.tlpMain.Controls.Add(Me.TitleColorPicker, 0, 19)
-        Me.tlpMain.Controls.Add(Me.lblBackcolor, 0, 20)
-        Me.tlpMain.Controls.Add(Me.BackColorPicker, 0, 21)
-        Me.tlpMain.Controls.Add(Me.PreviewPicture, 0, 22)
-        Me.tlpMain.Controls.Add(Me.PreviewGroupLabel, 0, 23)
-        Me.tlpMain.Controls.Add(Me.TitleFontCombo, 0, 24)
-        Me.tlpMain.Controls.Add(Me.EffectBox, 0, 25)
-        Me.tlpMain.Controls.Add(Me.lblEffect, 0, 26)
-        Me.tlpMain.Controls.Add(Me.lblShadow, 0, 27)
-        Me.tlpMain.Controls.Add(Me.picWatermark, 0, 28)
-        Me.tlpMain.Controls.Add(Me.BorderStyleCombo, 0, 29)
-        Me.tlpMain.Controls.Add(Me.InnerMarginHBox, 0, 30)
-        Me.tlpMain.Controls.Add(Me.lblInnerMarginH, 0, 31)
-        Me.tlpMain.Controls.Add(Me.InnerMarginVBox, 0, 32)
-        Me.tlpMain.Controls.Add(Me.lblInnerMarginV, 0, 33)
-        Me.tlpMain.Controls.Add(Me.TitleFontStyleSelector, 0, 34)
-        Me.tlpMain.Controls.Add(Me.lblStyle, 0, 35)
-        Me.tlpMain.Controls.Add(Me.ShadowColorPicker, 0, 36)
-        Me.tlpMain.Controls.Add(Me.lblAntiAlias, 0, 37)
-        Me.tlpMain.Controls.Add(Me.TitleAntiAliasBox, 0, 38)
-        Me.tlpMain.Controls.Add(Me.SubtitleFontCombo, 0, 39)
-        Me.tlpMain.Controls.Add(Me.SubtitleFontSizeBox, 0, 40)
-        Me.tlpMain.Controls.Add(Me.SubtitleColorPicker, 0, 41)
-        Me.tlpMain.Controls.Add(Me.SubtitleFontStyleSelector, 0, 42)
-        Me.tlpMain.Controls.Add(Me.SubtitleAntiAliasBox, 0, 43)
-        Me.tlpMain.Controls.Add(Me.lblGroupSubtitle, 0, 44)
-        Me.tlpMain.Controls.Add(Me.RoundnessTrackBar, 0, 45)
+        Me.tlpMain.Controls.Add(Me.BorderStyleCombo, 0, 2)
+        Me.tlpMain.Controls.Add(Me.lblBorderColor, 0, 3)
+        Me.tlpMain.Controls.Add(Me.BorderColorPicker, 0, 4)
+        Me.tlpMain.Controls.Add(Me.lblBorderSize, 0, 5)
+        Me.tlpMain.Controls.Add(Me.BorderSizeBox, 0, 6)
+        Me.tlpMain.Controls.Add(Me.lblBorderMargin, 0, 7)
+        Me.tlpMain.Controls.Add(Me.MarginCheck, 0, 8)
+        Me.tlpMain.Controls.Add(Me.lblRoundness, 0, 9)
+        Me.tlpMain.Controls.Add(Me.RoundnessTrackBar, 0, 10)
+        Me.tlpMain.Controls.Add(Me.MarginBottomBox, 0, 11)
+        Me.tlpMain.Controls.Add(Me.lblGroupMargins, 0, 12)
+        Me.tlpMain.Controls.Add(Me.MarginRightBox, 0, 13)
+        Me.tlpMain.Controls.Add(Me.MarginTopBox, 0, 14)
+        Me.tlpMain.Controls.Add(Me.MarginLeftBox, 0, 15)
+        Me.tlpMain.Controls.Add(Me.lblGroupTitle, 0, 16)
+        Me.tlpMain.Controls.Add(Me.lblFontFamily, 0, 17)
+        Me.tlpMain.Controls.Add(Me.lblFontSize, 0, 18)
+        Me.tlpMain.Controls.Add(Me.TitleFontSizeBox, 0, 19)
+        Me.tlpMain.Controls.Add(Me.lblForecolor, 0, 20)
+        Me.tlpMain.Controls.Add(Me.TitleColorPicker, 0, 21)
+        Me.tlpMain.Controls.Add(Me.lblBackcolor, 0, 22)
+        Me.tlpMain.Controls.Add(Me.BackColorPicker, 0, 23)
+        Me.tlpMain.Controls.Add(Me.PreviewGroupLabel, 0, 24)
+        Me.tlpMain.Controls.Add(Me.PreviewPicture, 0, 25)
+        Me.tlpMain.Controls.Add(Me.TitleFontCombo, 0, 26)
+        Me.tlpMain.Controls.Add(Me.lblEffect, 0, 27)
+        Me.tlpMain.Controls.Add(Me.EffectBox, 0, 28)
+        Me.tlpMain.Controls.Add(Me.lblShadow, 0, 29)
+        Me.tlpMain.Controls.Add(Me.ShadowColorPicker, 0, 30)
+        Me.tlpMain.Controls.Add(Me.picWatermark, 0, 31)
+        Me.tlpMain.Controls.Add(Me.lblInnerMarginH, 0, 32)
+        Me.tlpMain.Controls.Add(Me.InnerMarginHBox, 0, 33)
+        Me.tlpMain.Controls.Add(Me.lblInnerMarginV, 0, 34)
+        Me.tlpMain.Controls.Add(Me.InnerMarginVBox, 0, 35)
+        Me.tlpMain.Controls.Add(Me.lblStyle, 0, 36)
+        Me.tlpMain.Controls.Add(Me.TitleFontStyleSelector, 0, 37)
+        Me.tlpMain.Controls.Add(Me.lblAntiAlias, 0, 38)
+        Me.tlpMain.Controls.Add(Me.TitleAntiAliasBox, 0, 39)
+        Me.tlpMain.Controls.Add(Me.SubtitleFontCombo, 0, 40)
+        Me.tlpMain.Controls.Add(Me.SubtitleFontSizeBox, 0, 41)
+        Me.tlpMain.Controls.Add(Me.SubtitleColorPicker, 0, 42)
+        Me.tlpMain.Controls.Add(Me.SubtitleFontStyleSelector, 0, 43)
+        Me.tlpMain.Controls.Add(Me.SubtitleAntiAliasBox, 0, 44)
+        Me.tlpMain.Controls.Add(Me.lblGroupSubtitle, 0, 45)
         Me.tlpMain.Controls.Add(Me.RoundnessBox, 0, 46)
         Me.tlpMain.Controls.Add(Me.lblGroupEffects, 0, 47)
-        Me.tlpMain.Controls.Add(Me.TextAlignBox, 0, 48)
-        Me.tlpMain.Controls.Add(Me.lblGroupIcon, 0, 49)
-        Me.tlpMain.Controls.Add(Me.lblIconColor, 0, 50)
-        Me.tlpMain.Controls.Add(Me.lblIconSpacing, 0, 51)
-        Me.tlpMain.Controls.Add(Me.lblIconPosition, 0, 52)
-        Me.tlpMain.Controls.Add(Me.IconColorPicker, 0, 53)
-        Me.tlpMain.Controls.Add(Me.IconDistanceBox, 0, 54)
+        Me.tlpMain.Controls.Add(Me.lblTextAlign, 0, 48)
+        Me.tlpMain.Controls.Add(Me.TextAlignBox, 0, 49)
+        Me.tlpMain.Controls.Add(Me.lblGroupIcon, 0, 50)
+        Me.tlpMain.Controls.Add(Me.lblIconColor, 0, 51)
+        Me.tlpMain.Controls.Add(Me.IconColorPicker, 0, 52)
+        Me.tlpMain.Controls.Add(Me.lblIconSpacing, 0, 53)
+        Me.tlpMain.Controls.Add(Me.lblIconPosition, 0, 54)
         Me.tlpMain.Controls.Add(Me.IconPositionBox, 0, 55)
-        Me.tlpMain.Controls.Add(Me.lblTextAlign, 0, 56)
-        Me.tlpMain.Controls.Add(Me.IconSizeBox, 0, 57)
-        Me.tlpMain.Controls.Add(Me.IconSizeLabel, 0, 58)
-        Me.tlpMain.Controls.Add(Me.TextSpacingBox, 0, 59)
-        Me.tlpMain.Controls.Add(Me.TextSpacingLabel, 0, 60)
+        Me.tlpMain.Controls.Add(Me.IconDistanceBox, 0, 56)
+        Me.tlpMain.Controls.Add(Me.IconSizeLabel, 0, 57)
+        Me.tlpMain.Controls.Add(Me.IconSizeBox, 0, 58)
+        Me.tlpMain.Controls.Add(Me.TextSpacingLabel, 0, 59)
+        Me.tlpMain.Controls.Add(Me.TextSpacingBox, 0, 60)
         '
         'StyleEditorForm2
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 720)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

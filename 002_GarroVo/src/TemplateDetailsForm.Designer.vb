@@ -95,6 +95,7 @@ Partial Class TemplateDetailsForm
         'chkNew
         '
         Me.chkNew.Name = "chkNew"
+        Me.chkNew.Text = "New"
         Me.chkNew.AutoSize = True
         '
         'dtpDate
@@ -110,6 +111,7 @@ Partial Class TemplateDetailsForm
         'ChkHighlight
         '
         Me.ChkHighlight.Name = "ChkHighlight"
+        Me.ChkHighlight.Text = "Highlight"
         Me.ChkHighlight.AutoSize = True
         '
         'BtnHighlightReset
@@ -121,7 +123,7 @@ Partial Class TemplateDetailsForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 480)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -101,6 +101,7 @@ Partial Class TemplateSelectionForm
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblEsc
@@ -138,6 +139,7 @@ Partial Class TemplateSelectionForm
         'SyncLabel
         '
         Me.SyncLabel.Name = "SyncLabel"
+        Me.SyncLabel.Text = "Sync"
         Me.SyncLabel.AutoSize = True
         '
         'WaitPicture
@@ -156,6 +158,7 @@ Partial Class TemplateSelectionForm
         Me.MainLayoutPanel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.MainLayoutPanel.AutoSize = True
         Me.MainLayoutPanel.Name = "MainLayoutPanel"
+        Me.MainLayoutPanel.AutoScroll = True
         Me.MainLayoutPanel.Controls.Add(Me.picWatermark, 0, 0)
         Me.MainLayoutPanel.Controls.Add(Me.LargeLeftPicture, 0, 1)
         Me.MainLayoutPanel.Controls.Add(Me.LargeRightPicture, 0, 2)
@@ -169,7 +172,7 @@ Partial Class TemplateSelectionForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 330)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -66,6 +66,7 @@ Imports msplugin.clsMsPlugin
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblEsc
@@ -85,6 +86,7 @@ Imports msplugin.clsMsPlugin
         'lblDescription
         '
         Me.lblDescription.Name = "lblDescription"
+        Me.lblDescription.Text = "Description"
         Me.lblDescription.AutoSize = True
         '
         'TextBox1
@@ -98,6 +100,7 @@ Imports msplugin.clsMsPlugin
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.lblDescription, 0, 0)
         Me.tlpMain.Controls.Add(Me.TextBox1, 0, 1)
         '
@@ -105,7 +108,7 @@ Imports msplugin.clsMsPlugin
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 200)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

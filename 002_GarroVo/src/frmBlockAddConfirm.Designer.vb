@@ -87,6 +87,7 @@ Partial Class frmBlockAddConfirm
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'OkLabel
@@ -106,6 +107,7 @@ Partial Class frmBlockAddConfirm
         'lblInfo
         '
         Me.lblInfo.Name = "lblInfo"
+        Me.lblInfo.Text = "Info"
         Me.lblInfo.AutoSize = True
         '
         'NoResizeIcon
@@ -116,11 +118,13 @@ Partial Class frmBlockAddConfirm
         'NoResizeTitle
         '
         Me.NoResizeTitle.Name = "NoResizeTitle"
+        Me.NoResizeTitle.Text = "No resize title"
         Me.NoResizeTitle.AutoSize = True
         '
         'NoResizeDescription
         '
         Me.NoResizeDescription.Name = "NoResizeDescription"
+        Me.NoResizeDescription.Text = "No resize description"
         Me.NoResizeDescription.AutoSize = True
         '
         'ResizeIcon
@@ -131,11 +135,13 @@ Partial Class frmBlockAddConfirm
         'ResizeTitle
         '
         Me.ResizeTitle.Name = "ResizeTitle"
+        Me.ResizeTitle.Text = "Resize title"
         Me.ResizeTitle.AutoSize = True
         '
         'ResizeDescription
         '
         Me.ResizeDescription.Name = "ResizeDescription"
+        Me.ResizeDescription.Text = "Resize description"
         Me.ResizeDescription.AutoSize = True
         '
         'UndoIcon
@@ -146,11 +152,13 @@ Partial Class frmBlockAddConfirm
         'UndoTitle
         '
         Me.UndoTitle.Name = "UndoTitle"
+        Me.UndoTitle.Text = "Undo title"
         Me.UndoTitle.AutoSize = True
         '
         'UndoDescription
         '
         Me.UndoDescription.Name = "UndoDescription"
+        Me.UndoDescription.Text = "Undo description"
         Me.UndoDescription.AutoSize = True
         '
         'tlpMain
@@ -159,6 +167,7 @@ Partial Class frmBlockAddConfirm
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.lblInfo, 0, 0)
         Me.tlpMain.Controls.Add(Me.NoResizeIcon, 0, 1)
         Me.tlpMain.Controls.Add(Me.NoResizeTitle, 0, 2)
@@ -174,7 +183,7 @@ Partial Class frmBlockAddConfirm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 390)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

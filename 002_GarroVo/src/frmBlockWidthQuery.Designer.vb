@@ -74,6 +74,7 @@ Partial Class frmBlockWidthQuery
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -109,11 +110,13 @@ Partial Class frmBlockWidthQuery
         'lblInfo
         '
         Me.lblInfo.Name = "lblInfo"
+        Me.lblInfo.Text = "Info"
         Me.lblInfo.AutoSize = True
         '
         'lblInstrucitons
         '
         Me.lblInstrucitons.Name = "lblInstrucitons"
+        Me.lblInstrucitons.Text = "Instrucitons"
         Me.lblInstrucitons.AutoSize = True
         '
         'picWarning
@@ -127,6 +130,7 @@ Partial Class frmBlockWidthQuery
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.picWatermark, 0, 0)
         Me.tlpMain.Controls.Add(Me.pnlPreview, 0, 1)
         Me.tlpMain.Controls.Add(Me.nudWidth, 0, 2)
@@ -138,7 +142,7 @@ Partial Class frmBlockWidthQuery
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 270)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

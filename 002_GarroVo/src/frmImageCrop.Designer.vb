@@ -81,6 +81,7 @@ Partial Class frmImageCrop
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -110,6 +111,7 @@ Partial Class frmImageCrop
         'lblZoom
         '
         Me.lblZoom.Name = "lblZoom"
+        Me.lblZoom.Text = "Zoom"
         Me.lblZoom.AutoSize = True
         '
         'ZoomInPicture
@@ -130,6 +132,7 @@ Partial Class frmImageCrop
         'lblDestZoom
         '
         Me.lblDestZoom.Name = "lblDestZoom"
+        Me.lblDestZoom.Text = "Dest zoom"
         Me.lblDestZoom.AutoSize = True
         '
         'picWatermark
@@ -143,20 +146,21 @@ Partial Class frmImageCrop
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.SourcePane, 0, 0)
-        Me.tlpMain.Controls.Add(Me.ZoomTrackBar, 0, 1)
-        Me.tlpMain.Controls.Add(Me.lblZoom, 0, 2)
+        Me.tlpMain.Controls.Add(Me.lblZoom, 0, 1)
+        Me.tlpMain.Controls.Add(Me.ZoomTrackBar, 0, 2)
         Me.tlpMain.Controls.Add(Me.ZoomInPicture, 0, 3)
         Me.tlpMain.Controls.Add(Me.ZoomOutPicture, 0, 4)
-        Me.tlpMain.Controls.Add(Me.picDest, 0, 5)
-        Me.tlpMain.Controls.Add(Me.lblDestZoom, 0, 6)
+        Me.tlpMain.Controls.Add(Me.lblDestZoom, 0, 5)
+        Me.tlpMain.Controls.Add(Me.picDest, 0, 6)
         Me.tlpMain.Controls.Add(Me.picWatermark, 0, 7)
         '
         'frmImageCrop
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 330)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -340,6 +340,7 @@ Partial Class frmImages
         'lblTitle
         '
         Me.lblTitle.Name = "lblTitle"
+        Me.lblTitle.Text = "Title"
         Me.lblTitle.AutoSize = True
         '
         'lblOk
@@ -369,6 +370,7 @@ Partial Class frmImages
         'lblLink
         '
         Me.lblLink.Name = "lblLink"
+        Me.lblLink.Text = "Link"
         Me.lblLink.AutoSize = True
         '
         'txtAlt
@@ -379,11 +381,13 @@ Partial Class frmImages
         'lblAlt
         '
         Me.lblAlt.Name = "lblAlt"
+        Me.lblAlt.Text = "Alt"
         Me.lblAlt.AutoSize = True
         '
         'lblBorderStyle
         '
         Me.lblBorderStyle.Name = "lblBorderStyle"
+        Me.lblBorderStyle.Text = "Border style"
         Me.lblBorderStyle.AutoSize = True
         '
         'BorderColorPicker
@@ -394,6 +398,7 @@ Partial Class frmImages
         'lblBorderColor
         '
         Me.lblBorderColor.Name = "lblBorderColor"
+        Me.lblBorderColor.Text = "Border color"
         Me.lblBorderColor.AutoSize = True
         '
         'BorderSizeInput
@@ -404,6 +409,7 @@ Partial Class frmImages
         'lblBorderSize
         '
         Me.lblBorderSize.Name = "lblBorderSize"
+        Me.lblBorderSize.Text = "Border size"
         Me.lblBorderSize.AutoSize = True
         '
         'MarginBottomInput
@@ -429,6 +435,7 @@ Partial Class frmImages
         'MarginCheckBox
         '
         Me.MarginCheckBox.Name = "MarginCheckBox"
+        Me.MarginCheckBox.Text = "Margin"
         Me.MarginCheckBox.AutoSize = True
         '
         'tspSource
@@ -444,6 +451,7 @@ Partial Class frmImages
         'lblTooltip
         '
         Me.lblTooltip.Name = "lblTooltip"
+        Me.lblTooltip.Text = "Tooltip"
         Me.lblTooltip.AutoSize = True
         '
         'DestPictureBox
@@ -459,16 +467,19 @@ Partial Class frmImages
         'lblGroupBorders
         '
         Me.lblGroupBorders.Name = "lblGroupBorders"
+        Me.lblGroupBorders.Text = "Borders"
         Me.lblGroupBorders.AutoSize = True
         '
         'lblGroupMargin
         '
         Me.lblGroupMargin.Name = "lblGroupMargin"
+        Me.lblGroupMargin.Text = "Margin"
         Me.lblGroupMargin.AutoSize = True
         '
         'lblGroupLink
         '
         Me.lblGroupLink.Name = "lblGroupLink"
+        Me.lblGroupLink.Text = "Link"
         Me.lblGroupLink.AutoSize = True
         '
         'MarginsPanel
@@ -479,11 +490,13 @@ Partial Class frmImages
         'lblSourceSize
         '
         Me.lblSourceSize.Name = "lblSourceSize"
+        Me.lblSourceSize.Text = "Source size"
         Me.lblSourceSize.AutoSize = True
         '
         'lblDestZoom
         '
         Me.lblDestZoom.Name = "lblDestZoom"
+        Me.lblDestZoom.Text = "Dest zoom"
         Me.lblDestZoom.AutoSize = True
         '
         'BorderStyleCombo
@@ -504,11 +517,13 @@ Partial Class frmImages
         'chkEmbed
         '
         Me.chkEmbed.Name = "chkEmbed"
+        Me.chkEmbed.Text = "Embed"
         Me.chkEmbed.AutoSize = True
         '
         'chkNewWindow
         '
         Me.chkNewWindow.Name = "chkNewWindow"
+        Me.chkNewWindow.Text = "New window"
         Me.chkNewWindow.AutoSize = True
         '
         'BorderWarningPicture
@@ -519,6 +534,7 @@ Partial Class frmImages
         'lblGroupAdvanced
         '
         Me.lblGroupAdvanced.Name = "lblGroupAdvanced"
+        Me.lblGroupAdvanced.Text = "Advanced"
         Me.lblGroupAdvanced.AutoSize = True
         '
         'picWatermark
@@ -539,6 +555,7 @@ Partial Class frmImages
         'lblCompositInfo
         '
         Me.lblCompositInfo.Name = "lblCompositInfo"
+        Me.lblCompositInfo.Text = "Composit info"
         Me.lblCompositInfo.AutoSize = True
         '
         'ToolbarShadowSizeTrack
@@ -549,21 +566,25 @@ Partial Class frmImages
         'lblToolbarShadowDistance
         '
         Me.lblToolbarShadowDistance.Name = "lblToolbarShadowDistance"
+        Me.lblToolbarShadowDistance.Text = "Toolbar shadow distance"
         Me.lblToolbarShadowDistance.AutoSize = True
         '
         'lblToolbarShadowSizeValue
         '
         Me.lblToolbarShadowSizeValue.Name = "lblToolbarShadowSizeValue"
+        Me.lblToolbarShadowSizeValue.Text = "Toolbar shadow size value"
         Me.lblToolbarShadowSizeValue.AutoSize = True
         '
         'lblToolbarShadowSize
         '
         Me.lblToolbarShadowSize.Name = "lblToolbarShadowSize"
+        Me.lblToolbarShadowSize.Text = "Toolbar shadow size"
         Me.lblToolbarShadowSize.AutoSize = True
         '
         'lblToolbarShadowColor
         '
         Me.lblToolbarShadowColor.Name = "lblToolbarShadowColor"
+        Me.lblToolbarShadowColor.Text = "Toolbar shadow color"
         Me.lblToolbarShadowColor.AutoSize = True
         '
         'ToolbarShadowColorPicker
@@ -579,6 +600,7 @@ Partial Class frmImages
         'lblToolbarShadowAngle
         '
         Me.lblToolbarShadowAngle.Name = "lblToolbarShadowAngle"
+        Me.lblToolbarShadowAngle.Text = "Toolbar shadow angle"
         Me.lblToolbarShadowAngle.AutoSize = True
         '
         'ToolbarShadowAngleTrack
@@ -589,11 +611,13 @@ Partial Class frmImages
         'lblToolbarShadowAngleValue
         '
         Me.lblToolbarShadowAngleValue.Name = "lblToolbarShadowAngleValue"
+        Me.lblToolbarShadowAngleValue.Text = "Toolbar shadow angle value"
         Me.lblToolbarShadowAngleValue.AutoSize = True
         '
         'lblToolbarShadowOpacity
         '
         Me.lblToolbarShadowOpacity.Name = "lblToolbarShadowOpacity"
+        Me.lblToolbarShadowOpacity.Text = "Toolbar shadow opacity"
         Me.lblToolbarShadowOpacity.AutoSize = True
         '
         'ToolbarShadowOpacityTrack
@@ -604,11 +628,13 @@ Partial Class frmImages
         'lblToolbarShadowOpacityValue
         '
         Me.lblToolbarShadowOpacityValue.Name = "lblToolbarShadowOpacityValue"
+        Me.lblToolbarShadowOpacityValue.Text = "Toolbar shadow opacity value"
         Me.lblToolbarShadowOpacityValue.AutoSize = True
         '
         'lblToolbarShadowBlur
         '
         Me.lblToolbarShadowBlur.Name = "lblToolbarShadowBlur"
+        Me.lblToolbarShadowBlur.Text = "Toolbar shadow blur"
         Me.lblToolbarShadowBlur.AutoSize = True
         '
         'ToolbarShadowBlurTrack
@@ -619,16 +645,19 @@ Partial Class frmImages
         'lblToolbarShadowBlurValue
         '
         Me.lblToolbarShadowBlurValue.Name = "lblToolbarShadowBlurValue"
+        Me.lblToolbarShadowBlurValue.Text = "Toolbar shadow blur value"
         Me.lblToolbarShadowBlurValue.AutoSize = True
         '
         'lblToolbarOutlineColor
         '
         Me.lblToolbarOutlineColor.Name = "lblToolbarOutlineColor"
+        Me.lblToolbarOutlineColor.Text = "Toolbar outline color"
         Me.lblToolbarOutlineColor.AutoSize = True
         '
         'lblToolbarOutlineSize
         '
         Me.lblToolbarOutlineSize.Name = "lblToolbarOutlineSize"
+        Me.lblToolbarOutlineSize.Text = "Toolbar outline size"
         Me.lblToolbarOutlineSize.AutoSize = True
         '
         'ToolbarOutlineColorPicker
@@ -644,16 +673,19 @@ Partial Class frmImages
         'lblToolbarBorderStyle
         '
         Me.lblToolbarBorderStyle.Name = "lblToolbarBorderStyle"
+        Me.lblToolbarBorderStyle.Text = "Toolbar border style"
         Me.lblToolbarBorderStyle.AutoSize = True
         '
         'lblToolbarBorderColor
         '
         Me.lblToolbarBorderColor.Name = "lblToolbarBorderColor"
+        Me.lblToolbarBorderColor.Text = "Toolbar border color"
         Me.lblToolbarBorderColor.AutoSize = True
         '
         'lblToolbarBorderSize
         '
         Me.lblToolbarBorderSize.Name = "lblToolbarBorderSize"
+        Me.lblToolbarBorderSize.Text = "Toolbar border size"
         Me.lblToolbarBorderSize.AutoSize = True
         '
         'ToolbarBorderStyleCombo
@@ -674,6 +706,7 @@ Partial Class frmImages
         'lblToolbarOpacity
         '
         Me.lblToolbarOpacity.Name = "lblToolbarOpacity"
+        Me.lblToolbarOpacity.Text = "Toolbar opacity"
         Me.lblToolbarOpacity.AutoSize = True
         '
         'ToolbarOpacityTrack
@@ -684,6 +717,7 @@ Partial Class frmImages
         'lblToolbarOpacityValue
         '
         Me.lblToolbarOpacityValue.Name = "lblToolbarOpacityValue"
+        Me.lblToolbarOpacityValue.Text = "Toolbar opacity value"
         Me.lblToolbarOpacityValue.AutoSize = True
         '
         'FontFamilyCombo
@@ -714,21 +748,25 @@ Partial Class frmImages
         'lblSourcePath
         '
         Me.lblSourcePath.Name = "lblSourcePath"
+        Me.lblSourcePath.Text = "Source path"
         Me.lblSourcePath.AutoSize = True
         '
         'ToolbarShadowGroupLabel
         '
         Me.ToolbarShadowGroupLabel.Name = "ToolbarShadowGroupLabel"
+        Me.ToolbarShadowGroupLabel.Text = "Toolbar shadow group"
         Me.ToolbarShadowGroupLabel.AutoSize = True
         '
         'ToolbarBorderGroupLabel
         '
         Me.ToolbarBorderGroupLabel.Name = "ToolbarBorderGroupLabel"
+        Me.ToolbarBorderGroupLabel.Text = "Toolbar border group"
         Me.ToolbarBorderGroupLabel.AutoSize = True
         '
         'ToolbarOutlineGroupLabel
         '
         Me.ToolbarOutlineGroupLabel.Name = "ToolbarOutlineGroupLabel"
+        Me.ToolbarOutlineGroupLabel.Text = "Toolbar outline group"
         Me.ToolbarOutlineGroupLabel.AutoSize = True
         '
         'tspCompositSave
@@ -759,6 +797,7 @@ Partial Class frmImages
         'RoundnessGroupLabel
         '
         Me.RoundnessGroupLabel.Name = "RoundnessGroupLabel"
+        Me.RoundnessGroupLabel.Text = "Roundness group"
         Me.RoundnessGroupLabel.AutoSize = True
         '
         'RoundnessInput
@@ -774,6 +813,7 @@ Partial Class frmImages
         'BorderTypeLabel
         '
         Me.BorderTypeLabel.Name = "BorderTypeLabel"
+        Me.BorderTypeLabel.Text = "Border type"
         Me.BorderTypeLabel.AutoSize = True
         '
         'BorderTypeCombo
@@ -789,6 +829,7 @@ Partial Class frmImages
         'LibraryLinkLabel
         '
         Me.LibraryLinkLabel.Name = "LibraryLinkLabel"
+        Me.LibraryLinkLabel.Text = "Library link"
         Me.LibraryLinkLabel.AutoSize = True
         '
         'tlpMain
@@ -797,33 +838,34 @@ Partial Class frmImages
         Me.tlpMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpMain.AutoSize = True
         Me.tlpMain.Name = "tlpMain"
+        Me.tlpMain.AutoScroll = True
         Me.tlpMain.Controls.Add(Me.SourcePanel, 0, 0)
-        Me.tlpMain.Controls.Add(Me.LinkTextField, 0, 1)
-        Me.tlpMain.Controls.Add(Me.lblLink, 0, 2)
-        Me.tlpMain.Controls.Add(Me.txtAlt, 0, 3)
-        Me.tlpMain.Controls.Add(Me.lblAlt, 0, 4)
+        Me.tlpMain.Controls.Add(Me.lblLink, 0, 1)
+        Me.tlpMain.Controls.Add(Me.LinkTextField, 0, 2)
+        Me.tlpMain.Controls.Add(Me.lblAlt, 0, 3)
+        Me.tlpMain.Controls.Add(Me.txtAlt, 0, 4)
         Me.tlpMain.Controls.Add(Me.lblBorderStyle, 0, 5)
-        Me.tlpMain.Controls.Add(Me.BorderColorPicker, 0, 6)
+        Me.tlpMain.Controls.Add(Me.BorderStyleCombo, 0, 6)
         Me.tlpMain.Controls.Add(Me.lblBorderColor, 0, 7)
-        Me.tlpMain.Controls.Add(Me.BorderSizeInput, 0, 8)
+        Me.tlpMain.Controls.Add(Me.BorderColorPicker, 0, 8)
         Me.tlpMain.Controls.Add(Me.lblBorderSize, 0, 9)
-        Me.tlpMain.Controls.Add(Me.MarginBottomInput, 0, 10)
-        Me.tlpMain.Controls.Add(Me.MarginRightInput, 0, 11)
-        Me.tlpMain.Controls.Add(Me.MarginTopInput, 0, 12)
-        Me.tlpMain.Controls.Add(Me.MarginLeftInput, 0, 13)
-        Me.tlpMain.Controls.Add(Me.MarginCheckBox, 0, 14)
-        Me.tlpMain.Controls.Add(Me.tspSource, 0, 15)
-        Me.tlpMain.Controls.Add(Me.txtTitle, 0, 16)
-        Me.tlpMain.Controls.Add(Me.lblTooltip, 0, 17)
-        Me.tlpMain.Controls.Add(Me.DestPictureBox, 0, 18)
-        Me.tlpMain.Controls.Add(Me.DestToolStrip, 0, 19)
-        Me.tlpMain.Controls.Add(Me.lblGroupBorders, 0, 20)
-        Me.tlpMain.Controls.Add(Me.lblGroupMargin, 0, 21)
-        Me.tlpMain.Controls.Add(Me.lblGroupLink, 0, 22)
-        Me.tlpMain.Controls.Add(Me.MarginsPanel, 0, 23)
-        Me.tlpMain.Controls.Add(Me.lblSourceSize, 0, 24)
-        Me.tlpMain.Controls.Add(Me.lblDestZoom, 0, 25)
-        Me.tlpMain.Controls.Add(Me.BorderStyleCombo, 0, 26)
+        Me.tlpMain.Controls.Add(Me.BorderSizeInput, 0, 10)
+        Me.tlpMain.Controls.Add(Me.MarginBottomInput, 0, 11)
+        Me.tlpMain.Controls.Add(Me.MarginRightInput, 0, 12)
+        Me.tlpMain.Controls.Add(Me.MarginTopInput, 0, 13)
+        Me.tlpMain.Controls.Add(Me.MarginLeftInput, 0, 14)
+        Me.tlpMain.Controls.Add(Me.lblGroupMargin, 0, 15)
+        Me.tlpMain.Controls.Add(Me.MarginCheckBox, 0, 16)
+        Me.tlpMain.Controls.Add(Me.tspSource, 0, 17)
+        Me.tlpMain.Controls.Add(Me.txtTitle, 0, 18)
+        Me.tlpMain.Controls.Add(Me.lblTooltip, 0, 19)
+        Me.tlpMain.Controls.Add(Me.DestPictureBox, 0, 20)
+        Me.tlpMain.Controls.Add(Me.DestToolStrip, 0, 21)
+        Me.tlpMain.Controls.Add(Me.lblGroupBorders, 0, 22)
+        Me.tlpMain.Controls.Add(Me.lblGroupLink, 0, 23)
+        Me.tlpMain.Controls.Add(Me.MarginsPanel, 0, 24)
+        Me.tlpMain.Controls.Add(Me.lblSourceSize, 0, 25)
+        Me.tlpMain.Controls.Add(Me.lblDestZoom, 0, 26)
         Me.tlpMain.Controls.Add(Me.WidthInput, 0, 27)
         Me.tlpMain.Controls.Add(Me.HeightInput, 0, 28)
         Me.tlpMain.Controls.Add(Me.chkEmbed, 0, 29)
@@ -834,39 +876,39 @@ Partial Class frmImages
         Me.tlpMain.Controls.Add(Me.tspTools, 0, 34)
         Me.tlpMain.Controls.Add(Me.tspAdd, 0, 35)
         Me.tlpMain.Controls.Add(Me.lblCompositInfo, 0, 36)
-        Me.tlpMain.Controls.Add(Me.ToolbarShadowSizeTrack, 0, 37)
-        Me.tlpMain.Controls.Add(Me.lblToolbarShadowDistance, 0, 38)
-        Me.tlpMain.Controls.Add(Me.lblToolbarShadowSizeValue, 0, 39)
-        Me.tlpMain.Controls.Add(Me.lblToolbarShadowSize, 0, 40)
-        Me.tlpMain.Controls.Add(Me.lblToolbarShadowColor, 0, 41)
-        Me.tlpMain.Controls.Add(Me.ToolbarShadowColorPicker, 0, 42)
-        Me.tlpMain.Controls.Add(Me.ToolbarShadowDistanceInput, 0, 43)
-        Me.tlpMain.Controls.Add(Me.lblToolbarShadowAngle, 0, 44)
-        Me.tlpMain.Controls.Add(Me.ToolbarShadowAngleTrack, 0, 45)
-        Me.tlpMain.Controls.Add(Me.lblToolbarShadowAngleValue, 0, 46)
-        Me.tlpMain.Controls.Add(Me.lblToolbarShadowOpacity, 0, 47)
-        Me.tlpMain.Controls.Add(Me.ToolbarShadowOpacityTrack, 0, 48)
-        Me.tlpMain.Controls.Add(Me.lblToolbarShadowOpacityValue, 0, 49)
-        Me.tlpMain.Controls.Add(Me.lblToolbarShadowBlur, 0, 50)
-        Me.tlpMain.Controls.Add(Me.ToolbarShadowBlurTrack, 0, 51)
-        Me.tlpMain.Controls.Add(Me.lblToolbarShadowBlurValue, 0, 52)
-        Me.tlpMain.Controls.Add(Me.lblToolbarOutlineColor, 0, 53)
-        Me.tlpMain.Controls.Add(Me.lblToolbarOutlineSize, 0, 54)
+        Me.tlpMain.Controls.Add(Me.CompositPicture, 0, 37)
+        Me.tlpMain.Controls.Add(Me.lblToolbarShadowSizeValue, 0, 38)
+        Me.tlpMain.Controls.Add(Me.ToolbarShadowSizeTrack, 0, 39)
+        Me.tlpMain.Controls.Add(Me.lblToolbarShadowDistance, 0, 40)
+        Me.tlpMain.Controls.Add(Me.ToolbarShadowDistanceInput, 0, 41)
+        Me.tlpMain.Controls.Add(Me.lblToolbarShadowSize, 0, 42)
+        Me.tlpMain.Controls.Add(Me.lblToolbarShadowColor, 0, 43)
+        Me.tlpMain.Controls.Add(Me.ToolbarShadowColorPicker, 0, 44)
+        Me.tlpMain.Controls.Add(Me.lblToolbarShadowAngle, 0, 45)
+        Me.tlpMain.Controls.Add(Me.ToolbarShadowAngleTrack, 0, 46)
+        Me.tlpMain.Controls.Add(Me.lblToolbarShadowAngleValue, 0, 47)
+        Me.tlpMain.Controls.Add(Me.lblToolbarShadowOpacity, 0, 48)
+        Me.tlpMain.Controls.Add(Me.ToolbarShadowOpacityTrack, 0, 49)
+        Me.tlpMain.Controls.Add(Me.lblToolbarShadowOpacityValue, 0, 50)
+        Me.tlpMain.Controls.Add(Me.lblToolbarShadowBlur, 0, 51)
+        Me.tlpMain.Controls.Add(Me.ToolbarShadowBlurTrack, 0, 52)
+        Me.tlpMain.Controls.Add(Me.lblToolbarShadowBlurValue, 0, 53)
+        Me.tlpMain.Controls.Add(Me.lblToolbarOutlineColor, 0, 54)
         Me.tlpMain.Controls.Add(Me.ToolbarOutlineColorPicker, 0, 55)
-        Me.tlpMain.Controls.Add(Me.ToolbarOutlineSizeInput, 0, 56)
-        Me.tlpMain.Controls.Add(Me.lblToolbarBorderStyle, 0, 57)
-        Me.tlpMain.Controls.Add(Me.lblToolbarBorderColor, 0, 58)
-        Me.tlpMain.Controls.Add(Me.lblToolbarBorderSize, 0, 59)
-        Me.tlpMain.Controls.Add(Me.ToolbarBorderStyleCombo, 0, 60)
+        Me.tlpMain.Controls.Add(Me.lblToolbarOutlineSize, 0, 56)
+        Me.tlpMain.Controls.Add(Me.ToolbarOutlineSizeInput, 0, 57)
+        Me.tlpMain.Controls.Add(Me.lblToolbarBorderStyle, 0, 58)
+        Me.tlpMain.Controls.Add(Me.ToolbarBorderStyleCombo, 0, 59)
+        Me.tlpMain.Controls.Add(Me.lblToolbarBorderColor, 0, 60)
         Me.tlpMain.Controls.Add(Me.ToolbarBorderColorPicker, 0, 61)
-        Me.tlpMain.Controls.Add(Me.ToolbarBorderSizeInput, 0, 62)
-        Me.tlpMain.Controls.Add(Me.lblToolbarOpacity, 0, 63)
-        Me.tlpMain.Controls.Add(Me.ToolbarOpacityTrack, 0, 64)
-        Me.tlpMain.Controls.Add(Me.lblToolbarOpacityValue, 0, 65)
-        Me.tlpMain.Controls.Add(Me.FontFamilyCombo, 0, 66)
-        Me.tlpMain.Controls.Add(Me.FontSizeCombo, 0, 67)
-        Me.tlpMain.Controls.Add(Me.TextEditor, 0, 68)
-        Me.tlpMain.Controls.Add(Me.CompositPicture, 0, 69)
+        Me.tlpMain.Controls.Add(Me.lblToolbarBorderSize, 0, 62)
+        Me.tlpMain.Controls.Add(Me.ToolbarBorderSizeInput, 0, 63)
+        Me.tlpMain.Controls.Add(Me.lblToolbarOpacity, 0, 64)
+        Me.tlpMain.Controls.Add(Me.ToolbarOpacityTrack, 0, 65)
+        Me.tlpMain.Controls.Add(Me.lblToolbarOpacityValue, 0, 66)
+        Me.tlpMain.Controls.Add(Me.FontFamilyCombo, 0, 67)
+        Me.tlpMain.Controls.Add(Me.FontSizeCombo, 0, 68)
+        Me.tlpMain.Controls.Add(Me.TextEditor, 0, 69)
         Me.tlpMain.Controls.Add(Me.ImageToolStrip, 0, 70)
         Me.tlpMain.Controls.Add(Me.lblSourcePath, 0, 71)
         Me.tlpMain.Controls.Add(Me.ToolbarShadowGroupLabel, 0, 72)
@@ -889,7 +931,7 @@ Partial Class frmImages
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
-        Me.ClientSize = New System.Drawing.Size(420, 300)
+        Me.ClientSize = New System.Drawing.Size(460, 720)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.KeyPreview = True
         Me.ShowInTaskbar = False

@@ -31,6 +31,11 @@ Public Class DialogTests
         GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
+    ''' <summary>A click on c (a button, a label or an option).</summary>
+    Private Shared Sub Click(ByVal c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
     Private Shared Function NewDocument() As NewsletterEditor
         Return New NewsletterEditor(Nothing, NewsletterEditor.GetDefaultCanvasWidth(), NewsletterEditor.GetDefaultCanvasHeight(), NewsletterEditor.GetDefaultCanvasVariance(), True)
     End Function
@@ -183,7 +188,7 @@ Public Class DialogTests
     <Fact>
     Public Sub BlockAddConfirmHandsBackTheOptionClicked()
         Using frm As New frmBlockAddConfirm("Wider block", "Keep", "Resize", "Undo")
-            Run(frm, Sub() frm.ResizeTitle.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm.ResizeTitle, {EventArgs.Empty}))
+            Run(frm, Sub() Click(frm.ResizeTitle))
             Assert.Equal(frmBlockAddConfirm.MelroliaBlockWidthCheckResult.AddWithResize, frm.Result)
         End Using
     End Sub
@@ -200,7 +205,7 @@ Public Class DialogTests
             Run(frm, Sub()
                          sListed = String.Join(",", frm.lsbStyles.Items.Cast(Of String)())
                          frm.lsbStyles.SelectedIndex = 0
-                         frm.DeleteButton.PerformClick()
+                         Click(frm.DeleteButton)
                          Press(frm.lblOk)
                      End Sub)
             Assert.Equal("Mine,Other", sListed)
@@ -330,6 +335,24 @@ Public Class DialogTests
             Assert.Equal(New Rectangle(10, 10, 40, 20), New Rectangle(CInt(r.X / frm.ScaleFactor), CInt(r.Y / frm.ScaleFactor), CInt(r.Width / frm.ScaleFactor), CInt(r.Height / frm.ScaleFactor)))
             Assert.InRange(frm.Canvas.Image.Width, 39, 41)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub PreferencesHandBackTheSelectionColourChosenAndLeaveTheGivenOnes()
+        Dim oPrefs As New NewsletterEditor.EditorPreferences With {.BlockColor = NewsletterEditor.ThemeColor.Jaffa}
+        Using frm As New PreferencesForm(oPrefs)
+            Dim clrShown As Color
+            Run(frm, Sub()
+                         clrShown = frm.SelectedBlockPicture.BackColor
+                         Click(frm.SelectedBlockPicture)
+                         frm.ColorsMenu.Items.Cast(Of ToolStripItem)().First(Function(t) t.Text = "Salmon").PerformClick()
+                         frm.ColorsMenu.Close()
+                         Press(frm.lblOk)
+                     End Sub)
+            Assert.Equal(CInt(NewsletterEditor.ThemeColor.Jaffa) Or &HFF000000, clrShown.ToArgb())
+            Assert.Equal(NewsletterEditor.ThemeColor.Salmon, frm.NewPrefs.BlockColor)
+        End Using
+        Assert.Equal(NewsletterEditor.ThemeColor.Jaffa, oPrefs.BlockColor)
     End Sub
 
 End Class

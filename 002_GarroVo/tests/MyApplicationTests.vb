@@ -1,9 +1,10 @@
 Imports System.Globalization
+Imports System.Reflection
 Imports System.Threading
+Imports System.Windows.Forms
 Imports Xunit
 
-' My.MyApplication as the program starts it. Creating the main form (OnCreateMainForm) is tried
-' once the form's pieces are in the build.
+' My.MyApplication as the program starts it: its add-ins, its spell checker and its main form.
 Public Class MyApplicationTests
 
     <Fact>
@@ -24,6 +25,24 @@ Public Class MyApplicationTests
         Assert.Single(oApp.hua.GetErrors("The quikc brown fox"))
         Assert.Empty(oApp.hua.GetErrors("The quick brown fox"))
         Assert.Contains("spelling", oApp.hua.GetSuggestions("speling"))
+    End Sub
+
+    <Fact>
+    Public Sub TheMainFormItMakesListsTheAddInsInItsExportMenu()
+        GarroVo.My.MyProject.Application.LoadPlugins()
+        Dim oForm As GarroVo.MelroliaExportForm = GarroVo.My.MyProject.Forms.MelroliaExportForm
+        Try
+            ' A click on the lower half of the export button opens its menu.
+            Dim oPanel As Control = oForm.MenuExportPanel
+            GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oPanel, {New MouseEventArgs(MouseButtons.Left, 1, 1, oPanel.Height - 1, 0)})
+            Assert.NotEmpty(GarroVo.My.MyProject.Application.Plugins)
+            For Each oPlugin As msplugin.clsMsPlugin.IMelroliaExportPlugin In GarroVo.My.MyProject.Application.Plugins
+                Assert.Contains(oForm.PageContextMenu.Items.OfType(Of ToolStripMenuItem)(), Function(i) Equals(i.Tag, oPlugin.PluginId) AndAlso i.Text = oPlugin.MenuText(GarroVo.LocaleSettings.InstallFolder))
+            Next
+        Finally
+            oForm.PageContextMenu.Close()
+            oForm.Dispose()
+        End Try
     End Sub
 
 End Class

@@ -18,3 +18,5 @@ HWND GetDesktopWindow(void) { return 0; }
 int SetForegroundWindow(HWND hwnd) { return 0; }
 intptr_t SetWindowLongA(HWND hwnd, int index, intptr_t value) { return 0; }
 int BringWindowToTop(HWND hwnd) { return 0; }
+/* user32: joins the clipboard viewer chain; there is no next viewer. */
+HWND SetClipboardViewer(HWND hwnd) { return 0; }

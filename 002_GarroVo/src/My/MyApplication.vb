@@ -100,6 +100,7 @@ Namespace My
             m_bWin7OrHigher = OsVersion.Version >= OsVersion.WindowsVersion.Windows7
             m_iStartScreenCount = Screen.AllScreens.Length
             LoadPlugins()
+            AppUtilities.LoadLibraries()
         End Sub
 
         Private Sub MyApplication_UnhandledException(ByVal sender As Object, ByVal e As UnhandledExceptionEventArgs) Handles Me.UnhandledException
