@@ -2,9 +2,6 @@ Partial Friend Class MelroliaExportForm
     Inherits System.Windows.Forms.Form
     Implements msplugin.clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
     Private m_oOnOffBtnColl As New Collection
-    Private m_oAcgTemplate As ToolStripItem
-    Private m_oAcgListSave As ToolStripItem
-    Private m_oAcgListApply As ToolStripItem
 #Region " General Form Related Code "
     Private Sub RefreshFormatControls()
         If Me.m_oOnOffBtnColl.Count = 0 Then Exit Sub
@@ -55,20 +52,20 @@ Partial Friend Class MelroliaExportForm
             Me.m_oLastTextBackColor = oTps.BackColor
             Me.FontEraseButton.Enabled = Me.Document.gjv
             Dim oSel As LinkData = Me.Document.CurrentLink
-            Me.m_oAcgListApply.Enabled = (Not oSel Is Nothing AndAlso oSel.laj.Length > 0)
+            Me.TextPanelButton3.Enabled = (Not oSel Is Nothing AndAlso oSel.laj.Length > 0)
 
 
             If Me.Document.gjx Then
-                Me.m_oAcgTemplate.Tag = "PLUS"
-                Me.m_oAcgTemplate.ToolTipText = StringFormatter.Format("Make Current Email Content a Newsletter Template for Re-use")
-                Me.m_oAcgListSave.Enabled = False
+                Me.TextPanelButton6.Tag = "PLUS"
+                Me.TextPanelButton6.ToolTipText = StringFormatter.Format("Make Current Email Content a Newsletter Template for Re-use")
+                Me.TextPanelButton7.Enabled = False
             Else
-                Me.m_oAcgTemplate.Tag = "CLIPBOARD"
-                Me.m_oAcgTemplate.ToolTipText = StringFormatter.Format("Save as newsletter template defaults")
-                Me.m_oAcgListSave.Enabled = True
+                Me.TextPanelButton6.Tag = "CLIPBOARD"
+                Me.TextPanelButton6.ToolTipText = StringFormatter.Format("Save as newsletter template defaults")
+                Me.TextPanelButton7.Enabled = True
             End If
 
-            Me.ApplyPrefixedItemForeColor(Me.m_oAcgTemplate, False, "ACTL_Bookm")
+            Me.ApplyPrefixedItemForeColor(Me.TextPanelButton6, False, "ACTL_Bookm")
 
             oTps = Nothing
         Catch ex As Exception

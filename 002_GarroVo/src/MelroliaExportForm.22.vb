@@ -155,8 +155,8 @@ Partial Friend Class MelroliaExportForm
 
 #Region "Calculate button width"
     Private Sub AutoSizePreheaderButton()
-        Dim vp As System.Drawing.SizeF = AppUtilities.MeasureText(PreheaderButton.Handle, m_sPreheaderButtonCaption, Me.Font)
-        PreheaderButton.Width = CInt(vp.Width + DpiScaler.Scale(67))
+        Dim vp As System.Drawing.SizeF = AppUtilities.MeasureText(PbPreheaderEditorToggleView.Handle, m_sPreheaderButtonCaption, Me.Font)
+        PbPreheaderEditorToggleView.Width = CInt(vp.Width + DpiScaler.Scale(67))
     End Sub
 #End Region
 
@@ -283,14 +283,14 @@ Partial Friend Class MelroliaExportForm
             Select Case m_ePreheaderView
                 Case PreheaderView.Shown
                     'expand collapsed sections
-                    PreheaderButton.BackColor = AppUtilities.ActiveButtonColor
+                    PbPreheaderEditorToggleView.BackColor = AppUtilities.ActiveButtonColor
                     TemplatePanelHost.RowStyles(1).Height = m_aiTPPanelHeights(1)
                     TemplatePanelHost.RowStyles(2).Height = m_aiTPPanelHeights(2)                     'subject
                     TemplatePanelHost.RowStyles(3).Height = m_aiTPPanelHeights(3)                     'preheader
                     tlpTPFields.Visible = True
                 Case Else
                     'collapse the rows of the preheader panel
-                    PreheaderButton.BackColor = AppUtilities.InactiveButtonColor
+                    PbPreheaderEditorToggleView.BackColor = AppUtilities.InactiveButtonColor
                     TemplatePanelHost.RowStyles(1).Height = 0
                     TemplatePanelHost.RowStyles(2).Height = 0
                     TemplatePanelHost.RowStyles(3).Height = 0
@@ -347,10 +347,10 @@ Partial Friend Class MelroliaExportForm
             PreheaderDivider.Visible = False
             TextPanel.Visible = False
             PreviewPanel.Visible = False
-            SubjectPanel.Visible = False
-            SubjectEditPanel.Visible = False
+            lblTPTitle.Visible = False
+            TitleFieldPanel.Visible = False
             PreheaderPanel.Visible = False
-            PreheaderEditPanel.Visible = False
+            PreheaderFieldPanel.Visible = False
 
             '#Initialize animation
             Dim iVPasses As Int32 = 4   'Wait per step in ticks
@@ -451,11 +451,11 @@ Partial Friend Class MelroliaExportForm
             'TextBox controls                                              
             If m_ePreheaderView = PreheaderView.Shown Then
                 'state 2 shown
-                PreheaderButton.BackColor = AppUtilities.ActiveButtonColor
+                PbPreheaderEditorToggleView.BackColor = AppUtilities.ActiveButtonColor
                 tlpTPFields.Visible = True
                 PreheaderDivider.Visible = True
             Else
-                PreheaderButton.BackColor = AppUtilities.InactiveButtonColor
+                PbPreheaderEditorToggleView.BackColor = AppUtilities.InactiveButtonColor
             End If
 
             'Set controls
@@ -482,7 +482,7 @@ Partial Friend Class MelroliaExportForm
     ''' Readies the title/preheader rows of the template panel. Keeps in m_aiTPPanelHeights the height
     ''' each row has when shown (the header row's own, then the preferred height of the control in
     ''' rows 1 to 3) for ApplyPreheaderPanelLayout and the show/hide animation; with bEnabled the
-    ''' rows start hidden and PreheaderButton shows, else the preheader view is off (None).
+    ''' rows start hidden and PbPreheaderEditorToggleView shows, else the preheader view is off (None).
     ''' </summary>
     Private Sub SetupTemplateEditing(ByVal bEnabled As Boolean)
         m_aiTPPanelHeights = New Integer(3) {}
@@ -498,7 +498,7 @@ Partial Friend Class MelroliaExportForm
         ElseIf m_ePreheaderView = PreheaderView.None Then
             m_ePreheaderView = PreheaderView.Hidden
         End If
-        PreheaderButton.Visible = bEnabled
+        PbPreheaderEditorToggleView.Visible = bEnabled
     End Sub
 
 End Class

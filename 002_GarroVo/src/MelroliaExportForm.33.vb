@@ -164,6 +164,11 @@ Partial Friend Class MelroliaExportForm
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.menuinterface,,", New String() {}), False)
         LoadToolbarImages()
+        ApplyToolStripImages(ToolPanel1, StringTable.GetString("", 62758))
+        ApplyToolStripImages(ToolPanel2, StringTable.GetString("", 58427))
+        ApplyToolStripImages(ToolPanel3, k_strTagButtonFunction_Toggle)
+        ApplyToolStripImages(ToolPanel4, StringTable.htk("", 59777))
+        ApplyToolStripImages(BlockPanel, "")
         SetupUndoRedoButtons()
         AddFormatButtons()
         BuildDropDownMenu()
@@ -229,7 +234,7 @@ Partial Friend Class MelroliaExportForm
         StyleExpandLabel.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
         SavePagePicture.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
         DeletePagePicture.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
-        AddPagePicture.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
+        StyleExtraPicture.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
 
         icbFontFamily.BackColor = AppUtilities.STYLEMENU_BACKGROUNDCOLOUR
         icbFontFamily.ForeColor = Color.White

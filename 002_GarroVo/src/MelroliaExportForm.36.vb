@@ -54,7 +54,7 @@ Partial Friend Class MelroliaExportForm
 
         m_bMouseIsDown = False
         If m_sImageRectErrMsg.Length Then
-            MainToolTip.Hide(pnlEditor)
+            MainToolTip.Hide(TemplatePanelHost)
             m_sImageRectErrMsg = String.Empty
         End If
 

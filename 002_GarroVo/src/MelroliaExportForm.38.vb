@@ -72,9 +72,9 @@ Partial Friend Class MelroliaExportForm
 
 						tPos = MousePosition
 
-						tPos = tPos - CType(EditorPanel.RectangleToScreen(EditorPanel.Bounds).Location, Size)
+						tPos = tPos - CType(TemplatePanelHost.RectangleToScreen(TemplatePanelHost.Bounds).Location, Size)
 						tPos = tPos + CType(New Point(CInt(AppUtilities.ScaleDpi(32.0F)), 0), Size)
-						MainToolTip.Show(m_sImageRectErrMsg, EditorPanel, tPos, AUTOSAVE_RPTDELAY)
+						MainToolTip.Show(m_sImageRectErrMsg, TemplatePanelHost, tPos, AUTOSAVE_RPTDELAY)
 					End If
 				End If
 			End If

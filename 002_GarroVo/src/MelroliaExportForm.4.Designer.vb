@@ -228,7 +228,6 @@ Partial Class MelroliaExportForm
 	Friend WithEvents PbPreheaderEditorToggleView As PictureBox
 	Friend WithEvents PbPreheaderDesktopPreview As PictureBox
 	Friend WithEvents PbPreheaderMobilePreview As PictureBox
-	Friend WithEvents MapCloseMenuIcon As PictureBox
 	Friend WithEvents pbBlocksFullView As PictureBox
 	Friend WithEvents pbTextsFullView As PictureBox
 	Friend WithEvents pbButtonsFullView As PictureBox
@@ -245,31 +244,22 @@ Partial Class MelroliaExportForm
 	Friend WithEvents ImagesSearchButton As PictureBox
 	Friend WithEvents SocialsSearchButton As PictureBox
 	Friend WithEvents TextsCategoryButton As PictureBox
-	Friend WithEvents ButtonsCategoryButton As PictureBox
 	Friend WithEvents BlocksButton As PictureBox
 	Friend WithEvents MelroliaTPAdvStyleButton As PictureBox
 	Friend WithEvents MelroliaTPAdvSelectorButton As PictureBox
 	Friend WithEvents MelroliaTPAdvLibButton As PictureBox
 	Friend WithEvents btnTempSaveAs As PictureBox
 	Friend WithEvents btnTempImportTemplate As PictureBox
-	Friend WithEvents AddPagePicture As PictureBox
 	Friend WithEvents PreviewPanel As PreviewPanel
 	Friend WithEvents SendEmailButton As Panel
-	Friend WithEvents PreheaderButton As Panel
 	Friend WithEvents PreheaderPanel As Panel
 	Friend WithEvents PreheaderDivider As Panel
-	Friend WithEvents PreheaderEditPanel As Panel
-	Friend WithEvents SubjectPanel As Panel
-	Friend WithEvents SubjectEditPanel As Panel
 	Friend WithEvents SplitDividerPanel As Panel
 	Friend WithEvents IndicatorPanel As Panel
-	Friend WithEvents EditorPanel As Panel
 	Friend WithEvents MapPanel As Panel
 	Friend WithEvents LibraryBlendPanel As Panel
-	Friend WithEvents BrowserPanel As Panel
 	Friend WithEvents TopPanel As Panel
 	Friend WithEvents pnlStyleTools As Panel
-	Friend WithEvents pnlEditor As Panel
 	Friend WithEvents plTipIcon As Panel
 	Friend WithEvents templateBox As Panel
 	Friend WithEvents paneUnfiltered As Panel
@@ -313,7 +303,6 @@ Partial Class MelroliaExportForm
 		Me.PbPreheaderEditorToggleView = New PictureBox()
 		Me.PbPreheaderDesktopPreview = New PictureBox()
 		Me.PbPreheaderMobilePreview = New PictureBox()
-		Me.MapCloseMenuIcon = New PictureBox()
 		Me.pbBlocksFullView = New PictureBox()
 		Me.pbTextsFullView = New PictureBox()
 		Me.pbButtonsFullView = New PictureBox()
@@ -330,31 +319,22 @@ Partial Class MelroliaExportForm
 		Me.ImagesSearchButton = New PictureBox()
 		Me.SocialsSearchButton = New PictureBox()
 		Me.TextsCategoryButton = New PictureBox()
-		Me.ButtonsCategoryButton = New PictureBox()
 		Me.BlocksButton = New PictureBox()
 		Me.MelroliaTPAdvStyleButton = New PictureBox()
 		Me.MelroliaTPAdvSelectorButton = New PictureBox()
 		Me.MelroliaTPAdvLibButton = New PictureBox()
 		Me.btnTempSaveAs = New PictureBox()
 		Me.btnTempImportTemplate = New PictureBox()
-		Me.AddPagePicture = New PictureBox()
 		Me.PreviewPanel = New PreviewPanel()
 		Me.SendEmailButton = New Panel()
-		Me.PreheaderButton = New Panel()
 		Me.PreheaderPanel = New Panel()
 		Me.PreheaderDivider = New Panel()
-		Me.PreheaderEditPanel = New Panel()
-		Me.SubjectPanel = New Panel()
-		Me.SubjectEditPanel = New Panel()
 		Me.SplitDividerPanel = New Panel()
 		Me.IndicatorPanel = New Panel()
-		Me.EditorPanel = New Panel()
 		Me.MapPanel = New Panel()
 		Me.LibraryBlendPanel = New Panel()
-		Me.BrowserPanel = New Panel()
 		Me.TopPanel = New Panel()
 		Me.pnlStyleTools = New Panel()
-		Me.pnlEditor = New Panel()
 		Me.plTipIcon = New Panel()
 		Me.templateBox = New Panel()
 		Me.paneUnfiltered = New Panel()
@@ -1198,6 +1178,13 @@ Partial Class MelroliaExportForm
 		Me.TemplatePanelHost.Controls.Add(Me.tspUndo, 1, 0)
 		Me.TemplatePanelHost.Controls.Add(Me.MainBrowser, 0, 4)
 		Me.TemplatePanelHost.Controls.Add(Me.SettingsLayout, 0, 2)
+		Me.TemplatePanelHost.Controls.Add(Me.PreviewPanel, 0, 3)
+		Me.PreviewPanel.Dock = DockStyle.Fill
+		Me.PreheaderPanel.Controls.AddRange(New Control() {Me.PreheaderLabel, Me.PbPreheaderEditorToggleView, Me.SendEmailButton, Me.PbPreheaderMobilePreview, Me.PbPreheaderDesktopPreview})
+		Me.PbPreheaderEditorToggleView.Dock = DockStyle.Left
+		Me.SendEmailButton.Dock = DockStyle.Left
+		Me.PbPreheaderMobilePreview.Dock = DockStyle.Right
+		Me.PbPreheaderDesktopPreview.Dock = DockStyle.Right
 		Me.TemplatePanelHost.Dock = DockStyle.Fill
 		Me.TemplatePanelHost.Location = New System.Drawing.Point(323, 80)
 		Me.TemplatePanelHost.Margin = New System.Windows.Forms.Padding(3, 0, 3, 0)
@@ -1357,7 +1344,7 @@ Partial Class MelroliaExportForm
 		Me.tspUndo.GripStyle = ToolStripGripStyle.Hidden
 		Me.tspUndo.ImageScalingSize = New System.Drawing.Size(24, 24)
 		Me.tspUndo.Items.AddRange(New ToolStripItem() {Me.UndoButton, Me.RedoButton, UndoSeparator, Me.ZoomOutButton, Me.ZoomInButton})
-		Me.tspUndo.Items.AddRange(New ToolStripItem() {Me.CopyButton, Me.PasteButton})
+		Me.tspUndo.Items.AddRange(New ToolStripItem() {Me.CopyButton, Me.PasteButton, Me.ixv})
 		Me.tspUndo.Location = New System.Drawing.Point(488, 0)
 		Me.tspUndo.Name = StringTable.htk("", 61396)
 		Me.tspUndo.Padding = New System.Windows.Forms.Padding(0, 16, 0, 0)

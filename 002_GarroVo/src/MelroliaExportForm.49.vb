@@ -117,7 +117,7 @@ Partial Friend Class MelroliaExportForm
 
             Dim insideBrowser As Boolean = False
 
-            panelOffset = New Point(BrowserPanel.Left + panelOffset.X, BrowserPanel.Top + MainBrowser.Top)
+            panelOffset = New Point(TemplatePanelHost.Left + panelOffset.X, TemplatePanelHost.Top + MainBrowser.Top)
 
             Dim posY As Integer
             Dim posX As Integer

@@ -350,7 +350,7 @@ Partial Friend Class MelroliaExportForm
 
                 ContentPicture2.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Buttons, imageWidth)
                 ContentPicture2.Refresh()
-                ButtonsCategoryButton.Refresh()
+                ContentLabel2.Refresh()
                 TextsCategoryButton.Refresh()
                 ContentPicture1.Image = CreateViewButtonImage(False, MelroliaLibraryViewEnum.Texts, imageWidth)
                 ContentPicture1.Refresh()
@@ -405,7 +405,7 @@ Partial Friend Class MelroliaExportForm
         Return result
     End Function
 
-    Private Sub ToggleMapShowWhenLarge(ByVal e As Object, ByVal m As System.EventArgs) Handles MapCloseMenuIcon.Click
+    Private Sub ToggleMapShowWhenLarge(ByVal e As Object, ByVal m As System.EventArgs) Handles StylesHeaderPicture.Click
         Try
             'show map on new line
             m_bMapShowWhenLarge = Not m_bMapShowWhenLarge
@@ -418,12 +418,12 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub OnMapCloseMenuEnter(ByVal e As Object, ByVal m As System.EventArgs) Handles MapCloseMenuIcon.MouseEnter
-        MapCloseMenuIcon.Image = m_oMapCloseMenuIconHot
+    Private Sub OnMapCloseMenuEnter(ByVal e As Object, ByVal m As System.EventArgs) Handles StylesHeaderPicture.MouseEnter
+        StylesHeaderPicture.Image = m_oMapCloseMenuIconHot
     End Sub
 
-    Private Sub OnMapCloseMenuLeave(ByVal e As Object, ByVal m As System.EventArgs) Handles MapCloseMenuIcon.MouseLeave
-        MapCloseMenuIcon.Image = m_oMapCloseMenuIconNormal
+    Private Sub OnMapCloseMenuLeave(ByVal e As Object, ByVal m As System.EventArgs) Handles StylesHeaderPicture.MouseLeave
+        StylesHeaderPicture.Image = m_oMapCloseMenuIconNormal
     End Sub
 
     Private Sub OnMapStyleLabelClick(ByVal e As Object, ByVal m As System.EventArgs) Handles StylesTitleLabel.Click, StylesHeaderLabel.Click

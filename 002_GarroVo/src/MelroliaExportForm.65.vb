@@ -139,7 +139,7 @@ Partial Friend Class MelroliaExportForm
 
     End Function
 
-    Private Sub OnStyleChangeApply(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnStyleChangeApply(ByVal sender As Object, ByVal e As EventArgs) Handles cboStyles.SelectionChangeCommittedAfterClose
         Try
             Dim eCurrent As AppUtilities.StyleApplyChoice = AppUtilities.glb_StyleChangeApply
             If eCurrent <> AppUtilities.StyleApplyChoice.Apply Then

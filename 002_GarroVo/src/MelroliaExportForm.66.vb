@@ -402,7 +402,7 @@ Partial Friend Class MelroliaExportForm
 
     End Sub
 
-    Private Sub OnPictureMouseEnter(ByVal e As Object, ByVal m As System.EventArgs) Handles SavePagePicture.MouseEnter, DeletePagePicture.MouseEnter, AddPagePicture.MouseEnter
+    Private Sub OnPictureMouseEnter(ByVal e As Object, ByVal m As System.EventArgs) Handles SavePagePicture.MouseEnter, DeletePagePicture.MouseEnter, StyleExtraPicture.MouseEnter
 
         Try
             Dim oPb As PictureBox = TryCast(e, PictureBox)
@@ -418,7 +418,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnPictureMouseLeave(ByVal e As Object, ByVal m As System.EventArgs) Handles SavePagePicture.MouseLeave, DeletePagePicture.MouseLeave, AddPagePicture.MouseLeave
+    Private Sub OnPictureMouseLeave(ByVal e As Object, ByVal m As System.EventArgs) Handles SavePagePicture.MouseLeave, DeletePagePicture.MouseLeave, StyleExtraPicture.MouseLeave
 
         Try
             Dim oPb As PictureBox = TryCast(e, PictureBox)

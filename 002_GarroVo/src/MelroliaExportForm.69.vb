@@ -95,7 +95,7 @@ Partial Friend Class MelroliaExportForm
     ''' <summary>
     ''' Textelement-context menu
     ''' </summary>
-    Private Sub BuildContextMenu(ByVal e As Object, ByVal m As EventArgs)
+    Private Sub BuildContextMenu(ByVal e As Object, ByVal m As EventArgs) Handles LibrariesTitleLabel.Click
         If Not AppUtilities.DeveloperMode Then Return
         Try
             Using loDs = My.Application.huj

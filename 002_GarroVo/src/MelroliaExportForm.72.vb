@@ -154,7 +154,7 @@ Partial Friend Class MelroliaExportForm
         PasteTextEdit()
     End Sub
 
-    Private Sub OnResetMenuClick(sender As Object, e As EventArgs)
+    Private Sub OnResetMenuClick(sender As Object, e As EventArgs) Handles ixv.Click
         ResetEditorState()
     End Sub
 

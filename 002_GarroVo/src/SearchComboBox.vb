@@ -56,6 +56,12 @@ Friend Class BlockComboBox
 		End Set
 	End Property
 
+	''' <summary>Hands the committed choice on once the drop list has closed.</summary>
+	Protected Overrides Sub OnSelectionChangeCommitted(ByVal e As EventArgs)
+		MyBase.OnSelectionChangeCommitted(e)
+		RaiseEvent SelectionChangeCommittedAfterClose(Me, e)
+	End Sub
+
 	Protected Overrides Sub OnMeasureItem(ByVal e As MeasureItemEventArgs)
 		e.ItemHeight = m_iItemHeight
 		MyBase.OnMeasureItem(e)

@@ -29,6 +29,7 @@ Public Class MyApplicationTests
 
     <Fact>
     Public Sub TheMainFormItMakesListsTheAddInsInItsExportMenu()
+        GarroVo.AppUtilities.SilentMode = True ' a fault is logged, not shown in a box that nobody closes
         GarroVo.My.MyProject.Application.LoadPlugins()
         Dim oForm As GarroVo.MelroliaExportForm = GarroVo.My.MyProject.Forms.MelroliaExportForm
         Try
@@ -42,6 +43,7 @@ Public Class MyApplicationTests
         Finally
             oForm.PageContextMenu.Close()
             oForm.Dispose()
+            GarroVo.AppUtilities.SilentMode = False
         End Try
     End Sub
 
