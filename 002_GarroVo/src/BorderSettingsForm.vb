@@ -60,10 +60,6 @@ Partial Friend Class BorderSettingsForm
 		Return {m_oStyle.Left, m_oStyle.Top, m_oStyle.Right, m_oStyle.Bottom}
 	End Function
 
-	Private Shared Function Clamp(ByVal oNud As NumericUpDown, ByVal iValue As Integer) As Decimal
-		Return Math.Max(oNud.Minimum, Math.Min(oNud.Maximum, CDec(iValue)))
-	End Function
-
 	Private Sub BorderSettingsForm_Load(sender As Object, e As EventArgs) Handles Me.Load
 		m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
 		If m_oStyle.Left Is Nothing Then m_oStyle.Left = New BorderSettings
@@ -84,9 +80,9 @@ Partial Friend Class BorderSettingsForm
 			Next
 			aoColor(i).SelectedColor = aoSides(i).BorderColor
 			aoSize(i).Maximum = 50
-			aoSize(i).Value = Clamp(aoSize(i), aoSides(i).BorderSize)
+			aoSize(i).Value = StyleEditorForm.Clamp(aoSize(i), aoSides(i).BorderSize)
 			aoMargin(i).Maximum = 200
-			aoMargin(i).Value = Clamp(aoMargin(i), aoSides(i).Margin)
+			aoMargin(i).Value = StyleEditorForm.Clamp(aoMargin(i), aoSides(i).Margin)
 		Next
 		' One setting for all sides while the four are alike.
 		Me.StyleCheckBox.Checked = aoSides.All(Function(s) s.BorderStyle = aoSides(0).BorderStyle)

@@ -199,21 +199,12 @@ Partial Friend Class FontSettingsForm
         If Me.LineHeightComboBox.SelectedItem IsNot Nothing Then m_oTextStyle.LineHeight = CType(Me.LineHeightComboBox.SelectedItem, FontSettings.LineHeightStep)
         m_oTextStyle.Forecolor = Me.TextColorCcb.SelectedColor
         m_oTextStyle.Backcolor = Me.BackColorCcb.SelectedColor
-        m_oTextStyle.Effect = EffectOf(Me.TextSelector)
+        m_oTextStyle.Effect = Me.TextSelector.Effect
         m_oLinkStyle.TextColor = Me.LinkTextCcb.SelectedColor
         m_oLinkStyle.BackColor = Me.LinkBackCcb.SelectedColor
-        m_oLinkStyle.FontStyle = EffectOf(Me.LinkSelector) And Not FontStyle.Underline
+        m_oLinkStyle.FontStyle = Me.LinkSelector.Effect And Not FontStyle.Underline
         m_oLinkStyle.UnderLineStyle = If(Me.LinkSelector.Underline, LinkStyle.UnderlineMode.Underline, LinkStyle.UnderlineMode.None)
     End Sub
-
-    Private Shared Function EffectOf(ByVal oSel As FontStyleSelector) As FontStyle
-        Dim e As FontStyle = FontStyle.Regular
-        If oSel.Bold Then e = e Or FontStyle.Bold
-        If oSel.Italic Then e = e Or FontStyle.Italic
-        If oSel.Underline Then e = e Or FontStyle.Underline
-        If oSel.Strike Then e = e Or FontStyle.Strikeout
-        Return e
-    End Function
 
     Private Function TabOf(ByVal oTab As Label) As NewsletterEditor.DocumentPart
         If oTab Is Me.TabHeaderLabel Then Return NewsletterEditor.DocumentPart.Header

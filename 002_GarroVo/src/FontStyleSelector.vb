@@ -276,4 +276,22 @@ Public Class FontStyleSelector
     End Function
 #End Region 'Private Methods
 
+    ''' <summary>The four toggles as one FontStyle.</summary>
+    Public Property Effect() As FontStyle
+        Get
+            Dim e As FontStyle = FontStyle.Regular
+            If Bold Then e = e Or FontStyle.Bold
+            If Italic Then e = e Or FontStyle.Italic
+            If Underline Then e = e Or FontStyle.Underline
+            If Strike Then e = e Or FontStyle.Strikeout
+            Return e
+        End Get
+        Set(ByVal value As FontStyle)
+            Bold = (value And FontStyle.Bold) <> 0
+            Italic = (value And FontStyle.Italic) <> 0
+            Underline = (value And FontStyle.Underline) <> 0
+            Strike = (value And FontStyle.Strikeout) <> 0
+        End Set
+    End Property
+
 End Class

@@ -60,32 +60,16 @@ Partial Class StyleEditorForm
         Return If(oButton.Style, m_oDefaultStyle)
     End Function
 
-    Private Shared Sub Fill(ByVal oBox As ComboBox, ByVal oValues As IEnumerable)
+    Friend Shared Sub Fill(ByVal oBox As ComboBox, ByVal oValues As IEnumerable)
         oBox.DropDownStyle = ComboBoxStyle.DropDownList
         For Each o As Object In oValues
             oBox.Items.Add(o)
         Next
     End Sub
 
-    Private Shared Function Clamp(ByVal oNud As NumericUpDown, ByVal iValue As Integer) As Decimal
+    Friend Shared Function Clamp(ByVal oNud As NumericUpDown, ByVal iValue As Integer) As Decimal
         Return Math.Max(oNud.Minimum, Math.Min(oNud.Maximum, CDec(iValue)))
     End Function
-
-    Private Shared Function EffectOf(ByVal oSel As FontStyleSelector) As FontStyle
-        Dim e As FontStyle = FontStyle.Regular
-        If oSel.Bold Then e = e Or FontStyle.Bold
-        If oSel.Italic Then e = e Or FontStyle.Italic
-        If oSel.Underline Then e = e Or FontStyle.Underline
-        If oSel.Strike Then e = e Or FontStyle.Strikeout
-        Return e
-    End Function
-
-    Private Shared Sub ShowEffect(ByVal oSel As FontStyleSelector, ByVal e As FontStyle)
-        oSel.Bold = (e And FontStyle.Bold) <> 0
-        oSel.Italic = (e And FontStyle.Italic) <> 0
-        oSel.Underline = (e And FontStyle.Underline) <> 0
-        oSel.Strike = (e And FontStyle.Strikeout) <> 0
-    End Sub
 
     Private Sub StyleEditorForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
@@ -142,13 +126,13 @@ Partial Class StyleEditorForm
                     Me.TitleSizeCombo.SelectedItem = .TitleStyle.Size
                     Me.TitleColorPicker.SelectedColor = .TitleStyle.Forecolor
                     Me.BackColorPicker.SelectedColor = .TitleStyle.Backcolor
-                    ShowEffect(Me.TitleStyleSelector, .TitleStyle.Effect)
+                    Me.TitleStyleSelector.Effect = .TitleStyle.Effect
                 End If
                 If .SubtitleStyle IsNot Nothing Then
                     Me.SubtitleFontPicker.Text = If(.SubtitleStyle.Family, String.Empty)
                     Me.SubtitleSizeCombo.SelectedItem = .SubtitleStyle.Size
                     Me.SubtitleColorPicker.SelectedColor = .SubtitleStyle.Forecolor
-                    ShowEffect(Me.SubtitleStyleSelector, .SubtitleStyle.Effect)
+                    Me.SubtitleStyleSelector.Effect = .SubtitleStyle.Effect
                 End If
                 Me.EffectCombo.SelectedItem = .Effect
                 Me.TitleAntiAliasCombo.SelectedItem = .AntiAliasTitle
@@ -195,11 +179,11 @@ Partial Class StyleEditorForm
             If Me.TitleSizeCombo.SelectedItem IsNot Nothing Then .TitleStyle.Size = CInt(Me.TitleSizeCombo.SelectedItem)
             .TitleStyle.Forecolor = Me.TitleColorPicker.SelectedColor
             .TitleStyle.Backcolor = Me.BackColorPicker.SelectedColor
-            .TitleStyle.Effect = EffectOf(Me.TitleStyleSelector)
+            .TitleStyle.Effect = Me.TitleStyleSelector.Effect
             If Me.SubtitleFontPicker.Text.Trim <> String.Empty Then .SubtitleStyle.Family = Me.SubtitleFontPicker.Text.Trim
             If Me.SubtitleSizeCombo.SelectedItem IsNot Nothing Then .SubtitleStyle.Size = CInt(Me.SubtitleSizeCombo.SelectedItem)
             .SubtitleStyle.Forecolor = Me.SubtitleColorPicker.SelectedColor
-            .SubtitleStyle.Effect = EffectOf(Me.SubtitleStyleSelector)
+            .SubtitleStyle.Effect = Me.SubtitleStyleSelector.Effect
             If Me.EffectCombo.SelectedItem IsNot Nothing Then .Effect = CType(Me.EffectCombo.SelectedItem, BlockStyle.TitleEffect)
             If Me.TitleAntiAliasCombo.SelectedItem IsNot Nothing Then .AntiAliasTitle = CType(Me.TitleAntiAliasCombo.SelectedItem, BlockStyle.AntialiasMode)
             If Me.SubtitleAntiAliasCombo.SelectedItem IsNot Nothing Then .AntiAliasSubtitle = CType(Me.SubtitleAntiAliasCombo.SelectedItem, BlockStyle.AntialiasMode)

@@ -45,33 +45,6 @@ Friend Class StyleEditorForm2
         End Get
     End Property
 
-    Private Shared Sub Fill(ByVal oBox As ComboBox, ByVal oValues As IEnumerable)
-        oBox.DropDownStyle = ComboBoxStyle.DropDownList
-        For Each o As Object In oValues
-            oBox.Items.Add(o)
-        Next
-    End Sub
-
-    Private Shared Function Clamp(ByVal oNud As NumericUpDown, ByVal iValue As Integer) As Decimal
-        Return Math.Max(oNud.Minimum, Math.Min(oNud.Maximum, CDec(iValue)))
-    End Function
-
-    Private Shared Function EffectOf(ByVal oSel As FontStyleSelector) As FontStyle
-        Dim e As FontStyle = FontStyle.Regular
-        If oSel.Bold Then e = e Or FontStyle.Bold
-        If oSel.Italic Then e = e Or FontStyle.Italic
-        If oSel.Underline Then e = e Or FontStyle.Underline
-        If oSel.Strike Then e = e Or FontStyle.Strikeout
-        Return e
-    End Function
-
-    Private Shared Sub ShowEffect(ByVal oSel As FontStyleSelector, ByVal e As FontStyle)
-        oSel.Bold = (e And FontStyle.Bold) <> 0
-        oSel.Italic = (e And FontStyle.Italic) <> 0
-        oSel.Underline = (e And FontStyle.Underline) <> 0
-        oSel.Strike = (e And FontStyle.Strikeout) <> 0
-    End Sub
-
     Private Sub StyleEditorForm2_Load(sender As Object, e As EventArgs) Handles Me.Load
         m_snLastDpi = Me.CurrentAutoScaleDimensions.Width
         For Each oNud As NumericUpDown In {Me.BorderSizeBox, Me.RoundnessBox, Me.MarginTopBox, Me.MarginLeftBox, Me.MarginBottomBox, Me.MarginRightBox, Me.InnerMarginHBox, Me.InnerMarginVBox, Me.IconDistanceBox, Me.IconSizeBox, Me.TextSpacingBox}
@@ -82,12 +55,12 @@ Friend Class StyleEditorForm2
         Next
         Me.BorderStyleCombo.DropDownStyle = ComboBoxStyle.DropDownList
         Dim aiSizes As Integer() = Enumerable.Range(8, 41).ToArray
-        Fill(Me.TitleFontSizeBox, aiSizes) : Fill(Me.SubtitleFontSizeBox, aiSizes)
-        Fill(Me.EffectBox, [Enum].GetValues(GetType(BlockStyle.TitleEffect)))
-        Fill(Me.TitleAntiAliasBox, [Enum].GetValues(GetType(BlockStyle.AntialiasMode)))
-        Fill(Me.SubtitleAntiAliasBox, [Enum].GetValues(GetType(BlockStyle.AntialiasMode)))
-        Fill(Me.TextAlignBox, [Enum].GetValues(GetType(BlockStyle.TextAlignment)))
-        Fill(Me.IconPositionBox, [Enum].GetValues(GetType(BlockStyle.IconSide)))
+        StyleEditorForm.Fill(Me.TitleFontSizeBox, aiSizes) : StyleEditorForm.Fill(Me.SubtitleFontSizeBox, aiSizes)
+        StyleEditorForm.Fill(Me.EffectBox, [Enum].GetValues(GetType(BlockStyle.TitleEffect)))
+        StyleEditorForm.Fill(Me.TitleAntiAliasBox, [Enum].GetValues(GetType(BlockStyle.AntialiasMode)))
+        StyleEditorForm.Fill(Me.SubtitleAntiAliasBox, [Enum].GetValues(GetType(BlockStyle.AntialiasMode)))
+        StyleEditorForm.Fill(Me.TextAlignBox, [Enum].GetValues(GetType(BlockStyle.TextAlignment)))
+        StyleEditorForm.Fill(Me.IconPositionBox, [Enum].GetValues(GetType(BlockStyle.IconSide)))
         For Each oFamily As FontFamily In FontFamily.Families
             Me.TitleFontCombo.Items.Add(New FontListItem(oFamily.Name, True))
             Me.SubtitleFontCombo.Items.Add(New FontListItem(oFamily.Name, True))
@@ -98,32 +71,32 @@ Friend Class StyleEditorForm2
                 If CType(oItem.Tag, BorderSettings.BorderLineStyle) = .BorderStyle.BorderStyle Then Me.BorderStyleCombo.SelectedItem = oItem
             Next
             Me.BorderColorPicker.SelectedColor = .BorderStyle.BorderColor
-            Me.BorderSizeBox.Value = Clamp(Me.BorderSizeBox, .BorderStyle.BorderSize)
-            Me.RoundnessBox.Value = Clamp(Me.RoundnessBox, .BorderStyle.Roundness)
-            Me.InnerMarginHBox.Value = Clamp(Me.InnerMarginHBox, .BorderStyle.MarginHorizontal)
-            Me.InnerMarginVBox.Value = Clamp(Me.InnerMarginVBox, .BorderStyle.MarginVertical)
-            Me.MarginTopBox.Value = Clamp(Me.MarginTopBox, .OuterMargins.Top)
-            Me.MarginLeftBox.Value = Clamp(Me.MarginLeftBox, .OuterMargins.Left)
-            Me.MarginBottomBox.Value = Clamp(Me.MarginBottomBox, .OuterMargins.Bottom)
-            Me.MarginRightBox.Value = Clamp(Me.MarginRightBox, .OuterMargins.Right)
+            Me.BorderSizeBox.Value = StyleEditorForm.Clamp(Me.BorderSizeBox, .BorderStyle.BorderSize)
+            Me.RoundnessBox.Value = StyleEditorForm.Clamp(Me.RoundnessBox, .BorderStyle.Roundness)
+            Me.InnerMarginHBox.Value = StyleEditorForm.Clamp(Me.InnerMarginHBox, .BorderStyle.MarginHorizontal)
+            Me.InnerMarginVBox.Value = StyleEditorForm.Clamp(Me.InnerMarginVBox, .BorderStyle.MarginVertical)
+            Me.MarginTopBox.Value = StyleEditorForm.Clamp(Me.MarginTopBox, .OuterMargins.Top)
+            Me.MarginLeftBox.Value = StyleEditorForm.Clamp(Me.MarginLeftBox, .OuterMargins.Left)
+            Me.MarginBottomBox.Value = StyleEditorForm.Clamp(Me.MarginBottomBox, .OuterMargins.Bottom)
+            Me.MarginRightBox.Value = StyleEditorForm.Clamp(Me.MarginRightBox, .OuterMargins.Right)
             Me.TitleFontCombo.Text = If(.TitleStyle.Family, String.Empty)
             Me.TitleFontSizeBox.SelectedItem = .TitleStyle.Size
             Me.TitleColorPicker.SelectedColor = .TitleStyle.Forecolor
             Me.BackColorPicker.SelectedColor = .TitleStyle.Backcolor
-            ShowEffect(Me.TitleFontStyleSelector, .TitleStyle.Effect)
+            Me.TitleFontStyleSelector.Effect = .TitleStyle.Effect
             Me.SubtitleFontCombo.Text = If(.SubtitleStyle.Family, String.Empty)
             Me.SubtitleFontSizeBox.SelectedItem = .SubtitleStyle.Size
             Me.SubtitleColorPicker.SelectedColor = .SubtitleStyle.Forecolor
-            ShowEffect(Me.SubtitleFontStyleSelector, .SubtitleStyle.Effect)
+            Me.SubtitleFontStyleSelector.Effect = .SubtitleStyle.Effect
             Me.EffectBox.SelectedItem = .Effect
             Me.TitleAntiAliasBox.SelectedItem = .AntiAliasTitle
             Me.SubtitleAntiAliasBox.SelectedItem = .AntiAliasSubtitle
             Me.TextAlignBox.SelectedItem = .TextAlign
             Me.IconPositionBox.SelectedItem = .IconPosition
             Me.IconColorPicker.SelectedColor = .IconColor
-            Me.IconDistanceBox.Value = Clamp(Me.IconDistanceBox, .IconMargin)
-            Me.IconSizeBox.Value = Clamp(Me.IconSizeBox, .IconSize)
-            Me.TextSpacingBox.Value = Clamp(Me.TextSpacingBox, .TextSpacing)
+            Me.IconDistanceBox.Value = StyleEditorForm.Clamp(Me.IconDistanceBox, .IconMargin)
+            Me.IconSizeBox.Value = StyleEditorForm.Clamp(Me.IconSizeBox, .IconSize)
+            Me.TextSpacingBox.Value = StyleEditorForm.Clamp(Me.TextSpacingBox, .TextSpacing)
             Me.ShadowColorPicker.SelectedColor = .ShadowColor
         End With
         m_bLoaded = True
@@ -143,11 +116,11 @@ Friend Class StyleEditorForm2
             If Me.TitleFontSizeBox.SelectedItem IsNot Nothing Then .TitleStyle.Size = CInt(Me.TitleFontSizeBox.SelectedItem)
             .TitleStyle.Forecolor = Me.TitleColorPicker.SelectedColor
             .TitleStyle.Backcolor = Me.BackColorPicker.SelectedColor
-            .TitleStyle.Effect = EffectOf(Me.TitleFontStyleSelector)
+            .TitleStyle.Effect = Me.TitleFontStyleSelector.Effect
             If Me.SubtitleFontCombo.Text.Trim <> String.Empty Then .SubtitleStyle.Family = Me.SubtitleFontCombo.Text.Trim
             If Me.SubtitleFontSizeBox.SelectedItem IsNot Nothing Then .SubtitleStyle.Size = CInt(Me.SubtitleFontSizeBox.SelectedItem)
             .SubtitleStyle.Forecolor = Me.SubtitleColorPicker.SelectedColor
-            .SubtitleStyle.Effect = EffectOf(Me.SubtitleFontStyleSelector)
+            .SubtitleStyle.Effect = Me.SubtitleFontStyleSelector.Effect
             If Me.EffectBox.SelectedItem IsNot Nothing Then .Effect = CType(Me.EffectBox.SelectedItem, BlockStyle.TitleEffect)
             If Me.TitleAntiAliasBox.SelectedItem IsNot Nothing Then .AntiAliasTitle = CType(Me.TitleAntiAliasBox.SelectedItem, BlockStyle.AntialiasMode)
             If Me.SubtitleAntiAliasBox.SelectedItem IsNot Nothing Then .AntiAliasSubtitle = CType(Me.SubtitleAntiAliasBox.SelectedItem, BlockStyle.AntialiasMode)
@@ -172,7 +145,7 @@ Friend Class StyleEditorForm2
     Private Sub RoundnessTrackBar_Scroll(sender As Object, e As EventArgs) Handles RoundnessTrackBar.Scroll
         If m_bRoundnessUpdating Then Return
         m_bRoundnessUpdating = True
-        Me.RoundnessBox.Value = Clamp(Me.RoundnessBox, Me.RoundnessTrackBar.Value)
+        Me.RoundnessBox.Value = StyleEditorForm.Clamp(Me.RoundnessBox, Me.RoundnessTrackBar.Value)
         m_bRoundnessUpdating = False
     End Sub
 
