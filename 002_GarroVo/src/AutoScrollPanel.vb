@@ -26,4 +26,10 @@ Friend Class AutoScrollPanel
     Private _PreventAutoScrollOnLostFocus As Boolean
     Public Property PreventAutoScroll() As Boolean
 
+    ''' <summary>With PreventAutoScroll, a child taking the focus leaves the panel scrolled where it is.</summary>
+    Protected Overrides Function ScrollToControl(ByVal activeControl As Control) As System.Drawing.Point
+        If Me.PreventAutoScroll Then Return Me.AutoScrollPosition
+        Return MyBase.ScrollToControl(activeControl)
+    End Function
+
 End Class

@@ -49,4 +49,13 @@ Friend Class CueBannerTextBox
         End Set
     End Property
 
+    ''' <summary>After the box paints itself, an empty box without focus shows the cue banner in its cue colour (grey when none is set).</summary>
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        MyBase.WndProc(m)
+        If m.Msg <> WM_PAINT OrElse Me.TextLength > 0 OrElse Me.Focused OrElse String.IsNullOrEmpty(Me._CueBannerText) Then Return
+        Using g As Graphics = Me.CreateGraphics()
+            TextRenderer.DrawText(g, Me._CueBannerText, Me.Font, Me.ClientRectangle, If(Me._CueBannerForeColor.IsEmpty, SystemColors.GrayText, Me._CueBannerForeColor), TextFormatFlags.Left Or TextFormatFlags.Top Or TextFormatFlags.NoPadding)
+        End Using
+    End Sub
+
 End Class

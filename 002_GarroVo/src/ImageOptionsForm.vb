@@ -79,6 +79,11 @@ Friend Class ImageOptionsForm
 			Me._chkMargin.Checked = (.OuterMargins.All >= 0)
 		End With
 		Me.pnlPreview.BackColor = m_tPreviewBackcolor
+		m_lstLinks = m_oSocial.GetLinks()
+		For iLink As Integer = m_lstLinks.Count - 1 To 0 Step -1
+			Me._pnlLinkContainer.Controls.Add(New TextBox With {.Dock = DockStyle.Top, .Tag = iLink})
+		Next
+		Me._chkNewWindow.Checked = m_lstLinks.Exists(Function(a) a(2) = "_blank")
 		ShowLinkView()
 		m_bLoaded = True
 	End Sub
@@ -88,9 +93,23 @@ Friend Class ImageOptionsForm
 		Me._lblLinkUrl.Font = New Font(Me._lblLinkUrl.Font, If(m_bViewURL, FontStyle.Bold, FontStyle.Regular))
 		Me._lblLinkTitles.Font = New Font(Me._lblLinkTitles.Font, If(m_bViewURL, FontStyle.Regular, FontStyle.Bold))
 		Me.pnlPreview.Visible = Not m_bViewURL
+		For Each oBox As TextBox In Me._pnlLinkContainer.Controls.OfType(Of TextBox)()
+			oBox.Text = m_lstLinks(CInt(oBox.Tag))(If(m_bViewURL, 0, 1))
+		Next
+	End Sub
+
+	''' <summary>The icons' links, each {address, title, target}; the boxes edit the addresses or the titles, as the view shows.</summary>
+	Private m_lstLinks As List(Of String())
+
+	''' <summary>Takes what the boxes show into the links.</summary>
+	Private Sub StoreLinks()
+		For Each oBox As TextBox In Me._pnlLinkContainer.Controls.OfType(Of TextBox)()
+			m_lstLinks(CInt(oBox.Tag))(If(m_bViewURL, 0, 1)) = oBox.Text.Trim
+		Next
 	End Sub
 
 	Private Sub LinkView_Click(sender As Object, e As EventArgs) Handles _lblLinkUrl.Click, _lblLinkTitles.Click
+		StoreLinks()
 		m_bViewURL = (sender Is Me._lblLinkUrl)
 		ShowLinkView()
 	End Sub
@@ -112,6 +131,8 @@ Friend Class ImageOptionsForm
 			.Roundness = Me._tkbRoundness.Value
 			.OuterMargins = New Padding(CInt(Me._nudMarginLeft.Value), CInt(Me._nudMarginTop.Value), CInt(Me._nudMarginRight.Value), CInt(Me._nudMarginBottom.Value))
 		End With
+		StoreLinks()
+		m_oSocial.SetLinks(m_lstLinks, Me._chkNewWindow.Checked)
 		Me.DialogResult = DialogResult.OK
 		Me.Close()
 	End Sub
@@ -119,6 +140,49 @@ Friend Class ImageOptionsForm
 	Private Sub lblEsc_MouseDown(sender As Object, e As MouseEventArgs) Handles lblEsc.MouseDown, picTitleClose.MouseDown
 		Me.DialogResult = DialogResult.Cancel
 		Me.Close()
+	End Sub
+
+End Class
+
+''' <summary>The links of the social bar's icons, as the bar dialog (ImageOptionsForm) edits them.</summary>
+Partial Friend Class ContentTransform
+
+	''' <summary>Each icon's link in their order: {address, title, target}; an icon without a link gives empty ones and its alt as title.</summary>
+	Friend Function GetLinks() As List(Of String())
+		Dim lstLinks As New List(Of String())
+		Dim oDoc As New HtmlAgilityPack.HtmlDocument
+		oDoc.LoadHtml(If(m_sPageHtml, String.Empty))
+		For Each oImg As HtmlAgilityPack.HtmlNode In If(oDoc.DocumentNode.SelectNodes("//img"), Enumerable.Empty(Of HtmlAgilityPack.HtmlNode)())
+			Dim oA As HtmlAgilityPack.HtmlNode = oImg.Ancestors("a").FirstOrDefault
+			Dim sAlt As String = oImg.GetAttributeValue("alt", String.Empty)
+			If oA Is Nothing Then lstLinks.Add({String.Empty, sAlt, String.Empty}) Else lstLinks.Add({oA.GetAttributeValue("href", String.Empty), oA.GetAttributeValue("title", sAlt), oA.GetAttributeValue("target", String.Empty)})
+		Next
+		Return lstLinks
+	End Function
+
+	''' <summary>Writes the links (as GetLinks gives them) round the icons; bNewWindow: they open in a new window.</summary>
+	Friend Sub SetLinks(ByVal lstLinks As List(Of String()), ByVal bNewWindow As Boolean)
+		Dim oDoc As New HtmlAgilityPack.HtmlDocument
+		oDoc.LoadHtml(If(m_sPageHtml, String.Empty))
+		Dim iLink As Integer = 0
+		For Each oImg As HtmlAgilityPack.HtmlNode In If(oDoc.DocumentNode.SelectNodes("//img"), Enumerable.Empty(Of HtmlAgilityPack.HtmlNode)())
+			If iLink >= lstLinks.Count Then Exit For
+			Dim oA As HtmlAgilityPack.HtmlNode = oImg.Ancestors("a").FirstOrDefault
+			If oA Is Nothing AndAlso lstLinks(iLink)(0) <> String.Empty Then
+				oA = oDoc.CreateElement("a")
+				oImg.ParentNode.ReplaceChild(oA, oImg)
+				oA.AppendChild(oImg)
+			End If
+			If oA IsNot Nothing Then
+				oA.SetAttributeValue("href", lstLinks(iLink)(0))
+				oA.SetAttributeValue("title", lstLinks(iLink)(1))
+				If bNewWindow Then oA.SetAttributeValue("target", "_blank") Else oA.Attributes.Remove("target")
+			End If
+			iLink += 1
+		Next
+		If Not String.IsNullOrEmpty(m_sPageHtml) Then m_sPageHtml = oDoc.DocumentNode.OuterHtml
+		_TargetBlank = bNewWindow
+		_HasChanged = True
 	End Sub
 
 End Class

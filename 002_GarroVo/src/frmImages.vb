@@ -379,6 +379,7 @@ Partial Class frmImages
         Me.chkNewWindow.Checked = oLink.TargetBlank
         Me.chkEmbed.Checked = m_oSrcHtmlImg.Embed
         Me.DestPanel.BackColor = m_tPreviewBackcolor
+        ShowImageLook()
         m_bLoaded = True
     End Sub
 
@@ -388,6 +389,8 @@ Partial Class frmImages
             m_oSrcHtmlImg.Title = Me.txtTitle.Text
             m_oSrcHtmlImg.CurrentModifyLink = Me.chkNewWindow.Checked
             m_oSrcHtmlImg.Embed = Me.chkEmbed.Checked
+            If m_oDstImage IsNot Nothing Then m_oSrcHtmlImg.SetImageFile(m_oDstImage)
+            m_oSrcHtmlImg.SetImageLook(New Size(CInt(Me.WidthInput.Value), CInt(Me.HeightInput.Value)), ReadImageStyle(), CInt(Me.RoundnessInput.Value), Me.SizeProportionalButton.Checked)
             m_oResult = m_oSrcHtmlImg
         Catch ex As Exception
             m_sError = ex.Message
@@ -403,5 +406,176 @@ Partial Class frmImages
     End Sub
 
 #End Region
+
+#Region "Size, border, margins and roundness"
+
+    ''' <summary>Shows the image's size, border, margins and roundness (its own style, else the document's image style).</summary>
+    Private Sub ShowImageLook()
+        For Each eStyle As BorderSettings.BorderLineStyle In {BorderSettings.BorderLineStyle.Hidden, BorderSettings.BorderLineStyle.Solid, BorderSettings.BorderLineStyle.Dotted, BorderSettings.BorderLineStyle.Dashed}
+            Me.BorderStyleCombo.Items.Add(New FontListItem(eStyle.ToString) With {.Tag = eStyle})
+        Next
+        Me.BorderStyleCombo.DropDownStyle = ComboBoxStyle.DropDownList
+        For Each oNud As NumericUpDown In {Me.BorderSizeInput, Me.MarginTopInput, Me.MarginLeftInput, Me.MarginBottomInput, Me.MarginRightInput, Me.RoundnessInput}
+            oNud.Maximum = 100
+        Next
+        Me.WidthInput.Maximum = 5000 : Me.HeightInput.Maximum = 5000
+        Me.RoundnessTrack.Minimum = 0 : Me.RoundnessTrack.Maximum = 100
+        Me.SizeProportionalButton.CheckOnClick = True
+        Dim tSize As Size = m_oSrcHtmlImg.ImageSize
+        m_iInitWdt = tSize.Width
+        m_snProportionalChangeRatio = If(tSize.Width > 0, CSng(tSize.Height / tSize.Width), 1.0F)
+        Me.WidthInput.Value = StyleEditorForm.Clamp(Me.WidthInput, tSize.Width)
+        Me.HeightInput.Value = StyleEditorForm.Clamp(Me.HeightInput, tSize.Height)
+        Me.SizeProportionalButton.Checked = m_oSrcHtmlImg.AspectLocked
+        Dim oStyle As BorderSettings2 = m_oSrcHtmlImg.ImageStyleOf(m_oImgStyle)
+        For Each oItem As FontListItem In Me.BorderStyleCombo.Items
+            If CType(oItem.Tag, BorderSettings.BorderLineStyle) = oStyle.BorderStyle Then Me.BorderStyleCombo.SelectedItem = oItem
+        Next
+        Me.BorderColorPicker.SelectedColor = oStyle.BorderColor
+        Me.BorderSizeInput.Value = StyleEditorForm.Clamp(Me.BorderSizeInput, oStyle.BorderSize)
+        Me.MarginTopInput.Value = StyleEditorForm.Clamp(Me.MarginTopInput, oStyle.Margins.Top)
+        Me.MarginLeftInput.Value = StyleEditorForm.Clamp(Me.MarginLeftInput, oStyle.Margins.Left)
+        Me.MarginBottomInput.Value = StyleEditorForm.Clamp(Me.MarginBottomInput, oStyle.Margins.Bottom)
+        Me.MarginRightInput.Value = StyleEditorForm.Clamp(Me.MarginRightInput, oStyle.Margins.Right)
+        Me.MarginCheckBox.Checked = (oStyle.Margins.All >= 0)
+        Me.RoundnessInput.Value = StyleEditorForm.Clamp(Me.RoundnessInput, m_oSrcHtmlImg.Roundness)
+        Me.RoundnessTrack.Value = CInt(Me.RoundnessInput.Value)
+    End Sub
+
+    ''' <summary>The border and margins as the controls set them.</summary>
+    Private Function ReadImageStyle() As BorderSettings2
+        Dim oStyle As New BorderSettings2
+        oStyle.CopyFrom(m_oImgStyle)
+        Dim oItem As FontListItem = TryCast(Me.BorderStyleCombo.SelectedItem, FontListItem)
+        If oItem IsNot Nothing Then oStyle.BorderStyle = CType(oItem.Tag, BorderSettings.BorderLineStyle)
+        oStyle.BorderColor = Me.BorderColorPicker.SelectedColor
+        oStyle.BorderSize = CInt(Me.BorderSizeInput.Value)
+        oStyle.Margins = New Padding(CInt(Me.MarginLeftInput.Value), CInt(Me.MarginTopInput.Value), CInt(Me.MarginRightInput.Value), CInt(Me.MarginBottomInput.Value))
+        Return oStyle
+    End Function
+
+    ''' <summary>With the size kept proportional, the width sets the height and the height the width.</summary>
+    Private Sub SizeInput_ValueChanged(sender As Object, e As EventArgs) Handles WidthInput.ValueChanged, HeightInput.ValueChanged
+        If Not m_bLoaded OrElse m_bSizeProportionalChanging OrElse Not Me.SizeProportionalButton.Checked OrElse m_snProportionalChangeRatio <= 0 Then Return
+        m_bSizeProportionalChanging = True
+        If sender Is Me.WidthInput Then
+            Me.HeightInput.Value = StyleEditorForm.Clamp(Me.HeightInput, CInt(Me.WidthInput.Value * CDec(m_snProportionalChangeRatio)))
+        Else
+            Me.WidthInput.Value = StyleEditorForm.Clamp(Me.WidthInput, CInt(Me.HeightInput.Value / CDec(m_snProportionalChangeRatio)))
+        End If
+        m_bSizeProportionalChanging = False
+    End Sub
+
+    ''' <summary>The ratio kept is the one the size has when keeping it is switched on.</summary>
+    Private Sub SizeProportionalButton_CheckedChanged(sender As Object, e As EventArgs) Handles SizeProportionalButton.CheckedChanged
+        If Me.SizeProportionalButton.Checked AndAlso Me.WidthInput.Value > 0 Then m_snProportionalChangeRatio = CSng(Me.HeightInput.Value / Me.WidthInput.Value)
+    End Sub
+
+    ''' <summary>With one margin for all sides, the top margin sets the others.</summary>
+    Private Sub MarginTopInput_ValueChanged(sender As Object, e As EventArgs) Handles MarginTopInput.ValueChanged, MarginCheckBox.CheckedChanged
+        If Not m_bLoaded OrElse Not Me.MarginCheckBox.Checked Then Return
+        Me.MarginLeftInput.Value = Me.MarginTopInput.Value
+        Me.MarginBottomInput.Value = Me.MarginTopInput.Value
+        Me.MarginRightInput.Value = Me.MarginTopInput.Value
+    End Sub
+
+    Private Sub RoundnessTrack_Scroll(sender As Object, e As EventArgs) Handles RoundnessTrack.Scroll
+        If m_bRoundnessUpdating Then Return
+        m_bRoundnessUpdating = True
+        Me.RoundnessInput.Value = StyleEditorForm.Clamp(Me.RoundnessInput, Me.RoundnessTrack.Value)
+        m_bRoundnessUpdating = False
+    End Sub
+
+    Private Sub RoundnessInput_ValueChanged(sender As Object, e As EventArgs) Handles RoundnessInput.ValueChanged
+        If m_bRoundnessUpdating OrElse Not m_bLoaded Then Return
+        m_bRoundnessUpdating = True
+        Me.RoundnessTrack.Value = Math.Max(Me.RoundnessTrack.Minimum, Math.Min(Me.RoundnessTrack.Maximum, CInt(Me.RoundnessInput.Value)))
+        m_bRoundnessUpdating = False
+    End Sub
+
+    ''' <summary>
+    ''' Another picture for the image, from a file or the library (the image source dialog), cut to
+    ''' a part when the user asks for the crop; it takes the picture's size and is written on OK.
+    ''' </summary>
+    Private Sub ImageLibraryButton_Click(sender As Object, e As EventArgs) Handles ImageLibraryButton.Click
+        Dim bCrop As Boolean
+        Dim oPicker As StockImagePickerForm = AppUtilities.ShowImageSourceDialog(Me, True, bCrop)
+        If oPicker.DialogResult <> DialogResult.OK Then Return
+        Dim eSource As ElementContent.SourceKind = oPicker.CurrentImageSource
+        Dim sPath As String = If(eSource = ElementContent.SourceKind.File, oPicker.SearchFileName, String.Empty)
+        Dim oImage As Image = If(eSource = ElementContent.SourceKind.File, AppUtilities.LoadImageFile(Me, sPath, True, False, True), AppUtilities.LoadLibraryImage(oPicker.LibraryId))
+        If oImage Is Nothing Then Return
+        If bCrop Then
+            Dim bCropped As Boolean
+            Using oCrop As frmImageCrop = AppUtilities.ShowCropDialog(Me, eSource, sPath, oPicker.LibraryId, New Rectangle(Point.Empty, oImage.Size), ElementContent.CropMode.Crop, bCropped)
+                If oCrop IsNot Nothing AndAlso bCropped Then oImage = DpiScaler.CopyImage(oCrop.Canvas.Image)
+            End Using
+        End If
+        m_oDstImage = oImage
+        m_oSrcHtmlImg.SourceType = eSource
+        m_oSrcHtmlImg.SourceLibraryId = If(eSource = ElementContent.SourceKind.File, 0, oPicker.LibraryId)
+        Me.DestPictureBox.Image = oImage
+        Me.lblSourcePath.Text = sPath
+        m_snProportionalChangeRatio = CSng(oImage.Height / Math.Max(1, oImage.Width))
+        m_bSizeProportionalChanging = True
+        Me.WidthInput.Value = StyleEditorForm.Clamp(Me.WidthInput, oImage.Width)
+        Me.HeightInput.Value = StyleEditorForm.Clamp(Me.HeightInput, oImage.Height)
+        m_bSizeProportionalChanging = False
+    End Sub
+
+#End Region
+
+End Class
+
+''' <summary>The image's size, border, margins and roundness, as the image dialog (frmImages) edits them.</summary>
+Partial Friend Class ElementContent
+
+    ''' <summary>Saves oPicture as a new PNG in the document's image folder, which the image then shows (its src).</summary>
+    Friend Sub SetImageFile(ByVal oPicture As Image)
+        Dim sFolder As String = If(String.IsNullOrEmpty(m_sImagePath), IO.Path.GetTempPath, m_sImagePath)
+        IO.Directory.CreateDirectory(sFolder)
+        Dim sFile As String = IO.Path.Combine(sFolder, System.Guid.NewGuid.ToString("N") & ".png")
+        oPicture.Save(sFile, System.Drawing.Imaging.ImageFormat.Png)
+        m_sImgFile = sFile
+        _HasChanged = True
+        If m_oImage IsNot Nothing Then m_oImage.SetAttribute("src", New Uri(sFile).AbsoluteUri)
+    End Sub
+
+    ''' <summary>The image's width and height as the page gives them.</summary>
+    Friend ReadOnly Property ImageSize As Size
+        Get
+            Return m_tSize
+        End Get
+    End Property
+
+    ''' <summary>The rounding of the image's corners, in per cent (its border-radius).</summary>
+    Friend ReadOnly Property Roundness As Integer
+        Get
+            If m_oImage Is Nothing Then Return m_iRoundness
+            Return CInt(Val(NewsletterEditor.CssValue(If(m_oImage.Style, String.Empty), "border-radius")))
+        End Get
+    End Property
+
+    ''' <summary>The image's border and margins from its CSS; an image without either takes a copy of oDefault.</summary>
+    Friend Function ImageStyleOf(ByVal oDefault As BorderSettings2) As BorderSettings2
+        Dim oStyle As New BorderSettings2
+        oStyle.CopyFrom(If(_Style, oDefault))
+        Dim sCss As String = If(m_oImage Is Nothing, String.Empty, If(m_oImage.Style, String.Empty))
+        If NewsletterEditor.CssValue(sCss, "border") <> String.Empty OrElse NewsletterEditor.CssValue(sCss, "padding") <> String.Empty Then oStyle.ImageStyle = sCss
+        Return oStyle
+    End Function
+
+    ''' <summary>Writes the size, border, margins, roundness and the aspect lock into the image on the page, which Html then gives back.</summary>
+    Friend Sub SetImageLook(ByVal tSize As Size, ByVal oStyle As BorderSettings2, ByVal iRoundness As Integer, ByVal bAspectLocked As Boolean)
+        m_tSize = tSize
+        _Style = oStyle
+        m_iRoundness = iRoundness
+        m_bAspectLocked = bAspectLocked
+        _HasChanged = True
+        If m_oImage Is Nothing Then Return
+        m_oImage.SetAttribute("width", CStr(tSize.Width))
+        m_oImage.SetAttribute("height", CStr(tSize.Height))
+        m_oImage.Style = ReplaceCss(If(m_oImage.Style, String.Empty), {"border", "padding", "border-radius", "background-color"}, oStyle.ImageText & If(iRoundness > 0, "border-radius:" & CStr(iRoundness) & "%;", String.Empty))
+    End Sub
 
 End Class

@@ -11,7 +11,7 @@ Imports GarroVo
 Public Class DialogTests
 
     ''' <summary>Shows frm modally, runs act once it is up, and closes it if act left it open.</summary>
-    Private Shared Function Run(ByVal frm As Form, ByVal act As Action) As DialogResult
+    Friend Shared Function Run(ByVal frm As Form, ByVal act As Action) As DialogResult
         Using tmr As New Timer With {.Interval = 50}
             AddHandler tmr.Tick, Sub()
                                      tmr.Stop()
@@ -27,16 +27,16 @@ Public Class DialogTests
     End Function
 
     ''' <summary>A click on one of the dialog's label buttons (OK, Esc).</summary>
-    Private Shared Sub Press(ByVal c As Control, Optional ByVal x As Integer = 1, Optional ByVal y As Integer = 1)
+    Friend Shared Sub Press(ByVal c As Control, Optional ByVal x As Integer = 1, Optional ByVal y As Integer = 1)
         GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
     ''' <summary>A click on c (a button, a label or an option).</summary>
-    Private Shared Sub Click(ByVal c As Control)
+    Friend Shared Sub Click(ByVal c As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
-    Private Shared Function NewDocument() As NewsletterEditor
+    Friend Shared Function NewDocument() As NewsletterEditor
         Return New NewsletterEditor(Nothing, NewsletterEditor.GetDefaultCanvasWidth(), NewsletterEditor.GetDefaultCanvasHeight(), NewsletterEditor.GetDefaultCanvasVariance(), True)
     End Function
 
