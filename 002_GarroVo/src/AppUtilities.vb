@@ -1459,11 +1459,11 @@ Friend Module AppUtilities
   End Property
 
   ''' <summary>
-  ''' The ratio of the current dpi to 96: 1.5 at 144 dpi.
+  ''' The dpi that the add-ins' Icon16 takes (its snDpi) to scale their icons: 144 at 144 dpi.
   ''' </summary>
   Public ReadOnly Property IconScale As Single
     Get
-      Return CurrentDpi / DPI_DESIGN
+      Return CurrentDpi
     End Get
   End Property
 
@@ -1471,7 +1471,7 @@ Friend Module AppUtilities
   ''' A length given at 96 dpi in pixels of the current screen.
   ''' </summary>
   Public Function ScaleDpi(ByVal snValue As Single) As Single
-    Return snValue * IconScale
+    Return snValue * CurrentDpi / DPI_DESIGN
   End Function
 
   Public Sub RefreshDpiResources()
