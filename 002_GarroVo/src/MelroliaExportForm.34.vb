@@ -349,4 +349,11 @@ Partial Friend Class MelroliaExportForm
         m_bShowingWelcome = False
         m_frmWelcome = Nothing
     End Sub
+
+    ''' <summary>
+    ''' The welcome window closes with the editor (its owner).
+    ''' </summary>
+    Private Sub CloseWelcomeWithEditor(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        If m_frmWelcome IsNot Nothing Then m_frmWelcome.Close()
+    End Sub
 End Class

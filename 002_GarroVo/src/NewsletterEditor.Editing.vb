@@ -593,7 +593,7 @@ Partial Friend Class NewsletterEditor
     ''' <summary>The format of the selected text, as the toolbar shows it.</summary>
     Public ReadOnly Property kvg() As TextFormatState
         Get
-            Dim oState As New TextFormatState
+            Dim oState As New TextFormatState With {.FontFamily = String.Empty}
             If Page Is Nothing Then Return oState
             Dim oDoc As mshtml.IHTMLDocument2 = TryCast(Page.DomDocument, mshtml.IHTMLDocument2)
             If oDoc Is Nothing Then Return oState

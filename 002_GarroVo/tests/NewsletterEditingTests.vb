@@ -74,4 +74,9 @@ Public Class NewsletterEditingTests
         Assert.Equal(String.Empty, oDoc.SelectedElementId)
     End Sub
 
+    <Fact>
+    Public Sub FormatWithoutPageHasAnEmptyFontName()
+        Assert.Equal(String.Empty, NewDocument().kvg.FontFamily)
+    End Sub
+
 End Class
