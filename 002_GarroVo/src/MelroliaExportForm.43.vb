@@ -51,10 +51,10 @@ Partial Friend Class MelroliaExportForm
 				Dim sNextId As String = String.Empty
 				Dim sPreviousId As String = String.Empty
 				Dim iIndex As Integer = Document.Blocks.IndexOfId(sBlockId)
-				If iIndex > 0 Then
+				If iIndex > 1 Then
 					sPreviousId = Document.Blocks(iIndex - 1).Id
 				End If
-				If iIndex < Document.Blocks.Count - 1 Then
+				If iIndex > 0 AndAlso iIndex < Document.Blocks.Count Then
 					sNextId = Document.Blocks(iIndex + 1).Id
 				End If
 				ApplyStyle(StringTable.GetString("", 59899), ContentEvents.ChangeKind.BlockDelete, oBlock.Content, False, sNextId, abComposits, sPreviousId, "", False, Nothing, 0)

@@ -183,7 +183,7 @@ Partial Friend Class MelroliaExportForm
                     CommitPendingTextEdit()
                     If p_sInstanceId = String.Empty AndAlso p_sNextBlockId = String.Empty Then
                         Dim nextBlock As HtmlBlock = Document.CurrentBlock
-                        If nextBlock Is Nothing AndAlso Document.Blocks.Count Then nextBlock = Document.Blocks.Item(Document.Blocks.Count - 1)
+                        If nextBlock Is Nothing AndAlso Document.Blocks.Count Then nextBlock = Document.Blocks.Item(Document.Blocks.Count)
                         If Not nextBlock Is Nothing Then p_sNextBlockId = nextBlock.Id
                     End If
 
@@ -334,7 +334,7 @@ Partial Friend Class MelroliaExportForm
                         ApplyStyle(StringTable.GetString("", 61878), ContentEvents.ChangeKind.BlockAdd, elBlock.Id, False, "", abCustomBlock, "", "", False, Nothing, 0)
                         Dim previousInstanceIndex As Integer = Document.Blocks.FindIndex(elBlock.Id)
                         Dim isNextBlockId As String = String.Empty
-                        If previousInstanceIndex > 0 Then isNextBlockId = Document.Blocks.Item(previousInstanceIndex - 1).Id
+                        If previousInstanceIndex > 1 Then isNextBlockId = Document.Blocks.Item(previousInstanceIndex - 1).Id
                         ApplyStyle(StringTable.GetString("", 61878), ContentEvents.ChangeKind.BlockAdd, elBlock.Markup, True, isNextBlockId, abNewsletter, "", "", False, Nothing, 0)
                     End If
 

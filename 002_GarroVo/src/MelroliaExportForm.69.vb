@@ -190,7 +190,7 @@ Partial Friend Class MelroliaExportForm
                     HandleWindowRefresh(m_iLastEditedBlock, True)
 
                     Do While Document.Blocks.Count <> 0
-                        Document.Blocks.fue(Document.Blocks.Item(0).Id, Document.Composits)
+                        Document.Blocks.fue(Document.Blocks.Item(1).Id, Document.Composits)
                     Loop
 
                     Me.m_oAsyncSave = New AsyncSaveJob(AsyncSaveJob.JobType.FactoryBlockAdd, Document.glv(m_iLastEditedBlock))

@@ -252,7 +252,7 @@ lReset:
             If sBeforeID = String.Empty Then
                If Document.Blocks.Count <> 0 Then
                   '"after" is the first block
-                  sAfterID = Document.Blocks(0).Id
+                  sAfterID = Document.Blocks(1).Id
 
                End If
             End If
