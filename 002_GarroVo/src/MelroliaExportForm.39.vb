@@ -144,6 +144,7 @@ Partial Friend Class MelroliaExportForm
 
                             End If
                             Me.m_oElmDragMove = eTarget
+                            Me.m_iBlockMoveSourceIndex = Document.Blocks.IndexOfId(eTarget.Id)
                             Me.CurrentEditMode = StyleModel.EditAction.BlockDrag
 
                             Me.m_eLibraryOperation = LibraryOperation.BlockMove
