@@ -299,4 +299,44 @@ Partial Friend Class TemplateSelectionForm
 
 #End Region
 
+#Region " SYNC "
+
+    ''' <summary>A click on Sync downloads the templates that the editor's check found new (SyncWorker).</summary>
+    Private Sub SyncLabel_Click(sender As Object, e As EventArgs) Handles SyncLabel.Click
+        If m_bIsSyncyng Then Return
+        m_bIsSyncyng = True
+        Me.WaitPicture.Visible = True
+        Me.SyncWorker.RunWorkerAsync()
+    End Sub
+
+    ''' <summary>
+    ''' Downloads the service's template index and each template file that it names (guid.xml)
+    ''' into the template resources; the index becomes their library (library.xml).
+    ''' </summary>
+    Private Sub SyncWorker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles SyncWorker.DoWork
+        Using oClient As New Net.WebClient() With {.Proxy = AppUtilities.DefaultProxy}, oIndex As New DataSet
+            Using oStream As New IO.MemoryStream(oClient.DownloadData(AppUtilities.GetBackendUrl(AppUtilities.IdentifierKind.index, "")))
+                oIndex.ReadXml(oStream)
+            End Using
+            m_iTotProgress = oIndex.Tables(0).Rows.Count
+            m_iCurrentProgress = 0
+            For Each oRow As DataRow In oIndex.Tables(0).Rows
+                Dim sFile As String = CStr(oRow("Guid")) & ".xml"
+                oClient.DownloadFile(AppUtilities.GetBackendUrl(AppUtilities.IdentifierKind.file, sFile), IO.Path.Combine(AppUtilities.TemplateResourcesPath, sFile))
+                m_iCurrentProgress += 1
+            Next
+            oIndex.WriteXml(IO.Path.Combine(AppUtilities.TemplateResourcesPath, "library.xml"), XmlWriteMode.WriteSchema)
+            AppUtilities.glb_TemplateLibrary = oIndex.Copy()
+        End Using
+    End Sub
+
+    Private Sub SyncWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles SyncWorker.RunWorkerCompleted
+        m_bIsSyncyng = False
+        If e.Error IsNot Nothing Then AppUtilities.LogError(e.Error, "SyncWorker_RunWorkerCompleted()", "", False) Else m_tBackground.bOutNeedsSyncing = False
+        Me.WaitPicture.Visible = False
+        ShowGallery()
+    End Sub
+
+#End Region
+
 End Class
