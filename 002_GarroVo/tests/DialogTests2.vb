@@ -195,4 +195,17 @@ Public Class DialogTests2
         Assert.Equal(Padding.Empty, oDefault.Margins)
     End Sub
 
+    <Fact>
+    Public Sub AboutBoxShowsTheVersionAndClosesWithOk()
+        Using frm As New HelpDialogForm()
+            Dim sLabel As String = Nothing
+            Dim eResult As DialogResult = Run(frm, Sub()
+                                                       sLabel = frm.Label1.Text
+                                                       Press(frm.lblOk)
+                                                   End Sub)
+            Assert.Equal(DialogResult.OK, eResult)
+            Assert.EndsWith(GetType(HelpDialogForm).Assembly.GetName().Version.ToString(3), sLabel)
+        End Using
+    End Sub
+
 End Class
