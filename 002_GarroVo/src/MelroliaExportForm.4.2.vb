@@ -155,13 +155,16 @@ Partial Friend Class MelroliaExportForm
     End Function
 
     ''' <summary>
-    ''' The menu under the Open button: Open... and the recent files.
+    ''' The menu under the Open button: Open..., open from the cloud and the recent files.
     ''' </summary>
     Private Sub ShowOpenMenu(ByVal oPanel As Panel, ByVal e As MouseEventArgs) Handles MenuOpenPanel.MouseDown
         PageContextMenu.Items.Clear()
         Dim oItem As ToolStripItem = PageContextMenu.Items.Add(StringFormatter.Format("MenuOpenFile"))
         oItem.Tag = String.Empty
         AddHandler oItem.Click, AddressOf OnOpenMenuItemClick
+        oItem = PageContextMenu.Items.Add(StringFormatter.Format("MenuOpenCloud"))
+        oItem.Tag = CInt(FileBrowserForm.DialogMode.Open)
+        AddHandler oItem.Click, AddressOf ApplyMenuChoiceClick
         For Each sFile As String In RecentFiles()
             oItem = PageContextMenu.Items.Add(IO.Path.GetFileNameWithoutExtension(sFile))
             oItem.ToolTipText = sFile
@@ -178,7 +181,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
     ''' <summary>
-    ''' The menu under the Save button: Save and Save As, handled as the tool menu handles them.
+    ''' The menu under the Save button: Save and Save As, handled as the tool menu handles them, and save to the cloud.
     ''' </summary>
     Private Sub ShowSaveMenu(ByVal oPanel As Panel, ByVal e As MouseEventArgs) Handles MenuSavePanel.MouseDown
         PageContextMenu.Items.Clear()
@@ -188,6 +191,9 @@ Partial Friend Class MelroliaExportForm
         Dim oSaveAs As ToolStripItem = PageContextMenu.Items.Add(StringFormatter.Format("MenuSaveAs"))
         oSaveAs.Tag = 1
         AddHandler oSaveAs.Click, AddressOf HandleToolMenuClick
+        Dim oSaveCloud As ToolStripItem = PageContextMenu.Items.Add(StringFormatter.Format("MenuSaveCloud"))
+        oSaveCloud.Tag = CInt(FileBrowserForm.DialogMode.Save)
+        AddHandler oSaveCloud.Click, AddressOf ApplyMenuChoiceClick
         ShowPanelMenu(oPanel)
     End Sub
 

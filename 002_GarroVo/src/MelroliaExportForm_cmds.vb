@@ -617,4 +617,13 @@ Partial Class MelroliaExportForm
         End Try
     End Sub
 
+    ' The form previews the keys (KeyPreview): its key down and key up events hand them to the two handlers above.
+    Private Sub OnPreviewKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
+        HandleShortcutKey(e.KeyCode, e.KeyValue, e.Alt, e.Control, e.Shift, e.Handled)
+    End Sub
+
+    Private Sub OnPreviewKeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyUp
+        HandleDragMoveKey(e.KeyCode, e.KeyValue, e.Alt, e.Control, e.Shift, e.Handled)
+    End Sub
+
 End Class
