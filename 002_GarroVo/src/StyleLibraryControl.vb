@@ -65,6 +65,11 @@ Friend Class ElementTypes
         ''' </summary>
         Public ResetCursor As Boolean
 
+        ''' <summary>A click on the area of kind eArea.</summary>
+        Public Sub New(ByVal eArea As ElementKind)
+            Me.m_eArea = eArea
+        End Sub
+
         Public ReadOnly Property Area As ElementKind
             Get
                 Return Me.m_eArea

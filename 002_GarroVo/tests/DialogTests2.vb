@@ -208,4 +208,18 @@ Public Class DialogTests2
         End Using
     End Sub
 
+    <Fact>
+    Public Sub StylePanelAndLibraryTabsNameTheKindClicked()
+        Dim eStyle, eLibrary As ElementTypes.ElementKind
+        Using oStyles As New ElementTypes With {.kjb = ElementTypes.HeaderKind.Style, .Size = New Size(188, 310)},
+              oLibraries As New ElementTypes With {.kjb = ElementTypes.HeaderKind.Library, .Size = New Size(300, 48)}
+            AddHandler oStyles.StyleClick, Sub(s, e) eStyle = e.Area
+            AddHandler oLibraries.ButtonClick, Sub(s, e) eLibrary = e.Area
+            Dim oClick As Reflection.MethodInfo = GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            oClick.Invoke(oStyles, {New MouseEventArgs(MouseButtons.Left, 1, 10, 100, 0)})
+            oClick.Invoke(oLibraries, {New MouseEventArgs(MouseButtons.Left, 1, 130, 10, 0)})
+        End Using
+        Assert.Equal({ElementTypes.ElementKind.Cell, ElementTypes.ElementKind.Button}, {eStyle, eLibrary})
+    End Sub
+
 End Class
