@@ -1608,7 +1608,7 @@ Friend Module AppUtilities
   Public ReadOnly HighlightColor As Color = Color.FromArgb(244, 114, 0)
   Public ReadOnly HighlightFadeColor As Color = Color.FromArgb(255, 200, 150)
   Public ReadOnly HoverColor As Color = Color.FromArgb(229, 241, 251)
-  Public ReadOnly MenuBackColor As Color = Color.FromArgb(250, 250, 250)
+  Public ReadOnly MenuBackColor As Color = Color.FromArgb(51, 51, 51)
   Public ReadOnly clrMelroliaMenuBack As Color = MenuBackColor
   Public ReadOnly STYLEMENU_BACKGROUNDCOLOUR As Color = Color.FromArgb(245, 245, 245)
   Public ReadOnly TOOL_INTERFACE_COLOUR As Color = Color.FromArgb(240, 240, 240)
