@@ -115,7 +115,7 @@ Partial Friend Class MelroliaExportForm
         Try
             Dim plug As msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum = LocaleSettings.InstallFolder
             Dim b_ribbonChanged As Boolean = LocaleSettings.IsRightToLeft
-            Using ddd As New ProgressForm(Me)
+            Using ddd As New PreferencesForm()
                 Dim b_OnlyLanguageChanged As Boolean = True
                 Dim b_stayInDesignDialog As Boolean = True
                 Dim uiGoToSettings As Integer = 0

@@ -35,6 +35,10 @@ Partial Class PreferencesForm
         Me.SelectedBlockPicture.BackColor = ColorOf(NewPrefs.BlockColor)
         Me.SelectedCellPicture.BackColor = ColorOf(NewPrefs.CellColor)
         Me.SelectedContentsPicture.BackColor = ColorOf(NewPrefs.ContentsColor)
+        For Each eLang As msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum In [Enum].GetValues(GetType(msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum))
+            Me.LanguageCombo.Items.Add(eLang)
+        Next
+        Me.LanguageCombo.SelectedItem = LocaleSettings.InstallFolder
     End Sub
 
     ''' <summary>A click on a colour opens the colours to choose from.</summary>
@@ -56,7 +60,9 @@ Partial Class PreferencesForm
         If oTarget IsNot Nothing Then oTarget.BackColor = ColorOf(eTheme)
     End Sub
 
+    ''' <summary>OK: the language chosen becomes the interface language (its opener, ChangeLanguage, refreshes the panels).</summary>
     Private Sub lblOk_MouseDown(sender As Object, e As MouseEventArgs) Handles lblOk.MouseDown
+        If Me.LanguageCombo.SelectedItem IsNot Nothing Then LocaleSettings.InstallFolder = CType(Me.LanguageCombo.SelectedItem, msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum)
         Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub

@@ -355,4 +355,20 @@ Public Class DialogTests
         Assert.Equal(NewsletterEditor.ThemeColor.Jaffa, oPrefs.BlockColor)
     End Sub
 
+    <Fact>
+    Public Sub PreferencesOpenedByChangeLanguageSetTheLanguageChosenOnOk()
+        Dim eWas = LocaleSettings.InstallFolder
+        Try
+            Using frm As New PreferencesForm()
+                Run(frm, Sub()
+                             frm.LanguageCombo.SelectedItem = msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.German
+                             Press(frm.lblOk)
+                         End Sub)
+            End Using
+            Assert.Equal(msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.German, LocaleSettings.InstallFolder)
+        Finally
+            LocaleSettings.InstallFolder = eWas
+        End Try
+    End Sub
+
 End Class
