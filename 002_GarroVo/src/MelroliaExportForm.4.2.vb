@@ -155,7 +155,7 @@ Partial Friend Class MelroliaExportForm
     End Function
 
     ''' <summary>
-    ''' The menu under the Open button: Open..., open from the cloud and the recent files.
+    ''' The menu under the Open button: Open..., open from the cloud, the recent files and the program's folders (HandleOpenMenuClick).
     ''' </summary>
     Private Sub ShowOpenMenu(ByVal oPanel As Panel, ByVal e As MouseEventArgs) Handles MenuOpenPanel.MouseDown
         PageContextMenu.Items.Clear()
@@ -170,6 +170,12 @@ Partial Friend Class MelroliaExportForm
             oItem.ToolTipText = sFile
             oItem.Tag = sFile
             AddHandler oItem.Click, AddressOf OnOpenMenuItemClick
+        Next
+        ' The program's folders (documents, templates, work, program), a file of the work folder and the document's editor version.
+        For iFolder As Integer = 1 To 6
+            oItem = PageContextMenu.Items.Add(StringFormatter.Format("MenuOpenFolder" & iFolder))
+            oItem.Tag = iFolder
+            AddHandler oItem.Click, AddressOf HandleOpenMenuClick
         Next
         ShowPanelMenu(oPanel)
     End Sub
