@@ -222,4 +222,30 @@ Public Class DialogTests2
         Assert.Equal({ElementTypes.ElementKind.Cell, ElementTypes.ElementKind.Button}, {eStyle, eLibrary})
     End Sub
 
+    <Fact>
+    Public Sub WelcomeLanguageMenuSetsTheLanguageAndHideReachesTheStartSetting()
+        Dim eWas = LocaleSettings.InstallFolder
+        Dim oHideWas As Object = AppUtilities.GetSetting(StringTable.GetText("", 61109), Nothing)
+        Try
+            Using frm As New LanguageDialog()
+                Dim bMenuOpen As Boolean, sShown As String = Nothing
+                Run(frm, Sub()
+                             Click(frm.LanguageNameLabel)
+                             bMenuOpen = frm.cmsLang.Visible
+                             frm.cmsLang.Items.Cast(Of ToolStripMenuItem)().First(Function(i) i.Text = "Hebrew").PerformClick()
+                             sShown = frm.LanguageNameLabel.Text & "|" & frm.RightToLeft.ToString
+                             frm.chkHide.Checked = True
+                             Press(frm.lblOk)
+                         End Sub)
+                Assert.True(bMenuOpen)
+                Assert.Equal("Hebrew|Yes", sShown)
+            End Using
+            Assert.Equal(msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum.Hebrew, LocaleSettings.InstallFolder)
+            Assert.True(AppUtilities.GetSetting(StringTable.GetText("", 61109), False))
+        Finally
+            LocaleSettings.InstallFolder = eWas
+            AppUtilities.SaveSetting(StringTable.GetText("", 61109), oHideWas)
+        End Try
+    End Sub
+
 End Class
