@@ -339,6 +339,7 @@ Partial Friend Class MelroliaExportForm
             Return
         End If
         m_bWelcomeInitRtl = LocaleSettings.IsRightToLeft
+        m_eWelcomeInitLang = LocaleSettings.InstallFolder
         m_frmWelcome = New LanguageDialog()
         AddHandler m_frmWelcome.FormClosed, AddressOf OnWelcomeClosed
         m_bShowingWelcome = True
@@ -348,6 +349,8 @@ Partial Friend Class MelroliaExportForm
     Private Sub OnWelcomeClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
         m_bShowingWelcome = False
         m_frmWelcome = Nothing
+        ' A language chosen in the welcome window is taken over by the panels, as ChangeLanguage does.
+        If m_eWelcomeInitLang <> LocaleSettings.InstallFolder Then RefreshPanelState(m_bWelcomeInitRtl <> LocaleSettings.IsRightToLeft)
     End Sub
 
     ''' <summary>
