@@ -19,7 +19,7 @@ Public Class ExportTests
         Using oBitmap As New Bitmap(40, 30)
             oBitmap.Save(sImage, System.Drawing.Imaging.ImageFormat.Png)
         End Using
-        m_oDoc = New NewsletterEditor(Nothing, NewsletterEditor.GetDefaultCanvasWidth(), NewsletterEditor.GetDefaultCanvasHeight(), NewsletterEditor.GetDefaultCanvasVariance(), True)
+        m_oDoc = DialogTests.NewDocument()
         m_oDoc.Title = "Spring news"
         m_oDoc.Blocks.Add(New HtmlBlock("b1", "<table id=""b1""><tr><td><h1>Spring</h1><img src=""" & New Uri(sImage).AbsoluteUri & """>" &
                                               "<a href=""https://example.com/sale"">Sale</a> <a href=""http://"">Shop</a></td></tr></table>"), "", "")

@@ -7,8 +7,9 @@ Imports GarroVo
 ''' </summary>
 Public Class NewsletterBlocksTests
 
-    Private Shared Function DocumentWith(ByVal sBlockHtml As String) As NewsletterEditor
-        Dim oDoc As New NewsletterEditor(Nothing, NewsletterEditor.GetDefaultCanvasWidth(), NewsletterEditor.GetDefaultCanvasHeight(), NewsletterEditor.GetDefaultCanvasVariance(), True)
+    ''' <summary>A document of one block b1 with the HTML sBlockHtml.</summary>
+    Friend Shared Function DocumentWith(ByVal sBlockHtml As String) As NewsletterEditor
+        Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         oDoc.Blocks.Add(New HtmlBlock("b1", sBlockHtml), "", "")
         Return oDoc
     End Function

@@ -11,10 +11,6 @@ Imports GarroVo
 ''' </summary>
 Public Class NewsletterDocumentTests
 
-    Private Shared Function NewDocument() As NewsletterEditor
-        Return New NewsletterEditor(Nothing, NewsletterEditor.GetDefaultCanvasWidth(), NewsletterEditor.GetDefaultCanvasHeight(), NewsletterEditor.GetDefaultCanvasVariance(), True)
-    End Function
-
     Private Shared Function Reload(ByVal abPayload As Byte()) As NewsletterEditor
         Dim sError As String = Nothing
         Dim oLoaded As NewsletterEditor = NewsletterEditor.ghw(abPayload, Nothing, False, sError, False)
@@ -24,7 +20,7 @@ Public Class NewsletterDocumentTests
 
     <Fact>
     Public Sub SavedNewsletterLoadsBackWithItsBlocksAndPageProperties()
-        Dim oDoc As NewsletterEditor = NewDocument()
+        Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         oDoc.Blocks.Add(New HtmlBlock("b1", "<table id=""b1""><tr><td>First</td></tr></table>"), "", "")
         oDoc.Blocks.Add(New HtmlBlock("b2", "<table id=""b2""><tr><td id=""c2"">Second</td></tr></table>"), "", "b1")
         oDoc.Blocks("b2").Locked = True
@@ -59,7 +55,7 @@ Public Class NewsletterDocumentTests
         Dim sImage As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".png")
         File.WriteAllBytes(sImage, New Byte() {1, 2, 3, 4})
         Dim sSource As String = New Uri(sImage).AbsoluteUri
-        Dim oDoc As NewsletterEditor = NewDocument()
+        Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         oDoc.Blocks.Add(New HtmlBlock("b1", "<table id=""b1""><tr><td><img src=""" & sSource & """></td></tr></table>"), "", "")
         oDoc.ktz = True
 
@@ -89,7 +85,7 @@ Public Class NewsletterDocumentTests
 
     <Fact>
     Public Sub ExportHtmlHoldsThePageContentWithoutEditorMarkup()
-        Dim oDoc As NewsletterEditor = NewDocument()
+        Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         oDoc.Blocks.Add(New HtmlBlock("b1", "<table id=""b1"" class=""mle-selected news"" data-mle-state=""1""><tr><td contenteditable=""true"">Hello readers<div data-mle-editor=""drop"">DROP HERE</div><a href=""#viewonline"">online</a></td></tr></table>"), "", "")
         oDoc.Title = "Issue 7"
         oDoc.BodyWidth = 580
@@ -113,7 +109,7 @@ Public Class NewsletterDocumentTests
 
     <Fact>
     Public Sub ImageDestinationHandlerRedirectsOrCancelsTheExport()
-        Dim oDoc As NewsletterEditor = NewDocument()
+        Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         oDoc.Blocks.Add(New HtmlBlock("b1", "<table id=""b1""><tr><td><img src=""file:///tmp/pic.png""><img src=""https://example.org/x.png""></td></tr></table>"), "", "")
         Dim iCalls As Integer = 0
         Dim bCancel As Boolean = False

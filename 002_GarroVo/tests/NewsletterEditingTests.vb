@@ -8,10 +8,6 @@ Imports GarroVo
 ''' </summary>
 Public Class NewsletterEditingTests
 
-    Private Shared Function NewDocument() As NewsletterEditor
-        Return New NewsletterEditor(Nothing, NewsletterEditor.GetDefaultCanvasWidth(), NewsletterEditor.GetDefaultCanvasHeight(), NewsletterEditor.GetDefaultCanvasVariance(), True)
-    End Function
-
     <Fact>
     Public Sub LinksWithoutUsableAddressAreInvalid()
         Assert.False(NewsletterEditor.HasInvalidLinks("<p><a href=""https://example.com/a"">x</a> <a href=""mailto:me@example.com"">m</a> <a href=""[unsubscribe]"">u</a> <a name=""top""></a></p>"))
@@ -45,7 +41,7 @@ Public Class NewsletterEditingTests
 
     <Fact>
     Public Sub CellContentsShiftWithinTheBlockGridOnly()
-        Dim oDoc As NewsletterEditor = NewDocument()
+        Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         Dim oBlock As HtmlBlock = oDoc.Blocks.Add("<table id=""b1""><tr><td id=""c1"">Alpha</td><td id=""c2"">Beta</td></tr></table>", "", "")
         Assert.False(oDoc.canShiftLeft("c1"))
         Assert.False(oDoc.canShiftUp("c1"))
@@ -64,7 +60,7 @@ Public Class NewsletterEditingTests
 
     <Fact>
     Public Sub WithoutAPageTheEditingMembersDoNothing()
-        Dim oDoc As NewsletterEditor = NewDocument()
+        Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         oDoc.SelectElement(Nothing, False, False)
         oDoc.ClearSelection(False, False, NewsletterEditor.StyleOption.None)
         Assert.Equal(NewsletterEditor.StyleOption.None, oDoc.GetSelectionType(True))
@@ -76,7 +72,7 @@ Public Class NewsletterEditingTests
 
     <Fact>
     Public Sub FormatWithoutPageHasAnEmptyFontName()
-        Assert.Equal(String.Empty, NewDocument().kvg.FontFamily)
+        Assert.Equal(String.Empty, DialogTests.NewDocument().kvg.FontFamily)
     End Sub
 
 End Class

@@ -8,15 +8,9 @@ Imports GarroVo
 ''' </summary>
 Public Class NewsletterMoreTests
 
-    Private Shared Function DocumentWith(ByVal sBlockHtml As String) As NewsletterEditor
-        Dim oDoc As New NewsletterEditor(Nothing, NewsletterEditor.GetDefaultCanvasWidth(), NewsletterEditor.GetDefaultCanvasHeight(), NewsletterEditor.GetDefaultCanvasVariance(), True)
-        oDoc.Blocks.Add(New HtmlBlock("b1", sBlockHtml), "", "")
-        Return oDoc
-    End Function
-
     <Fact>
     Public Sub BodyResizeUndoBytesPutTheDocumentBack()
-        Dim oDoc As NewsletterEditor = DocumentWith("<table id=""b1""><tr><td id=""c1"">Hello</td></tr></table>")
+        Dim oDoc As NewsletterEditor = NewsletterBlocksTests.DocumentWith("<table id=""b1""><tr><td id=""c1"">Hello</td></tr></table>")
         oDoc.SetBodyWidth(640)
         Dim abUndo As Byte() = oDoc.GetBodyWidthValue(False, True)
         oDoc.SetBodyWidth(500)
@@ -28,7 +22,7 @@ Public Class NewsletterMoreTests
 
     <Fact>
     Public Sub BlockAddFitsOnlyTheImagesThatFollowTheirCell()
-        Dim oDoc As NewsletterEditor = DocumentWith("<table id=""b1""><tr><td id=""c1"">" &
+        Dim oDoc As NewsletterEditor = NewsletterBlocksTests.DocumentWith("<table id=""b1""><tr><td id=""c1"">" &
             "<img id=""i1"" data-kind=""image"" data-percent=""50"" src=""a.png"" width=""100"">" &
             "<img id=""i2"" data-kind=""image"" src=""b.png"" width=""80""></td></tr></table>")
         Assert.Equal({"i1"}, oDoc.GetBlockImages().ToArray())

@@ -8,7 +8,7 @@ Imports GarroVo
 Public Class NewsletterRegistrationTests
 
     Private Shared Function DocumentWith(ByVal ParamArray aoBlocks As HtmlBlock()) As NewsletterEditor
-        Dim oDoc As New NewsletterEditor(Nothing, NewsletterEditor.GetDefaultCanvasWidth(), NewsletterEditor.GetDefaultCanvasHeight(), NewsletterEditor.GetDefaultCanvasVariance(), True)
+        Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         For Each oBlock As HtmlBlock In aoBlocks
             oDoc.Blocks.Add(oBlock, "", "")
         Next

@@ -26,13 +26,9 @@ Public Class OnlineTests
         Directory.Delete(m_sFolder, True)
     End Sub
 
-    Private Shared Function NewDocument() As NewsletterEditor
-        Return New NewsletterEditor(Nothing, NewsletterEditor.GetDefaultCanvasWidth(), NewsletterEditor.GetDefaultCanvasHeight(), NewsletterEditor.GetDefaultCanvasVariance(), True)
-    End Function
-
     <Fact>
     Public Sub NewsletterSavedToTheCloudIsListedAndOpensBack()
-        Dim oDoc As NewsletterEditor = NewDocument()
+        Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         oDoc.Blocks.Add(New HtmlBlock("b1", "<table id=""b1""><tr><td>From the cloud</td></tr></table>"), "", "")
         oDoc.Title = "Cloud news"
         Using oSave As New FileBrowserForm(Path.Combine(Path.GetTempPath(), "Cloud news.mle"), Nothing, New List(Of String), New List(Of NewsletterEditor.EmbeddedFile), oDoc, Nothing)
@@ -40,7 +36,7 @@ Public Class OnlineTests
             Assert.True(oSave.UploadNewsletter(oSave.txtFileName.Text, 0))
         End Using
 
-        Using oOpen As New FileBrowserForm(NewDocument(), Nothing)
+        Using oOpen As New FileBrowserForm(DialogTests.NewDocument(), Nothing)
             Dim oFile As FileBrowserForm.JsonFileInfoData = Assert.Single(oOpen.RequestFileList())
             Assert.Equal("Cloud news", oFile.file_name)
             Dim sError As String = Nothing
@@ -53,7 +49,7 @@ Public Class OnlineTests
 
     <Fact>
     Public Sub SecondNewCloudFileOfTheSameNameIsRefusedAndOverwriteReplacesIt()
-        Dim oDoc As NewsletterEditor = NewDocument()
+        Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         Using oSave As New FileBrowserForm("Weekly", Nothing, New List(Of String), New List(Of NewsletterEditor.EmbeddedFile), oDoc, Nothing)
             oSave.UploadNewsletter("Weekly", 0)
             Assert.ThrowsAny(Of Exception)(Sub() oSave.UploadNewsletter("Weekly", 0))
