@@ -2160,6 +2160,15 @@ Friend Module AppUtilities
     Application.DoEvents()
   End Sub
 
+  ''' <summary>
+  ''' The dialogs' "one value for all sides": the sides take the value of the first (top) box.
+  ''' </summary>
+  Public Sub CopyValue(ByVal oFrom As NumericUpDown, ByVal ParamArray aoTo As NumericUpDown())
+    For Each oTo As NumericUpDown In aoTo
+      oTo.Value = oFrom.Value
+    Next
+  End Sub
+
   Public Sub ShowOptionsDialog(ByVal oOwner As IWin32Window)
     Using oDialog As New PreferencesForm()
       oDialog.ShowDialog(oOwner)

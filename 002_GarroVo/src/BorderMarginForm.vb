@@ -112,9 +112,7 @@ Friend Class BorderMarginForm
     ''' <summary>With one margin for all sides, the top margin sets the others.</summary>
     Private Sub NudMarginTop_ValueChanged(sender As Object, e As EventArgs) Handles NudMarginTop.ValueChanged, ChkMargin.CheckedChanged
         If Not m_bLoaded OrElse Not Me.ChkMargin.Checked Then Return
-        Me.NudMarginLeft.Value = Me.NudMarginTop.Value
-        Me.NudMarginBottom.Value = Me.NudMarginTop.Value
-        Me.NudMarginRight.Value = Me.NudMarginTop.Value
+        AppUtilities.CopyValue(Me.NudMarginTop, Me.NudMarginLeft, Me.NudMarginBottom, Me.NudMarginRight)
     End Sub
 
     Private Sub lblOk_MouseDown(sender As Object, e As MouseEventArgs) Handles lblOk.MouseDown

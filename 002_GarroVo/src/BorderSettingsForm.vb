@@ -118,10 +118,10 @@ Partial Friend Class BorderSettingsForm
 			Next
 		End If
 		If Me.SizeCheckBox.Checked Then
-			Me.SizeLeftNud.Value = Me.SizeTopNud.Value : Me.SizeRightNud.Value = Me.SizeTopNud.Value : Me.SizeBottomNud.Value = Me.SizeTopNud.Value
+			AppUtilities.CopyValue(Me.SizeTopNud, Me.SizeLeftNud, Me.SizeRightNud, Me.SizeBottomNud)
 		End If
 		If Me.MarginCheckBox.Checked Then
-			Me.MarginLeftNud.Value = Me.MarginTopNud.Value : Me.MarginRightNud.Value = Me.MarginTopNud.Value : Me.MarginBottomNud.Value = Me.MarginTopNud.Value
+			AppUtilities.CopyValue(Me.MarginTopNud, Me.MarginLeftNud, Me.MarginRightNud, Me.MarginBottomNud)
 		End If
 	End Sub
 

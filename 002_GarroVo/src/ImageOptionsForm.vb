@@ -117,9 +117,7 @@ Friend Class ImageOptionsForm
 	''' <summary>With one margin for all sides, the top margin sets the others.</summary>
 	Private Sub _nudMarginTop_ValueChanged(sender As Object, e As EventArgs) Handles _nudMarginTop.ValueChanged, _chkMargin.CheckedChanged
 		If Not m_bLoaded OrElse Not Me._chkMargin.Checked Then Return
-		Me._nudMarginLeft.Value = Me._nudMarginTop.Value
-		Me._nudMarginBottom.Value = Me._nudMarginTop.Value
-		Me._nudMarginRight.Value = Me._nudMarginTop.Value
+		AppUtilities.CopyValue(Me._nudMarginTop, Me._nudMarginLeft, Me._nudMarginBottom, Me._nudMarginRight)
 	End Sub
 
 	Private Sub lblOk_MouseDown(sender As Object, e As MouseEventArgs) Handles lblOk.MouseDown

@@ -67,9 +67,7 @@ Partial Class LayoutSettingsForm
     ''' <summary>With one margin for all sides, the top margin sets the others.</summary>
     Private Sub MarginTopUpDown_ValueChanged(sender As Object, e As EventArgs) Handles MarginTopUpDown.ValueChanged, MarginCheck.CheckedChanged
         If Not m_bLoaded OrElse Not Me.MarginCheck.Checked Then Return
-        Me.MarginLeftUpDown.Value = Me.MarginTopUpDown.Value
-        Me.MarginBottomUpDown.Value = Me.MarginTopUpDown.Value
-        Me.MarginRightUpDown.Value = Me.MarginTopUpDown.Value
+        AppUtilities.CopyValue(Me.MarginTopUpDown, Me.MarginLeftUpDown, Me.MarginBottomUpDown, Me.MarginRightUpDown)
     End Sub
 
     Private Sub lblOk_MouseDown(sender As Object, e As MouseEventArgs) Handles lblOk.MouseDown

@@ -474,9 +474,7 @@ Partial Class frmImages
     ''' <summary>With one margin for all sides, the top margin sets the others.</summary>
     Private Sub MarginTopInput_ValueChanged(sender As Object, e As EventArgs) Handles MarginTopInput.ValueChanged, MarginCheckBox.CheckedChanged
         If Not m_bLoaded OrElse Not Me.MarginCheckBox.Checked Then Return
-        Me.MarginLeftInput.Value = Me.MarginTopInput.Value
-        Me.MarginBottomInput.Value = Me.MarginTopInput.Value
-        Me.MarginRightInput.Value = Me.MarginTopInput.Value
+        AppUtilities.CopyValue(Me.MarginTopInput, Me.MarginLeftInput, Me.MarginBottomInput, Me.MarginRightInput)
     End Sub
 
     Private Sub RoundnessTrack_Scroll(sender As Object, e As EventArgs) Handles RoundnessTrack.Scroll
