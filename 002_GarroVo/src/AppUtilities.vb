@@ -1069,6 +1069,17 @@ Friend Module AppUtilities
   End Sub
 
   ''' <summary>
+  ''' A background job's failure: logs ex under sText and shows its message to the user over oOwner.
+  ''' True when there was an error (ex is set), False when the job ended well.
+  ''' </summary>
+  Public Function ReportError(ByVal oOwner As IWin32Window, ByVal ex As Exception, ByVal sText As String) As Boolean
+    If ex Is Nothing Then Return False
+    LogError(ex, sText, "", False)
+    ShowMessage(oOwner, ex.Message, MessageSeverity.Critical)
+    Return True
+  End Function
+
+  ''' <summary>
   ''' Adds an entry to the journal of the user's actions (kept for the session and appended to
   ''' journal.log in the work folder).
   ''' </summary>

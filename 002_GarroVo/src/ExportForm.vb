@@ -486,9 +486,7 @@ Friend Class ExportForm
     End Sub
 
     Private Sub MainWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles MainWorker.RunWorkerCompleted
-        If e.Error IsNot Nothing Then
-            AppUtilities.LogError(e.Error, "ExportForm.MainWorker", "", False)
-            AppUtilities.ShowMessage(Me, e.Error.Message, AppUtilities.MessageSeverity.Critical)
+        If AppUtilities.ReportError(Me, e.Error, "ExportForm.MainWorker") Then
             ShowStep(ExportStep.Compression)
             Exit Sub
         End If
@@ -507,9 +505,7 @@ Friend Class ExportForm
     End Sub
 
     Private Sub EmailWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles EmailWorker.RunWorkerCompleted
-        If e.Error IsNot Nothing Then
-            AppUtilities.LogError(e.Error, "ExportForm.EmailWorker", "", False)
-            AppUtilities.ShowMessage(Me, e.Error.Message, AppUtilities.MessageSeverity.Critical)
+        If AppUtilities.ReportError(Me, e.Error, "ExportForm.EmailWorker") Then
             ShowStep(ExportStep.Compression)
             Exit Sub
         End If

@@ -176,11 +176,7 @@ Partial Class FileBrowserForm
 
     Private Sub OnListDone(sender As Object, e As RunWorkerCompletedEventArgs) Handles ListWorker.RunWorkerCompleted
         SetWaiting(False, WaitState.Spinner)
-        If e.Error IsNot Nothing Then
-            AppUtilities.LogError(e.Error, "Failed to list the cloud's files.", "", False)
-            AppUtilities.ShowMessage(Me, e.Error.Message, AppUtilities.MessageSeverity.Critical)
-            Exit Sub
-        End If
+        If AppUtilities.ReportError(Me, e.Error, "Failed to list the cloud's files.") Then Exit Sub
         m_lstFiles = DirectCast(e.Result, List(Of JsonFileInfoData))
         ShowFileList()
         If Not ThumbsWorker.IsBusy Then ThumbsWorker.RunWorkerAsync(m_lstFiles.ToList())
@@ -288,11 +284,7 @@ Partial Class FileBrowserForm
 
     Private Sub OnUploadDone(sender As Object, e As RunWorkerCompletedEventArgs) Handles UploadWorker.RunWorkerCompleted
         SetWaiting(False, WaitState.Upload)
-        If e.Error IsNot Nothing Then
-            AppUtilities.LogError(e.Error, "Failed to save to the cloud.", "", False)
-            AppUtilities.ShowMessage(Me, e.Error.Message, AppUtilities.MessageSeverity.Critical)
-            Exit Sub
-        End If
+        If AppUtilities.ReportError(Me, e.Error, "Failed to save to the cloud.") Then Exit Sub
         Dim oUpload As UploadResult = DirectCast(e.Result, UploadResult)
         If Not oUpload.Success Then Exit Sub
         m_sReturnFileName = oUpload.FileName
@@ -306,11 +298,7 @@ Partial Class FileBrowserForm
 
     Private Sub OnDownloadDone(sender As Object, e As RunWorkerCompletedEventArgs) Handles DownloadWorker.RunWorkerCompleted
         SetWaiting(False, WaitState.Download)
-        If e.Error IsNot Nothing Then
-            AppUtilities.LogError(e.Error, "Failed to open from the cloud.", "", False)
-            AppUtilities.ShowMessage(Me, e.Error.Message, AppUtilities.MessageSeverity.Critical)
-            Exit Sub
-        End If
+        If AppUtilities.ReportError(Me, e.Error, "Failed to open from the cloud.") Then Exit Sub
         m_abDownloadedFile = DirectCast(e.Result, Byte())
         m_sReturnFileName = m_sSelectedFile
         DialogResult = DialogResult.OK
@@ -331,10 +319,7 @@ Partial Class FileBrowserForm
 
     Private Sub OnDeleteDone(sender As Object, e As RunWorkerCompletedEventArgs) Handles DeleteWorker.RunWorkerCompleted
         SetWaiting(False, WaitState.Spinner)
-        If e.Error IsNot Nothing Then
-            AppUtilities.LogError(e.Error, "Failed to delete from the cloud.", "", False)
-            AppUtilities.ShowMessage(Me, e.Error.Message, AppUtilities.MessageSeverity.Critical)
-        End If
+        AppUtilities.ReportError(Me, e.Error, "Failed to delete from the cloud.")
         RefreshFileList()
     End Sub
 

@@ -134,11 +134,7 @@ Partial Class StockImagePickerForm
 
     Private Sub OnSearchDone(sender As Object, e As RunWorkerCompletedEventArgs) Handles m_bgwSearch.RunWorkerCompleted
         picSpinner.Visible = False
-        If e.Error IsNot Nothing Then
-            AppUtilities.LogError(e.Error, "Failed to search the images.", "", False)
-            AppUtilities.ShowMessage(Me, e.Error.Message, AppUtilities.MessageSeverity.Critical)
-            Exit Sub
-        End If
+        If AppUtilities.ReportError(Me, e.Error, "Failed to search the images.") Then Exit Sub
         Dim aoResult As Object() = DirectCast(e.Result, Object())
         Dim oSession As SearchSession = DirectCast(aoResult(0), SearchSession)
         oSession.Results2.AddRange(DirectCast(aoResult(1), List(Of ImageThumbnail)))
