@@ -779,12 +779,7 @@ Partial Friend Class HtmlBlock : Implements IDisposable
         If m_oWebBrowser Is Nothing OrElse m_oWebBrowser.Document Is Nothing Then Return
         Dim oElm As System.Windows.Forms.HtmlElement = m_oWebBrowser.Document.GetElementById(m_sId)
         If oElm Is Nothing Then Return
-        Dim tRect As Rectangle = oElm.OffsetRectangle
-        Dim oParent As System.Windows.Forms.HtmlElement = oElm.OffsetParent
-        Do While oParent IsNot Nothing
-            tRect.Offset(oParent.OffsetRectangle.Location)
-            oParent = oParent.OffsetParent
-        Loop
+        Dim tRect As Rectangle = NewsletterEditor.PageRectangle(oElm)
         If tRect.Width <= 0 OrElse tRect.Height <= 0 Then Return
         Dim tSize As Size = m_oWebBrowser.Document.Body.ScrollRectangle.Size
         Using oPage As New Bitmap(Math.Max(tSize.Width, tRect.Right), Math.Max(tSize.Height, tRect.Bottom))

@@ -65,11 +65,20 @@ Partial Friend Class NewsletterEditor
         Return String.Empty
     End Function
 
+    ''' <summary>
+    ''' The element around oElm, Nothing above the page's HTML element (Mono's HtmlElement.Parent
+    ''' gives an empty HtmlElement there, never Nothing).
+    ''' </summary>
+    Private Shared Function ParentOf(ByVal oElm As HtmlElement) As HtmlElement
+        If oElm.TagName = "HTML" Then Return Nothing
+        Return oElm.Parent
+    End Function
+
     ''' <summary>The nearest TABLE around oElm.</summary>
     Private Shared Function OuterTable(ByVal oElm As HtmlElement) As HtmlElement
-        Dim oTable As HtmlElement = oElm.Parent
+        Dim oTable As HtmlElement = ParentOf(oElm)
         Do While oTable IsNot Nothing AndAlso oTable.TagName.ToUpperInvariant <> "TABLE"
-            oTable = oTable.Parent
+            oTable = ParentOf(oTable)
         Loop
         Return oTable
     End Function
@@ -78,7 +87,7 @@ Partial Friend Class NewsletterEditor
     Private Shared Function ClosestOfKind(ByVal oElm As HtmlElement, ByVal sKind As String) As HtmlElement
         Do While oElm IsNot Nothing
             If KindOf(oElm) = sKind Then Return oElm
-            oElm = oElm.Parent
+            oElm = ParentOf(oElm)
         Loop
         Return Nothing
     End Function
@@ -1182,12 +1191,13 @@ Partial Friend Class NewsletterEditor
 #Region " Images "
 
     ''' <summary>The page rectangle of an element (offsets summed up its offset parents), unzoomed.</summary>
-    Private Shared Function PageRectangle(ByVal oElm As HtmlElement) As Rectangle
+    Friend Shared Function PageRectangle(ByVal oElm As HtmlElement) As Rectangle
         Dim rc As Rectangle = oElm.OffsetRectangle
         Dim oParent As HtmlElement = oElm.OffsetParent
         Do While oParent IsNot Nothing
             rc.Offset(oParent.OffsetRectangle.Location)
-            oParent = oParent.OffsetParent
+            ' The BODY has no offset parent (under Mono an empty HtmlElement stands for it).
+            oParent = If(oParent.TagName = "BODY", Nothing, oParent.OffsetParent)
         Loop
         Return rc
     End Function
@@ -1213,8 +1223,8 @@ Partial Friend Class NewsletterEditor
     Private Function ImageInfo(ByVal oImg As HtmlElement) As BlockImage
         Dim tInfo As New BlockImage
         tInfo.ImageID = oImg.Id
-        Dim oFrame As HtmlElement = oImg.Parent
-        If oFrame IsNot Nothing AndAlso oFrame.TagName.ToLowerInvariant = "a" Then oFrame = oFrame.Parent
+        Dim oFrame As HtmlElement = ParentOf(oImg)
+        If oFrame IsNot Nothing AndAlso oFrame.TagName.ToLowerInvariant = "a" Then oFrame = ParentOf(oFrame)
         If oFrame IsNot Nothing AndAlso KindOf(oFrame) <> KIND_CELL Then tInfo.BorderTableID = oFrame.Id
         tInfo.InitWidth = CInt(Val(String.Empty & oImg.GetAttribute("width")))
         tInfo.InitHeight = CInt(Val(String.Empty & oImg.GetAttribute("height")))
@@ -1448,7 +1458,7 @@ Partial Friend Class NewsletterEditor
         If oButton Is Nothing Then Return False
         Dim oBlock As HtmlBlock = GetBlockEntry(oButton.Id)
         If oBlock IsNot Nothing AndAlso oBlock.Locked Then Return False
-        Dim oBar As HtmlElement = oButton.Parent
+        Dim oBar As HtmlElement = ParentOf(oButton)
         oButton.OuterHtml = String.Empty
         If oBar IsNot Nothing AndAlso KindOf(oBar) <> KIND_CELL AndAlso ElementsOfKind(oBar, KIND_BUTTON).Count = 0 AndAlso
            String.IsNullOrEmpty(If(oBar.InnerText, String.Empty).Trim) Then oBar.OuterHtml = String.Empty
@@ -2036,10 +2046,10 @@ Partial Friend Class NewsletterEditor
             Return
         End If
         Dim oTarget As HtmlElement = oHit
-        Do While oTarget IsNot Nothing AndAlso oTarget.Parent IsNot oCell AndAlso oTarget IsNot oCell
-            oTarget = oTarget.Parent
+        Do While oTarget IsNot Nothing AndAlso oTarget.Parent <> oCell AndAlso oTarget <> oCell
+            oTarget = ParentOf(oTarget)
         Loop
-        If oTarget Is oCell Then oTarget = Nothing
+        If oTarget = oCell Then oTarget = Nothing
         Dim rc As Rectangle = PageRectangle(If(oTarget, oCell))
         If Page.Body IsNot Nothing Then pt.Offset(Page.Body.ScrollLeft, Page.Body.ScrollTop)
         Dim ePosition As DragElement.DropPosition = DropPositionIn(rc, pt)
@@ -2709,7 +2719,7 @@ Partial Friend Class NewsletterEditor
         Dim oFrame As HtmlElement = oImage
         Do While oFrame.Parent IsNot Nothing AndAlso KindOf(oFrame.Parent) <> KIND_CELL AndAlso ElementsOfKind(oFrame.Parent, KIND_IMAGE).Count = 1 AndAlso
                  String.IsNullOrEmpty(If(oFrame.Parent.InnerText, String.Empty).Trim)
-            oFrame = oFrame.Parent
+            oFrame = ParentOf(oFrame)
         Loop
         Dim oCell As HtmlElement = ClosestOfKind(oFrame, KIND_CELL)
         oFrame.OuterHtml = String.Empty

@@ -111,7 +111,7 @@ Partial Friend Class NewsletterEditor
     Private Shared Function ContainerOf(ByVal oElm As HtmlElement, ByVal eKind As ElementKind) As HtmlElement
         While oElm IsNot Nothing
             If TargetOf(oElm) = eKind Then Return oElm
-            oElm = oElm.Parent
+            oElm = ParentOf(oElm)
         End While
         Return Nothing
     End Function
@@ -180,7 +180,7 @@ Partial Friend Class NewsletterEditor
     Public Function GetTargetElement(ByVal sId As String) As HtmlElement
         Dim oElm As HtmlElement = ElementById(sId)
         While oElm IsNot Nothing AndAlso TargetOf(oElm) = ElementKind.None
-            oElm = oElm.Parent
+            oElm = ParentOf(oElm)
         End While
         Return oElm
     End Function
@@ -192,9 +192,9 @@ Partial Friend Class NewsletterEditor
     Public Function GetParentElement(ByVal sId As String) As HtmlElement
         Dim oTarget As HtmlElement = GetTargetElement(sId)
         If oTarget Is Nothing Then Return Nothing
-        Dim oElm As HtmlElement = oTarget.Parent
+        Dim oElm As HtmlElement = ParentOf(oTarget)
         While oElm IsNot Nothing AndAlso TargetOf(oElm) = ElementKind.None
-            oElm = oElm.Parent
+            oElm = ParentOf(oElm)
         End While
         Return If(oElm, oTarget)
     End Function
@@ -295,7 +295,7 @@ Partial Friend Class NewsletterEditor
         Dim oCell As HtmlElement = ContainerOf(oActive, ElementKind.Cell)
         If oCell IsNot Nothing Then Return oCell
         While oActive IsNot Nothing AndAlso String.IsNullOrEmpty(oActive.Id)
-            oActive = oActive.Parent
+            oActive = ParentOf(oActive)
         End While
         Return oActive
     End Function
@@ -615,7 +615,7 @@ Partial Friend Class NewsletterEditor
             Dim oElm As HtmlElement = GetSelectedTextElement()
             While oElm IsNot Nothing AndAlso oState.FontSize = 0
                 oState.FontSize = CInt(Val(CssValue(oElm.Style, "font-size")))
-                oElm = oElm.Parent
+                oElm = ParentOf(oElm)
             End While
             Return oState
         End Get
@@ -666,7 +666,7 @@ Partial Friend Class NewsletterEditor
                     If LineHeightPercent(eStep) = iPercent Then Return eStep
                 Next
             End If
-            oElm = oElm.Parent
+            oElm = ParentOf(oElm)
         End While
         Return FontSettings.LineHeightStep.Normal
     End Function
@@ -710,7 +710,7 @@ Partial Friend Class NewsletterEditor
             Select Case oElm.TagName.ToUpperInvariant()
                 Case "P", "DIV", "LI", "TD", "H1", "H2", "H3", "H4", "H5", "H6" : Return oElm
             End Select
-            oElm = oElm.Parent
+            oElm = ParentOf(oElm)
         End While
         Return Nothing
     End Function
@@ -721,7 +721,7 @@ Partial Friend Class NewsletterEditor
         While oElm IsNot Nothing
             Dim sDir As String = oElm.GetAttribute("dir")
             If Not String.IsNullOrEmpty(sDir) Then Return If(sDir.ToLowerInvariant() = "rtl", TextDirection.RightToLeft, TextDirection.LeftToRight)
-            oElm = oElm.Parent
+            oElm = ParentOf(oElm)
         End While
         Return TextDirection.LeftToRight
     End Function
@@ -839,7 +839,7 @@ Partial Friend Class NewsletterEditor
     Private Function CurrentAnchor() As HtmlElement
         Dim oElm As HtmlElement = GetSelectedTextElement()
         While oElm IsNot Nothing AndAlso oElm.TagName.ToUpperInvariant() <> "A"
-            oElm = oElm.Parent
+            oElm = ParentOf(oElm)
         End While
         Return oElm
     End Function

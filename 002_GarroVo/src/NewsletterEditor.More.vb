@@ -238,17 +238,15 @@ Partial Friend Class NewsletterEditor
         End Try
     End Sub
 
-    ''' <summary>Closes the document: the page is emptied and the blocks, selection and command state dropped.</summary>
+    ''' <summary>
+    ''' Closes the editing of the document: its selection, drop marker and command state are dropped.
+    ''' The form calls it right after a newsletter was loaded, so the blocks and the page stay.
+    ''' </summary>
     Public Sub Close()
         ResetCommandState()
         ClearSelection()
         ClearDropMarker()
-        Do While Blocks.Count > 0
-            Blocks.Remove(Blocks(Blocks.Count).Id)
-        Loop
         m_sLastSelectedElement = String.Empty
-        m_bModified = False
-        If m_oWebBrowser IsNot Nothing AndAlso m_oWebBrowser.Document IsNot Nothing Then ShowInBrowser()
     End Sub
 
     ''' <summary>The model takes the page as it stands (after an undo step put it back).</summary>
@@ -830,7 +828,7 @@ Partial Friend Class NewsletterEditor
                 If sBg <> String.Empty Then c = New CellFormat("background-color:" & sBg).Color
             End If
             If Not c.IsEmpty AndAlso c.A <> 0 Then Return c
-            oElm = oElm.Parent
+            oElm = ParentOf(oElm)
         Loop
         Return If(m_oPageColor.IsEmpty OrElse m_oPageColor.A = 0, Color.White, m_oPageColor)
     End Function
@@ -900,8 +898,8 @@ Partial Friend Class NewsletterEditor
         Dim asPos As String() = CssValue(oElem.Style, "background-position").Replace("px", String.Empty).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim tOffset As Point = If(asPos.Length = 2, New Point(CInt(Val(asPos(0))), CInt(Val(asPos(1)))), Point.Empty)
         If tOffset = m_tImageRectInitOffset Then Return Nothing
-        Dim oFrame As HtmlElement = oElem.Parent
-        If oFrame IsNot Nothing AndAlso oFrame.TagName.Equals("A", StringComparison.OrdinalIgnoreCase) Then oFrame = oFrame.Parent
+        Dim oFrame As HtmlElement = ParentOf(oElem)
+        If oFrame IsNot Nothing AndAlso oFrame.TagName.Equals("A", StringComparison.OrdinalIgnoreCase) Then oFrame = ParentOf(oFrame)
         If oFrame IsNot Nothing AndAlso KindOf(oFrame) = KIND_CELL Then oFrame = Nothing
         MarkBlockChanged(oElem)
         NotifyDocumentChanged()
