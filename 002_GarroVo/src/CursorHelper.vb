@@ -60,7 +60,7 @@ Friend Module CursorHelper
   Public Sub SetBusy(ByVal oControl As Control, ByVal bBusy As Boolean)
     If oControl Is Nothing Then Exit Sub
     oControl.UseWaitCursor = bBusy
-    oControl.Cursor = If(bBusy, Cursors.WaitCursor, Cursors.Default)
+    If Not TypeOf oControl Is WebBrowserBase Then oControl.Cursor = If(bBusy, Cursors.WaitCursor, Cursors.Default) ' a WebBrowser's Cursor setter throws NotSupportedException
   End Sub
 
   ''' <summary>

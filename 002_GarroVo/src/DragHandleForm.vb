@@ -71,6 +71,23 @@ Friend Class DragEffects
         If MainPicture IsNot Nothing Then MainPicture.Image = oImage
         Me.ClientSize = oImage.Size
         Me.Location = New Point(Control.MousePosition.X - ptHotspot.X, Control.MousePosition.Y - ptHotspot.Y)
+        Me.Show()
+        Me.Capture = True
+    End Sub
+
+    ''' <summary>The image follows the mouse; DragOverY tells where it is (screen coordinates).</summary>
+    Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
+        MyBase.OnMouseMove(e)
+        Me.Location = New Point(Control.MousePosition.X - m_ptHotspot.X, Control.MousePosition.Y - m_ptHotspot.Y)
+        RaiseEvent DragOverY(Me, New DragOverEventArgs(Control.MousePosition))
+    End Sub
+
+    ''' <summary>The mouse let go: hides the image and tells DragStop of the drop.</summary>
+    Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
+        MyBase.OnMouseUp(e)
+        Me.Capture = False
+        Me.Hide()
+        RaiseEvent DragStop(Me, New DragStopEventArgs(m_bWasCancelled))
     End Sub
 
     ''' <summary>Ends the drag without a drop: hides the image and tells DragStop that it was cancelled.</summary>
@@ -85,6 +102,10 @@ Friend Class DragEffects
         Inherits EventArgs
 
         Private m_tPoint As Point
+
+        Public Sub New(tPoint As Point)
+            m_tPoint = tPoint
+        End Sub
 
         Public ReadOnly Property ToolPos As Point
             Get

@@ -119,7 +119,7 @@ Partial Friend Class MelroliaExportForm
         Dim str_Result As String = String.Empty
 
         Try
-            Dim CTR As New ButtonElement
+            Dim CTR As New ButtonElement With {.Style = New BlockStyle}
 
             With CTR.Style
                 .CopyFrom(Document.DefaultStyleButton)

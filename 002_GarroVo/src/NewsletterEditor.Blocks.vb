@@ -1891,7 +1891,7 @@ Partial Friend Class NewsletterEditor
     ''' <summary>Sets the drag state (and the browser's cursor for it); Update shows the present state again.</summary>
     Friend Sub SetDragKind(ByVal eKind As DragKind)
         If eKind <> DragKind.Update Then m_eLastFixedCursor = eKind
-        If m_oWebBrowser IsNot Nothing Then m_oWebBrowser.Cursor = CursorOf(m_eLastFixedCursor)
+        If m_oWebBrowser IsNot Nothing Then System.Windows.Forms.Cursor.Current = CursorOf(m_eLastFixedCursor) ' a WebBrowser takes no Cursor (its setter throws NotSupportedException)
     End Sub
 
     Friend Sub UpdateDragState(ByVal eKind As DragKind)

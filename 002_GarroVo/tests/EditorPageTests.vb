@@ -5,20 +5,20 @@ Imports Xunit
 Imports GarroVo
 
 ''' <summary>
-''' The editor's page as the running program has it: the main form loaded (its Load makes the
-''' document and the page in MainBrowser, on the engine stand-in that MONO_BROWSER_ENGINE=webkit
-''' names), a newsletter opened into it, saved from it and exported from it.
+''' The running editor for the tests of its page: the main form loaded after the libraries, as the
+''' program's start does (its Load makes the document and the page in MainBrowser, on the engine
+''' stand-in that MONO_BROWSER_ENGINE=webkit names), and a newsletter opened into it.
 ''' </summary>
-Public Class EditorPageTests
+Public MustInherit Class EditorFormTest
     Implements IDisposable
 
-    Private ReadOnly m_sDir As String = Path.Combine(Path.GetTempPath(), "page-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly m_oForm As MelroliaExportForm
+    Protected ReadOnly m_sDir As String = Path.Combine(Path.GetTempPath(), "page-" & Guid.NewGuid().ToString("N"))
+    Friend ReadOnly m_oForm As MelroliaExportForm
 
-    Public Sub New()
+    Protected Sub New()
         Directory.CreateDirectory(m_sDir)
         AppUtilities.SilentMode = True ' a fault is logged, not shown in a box that nobody closes
-        AppUtilities.LoadLibraries() ' as the program's start does
+        AppUtilities.LoadLibraries()
         m_oForm = New MelroliaExportForm()
         GetType(Form).GetMethod("OnLoad", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m_oForm, {EventArgs.Empty})
     End Sub
@@ -29,20 +29,40 @@ Public Class EditorPageTests
         Directory.Delete(m_sDir, True)
     End Sub
 
-    Private Function Invoke(ByVal sMethod As String, ByVal ParamArray aoArgs As Object()) As Object
+    Protected Function Invoke(ByVal sMethod As String, ByVal ParamArray aoArgs As Object()) As Object
         Dim oMethod As MethodInfo = GetType(MelroliaExportForm).GetMethods(BindingFlags.NonPublic Or BindingFlags.Instance).First(Function(m) m.Name = sMethod AndAlso m.GetParameters().Length = aoArgs.Length)
         Return oMethod.Invoke(m_oForm, aoArgs)
     End Function
 
-    ''' <summary>Opens a newsletter file of two blocks as Ctrl+O does once the file is picked.</summary>
-    Private Function OpenNewsletter() As String
+    Protected Function Field(ByVal sName As String) As Object
+        Return GetType(MelroliaExportForm).GetField(sName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m_oForm)
+    End Function
+
+    ''' <summary>
+    ''' Opens a newsletter file of the blocks b1, b2 … holding the given HTML, as Ctrl+O does once the
+    ''' file is picked. Its guid is fixed, so that the file ends in the same bytes on every run: the
+    ''' loader looks there for a trailer whose marker is a hidden (empty) string.
+    ''' </summary>
+    Protected Function OpenNewsletter(ByVal ParamArray asCells As String()) As String
         Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
-        oDoc.Blocks.Add(New HtmlBlock("b1", "<table id=""b1"" width=""100%""><tr><td><h1>Spring news</h1><p>The shop opens.</p></td></tr></table>"), "", "")
-        oDoc.Blocks.Add(New HtmlBlock("b2", "<table id=""b2"" width=""100%""><tr><td><p>Seeds and tools.</p></td></tr></table>"), "", "")
+        oDoc.kue = "0f5e8a52-3c1d-4b7e-9a66-2d4c8b1e7f90"
+        For i As Integer = 1 To asCells.Length
+            oDoc.Blocks.Add(New HtmlBlock("b" & i, "<table id=""b" & i & """ width=""100%""><tr><td>" & asCells(i - 1) & "</td></tr></table>"), "", "")
+        Next
         Dim sFile As String = Path.Combine(m_sDir, "spring.nl")
         File.WriteAllBytes(sFile, StringFormatter.bgh(oDoc.ghv(False, Nothing, Nothing)))
         Assert.True(CBool(Invoke("LoadDocument", sFile, False, True, True, True, True, Nothing, False, False)))
         Return sFile
+    End Function
+
+End Class
+
+''' <summary>The editor's page: a newsletter opened into it, saved from it and exported from it.</summary>
+Public Class EditorPageTests
+    Inherits EditorFormTest
+
+    Private Function OpenSpringNews() As String
+        Return OpenNewsletter("<h1>Spring news</h1><p>The shop opens.</p>", "<p>Seeds and tools.</p>")
     End Function
 
     ''' <summary>The page's paragraph "Seeds and tools." is written anew.</summary>
@@ -52,7 +72,7 @@ Public Class EditorPageTests
 
     <Fact>
     Public Sub AnOpenedNewsletterShowsItsBlocksOnThePage()
-        OpenNewsletter()
+        OpenSpringNews()
         Dim oPage As HtmlDocument = m_oForm.MainBrowser.Document
         Dim oFirst As HtmlElement = oPage.GetElementById("b1"), oSecond As HtmlElement = oPage.GetElementById("b2")
         Assert.Contains("Spring news", oFirst.InnerText)
@@ -64,7 +84,7 @@ Public Class EditorPageTests
 
     <Fact>
     Public Sub SavingKeepsAChangeMadeOnThePage()
-        Dim sFile As String = OpenNewsletter()
+        Dim sFile As String = OpenSpringNews()
         ChangeThePage()
         Assert.True(CBool(Invoke("SaveDocument", False, "")))
         Dim sError As String = String.Empty
@@ -75,7 +95,7 @@ Public Class EditorPageTests
 
     <Fact>
     Public Sub TheStandardExportWritesTheTextOfThePage()
-        OpenNewsletter()
+        OpenSpringNews()
         ChangeThePage()
         Dim sFile As String = Path.Combine(m_sDir, "out", "spring.html")
         Directory.CreateDirectory(Path.GetDirectoryName(sFile))

@@ -1,0 +1,121 @@
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports GarroVo
+
+''' <summary>
+''' The page's styles and the dialogs of its elements as the running form opens them: the style
+''' panel (StylesElements) raises StyleClick for the area clicked, and a new button or bar of
+''' social icons dropped on the page asks for its style first.
+''' </summary>
+Public Class EditorStyleTests
+    Inherits EditorFormTest
+
+    ''' <summary>Opens a one-block newsletter of 540 px on a light orange page, as Ctrl+O does.</summary>
+    Private Sub OpenOrangeNewsletter()
+        Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
+        oDoc.BodyWidth = 540
+        oDoc.PageColor = Color.FromArgb(255, 224, 160)
+        oDoc.Blocks.Add(New HtmlBlock("b1", "<table id=""b1"" width=""100%""><tr><td><p>Seeds and tools.</p></td></tr></table>"), "", "")
+        ' The file's payload as LoadDocument reads it from spring.nl.
+        Assert.True(CBool(Invoke("LoadDocument", Path.Combine(m_sDir, "spring.nl"), False, True, True, True, True, oDoc.ghv(False, Nothing, Nothing), False, False)))
+    End Sub
+
+    ''' <summary>Clicks the style panel's area of eKind and gives the dialog that it opened to act, which closes it.</summary>
+    Private Function ClickStyleArea(ByVal eKind As ElementTypes.ElementKind, ByVal act As Action(Of Form)) As Form
+        Dim oPanel As ElementTypes = m_oForm.StylesElements
+        Dim aKinds As ElementTypes.ElementKind() = oPanel.AreaKinds()
+        Dim iIndex As Integer = Array.IndexOf(aKinds, eKind)
+        Dim oOpened As Form = Nothing
+        Using tmr As New Timer With {.Interval = 50}
+            AddHandler tmr.Tick, Sub()
+                                     Dim oDialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f IsNot m_oForm AndAlso f.Modal)
+                                     If oDialog Is Nothing Then Return
+                                     tmr.Stop()
+                                     oOpened = oDialog
+                                     Try
+                                         act(oDialog)
+                                     Finally
+                                         If oDialog.Visible Then oDialog.Close()
+                                     End Try
+                                 End Sub
+            tmr.Start()
+            Dim tPoint As New Point(oPanel.Width \ 2, iIndex * oPanel.Height \ aKinds.Length + oPanel.Height \ aKinds.Length \ 2)
+            GetType(Control).GetMethod("OnMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oPanel, {New MouseEventArgs(MouseButtons.Left, 1, tPoint.X, tPoint.Y, 0)})
+        End Using
+        Return oOpened
+    End Function
+
+    <Fact>
+    Public Sub PageSettingsShowTheWidthAndColourOfTheOpenedNewsletter()
+        OpenOrangeNewsletter()
+        Dim iWidth As Decimal = 0, tColor As Color = Color.Empty
+        Dim oDialog As Form = ClickStyleArea(ElementTypes.ElementKind.Newsletter, Sub(f)
+                                                                                      Dim dlg As PageColorDialog = CType(f, PageColorDialog)
+                                                                                      iWidth = dlg.nudBodyWidth.Value
+                                                                                      tColor = dlg.ccbPagecolor.SelectedColor
+                                                                                  End Sub)
+        Assert.IsType(Of PageColorDialog)(oDialog)
+        Assert.Equal(540D, iWidth)
+        Assert.Equal(Color.FromArgb(255, 224, 160).ToArgb(), tColor.ToArgb())
+    End Sub
+
+    <Theory>
+    <InlineData(ElementTypes.ElementKind.Block, GetType(BorderSettingsForm))>
+    <InlineData(ElementTypes.ElementKind.Image, GetType(BorderMarginForm))>
+    <InlineData(ElementTypes.ElementKind.Button, GetType(StyleEditorForm2))>
+    <InlineData(ElementTypes.ElementKind.Text, GetType(FontSettingsForm))>
+    <InlineData(ElementTypes.ElementKind.Social, GetType(LayoutSettingsForm))>
+    Public Sub EachAreaOfTheStylePanelOpensItsStyleDialog(ByVal iKind As Integer, ByVal tDialog As Type)
+        OpenOrangeNewsletter()
+        Dim oDialog As Form = ClickStyleArea(CType(iKind, ElementTypes.ElementKind), Sub(f)
+                                                    End Sub)
+        Assert.NotNull(oDialog)
+        Assert.Equal(tDialog, oDialog.GetType())
+    End Sub
+
+    <Fact>
+    Public Sub ANewButtonDroppedOnThePageAsksForItsStyle()
+        OpenOrangeNewsletter()
+        Dim sHtml As String = String.Empty
+        Dim bOpened As Boolean = False
+        Using tmr As New Timer With {.Interval = 50}
+            AddHandler tmr.Tick, Sub()
+                                     Dim oDialog As StyleEditorForm = Application.OpenForms.OfType(Of StyleEditorForm)().FirstOrDefault()
+                                     If oDialog Is Nothing Then Return
+                                     tmr.Stop()
+                                     bOpened = True
+                                     DialogTests.Press(oDialog.OkLabel)
+                                 End Sub
+            tmr.Start()
+            ' What HandleLibraryInsertDrop calls for the library's "new button" dropped on a cell.
+            sHtml = CStr(Invoke("SelectButtonStyle", Color.White))
+        End Using
+        Assert.True(bOpened)
+        Assert.Contains("data-kind=""button""", sHtml)
+    End Sub
+
+    <Fact>
+    Public Sub ANewBarOfSocialIconsDroppedOnThePageAsksForItsStyle()
+        OpenOrangeNewsletter()
+        Dim sHtml As String = String.Empty
+        Dim bOpened As Boolean = False
+        Using tmr As New Timer With {.Interval = 50}
+            AddHandler tmr.Tick, Sub()
+                                     Dim oDialog As ImageOptionsForm = Application.OpenForms.OfType(Of ImageOptionsForm)().FirstOrDefault()
+                                     If oDialog Is Nothing Then Return
+                                     tmr.Stop()
+                                     bOpened = True
+                                     DialogTests.Press(oDialog.lblOk)
+                                 End Sub
+            tmr.Start()
+            ' What HandleLibraryInsertDrop calls for the library's "new social icons" dropped on a cell.
+            sHtml = CStr(Invoke("SelectSocialStyle", Color.White))
+        End Using
+        Assert.True(bOpened)
+        Assert.Contains("data-kind=""social""", sHtml)
+    End Sub
+
+End Class
