@@ -76,46 +76,38 @@ Public Class EditorStyleTests
         Assert.Equal(tDialog, oDialog.GetType())
     End Sub
 
-    <Fact>
-    Public Sub ANewButtonDroppedOnThePageAsksForItsStyle()
-        OpenOrangeNewsletter()
-        Dim sHtml As String = String.Empty
+    ''' <summary>
+    ''' What HandleLibraryInsertDrop calls for a new element of the library dropped on a cell: sSelect
+    ''' opens the style dialog TDialog, whose OK (okOf) hands back the element's HTML.
+    ''' </summary>
+    Private Function DropNewElement(Of TDialog As Form)(ByVal sSelect As String, ByVal okOf As Func(Of TDialog, Control)) As String
         Dim bOpened As Boolean = False
+        Dim sHtml As String
         Using tmr As New Timer With {.Interval = 50}
             AddHandler tmr.Tick, Sub()
-                                     Dim oDialog As StyleEditorForm = Application.OpenForms.OfType(Of StyleEditorForm)().FirstOrDefault()
+                                     Dim oDialog As TDialog = Application.OpenForms.OfType(Of TDialog)().FirstOrDefault()
                                      If oDialog Is Nothing Then Return
                                      tmr.Stop()
                                      bOpened = True
-                                     DialogTests.Press(oDialog.OkLabel)
+                                     DialogTests.Press(okOf(oDialog))
                                  End Sub
             tmr.Start()
-            ' What HandleLibraryInsertDrop calls for the library's "new button" dropped on a cell.
-            sHtml = CStr(Invoke("SelectButtonStyle", Color.White))
+            sHtml = CStr(Invoke(sSelect, Color.White))
         End Using
         Assert.True(bOpened)
-        Assert.Contains("data-kind=""button""", sHtml)
+        Return sHtml
+    End Function
+
+    <Fact>
+    Public Sub ANewButtonDroppedOnThePageAsksForItsStyle()
+        OpenOrangeNewsletter()
+        Assert.Contains("data-kind=""button""", DropNewElement(Of StyleEditorForm)("SelectButtonStyle", Function(f) f.OkLabel))
     End Sub
 
     <Fact>
     Public Sub ANewBarOfSocialIconsDroppedOnThePageAsksForItsStyle()
         OpenOrangeNewsletter()
-        Dim sHtml As String = String.Empty
-        Dim bOpened As Boolean = False
-        Using tmr As New Timer With {.Interval = 50}
-            AddHandler tmr.Tick, Sub()
-                                     Dim oDialog As ImageOptionsForm = Application.OpenForms.OfType(Of ImageOptionsForm)().FirstOrDefault()
-                                     If oDialog Is Nothing Then Return
-                                     tmr.Stop()
-                                     bOpened = True
-                                     DialogTests.Press(oDialog.lblOk)
-                                 End Sub
-            tmr.Start()
-            ' What HandleLibraryInsertDrop calls for the library's "new social icons" dropped on a cell.
-            sHtml = CStr(Invoke("SelectSocialStyle", Color.White))
-        End Using
-        Assert.True(bOpened)
-        Assert.Contains("data-kind=""social""", sHtml)
+        Assert.Contains("data-kind=""social""", DropNewElement(Of ImageOptionsForm)("SelectSocialStyle", Function(f) f.lblOk))
     End Sub
 
 End Class
