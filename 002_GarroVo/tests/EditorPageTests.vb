@@ -26,7 +26,12 @@ Public MustInherit Class EditorFormTest
     Public Sub Dispose() Implements IDisposable.Dispose
         m_oForm.Dispose()
         AppUtilities.SilentMode = False
+        Finish()
         Directory.Delete(m_sDir, True)
+    End Sub
+
+    ''' <summary>What a test class started besides the editor ends here.</summary>
+    Protected Overridable Sub Finish()
     End Sub
 
     Protected Function Invoke(ByVal sMethod As String, ByVal ParamArray aoArgs As Object()) As Object
