@@ -33,8 +33,18 @@ namespace Mono.WebKit
         private readonly ConditionalWeakTable<A.IElement, object> m_colBoxes = new ConditionalWeakTable<A.IElement, object>();
         private readonly List<Word> m_colWords = new List<Word>();
         private readonly List<A.IElement> m_colOrder = new List<A.IElement>();
+        private readonly List<Decoration> m_colDecorations = new List<Decoration>();
+        private Color m_tPageBack;
         private bool m_bValid;
         private Size m_tExtent;
+
+        /// <summary>What Paint draws of an element's box, read from its attributes once a layout.</summary>
+        private struct Decoration
+        {
+            internal Rectangle Box;
+            internal Color Back, Border;
+            internal bool Outline;
+        }
 
         private struct Word
         {
@@ -107,10 +117,12 @@ namespace Mono.WebKit
             m_bValid = true;
             m_colWords.Clear();
             m_colOrder.Clear();
+            m_colDecorations.Clear();
             A.IDocument oDoc = (A.IDocument)m_oPage.Document.SourceNode;
             if (oDoc.Body == null)
             {
                 m_tExtent = Size.Empty;
+                m_tPageBack = Color.White;
                 return;
             }
             int iWidth = m_oPage.Browser.ViewSize.Width;
@@ -118,6 +130,9 @@ namespace Mono.WebKit
             SetBox(oDoc.DocumentElement, new Rectangle(0, 0, iWidth, iHeight));
             m_colOrder.AddRange(oDoc.Body.GetElementsByTagName("*").Where(e => m_colBoxes.TryGetValue(e, out _)));
             m_tExtent = new Size(Math.Max(iWidth, m_colOrder.Select(e => Box(e).Right).DefaultIfEmpty(0).Max()), iHeight);
+            m_tPageBack = BackColorOf(oDoc.Body);
+            if (m_tPageBack.IsEmpty) m_tPageBack = Color.White;
+            m_colDecorations.AddRange(m_colOrder.Select(e => new Decoration { Box = Box(e), Back = BackColorOf(e), Border = BorderColorOf(e), Outline = e.LocalName == "table" || IsImage(e) }));
         }
 
         private void SetBox(A.IElement oElement, Rectangle tBox)
@@ -388,22 +403,19 @@ namespace Mono.WebKit
         internal void Paint(Graphics g, Size tView, int iScrollLeft, int iScrollTop)
         {
             Ensure();
-            A.IDocument oDoc = (A.IDocument)m_oPage.Document.SourceNode;
-            Color tPage = oDoc.Body == null ? Color.Empty : BackColorOf(oDoc.Body);
-            g.Clear(tPage.IsEmpty ? Color.White : tPage);
+            g.Clear(m_tPageBack);
             GraphicsState oState = g.Save();
             g.TranslateTransform(-iScrollLeft, -iScrollTop);
             Rectangle tVisible = new Rectangle(iScrollLeft, iScrollTop, tView.Width, tView.Height);
             using (Pen oOutline = new Pen(Color.LightGray) { DashStyle = DashStyle.Dot })
             {
-                foreach (A.IElement oElement in m_colOrder)
+                foreach (Decoration oDecoration in m_colDecorations)
                 {
-                    Rectangle tBox = Box(oElement);
+                    Rectangle tBox = oDecoration.Box;
                     if (!tBox.IntersectsWith(tVisible)) continue;
-                    Color tBack = BackColorOf(oElement), tBorder = BorderColorOf(oElement);
-                    if (!tBack.IsEmpty) using (Brush oBrush = new SolidBrush(tBack)) g.FillRectangle(oBrush, tBox);
-                    if (!tBorder.IsEmpty) using (Pen oPen = new Pen(tBorder)) g.DrawRectangle(oPen, tBox.X, tBox.Y, tBox.Width - 1, tBox.Height - 1);
-                    else if (oElement.LocalName == "table" || IsImage(oElement)) g.DrawRectangle(oOutline, tBox.X, tBox.Y, tBox.Width - 1, tBox.Height - 1);
+                    if (!oDecoration.Back.IsEmpty) using (Brush oBrush = new SolidBrush(oDecoration.Back)) g.FillRectangle(oBrush, tBox);
+                    if (!oDecoration.Border.IsEmpty) using (Pen oPen = new Pen(oDecoration.Border)) g.DrawRectangle(oPen, tBox.X, tBox.Y, tBox.Width - 1, tBox.Height - 1);
+                    else if (oDecoration.Outline) g.DrawRectangle(oOutline, tBox.X, tBox.Y, tBox.Width - 1, tBox.Height - 1);
                 }
             }
             foreach (Word oWord in m_colWords)
