@@ -49,8 +49,14 @@ Public MustInherit Class EditorFormTest
     ''' loader looks there for a trailer whose marker is a hidden (empty) string.
     ''' </summary>
     Protected Function OpenNewsletter(ByVal ParamArray asCells As String()) As String
+        Return OpenNewsletter(Nothing, asCells)
+    End Function
+
+    ''' <summary>The same, the document's page settings made by oSetUp first.</summary>
+    Friend Function OpenNewsletter(ByVal oSetUp As Action(Of NewsletterEditor), ByVal ParamArray asCells As String()) As String
         Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         oDoc.kue = "0f5e8a52-3c1d-4b7e-9a66-2d4c8b1e7f90"
+        If oSetUp IsNot Nothing Then oSetUp(oDoc)
         For i As Integer = 1 To asCells.Length
             oDoc.Blocks.Add(New HtmlBlock("b" & i, "<table id=""b" & i & """ width=""100%""><tr><td>" & asCells(i - 1) & "</td></tr></table>"), "", "")
         Next

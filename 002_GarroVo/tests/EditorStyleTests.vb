@@ -15,12 +15,10 @@ Public Class EditorStyleTests
 
     ''' <summary>Opens a one-block newsletter of 540 px on a light orange page, as Ctrl+O does.</summary>
     Private Sub OpenOrangeNewsletter()
-        Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
-        oDoc.BodyWidth = 540
-        oDoc.PageColor = Color.FromArgb(255, 224, 160)
-        oDoc.Blocks.Add(New HtmlBlock("b1", "<table id=""b1"" width=""100%""><tr><td><p>Seeds and tools.</p></td></tr></table>"), "", "")
-        ' The file's payload as LoadDocument reads it from spring.nl.
-        Assert.True(CBool(Invoke("LoadDocument", Path.Combine(m_sDir, "spring.nl"), False, True, True, True, True, oDoc.ghv(False, Nothing, Nothing), False, False)))
+        OpenNewsletter(Sub(d)
+                           d.BodyWidth = 540
+                           d.PageColor = Color.FromArgb(255, 224, 160)
+                       End Sub, "<p>Seeds and tools.</p>")
     End Sub
 
     ''' <summary>Clicks the style panel's area of eKind and gives the dialog that it opened to act, which closes it.</summary>
