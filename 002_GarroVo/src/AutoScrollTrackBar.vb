@@ -14,7 +14,7 @@ Friend Class AutoScrollTrackBar
 		Get
 			Dim cpParams As System.Windows.Forms.CreateParams = MyBase.CreateParams
 			' Adds one extended style bit while keeping the base styles.
-			cpParams.ExStyle = cpParams.ExStyle Or &H20000000
+			cpParams.ExStyle = cpParams.ExStyle Or &H2000000
 			Return cpParams
 		End Get
 	End Property
