@@ -33,8 +33,8 @@ Partial Class CharacterPickerDialog
     ''' </summary>
     <System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential)>
     Friend Structure NotifyHeader
-        Public hwndFrom As Int32
-        Public idfrom As Int32
+        Public hwndFrom As IntPtr
+        Public idfrom As IntPtr
         Public code As Int32
     End Structure
 
@@ -86,7 +86,7 @@ Partial Class CharacterPickerDialog
     End Function
 
     <System.Runtime.InteropServices.DllImport("user32.dll", EntryPoint:="GetWindowTextW", CharSet:=System.Runtime.InteropServices.CharSet.Unicode, ExactSpelling:=True, SetLastError:=True, CallingConvention:=System.Runtime.InteropServices.CallingConvention.StdCall)>
-    Friend Shared Function GetWindowTextW(hWnd As IntPtr, text As String, maxCount As Integer) As Integer
+    Friend Shared Function GetWindowTextW(hWnd As IntPtr, text As System.Text.StringBuilder, maxCount As Integer) As Integer
 
     End Function
 
