@@ -13,7 +13,7 @@ Friend Interface ICommandTarget
     ''' </summary>
     <PreserveSig()> _
     Function QueryStatus(<[In](), MarshalAs(UnmanagedType.Struct)> ByRef cmdGroup As Guid, ByVal cmdCount As UInt32, _
-            <MarshalAs(UnmanagedType.LPArray, SizeParamIndex:=1)> ByVal cmds As CommandEntry, ByRef pCmdText As CommandText) As <MarshalAs(UnmanagedType.I4)> Integer
+            ByRef cmds As CommandEntry, ByRef pCmdText As CommandText) As <MarshalAs(UnmanagedType.I4)> Integer
     <PreserveSig()> _
     Function Exec(<[In](), MarshalAs(UnmanagedType.Struct)> ByRef cmdGroup As Guid, <MarshalAs(UnmanagedType.U4)> ByVal cmdID As UInt32, _
             <MarshalAs(UnmanagedType.U4)> ByVal cmdexecopt As UInt32, ByRef pvaIn As Object, ByRef pvaOut As Object) As <MarshalAs(UnmanagedType.I4)> Integer
