@@ -23,8 +23,10 @@ Public Class ImageSearchBox
         Get
             If m_lstEnglish.Contains(Text) Then Return Text
             ' The gallery and English lists are parallel, so the text's index in one picks the
-            ' term in the other. Text in neither list throws.
-            Return m_lstEnglish(m_lstGallery.IndexOf(Text))
+            ' term in the other. Text in neither list is returned as typed.
+            Dim intIndex As Integer = m_lstGallery.IndexOf(Text)
+            If intIndex < 0 Then Return Text
+            Return m_lstEnglish(intIndex)
         End Get
     End Property
 
