@@ -1426,10 +1426,8 @@ Partial Friend Class NewsletterEditor
         End Property
         Public ReadOnly Property ImageCount() As Integer
             Get
-                ' Parses m_sSourceBlockId with Integer.Parse in the current culture. Nothing
-                ' throws ArgumentNullException, text that is not a whole number throws
-                ' FormatException, and a value outside Int32 throws OverflowException.
-                Return Integer.Parse(m_sSourceBlockId)
+                ' Returns the number of entries in the image list of the payload.
+                Return m_lstImages.Count
             End Get
         End Property
         Public ReadOnly Property HasComposits() As Boolean
