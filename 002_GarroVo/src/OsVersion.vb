@@ -365,7 +365,12 @@ Partial Friend NotInheritable Class OsVersion
                                             m_eVersion = WindowsVersion.Windows8_1
                                         End If
                                     Case 10
-                                        m_eVersion = WindowsVersion.Windows10
+                                        ' Windows 11 still reports major version 10; its builds start at 22000.
+                                        If Environment.OSVersion.Version.Build >= 22000 Then
+                                            m_eVersion = WindowsVersion.Windows11
+                                        Else
+                                            m_eVersion = WindowsVersion.Windows10
+                                        End If
                                     Case 11
                                         m_eVersion = WindowsVersion.Windows11
                                     ' Other NT major versions fall back to matching the name text.
