@@ -120,6 +120,7 @@ Partial Class StockImagePickerForm
     Private Class UnsplashUser
         Public id As String
         Public name As String
+        <JsonProperty("first_name")>
         Public fist_name As String
         Public Last_name As String
         Public portfolio_url As String
