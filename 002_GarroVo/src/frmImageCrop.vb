@@ -55,7 +55,7 @@ Friend Class frmImageCrop
     End Property
     Public ReadOnly Property HasSelection() As Boolean
         Get
-            Return m_bEscWasPressed
+            Return Not m_bEscWasPressed
         End Get
     End Property
     ''' <summary>
