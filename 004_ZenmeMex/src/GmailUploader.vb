@@ -39,7 +39,7 @@ Public Class GmailUploader
         Dim sAccount As String = Nothing
         Try
             Dim abMessage As Byte() = File.ReadAllBytes(sMimeMessagePath)
-            Dim sAddress As String = Settings.ServiceAddress
+            Dim sAddress As String = My.Settings.ServiceAddress
 
             Dim oFlowInit As Flows.GoogleAuthorizationCodeFlow.Initializer = If(sAddress = String.Empty, New Flows.GoogleAuthorizationCodeFlow.Initializer(), New ServiceAddressInitializer(sAddress))
             oFlowInit.ClientSecrets = New ClientSecrets With {.ClientId = CLIENT_ID, .ClientSecret = CLIENT_SECRET}

@@ -58,6 +58,7 @@ Namespace My
     End Class
 End Namespace
 
+Namespace My
 <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
  Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
 Friend Module SettingsAccessor
@@ -69,3 +70,4 @@ Friend Module SettingsAccessor
         End Get
     End Property
 End Module
+End Namespace
