@@ -278,6 +278,7 @@ Friend Module AppHelpers
                 fontName = ResourceStrings.GetString2(20572)
                 result = New Font(fontName, e, o)
                 If result.Name <> fontName Then
+                    result.Dispose()
                     result = New Font(defaultName, e, o)
                 End If
             Case Else
@@ -286,9 +287,11 @@ Friend Module AppHelpers
                 fontName = ResourceStrings.GetString2(20559)
                 result = New Font(fontName, e, o)
                 If result.Name <> fontName Then
+                    result.Dispose()
                     fontName = ResourceStrings.GetString2(20572)
                     result = New Font(fontName, e, o)
                     If result.Name <> fontName Then
+                        result.Dispose()
                         result = New Font(defaultName, e, o)
                     End If
                 End If
@@ -1085,7 +1088,7 @@ Friend Module AppHelpers
         Dim myImageCodecInfo As ImageCodecInfo
         Dim j As Integer
         Dim myImageCodecInfos As ImageCodecInfo()
-        myImageCodecInfos = ImageCodecInfo.GetImageDecoders()
+        myImageCodecInfos = ImageCodecInfo.GetImageEncoders()
 
         j = 0
         While (j < myImageCodecInfos.Length)
