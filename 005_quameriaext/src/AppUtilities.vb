@@ -91,7 +91,7 @@ Module AppUtilities
                             If myImage IsNot Nothing Then
                                 ' The x position is taken from the right edge of the bounds, using
                                 ' the loaded image's own width.
-                                e.Graphics.DrawImage(myImage, New Rectangle(e.Bounds.Width - myImage.Width + ExportHelpers.ToScaledPixels(4), myLeft, ExportHelpers.ToScaledPixels(16), ExportHelpers.ToScaledPixels(16)), New Rectangle(0, 0, myImage.Width, myImage.Height), GraphicsUnit.Pixel)
+                                e.Graphics.DrawImage(myImage, New Rectangle(e.Bounds.Width - myImage.Width - ExportHelpers.ToScaledPixels(4), myLeft, ExportHelpers.ToScaledPixels(16), ExportHelpers.ToScaledPixels(16)), New Rectangle(0, 0, myImage.Width, myImage.Height), GraphicsUnit.Pixel)
                             End If
                             sf.FormatFlags = StringFormatFlags.DirectionRightToLeft
                             If myOwner.ToolTipTitle.Length Then
@@ -384,7 +384,7 @@ Module AppUtilities
                 ' 24.9 days of uptime (2^31 ms), and it is the only case routed to the branch
                 ' below.
                 If LoResTimer < 0 Then
-                    HiresTimer = CUInt("&h" & "10000000" & Hex(LoResTimer))
+                    HiresTimer = CULng(CLng(LoResTimer) + &H100000000L)
                 Else
                     HiresTimer = CULng(LoResTimer)
                 End If
