@@ -288,13 +288,14 @@ Friend Module ExportHelpers
             Case (18), (19), (20), (22), (23)
                 fntPrin = StringTable.wy(9158)
                 newFont = New Font(fntPrin, emSize, style)
-                If newFont.Name <> fntPrin Then newFont = New Font(stdFont, emSize, style)
+                If newFont.Name <> fntPrin Then newFont.Dispose() : newFont = New Font(stdFont, emSize, style)
                 Return newFont
 
             Case Else
                 fntPrin = StringTable.wy(9175)
                 newFont = New Font(fntPrin, emSize, style)
                 If newFont.Name = fntPrin Then Return newFont
+                newFont.Dispose()
                 fntPrin = StringTable.wy(9158)
                 newFont = New Font(fntPrin, emSize, style)
 
@@ -305,6 +306,7 @@ Friend Module ExportHelpers
             Return newFont
         Else
             'la fuente de "reserva" no está instalada en el equipo del usuario, usar fuente predeterminada del sistema
+            newFont.Dispose()
             Return New Font(stdFont, emSize, style)
         End If
     End Function
@@ -430,9 +432,9 @@ Friend Module ExportHelpers
         Try
             ' Null, empty or undecodable data gives Nothing instead of an exception.
             If data IsNot Nothing AndAlso data.Length > 0 Then
-                Using ms As New MemoryStream(data)
-                    result = System.Drawing.Image.FromStream(ms, True)
-                End Using
+                ' The MemoryStream stays open for the image's lifetime, since GDI+ may read from it later.
+                Dim ms As New MemoryStream(data)
+                result = System.Drawing.Image.FromStream(ms, True)
             End If
         Catch
         End Try
@@ -807,7 +809,7 @@ Friend Module ExportHelpers
 
         ' Characters come from the table string, and a length of 0 or less returns "".
         For i As Integer = 0 To length - 1
-            idRes &= CStr(chars(randObj.Next(0, chars.Length - 1)))
+            idRes &= CStr(chars(randObj.Next(0, chars.Length)))
         Next
         Return idRes
     End Function
@@ -1124,9 +1126,9 @@ Friend Module ExportHelpers
     Private Function GetCodecInfo(ByVal format As Imaging.ImageFormat) As Imaging.ImageCodecInfo
         ' Returns the codec whose FormatID equals the format's Guid, or Nothing if none matches,
         ' in which case the Save call throws.
-        Dim decoders() As Imaging.ImageCodecInfo = Imaging.ImageCodecInfo.GetImageDecoders()
+        Dim encoders() As Imaging.ImageCodecInfo = Imaging.ImageCodecInfo.GetImageEncoders()
         Dim d As Imaging.ImageCodecInfo
-        For Each d In decoders
+        For Each d In encoders
             If d.FormatID = format.Guid Then
                 Return d
             End If
