@@ -11,7 +11,7 @@ Namespace My.Resources
 <Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
  Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
  Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0")> _
-Friend Module Resources
+Partial Friend Module Resources
     Private resourceMan As Global.System.Resources.ResourceManager
     Private resourceCulture As Global.System.Globalization.CultureInfo
     '''     <summary>
