@@ -433,7 +433,7 @@ Partial Public Class frmExportQuameRia
         With ContentPanel
             ' The bottom padding grows by the checkbox panel's height, so content is not laid out
             ' under that strip.
-            .Padding = New Padding(.Padding.Left, .Padding.Right, .Padding.Right, .Padding.Bottom + CheckboxPanel.Height)
+            .Padding = New Padding(.Padding.Left, .Padding.Top, .Padding.Right, .Padding.Bottom + CheckboxPanel.Height)
         End With
 
         CheckboxPanel.BackColor = ContentPanel.BackColor
@@ -490,7 +490,7 @@ Partial Public Class frmExportQuameRia
         For Each oControl As Control In oControls
             If (TypeOf oControl Is Label OrElse TypeOf oControl Is ComboBox OrElse TypeOf oControl Is TextBox) Then
 
-                ExportHelpers.CreateFont(oControl.Font.Size, oControl.Font.Style)
+                oControl.Font = ExportHelpers.CreateFont(oControl.Font.Size, oControl.Font.Style)
 
             End If
         Next
