@@ -222,7 +222,7 @@ Partial Public Class frmExportQuameRia
         ' left. The "/" result is a Double and is rounded when stored in an Integer.
         If _selectedCount = 2 Then
             With ContentPanel2
-                .Padding = New Padding(.Padding.Left, .Padding.Right, .Padding.Right, .Padding.Bottom + CredentialsFormPanel.Height)
+                .Padding = New Padding(.Padding.Left, .Padding.Top, .Padding.Right, .Padding.Bottom + CredentialsFormPanel.Height)
             End With
             CredentialsFormPanel.BackColor = ContentPanel2.BackColor
             Dim w As Integer = AppHelpers.ScaleXToDpi(622)
@@ -257,6 +257,7 @@ Partial Public Class frmExportQuameRia
             Dim l As Label = TryCast(ctrl, Label)
             If l IsNot Nothing OrElse TypeOf ctrl Is ComboBox OrElse TypeOf ctrl Is TextBox Then
                 Dim nfont = AppHelpers.CreateUiFont(ctrl.Font.Size, ctrl.Font.Style)
+                ctrl.Font = nfont
 
             End If
         Next
