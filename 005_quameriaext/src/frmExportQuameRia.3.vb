@@ -217,6 +217,10 @@ Partial Public Class frmExportQuameRia
             ' Stop background fetches
             If ThumbsWorker.IsBusy = True Then
                 ThumbsWorker.CancelAsync()
+                ' Wait for the worker to finish before it is restarted below
+                While ThumbsWorker.IsBusy
+                    Application.DoEvents()
+                End While
             End If
 
             ' Empty pictures
