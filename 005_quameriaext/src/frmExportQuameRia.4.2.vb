@@ -502,8 +502,8 @@ Partial Public Class frmExportQuameRia
     Private Function SendRequest(ByVal sURI As Uri, ByVal sVerb As String, ByVal sPostData As String, ByVal bErr As Boolean) As String
         Dim tmpStr As String = ""
         Dim myResp As WebResponse = Nothing
-        ' Every failure is swallowed and the function returns "". Callers cannot tell an empty
-        ' reply from a failed request.
+        ' Every failure is passed on to the caller, so an empty string means an empty reply
+        ' and not a failed request.
         Try
             Dim b As Boolean = bErr
             ' When bErr is False the data is wrapped between two fixed resource strings. When it
@@ -538,6 +538,7 @@ Partial Public Class frmExportQuameRia
                 End Using
             End Using
         Catch ex As Exception
+            Throw
         Finally
             If Not myResp Is Nothing Then
                 myResp.Close()
