@@ -236,7 +236,7 @@ Partial Public Class frmExportQuameRia
       ' UploadImage catches errors from the response phase and returns an empty string, so an
       ' empty result is the only sign that the upload failed. Errors thrown while the request is
       ' written reach the Catch below.
-      dstImageFile = UploadImage(ApiBaseUrl & "/campaigns/" & CurrentRequest.Name & "/instances/" & CurrentRequest.Value, dstImageFile, "Images" & e.Extension)
+      dstImageFile = UploadImage(ApiBaseUrl & "/campaigns/" & CurrentRequest.Name & "/instances/" & CurrentRequest.Value, dstImageFile, "Images." & e.Extension)
 
       If dstImageFile = String.Empty Then Throw New Exception("Upload error")
 
@@ -341,7 +341,7 @@ Partial Public Class frmExportQuameRia
 
     Dim boundaryText As String = fileNameWithAppendedRandomString
 
-    Dim boundaryBytes As Byte() = Encoding.ASCII.GetBytes(vbCrLf + "--" + boundaryText + "--" + vbCrLf)
+    Dim boundaryBytes As Byte() = Encoding.ASCII.GetBytes(vbCrLf + "--" + boundaryText + vbCrLf)
 
     Dim uploadRequest = CType(WebRequest.Create(uploadUrl), HttpWebRequest)
     uploadRequest.ContentType = "multipart/form-data; boundary=" & boundaryText
@@ -349,30 +349,32 @@ Partial Public Class frmExportQuameRia
     uploadRequest.KeepAlive = True
     uploadRequest.Credentials = CredentialCache.DefaultCredentials
 
-    Dim requestStream As Stream = uploadRequest.GetRequestStream()
-    requestStream.Write(boundaryBytes, 0, boundaryBytes.Length)
+    Using requestStream As Stream = uploadRequest.GetRequestStream()
+      requestStream.Write(boundaryBytes, 0, boundaryBytes.Length)
 
-    Dim formitem As String = String.Format("Content-Disposition: form-data; name=""{0}""; filename=""{1}""" & vbCrLf & "Content-Type: application/octet-stream" & vbCrLf & "Content-Transfer-Encoding: base64" & vbCrLf & vbCrLf, "image", pathToFile, uploadName)
-    Dim formitembytes As Byte() = Encoding.UTF8.GetBytes(formitem)
-    requestStream.Write(formitembytes, 0, formitembytes.Length)
+      Dim formitem As String = String.Format("Content-Disposition: form-data; name=""{0}""; filename=""{2}""" & vbCrLf & "Content-Type: application/octet-stream" & vbCrLf & vbCrLf, "image", pathToFile, uploadName)
+      Dim formitembytes As Byte() = Encoding.UTF8.GetBytes(formitem)
+      requestStream.Write(formitembytes, 0, formitembytes.Length)
 
 
-    Dim sourceStream As New IO.FileStream(pathToFile, IO.FileMode.Open, IO.FileAccess.Read)
-    Const bufferSize As Integer = 4096
-    Dim buffer As Byte() = New Byte(bufferSize - 1) {}
-    Dim bytesRead As Integer = 0
+      Using sourceStream As New IO.FileStream(pathToFile, IO.FileMode.Open, IO.FileAccess.Read)
+        Const bufferSize As Integer = 4096
+        Dim buffer As Byte() = New Byte(bufferSize - 1) {}
+        Dim bytesRead As Integer = 0
 
-    ' Copies the file in 4096-byte chunks. Read returns 0 only at end of file, which ends the
-    ' loop.
-    While AssignValue(bytesRead, sourceStream.Read(buffer, 0, buffer.Length)) <> 0
-      requestStream.Write(buffer, 0, bytesRead)
-    End While
-    sourceStream.Close()
+        ' Copies the file in 4096-byte chunks. Read returns 0 only at end of file, which ends the
+        ' loop.
+        While AssignValue(bytesRead, sourceStream.Read(buffer, 0, buffer.Length)) <> 0
+          requestStream.Write(buffer, 0, bytesRead)
+        End While
+        sourceStream.Close()
+      End Using
 
-    Dim trailer As Byte() = Encoding.ASCII.GetBytes(vbCrLf + "--" + boundaryText + "--" + vbCrLf)
-    requestStream.Write(trailer, 0, trailer.Length)
+      Dim trailer As Byte() = Encoding.ASCII.GetBytes(vbCrLf + "--" + boundaryText + "--" + vbCrLf)
+      requestStream.Write(trailer, 0, trailer.Length)
 
-    requestStream.Close()
+      requestStream.Close()
+    End Using
 
     Dim serverResponse As WebResponse = Nothing
 
@@ -623,7 +625,8 @@ Partial Public Class frmExportQuameRia
 
         ' An error status still comes with a response. Reading it lets a rejected login report the
         ' credential message instead of "Invalid server response".
-        httpResp = TryCast(ex.Response, HttpWebResponse)
+        response = ex.Response
+        httpResp = TryCast(response, HttpWebResponse)
 
       End Try
 

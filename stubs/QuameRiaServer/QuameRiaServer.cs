@@ -108,8 +108,10 @@ namespace QuameRiaServer
                 if (parts[1] != user || parts[3] != password) { Refuse(context.Response); return; }
                 if ((request.ContentType ?? "").StartsWith("multipart/form-data"))
                 {
+                    byte[] file = FilePart(body, request.ContentType.Substring(request.ContentType.IndexOf("boundary=") + 9));
+                    if (file == null) { Reply(context.Response, 400, new JObject { ["status"] = "error", ["message"] = "No file part" }); return; }
                     string url = Address + "images/" + Interlocked.Increment(ref lastId) + Path.GetExtension(FileName(body));
-                    Images[url] = FilePart(body, request.ContentType.Substring(request.ContentType.IndexOf("boundary=") + 9));
+                    Images[url] = file;
                     Reply(context.Response, 200, new JObject { ["status"] = "ok", ["url"] = url });
                 }
                 else
@@ -142,10 +144,15 @@ namespace QuameRiaServer
             return text.Substring(start, text.IndexOf('"', start) - start);
         }
 
-        /// <summary>The file's bytes: from after the part's headers to the closing boundary.</summary>
+        /// <summary>
+        /// The file's bytes: from after the part's headers to the closing boundary; null when the
+        /// body opens no part (a part starts after a "--boundary" line).
+        /// </summary>
         private static byte[] FilePart(byte[] body, string boundary)
         {
-            int start = IndexOf(body, Encoding.ASCII.GetBytes("\r\n\r\n"), 0) + 4;
+            int open = IndexOf(body, Encoding.ASCII.GetBytes("--" + boundary + "\r\n"), 0);
+            if (open < 0) return null;
+            int start = IndexOf(body, Encoding.ASCII.GetBytes("\r\n\r\n"), open) + 4;
             byte[] close = Encoding.ASCII.GetBytes("\r\n--" + boundary);
             int end = start, next;
             while ((next = IndexOf(body, close, end + 1)) >= 0) end = next;
