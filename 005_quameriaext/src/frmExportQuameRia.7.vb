@@ -142,10 +142,10 @@ Partial Public Class frmExportQuameRia
             ' With _qualityValue at 75, a JPEG is copied byte for byte; any other value
             ' re-encodes it with its EXIF orientation applied.
             If e.Extension.ToLower = "jpg" AndAlso Me._qualityValue <> 75 Then
-                Dim img As Image = Image.FromFile(e.FilePath)
-                AppUtilities.ApplyExifOrientation(img)
-                ExportHelpers.SaveImage(img, sFileName, e.Extension, _qualityValue, Me._exportOptions)
-                img.Dispose()
+                Using img As Image = Image.FromFile(e.FilePath)
+                    AppUtilities.ApplyExifOrientation(img)
+                    ExportHelpers.SaveImage(img, sFileName, e.Extension, _qualityValue, Me._exportOptions)
+                End Using
             Else
                 FileCopy(e.FilePath, sFileName)
 

@@ -95,7 +95,7 @@ Partial Public Class frmExportQuameRia
                 Return m_sDate
             End Get
             Set(value As String)
-                m_sDate = value.Trim
+                m_sDate = If(value, "").Trim
 
                 Try
                     If m_sDate = "" Then Exit Property
@@ -313,10 +313,10 @@ Partial Public Class frmExportQuameRia
             ' With _durationSeconds at 75, a JPEG is copied byte for byte; any other value
             ' re-encodes it with its EXIF orientation applied.
             If e.Extension.ToLower = "jpg" AndAlso Me._durationSeconds <> 75 Then
-                Dim img As Image = Image.FromFile(e.FilePath)
-                ToolTipRenderer.ApplyExifOrientation(img)
-                AppHelpers.SaveImage(img, sFileName, e.Extension, _durationSeconds, Me._encoderSettings)
-                img.Dispose()
+                Using img As Image = Image.FromFile(e.FilePath)
+                    ToolTipRenderer.ApplyExifOrientation(img)
+                    AppHelpers.SaveImage(img, sFileName, e.Extension, _durationSeconds, Me._encoderSettings)
+                End Using
             Else
                 FileCopy(e.FilePath, sFileName)
 
@@ -399,7 +399,7 @@ Partial Public Class frmExportQuameRia
 
             Using mypen As New Pen(AppHelpers.AccentColor)
                 mypen.Alignment = Drawing2D.PenAlignment.Inset
-                mypen.Width = 3
+                mypen.Width = AppHelpers.ScaleYToDpi(3)
 
                 ' In right-to-left layouts the bar fills from the right edge.
                 If AppHelpers.IsRightToLeft Then
