@@ -99,7 +99,7 @@ Partial Friend Class BorderSettingsForm
 		For Each eView As NewsletterEditor.CellFormat.ResponsiveViewMode In [Enum].GetValues(GetType(NewsletterEditor.CellFormat.ResponsiveViewMode))
 			Dim oItem As New FontListItem(eView.ToString) With {.Tag = eView}
 			Me.imcResponsiveView.Items.Add(oItem)
-			If eView = m_oStyle.StyleType Then Me.imcResponsiveView.SelectedItem = oItem
+			If eView = m_oStyle.ResponsiveView Then Me.imcResponsiveView.SelectedItem = oItem
 		Next
 		Me.DontStackCellsCheckBox.Checked = m_oStyle.DontStackCells
 		' Stacking and the responsive view are a block's; a column has its vertical alignment.
@@ -143,7 +143,7 @@ Partial Friend Class BorderSettingsForm
 		m_oStyle.Color = Me.BackcolorCcb.SelectedColor
 		If Me.VAlignComboBox.SelectedItem IsNot Nothing Then m_oStyle.VAlign = CType(Me.VAlignComboBox.SelectedItem, NewsletterEditor.CellFormat.VerticalAlign)
 		Dim oView As FontListItem = TryCast(Me.imcResponsiveView.SelectedItem, FontListItem)
-		If oView IsNot Nothing Then m_oStyle.StyleType = CType(oView.Tag, NewsletterEditor.CellFormat.ResponsiveViewMode)
+		If oView IsNot Nothing Then m_oStyle.ResponsiveView = CType(oView.Tag, NewsletterEditor.CellFormat.ResponsiveViewMode)
 		m_oStyle.DontStackCells = Me.DontStackCellsCheckBox.Checked
 	End Sub
 

@@ -109,8 +109,8 @@ Partial Class FileBrowserForm
                 dctImages.Add(tFile.Base64Path, IO.File.ReadAllBytes(tFile.FileName))
             End If
         Next
-        Dim abFile As Byte() = m_oHtml.ghv(m_oHtml.BodyRtl, m_lstComposits, dctImages)
-        Using oThumb As Image = m_oHtml.gqm()
+        Dim abFile As Byte() = m_oHtml.BuildFilePayload(m_oHtml.BodyRtl, m_lstComposits, dctImages)
+        Using oThumb As Image = m_oHtml.RenderNewsletterImage()
             m_abThumb = If(DpiScaler.ImageToBytes(oThumb), New Byte() {})
         End Using
         Dim oValues As New NameValueCollection From {

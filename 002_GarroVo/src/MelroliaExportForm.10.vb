@@ -26,7 +26,7 @@ Partial Friend Class MelroliaExportForm
         Try
             Dim topElement As HtmlElement = FindStyleElement(element, True)
             Dim bottomElement As HtmlElement = FindStyleElement(element, False)
-            Dim content As New ElementContent(element, topElement, bottomElement, Document.kue)
+            Dim content As New ElementContent(element, topElement, bottomElement, Document.DocumentGuid)
             If content Is Nothing Then Exit Sub
             With content
                 .kzk = alignment
@@ -35,7 +35,7 @@ Partial Friend Class MelroliaExportForm
             Dim styleElement As HtmlElement = MainBrowser.Document.GetElementById(styleId)
             If styleElement Is Nothing Then Exit Sub
             ApplyStyle(StringTable.htk("", 63172), ContentEvents.ChangeKind.ImageStyle, styleElement.OuterHtml, False, styleId, Nothing, "", "", False, Nothing, 0)
-            If Document.gno(element, content, False) = True Then
+            If Document.ApplyImageContent(element, content, False) = True Then
                 Dim newHtml As String = content.kzt
                 styleElement.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.UpdateSelection()
                 ToolbarTimer.Enabled = True
@@ -59,7 +59,7 @@ Partial Friend Class MelroliaExportForm
                 .lbn = alignment
             End With
             ApplyStyle(StringTable.htk("", 60568), ContentEvents.ChangeKind.Social, element.OuterHtml, False, element.Id, Nothing, "", "", False, Nothing, 0)
-            If Document.gnp(element, transform) = True Then
+            If Document.ApplySocialTransform(element, transform) = True Then
                 Dim newHtml As String = transform.lbt
                 ApplyStyle(StringTable.htk("", 60568), ContentEvents.ChangeKind.Social, newHtml, True, element.Id, Nothing, "", "", False, Nothing, 0)
                 element.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.UpdateSelection()
@@ -84,14 +84,14 @@ Partial Friend Class MelroliaExportForm
 
             Dim topElement As HtmlElement = FindStyleElement(element, True)
             Dim bottomElement As HtmlElement = FindStyleElement(element, False)
-            Dim content As New ElementContent(element, topElement, bottomElement, Document.kue)
+            Dim content As New ElementContent(element, topElement, bottomElement, Document.DocumentGuid)
             If content Is Nothing Then Exit Sub
             content.Locked = locked
             Dim styleId As String = StringTable.htk("", 63259) & content.kzc.Replace(StringTable.htk("", 58975), String.Empty)
             Dim styleElement As HtmlElement = MainBrowser.Document.GetElementById(styleId)
             If styleElement Is Nothing Then Exit Sub
             ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageStyle, styleElement.OuterHtml, False, styleId, Nothing, "", "", False, Nothing, 0)
-            If Document.gno(element, content, False) = True Then
+            If Document.ApplyImageContent(element, content, False) = True Then
                 Dim newHtml As String = content.kzt
                 styleElement.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.UpdateSelection()
                 ToolbarTimer.Enabled = True
@@ -153,10 +153,10 @@ Partial Friend Class MelroliaExportForm
 
                 Dim topElement As HtmlElement = FindStyleElement(element, True)
                 Dim bottomElement As HtmlElement = FindStyleElement(element, False)
-                Dim content As New ElementContent(element, topElement, bottomElement, Document.kue)
+                Dim content As New ElementContent(element, topElement, bottomElement, Document.DocumentGuid)
                 If content Is Nothing Then GoTo SkipDoingAll
                 content.Locked = locked
-                Document.gno(element, content, False)
+                Document.ApplyImageContent(element, content, False)
                 element.SetAttribute(StringTable.htk("", 58878), lockValue)
             Next
 
@@ -268,7 +268,7 @@ SkipDoingAll:
             If element Is Nothing Then Exit Sub
             ApplyStyle(StringTable.htk("", 62925), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
 
-            If Document.goi(part) = True Then
+            If Document.ApplyDocumentPartFont(part) = True Then
                 Document.CleanupContent() : Document.UpdateSelection() : element = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(element))
             Else
                 UndoRedo.hdb() : Exit Sub
@@ -283,9 +283,9 @@ SkipDoingAll:
         End Try
     End Sub
 
-    ''' <summary>Sets the paragraph at the caret back to the font of the document part it lies in (Document.goe), as one undo step.</summary>
+    ''' <summary>Sets the paragraph at the caret back to the font of the document part it lies in (Document.GetCurrentDocumentPart), as one undo step.</summary>
     Private Sub ApplyDocumentPart()
-        ApplyTextEditWithOptions(Document.goe())
+        ApplyTextEditWithOptions(Document.GetCurrentDocumentPart())
     End Sub
 
     ''' <summary>

@@ -15,7 +15,7 @@ Partial Friend Class MelroliaExportForm
             If sCtrlText.StartsWith("IMG_TMPL_") Then UpdateMenuState() : Return
             If sCtrlText.StartsWith("IMG_HTML_") Then UpdateTableMenuState() : Return
 
-            Dim oTps As StyleModel.TextFormatState = Me.Document.kvg
+            Dim oTps As StyleModel.TextFormatState = Me.Document.CurrentTextFormat
 
             Me.ApplyItemForeColor(Me.FontBoldButton, oTps.Bold)
             Me.ApplyItemForeColor(Me.FontItalicButton, oTps.Italic)
@@ -50,12 +50,12 @@ Partial Friend Class MelroliaExportForm
             Me.SelectComboItem(Me.cbxFontSize, oTps.FontSize)
             Me.m_oLastTextForeColor = oTps.ForeColor
             Me.m_oLastTextBackColor = oTps.BackColor
-            Me.FontEraseButton.Enabled = Me.Document.gjv
+            Me.FontEraseButton.Enabled = Me.Document.CanRemoveFormat
             Dim oSel As LinkData = Me.Document.CurrentLink
             Me.TextPanelButton3.Enabled = (Not oSel Is Nothing AndAlso oSel.laj.Length > 0)
 
 
-            If Me.Document.gjx Then
+            If Me.Document.HasSuccessFailureStyle Then
                 Me.TextPanelButton6.Tag = "PLUS"
                 Me.TextPanelButton6.ToolTipText = StringFormatter.Format("Make Current Email Content a Newsletter Template for Re-use")
                 Me.TextPanelButton7.Enabled = False

@@ -48,7 +48,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub UpdateDropDownChecks(sender As Object, e As EventArgs) Handles TextPanelButton5.DropDownOpening
         Try
-            Dim scale As FontSettings.LineHeightStep = Document.GetImageScale()
+            Dim scale As FontSettings.LineHeightStep = Document.GetLineSpacingStep()
             For Each itm As ToolStripDropDownItem In TextPanelButton5.DropDownItems
                 Dim mnu As ToolStripMenuItem = TryCast(itm, ToolStripMenuItem)
                 If mnu IsNot Nothing Then

@@ -72,7 +72,7 @@ Partial Class MelroliaExportForm
                     End If
 
                     Dim bThumbnail As Byte() = Nothing
-                    Using imgThumbnail As Image = Document.gqm()
+                    Using imgThumbnail As Image = Document.RenderNewsletterImage()
                         bThumbnail = DpiScaler.ImageToBytes(imgThumbnail)
                     End Using
                     If bThumbnail.Length = 0 Then

@@ -104,7 +104,7 @@ Partial Friend Class MelroliaExportForm
             Dim tables = MainBrowser.Document.All(e.ElementId)
             If tables Is Nothing Then Exit Sub
             Dim LockStyle = Val(String.Concat(String.Empty, tables.GetAttribute(StringTable.GetString("", 60357))))
-            Document.ApplyCssClasstoElement(e.ElementId, css, True, False, (Not LockStyle = 0), True)
+            Document.ApplyElementFormat(e.ElementId, css, True, False, (Not LockStyle = 0), True)
             Document.ApplyStyleOnTableCell(tables.DomElement, css, True, False, True)
 
             UpdateMenuState()

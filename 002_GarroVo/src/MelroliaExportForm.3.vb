@@ -24,7 +24,7 @@ Partial Friend Class MelroliaExportForm
         If My.Application.hua IsNot Nothing Then
             Try
                 ' Initialize word to use for suggestions and errors
-                m_sLastTextContextWord = Document.gec(e)
+                m_sLastTextContextWord = Document.GetWordAt(e)
 
                 ' Check errors
                 Dim alRet As List(Of String) = Nothing
@@ -270,7 +270,7 @@ Partial Friend Class MelroliaExportForm
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
 
             ' Line and Paragraph spacing
-            Dim eLineSpacing As FontSettings.LineHeightStep = Document.goc()
+            Dim eLineSpacing As FontSettings.LineHeightStep = Document.GetLineHeightStep()
             Dim eSpacing As FontSettings.LineHeightStep = FontSettings.LineHeightStep.Normal
             tsmiFont = AddSubMenuItem("ctxDesignLineSpacing", My.Resources.iow, True)
             tMenuitem = AddMenuItem("ctxDesignLineSpacing1", IIf(eLineSpacing = FontSettings.LineHeightStep.Less25Percent, My.Resources.hyx, Nothing), 300, True, tsmiFont, True, False)
@@ -284,13 +284,13 @@ Partial Friend Class MelroliaExportForm
                 tMenuitem = AddMenuItem("ctxDesignLineSpacing" & iPercent & "*", IIf(eSpacing = eLineSpacing, My.Resources.hyx, Nothing), 302 + CInt(eSpacing), True, tsmiFont, True, False)
                 AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
             Next
-            tMenuitem = AddMenuItem("ctxDesignLineSpacingDecreaseParaSpace", IIf(Document.gok(), My.Resources.hyx, Nothing), 310, True, Nothing, False, False)
+            tMenuitem = AddMenuItem("ctxDesignLineSpacingDecreaseParaSpace", IIf(Document.HasDecreasedParagraphSpace(), My.Resources.hyx, Nothing), 310, True, Nothing, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
 
             ' Paragraph formatting
             AddMenuSeparator(Nothing)
             tsmiFont = AddSubMenuItem(" Font Color", My.Resources.iko, True)
-            Dim ppParagraphPos As StyleModel.DocumentPart = Document.goe()
+            Dim ppParagraphPos As StyleModel.DocumentPart = Document.GetCurrentDocumentPart()
             tMenuitem = AddMenuItem("ctxDesignTextPos0", IIf(ppParagraphPos = StyleModel.DocumentPart.Header, My.Resources.hyx, Nothing), 401, True, tsmiFont, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
             tMenuitem = AddMenuItem("ctxDesignTextPos1", IIf(ppParagraphPos = StyleModel.DocumentPart.Footer, My.Resources.hyx, Nothing), 402, True, tsmiFont, False, False)
@@ -302,11 +302,11 @@ Partial Friend Class MelroliaExportForm
             bColorImagesSet = True
 
             ' Information
-            tMenuitem = AddMenuItem("ctxInfo", My.Resources.iom, 5, Document.gjv(), Nothing, False, False)
+            tMenuitem = AddMenuItem("ctxInfo", My.Resources.iom, 5, Document.CanRemoveFormat(), Nothing, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
 
             ' Success/Failure Styling
-            Dim bShowSuccessFailureMsg As Boolean = Document.gjx()
+            Dim bShowSuccessFailureMsg As Boolean = Document.HasSuccessFailureStyle()
             If bShowSuccessFailureMsg Then
                 tMenuitem = AddMenuItem("ctxSuccessFailureAutoStyle", My.Resources.ilj, 34, True, Nothing, False, False)
             Else

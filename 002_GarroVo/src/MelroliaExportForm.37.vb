@@ -9,15 +9,15 @@ Partial Friend Class MelroliaExportForm
     Private Sub ShowProgressMessage(sender As Object, m As StyleModel.ProgressEventArgs)
         Static bMessageShown As Boolean = False
         Try
-            If m.kwy > 0 AndAlso AppUtilities.GetSetting(StringTable.htk("", 57927), False) = False Then
+            If m.TotalSteps > 0 AndAlso AppUtilities.GetSetting(StringTable.htk("", 57927), False) = False Then
                 m_iLoadingProgressCurrent = 0
                 m_iLoadingProgressTotal = 0
                 LoadingIndicator.Refresh()
                 Dim sText As String = String.Empty
-                If m.kwy = 1 Then
+                If m.TotalSteps = 1 Then
                     sText = StringFormatter.Format(StringTable.htk("", 62555)) & StringTable.htk("", 63510)
                 Else
-                    sText = StringFormatter.Format(StringTable.htk("", 63604), m.kwy) & StringTable.htk("", 63510)
+                    sText = StringFormatter.Format(StringTable.htk("", 63604), m.TotalSteps) & StringTable.htk("", 63510)
                 End If
                 sText &= StringFormatter.Format(StringTable.htk("", 59086)) & StringTable.htk("", 63510)
                 Dim sTitle As String = StringFormatter.Format(StringTable.htk("", 60558))
@@ -49,7 +49,7 @@ Partial Friend Class MelroliaExportForm
             End If
             If oElem.Id IsNot Nothing AndAlso ElementHelper.GetElementId(oElem).StartsWith(StringTable.htk("", 58975)) Then
                 ' Found!
-                Dim tColumn As ElementContent = Document.ggh(oElem)
+                Dim tColumn As ElementContent = Document.EndImageRect(oElem)
                 If tColumn IsNot Nothing Then
                     Dim sImageRectElementId As String = StringTable.htk("", 63259) & m_tImageRectInfo.sImageRectId.Replace(StringTable.htk("", 58975), String.Empty)
                     Dim tImageRect As HtmlElement = MainBrowser.Document.GetElementById(sImageRectElementId)
@@ -71,7 +71,7 @@ Partial Friend Class MelroliaExportForm
             Document.ClearSelection()
             Document.SelectElement(MainBrowser.Document.All(m_tImageRectInfo.sImageRectId), False, False)
         Finally
-            Document.gfy(StyleModel.DragKind.Auto)
+            Document.SetDragCursor(StyleModel.DragKind.Auto)
 
             With m_tImageRectInfo
                 .tImageRectInitPosition = Nothing
@@ -94,10 +94,10 @@ Partial Friend Class MelroliaExportForm
         If bResizeUpdate Then Return
         bResizeUpdate = True
         Try
-            If Document.kva Then
-                Select Case Document.geu()
-                    Case StyleModel.ElementKind2.Column
-                        Dim tColumn As HtmlBlock = Document.gdz(m_sLastResizedColumn)
+            If Document.IsPagePartResizing Then
+                Select Case Document.ApplyPagePartResize()
+                    Case StyleModel.ResizePart.Column
+                        Dim tColumn As HtmlBlock = Document.GetContainingBlock(m_sLastResizedColumn)
                         Select Case m_eLastResizedImageType
                             Case StyleModel.CompositeMode.None
                                 ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.kso, False, tColumn.Id, Nothing, "", "", False, Nothing, 0)
@@ -107,12 +107,12 @@ Partial Friend Class MelroliaExportForm
                                 ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.ksk, False, tColumn.Id, Document.Composits.iqu, "", "", False, Nothing, 0)
                         End Select
                 End Select
-                Select Case Document.gfu()
-                    Case StyleModel.ElementKind2.None
+                Select Case Document.EndPagePartResize()
+                    Case StyleModel.ResizePart.None
                         UndoRedo.hdb()
 
-                    Case StyleModel.ElementKind2.Column
-                        Dim tColumn As HtmlBlock = Document.gdz(m_sLastResizedColumn)
+                    Case StyleModel.ResizePart.Column
+                        Dim tColumn As HtmlBlock = Document.GetContainingBlock(m_sLastResizedColumn)
                         Select Case m_eLastResizedImageType
                             Case StyleModel.CompositeMode.None
                                 ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.kso, True, tColumn.Id, Nothing, "", "", False, Nothing, 0)
@@ -121,30 +121,30 @@ Partial Friend Class MelroliaExportForm
                             Case StyleModel.CompositeMode.IncludeComposits
                                 ApplyStyle(StringTable.htk("", 59819), ContentEvents.ChangeKind.ResizeColumn, tColumn.ksk, True, tColumn.Id, Document.Composits.iqu, "", "", False, Nothing, 0)
                         End Select
-                    Case StyleModel.ElementKind2.TopMargin
-                        ApplyStyle(StringTable.htk("", 63509), ContentEvents.ChangeKind.ResizeTop, Document.kux, True, "", Nothing, "", "", False, Nothing, 0)
-                    Case StyleModel.ElementKind2.Row
+                    Case StyleModel.ResizePart.TopMargin
+                        ApplyStyle(StringTable.htk("", 63509), ContentEvents.ChangeKind.ResizeTop, Document.ResizedTopMargin, True, "", Nothing, "", "", False, Nothing, 0)
+                    Case StyleModel.ResizePart.Row
                         Dim tStyle As mshtml.IHTMLElement = TryCast(MainBrowser.Document.GetElementById(m_sLastResizedRow).DomElement, mshtml.IHTMLElement)
                         ApplyStyle(StringTable.htk("", 61991), ContentEvents.ChangeKind.ResizeRow, CInt(Val(tStyle.style.height)), True, m_sLastResizedRow, Nothing, "", "", False, Nothing, 0)
                 End Select
-            ElseIf Document.kvb Then
-                Document.gfy(StyleModel.DragKind.Wait)
+            ElseIf Document.IsImageResizing Then
+                Document.SetDragCursor(StyleModel.DragKind.Wait)
                 CursorHelper.SetBusy(MainBrowser, False)
                 Try
-                    If Document.gfz() Then
+                    If Document.EndImageResize() Then
                         Dim oImageElement As HtmlElement = MainBrowser.Document.All(m_sLastResizedImage)
-                        Dim tImage As HtmlBlock = Document.gdz(m_sLastResizedImage)
+                        Dim tImage As HtmlBlock = Document.GetContainingBlock(m_sLastResizedImage)
                         If String.Empty & oImageElement.GetAttribute(StringTable.htk("", 63012)) = String.Empty Then
                             ApplyStyle(StringTable.htk("", 62907), ContentEvents.ChangeKind.ResizeImage, tImage.ksk, True, tImage.Id, Nothing, "", "", False, Nothing, 0)
                         Else
                             ApplyStyle(StringTable.htk("", 62907), ContentEvents.ChangeKind.ResizeImage, tImage.ksk, True, tImage.Id, Document.Composits.iqu, "", "", False, Nothing, 0)
                         End If
-                        Document.glm(tImage.Id)
+                        Document.RebuildContainingBlock(tImage.Id)
                     End If
                 Catch ex As Exception
                     AppUtilities.LogError(ex, StringTable.htk("", 58973), "", False)
                 Finally
-                    Document.gfy(StyleModel.DragKind.Auto)
+                    Document.SetDragCursor(StyleModel.DragKind.Auto)
                     CursorHelper.SetBusy(MainBrowser, True)
                 End Try
             End If
@@ -220,7 +220,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub SuppressDefaultSelection(sender As Object, e As EventArgs)
         Try
-            CType(MainBrowser.Document.Window.DomWindow, mshtml.IHTMLWindow2).[event].returnValue = Not Document.kva And Not m_bIsSelectionExtension
+            CType(MainBrowser.Document.Window.DomWindow, mshtml.IHTMLWindow2).[event].returnValue = Not Document.IsPagePartResizing And Not m_bIsSelectionExtension
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 62376), "", False)
         End Try
@@ -255,8 +255,8 @@ Partial Friend Class MelroliaExportForm
                 With CType(MainBrowser.Document.Window.DomWindow, mshtml.IHTMLWindow2)
                     .[event].returnValue = False
                     Dim iMouseInc As Integer = CInt(TryCast(.[event], mshtml.IHTMLEventObj4).wheelDelta / 120)
-                    If Document.kuw = 25 And iMouseInc < 0 Then Return
-                    If Document.kuw = 500 And iMouseInc > 0 Then Return
+                    If Document.ZoomPercent = 25 And iMouseInc < 0 Then Return
+                    If Document.ZoomPercent = 500 And iMouseInc > 0 Then Return
                     ChangeZoomLevel(iMouseInc > 0, Math.Abs(iMouseInc))
                 End With
             End If

@@ -315,10 +315,10 @@ Partial Friend Class MelroliaExportForm
             End If
 
             iStep += 1
-            Dim eKind As StyleModel.ElementKind2 = Document.GetElementKind(eClicked)
+            Dim eKind As StyleModel.ResizePart = Document.GetElementKind(eClicked)
             If eKind > 0 Then
                 Select Case eKind
-                    Case StyleModel.ElementKind2.NewsletterBody
+                    Case StyleModel.ResizePart.NewsletterBody
                         If AppUtilities.GetSetting(StringTable.GetString("", 58307), False) = False Then
                             Dim sMessage As String = StringFormatter.Format(StringTable.GetString("", 60394), New String() {})
                             sMessage &= StringTable.GetString("", 62646) & StringFormatter.Format(StringTable.GetString("", 62697), New String() {})
@@ -345,7 +345,7 @@ Partial Friend Class MelroliaExportForm
                         End If
                         Return
 
-                    Case StyleModel.ElementKind2.Column
+                    Case StyleModel.ResizePart.Column
                         m_sLastResizedColumn = eClicked.Id.Replace(StringTable.GetString("", 57667), String.Empty)
 
 
@@ -354,7 +354,7 @@ Partial Friend Class MelroliaExportForm
                         Else
                             m_eLastResizedImageType = StyleModel.CompositeMode.None
                         End If
-                    Case StyleModel.ElementKind2.TopMargin
+                    Case StyleModel.ResizePart.TopMargin
                         Me.ApplyStyle(
                             StringTable.GetString("", 63509), _
                             ContentEvents.ChangeKind.ResizeTop, _
@@ -368,7 +368,7 @@ Partial Friend Class MelroliaExportForm
                             Nothing, _
                             0)
 
-                    Case StyleModel.ElementKind2.Row
+                    Case StyleModel.ResizePart.Row
                         m_sLastResizedRow = eClicked.Id.Replace(StringTable.GetString("", 59364), String.Empty)
                         Dim ieh As IHTMLElement = TryCast( _
                             MainBrowser.Document.GetElementById(m_sLastResizedRow).DomElement, _

@@ -65,8 +65,8 @@ Partial Friend Class MelroliaExportForm
 
             If Not Me.m_bTextDragStart Then
 
-                m_oParams.SelectionRange = Document.gjy(m_oElmDragMove)
-                Document.gka(m_oElmDragMove, m_oParams.SelectionRange)
+                m_oParams.SelectionRange = Document.GetTextDragRange(m_oElmDragMove)
+                Document.SetTextDragSource(m_oElmDragMove, m_oParams.SelectionRange)
                 TextDragTimer.Tag = m_oParams
                 Me.m_bTextDragStart = True
 
@@ -79,13 +79,13 @@ Partial Friend Class MelroliaExportForm
 
                 If m_oMoveRangeRect.Contains(Cursor.Position) AndAlso System.Windows.Forms.Control.MouseButtons = MouseButtons.Left AndAlso Not Nothing Is m_oElmDragMove AndAlso Not Me.m_bDragMoveFormShown Then
                     Dim lMousePosition As Point = m_oParams.ClientMousePosition
-                    Dim lElementRect As Rectangle = Document.gmh(m_oElmDragMove)
+                    Dim lElementRect As Rectangle = Document.GetPageRectangle(m_oElmDragMove)
                     lMousePosition.X -= lElementRect.X
                     lMousePosition.Y -= lElementRect.Y
                     Dim lVisibleRegionScroll As Point = New Point(MainBrowser.Document.GetElementsByTagName(StringTable.htk("", 61124))(0).ScrollLeft, MainBrowser.Document.GetElementsByTagName(StringTable.htk("", 61124))(0).ScrollTop)
                     lMousePosition.X += lVisibleRegionScroll.X
                     lMousePosition.Y += lVisibleRegionScroll.Y
-                    Dim lBodyElm As HtmlElement = Document.gdn(m_oElmDragMove.Id)
+                    Dim lBodyElm As HtmlElement = Document.FindBlockTable(m_oElmDragMove.Id)
                     If Not Nothing Is lBodyElm Then
                         Dim lStyle As mshtml.IHTMLElement = TryCast(lBodyElm.DomElement, mshtml.IHTMLElement)
                         If Not Nothing Is lStyle AndAlso Not Nothing Is lStyle.style Then
@@ -103,14 +103,14 @@ Partial Friend Class MelroliaExportForm
                     End If
 
                     Dim m_oImgSize As Size = Size.Empty
-                    Me.m_oDragMoveImage = CType(AppUtilities.RenderMenuIcon(Document.gqq(False, m_oImgSize), RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0), Bitmap)
+                    Me.m_oDragMoveImage = CType(AppUtilities.RenderMenuIcon(Document.GetTextDragImage(False, m_oImgSize), RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0), Bitmap)
                     Dim m_oBrowserSize As Size = m_oImgSize
                     Dim m_oImageSize As Size = Me.m_oDragMoveImage.Size
                     lMousePosition.X = CInt(lMousePosition.X * m_oImageSize.Width / m_oBrowserSize.Width)
                     lMousePosition.Y = CInt(lMousePosition.Y * m_oImageSize.Height / m_oBrowserSize.Height)
                     BeginBlockDrag(0, Me.m_oDragMoveImage, lMousePosition, LibraryOperation.TextMove, False, m_oElmDragMove)
                     Me.m_bDragMoveFormShown = True
-                    Document.gqn(MainBrowser, m_oElmDragMove, m_oParams.SelectionRange)
+                    Document.BeginTextDrag(MainBrowser, m_oElmDragMove, m_oParams.SelectionRange)
                 End If
             End If
         Catch ex As Exception
@@ -166,7 +166,7 @@ Partial Friend Class MelroliaExportForm
 
             If sBlockId = String.Empty Then Exit Try
             If Document Is Nothing Then Exit Try
-            Dim m_oStyleTable As HtmlBlock = Document.gdz(sBlockId)
+            Dim m_oStyleTable As HtmlBlock = Document.GetContainingBlock(sBlockId)
             If m_oStyleTable Is Nothing Then Exit Try
 
             If m_oStyleTable.Table.Rows(0).Cells.Count < 2 Then
@@ -204,7 +204,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
             ApplyStyle(StringTable.htk("", 60219), ContentEvents.ChangeKind.BlockContents, m_oStyleTable.ksk, False, m_oStyleTable.Id, Nothing, "", "", False, Nothing, 0)
-            If Not Document.gqw(m_oStyleTable, lColWidths) Then
+            If Not Document.ApplyColumnWidths(m_oStyleTable, lColWidths) Then
                 UndoRedo.hdb()
             End If
             ApplyStyle(StringTable.htk("", 60219), ContentEvents.ChangeKind.BlockContents, m_oStyleTable.ksk, True, m_oStyleTable.Id, Nothing, "", "", False, Nothing, 0)

@@ -31,13 +31,13 @@ Partial Friend Class MelroliaExportForm
                     End If
 
                     SetLightboxVisible(True, True, 0UI)
-                    Dim dialogResult As SaveDialogResult = ShowSaveAsDialog(fileName, Document.ktz)
+                    Dim dialogResult As SaveDialogResult = ShowSaveAsDialog(fileName, Document.SaveImagesInFile)
                     SetLightboxVisible(False, True, 0UI)
 
                     If dialogResult.Result <> CommonFileDialogResult.Ok Then Return False
 
                     targetPath = dialogResult.FileName
-                    Document.ktz = dialogResult.IncludeImages
+                    Document.SaveImagesInFile = dialogResult.IncludeImages
                 Else
                     targetPath = path
                 End If
@@ -60,10 +60,10 @@ Partial Friend Class MelroliaExportForm
             CommitPendingTextEdit()
 
             If saveAs AndAlso previousPath <> targetPath Then
-                Document.kue = System.Guid.NewGuid.ToString
+                Document.DocumentGuid = System.Guid.NewGuid.ToString
             End If
 
-            Dim data As Byte() = BuildThumbnailBytes(Document.ktz)
+            Dim data As Byte() = BuildThumbnailBytes(Document.SaveImagesInFile)
 
             Dim dataLength As Integer = data.Length
             If dataLength < 20 Then

@@ -225,7 +225,7 @@ Partial Friend Class MelroliaExportForm
                     CurrentFile = String.Empty
 
                     TextEditTimer.Enabled = False
-                    Document.gib()
+                    Document.ResetDocumentIdentity()
                 End If
 
                 lbDefaultTemplateFileContent = Nothing
@@ -257,7 +257,7 @@ Partial Friend Class MelroliaExportForm
 
                     CurrentFile = String.Empty
                     TextEditTimer.Enabled = False
-                    Document.gib()
+                    Document.ResetDocumentIdentity()
                     AppUtilities.AddJournalEntry(AppUtilities.CommandKind.TemplateSelect, loTemplatesRows(0)(StringTable.htk("", 58765)) & StringTable.htk("", 59051) & loTemplatesRows(0)(StringTable.htk("", 62324)))
                 End If
 

@@ -284,13 +284,13 @@ Partial Friend Class MelroliaExportForm
 
             Select Case type
                 Case CellDirection.Left
-                    res = Document.canShiftLeft(id)
+                    res = Document.ShiftCellLeft(id)
                 Case CellDirection.Up
-                    res = Document.canShiftUp(id)
+                    res = Document.ShiftCellUp(id)
                 Case CellDirection.Right
-                    res = Document.canShiftRight(id)
+                    res = Document.ShiftCellRight(id)
                 Case CellDirection.Down
-                    res = Document.canShiftDown(id)
+                    res = Document.ShiftCellDown(id)
             End Select
 
             If res Then
@@ -334,7 +334,7 @@ Partial Friend Class MelroliaExportForm
 
             Dim images As List(Of StyleModel.BlockImage) = Document.GetBlockImages(String.Empty)
 
-            If Document.ReapplyContents(id) Then
+            If Document.SplitJoinedCell(id) Then
                 blockData = Document.FindBlockDataById(blockId)
                 ApplyStyle(StringTable.Localize("", 59319), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockId, Nothing, "", "", False, Nothing, 0)
 

@@ -23,25 +23,25 @@ Partial Friend Class MelroliaExportForm
 
         Try
             If Document Is Nothing Then Exit Sub
-            If Document.CommandName = String.Empty Then Exit Sub
+            If Document.CommandElementId = String.Empty Then Exit Sub
 
-            Dim element As HtmlElement = MainBrowser.Document.GetElementById(Document.CommandName)
+            Dim element As HtmlElement = MainBrowser.Document.GetElementById(Document.CommandElementId)
             If element Is Nothing Then Exit Sub
 
             Select Case True
-                Case Document.CommandName.StartsWith(StringTable.GetString("", 62061))
-                    ApplyBlockStyle(Document.CommandName)
+                Case Document.CommandElementId.StartsWith(StringTable.GetString("", 62061))
+                    ApplyBlockStyle(Document.CommandElementId)
 
-                Case Document.CommandName.StartsWith(StringTable.GetString("", 60292))
-                    ApplyCellStyle(Document.CommandName)
+                Case Document.CommandElementId.StartsWith(StringTable.GetString("", 60292))
+                    ApplyCellStyle(Document.CommandElementId)
 
-                Case Document.CommandName.StartsWith(StringTable.GetString("", 58975))
+                Case Document.CommandElementId.StartsWith(StringTable.GetString("", 58975))
                     EditImageElement(element, False)
 
-                Case Document.CommandName.StartsWith(StringTable.GetString("", 58231))
+                Case Document.CommandElementId.StartsWith(StringTable.GetString("", 58231))
                     EditButtonElement(element)
 
-                Case Document.CommandName.StartsWith(StringTable.GetString("", 62050))
+                Case Document.CommandElementId.StartsWith(StringTable.GetString("", 62050))
                     EditSocialElement(element)
             End Select
 

@@ -94,7 +94,7 @@ Partial Friend Class MelroliaExportForm
                 Case 404
                     ApplyTextEditWithOptions(StyleModel.DocumentPart.Title)
                 Case 1000
-                    Document.AddLink(m_tLastTextContextMousePos, tsi.Text)
+                    Document.ReplaceWordAt(m_tLastTextContextMousePos, tsi.Text)
                 Case 1001
                     My.Application.hua.AddWord(m_sLastTextContextWord)
                 Case 1002

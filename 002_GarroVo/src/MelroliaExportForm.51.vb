@@ -86,7 +86,7 @@ Partial Friend Class MelroliaExportForm
                 AppUtilities.glb_bDontRenewGuids = True
             End If
 
-            Dim oAddedLibItem As HtmlBlock = Document.AddLibooToTextLibrary(sTabSel, bComposit, sSubFolder, sText, Nothing)
+            Dim oAddedLibItem As HtmlBlock = Document.InsertBlockCopy(sTabSel, bComposit, sSubFolder, sText, Nothing)
 
 
             If oAddedLibItem Is Nothing Then

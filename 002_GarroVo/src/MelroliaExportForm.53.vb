@@ -286,10 +286,10 @@ Partial Friend Class MelroliaExportForm
 
             ApplyStyle(StringTable.htk("", 58373), ContentEvents.ChangeKind.ImageStyle, iconDiv.OuterHtml, False, strSocialDivElemId, Nothing, "", "", False, Nothing, 0)
 
-            Dim aobjListOfNodesContainingThisClass As List(Of StyleModel.BlockImage) = Document.gml(strChangedClassId)
+            Dim aobjListOfNodesContainingThisClass As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(strChangedClassId)
 
-            If (Document.gkk(strChangedClassId)) Then
-                Document.glm(strChangedClassId)
+            If (Document.HasElementsWithClass(strChangedClassId)) Then
+                Document.RebuildContainingBlock(strChangedClassId)
                 iconDiv = MainBrowser.Document.GetElementById(strSocialDivElemId)
                 If (iconDiv Is Nothing) Then
                     Throw New Exception(StringTable.htk("", 59727))

@@ -419,9 +419,9 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub SetDragInfo(ByVal sender As Object, ByVal ps As StyleModel.DragElement) Handles Document.LibraryDragTest
         With m_tLibraryDragInfo
-            .CellId = ps.kyc
-            .ElementId = ps.kyb
-            .Position = ps.kyd
+            .CellId = ps.TargetCellId
+            .ElementId = ps.TargetElementId
+            .Position = ps.TargetPosition
         End With
     End Sub
 End Class

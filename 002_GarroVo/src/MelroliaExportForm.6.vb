@@ -135,7 +135,7 @@ Partial Friend Class MelroliaExportForm
                 If k IsNot Nothing Then
                     Dim ll As HtmlElement = FindStyleElement(k, True)
                     Dim kl As HtmlElement = FindStyleElement(k, False)
-                    Dim kk As New ElementContent(k, ll, kl, Document.ContentOptions)
+                    Dim kk As New ElementContent(k, ll, kl, Document.ImageFolder)
                     If kk Is Nothing Then Return
                     SetElementLocked(k, Not kk.Locked)
 
@@ -161,7 +161,7 @@ Partial Friend Class MelroliaExportForm
                 If k IsNot Nothing Then
                     Dim ll As HtmlElement = FindStyleElement(k, True)
                     Dim kl As HtmlElement = FindStyleElement(k, False)
-                    Dim kk As New ElementContent(k, ll, kl, Document.ContentOptions)
+                    Dim kk As New ElementContent(k, ll, kl, Document.ImageFolder)
                     If kk Is Nothing Then Return
                     kk.AspectLocked = Not kk.AspectLocked
                     Dim o As String = StringTable.GetString("ImageEditorAspectLockIconID", 63259) & kk.ElementId.Replace(StringTable.GetString("ImageElementIDPrefix", 58975), String.Empty)

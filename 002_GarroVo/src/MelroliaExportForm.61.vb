@@ -368,10 +368,10 @@ Partial Friend Class MelroliaExportForm
                             ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.BodyWidth, False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 2
                             'Resize body(Include images)
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyWidthValue(False, False), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyResizeUndoData(False, False), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 3
                             'Resize body(Include composits)
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyWidthValue(True, False), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyResizeUndoData(True, False), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 4
                             'BodyRTL
                             ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyRTL, Document.BodyRtl, False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
@@ -414,10 +414,10 @@ Partial Friend Class MelroliaExportForm
                             ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.BodyWidth, True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 2
                             'Resize body(Include images)
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyWidthValue(False, False), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyResizeUndoData(False, False), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 3
                             'Resize body(Include composits)
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyWidthValue(True, False), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyResizeUndoData(True, False), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 4
                             'BodyRTL
                             ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyRTL, Document.BodyRtl, True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)

@@ -27,10 +27,10 @@ Partial Friend Class MelroliaExportForm
             End While
 
             'preserve course_index_mark_selected
-            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
             'refresh design area 
-            If (Document.gmq(StyleModel.BlockKinds.Block, True, False, 0, 0, False, Nothing)) Then
+            If (Document.ApplyDefaultStyles(StyleModel.BlockKinds.Block, True, False, 0, 0, False, Nothing)) Then
                 Me.UpdateStyleList(True, String.Empty, Nothing)
                 ApplyStyle(StringTable.htk("", 62959), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
@@ -79,10 +79,10 @@ Partial Friend Class MelroliaExportForm
             End While
 
             'preserve course_index_mark_selected
-            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
             'refresh design area 
-            If (Document.gmq(StyleModel.BlockKinds.Cell, True, False, 0, 0, False, Nothing)) Then
+            If (Document.ApplyDefaultStyles(StyleModel.BlockKinds.Cell, True, False, 0, 0, False, Nothing)) Then
                 Me.UpdateStyleList(True, String.Empty, Nothing)
                 ApplyStyle(StringTable.htk("", 60516), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
@@ -220,10 +220,10 @@ Partial Friend Class MelroliaExportForm
 
             Me.ApplyStyle(StringTable.htk("", 60652), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
 
-            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
             'refresh design area 
-            If (Document.gmq(changedStyle, True, False, 0, 0, False, Nothing)) Then
+            If (Document.ApplyDefaultStyles(changedStyle, True, False, 0, 0, False, Nothing)) Then
                 Me.UpdateStyleList(True, String.Empty, Nothing)
                 ApplyStyle(StringTable.htk("", 60652), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
@@ -273,10 +273,10 @@ Partial Friend Class MelroliaExportForm
 
             Me.ApplyStyle(StringTable.htk("", 60527), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
 
-            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
             'refresh design area 
-            If (Document.gmq(StyleModel.BlockKinds.Image, True, False, 0, 0, False, Nothing)) Then
+            If (Document.ApplyDefaultStyles(StyleModel.BlockKinds.Image, True, False, 0, 0, False, Nothing)) Then
                 Me.UpdateStyleList(True, String.Empty, Nothing)
                 ApplyStyle(StringTable.htk("", 60527), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
@@ -324,10 +324,10 @@ Partial Friend Class MelroliaExportForm
 
             Me.ApplyStyle(StringTable.htk("", 62951), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
 
-            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
             'refresh design area 
-            If (Document.gmq(StyleModel.BlockKinds.Button, True, False, 0, 0, False, Nothing)) Then
+            If (Document.ApplyDefaultStyles(StyleModel.BlockKinds.Button, True, False, 0, 0, False, Nothing)) Then
                 Me.UpdateStyleList(True, String.Empty, Nothing)
                 ApplyStyle(StringTable.htk("", 62951), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
@@ -382,10 +382,10 @@ Partial Friend Class MelroliaExportForm
 
             Me.ApplyStyle(StringTable.htk("", 59889), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
 
-            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+            Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
             'refresh design area 
-            If (Document.gmq(StyleModel.BlockKinds.Social, True, False, 0, 0, False, Nothing)) Then
+            If (Document.ApplyDefaultStyles(StyleModel.BlockKinds.Social, True, False, 0, 0, False, Nothing)) Then
                 Me.UpdateStyleList(True, String.Empty, Nothing)
                 ApplyStyle(StringTable.htk("", 59889), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
@@ -431,7 +431,7 @@ Partial Friend Class MelroliaExportForm
                     My.Application.DoEvents()
                 End While
                 Me.ApplyStyle(StringTable.htk("", 62950), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
-                If Document.gim(tabtype) Then
+                If Document.ApplyDefaultStylesToAll(tabtype) Then
                     Me.UpdateStyleList(True, String.Empty, Nothing)
                     ApplyStyle(StringTable.htk("", 62950), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                     Me.ResetBlockNavigation()

@@ -136,7 +136,7 @@ Partial Friend Class MelroliaExportForm
 
                     ' Get the prior page script list
                     Dim oPageInfo As List(Of StyleModel.BlockImage)
-                    oPageInfo = Document.GetPageBlocks(String.Empty)
+                    oPageInfo = Document.GetPercentWidthImages(String.Empty)
 
                     if Document.ApplyDefaults(oFlags, True, False, 0, 0, False, Nothing) = true then
                         DrawSelectedColorIcon()
@@ -364,7 +364,7 @@ Partial Friend Class MelroliaExportForm
 
             ' Get the prior page script list
             Dim oPageInfo As List(Of StyleModel.BlockImage)
-            oPageInfo = Document.GetPageBlocks(String.Empty)
+            oPageInfo = Document.GetPercentWidthImages(String.Empty)
 
             If Document.ApplyDefaults(oFlags, True, False, 0, 0, False, Nothing) = True Then
 

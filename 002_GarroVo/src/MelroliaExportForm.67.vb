@@ -357,17 +357,17 @@ Partial Class MelroliaExportForm
             If m_bHoldSelectionUpdate = True Then Exit Sub
             Dim eSelectedType As StyleModel.ElementKind = Nothing
             Select Case True
-                Case ev.kwo = String.Empty
+                Case ev.SelectedId = String.Empty
                     eSelectedType = StyleModel.ElementKind.None
-                Case ev.kwo.StartsWith(EMS_BLOCK_ROW_ID & EMS_UNIQ_SUFFIX)
+                Case ev.SelectedId.StartsWith(EMS_BLOCK_ROW_ID & EMS_UNIQ_SUFFIX)
                     eSelectedType = StyleModel.ElementKind.Block
-                Case ev.kwo.StartsWith(EMS_BLOCK_CELL_ID & EMS_UNIQ_SUFFIX)
+                Case ev.SelectedId.StartsWith(EMS_BLOCK_CELL_ID & EMS_UNIQ_SUFFIX)
                     eSelectedType = StyleModel.ElementKind.Cell
-                Case ev.kwo.StartsWith(EMS_IMAGE_ID & EMS_UNIQ_SUFFIX)
+                Case ev.SelectedId.StartsWith(EMS_IMAGE_ID & EMS_UNIQ_SUFFIX)
                     eSelectedType = StyleModel.ElementKind.Image
-                Case ev.kwo.StartsWith(EMS_BUTTON_ID & EMS_UNIQ_SUFFIX)
+                Case ev.SelectedId.StartsWith(EMS_BUTTON_ID & EMS_UNIQ_SUFFIX)
                     eSelectedType = StyleModel.ElementKind.Button
-                Case ev.kwo.StartsWith(EMS_SOCIAL_ROW_ID & EMS_UNIQ_SUFFIX)
+                Case ev.SelectedId.StartsWith(EMS_SOCIAL_ROW_ID & EMS_UNIQ_SUFFIX)
                     eSelectedType = StyleModel.ElementKind.Social
             End Select
 
@@ -384,8 +384,8 @@ Partial Class MelroliaExportForm
             End If
 
             ' tell the last move point where it should be - its own it wont move
-            If ev.kwo.Length > 0 Then
-                Dim e = Me.MainBrowser.Document.All.Item(ev.kwo)
+            If ev.SelectedId.Length > 0 Then
+                Dim e = Me.MainBrowser.Document.All.Item(ev.SelectedId)
                 If e IsNot Nothing Then
                     Dim iScrollPos As Integer = Me.MainBrowser.Document.GetElementsByTagName(SCROLL_BOX_TAG)(0).ScrollTop
                     Dim iScrollPosX As Integer = Me.MainBrowser.Document.GetElementsByTagName(SCROLL_BOX_TAG)(0).ScrollLeft
@@ -400,7 +400,7 @@ Partial Class MelroliaExportForm
                     cew(CType(0, IntPtr))
 
                     ' add a tool tip to the image
-                    If ev.kwo.StartsWith(EMS_IMAGE_ID & EMS_UNIQ_SUFFIX) Then
+                    If ev.SelectedId.StartsWith(EMS_IMAGE_ID & EMS_UNIQ_SUFFIX) Then
                         Dim sDesc As String = String.Empty & e.GetAttribute(ALT_TEXT_ATTRIBUTE)
                         Dim sTooltip As String = String.Empty
                         If sDesc.Length = 0 Then

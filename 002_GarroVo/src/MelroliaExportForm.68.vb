@@ -25,7 +25,7 @@ Partial Friend Class MelroliaExportForm
         Try
             'do we need to change the current tab selection on the next screen?
             If m_sNextTabSelection <> String.Empty Then
-                Document.kun = m_sNextTabSelection
+                Document.NextEditId = m_sNextTabSelection
             End If
 
             Select Case m.Area
@@ -78,7 +78,7 @@ Partial Friend Class MelroliaExportForm
         Dim m_ResultElement As HtmlElement = Nothing
 
         Try
-            m_ResultElement = Document.gdt(ElementHelper.GetElementId(e))
+            m_ResultElement = Document.GetElementCell(ElementHelper.GetElementId(e))
 
         Catch ex As Exception
             AppUtilities.LogError(ex, "GetHTMLElement", "", False)
@@ -100,9 +100,9 @@ Partial Friend Class MelroliaExportForm
                 Dim oStyleElement As HtmlElement = FindStyleElement(e, True)
                 Dim oFirstElement As HtmlElement = FindStyleElement(e, False)
 
-                Dim oImage = New ElementContent(e, oStyleElement, oFirstElement, Document.kue)
+                Dim oImage = New ElementContent(e, oStyleElement, oFirstElement, Document.DocumentGuid)
 
-                Dim bg_Color As Color = Document.gqk(e)                                         'get the colour of a parent style item. If null then white is approritate
+                Dim bg_Color As Color = Document.GetBackgroundColor(e)                                         'get the colour of a parent style item. If null then white is approritate
                 Dim sGUID() As Byte = Document.Composits.iqu
 
                 'this can be a MOVEABLE TABLE, a Layer or an Image. Check.
@@ -126,9 +126,9 @@ Partial Friend Class MelroliaExportForm
 
                 Dim frm As frmImages = Nothing
                 If oImage.VideoImageSource > 0 Then
-                    frm = New frmImages(e, oImage, Document.DefaultStyleImage, bg_Color, Document.Composits, Document.kue)
+                    frm = New frmImages(e, oImage, Document.DefaultStyleImage, bg_Color, Document.Composits, Document.DocumentGuid)
                 Else
-                    frm = New GarroVo.frmImages(e, oImage, Document.DefaultStyleImage, bg_Color, Document.Composits, m, Document.kue)
+                    frm = New GarroVo.frmImages(e, oImage, Document.DefaultStyleImage, bg_Color, Document.Composits, m, Document.DocumentGuid)
                 End If
                 Dim sError As String = String.Empty
                 If frm.__nda994ae702706699db344975(Me) = DialogResult.OK Then
@@ -160,12 +160,12 @@ Partial Friend Class MelroliaExportForm
                     ApplyStyle("Dropped image", ContentEvents.ChangeKind.ImageEdit, sOldImageHTML, False, sElementId, sGUID, "", "", False, Nothing, 0)
                 End If
 
-                Dim OldUndoState As List(Of StyleModel.BlockImage) = Document.gml(ElementHelper.GetElementId(e))
+                Dim OldUndoState As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(ElementHelper.GetElementId(e))
 
                 sOldImageHTML = String.Empty
                 sGUID = Nothing
                 Dim sInnerHtml_Bookmark As String
-                If Document.gno(e, newLayerImageData, False) Then
+                If Document.ApplyImageContent(e, newLayerImageData, False) Then
 
                     'set the image and keep the new properties
                     sInnerHtml_Bookmark = newLayerImageData.kzt
@@ -238,7 +238,7 @@ Partial Friend Class MelroliaExportForm
                     Exit Do
                 End If
 
-                e2 = Document.gdt(e.Id)
+                e2 = Document.GetElementCell(e.Id)
                 If e2 Is Nothing Then
                     Exit Do
                 End If
@@ -251,8 +251,8 @@ Partial Friend Class MelroliaExportForm
 
                 ApplyStyle("Dropped image", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, False, e2.Id, sGUID, "", "", False, Nothing, 0)
 
-                If Document.gnq(e, True, String.Empty) Then
-                    e2.InnerHtml = Document.gjn(e2.Id)  'generate the current innerHTML
+                If Document.CommitImageCellEdit(e, True, String.Empty) Then
+                    e2.InnerHtml = Document.GetCellModelHtml(e2.Id)  'generate the current innerHTML
 
                     Dim sGUID2() As Byte = Nothing
                     If bIsImageLink Then
@@ -286,15 +286,15 @@ Partial Friend Class MelroliaExportForm
                     Exit Do
                 End If
 
-                e2 = Document.gdt(e.Id)
+                e2 = Document.GetElementCell(e.Id)
                 If e2 Is Nothing Then
                     Exit Do
                 End If
 
                 ApplyStyle("Hop-over editor", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, False, e2.Id, Nothing, "", "", False, Nothing, 0)
 
-                If Document.gnw(e) Then
-                    e2.InnerHtml = Document.gjn(e2.Id)
+                If Document.CommitHopOverCellEdit(e) Then
+                    e2.InnerHtml = Document.GetCellModelHtml(e2.Id)
 
                     ApplyStyle("Hop-over editor", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, True, e2.Id, Nothing, "", "", False, Nothing, 0)
                     Document.ClearSelection()
@@ -325,7 +325,7 @@ Partial Friend Class MelroliaExportForm
 
                 Dim oParent = New ButtonElement(e)
 
-                Dim bg_Color As Color = Document.gqk(e)           'get the colour of a parent style item. If null then white is approritate
+                Dim bg_Color As Color = Document.GetBackgroundColor(e)           'get the colour of a parent style item. If null then white is approritate
 
                 Using frm As New StyleEditorForm(oParent, Document.DefaultStyleButton, bg_Color)
                     Dim bCanDisplayImage As Boolean = True
@@ -341,10 +341,10 @@ Partial Friend Class MelroliaExportForm
 
                             ApplyStyle(CS_DEFAULT_UNDO_CAPTION_BUTTON, ContentEvents.ChangeKind.Button, x.OuterHtml, False, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
 
-                            Dim OldUndoState As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+                            Dim OldUndoState As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
                             Dim oFinalProperties As ButtonElement = frm.ehg(False)      'back the OK'd properties
-                            If Document.gnv(e, oFinalProperties, False) Then
+                            If Document.ApplyButtonElement(e, oFinalProperties, False) Then
                                 'they said OK
                                 Application.DoEvents()
 
@@ -399,7 +399,7 @@ Partial Friend Class MelroliaExportForm
 
                 Dim oImage As New ContentTransform(e)
                 If oImage Is Nothing Then Exit Do
-                Dim bg_Color As Color = Document.gqk(e)           'get the colour of a parent style item. If null then white is approritate
+                Dim bg_Color As Color = Document.GetBackgroundColor(e)           'get the colour of a parent style item. If null then white is approritate
                 Dim sOldImageHTML As String = e.OuterHtml
 
                 Using frmLS As New ImageOptionsForm(oImage, bg_Color, m_bSocialFormViewURL)
@@ -414,9 +414,9 @@ Partial Friend Class MelroliaExportForm
                         'do an EDIT
                         ApplyStyle("Social Icons", ContentEvents.ChangeKind.Social, sOldImageHTML, False, e.Id, Nothing, "", "", False, Nothing, 0)
 
-                        Dim OldUndoState As List(Of StyleModel.BlockImage) = Document.gml(String.Empty)
+                        Dim OldUndoState As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
-                        If Document.gnp(e, oImage) = True Then
+                        If Document.ApplySocialTransform(e, oImage) = True Then
                             'get the new HTML
                             Application.DoEvents()
                             Dim sHTML As String = oImage.lbt
@@ -459,15 +459,15 @@ Partial Friend Class MelroliaExportForm
             Do While Not e Is Nothing
                 If ElementHelper.GetElementId(e) = String.Empty OrElse e.Id.StartsWith(CS_ELEMENT_ID_SOCIAL) = False Then Exit Do
 
-                e2 = Document.gdt(e.Id)
+                e2 = Document.GetElementCell(e.Id)
                 If e2 Is Nothing Then
                     Exit Do
                 End If
 
                 ApplyStyle("Social links editor", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, False, e2.Id, Nothing, "", "", False, Nothing, 0)
 
-                If Document.gnr(e) = True Then
-                    e2.InnerHtml = Document.gjn(e2.Id)
+                If Document.CommitSocialLinksCellEdit(e) = True Then
+                    e2.InnerHtml = Document.GetCellModelHtml(e2.Id)
                     ApplyStyle("Social links editor", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, True, e2.Id, Nothing, "", "", False, Nothing, 0)
                     Document.ClearSelection()
                 Else

@@ -25,7 +25,7 @@ Partial Friend Class MelroliaExportForm
                     m = True
 
                 Case WM_SETCURSOR
-                    If Document IsNot Nothing AndAlso (Document.kvc = StyleModel.DragKind.DragCopy OrElse Document.kvc = StyleModel.DragKind.DragMove) Then
+                    If Document IsNot Nothing AndAlso (Document.CurrentDragKind = StyleModel.DragKind.DragCopy OrElse Document.CurrentDragKind = StyleModel.DragKind.DragMove) Then
                         m = True
                     End If
 
@@ -193,7 +193,7 @@ Partial Friend Class MelroliaExportForm
                         Document.Blocks.fue(Document.Blocks.Item(1).Id, Document.Composits)
                     Loop
 
-                    Me.m_oAsyncSave = New AsyncSaveJob(AsyncSaveJob.JobType.FactoryBlockAdd, Document.glv(m_iLastEditedBlock))
+                    Me.m_oAsyncSave = New AsyncSaveJob(AsyncSaveJob.JobType.FactoryBlockAdd, Document.LoadFactoryBlock(m_iLastEditedBlock))
 
                     AddLibraryBlock(m_iLastEditedBlock, String.Empty, String.Empty)
 

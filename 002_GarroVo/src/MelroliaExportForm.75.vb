@@ -23,7 +23,7 @@ Partial Friend Class MelroliaExportForm
         Try
             If (Me.Document Is Nothing) Then Return
             If (Me.Document.Blocks.Count = 0) Then Return
-            Dim raw() As Byte = Me.Document.ghv(Me.m_bAutoSaveRtl, Me.m_lstAutoSaveComposits, Nothing)
+            Dim raw() As Byte = Me.Document.BuildFilePayload(Me.m_bAutoSaveRtl, Me.m_lstAutoSaveComposits, Nothing)
             If (raw Is Nothing) Then Exit Sub
             If (raw.Length = 0) Then Exit Sub
             Dim packed() As Byte = StringFormatter.bgh(raw)
@@ -31,7 +31,7 @@ Partial Friend Class MelroliaExportForm
             If (packed.Length = 0) Then Exit Sub 'nothing to do
             raw = Nothing
             If (packed.Length < 20) Then Throw New Exception(StringFormatter.Format(StringTable.htk("", 62588), New String() {})) 'too small for a template
-            Dim model As StyleModel = StyleModel.ghw(StringFormatter.bgi(packed), Nothing, False, Nothing, True) 'to validate it is valid
+            Dim model As StyleModel = StyleModel.FromFilePayload(StringFormatter.bgi(packed), Nothing, False, Nothing, True) 'to validate it is valid
             If (model Is Nothing) Then
                 Throw New Exception(StringFormatter.Format(StringTable.htk("", 60703), New String() {})) 'unsigned
             End If
@@ -43,7 +43,7 @@ Partial Friend Class MelroliaExportForm
             Dim savePath As String = Me.AutoSavePath
             If (IO.File.Exists(savePath)) Then IO.File.Delete(savePath)
             IO.File.Move(tempPath, savePath)
-            Dim docName As String = Me.Document.kue
+            Dim docName As String = Me.Document.DocumentGuid
             If (docName <> String.Empty) Then
                 Dim copyPath As String = IO.Path.Combine(AppUtilities.lfv, docName & StringTable.htk("", 60347)) 'as stand-alone
                 If (IO.File.Exists(copyPath)) Then IO.File.Delete(copyPath)
@@ -157,10 +157,10 @@ Partial Friend Class MelroliaExportForm
         Dim result As Byte() = Nothing
         Try
             If (Me.Document Is Nothing) Then Exit Try
-            result = StringFormatter.bgh(Me.Document.ghu(True, flag))
+            result = StringFormatter.bgh(Me.Document.GetFilePayload(True, flag))
 
             Dim thumbnail As Image = Nothing
-            Using img As Image = Me.Document.gqm()
+            Using img As Image = Me.Document.RenderNewsletterImage()
                 If (img IsNot Nothing) Then
                     thumbnail = New Bitmap(180, 110)
                     Using g As Graphics = Graphics.FromImage(thumbnail)

@@ -10,17 +10,17 @@ Partial Friend Class MelroliaExportForm
 
             Dim element = MainBrowser.Document.All(id)
             If element Is Nothing Then Exit While
-            Dim styleFormat = Document.glk(id)
+            Dim styleFormat = Document.ReadCellFormat(id)
             If styleFormat Is Nothing Then Exit While
 
             ApplyPrefixedItemForeColor(ToolPanel4Button4, styleFormat.VAlign = StyleModel.CellFormat.VerticalAlign.Top, StringTable.htk("", 59777))
             ApplyPrefixedItemForeColor(ToolPanel4Button5, styleFormat.VAlign = StyleModel.CellFormat.VerticalAlign.Middle, StringTable.htk("", 59777))
             ApplyPrefixedItemForeColor(ToolPanel4Button6, styleFormat.VAlign = StyleModel.CellFormat.VerticalAlign.Bottom, StringTable.htk("", 59777))
 
-            Dim canMoveFirst = Document.ghn(element.Id)
-            Dim canMoveSecond = Document.ghp(element.Id)
-            Dim canMoveThird = Document.gho(element.Id)
-            Dim canMoveFourth = Document.ghq(element.Id)
+            Dim canMoveFirst = Document.HasCellLeft(element.Id)
+            Dim canMoveSecond = Document.HasCellAbove(element.Id)
+            Dim canMoveThird = Document.HasCellRight(element.Id)
+            Dim canMoveFourth = Document.HasCellBelow(element.Id)
 
             Dim canMove = canMoveFirst Or canMoveSecond Or canMoveThird Or canMoveFourth
 
@@ -37,7 +37,7 @@ Partial Friend Class MelroliaExportForm
 
             ToolPanel4Button11.Enabled = Clipboard.ContainsData(StringTable.htk("", 59271)) OrElse Clipboard.ContainsData(StringTable.htk("", 58475)) OrElse Clipboard.ContainsData(StringTable.htk("", 59725)) OrElse Clipboard.ContainsData(StringTable.htk("", 60422)) OrElse Clipboard.ContainsData(StringTable.htk("", 60970))
             ToolPanel4Button3.Enabled = Clipboard.ContainsData(StringTable.htk("", 62199))
-            ToolPanel4Button9.Enabled = Document.ghr(element.Id)
+            ToolPanel4Button9.Enabled = Document.CanSplitCell(element.Id)
             Dim locked = Val(String.Empty & element.GetAttribute(StringTable.htk("", 60357))) <> 0
 
             'Style
@@ -173,20 +173,20 @@ Partial Friend Class MelroliaExportForm
             Dim element = MainBrowser.Document.All(id)
             If element Is Nothing Then Return
 
-            Dim styleFormat = Document.glk(id)
+            Dim styleFormat = Document.ReadCellFormat(id)
             If styleFormat Is Nothing Then Return
 
-            ApplyStyle(StringTable.htk("", 62265), ContentEvents.ChangeKind.CellStyle, styleFormat.kwx, False, id, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 62265), ContentEvents.ChangeKind.CellStyle, styleFormat.CssText, False, id, Nothing, "", "", False, Nothing, 0)
 
             styleFormat.VAlign = e
 
             Dim locked = Val(String.Empty & element.GetAttribute(StringTable.htk("", 60357))) <> 0
 
-            If Document.gln(id, styleFormat, True, False, locked, True) Then
-                styleFormat = Document.glk(id)
+            If Document.SetCellFormat(id, styleFormat, True, False, locked, True) Then
+                styleFormat = Document.ReadCellFormat(id)
 
-                ApplyStyle(StringTable.htk("", 62265), ContentEvents.ChangeKind.CellStyle, styleFormat.kwx, True, id, Nothing, "", "", False, Nothing, 0)
-                Document.glm(id)
+                ApplyStyle(StringTable.htk("", 62265), ContentEvents.ChangeKind.CellStyle, styleFormat.CssText, True, id, Nothing, "", "", False, Nothing, 0)
+                Document.RebuildContainingBlock(id)
                 Document.UpdateSelection()
                 UpdateMenuState()
             Else
@@ -231,7 +231,7 @@ Partial Friend Class MelroliaExportForm
 
             Dim locked = Val(String.Empty & element.GetAttribute(StringTable.htk("", 60357))) <> 0
 
-            Dim block = Document.gdz(id)
+            Dim block = Document.GetContainingBlock(id)
             If block Is Nothing Then Return
 
             If e Then
@@ -242,7 +242,7 @@ Partial Friend Class MelroliaExportForm
             End If
             locked = Not locked
             element.SetAttribute(StringTable.htk("", 60357), CStr(IIf(locked, StringTable.htk("", 62646), StringTable.htk("", 58604))))
-            If Document.gdg(element, locked, e) Then
+            If Document.SetCellLock(element, locked, e) Then
                 If e Then
                     ApplyStyle(StringTable.htk("", 62323), ContentEvents.ChangeKind.BlockContents, block.ksk, True, block.Id, Nothing, "", "", False, Nothing, 0)
                 Else
@@ -252,7 +252,7 @@ Partial Friend Class MelroliaExportForm
                 UndoRedo.hdb()
             End If
 
-            If e Then Document.glm(id)
+            If e Then Document.RebuildContainingBlock(id)
             Document.UpdateSelection()
             UpdateMenuState()
 
@@ -278,7 +278,7 @@ Partial Friend Class MelroliaExportForm
 
             jda.Enabled = block.Table.Rows(0).Cells.Count > 1
 
-            If Document.gll(id) Is Nothing Then Exit While
+            If Document.GetBlockTable(id) Is Nothing Then Exit While
 
             BlockPanelButton6.Enabled = Clipboard.ContainsData(StringTable.htk("", 63137)) OrElse Clipboard.ContainsData(StringTable.htk("", 58475)) OrElse Clipboard.ContainsData(StringTable.htk("", 59725)) OrElse Clipboard.ContainsData(StringTable.htk("", 60422)) OrElse Clipboard.ContainsData(StringTable.htk("", 60149))
             BlockPanelButton4.Enabled = Clipboard.ContainsData(StringTable.htk("", 61118))

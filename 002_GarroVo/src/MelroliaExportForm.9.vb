@@ -23,15 +23,15 @@ Partial Friend Class MelroliaExportForm
             Dim z As Object = o.Tag
             Select Case z
                 Case DESIGN_MENU_BORDER
-                    Document.ShowStylePanel(False, False, StyleModel.StyleOption.BlockStyle)
+                    Document.ApplyBlockStyleOption(False, False, StyleModel.StyleOption.BlockStyle)
                 Case 11
-                    Document.ShowStylePanel(False, False, StyleModel.StyleOption.StyleBorders)
+                    Document.ApplyBlockStyleOption(False, False, StyleModel.StyleOption.StyleBorders)
                 Case 12
-                    Document.ShowStylePanel(False, False, StyleModel.StyleOption.StyleMargins)
+                    Document.ApplyBlockStyleOption(False, False, StyleModel.StyleOption.StyleMargins)
                 Case 13
-                    Document.ShowStylePanel(False, False, StyleModel.StyleOption.StyleBackground)
+                    Document.ApplyBlockStyleOption(False, False, StyleModel.StyleOption.StyleBackground)
                 Case 14
-                    Document.ShowStylePanel(False, False, StyleModel.StyleOption.BlockStyleLayout)
+                    Document.ApplyBlockStyleOption(False, False, StyleModel.StyleOption.BlockStyleLayout)
                 Case 20
                     ResetBlockStyle()
                 Case 21
@@ -77,7 +77,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
     Private Sub OnResetClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlockPanelButton3.Click
-        Document.ShowStylePanel(True, False, StyleModel.StyleOption.None)
+        Document.ApplyBlockStyleOption(True, False, StyleModel.StyleOption.None)
         UpdateTableMenuState()
     End Sub
     Private Sub OnOpenClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles BlockPanelButton10.Click

@@ -577,7 +577,7 @@ lReset:
          If vElement Is Nothing Then Return
 
          vElement.Style = tBlock.Style
-         vElement.SetAttribute(StringTable.GetString("", 60284), CStr(tBlockStyle.StyleType))
+         vElement.SetAttribute(StringTable.GetString("", 60284), CStr(tBlockStyle.ResponsiveView))
 
          'tell template factory to reposition all values where they should be
          Document.RepositionBlocks()

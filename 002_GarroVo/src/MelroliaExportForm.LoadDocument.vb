@@ -28,7 +28,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
             Dim sError As String = String.Empty
-            Dim oLoaded As StyleModel = StyleModel.ghw(abPayload, Document, True, sError, False)
+            Dim oLoaded As StyleModel = StyleModel.FromFilePayload(abPayload, Document, True, sError, False)
             If oLoaded Is Nothing Then Throw New InvalidDataException(sError)
 
             CloseDocument()
@@ -75,7 +75,7 @@ Partial Friend Class MelroliaExportForm
     Private Property DocumentBytes() As Byte()
         Get
             If Document Is Nothing Then Return Nothing
-            Return Document.ghu(True, False)
+            Return Document.GetFilePayload(True, False)
         End Get
         Set(ByVal value As Byte())
             LoadDocument(CurrentFile, True, False, False, False, True, value, False, False)

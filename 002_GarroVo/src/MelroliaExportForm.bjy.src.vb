@@ -8,14 +8,14 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub BuildElementMenu2(ByVal e As HtmlElement)
         m_oContextMenuElm = e
-        Dim oShape As HtmlBlock = Document.gdz(e.Id)
+        Dim oShape As HtmlBlock = Document.GetContainingBlock(e.Id)
         If oShape IsNot Nothing AndAlso (Not oShape.ksb) Then
-            Dim oCellStyle As StyleModel.CellFormat = Document.glk(m_oContextMenuElm.Id)
+            Dim oCellStyle As StyleModel.CellFormat = Document.ReadCellFormat(m_oContextMenuElm.Id)
             If oCellStyle IsNot Nothing Then
-                Dim bBorderExists As Boolean = Document.ghn(e.Id)
-                Dim bFontExists As Boolean = Document.ghp(e.Id)
-                Dim bBackgoundExists As Boolean = Document.gho(e.Id)
-                Dim bMarginExists As Boolean = Document.ghq(e.Id)
+                Dim bBorderExists As Boolean = Document.HasCellLeft(e.Id)
+                Dim bFontExists As Boolean = Document.HasCellAbove(e.Id)
+                Dim bBackgoundExists As Boolean = Document.HasCellRight(e.Id)
+                Dim bMarginExists As Boolean = Document.HasCellBelow(e.Id)
 
                 Dim bDesignExists As Boolean = bBorderExists Or bFontExists Or bBackgoundExists Or bMarginExists
                 Dim bCanPaste As Boolean = Clipboard.ContainsData("Design")
@@ -23,7 +23,7 @@ Partial Friend Class MelroliaExportForm
 
                 PageContextMenu.Items.Clear()
                 AddHandler AddMenuItem("_2409_BB_Ourlines_", My.Resources.imh, 1, True, Nothing, False, False).Click, AddressOf OnMenuItemClick
-                AddHandler AddMenuItem("_4049_AU_Edjck_Niaajrah_Radqn_rgan__SA_", My.Resources.imf, 30, Document.gku(e), Nothing, False, False).Click, AddressOf OnMenuItemClick
+                AddHandler AddMenuItem("_4049_AU_Edjck_Niaajrah_Radqn_rgan__SA_", My.Resources.imf, 30, Document.CanEditElement(e), Nothing, False, False).Click, AddressOf OnMenuItemClick
                 AddHandler AddMenuItem("_4887_Aj_Pa_Hkcj_Af_Niaajrah_EX_", My.Resources.ims, 31, bCanPaste, Nothing, False, False).Click, AddressOf OnMenuItemClick
 
                 AddMenuSeparator(Nothing)
@@ -44,7 +44,7 @@ Partial Friend Class MelroliaExportForm
                     If bBorderExists Then AddHandler AddMenuItem("_3700_U_Njavr_Pic_DQ_Xupp_Cud_Krui_", My.Resources.imk, 9, True, Nothing, False, False).Click, AddressOf OnMenuItemClick
                 End If
 
-                If Document.ghr(e.Id) Then
+                If Document.CanSplitCell(e.Id) Then
                     AddHandler AddMenuItem("_4922_TD_Uvbpdg_DQ_Aqy_Qdum_", My.Resources.imu, 13, True, Nothing, False, False).Click, AddressOf OnMenuItemClick
                 End If
 
@@ -105,7 +105,7 @@ Partial Friend Class MelroliaExportForm
                 Case 7
                     MoveBlockInDirection(m_oContextMenuElm.Id, CellDirection.Down)
                 Case 8
-                    Dim oElm As HtmlElement = Document.gdn(m_oContextMenuElm.Id)
+                    Dim oElm As HtmlElement = Document.FindBlockTable(m_oContextMenuElm.Id)
                     Document.SelectElement(oElm, True, False)
                 Case 9
                     MoveCellSelection(m_oContextMenuElm.Id, CellDirection.Left)
@@ -153,7 +153,7 @@ Partial Friend Class MelroliaExportForm
                     Dim sText As String = Clipboard.GetText()
                     If sText = String.Empty Then Return
                     m_oContextMenuElm.InnerHtml = sText
-                    Document.gdf(m_oContextMenuElm, False)
+                    Document.UpdateCellModel(m_oContextMenuElm, False)
             End Select
 
             UpdateMenuState()
@@ -169,7 +169,7 @@ Partial Friend Class MelroliaExportForm
         If imgPlace IsNot Nothing Then
             Dim oInner As HtmlElement = FindStyleElement(e, False)
             If oInner IsNot Nothing Then
-                Dim oParams As ElementContent = New ElementContent(e, imgPlace, oInner, Document.kue)
+                Dim oParams As ElementContent = New ElementContent(e, imgPlace, oInner, Document.DocumentGuid)
 
                 If oParams IsNot Nothing Then
 

@@ -26,7 +26,7 @@ Partial Friend Class MelroliaExportForm
             Else
                 'Determine if an object is selected.
                 Dim oSelectedObjElm As HtmlElement = Nothing
-                If Document.kuv <> 0 AndAlso Document.SelectedElementId <> String.Empty Then
+                If Document.SelectionCount <> 0 AndAlso Document.SelectedElementId <> String.Empty Then
                     oSelectedObjElm = MainBrowser.Document.All(Document.SelectedElementId)
                 End If
                 'Create context menue.
@@ -41,7 +41,7 @@ Partial Friend Class MelroliaExportForm
                         BuildMainContextMenu(oSelectedObjElm)
                     Case (oSelectedObjElm IsNot Nothing AndAlso (ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 62476)) OrElse ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 59811)) OrElse ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 62262)) OrElse ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 58589)) OrElse ElementHelper.GetElementId(oSelectedObjElm).StartsWith(StringTable.htk("", 59312))))
                         BuildSocialContextMenu(oSelectedObjElm)
-                    Case Document.gju(element)
+                    Case Document.IsCellText(element)
                         BuildTextContextMenu(menuLocation)
                     Case Else
                         Return
@@ -113,7 +113,7 @@ Partial Friend Class MelroliaExportForm
     Private Sub BuildElementMenu(ByVal element As System.Windows.Forms.HtmlElement)
         With Me
             .m_oContextMenuElm = element
-            Dim entry As HtmlBlock = Document.gdz(element.Id)
+            Dim entry As HtmlBlock = Document.GetContainingBlock(element.Id)
             If entry Is Nothing Then
                 Return
             End If

@@ -639,7 +639,7 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>Cell sCellId spans more than one row or column, so it can be split.</summary>
-    Friend Function ghr(ByVal sCellId As String) As Boolean
+    Friend Function CanSplitCell(ByVal sCellId As String) As Boolean
         Dim oBlock As HtmlBlock = GetBlockEntry(sCellId)
         If oBlock Is Nothing Then Return False
         Dim oCell As HC.HtmlTableCell = oBlock.FindCell(sCellId)
@@ -650,7 +650,7 @@ Partial Friend Class NewsletterEditor
     ''' Splits the joined cell sCellId back into single cells: it keeps its contents in its first
     ''' row and column, the other places it covered get new empty cells.
     ''' </summary>
-    Friend Function ReapplyContents(ByVal sCellId As String) As Boolean
+    Friend Function SplitJoinedCell(ByVal sCellId As String) As Boolean
         Dim oBlock As HtmlBlock = GetBlockEntry(sCellId)
         If oBlock Is Nothing OrElse oBlock.Locked OrElse oBlock.PageGrid() Is Nothing Then Return False
         If Not SplitCell(oBlock.Grid(), sCellId) Then Return False
@@ -1898,12 +1898,12 @@ Partial Friend Class NewsletterEditor
         SetDragKind(eKind)
     End Sub
 
-    Friend Sub gfy(ByVal eKind As DragKind)
+    Friend Sub SetDragCursor(ByVal eKind As DragKind)
         SetDragKind(eKind)
     End Sub
 
     ''' <summary>The present drag state.</summary>
-    Friend ReadOnly Property kvc() As DragKind
+    Friend ReadOnly Property CurrentDragKind() As DragKind
         Get
             Return m_eLastFixedCursor
         End Get
@@ -2165,7 +2165,7 @@ Partial Friend Class NewsletterEditor
     ''' Drops the copy of a block (its HTML as UTF-8 in abBlock) before block sBeforeId or after
     ''' block sAfterId, with new ids for the block and its cells. Returns the new block.
     ''' </summary>
-    Friend Function AddLibooToTextLibrary(ByVal sGuid As String, ByVal abBlock As Byte(), ByVal sBeforeId As String, ByVal sAfterId As String, ByVal oComposits As Object) As HtmlBlock
+    Friend Function InsertBlockCopy(ByVal sGuid As String, ByVal abBlock As Byte(), ByVal sBeforeId As String, ByVal sAfterId As String, ByVal oComposits As Object) As HtmlBlock
         If abBlock Is Nothing OrElse abBlock.Length = 0 Then Return Nothing
         Dim oDoc As New HtmlAgilityPack.HtmlDocument
         oDoc.LoadHtml(System.Text.Encoding.UTF8.GetString(abBlock))
@@ -2211,62 +2211,62 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>Cell sCellId has a cell on its left.</summary>
-    Friend Function ghn(ByVal sCellId As String) As Boolean
+    Friend Function HasCellLeft(ByVal sCellId As String) As Boolean
         Return HasNeighbourCell(sCellId, 0, -1)
     End Function
 
     ''' <summary>Cell sCellId has a cell above it.</summary>
-    Friend Function ghp(ByVal sCellId As String) As Boolean
+    Friend Function HasCellAbove(ByVal sCellId As String) As Boolean
         Return HasNeighbourCell(sCellId, -1, 0)
     End Function
 
     ''' <summary>Cell sCellId has a cell on its right.</summary>
-    Friend Function gho(ByVal sCellId As String) As Boolean
+    Friend Function HasCellRight(ByVal sCellId As String) As Boolean
         Return HasNeighbourCell(sCellId, 0, 1)
     End Function
 
     ''' <summary>Cell sCellId has a cell below it.</summary>
-    Friend Function ghq(ByVal sCellId As String) As Boolean
+    Friend Function HasCellBelow(ByVal sCellId As String) As Boolean
         Return HasNeighbourCell(sCellId, 1, 0)
     End Function
 
-    Friend Function gdz(ByVal sId As String) As HtmlBlock
+    Friend Function GetContainingBlock(ByVal sId As String) As HtmlBlock
         Return GetBlockEntry(sId)
     End Function
 
-    Friend Function glk(ByVal sCellId As String) As CellFormat
+    Friend Function ReadCellFormat(ByVal sCellId As String) As CellFormat
         Return GetCellFormat(sCellId)
     End Function
 
-    Friend Function gln(ByVal sCellId As String, ByVal oFormat As CellFormat, ByVal bBorders As Boolean, ByVal bColorOnly As Boolean, ByVal bKeepWidth As Boolean, ByVal bMarkChanged As Boolean) As Boolean
+    Friend Function SetCellFormat(ByVal sCellId As String, ByVal oFormat As CellFormat, ByVal bBorders As Boolean, ByVal bColorOnly As Boolean, ByVal bKeepWidth As Boolean, ByVal bMarkChanged As Boolean) As Boolean
         Return ApplyCellFormat(sCellId, oFormat, bBorders, bColorOnly, bKeepWidth, bMarkChanged)
     End Function
 
-    Friend Function gdf(ByVal oCell As HtmlElement, ByVal bRebuild As Boolean) As Boolean
+    Friend Function UpdateCellModel(ByVal oCell As HtmlElement, ByVal bRebuild As Boolean) As Boolean
         Return RebuildCell(oCell, bRebuild)
     End Function
 
     ''' <summary>The block TABLE on the page that holds the element sId.</summary>
-    Friend Function gdn(ByVal sId As String) As HtmlElement
+    Friend Function FindBlockTable(ByVal sId As String) As HtmlElement
         Return ClosestOfKind(ElementById(sId), KIND_BLOCK)
     End Function
 
     ''' <summary>Takes the block that holds sId from the page into its model and renders it anew.</summary>
-    Friend Function glm(ByVal sId As String) As Boolean
+    Friend Function RebuildContainingBlock(ByVal sId As String) As Boolean
         Dim oBlock As HtmlBlock = GetBlockEntry(sId)
         If oBlock Is Nothing Then Return False
         Return UpdateBlock(oBlock.Id, True)
     End Function
 
     ''' <summary>The blocks (the name under which the form counts and empties them).</summary>
-    Friend ReadOnly Property kty() As BlockCollection
+    Friend ReadOnly Property BlockEntries() As BlockCollection
         Get
             Return Blocks
         End Get
     End Property
 
     ''' <summary>The images to fit anew before the document's styles are applied to all blocks.</summary>
-    Friend Function GetPageBlocks(ByVal sId As String) As List(Of BlockImage)
+    Friend Function GetPercentWidthImages(ByVal sId As String) As List(Of BlockImage)
         Return GetBlockImages(sId)
     End Function
 
@@ -2274,7 +2274,7 @@ Partial Friend Class NewsletterEditor
     ''' The images whose width follows their cell inside the elements that carry the class (or id)
     ''' sClass; all such images of the page for "".
     ''' </summary>
-    Friend Function gml(ByVal sClass As String) As List(Of BlockImage)
+    Friend Function GetPercentWidthImagesOfClass(ByVal sClass As String) As List(Of BlockImage)
         If String.IsNullOrEmpty(sClass) OrElse Page Is Nothing Then Return GetBlockImages(String.Empty)
         Dim lst As New List(Of BlockImage)
         For Each oElm As HtmlElement In ElementsWithClass(sClass)
@@ -2286,7 +2286,7 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>Whether an element of the page carries the class (or id) sClass.</summary>
-    Friend Function gkk(ByVal sClass As String) As Boolean
+    Friend Function HasElementsWithClass(ByVal sClass As String) As Boolean
         Return Not String.IsNullOrEmpty(sClass) AndAlso ElementsWithClass(sClass).Count > 0
     End Function
 
@@ -2303,7 +2303,7 @@ Partial Friend Class NewsletterEditor
         Return lst
     End Function
 
-    Friend Function gmq(ByVal eKinds As BlockKinds, ByVal bSkipLocked As Boolean, ByVal bOnlyCells As Boolean, ByRef iCells As Integer, ByRef iElements As Integer, ByVal bIsPaletteChange As Boolean, ByVal lstIds As List(Of String)) As Boolean
+    Friend Function ApplyDefaultStyles(ByVal eKinds As BlockKinds, ByVal bSkipLocked As Boolean, ByVal bOnlyCells As Boolean, ByRef iCells As Integer, ByRef iElements As Integer, ByVal bIsPaletteChange As Boolean, ByVal lstIds As List(Of String)) As Boolean
         Return ApplyDefaults(eKinds, bSkipLocked, bOnlyCells, iCells, iElements, bIsPaletteChange, lstIds)
     End Function
 
@@ -2311,7 +2311,7 @@ Partial Friend Class NewsletterEditor
     ''' Locks (or frees) cell oCell against edits; with bContents its images, buttons and social bars
     ''' too. The block's model takes the cell's new state.
     ''' </summary>
-    Friend Function gdg(ByVal oCell As HtmlElement, ByVal bLocked As Boolean, ByVal bContents As Boolean) As Boolean
+    Friend Function SetCellLock(ByVal oCell As HtmlElement, ByVal bLocked As Boolean, ByVal bContents As Boolean) As Boolean
         If oCell Is Nothing Then Return False
         oCell.SetAttribute(ATTR_LOCKED, If(bLocked, "1", "0"))
         If bContents Then
@@ -2344,7 +2344,7 @@ Partial Friend Class NewsletterEditor
     ''' Gives the cells of the first row of oBlock the widths of atWidths (Current, in pixels) as
     ''' percents of the row, and renders the block anew.
     ''' </summary>
-    Friend Function gqw(ByVal oBlock As HtmlBlock, ByVal atWidths As CellSizeInfo()) As Boolean
+    Friend Function ApplyColumnWidths(ByVal oBlock As HtmlBlock, ByVal atWidths As CellSizeInfo()) As Boolean
         If oBlock Is Nothing OrElse atWidths Is Nothing OrElse atWidths.Length = 0 OrElse oBlock.Locked Then Return False
         Dim oTable As HC.HtmlTable = oBlock.PageGrid()
         If oTable Is Nothing Then Return False
@@ -2468,7 +2468,7 @@ Partial Friend Class NewsletterEditor
     End Sub
 
     ''' <summary>An image resize runs.</summary>
-    Friend ReadOnly Property kvb() As Boolean
+    Friend ReadOnly Property IsImageResizing() As Boolean
         Get
             Return m_tImgResize.Resizing
         End Get
@@ -2478,7 +2478,7 @@ Partial Friend Class NewsletterEditor
     ''' Ends the image resize at the present mouse position: the image gets the size the handle was
     ''' dragged to. True when its size changed.
     ''' </summary>
-    Friend Function gfz() As Boolean
+    Friend Function EndImageResize() As Boolean
         If Not m_tImgResize.Resizing Then Return False
         Dim tNow As Point = If(m_oWebBrowser Is Nothing, m_tImgResize.InitMousePos, m_oWebBrowser.PointToClient(Control.MousePosition))
         Dim snZoom As Single = If(m_iZoom > 0, m_iZoom / 100.0F, 1.0F)
@@ -2630,7 +2630,7 @@ Partial Friend Class NewsletterEditor
 
 #Region " Dragging text out of the page "
 
-    ''' <summary>The element whose text is dragged (gka) and the range of its text that goes along.</summary>
+    ''' <summary>The element whose text is dragged (SetTextDragSource) and the range of its text that goes along.</summary>
     Private m_sTextDragId As String = String.Empty
     Private m_tTextDragRange As Point
 
@@ -2638,7 +2638,7 @@ Partial Friend Class NewsletterEditor
     ''' The range of oElm's text that a drag takes along: X the first character, Y the length of
     ''' the selected text in it, or all its text when the selection lies elsewhere.
     ''' </summary>
-    Friend Function gjy(ByVal oElm As HtmlElement) As Point
+    Friend Function GetTextDragRange(ByVal oElm As HtmlElement) As Point
         If oElm Is Nothing Then Return Point.Empty
         Return TextRangeIn(If(oElm.InnerText, String.Empty), If(SelectedTextRange() Is Nothing, String.Empty, SelectedTextRange().text))
     End Function
@@ -2650,22 +2650,22 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>Keeps oElm and tRange as the source of the text drag that starts.</summary>
-    Friend Sub gka(ByVal oElm As HtmlElement, ByVal tRange As Point)
+    Friend Sub SetTextDragSource(ByVal oElm As HtmlElement, ByVal tRange As Point)
         m_sTextDragId = If(oElm Is Nothing, String.Empty, oElm.Id)
         m_tTextDragRange = tRange
     End Sub
 
     ''' <summary>The rectangle of oElm in the page (not scrolled, not zoomed).</summary>
-    Friend Function gmh(ByVal oElm As HtmlElement) As Rectangle
+    Friend Function GetPageRectangle(ByVal oElm As HtmlElement) As Rectangle
         If oElm Is Nothing Then Return Rectangle.Empty
         Return PageRectangle(oElm)
     End Function
 
     ''' <summary>
-    ''' The picture of the dragged element (gka) as the browser shows it, to go along with the
+    ''' The picture of the dragged element (SetTextDragSource) as the browser shows it, to go along with the
     ''' mouse; tSize gets the element's size in the page. bWholeBlock takes its whole block.
     ''' </summary>
-    Friend Function gqq(ByVal bWholeBlock As Boolean, ByRef tSize As Size) As Image
+    Friend Function GetTextDragImage(ByVal bWholeBlock As Boolean, ByRef tSize As Size) As Image
         Dim oElm As HtmlElement = ElementById(m_sTextDragId)
         If oElm IsNot Nothing AndAlso bWholeBlock Then oElm = If(ClosestOfKind(oElm, KIND_BLOCK), oElm)
         If oElm Is Nothing Then Return Nothing
@@ -2687,8 +2687,8 @@ Partial Friend Class NewsletterEditor
     ''' The text drag of oElm starts in oBrowser: the drag moves, and the text range tRange of
     ''' oElm is what it takes along.
     ''' </summary>
-    Friend Sub gqn(ByVal oBrowser As WebBrowser, ByVal oElm As HtmlElement, ByVal tRange As Point)
-        gka(oElm, tRange)
+    Friend Sub BeginTextDrag(ByVal oBrowser As WebBrowser, ByVal oElm As HtmlElement, ByVal tRange As Point)
+        SetTextDragSource(oElm, tRange)
         SetDragKind(DragKind.DragMove)
         If oBrowser IsNot Nothing AndAlso oBrowser IsNot m_oWebBrowser Then oBrowser.Cursor = CursorOf(DragKind.DragMove)
     End Sub

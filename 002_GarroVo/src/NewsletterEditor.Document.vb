@@ -157,7 +157,7 @@ Partial Friend Class NewsletterEditor
     ''' The document's own guid: it names the folder of its images and the stand-alone copy of its
     ''' auto save. Save As under a new name gives it a new one.
     ''' </summary>
-    Public Property kue() As String
+    Public Property DocumentGuid() As String
         Get
             Return _FileGuid
         End Get
@@ -169,7 +169,7 @@ Partial Friend Class NewsletterEditor
     ''' <summary>
     ''' Whether a save puts the images that the page shows from local files into the file.
     ''' </summary>
-    Public Property ktz() As Boolean
+    Public Property SaveImagesInFile() As Boolean
         Get
             Return _SerializeImageSource
         End Get
@@ -215,7 +215,7 @@ Partial Friend Class NewsletterEditor
     ''' <summary>
     ''' A document made from a template or an add-in's default becomes a new document of its own.
     ''' </summary>
-    Public Sub gib()
+    Public Sub ResetDocumentIdentity()
         _FileGuid = Guid.NewGuid().ToString()
         m_sTemplateId = String.Empty
     End Sub
@@ -247,7 +247,7 @@ Partial Friend Class NewsletterEditor
     ''' <summary>
     ''' A picture of the newsletter as the page shows it; Nothing while the browser shows no page.
     ''' </summary>
-    Public Function gqm() As Image
+    Public Function RenderNewsletterImage() As Image
         Dim oPage As HtmlDocument = PageDocument()
         If oPage Is Nothing OrElse oPage.Body Is Nothing Then Return Nothing
         Dim oSize As Size = oPage.Body.ScrollRectangle.Size
@@ -481,9 +481,9 @@ Partial Friend Class NewsletterEditor
     ''' The document's payload for its file. bFromPage first reads the blocks back from the page;
     ''' bIncludeImages puts the local images that the blocks show into the file.
     ''' </summary>
-    Public Function ghu(ByVal bFromPage As Boolean, ByVal bIncludeImages As Boolean) As Byte()
+    Public Function GetFilePayload(ByVal bFromPage As Boolean, ByVal bIncludeImages As Boolean) As Byte()
         If bFromPage Then SyncFromEditor()
-        Return ghv(m_bRtl, If(bIncludeImages, GetModelImageSources(), Nothing), Nothing)
+        Return BuildFilePayload(m_bRtl, If(bIncludeImages, GetModelImageSources(), Nothing), Nothing)
     End Function
 
     ''' <summary>
@@ -491,7 +491,7 @@ Partial Friend Class NewsletterEditor
     ''' bRtl is the direction that the page had, lstImageSources the images to put in the file, and
     ''' dctImageData the bytes of any of them already read (Nothing: they are read from their files).
     ''' </summary>
-    Public Function ghv(ByVal bRtl As Boolean, ByVal lstImageSources As List(Of String), ByVal dctImageData As Dictionary(Of String, Byte())) As Byte()
+    Public Function BuildFilePayload(ByVal bRtl As Boolean, ByVal lstImageSources As List(Of String), ByVal dctImageData As Dictionary(Of String, Byte())) As Byte()
         Dim oFile As New DocumentFile With {
             .Format = FILE_FORMAT, .FormatVersion = FILE_FORMAT_VERSION, .EditorVersion = EditorVersion,
             .FileGuid = _FileGuid, .TemplateId = m_sTemplateId, .Title = m_sTitle, .Preheader = m_sPreHeader,
@@ -528,7 +528,7 @@ Partial Friend Class NewsletterEditor
     ''' colours from oCurrent (Nothing: no browser) and is shown in the browser unless bCheckOnly.
     ''' A payload that holds no newsletter gives Nothing, with the reason in sError.
     ''' </summary>
-    Public Shared Function ghw(ByVal abData As Byte(), ByVal oCurrent As NewsletterEditor, ByVal bShowRuler As Boolean, ByRef sError As String, ByVal bCheckOnly As Boolean) As NewsletterEditor
+    Public Shared Function FromFilePayload(ByVal abData As Byte(), ByVal oCurrent As NewsletterEditor, ByVal bShowRuler As Boolean, ByRef sError As String, ByVal bCheckOnly As Boolean) As NewsletterEditor
         Dim oFile As DocumentFile
         Try
             If abData Is Nothing OrElse abData.Length = 0 Then Throw New InvalidDataException("The newsletter file is empty.")

@@ -490,19 +490,19 @@ Partial Friend Class NewsletterEditor
         Return True
     End Function
 
-    Public Function canShiftLeft(ByVal sId As String) As Boolean
+    Public Function ShiftCellLeft(ByVal sId As String) As Boolean
         Return ShiftCellOnPage(sId, 0, -1)
     End Function
 
-    Public Function canShiftRight(ByVal sId As String) As Boolean
+    Public Function ShiftCellRight(ByVal sId As String) As Boolean
         Return ShiftCellOnPage(sId, 0, 1)
     End Function
 
-    Public Function canShiftUp(ByVal sId As String) As Boolean
+    Public Function ShiftCellUp(ByVal sId As String) As Boolean
         Return ShiftCellOnPage(sId, -1, 0)
     End Function
 
-    Public Function canShiftDown(ByVal sId As String) As Boolean
+    Public Function ShiftCellDown(ByVal sId As String) As Boolean
         Return ShiftCellOnPage(sId, 1, 0)
     End Function
 
@@ -591,7 +591,7 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>The format of the selected text, as the toolbar shows it.</summary>
-    Public ReadOnly Property kvg() As TextFormatState
+    Public ReadOnly Property CurrentTextFormat() As TextFormatState
         Get
             Dim oState As New TextFormatState With {.FontFamily = String.Empty}
             If Page Is Nothing Then Return oState
@@ -622,7 +622,7 @@ Partial Friend Class NewsletterEditor
     End Property
 
     ''' <summary>True where the text edit has formatting that RemoveFormat can take away.</summary>
-    Public Function gjv() As Boolean
+    Public Function CanRemoveFormat() As Boolean
         If Not IsTextEditing() Then Return False
         Dim oDoc As mshtml.IHTMLDocument2 = TryCast(Page.DomDocument, mshtml.IHTMLDocument2)
         Return oDoc IsNot Nothing AndAlso oDoc.queryCommandEnabled("RemoveFormat")
@@ -635,14 +635,14 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>The number of selected elements.</summary>
-    Public ReadOnly Property kuv() As Integer
+    Public ReadOnly Property SelectionCount() As Integer
         Get
             Return Selection.Count
         End Get
     End Property
 
     ''' <summary>True for text of a cell (not an image, button or social bar in it).</summary>
-    Public Function gju(ByVal oElm As HtmlElement) As Boolean
+    Public Function IsCellText(ByVal oElm As HtmlElement) As Boolean
         If ContainerOf(oElm, ElementKind.Cell) Is Nothing Then Return False
         Return ContainerOf(oElm, ElementKind.Image) Is Nothing AndAlso ContainerOf(oElm, ElementKind.Button) Is Nothing AndAlso ContainerOf(oElm, ElementKind.Social) Is Nothing
     End Function
@@ -657,7 +657,7 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>The line height step of the paragraph at the caret (Normal where it sets none).</summary>
-    Public Function goc() As FontSettings.LineHeightStep
+    Public Function GetLineHeightStep() As FontSettings.LineHeightStep
         Dim oElm As HtmlElement = GetSelectedTextElement()
         While oElm IsNot Nothing
             Dim iPercent As Integer = CInt(Val(CssValue(oElm.Style, "line-height")))
@@ -681,7 +681,7 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>The text part (header, title, body, footer) whose font the paragraph at the caret has; Body where none fits.</summary>
-    Public Function goe() As DocumentPart
+    Public Function GetCurrentDocumentPart() As DocumentPart
         Dim oPara As HtmlElement = GetCurrentTextBlock()
         If oPara Is Nothing Then Return DocumentPart.Body
         For Each ePart As DocumentPart In {DocumentPart.Header, DocumentPart.Title, DocumentPart.Footer}
@@ -692,7 +692,7 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>Gives the paragraph at the caret the font of a text part; False without one.</summary>
-    Public Function goi(ByVal ePart As DocumentPart) As Boolean
+    Public Function ApplyDocumentPartFont(ByVal ePart As DocumentPart) As Boolean
         Dim oPara As HtmlElement = GetCurrentTextBlock()
         Dim oFont As FontSettings = FontOf(ePart)
         If oPara Is Nothing OrElse oFont Is Nothing Then Return False
@@ -760,7 +760,7 @@ Partial Friend Class NewsletterEditor
     End Sub
 
     ''' <summary>The word at a point of the page, for the spelling menu.</summary>
-    Public Function gec(ByVal tPoint As Point) As String
+    Public Function GetWordAt(ByVal tPoint As Point) As String
         Dim oRange As mshtml.IHTMLTxtRange = WordRangeAt(tPoint)
         If oRange Is Nothing Then Return String.Empty
         Return If(oRange.text, String.Empty).Trim()
@@ -777,7 +777,7 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>Puts a spelling suggestion in place of the word at a point, keeping the space after it.</summary>
-    Public Sub AddLink(ByVal tPoint As Point, ByVal sText As String)
+    Public Sub ReplaceWordAt(ByVal tPoint As Point, ByVal sText As String)
         Dim oRange As mshtml.IHTMLTxtRange = WordRangeAt(tPoint)
         If oRange Is Nothing OrElse String.IsNullOrEmpty(oRange.text) Then Return
         Dim sWord As String = oRange.text
@@ -1175,16 +1175,16 @@ Partial Friend Class NewsletterEditor
         SetDragKind(eKind)
     End Sub
 
-    ''' <summary>The line height step of the paragraph at the caret, for the line-spacing menu (goc).</summary>
-    Public Function GetImageScale() As FontSettings.LineHeightStep
-        Return goc()
+    ''' <summary>The line height step of the paragraph at the caret, for the line-spacing menu (GetLineHeightStep).</summary>
+    Public Function GetLineSpacingStep() As FontSettings.LineHeightStep
+        Return GetLineHeightStep()
     End Function
 
     ''' <summary>Set on a paragraph that has success/failure styling (menu item 34 toggles it).</summary>
     Friend Const ATTR_SUCCESSFAILURE As String = "data-successfailure"
 
     ''' <summary>True where the paragraph at the caret has success/failure styling.</summary>
-    Public Function gjx() As Boolean
+    Public Function HasSuccessFailureStyle() As Boolean
         Dim oPara As HtmlElement = GetCurrentTextBlock()
         Return oPara IsNot Nothing AndAlso Not String.IsNullOrEmpty(oPara.GetAttribute(ATTR_SUCCESSFAILURE))
     End Function
@@ -1195,7 +1195,7 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>"Decrease paragraph space" is on for the paragraph at the caret.</summary>
-    Public Function gok() As Boolean
+    Public Function HasDecreasedParagraphSpace() As Boolean
         Dim oPara As HtmlElement = GetCurrentTextBlock()
         Return oPara IsNot Nothing AndAlso HasNoParagraphSpace(oPara.Style)
     End Function

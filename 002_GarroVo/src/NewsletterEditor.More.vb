@@ -29,7 +29,7 @@ Partial Friend Class NewsletterEditor
     End Property
 
     ''' <summary>The zoom (the mouse wheel stops at ZOOM_MIN and ZOOM_MAX).</summary>
-    Public ReadOnly Property kuw() As Integer
+    Public ReadOnly Property ZoomPercent() As Integer
         Get
             Return ZoomLevel
         End Get
@@ -47,14 +47,14 @@ Partial Friend Class NewsletterEditor
         End Set
     End Property
 
-    ''' <summary>The top margin as it stands, before a resize of it (TopMargin) and after it (kux).</summary>
+    ''' <summary>The top margin as it stands, before a resize of it (TopMargin) and after it (ResizedTopMargin).</summary>
     Public ReadOnly Property TopMargin() As Integer
         Get
             Return TopHeight
         End Get
     End Property
 
-    Public ReadOnly Property kux() As Integer
+    Public ReadOnly Property ResizedTopMargin() As Integer
         Get
             Return TopHeight
         End Get
@@ -165,14 +165,14 @@ Partial Friend Class NewsletterEditor
     ''' bWithImages, as the images are resized with the body), read from the page unless
     ''' bModelOnly.
     ''' </summary>
-    Public Function GetBodyWidthValue(ByVal bWithImages As Boolean, ByVal bModelOnly As Boolean) As Byte()
-        Return ghu(Not bModelOnly, bWithImages)
+    Public Function GetBodyResizeUndoData(ByVal bWithImages As Boolean, ByVal bModelOnly As Boolean) As Byte()
+        Return GetFilePayload(Not bModelOnly, bWithImages)
     End Function
 
     ''' <summary>The document as it stands, for a block move that runs beside the drag.</summary>
     Public ReadOnly Property Contents() As Byte()
         Get
-            Return ghu(True, False)
+            Return GetFilePayload(True, False)
         End Get
     End Property
 
@@ -264,26 +264,26 @@ Partial Friend Class NewsletterEditor
 
 #Region " Command state of the element actions "
 
-    Private m_sCommandName As String = String.Empty
+    Private m_sCommandElementId As String = String.Empty
     Private m_sNextEditId As String = String.Empty
 
     ''' <summary>
     ''' The id of the element that the next element action (Enter) works on: the one EditElement
     ''' went to, else the selected element.
     ''' </summary>
-    Public ReadOnly Property CommandName() As String
+    Public ReadOnly Property CommandElementId() As String
         Get
-            If m_sCommandName <> String.Empty AndAlso ElementById(m_sCommandName) IsNot Nothing Then Return m_sCommandName
+            If m_sCommandElementId <> String.Empty AndAlso ElementById(m_sCommandElementId) IsNot Nothing Then Return m_sCommandElementId
             Return If(SelectedElementId, String.Empty)
         End Get
     End Property
 
     Public Sub ResetCommandState()
-        m_sCommandName = String.Empty
+        m_sCommandElementId = String.Empty
     End Sub
 
     ''' <summary>The element that the next EditElement goes to (a block just added).</summary>
-    Public Property kun() As String
+    Public Property NextEditId() As String
         Get
             Return m_sNextEditId
         End Get
@@ -317,7 +317,7 @@ Partial Friend Class NewsletterEditor
 
     ''' <summary>
     ''' Tab: goes to the next element of kind eKind after the selected one (the previous with
-    ''' bBackward, round the page), or to kun when it is set; it becomes the selection and the
+    ''' bBackward, round the page), or to NextEditId when it is set; it becomes the selection and the
     ''' element of the next action.
     ''' </summary>
     Public Sub EditElement(ByVal eKind As ElementKind, ByVal bBackward As Boolean)
@@ -332,7 +332,7 @@ Partial Friend Class NewsletterEditor
             oTarget = lst(NextIndexRound(iIndex, lst.Count, bBackward))
         End If
         SelectElement(oTarget, False, True)
-        m_sCommandName = oTarget.Id
+        m_sCommandElementId = oTarget.Id
     End Sub
 
     ''' <summary>The next index round a list of iCount (the previous when bBackward); from -1 the first or the last.</summary>
@@ -416,7 +416,7 @@ Partial Friend Class NewsletterEditor
     ''' names (borders, margins, background; BlockStyle and BlockStyleLayout the whole style);
     ''' bReset gives it the whole default style. True when the block changed.
     ''' </summary>
-    Public Function ShowStylePanel(ByVal bReset As Boolean, ByVal bAllBlocks As Boolean, ByVal eOption As StyleOption) As Boolean
+    Public Function ApplyBlockStyleOption(ByVal bReset As Boolean, ByVal bAllBlocks As Boolean, ByVal eOption As StyleOption) As Boolean
         If DefaultStyleBlock Is Nothing Then Return False
         Dim lstBlocks As List(Of HtmlBlock) = If(bAllBlocks, LibItems, New List(Of HtmlBlock) From {GetCurrentBlock()})
         Dim bChanged As Boolean = False
@@ -438,21 +438,21 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>The document's default styles go to every block: the kinds eKinds (all for 0). True when anything changed.</summary>
-    Public Function gim(ByVal eKinds As Integer) As Boolean
+    Public Function ApplyDefaultStylesToAll(ByVal eKinds As Integer) As Boolean
         Dim eApply As BlockKinds = If(eKinds > 0, CType(eKinds, BlockKinds), BlockKinds.Block Or BlockKinds.Cell Or BlockKinds.Image Or BlockKinds.Button Or BlockKinds.Social)
         Dim iCells, iElements As Integer
         Return ApplyDefaults(eApply, True, False, iCells, iElements, False, Nothing)
     End Function
 
     ''' <summary>The element e may be edited from the context menu: it stands in a block that is not locked.</summary>
-    Public Function gku(ByVal e As HtmlElement) As Boolean
+    Public Function CanEditElement(ByVal e As HtmlElement) As Boolean
         If e Is Nothing Then Return False
         Dim oBlock As HtmlElement = ClosestOfKind(e, KIND_BLOCK)
         Return oBlock IsNot Nothing AndAlso Not IsLockedElement(oBlock)
     End Function
 
     ''' <summary>The TABLE of block sId on the page; Nothing when it is not shown.</summary>
-    Public Function gll(ByVal sId As String) As HtmlElement
+    Public Function GetBlockTable(ByVal sId As String) As HtmlElement
         If Not Blocks.Contains(sId) Then Return Nothing
         Return ElementById(sId)
     End Function
@@ -467,7 +467,7 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>A cell's style given to element sId (a block's or cell's table); the same as ApplyCellFormat.</summary>
-    Public Function ApplyCssClasstoElement(ByVal sId As String, ByVal oFormat As CellFormat, ByVal bBorders As Boolean, ByVal bColorOnly As Boolean, ByVal bKeepWidth As Boolean, ByVal bMarkChanged As Boolean) As Boolean
+    Public Function ApplyElementFormat(ByVal sId As String, ByVal oFormat As CellFormat, ByVal bBorders As Boolean, ByVal bColorOnly As Boolean, ByVal bKeepWidth As Boolean, ByVal bMarkChanged As Boolean) As Boolean
         Return ApplyCellFormat(sId, oFormat, bBorders, bColorOnly, bKeepWidth, bMarkChanged)
     End Function
 
@@ -479,24 +479,24 @@ Partial Friend Class NewsletterEditor
     ''' The part of the page that a press on eClicked resizes: the top margin (a press on the body
     ''' above the newsletter), the newsletter's width, a column or a row (the bands along a cell's
     ''' right and bottom edges). A press on the top margin, a column or a row starts its resize,
-    ''' which geu applies at the mouse's place and gfu ends.
+    ''' which ApplyPagePartResize applies at the mouse's place and EndPagePartResize ends.
     ''' </summary>
-    Public Function GetElementKind(ByVal eClicked As HtmlElement) As ElementKind2
-        If eClicked Is Nothing OrElse Page Is Nothing Then Return ElementKind2.None
+    Public Function GetElementKind(ByVal eClicked As HtmlElement) As ResizePart
+        If eClicked Is Nothing OrElse Page Is Nothing Then Return ResizePart.None
         Dim tPoint As Point = PagePointOfMouse()
-        Dim eKind As ElementKind2 = ElementKind2.None
+        Dim eKind As ResizePart = ResizePart.None
         Dim oTarget As HtmlElement = Nothing
         If eClicked.TagName.Equals("BODY", StringComparison.OrdinalIgnoreCase) Then
             Dim oNewsletter As HtmlElement = ElementById(NEWSLETTER_ID)
-            If oNewsletter IsNot Nothing AndAlso tPoint.Y < PageRectangle(oNewsletter).Top Then eKind = ElementKind2.TopMargin
+            If oNewsletter IsNot Nothing AndAlso tPoint.Y < PageRectangle(oNewsletter).Top Then eKind = ResizePart.TopMargin
         ElseIf eClicked.Id = NEWSLETTER_ID Then
-            Return ElementKind2.NewsletterBody
+            Return ResizePart.NewsletterBody
         Else
             oTarget = ClosestOfKind(eClicked, KIND_CELL)
-            If oTarget Is Nothing OrElse IsLockedElement(ClosestOfKind(oTarget, KIND_BLOCK)) Then Return ElementKind2.None
+            If oTarget Is Nothing OrElse IsLockedElement(ClosestOfKind(oTarget, KIND_BLOCK)) Then Return ResizePart.None
             eKind = ResizeEdgeOf(PageRectangle(oTarget), tPoint)
         End If
-        If eKind <> ElementKind2.None Then
+        If eKind <> ResizePart.None Then
             With m_tResizeData
                 .eResizeOperation = eKind
                 .oResizeElement = oTarget
@@ -506,7 +506,7 @@ Partial Friend Class NewsletterEditor
                 .bHasResized = False
                 .CtrlKeyDown = (Control.ModifierKeys And Keys.Control) = Keys.Control
             End With
-            SetDragKind(If(eKind = ElementKind2.Column, DragKind.ResizeE, DragKind.ResizeS))
+            SetDragKind(If(eKind = ResizePart.Column, DragKind.ResizeE, DragKind.ResizeS))
         End If
         Return eKind
     End Function
@@ -515,11 +515,11 @@ Partial Friend Class NewsletterEditor
     Private Const RESIZE_EDGE As Integer = 4
 
     ''' <summary>Column when pt lies on the band along rc's right edge, Row on the band along its bottom, else None.</summary>
-    Friend Shared Function ResizeEdgeOf(ByVal rc As Rectangle, ByVal pt As Point) As ElementKind2
-        If Not Rectangle.Inflate(rc, RESIZE_EDGE, RESIZE_EDGE).Contains(pt) Then Return ElementKind2.None
-        If Math.Abs(pt.X - rc.Right) <= RESIZE_EDGE Then Return ElementKind2.Column
-        If Math.Abs(pt.Y - rc.Bottom) <= RESIZE_EDGE Then Return ElementKind2.Row
-        Return ElementKind2.None
+    Friend Shared Function ResizeEdgeOf(ByVal rc As Rectangle, ByVal pt As Point) As ResizePart
+        If Not Rectangle.Inflate(rc, RESIZE_EDGE, RESIZE_EDGE).Contains(pt) Then Return ResizePart.None
+        If Math.Abs(pt.X - rc.Right) <= RESIZE_EDGE Then Return ResizePart.Column
+        If Math.Abs(pt.Y - rc.Bottom) <= RESIZE_EDGE Then Return ResizePart.Row
+        Return ResizePart.None
     End Function
 
     ''' <summary>The mouse in page coordinates (scroll and zoom taken off).</summary>
@@ -532,7 +532,7 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>A resize of a page part runs.</summary>
-    Public ReadOnly Property kva() As Boolean
+    Public ReadOnly Property IsPagePartResizing() As Boolean
         Get
             Return m_tResizeData.bResizing
         End Get
@@ -542,26 +542,26 @@ Partial Friend Class NewsletterEditor
     ''' The mouse was let go: the part being resized takes the size the mouse dragged it to (a
     ''' column's width, a row's height, the top margin's height); gives the part.
     ''' </summary>
-    Public Function geu() As ElementKind2
+    Public Function ApplyPagePartResize() As ResizePart
         If Not m_tResizeData.bResizing OrElse m_tResizeData.bHasResized Then Return m_tResizeData.eResizeOperation
         Dim tNow As Point = PagePointOfMouse()
         Dim iDx As Integer = tNow.X - m_tResizeData.ptResizeStart.X
         Dim iDy As Integer = tNow.Y - m_tResizeData.ptResizeStart.Y
         Dim oCell As HtmlElement = m_tResizeData.oResizeElement
         Select Case m_tResizeData.eResizeOperation
-            Case ElementKind2.TopMargin
+            Case ResizePart.TopMargin
                 If iDy <> 0 Then
                     TopHeight = Math.Max(0, TopHeight + iDy)
                     m_tResizeData.bHasResized = True
                 End If
-            Case ElementKind2.Column
+            Case ResizePart.Column
                 If iDx <> 0 AndAlso oCell IsNot Nothing Then
                     Dim iWidth As Integer = Math.Max(RESIZE_EDGE * 2, oCell.OffsetRectangle.Width + iDx)
                     oCell.SetAttribute("width", CStr(iWidth))
                     oCell.Style = ElementContent.ReplaceCss(oCell.Style, {"width"}, "width:" & iWidth & "px;")
                     m_tResizeData.bHasResized = True
                 End If
-            Case ElementKind2.Row
+            Case ResizePart.Row
                 If iDy <> 0 AndAlso oCell IsNot Nothing Then
                     Dim iHeight As Integer = Math.Max(1, oCell.OffsetRectangle.Height + iDy)
                     oCell.Style = ElementContent.ReplaceCss(oCell.Style, {"height"}, "height:" & iHeight & "px;")
@@ -573,12 +573,12 @@ Partial Friend Class NewsletterEditor
     End Function
 
     ''' <summary>Ends the resize: the part that was resized, None when nothing changed.</summary>
-    Public Function gfu() As ElementKind2
-        If m_tResizeData.bResizing AndAlso Not m_tResizeData.bHasResized Then geu()
-        Dim eResult As ElementKind2 = If(m_tResizeData.bHasResized, m_tResizeData.eResizeOperation, ElementKind2.None)
+    Public Function EndPagePartResize() As ResizePart
+        If m_tResizeData.bResizing AndAlso Not m_tResizeData.bHasResized Then ApplyPagePartResize()
+        Dim eResult As ResizePart = If(m_tResizeData.bHasResized, m_tResizeData.eResizeOperation, ResizePart.None)
         m_tResizeData = New ResizeState
         SetDragKind(DragKind.Auto)
-        If eResult <> ElementKind2.None Then NotifyDocumentChanged()
+        If eResult <> ResizePart.None Then NotifyDocumentChanged()
         Return eResult
     End Function
 
@@ -621,17 +621,17 @@ Partial Friend Class NewsletterEditor
         Return ElementById(sId)
     End Function
 
-    ''' <summary>The cell that holds element sId (gdt is the same).</summary>
+    ''' <summary>The cell that holds element sId (GetElementCell is the same).</summary>
     Public Function GetContainerElement(ByVal sId As String) As HtmlElement
         Return FindCell(sId)
     End Function
 
-    Public Function gdt(ByVal sId As String) As HtmlElement
+    Public Function GetElementCell(ByVal sId As String) As HtmlElement
         Return FindCell(sId)
     End Function
 
     ''' <summary>The contents of cell sCellId as its block's model holds them (after an editor wrote to it).</summary>
-    Public Function gjn(ByVal sCellId As String) As String
+    Public Function GetCellModelHtml(ByVal sCellId As String) As String
         Dim oBlock As HtmlBlock = GetBlockEntry(sCellId)
         Dim oCell As HC.HtmlTableCell = If(oBlock Is Nothing, Nothing, oBlock.FindCell(sCellId))
         If oCell IsNot Nothing Then Return oCell.InnerHtml
@@ -678,7 +678,7 @@ Partial Friend Class NewsletterEditor
         Return True
     End Function
 
-    Public Function gno(ByVal oElm As HtmlElement, ByVal oContent As ElementContent, ByVal bSilent As Boolean) As Boolean
+    Public Function ApplyImageContent(ByVal oElm As HtmlElement, ByVal oContent As ElementContent, ByVal bSilent As Boolean) As Boolean
         Return UpdateImageContent(oElm, oContent, bSilent)
     End Function
 
@@ -713,7 +713,7 @@ Partial Friend Class NewsletterEditor
         Return True
     End Function
 
-    Public Function gnv(ByVal oElm As HtmlElement, ByVal oButton As ButtonElement, ByVal bSilent As Boolean) As Boolean
+    Public Function ApplyButtonElement(ByVal oElm As HtmlElement, ByVal oButton As ButtonElement, ByVal bSilent As Boolean) As Boolean
         Return EditButtonElement(oElm, oButton, bSilent)
     End Function
 
@@ -740,7 +740,7 @@ Partial Friend Class NewsletterEditor
         Return True
     End Function
 
-    Public Function gnp(ByVal oElm As HtmlElement, ByVal oSocial As ContentTransform) As Boolean
+    Public Function ApplySocialTransform(ByVal oElm As HtmlElement, ByVal oSocial As ContentTransform) As Boolean
         Return EditSocialTransform(oElm, oSocial)
     End Function
 
@@ -789,7 +789,7 @@ Partial Friend Class NewsletterEditor
 
     ''' <summary>
     ''' An element editor of a cell's element e closed with OK: the cell's model takes the page
-    ''' (gnq the image cell editor, gnw the hop-over editor, gnr the social links editor).
+    ''' (CommitImageCellEdit the image cell editor, CommitHopOverCellEdit the hop-over editor, CommitSocialLinksCellEdit the social links editor).
     ''' </summary>
     Private Function WriteCellOf(ByVal e As HtmlElement) As Boolean
         Dim oCell As HtmlElement = ClosestOfKind(e, KIND_CELL)
@@ -799,7 +799,7 @@ Partial Friend Class NewsletterEditor
         Return True
     End Function
 
-    Public Function gnq(ByVal e As HtmlElement, ByVal bWithImage As Boolean, ByVal sImageFile As String) As Boolean
+    Public Function CommitImageCellEdit(ByVal e As HtmlElement, ByVal bWithImage As Boolean, ByVal sImageFile As String) As Boolean
         If e Is Nothing Then Return False
         If bWithImage AndAlso Not String.IsNullOrEmpty(sImageFile) AndAlso IO.File.Exists(sImageFile) Then
             Dim oImg As HtmlElement = If(KindOf(e) = KIND_IMAGE, e, ElementsOfKind(e, KIND_IMAGE).FirstOrDefault)
@@ -808,17 +808,17 @@ Partial Friend Class NewsletterEditor
         Return WriteCellOf(e)
     End Function
 
-    Public Function gnw(ByVal e As HtmlElement) As Boolean
+    Public Function CommitHopOverCellEdit(ByVal e As HtmlElement) As Boolean
         Return WriteCellOf(e)
     End Function
 
-    Public Function gnr(ByVal e As HtmlElement) As Boolean
+    Public Function CommitSocialLinksCellEdit(ByVal e As HtmlElement) As Boolean
         Return WriteCellOf(e)
     End Function
 
     ''' <summary>
     ''' The background colour an element shows on: the first background colour of it or an element
-    ''' round it, else the page colour, else white (gqk is the same).
+    ''' round it, else the page colour, else white (GetBackgroundColor is the same).
     ''' </summary>
     Public Function JS_Element_GetBackgroundColor(ByVal oElm As HtmlElement) As Color
         Do While oElm IsNot Nothing
@@ -833,12 +833,12 @@ Partial Friend Class NewsletterEditor
         Return If(m_oPageColor.IsEmpty OrElse m_oPageColor.A = 0, Color.White, m_oPageColor)
     End Function
 
-    Public Function gqk(ByVal oElm As HtmlElement) As Color
+    Public Function GetBackgroundColor(ByVal oElm As HtmlElement) As Color
         Return JS_Element_GetBackgroundColor(oElm)
     End Function
 
     ''' <summary>The image folder of the document, where the editors of images and links keep their files.</summary>
-    Public ReadOnly Property ContentOptions() As String
+    Public ReadOnly Property ImageFolder() As String
         Get
             Return ImagePath
         End Get
@@ -891,7 +891,7 @@ Partial Friend Class NewsletterEditor
     ''' The move of the picture inside image oElem (StartImageRect) ends: the image's settings to
     ''' write back with its frame, Nothing when the picture did not move or another image's move ran.
     ''' </summary>
-    Public Function ggh(ByVal oElem As HtmlElement) As ElementContent
+    Public Function EndImageRect(ByVal oElem As HtmlElement) As ElementContent
         If oElem Is Nothing OrElse oElem.Id <> m_sImageRectInitId Then Return Nothing
         m_sImageRectInitId = String.Empty
         SetDragKind(DragKind.Auto)
@@ -1136,12 +1136,12 @@ Partial Friend Class NewsletterEditor
         Return lst
     End Function
 
-    ''' <summary>Factory block iId of the block library (glv is the same).</summary>
+    ''' <summary>Factory block iId of the block library (LoadFactoryBlock is the same).</summary>
     Public Function GetFactoryBlock(ByVal iId As Integer) As LibraryBlockData
         Return ReadLibraryBlock(iId)
     End Function
 
-    Public Function glv(ByVal iId As Integer) As LibraryBlockData
+    Public Function LoadFactoryBlock(ByVal iId As Integer) As LibraryBlockData
         Return GetFactoryBlock(iId)
     End Function
 
@@ -1178,7 +1178,7 @@ Partial Friend Class NewsletterEditor
 
     Partial Friend Class CellFormat
         ''' <summary>How the block or cell shows in the responsive and the standard view (written to the block's element).</summary>
-        Public Property StyleType() As ResponsiveViewMode
+        Public Property ResponsiveView() As ResponsiveViewMode
             Get
                 Return m_eResponsiveView
             End Get

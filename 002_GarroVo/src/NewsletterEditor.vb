@@ -559,7 +559,7 @@ Partial Friend Class NewsletterEditor
         Inherits System.EventArgs
         Private m_sSelectionId As String
         ''' <summary>The id of the element now selected; empty when nothing is.</summary>
-        Public ReadOnly Property kwo() As String
+        Public ReadOnly Property SelectedId() As String
             Get
                 Return If(m_sSelectionId, String.Empty)
             End Get
@@ -703,14 +703,14 @@ Partial Friend Class NewsletterEditor
         Public DontStackCells As Boolean
         Private m_eResponsiveView As ResponsiveViewMode
 
-        ''' <summary>The style as the text that New CellFormat(text) reads back (an undo step keeps it; kwx is the same).</summary>
+        ''' <summary>The style as the text that New CellFormat(text) reads back (an undo step keeps it; CssText is the same).</summary>
         Public ReadOnly Property ID() As String
             Get
                 Return StyleText
             End Get
         End Property
 
-        Public ReadOnly Property kwx() As String
+        Public ReadOnly Property CssText() As String
             Get
                 Return StyleText
             End Get
@@ -762,7 +762,7 @@ Partial Friend Class NewsletterEditor
     ''' <summary>
     ''' None comes first, so m_tResizeData.eResizeOperation is None until it is assigned.
     ''' </summary>
-    Enum ElementKind2
+    Enum ResizePart
         None
         TopMargin
         NewsletterBody
@@ -783,7 +783,7 @@ Partial Friend Class NewsletterEditor
         Dim ptResizeStart As Point
         Dim bHasResized As Boolean
         Dim bResizing As Boolean
-        Dim eResizeOperation As ElementKind2
+        Dim eResizeOperation As ResizePart
         Dim CtrlKeyDown As Boolean
     End Structure
     ''' <summary>
@@ -1498,23 +1498,23 @@ Partial Friend Class NewsletterEditor
                 Return m_eInsertPosition
             End Get
         End Property
-        ''' <summary>The element the drop lands at (kyb is the same id).</summary>
+        ''' <summary>The element the drop lands at (TargetElementId is the same id).</summary>
         Public ReadOnly Property Id() As String
             Get
                 Return If(m_sInsertElementId, String.Empty)
             End Get
         End Property
-        Public ReadOnly Property kyb() As String
+        Public ReadOnly Property TargetElementId() As String
             Get
                 Return Id
             End Get
         End Property
-        Public ReadOnly Property kyc() As String
+        Public ReadOnly Property TargetCellId() As String
             Get
                 Return m_sInsertCell
             End Get
         End Property
-        Public ReadOnly Property kyd() As DropPosition
+        Public ReadOnly Property TargetPosition() As DropPosition
             Get
                 Return m_eInsertPosition
             End Get
@@ -1592,7 +1592,7 @@ Partial Friend Class NewsletterEditor
             End Get
         End Property
         ''' <summary>The steps in all (the number of images to resize); as Total.</summary>
-        Public ReadOnly Property kwy() As Integer
+        Public ReadOnly Property TotalSteps() As Integer
             Get
                 Return m_iTot
             End Get

@@ -55,13 +55,13 @@ Public MustInherit Class EditorFormTest
     ''' <summary>The same, the document's page settings made by oSetUp first.</summary>
     Friend Function OpenNewsletter(ByVal oSetUp As Action(Of NewsletterEditor), ByVal ParamArray asCells As String()) As String
         Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
-        oDoc.kue = "0f5e8a52-3c1d-4b7e-9a66-2d4c8b1e7f90"
+        oDoc.DocumentGuid = "0f5e8a52-3c1d-4b7e-9a66-2d4c8b1e7f90"
         If oSetUp IsNot Nothing Then oSetUp(oDoc)
         For i As Integer = 1 To asCells.Length
             oDoc.Blocks.Add(New HtmlBlock("b" & i, "<table id=""b" & i & """ width=""100%""><tr><td>" & asCells(i - 1) & "</td></tr></table>"), "", "")
         Next
         Dim sFile As String = Path.Combine(m_sDir, "spring.nl")
-        File.WriteAllBytes(sFile, StringFormatter.bgh(oDoc.ghv(False, Nothing, Nothing)))
+        File.WriteAllBytes(sFile, StringFormatter.bgh(oDoc.BuildFilePayload(False, Nothing, Nothing)))
         Assert.True(CBool(Invoke("LoadDocument", sFile, False, True, True, True, True, Nothing, False, False)))
         Return sFile
     End Function
@@ -99,7 +99,7 @@ Public Class EditorPageTests
         ChangeThePage()
         Assert.True(CBool(Invoke("SaveDocument", False, "")))
         Dim sError As String = String.Empty
-        Dim oSaved As NewsletterEditor = NewsletterEditor.ghw(CType(Invoke("ExtractPayloadFromFile", sFile), Byte()), Nothing, False, sError, True)
+        Dim oSaved As NewsletterEditor = NewsletterEditor.FromFilePayload(CType(Invoke("ExtractPayloadFromFile", sFile), Byte()), Nothing, False, sError, True)
         Assert.Contains("Bulbs and seeds.", oSaved.Blocks(2).OuterHtml)
         Assert.Contains("Spring news", oSaved.Blocks(1).OuterHtml)
     End Sub

@@ -50,9 +50,9 @@ Public Class NewsletterBlocksTests
         Assert.Null(oDoc.Blocks("b1").FindCell("r"))
         Assert.Contains("colspan=""2""", oDoc.Blocks("b1").OuterHtml)
         ' Splitting the joined cell gives the row its two cells again.
-        Assert.True(oDoc.ReapplyContents("l"))
+        Assert.True(oDoc.SplitJoinedCell("l"))
         Assert.Equal(2, oDoc.Blocks("b1").Grid().Rows(0).Cells.Count)
-        Assert.False(oDoc.ghr("l"))
+        Assert.False(oDoc.CanSplitCell("l"))
     End Sub
 
     <Fact>

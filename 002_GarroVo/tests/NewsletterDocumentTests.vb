@@ -6,14 +6,14 @@ Imports GarroVo
 
 ''' <summary>
 ''' The newsletter document's file and output, through the members that the main form calls
-''' (ghu/ghv save, ghw load, BuildExportHtml/GetExportHtml export). Mono's WebBrowser shows no page,
+''' (GetFilePayload/BuildFilePayload save, FromFilePayload load, BuildExportHtml/GetExportHtml export). Mono's WebBrowser shows no page,
 ''' so the document works from its model here.
 ''' </summary>
 Public Class NewsletterDocumentTests
 
     Private Shared Function Reload(ByVal abPayload As Byte()) As NewsletterEditor
         Dim sError As String = Nothing
-        Dim oLoaded As NewsletterEditor = NewsletterEditor.ghw(abPayload, Nothing, False, sError, False)
+        Dim oLoaded As NewsletterEditor = NewsletterEditor.FromFilePayload(abPayload, Nothing, False, sError, False)
         Assert.True(oLoaded IsNot Nothing, sError)
         Return oLoaded
     End Function
@@ -33,7 +33,7 @@ Public Class NewsletterDocumentTests
         oDoc.DefaultFontBody.Size = 17
         oDoc.DefaultLinkBody.TextColor = Color.Red
 
-        Dim oLoaded As NewsletterEditor = Reload(oDoc.ghu(True, False))
+        Dim oLoaded As NewsletterEditor = Reload(oDoc.GetFilePayload(True, False))
 
         Assert.Equal(New String() {"b2", "b1"}, oLoaded.Blocks.Cast(Of HtmlBlock)().Select(Function(b) b.Id).ToArray())
         Assert.Contains("Second", oLoaded.Blocks("b2").OuterHtml)
@@ -44,7 +44,7 @@ Public Class NewsletterDocumentTests
         Assert.Equal(640, oLoaded.BodyWidth)
         Assert.True(oLoaded.BodyRtl)
         Assert.Equal("t-1", oLoaded.TemplateId)
-        Assert.Equal(oDoc.kue, oLoaded.kue)
+        Assert.Equal(oDoc.DocumentGuid, oLoaded.DocumentGuid)
         Assert.Equal(17, oLoaded.DefaultFontBody.Size)
         Assert.Equal(Color.Red.ToArgb(), oLoaded.DefaultLinkBody.TextColor.ToArgb())
         Assert.False(oLoaded.IsModified)
@@ -57,9 +57,9 @@ Public Class NewsletterDocumentTests
         Dim sSource As String = New Uri(sImage).AbsoluteUri
         Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         oDoc.Blocks.Add(New HtmlBlock("b1", "<table id=""b1""><tr><td><img src=""" & sSource & """></td></tr></table>"), "", "")
-        oDoc.ktz = True
+        oDoc.SaveImagesInFile = True
 
-        Dim abPayload As Byte() = oDoc.ghu(True, oDoc.ktz)
+        Dim abPayload As Byte() = oDoc.GetFilePayload(True, oDoc.SaveImagesInFile)
         File.Delete(sImage)
         Dim oLoaded As NewsletterEditor = Reload(abPayload)
 
@@ -71,15 +71,15 @@ Public Class NewsletterDocumentTests
     <Fact>
     Public Sub DamagedOrMissingFileLoadsNoDocument()
         Dim sError As String = Nothing
-        Assert.Null(NewsletterEditor.ghw(Encoding.UTF8.GetBytes("{""Format"": ""GarroVo.Newsletter"", ""Blocks"": [{"), Nothing, False, sError, True))
+        Assert.Null(NewsletterEditor.FromFilePayload(Encoding.UTF8.GetBytes("{""Format"": ""GarroVo.Newsletter"", ""Blocks"": [{"), Nothing, False, sError, True))
         Assert.False(String.IsNullOrEmpty(sError))
 
         sError = Nothing
-        Assert.Null(NewsletterEditor.ghw(Encoding.UTF8.GetBytes("{""Title"": ""not a newsletter""}"), Nothing, False, sError, True))
+        Assert.Null(NewsletterEditor.FromFilePayload(Encoding.UTF8.GetBytes("{""Title"": ""not a newsletter""}"), Nothing, False, sError, True))
         Assert.False(String.IsNullOrEmpty(sError))
 
         sError = Nothing
-        Assert.Null(NewsletterEditor.ghw(Nothing, Nothing, False, sError, True))
+        Assert.Null(NewsletterEditor.FromFilePayload(Nothing, Nothing, False, sError, True))
         Assert.False(String.IsNullOrEmpty(sError))
     End Sub
 

@@ -43,10 +43,10 @@ Public Class NewsletterEditingTests
     Public Sub CellContentsShiftWithinTheBlockGridOnly()
         Dim oDoc As NewsletterEditor = DialogTests.NewDocument()
         Dim oBlock As HtmlBlock = oDoc.Blocks.Add("<table id=""b1""><tr><td id=""c1"">Alpha</td><td id=""c2"">Beta</td></tr></table>", "", "")
-        Assert.False(oDoc.canShiftLeft("c1"))
-        Assert.False(oDoc.canShiftUp("c1"))
-        Assert.False(oDoc.canShiftRight("c2"))
-        Assert.True(oDoc.canShiftRight("c1"))
+        Assert.False(oDoc.ShiftCellLeft("c1"))
+        Assert.False(oDoc.ShiftCellUp("c1"))
+        Assert.False(oDoc.ShiftCellRight("c2"))
+        Assert.True(oDoc.ShiftCellRight("c1"))
         Assert.True(oBlock.HasChanged)
         Assert.True(oBlock.OuterHtml.IndexOf("Beta") < oBlock.OuterHtml.IndexOf("Alpha"))
     End Sub
@@ -72,7 +72,7 @@ Public Class NewsletterEditingTests
 
     <Fact>
     Public Sub FormatWithoutPageHasAnEmptyFontName()
-        Assert.Equal(String.Empty, DialogTests.NewDocument().kvg.FontFamily)
+        Assert.Equal(String.Empty, DialogTests.NewDocument().CurrentTextFormat.FontFamily)
     End Sub
 
 End Class

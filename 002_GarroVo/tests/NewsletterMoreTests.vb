@@ -12,10 +12,10 @@ Public Class NewsletterMoreTests
     Public Sub BodyResizeUndoBytesPutTheDocumentBack()
         Dim oDoc As NewsletterEditor = NewsletterBlocksTests.DocumentWith("<table id=""b1""><tr><td id=""c1"">Hello</td></tr></table>")
         oDoc.SetBodyWidth(640)
-        Dim abUndo As Byte() = oDoc.GetBodyWidthValue(False, True)
+        Dim abUndo As Byte() = oDoc.GetBodyResizeUndoData(False, True)
         oDoc.SetBodyWidth(500)
         Dim sError As String = Nothing
-        Dim oBack As NewsletterEditor = NewsletterEditor.ghw(abUndo, Nothing, True, sError, True)
+        Dim oBack As NewsletterEditor = NewsletterEditor.FromFilePayload(abUndo, Nothing, True, sError, True)
         Assert.Equal(640, oBack.BodyWidth)
         Assert.Contains("Hello", oBack.Blocks("b1").OuterHtml)
     End Sub
@@ -50,10 +50,10 @@ Public Class NewsletterMoreTests
     <Fact>
     Public Sub CellEdgesResizeColumnsAndRows()
         Dim rc As New Drawing.Rectangle(10, 10, 100, 50)
-        Assert.Equal(NewsletterEditor.ElementKind2.Column, NewsletterEditor.ResizeEdgeOf(rc, New Drawing.Point(112, 30)))
-        Assert.Equal(NewsletterEditor.ElementKind2.Row, NewsletterEditor.ResizeEdgeOf(rc, New Drawing.Point(50, 58)))
-        Assert.Equal(NewsletterEditor.ElementKind2.None, NewsletterEditor.ResizeEdgeOf(rc, New Drawing.Point(50, 30)))
-        Assert.Equal(NewsletterEditor.ElementKind2.None, NewsletterEditor.ResizeEdgeOf(rc, New Drawing.Point(200, 30)))
+        Assert.Equal(NewsletterEditor.ResizePart.Column, NewsletterEditor.ResizeEdgeOf(rc, New Drawing.Point(112, 30)))
+        Assert.Equal(NewsletterEditor.ResizePart.Row, NewsletterEditor.ResizeEdgeOf(rc, New Drawing.Point(50, 58)))
+        Assert.Equal(NewsletterEditor.ResizePart.None, NewsletterEditor.ResizeEdgeOf(rc, New Drawing.Point(50, 30)))
+        Assert.Equal(NewsletterEditor.ResizePart.None, NewsletterEditor.ResizeEdgeOf(rc, New Drawing.Point(200, 30)))
     End Sub
 
 End Class

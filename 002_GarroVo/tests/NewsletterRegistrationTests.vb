@@ -3,7 +3,7 @@ Imports GarroVo
 
 ''' <summary>
 ''' The document's registration members (kvs/gnn, kvr/gnm) that the main form's registration
-''' check calls, and the paragraph-space rule that gok shares with the form's ApplyFormatFlag.
+''' check calls, and the paragraph-space rule that HasDecreasedParagraphSpace shares with the form's ApplyFormatFlag.
 ''' </summary>
 Public Class NewsletterRegistrationTests
 

@@ -40,7 +40,7 @@ Public Class OnlineTests
             Dim oFile As FileBrowserForm.JsonFileInfoData = Assert.Single(oOpen.RequestFileList())
             Assert.Equal("Cloud news", oFile.file_name)
             Dim sError As String = Nothing
-            Dim oLoaded As NewsletterEditor = NewsletterEditor.ghw(oOpen.DownloadNewsletter(oFile), Nothing, False, sError, False)
+            Dim oLoaded As NewsletterEditor = NewsletterEditor.FromFilePayload(oOpen.DownloadNewsletter(oFile), Nothing, False, sError, False)
             Assert.True(oLoaded IsNot Nothing, sError)
             Assert.Equal("Cloud news", oLoaded.Title)
             Assert.Contains("From the cloud", oLoaded.Blocks("b1").OuterHtml)
@@ -58,7 +58,7 @@ Public Class OnlineTests
             Assert.True(oSave.UploadNewsletter("Weekly", iId))
             Dim oFile As FileBrowserForm.JsonFileInfoData = Assert.Single(oSave.RequestFileList())
             Dim sError As String = Nothing
-            Assert.Equal("Second", NewsletterEditor.ghw(oSave.DownloadNewsletter(oFile), Nothing, False, sError, False).Title)
+            Assert.Equal("Second", NewsletterEditor.FromFilePayload(oSave.DownloadNewsletter(oFile), Nothing, False, sError, False).Title)
         End Using
     End Sub
 
