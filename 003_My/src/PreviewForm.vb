@@ -64,7 +64,7 @@ Public Class PreviewForm
         '
         'colors
         '
-        cnt_colorize(Me.Controls)
+        ColorizeControls(Me.Controls)
         Me.BackColor = ViewBackground
         Me.ForeColor = ViewFore
         tlpTop.BackColor = ViewEven
@@ -389,24 +389,24 @@ Public Class PreviewForm
     End Property
 
     Private m_sRegSection As String = "Software\" & My.Application.Info.AssemblyName
-    Private Sub cnt_colorize(ByVal collection As Control.ControlCollection)
+    Private Sub ColorizeControls(ByVal collection As Control.ControlCollection)
         For Each ctrl As Control In collection
             If ctrl.Name = "pnlLeft" Then
                 ctrl.BackColor = ViewOdd
             ElseIf ctrl.Name = "pnlbottombar" Then
                 ctrl.BackColor = ViewEven
-                cnt_colorize(ctrl.Controls)
+                ColorizeControls(ctrl.Controls)
             ElseIf ctrl.Name Like "lbl*" Then
                 ctrl.BackColor = Color.Transparent
                 ctrl.ForeColor = Color.White
             Else
                 If TypeOf ctrl Is Panel Then
                     Dim p As Panel = ctrl
-                    cnt_colorize(p.Controls)
+                    ColorizeControls(p.Controls)
                 Else
                     If TypeOf ctrl Is TableLayoutPanel Then
                         Dim p As TableLayoutPanel = ctrl
-                        cnt_colorize(p.Controls)
+                        ColorizeControls(p.Controls)
                     End If
                 End If
             End If

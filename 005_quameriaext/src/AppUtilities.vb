@@ -436,7 +436,7 @@ Module AppUtilities
     ''' The value returned is always a String path, and reading it also creates the AppData and
     ''' Cache folders when they are missing.
     ''' </summary>
-    Public ReadOnly Property DataFolderPath As Object
+    Public ReadOnly Property CacheFolderPath As Object
         Get
             Dim myChacheFolder As String = Path.Combine(AppDataFolder, "Cache")
             If Directory.Exists(myChacheFolder) = False Then

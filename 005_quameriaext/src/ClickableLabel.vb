@@ -1,6 +1,6 @@
 ''' <summary>
 ''' A label that works as a button on the wizard (the refresh and check-links labels): it shows a
-''' hand cursor and is clicked like a button. ll sets the colour of its text to go with the icon
+''' hand cursor and is clicked like a button. SetTextColour sets the colour of its text to go with the icon
 ''' that the caller puts on it.
 ''' </summary>
 Friend Class ClickableLabel
@@ -11,7 +11,7 @@ Friend Class ClickableLabel
         Me.Cursor = Cursors.Hand
     End Sub
 
-    Public Sub ll(ByVal textColour As Color)
+    Public Sub SetTextColour(ByVal textColour As Color)
         Me.ForeColor = textColour
     End Sub
 

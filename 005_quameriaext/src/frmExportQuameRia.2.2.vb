@@ -9,44 +9,44 @@ Partial Public Class frmExportQuameRia
     'Drag-variable
     Private _isDragging As Boolean = False
     Private _dragOffsetX As Integer = 0
-    Private _currentStep As Integer = 0
+    Private _dragOffsetY As Integer = 0
 
     'Content-variable
     Private _html As String = ""
     Private _hasPendingChanges As Boolean = False
-    Private _pageIndex As Integer = 0
+    Private _physicalBodyWidth As Integer = 0
     Private _exportProtocol As MelroliaExportProtocol = 0
-    Private _selectedCount As Integer = 0
+    Private _hostMajorVersion As Integer = 0
 
     Private _highlightColor As Color = Color.FromArgb(178, 178, 178)
     Private CurrentStage As ExportStage = ExportStage.CampaignManagement
     ''' <summary>
     ''' With this default, SaveSettings stores duration bucket 3.
     ''' </summary>
-    Private _durationSeconds As Long = 75
-    Private _accountName As String = ""
+    Private _jpegQuality As Long = 75
+    Private _destinationName As String = ""
 
     Private _hasCredentials As Boolean = False
-    Private _accountKey As String = ""
-    Private _accountKey2 As String = ""
+    Private _userName As String = ""
+    Private _password As String = ""
 
-    Private _htmlSize As Integer = 0
+    Private _progressStepsDone As Integer = 0
 
     Private _reportTitle As String = ""
     Private _imageCount2 As Integer = 0
     Private _completedSteps As Integer = 0
-    Private _isCancelled As Boolean = False
+    Private _isProgressShown As Boolean = False
     Private _encoderSettings As AppHelpers.ImageSaveMode = 0
     Private _selectedIndex As Integer = 0
 
     ''' <summary>
-    ''' RightToLeft is stored in _embedAssets and PhysicalBodyWidth in _pageIndex.
+    ''' RightToLeft is stored in _isRightToLeft and PhysicalBodyWidth in _physicalBodyWidth.
     ''' </summary>
     Public Sub New(sHtml As String, oHost As IMelroliaExportPluginHost, RightToLeft As Boolean, PhysicalBodyWidth As Integer, eHttpProtocol As MelroliaExportProtocol)
         InitializeComponent()
         _html = sHtml
-        _embedAssets = RightToLeft
-        _pageIndex = PhysicalBodyWidth
+        _isRightToLeft = RightToLeft
+        _physicalBodyWidth = PhysicalBodyWidth
         _pluginHost = oHost
         _exportProtocol = eHttpProtocol
     End Sub
@@ -104,14 +104,14 @@ Partial Public Class frmExportQuameRia
             Case Val(ContentPanel.Tag) <> 0
                 AppHelpers.WriteRegistrySetting(ResourceStrings.GetString2(16681), True)
             Case Val(BottomPanel.Tag) <> 0
-                AppHelpers.WriteRegistrySetting(ResourceStrings.GetString2(16658), _accountName)
+                AppHelpers.WriteRegistrySetting(ResourceStrings.GetString2(16658), _destinationName)
             Case Val(MiddlePanel.Tag) <> 0
-                AppHelpers.WriteRegistrySetting(ResourceStrings.GetString2(16643), _accountName)
+                AppHelpers.WriteRegistrySetting(ResourceStrings.GetString2(16643), _destinationName)
         End Select
 
         ' Saves a bucket rather than the seconds: under 30 gives 1, 30 to 59 gives 2, and 60 or
         ' more gives 3. For example, the default of 75 saves as 3.
-        Select Case _durationSeconds
+        Select Case _jpegQuality
             Case Is < 30
                 AppHelpers.WriteRegistrySetting(ResourceStrings.GetString2(18118), 1)
             Case Is < 60
@@ -128,17 +128,17 @@ Partial Public Class frmExportQuameRia
 
     ''' <summary>
     ''' Stores the cursor's screen offset from the form's top-left corner. _dragOffsetX holds X and
-    ''' _currentStep holds Y, so the form keeps the same grab point while it moves.
+    ''' _dragOffsetY holds Y, so the form keeps the same grab point while it moves.
     ''' </summary>
     Private Sub OnMouseDown(sender As Object, e As MouseEventArgs)
         Me._isDragging = True
         Me._dragOffsetX = Cursor.Position.X - Me.Left
-        Me._currentStep = Cursor.Position.Y - Me.Top
+        Me._dragOffsetY = Cursor.Position.Y - Me.Top
     End Sub
 
     Private Sub OnMouseMove(sender As Object, e As MouseEventArgs)
         If Me._isDragging Then
-            Me.Location = New Point(Cursor.Position.X - Me._dragOffsetX, Cursor.Position.Y - Me._currentStep)
+            Me.Location = New Point(Cursor.Position.X - Me._dragOffsetX, Cursor.Position.Y - Me._dragOffsetY)
         End If
     End Sub
 

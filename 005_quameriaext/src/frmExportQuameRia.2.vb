@@ -11,15 +11,15 @@ Imports System.Web.Script.Serialization
 Partial Public Class frmExportQuameRia
     Inherits Form
 
-    Private _isBusy As Boolean = False
-    Private _retryCount As Integer = 0
-    Private _totalCount As Integer = 0
+    Private _isDraggingHeader As Boolean = False
+    Private _grabOffsetX As Integer = 0
+    Private _grabOffsetY As Integer = 0
     Private SourceDocument As String = String.Empty
     Private PlainTextBody As String = String.Empty
     Private CampaignSubject As String = String.Empty
     Private PreHeaderText As String = String.Empty
     Private _isAutoResponderExport As Boolean = False
-    Private ProcessingOptions As Integer = 0
+    Private PhysicalBodyWidth As Integer = 0
     ''' <summary>
     ''' Marks hovered and selected destination panels. Tag decides which color a panel keeps after
     ''' the pointer leaves.
@@ -34,9 +34,9 @@ Partial Public Class frmExportQuameRia
     Private CredentialsValidated As Boolean = False
     Private SavedUserName As String = String.Empty
     Private SavedPassword As String = String.Empty
-    Private _imageCount As Integer = 0
+    Private _totalProgressSteps As Integer = 0
     Private _completedProgressSteps As Integer = 0
-    Private _isRemembered As Boolean = False
+    Private _exportSucceeded As Boolean = False
     Private _clipboardText As String = String.Empty
     Private ProgressMaximum As Integer = 0
     Private ProgressValue As Integer = 0
@@ -89,15 +89,15 @@ Partial Public Class frmExportQuameRia
 
     ''' <summary>
     ''' Stores the cursor's offset from the form's top-left corner. Cursor X 500 with Left 420 gives
-    ''' an offset of 80, so moving the cursor to 600 puts Left at 520. _isBusy marks that the header
+    ''' an offset of 80, so moving the cursor to 600 puts Left at 520. _isDraggingHeader marks that the header
     ''' is being held.
     ''' </summary>
     Private Sub HeaderMouseDown(e As Object, oMouse As MouseEventArgs)
 
-        Me._isBusy = True
+        Me._isDraggingHeader = True
 
-        _retryCount = System.Windows.Forms.Cursor.Position.X - Me.Left
-        _totalCount = System.Windows.Forms.Cursor.Position.Y - Me.Top
+        _grabOffsetX = System.Windows.Forms.Cursor.Position.X - Me.Left
+        _grabOffsetY = System.Windows.Forms.Cursor.Position.Y - Me.Top
 
     End Sub
 
@@ -105,15 +105,15 @@ Partial Public Class frmExportQuameRia
 
         ' The form moves only between a header MouseDown and MouseUp. Without the flag, hovering
         ' over the header would drag the form.
-        If (_isBusy) Then
-            Me.Location = New Point(System.Windows.Forms.Cursor.Position.X - _retryCount, System.Windows.Forms.Cursor.Position.Y - _totalCount)
+        If (_isDraggingHeader) Then
+            Me.Location = New Point(System.Windows.Forms.Cursor.Position.X - _grabOffsetX, System.Windows.Forms.Cursor.Position.Y - _grabOffsetY)
         End If
 
     End Sub
 
     Private Sub HeaderMouseUp(e As Object, oMouse As MouseEventArgs)
 
-        _isBusy = False
+        _isDraggingHeader = False
 
     End Sub
 
@@ -133,8 +133,8 @@ Partial Public Class frmExportQuameRia
         Me.CampaignSubject = sTitle
         Me.PreHeaderText = sPreheader
 
-        Me.EmbedImages = RightToLeft
-        Me.ProcessingOptions = PhysicalBodyWidth
+        Me.IsRightToLeftDocument = RightToLeft
+        Me.PhysicalBodyWidth = PhysicalBodyWidth
 
         Me._pluginHost = oHost
         Me.ExportProtocol = eHttpProtocol
@@ -683,7 +683,7 @@ Partial Public Class frmExportQuameRia
         OnActionClicked(NextLabel, New EventArgs())
     End Sub
 
-    Private Sub HeaderMouseEnter(sender As Object, e As EventArgs) Handles CampaignNewPicture.MouseEnter,
+    Private Sub DestinationMouseEnter(sender As Object, e As EventArgs) Handles CampaignNewPicture.MouseEnter,
         CampaignNewLabel.MouseEnter, CampaignSelectPicture.MouseEnter, CampaignSelectLabel.MouseEnter, ResponderNewPicture.MouseEnter, ResponderNewLabel.MouseEnter, ResponderSelectPicture.MouseEnter, ResponderSelectLabel.MouseEnter, ResponderSelectPanel.MouseEnter, CampaignSelectPanel.MouseEnter, ResponderNewPanel.MouseEnter, CampaignNewPanel.MouseEnter
 
         Dim oControl = TryCast(sender, Control)
@@ -700,7 +700,7 @@ Partial Public Class frmExportQuameRia
 
     End Sub
 
-    Private Sub HeaderMouseLeave(sender As Object, e As EventArgs) Handles CampaignNewPicture.MouseLeave,
+    Private Sub DestinationMouseLeave(sender As Object, e As EventArgs) Handles CampaignNewPicture.MouseLeave,
         CampaignNewLabel.MouseLeave, CampaignSelectPicture.MouseLeave, CampaignSelectLabel.MouseLeave, ResponderNewPicture.MouseLeave, ResponderNewLabel.MouseLeave, ResponderSelectPicture.MouseLeave, ResponderSelectLabel.MouseLeave, ResponderSelectPanel.MouseLeave, CampaignSelectPanel.MouseLeave, ResponderNewPanel.MouseLeave, CampaignNewPanel.MouseLeave
 
         Dim objControl = TryCast(sender, Control)

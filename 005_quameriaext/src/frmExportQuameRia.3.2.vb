@@ -30,7 +30,7 @@ Partial Public Class frmExportQuameRia
 
         Dim vals As String() = _pluginHost.Version.Split(".")
         If vals.Length = 4 Then
-            _selectedCount = CInt(Val(vals(0)))
+            _hostMajorVersion = CInt(Val(vals(0)))
         End If
 
         ServerLabel.Text = AppHelpers.FormatLocalizedText(ResourceStrings.GetString2(23873))
@@ -98,12 +98,12 @@ Partial Public Class frmExportQuameRia
         Dim arsize As CompressionLevel = CType(AppHelpers.ReadRegistrySetting(ResourceStrings.GetString2(18118), CompressionLevel.High), CompressionLevel)
         Select Case arsize
             Case CompressionLevel.Low
-                _durationSeconds = 25
+                _jpegQuality = 25
             Case CompressionLevel.Medium
-                _durationSeconds = 50
+                _jpegQuality = 50
             Case Else
                 arsize = CompressionLevel.High
-                _durationSeconds = 75
+                _jpegQuality = 75
         End Select
         ' The combo is filled from Low to High, so subtracting 1 gives the index only if
         ' CompressionLevel.Low is 1. A stored value outside Low and Medium has already been
@@ -115,11 +115,11 @@ Partial Public Class frmExportQuameRia
         If texsize < 1 OrElse texsize > 100 Then texsize = 80
         JpgCompression2Trackbar.Value = texsize
         ' This replaces the value set from the compression level above, so the trackbar
-        ' quality is what remains in _durationSeconds.
-        _durationSeconds = texsize
-        ' The saved PNG mode is restored only when _selectedCount is above 1; otherwise Normal
+        ' quality is what remains in _jpegQuality.
+        _jpegQuality = texsize
+        ' The saved PNG mode is restored only when _hostMajorVersion is above 1; otherwise Normal
         ' is always used.
-        If _selectedCount > 1 Then
+        If _hostMajorVersion > 1 Then
             Dim exp As AppHelpers.ImageSaveMode = CType(AppHelpers.ReadRegistrySetting(ResourceStrings.GetString2(18154), AppHelpers.ImageSaveMode.Normal), AppHelpers.ImageSaveMode)
             Select Case exp
 
@@ -169,7 +169,7 @@ Partial Public Class frmExportQuameRia
         ' are non-empty, sign-in is skipped and the dialog starts at the Account stage.
         If Not _hasPendingChanges Then
             LoadCredentials()
-            If _accountKey.Length <> 0 AndAlso _accountKey2.Length <> 0 Then
+            If _userName.Length <> 0 AndAlso _password.Length <> 0 Then
                 CurrentStage = ExportStage.Account
             End If
         End If
@@ -183,15 +183,15 @@ Partial Public Class frmExportQuameRia
             Case Val(AppHelpers.ReadRegistrySetting(ResourceStrings.GetString2(16703), False)) <> 0
                 ActionPanel.Tag = 1
                 ActionPanel.BackColor = _highlightColor
-                _accountName = BuildCampaignName(True)
+                _destinationName = BuildCampaignName(True)
             Case Val(AppHelpers.ReadRegistrySetting(ResourceStrings.GetString2(16681), False)) <> 0
                 ContentPanel.Tag = 1
                 ContentPanel.BackColor = _highlightColor
-                _accountName = BuildCampaignName(False)
+                _destinationName = BuildCampaignName(False)
             Case previous_username.Length <> 0
-                _accountName = previous_username
+                _destinationName = previous_username
             Case previous_address.Length <> 0
-                _accountName = previous_address
+                _destinationName = previous_address
         End Select
 
         Dim rend As New AppHelpers.QuameRiaRenderer()
@@ -217,10 +217,10 @@ Partial Public Class frmExportQuameRia
         ClosePictureBox.Image = arrowImage
         ReportThumbnail1.Image = AppHelpers.ScaleImageToDpi(My.Resources.ImageAsset08, RotateFlipType.RotateNoneFlipNone)
         ReportIcon2Picture.Image = ReportThumbnail1.Image
-        ' With _selectedCount = 2 the form grows to a DPI-scaled 622x523 and stays centred.
+        ' With _hostMajorVersion = 2 the form grows to a DPI-scaled 622x523 and stays centred.
         ' For example, a 500-wide form gives l = (622 - 500) / 2 = 61, so Left moves 61 pixels
         ' left. The "/" result is a Double and is rounded when stored in an Integer.
-        If _selectedCount = 2 Then
+        If _hostMajorVersion = 2 Then
             With ContentPanel2
                 .Padding = New Padding(.Padding.Left, .Padding.Top, .Padding.Right, .Padding.Bottom + CredentialsFormPanel.Height)
             End With
@@ -269,7 +269,7 @@ Partial Public Class frmExportQuameRia
     ''' </summary>
     Private Sub OnOptionOneClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThumbnailPictureBox.Click, TitleLabel.Click, ActionPanel.Click
         ResetOptionSelection(False, False)
-        _campaign2 = Nothing
+        _selectedMenuCampaign = Nothing
 
         ActionPanel.Tag = 1
         ActionPanel.BackColor = _highlightColor
@@ -285,7 +285,7 @@ Partial Public Class frmExportQuameRia
     ''' </summary>
     Private Sub OnOptionTwoClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreviewPictureBox.Click, SubtitleLabel.Click, ContentPanel.Click
         ResetOptionSelection(False, False)
-        _campaign2 = Nothing
+        _selectedMenuCampaign = Nothing
 
         ContentPanel.Tag = 1
         ContentPanel.BackColor = _highlightColor
@@ -300,7 +300,7 @@ Partial Public Class frmExportQuameRia
     ''' label from being reset to its default text just before the caller overwrites it.
     ''' </summary>
     Private Sub ResetOptionSelection(ByVal keepHeader As Boolean, keepFooter As Boolean)
-        _accountName = ""
+        _destinationName = ""
         ActionPanel.Tag = 0
         BottomPanel.Tag = 0
         ContentPanel.Tag = 0
@@ -333,7 +333,7 @@ Partial Public Class frmExportQuameRia
         Dim mitem As ToolStripMenuItem = TryCast(sender, ToolStripMenuItem)
         If mitem Is Nothing Then Exit Sub
         ' Tag must hold a QuameRiaCampaign; any other type throws InvalidCastException.
-        _campaign2 = CType(mitem.Tag, QuameRiaCampaign)
+        _selectedMenuCampaign = CType(mitem.Tag, QuameRiaCampaign)
         ResetOptionSelection(True, False)
         With Me
             .HeaderLabel.Text = mitem.Text
@@ -341,14 +341,14 @@ Partial Public Class frmExportQuameRia
             .BottomPanel.BackColor = _highlightColor
         End With
         BottomPanel.Refresh()
-        _accountName = mitem.Text
+        _destinationName = mitem.Text
         SiteExportLabel.Enabled = True
     End Sub
 
-    Private Sub OnAltCampaignMenuItemClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnAutoResponderMenuItemClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim mitem As ToolStripMenuItem = TryCast(sender, ToolStripMenuItem)
         If mitem Is Nothing Then Exit Sub
-        _campaign2 = CType(mitem.Tag, QuameRiaCampaign)
+        _selectedMenuCampaign = CType(mitem.Tag, QuameRiaCampaign)
         ' The footer label is kept so that it can show the chosen item; the header label goes
         ' back to its default text.
         ResetOptionSelection(False, True)
@@ -358,7 +358,7 @@ Partial Public Class frmExportQuameRia
             .MiddlePanel.BackColor = _highlightColor
         End With
         MiddlePanel.Refresh()
-        _accountName = mitem.Text
+        _destinationName = mitem.Text
         SiteExportLabel.Enabled = True
     End Sub
 
@@ -442,17 +442,17 @@ Partial Public Class frmExportQuameRia
     ''' <summary>
     ''' Low maps to 25, Medium to 50, and any other level to 75.
     ''' </summary>
-    Private Sub SetPercentageFromQuality(ByVal e As CompressionLevel)
+    Private Sub SetQualityFromLevel(ByVal e As CompressionLevel)
         Select Case e
 
             Case CompressionLevel.Low
-                _durationSeconds = 25
+                _jpegQuality = 25
 
             Case CompressionLevel.Medium
-                _durationSeconds = 50
+                _jpegQuality = 50
 
             Case Else
-                _durationSeconds = 75
+                _jpegQuality = 75
         End Select
     End Sub
 
@@ -464,7 +464,7 @@ Partial Public Class frmExportQuameRia
         Select Case CurrentStage
 
             Case ExportStage.Account
-                LoginStatusLabel2.Text = _accountKey
+                LoginStatusLabel2.Text = _userName
                 SiteExportLabel.Text = AppHelpers.FormatLocalizedText(ResourceStrings.GetString2(23763)) & ResourceStrings.GetString2(17592)
                 SiteExportLabel.Enabled = True
 
@@ -513,7 +513,7 @@ Partial Public Class frmExportQuameRia
                 PlaceInLayoutCell(TopPanel)
 
             Case ExportStage.Settings
-                If _selectedCount = 2 Then
+                If _hostMajorVersion = 2 Then
                     PlaceInLayoutCell(Compression2Panel)
                     ShowInitialState()
                 Else
@@ -563,7 +563,7 @@ Partial Public Class frmExportQuameRia
     ''' credentials are held; Settings and Export return to Campaign; clicks in any other stage
     ''' are ignored.
     ''' </summary>
-    Private Sub AdvanceExportState(ByVal sender As Object, ByVal e As System.EventArgs) Handles CredentialsExportLabel.Click
+    Private Sub GoToPreviousExportState(ByVal sender As Object, ByVal e As System.EventArgs) Handles CredentialsExportLabel.Click
         Select Case CurrentStage
             Case ExportStage.Campaign
                 If _hasCredentials Then
@@ -616,8 +616,8 @@ Partial Public Class frmExportQuameRia
                         ClearCredentials()
                     End If
                     _hasCredentials = True
-                    _accountKey2 = LoginPasswordBox.Text.Trim()
-                    _accountKey = LoginUsernameBox.Text.Trim()
+                    _password = LoginPasswordBox.Text.Trim()
+                    _userName = LoginUsernameBox.Text.Trim()
                     If RememberCheckBox.Checked Then
                         SaveCredentials("")
                     End If
@@ -625,7 +625,7 @@ Partial Public Class frmExportQuameRia
                 End If
 
             Case ExportStage.Account
-                If Not SelectCampaign(_accountKey, _accountKey2, ProgressLabel) Then
+                If Not SelectCampaign(_userName, _password, ProgressLabel) Then
                     Return
                 End If
                 CurrentStage = ExportStage.Campaign
@@ -650,20 +650,20 @@ Partial Public Class frmExportQuameRia
                 Return
         End Select
         RefreshExportState()
-        ' The ShowProgress(True) step runs only once: _isCancelled is set right after it, so
+        ' The ShowProgress(True) step runs only once: _isProgressShown is set right after it, so
         ' later visits to Settings skip it. It also runs only in the single-panel layout and
         ' only when RefreshWorker is idle.
-        If CurrentStage = ExportStage.Settings AndAlso _selectedCount < 2 AndAlso Not RefreshWorker.IsBusy AndAlso Not _isCancelled Then
+        If CurrentStage = ExportStage.Settings AndAlso _hostMajorVersion < 2 AndAlso Not RefreshWorker.IsBusy AndAlso Not _isProgressShown Then
             ShowProgress(True)
-            _isCancelled = True
+            _isProgressShown = True
         End If
     End Sub
 
-    Private Sub OnFirstLinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LoginLink.LinkClicked
+    Private Sub OnLoginLinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LoginLink.LinkClicked
         AppHelpers.OpenUrl(ResourceStrings.GetString2(17529))
     End Sub
 
-    Private Sub OnSecondLinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LoginInfoLink.LinkClicked
+    Private Sub OnLoginInfoLinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LoginInfoLink.LinkClicked
         AppHelpers.OpenUrl(ResourceStrings.GetString2(17432))
     End Sub
 

@@ -24,7 +24,7 @@ Partial Public Class frmExportQuameRia
         panel.Visible = True
     End Sub
 
-    Private Sub AdvanceStage(ByVal sender As Object, ByVal e As EventArgs) Handles BackLabel.Click
+    Private Sub GoToPreviousStage(ByVal sender As Object, ByVal e As EventArgs) Handles BackLabel.Click
         ' Backtrack from a state
         Select Case _currentStage
             ' Backing out of Target returns to the saved-sign-in stage only when credentials were
@@ -197,7 +197,7 @@ Partial Public Class frmExportQuameRia
         End Try
     End Sub
 
-    Private Sub OnSwitchModeClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles CredentialsChangeLink.LinkClicked
+    Private Sub OnChangeCredentialsClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs) Handles CredentialsChangeLink.LinkClicked
         ' Enter other credentials
         _currentStage = ExportStage.Login
         UpdateStage()
@@ -281,7 +281,7 @@ Partial Public Class frmExportQuameRia
         Catch ex As Exception
             ' Validation failed
             statusLabel.Text = String.Empty
-            _imageCount = 0
+            _totalProgressSteps = 0
             _completedProgressSteps = 0
             statusLabel.Text = String.Empty
             statusLabel.Refresh()
@@ -340,7 +340,7 @@ Partial Public Class frmExportQuameRia
             End If
 
             ' Success turns true only after the whole export path has run.
-            _isRemembered = True
+            _exportSucceeded = True
             CompleteExport()
 
         Catch ex As Exception
@@ -350,7 +350,7 @@ Partial Public Class frmExportQuameRia
 
     Public ReadOnly Property Success As Boolean
         Get
-            Return _isRemembered
+            Return _exportSucceeded
         End Get
     End Property
 
@@ -474,8 +474,8 @@ Partial Public Class frmExportQuameRia
                 Next
                 ' Progress has two steps per shown entry: one while building the menu items below
                 ' and one while sizing them afterwards. For example, 5 shown entries give
-                ' _imageCount 10, and each loop adds 5.
-                _imageCount = count * 2
+                ' _totalProgressSteps 10, and each loop adds 5.
+                _totalProgressSteps = count * 2
                 statusLabel.Refresh()
 
                 Dim itemFont As Font = ExportHelpers.CreateFont(11, FontStyle.Regular)
@@ -503,7 +503,7 @@ Partial Public Class frmExportQuameRia
 
                         ' CInt throws when the id is not numeric, and that fails the whole fetch
                         ' and the sign-in.
-                        _campaignItems.Add(New CampaignEntry With {.Index = CInt(campaign.id), .FilePath = campaign.image_url, .IsSelected = isAutoResponder})
+                        _campaignItems.Add(New CampaignEntry With {.CampaignId = CInt(campaign.id), .ImageUrl = campaign.image_url, .IsAutoResponder = isAutoResponder})
                     End If
                 Next
 
@@ -533,7 +533,7 @@ Partial Public Class frmExportQuameRia
         Finally
             ' Clear the progress data state
             _pluginHost.Win7TaskBarReset()
-            _imageCount = 0
+            _totalProgressSteps = 0
             _completedProgressSteps = 0
             statusLabel.Refresh()
             statusLabel.Text = String.Empty
@@ -547,7 +547,7 @@ Partial Public Class frmExportQuameRia
     Private Sub OnProgressPaint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles CredentialsProgressLabel.Paint, LoginProgressLabel.Paint
         Try
             ' Draw a nice progress bar when syncing
-            If _imageCount = 0 Then
+            If _totalProgressSteps = 0 Then
                 Exit Sub
             End If
 
@@ -557,8 +557,8 @@ Partial Public Class frmExportQuameRia
             End If
 
             ' Clamp so the bar and the taskbar progress never pass 100%.
-            If _completedProgressSteps > _imageCount Then
-                Me._completedProgressSteps = _imageCount
+            If _completedProgressSteps > _totalProgressSteps Then
+                Me._completedProgressSteps = _totalProgressSteps
             End If
 
             Dim lineY As Integer = CInt(ExportHelpers.ToScaledPixels(24))
@@ -570,10 +570,10 @@ Partial Public Class frmExportQuameRia
                 e.Graphics.DrawLine(trackPen, lineStart, New Point(progressLabel.Width, lineY))
             End Using
 
-            ' Scales the steps done to the label width. With a width of 300, _imageCount 10 and 4
-            ' steps, the bar is 120 pixels. A zero _imageCount never reaches here because of the
+            ' Scales the steps done to the label width. With a width of 300, _totalProgressSteps 10 and 4
+            ' steps, the bar is 120 pixels. A zero _totalProgressSteps never reaches here because of the
             ' early exit.
-            Dim barWidth As Integer = CInt(progressLabel.Width / _imageCount * _completedProgressSteps)
+            Dim barWidth As Integer = CInt(progressLabel.Width / _totalProgressSteps * _completedProgressSteps)
             If barWidth > progressLabel.Width Then
                 barWidth = progressLabel.Width
             End If
@@ -594,7 +594,7 @@ Partial Public Class frmExportQuameRia
 
             End Using
 
-            _pluginHost.Win7TaskBarProgress(_completedProgressSteps, _imageCount)
+            _pluginHost.Win7TaskBarProgress(_completedProgressSteps, _totalProgressSteps)
         Catch ex As Exception
 
         End Try
@@ -678,7 +678,7 @@ Partial Public Class frmExportQuameRia
             Dim encodedPassword As String = HttpUtility.UrlEncode(SavedPassword)
 
             CurrentRequest = New ExportRequest(encodedUser, encodedPassword, kind)
-            CurrentRequest.Note = note
+            CurrentRequest.CampaignId = note
 
             ' Launch the export logic
             ProgressMaximum = 0
@@ -702,10 +702,10 @@ Partial Public Class frmExportQuameRia
             End While
 
             ' Check for errors
-            If CurrentRequest.Tag.Length <> 0 Then Throw New Exception(CurrentRequest.Tag)
+            If CurrentRequest.ErrorMessage.Length <> 0 Then Throw New Exception(CurrentRequest.ErrorMessage)
 
             ' Return refined response
-            Return CurrentRequest.Label
+            Return CurrentRequest.Html
 
         Catch ex As Exception
             ProgressMaximum = 0

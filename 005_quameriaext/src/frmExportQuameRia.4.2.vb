@@ -41,10 +41,10 @@ Partial Public Class frmExportQuameRia
                 Exit Sub
             End If
 
-            _accountKey = loginDetails(0)
-            _accountKey2 = loginDetails(1)
+            _userName = loginDetails(0)
+            _password = loginDetails(1)
             ' Credentials count only when both parts are non-empty.
-            _hasCredentials = (_accountKey.Length > 0 AndAlso _accountKey2.Length > 0)
+            _hasCredentials = (_userName.Length > 0 AndAlso _password.Length > 0)
         Catch
         End Try
     End Sub
@@ -91,8 +91,8 @@ Partial Public Class frmExportQuameRia
             Dim encryptedData As Byte() = AppHelpers.EncryptString(toSave)
             AppHelpers.WriteRegistrySetting(ResourceStrings.GetString2(17459), encryptedData)
 
-            _accountKey2 = ""
-            _accountKey = ""
+            _password = ""
+            _userName = ""
             _hasCredentials = False
         Catch
         End Try
@@ -127,7 +127,7 @@ Partial Public Class frmExportQuameRia
 
             For Each mnuItem As ToolStripMenuItem In CampaignMenu.Items
                 Dim tag As QuameRiaCampaign = TryCast(mnuItem.Tag, QuameRiaCampaign)
-                If Not tag Is Nothing AndAlso tag.name = _accountName Then
+                If Not tag Is Nothing AndAlso tag.name = _destinationName Then
                     ResetOptionSelection(False, False)
                     ' A non-zero Tag marks the selected option for StartExport and for
                     ' PaintPanelBorder.
@@ -136,26 +136,26 @@ Partial Public Class frmExportQuameRia
                     BottomPanel.Refresh()
 
                     HeaderLabel.Text = tag.name
-                    _accountName = tag.name
-                    _campaign2 = tag
+                    _destinationName = tag.name
+                    _selectedMenuCampaign = tag
                     Exit For
                 End If
             Next
 
-            ' This loop runs after the campaign loop and compares against the same _accountName.
+            ' This loop runs after the campaign loop and compares against the same _destinationName.
             ' An autoresponder with the same name replaces the campaign as the selection.
             For Each mnuItem As ToolStripMenuItem In AutoResponderMenu.Items
                 Dim tag As QuameRiaCampaign = TryCast(mnuItem.Tag, QuameRiaCampaign)
-                If Not tag Is Nothing AndAlso tag.name = _accountName Then
+                If Not tag Is Nothing AndAlso tag.name = _destinationName Then
                     ResetOptionSelection(False, False)
                     MiddlePanel.Tag = 1
                     MiddlePanel.BackColor = _highlightColor
                     MiddlePanel.Refresh()
 
                     FooterLabel.Text = tag.name
-                    _accountName = tag.name
+                    _destinationName = tag.name
 
-                    _campaign2 = tag
+                    _selectedMenuCampaign = tag
                     Exit For
                 End If
             Next
@@ -165,11 +165,11 @@ Partial Public Class frmExportQuameRia
             ' The progress counters are cleared so that no stale bar is painted after a failure.
             lZero.Text = ""
             _imageCount = 0
-            _htmlSize = 0
+            _progressStepsDone = 0
             lZero.Text = ""
             lZero.Refresh()
             _pluginHost.HostMsgBox(Me, ex.Message, msplugin.clsMsPlugin.IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.mMsgBxCritical)
-            _accountName = ""
+            _destinationName = ""
             Return False
         End Try
     End Function
@@ -194,19 +194,19 @@ Partial Public Class frmExportQuameRia
                 Case Val(BottomPanel.Tag) <> 0
                     ' Campaign and Group exports need a selected remote item, and its id is sent
                     ' as the group name.
-                    If _campaign2 Is Nothing Then
+                    If _selectedMenuCampaign Is Nothing Then
                         Throw New Exception(AppHelpers.FormatLocalizedText(ResourceStrings.GetString2(17899)))
                     Else
-                        groupName = _campaign2.id
+                        groupName = _selectedMenuCampaign.id
                     End If
                     state = ExportItem.ExportKind.Campaign
                 Case Val(ContentPanel.Tag) <> 0
                     state = ExportItem.ExportKind.Mapping
                 Case Val(MiddlePanel.Tag) <> 0
-                    If _campaign2 Is Nothing Then
+                    If _selectedMenuCampaign Is Nothing Then
                         Throw New Exception(AppHelpers.FormatLocalizedText(ResourceStrings.GetString2(17803)))
                     Else
-                        groupName = _campaign2.id
+                        groupName = _selectedMenuCampaign.id
                     End If
                     state = ExportItem.ExportKind.Group
             End Select
@@ -381,7 +381,7 @@ Partial Public Class frmExportQuameRia
             ' items behind.
             cmsMenu.Items.Clear()
             If Not (minfo Is Nothing OrElse minfo.Length = 0) Then
-                ' Each item advances _htmlSize twice, once when its menu entry is built and once
+                ' Each item advances _progressStepsDone twice, once when its menu entry is built and once
                 ' when it is sized, so the maximum is twice the count. For example, 5 campaigns
                 ' give a maximum of 10, reaching 5 after the first loop and 10 after the second.
                 _imageCount = minfo.Length * 2
@@ -389,7 +389,7 @@ Partial Public Class frmExportQuameRia
                 Dim f As Font = AppHelpers.CreateUiFont(11, FontStyle.Regular)
                 Dim fillBack As Boolean = True
                 For Each _minfo As QuameRiaCampaign In minfo
-                    _htmlSize += 1
+                    _progressStepsDone += 1
                     lZero.Refresh()
                     _minfo.FillBackground = fillBack
                     _minfo.IsAutoResponder = autoResponder
@@ -397,7 +397,7 @@ Partial Public Class frmExportQuameRia
                     Dim mnuItem As New ToolStripMenuItem(_minfo.name)
                     mnuItem.Font = f
                     If autoResponder Then
-                        AddHandler mnuItem.Click, AddressOf OnAltCampaignMenuItemClick
+                        AddHandler mnuItem.Click, AddressOf OnAutoResponderMenuItemClick
                     Else
                         AddHandler mnuItem.Click, AddressOf OnCampaignMenuItemClick
                     End If
@@ -407,7 +407,7 @@ Partial Public Class frmExportQuameRia
             End If
 
             For Each _minfo As ToolStripMenuItem In cmsMenu.Items
-                _htmlSize += 1
+                _progressStepsDone += 1
                 lZero.Refresh()
                 _minfo.AutoSize = False
                 ' Each item is given a fixed size: the menu's width and 70 pixels high.
@@ -430,7 +430,7 @@ Partial Public Class frmExportQuameRia
             ' are always reset and the response is always closed.
             _pluginHost.Win7TaskBarReset()
             _imageCount = 0
-            _htmlSize = 0
+            _progressStepsDone = 0
             lZero.Refresh()
             lZero.Text = ""
             If Not myResp Is Nothing Then
@@ -451,17 +451,17 @@ Partial Public Class frmExportQuameRia
             If _imageCount = 0 Then Exit Sub
             Dim _sender As Label = TryCast(sender, Label)
             If _sender Is Nothing Then Exit Sub
-            Dim progressValue As Integer = _htmlSize
+            Dim progressValue As Integer = _progressStepsDone
             Dim progressMax As Integer = _imageCount
             ' The value is clamped to the maximum before the offset is computed, so the fill never
             ' runs past the track.
             If progressValue > progressMax Then
-                _htmlSize = _imageCount
+                _progressStepsDone = _imageCount
             End If
             Dim yPos As Integer = CInt(AppHelpers.ScaleYToDpi(24))
             ' The fill is proportional to the value. For example, a 300-pixel label with a maximum
             ' of 10 and a value of 4 gives an offset of 300 / 10 * 4 = 120.
-            Dim xOffset As Integer = CInt(((_sender.Width / _imageCount) * _htmlSize))
+            Dim xOffset As Integer = CInt(((_sender.Width / _imageCount) * _progressStepsDone))
             If xOffset > _sender.Width Then xOffset = _sender.Width
             Dim pt As New Point(0, yPos)
             Using ap As New Pen(_highlightColor)
@@ -485,7 +485,7 @@ Partial Public Class frmExportQuameRia
                 End If
             End Using
             ' The taskbar gets the same value and maximum as the painted bar.
-            _pluginHost.Win7TaskBarProgress(_htmlSize, _imageCount)
+            _pluginHost.Win7TaskBarProgress(_progressStepsDone, _imageCount)
         Catch
         End Try
     End Sub
@@ -581,10 +581,10 @@ Partial Public Class frmExportQuameRia
         Try
             _pluginHost.Win7TaskBarInit()
             ' Both keys are URL-encoded before being handed to the job.
-            Dim account As String = HttpUtility.UrlEncode(_accountKey)
-            Dim token As String = HttpUtility.UrlEncode(_accountKey2)
+            Dim account As String = HttpUtility.UrlEncode(_userName)
+            Dim token As String = HttpUtility.UrlEncode(_password)
             ActiveJob = New ExportItem(account, token, kind)
-            ActiveJob._notes = groupName
+            ActiveJob.CampaignId = groupName
             ' The progress counters and the cancel flag are reset before the worker starts, so a
             ' previous run cannot leak into this one.
             _imageCount2 = 0

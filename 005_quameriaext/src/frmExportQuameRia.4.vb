@@ -33,8 +33,8 @@ Partial Public Class frmExportQuameRia
       Dim srcHtml As String
 
       srcHtml = _pluginHost.GetProcessedHtml(SourceDocument,
-                                             EmbedImages,
-                                             ProcessingOptions,
+                                             IsRightToLeftDocument,
+                                             PhysicalBodyWidth,
                                              IMelroliaExportPlugin.MelroliaPluginEnum.Infographic,
                                              "QuameRia")
 
@@ -42,7 +42,7 @@ Partial Public Class frmExportQuameRia
         Return
       End If
 
-      CurrentRequest.Label = srcHtml
+      CurrentRequest.Html = srcHtml
 
       ' Sent once the HTML is built and every image has been handled. OnExportProgressChanged
       ' treats -1 as the last step, or as the only step when the design has no images.
@@ -55,7 +55,7 @@ Partial Public Class frmExportQuameRia
       Select Case CurrentRequest.Kind
 
         Case ExportRequest.ExportKind.NewCampaign
-          uriAPI = New Uri(ApiBaseUrl & "/campaigns/" & CurrentRequest.Name & "/instances/" & CurrentRequest.Value)
+          uriAPI = New Uri(ApiBaseUrl & "/campaigns/" & CurrentRequest.UserName & "/instances/" & CurrentRequest.Password)
           apiMethod = "POST"
           Dim newCampaignRequest As New QuameRiaNewCampaignInstance
           With newCampaignRequest.instance_in
@@ -68,40 +68,40 @@ Partial Public Class frmExportQuameRia
           myJSON = JsonConvert.SerializeObject(newCampaignRequest, Formatting.Indented)
 
         Case ExportRequest.ExportKind.ModifyCampaign
-          uriAPI = New Uri(ApiBaseUrl & "/campaigns/" & CurrentRequest.Note & "/latest/" & CurrentRequest.Name & "/instances/" & CurrentRequest.Value & "/revisions")
+          uriAPI = New Uri(ApiBaseUrl & "/campaigns/" & CurrentRequest.CampaignId & "/latest/" & CurrentRequest.UserName & "/instances/" & CurrentRequest.Password & "/revisions")
           apiMethod = "POST"
           Dim modifyCampaignRequest As New QuameRiaModifyCampaignInstance
           With modifyCampaignRequest.instance_in
-            ' Note must hold a numeric id here. CInt throws otherwise, and the Catch turns that
-            ' into the Tag message.
-            .id = CInt(CurrentRequest.Note)
+            ' CampaignId must hold a numeric id here. CInt throws otherwise, and the Catch turns that
+            ' into the ErrorMessage text.
+            .id = CInt(CurrentRequest.CampaignId)
             .name = _selectedCampaign.name
             .subject = CampaignSubject
             .html_body = srcHtml
             .text_body = PlainTextBody
             .pre_header = PreHeaderText
-            .campaign.id = CInt(CurrentRequest.Note)
+            .campaign.id = CInt(CurrentRequest.CampaignId)
           End With
           myJSON = JsonConvert.SerializeObject(modifyCampaignRequest, Formatting.Indented)
 
         Case ExportRequest.ExportKind.ModifyAutoresponder
-          uriAPI = New Uri(ApiBaseUrl & "/campaigns/" & CurrentRequest.Note & "/latest/" & CurrentRequest.Name & "/instances/" & CurrentRequest.Value & "/revisions")
+          uriAPI = New Uri(ApiBaseUrl & "/campaigns/" & CurrentRequest.CampaignId & "/latest/" & CurrentRequest.UserName & "/instances/" & CurrentRequest.Password & "/revisions")
           apiMethod = "POST"
           Dim modifyAutoresponderRequest As New QuameRiaModifyAutoresponderInstance
           With modifyAutoresponderRequest.instance_in
-            .id = CInt(CurrentRequest.Note)
+            .id = CInt(CurrentRequest.CampaignId)
             .name = _selectedCampaign.name
             .subject = CampaignSubject
             .html_body = srcHtml
             .text_body = PlainTextBody
             .pre_header = PreHeaderText
-            .autoresponder.id = CInt(CurrentRequest.Note)
+            .autoresponder.id = CInt(CurrentRequest.CampaignId)
           End With
           myJSON = JsonConvert.SerializeObject(modifyAutoresponderRequest, Formatting.Indented)
 
 
         Case ExportRequest.ExportKind.NewAutoreponder
-          uriAPI = New Uri(ApiBaseUrl & "/campaigns/" & CurrentRequest.Name & "/instances/" & CurrentRequest.Value)
+          uriAPI = New Uri(ApiBaseUrl & "/campaigns/" & CurrentRequest.UserName & "/instances/" & CurrentRequest.Password)
           apiMethod = "POST"
           Dim newAutoresponderRequest As New QuameRiaNewAutoresponderInstance
           With newAutoresponderRequest.instance_in
@@ -147,7 +147,7 @@ Partial Public Class frmExportQuameRia
               ' message.
               If oResult.status.ToUpper <> "OK" Then
 
-                ' An empty message from the service is replaced with a generic one, so the Tag
+                ' An empty message from the service is replaced with a generic one, so the ErrorMessage
                 ' text is never blank.
                 If oResult.message = String.Empty Then
                   oResult.message = ExportHelpers.GetLocalizedString("There was an error with the QuameRia API", New String() {})
@@ -155,9 +155,9 @@ Partial Public Class frmExportQuameRia
                 Throw New Exception(oResult.message)
 
               Else
-                ' On success, Note is overwritten with the id the service returned for the new
+                ' On success, CampaignId is overwritten with the id the service returned for the new
                 ' campaign or autoresponder.
-                CurrentRequest.Note = oResult.id
+                CurrentRequest.CampaignId = oResult.id
               End If
             End If
 
@@ -204,9 +204,9 @@ Partial Public Class frmExportQuameRia
 
     Catch ex As Exception
       ' Failures are not rethrown from the worker thread. The message is kept in
-      ' CurrentRequest.Tag for the caller to read. An empty HTML result returns early and leaves
-      ' Tag unchanged.
-      CurrentRequest.Tag = ex.Message
+      ' CurrentRequest.ErrorMessage for the caller to read. An empty HTML result returns early and leaves
+      ' ErrorMessage unchanged.
+      CurrentRequest.ErrorMessage = ex.Message
     Finally
       RemoveHandler _pluginHost.ProcessImageDestination, AddressOf HandleImageDestination
     End Try
@@ -236,7 +236,7 @@ Partial Public Class frmExportQuameRia
       ' UploadImage catches errors from the response phase and returns an empty string, so an
       ' empty result is the only sign that the upload failed. Errors thrown while the request is
       ' written reach the Catch below.
-      dstImageFile = UploadImage(ApiBaseUrl & "/campaigns/" & CurrentRequest.Name & "/instances/" & CurrentRequest.Value, dstImageFile, "Images." & e.Extension)
+      dstImageFile = UploadImage(ApiBaseUrl & "/campaigns/" & CurrentRequest.UserName & "/instances/" & CurrentRequest.Password, dstImageFile, "Images." & e.Extension)
 
       If dstImageFile = String.Empty Then Throw New Exception("Upload error")
 
@@ -685,8 +685,8 @@ Partial Public Class frmExportQuameRia
       Dim srcHtml As String
 
       srcHtml = _pluginHost.GetProcessedHtml(SourceDocument,
-                                             EmbedImages,
-                                             ProcessingOptions,
+                                             IsRightToLeftDocument,
+                                             PhysicalBodyWidth,
                                              IMelroliaExportPlugin.MelroliaPluginEnum.Infographic,
                                              "QuameRia")
 
@@ -696,7 +696,7 @@ Partial Public Class frmExportQuameRia
       Dim fInfo As FileInfo
       fInfo = New FileInfo(oTempPath)
 
-      ImageCounters.Left = fInfo.Length
+      ImageCounters.HtmlSize = fInfo.Length
 
       File.Delete(oTempPath)
 
@@ -746,12 +746,12 @@ Partial Public Class frmExportQuameRia
 
     Try
 
-      ImageCounters.Height = e.TotExternalImages
+      ImageCounters.ExternalImageCount = e.TotExternalImages
 
       If e.Extension.ToLower = ".png" Then
-        ImageCounters.Bottom += 1
+        ImageCounters.PngCount += 1
       ElseIf e.Extension.ToLower = ".jpg" Then
-        ImageCounters.Width += 1
+        ImageCounters.JpegCount += 1
       End If
 
       'Operation cancelled
@@ -760,7 +760,7 @@ Partial Public Class frmExportQuameRia
         Return
       End If
 
-      ImageCounters.Right += 1
+      ImageCounters.ProcessedImageCount += 1
       ImageCounters.Depth += 1
 
       ReportWorker.ReportProgress(e.TotImages)
@@ -775,7 +775,7 @@ Partial Public Class frmExportQuameRia
 
       ' Accumulates the byte size of each saved image. The file is deleted right after, because
       ' only its size is needed here.
-      ImageCounters.Top += fInfo.Length
+      ImageCounters.ImagesSize += fInfo.Length
 
       e.FilePath = dstImageFile
 

@@ -12,17 +12,17 @@ Partial Public Class frmExportQuameRia
                If _pluginHost Is Nothing Then Exit Sub
                Me.Cursor = Cursors.WaitCursor
                ' The two branches differ in tooltip, icon (20x20 with a white argument versus
-               ' 18x18 with none) and the colour passed to ll.
+               ' 18x18 with none) and the colour passed to SetTextColour.
                If _pluginHost.HasInvalidLinks() Then
                    ' When links are invalid the tooltip is cleared rather than left at the
                    ' valid-state text.
                    MainToolTip.SetToolTip(CheckLinksLabel, String.Empty)
                    CheckLinksLabel.Image = ExportHelpers.LoadImage(My.Resources.BinaryResource18, RotateFlipType.RotateNoneFlipNone, New Size(20, 20), Color.White, True, 0.0F)
-                   CheckLinksLabel.ll(Color.White)
+                   CheckLinksLabel.SetTextColour(Color.White)
                Else
                    MainToolTip.SetToolTip(CheckLinksLabel, ExportHelpers.GetLocalizedString(StringTable.wy(15320)))
                    CheckLinksLabel.Image = ExportHelpers.LoadImage(My.Resources.BinaryResource8, RotateFlipType.RotateNoneFlipNone, New Size(18, 18), Nothing, True, 0.0F)
-                   CheckLinksLabel.ll(ExportHelpers.AccentOrange)
+                   CheckLinksLabel.SetTextColour(ExportHelpers.AccentOrange)
                End If
            Catch ex As Exception
            Finally
@@ -199,54 +199,54 @@ Partial Public Class frmExportQuameRia
 
        Private Class ExportRequest
            ''' <summary>
-           ''' Unlike the other backing fields this one has no initializer, so Label is Nothing
+           ''' Unlike the other backing fields this one has no initializer, so Html is Nothing
            ''' until set.
            ''' </summary>
-           Private _labelText As String
-           Private _nameText As String = String.Empty
-           Private _valueText As String = String.Empty
-           Private _stage As ExportKind = ExportKind.Unset
-           Private _tagText As String = String.Empty
-           Public Note As String = String.Empty
-           Public Property Label() As String
+           Private _htmlText As String
+           Private _userNameText As String = String.Empty
+           Private _passwordText As String = String.Empty
+           Private _kind As ExportKind = ExportKind.Unset
+           Private _errorText As String = String.Empty
+           Public CampaignId As String = String.Empty
+           Public Property Html() As String
                Get
-                   Return _labelText
+                   Return _htmlText
                End Get
                Set(ByVal value As String)
-                   _labelText = value
+                   _htmlText = value
                End Set
            End Property
            ''' <summary>
-           ''' Name, Value and Kind are set only by the constructor; Label, Tag and Note stay
-           ''' writable.
+           ''' UserName, Password and Kind are set only by the constructor; Html, ErrorMessage and
+           ''' CampaignId stay writable.
            ''' </summary>
-           Public ReadOnly Property Name() As String
+           Public ReadOnly Property UserName() As String
                Get
-                   Return _nameText
+                   Return _userNameText
                End Get
            End Property
-           Public ReadOnly Property Value() As String
+           Public ReadOnly Property Password() As String
                Get
-                   Return _valueText
+                   Return _passwordText
                End Get
            End Property
            Public ReadOnly Property Kind() As ExportKind
                Get
-                   Return _stage
+                   Return _kind
                End Get
            End Property
-           Public Property Tag() As String
+           Public Property ErrorMessage() As String
                Get
-                   Return _tagText
+                   Return _errorText
                End Get
                Set(ByVal value As String)
-                   _tagText = value
+                   _errorText = value
                End Set
            End Property
            Public Sub New(ByVal newName As String, ByVal newValue As String, ByVal newKind As ExportKind)
-               _nameText = newName
-               _valueText = newValue
-               _stage = newKind
+               _userNameText = newName
+               _passwordText = newValue
+               _kind = newKind
            End Sub
            ''' <summary>
            ''' Explicit values keep the numeric meaning fixed if members are reordered.
@@ -269,17 +269,17 @@ Partial Public Class frmExportQuameRia
 		Public url As String
 	End Class
 	Private Structure CampaignEntry
-		Public Index As Integer
+		Public CampaignId As Integer
 		Public Thumbnail2 As Image
-		Public FilePath As String
-           Public IsSelected As Boolean
+		Public ImageUrl As String
+           Public IsAutoResponder As Boolean
            Public ReadOnly Property FileName() As String
                Get
                    Dim shortFileName As String = String.Empty
                    ' Path.GetFileName throws on a path with invalid characters. That case yields
                    ' an empty string here.
                    Try
-                       shortFileName = Path.GetFileName(FilePath)
+                       shortFileName = Path.GetFileName(ImageUrl)
                    Catch
                    End Try
                    Return shortFileName
@@ -301,13 +301,13 @@ Partial Public Class frmExportQuameRia
 		Target = Campaign
 		Options = Compression
 	End Enum
-	Private Structure ExportProgress
-		Public Left As Integer
-		Public Top As Integer
-		Public Right As Integer
-		Public Bottom As Integer
-		Public Width As Integer
-		Public Height As Integer
+	Private Structure ExportSizeReport
+		Public HtmlSize As Integer
+		Public ImagesSize As Integer
+		Public ProcessedImageCount As Integer
+		Public PngCount As Integer
+		Public JpegCount As Integer
+		Public ExternalImageCount As Integer
 		Public Depth As Integer
 	End Structure
 

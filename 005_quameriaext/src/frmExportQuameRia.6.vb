@@ -79,8 +79,8 @@ Partial Public Class frmExportQuameRia
     Friend WithEvents reportRefresh2Label As System.Windows.Forms.Label
     Friend WithEvents jpgCompression2Trackbar As DoubleBufferedTrackbar
 
-    Private _embedAssets As Boolean
-    Private _campaign2 As QuameRiaCampaign
+    Private _isRightToLeft As Boolean
+    Private _selectedMenuCampaign As QuameRiaCampaign
     Private _exportProgress As ExportProgress
     Private ActiveJob As ExportItem
 

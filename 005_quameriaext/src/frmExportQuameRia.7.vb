@@ -26,7 +26,7 @@ Partial Public Class frmExportQuameRia
 
     Private Sub StartReport()
         If ReportWorker.IsBusy Then Exit Sub
-        ImageCounters = New ExportProgress()
+        ImageCounters = New ExportSizeReport()
         ProgressMaximum = 0
         ProgressValue = 0
         LayoutResultLabels()
@@ -71,11 +71,11 @@ Partial Public Class frmExportQuameRia
             _pluginHost.HostMsgBox(Me, DirectCast(e.Result, Exception).Message, IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Critical)
             Exit Sub
         End If
-        ReportHtmlSizeValue.Text = FormatFileSize(ImageCounters.Left)
-        ReportImagesValue.Text = FormatFileSize(ImageCounters.Top)
-        ReportResultLabel.Text = FormatFileSize(ImageCounters.Left + ImageCounters.Top)
-        ReportJpegLabel.Text = CStr(ImageCounters.Width)
-        ReportPngLabel.Text = CStr(ImageCounters.Bottom)
+        ReportHtmlSizeValue.Text = FormatFileSize(ImageCounters.HtmlSize)
+        ReportImagesValue.Text = FormatFileSize(ImageCounters.ImagesSize)
+        ReportResultLabel.Text = FormatFileSize(ImageCounters.HtmlSize + ImageCounters.ImagesSize)
+        ReportJpegLabel.Text = CStr(ImageCounters.JpegCount)
+        ReportPngLabel.Text = CStr(ImageCounters.PngCount)
     End Sub
 
     ''' <summary>
@@ -86,7 +86,7 @@ Partial Public Class frmExportQuameRia
         For Each oEntry As CampaignEntry In _campaignItems
             oKeep.Add(oEntry.FileName)
         Next
-        For Each sFile As String In Directory.GetFiles(CStr(AppUtilities.DataFolderPath))
+        For Each sFile As String In Directory.GetFiles(CStr(AppUtilities.CacheFolderPath))
             If Not oKeep.Contains(Path.GetFileName(sFile)) Then
                 Try : File.Delete(sFile) : Catch : End Try
             End If
@@ -102,14 +102,14 @@ Partial Public Class frmExportQuameRia
             If ThumbsWorker.CancellationPending Then Exit Sub
             If oEntry.FileName = String.Empty Then Continue For
             Try
-                Dim sLocal As String = Path.Combine(CStr(AppUtilities.DataFolderPath), oEntry.FileName)
+                Dim sLocal As String = Path.Combine(CStr(AppUtilities.CacheFolderPath), oEntry.FileName)
                 If Not File.Exists(sLocal) Then
                     Using oClient As New WebClient()
-                        oClient.DownloadFile(oEntry.FilePath, sLocal)
+                        oClient.DownloadFile(oEntry.ImageUrl, sLocal)
                     End Using
                 End If
                 Dim oThumb As Image = ExportHelpers.LoadImage(File.ReadAllBytes(sLocal), RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, False, 0)
-                Dim sKey As String = CStr(oEntry.Index)
+                Dim sKey As String = CStr(oEntry.CampaignId)
                 Me.BeginInvoke(Sub()
                                    ThumbsImageList.Images.Add(sKey, oThumb)
                                    For Each oMenu As ContextMenuStrip In New ContextMenuStrip() {ImageMenu, AutoResponderCampaignMenu}
@@ -189,7 +189,7 @@ Partial Public Class frmExportQuameRia
             Dim sLogin As String = SendRequest(New Uri(LoginEndpoint), "POST", JsonConvert.SerializeObject(New QuameRiaOneTimeLoginRequest With {.username = SavedUserName, .password = SavedPassword}))
             Dim oLogin As QuameRiaOneTimeLoginResponse = JsonConvert.DeserializeObject(Of QuameRiaOneTimeLoginResponse)(sLogin)
             Dim bResponder As Boolean = (CurrentRequest.Kind = ExportRequest.ExportKind.NewAutoResponder OrElse CurrentRequest.Kind = ExportRequest.ExportKind.ExistingAutoResponder)
-            Dim oRedirect As New QuameRiaRedirectRequest With {.token = oLogin.value, .type = If(bResponder, StringTable.wy(15234), StringTable.wy(15357)), .id = CurrentRequest.Note}
+            Dim oRedirect As New QuameRiaRedirectRequest With {.token = oLogin.value, .type = If(bResponder, StringTable.wy(15234), StringTable.wy(15357)), .id = CurrentRequest.CampaignId}
             ExportHelpers.OpenInBrowser(ExportHelpers.BuildLocalizedUrl(HttpUtility.UrlEncode(JsonConvert.SerializeObject(oRedirect))))
         Catch ex As Exception
             _pluginHost.HostMsgBox(Me, ex.Message, IMelroliaExportPluginHost.MelroliaMsgBoxStyleEnum.Critical)

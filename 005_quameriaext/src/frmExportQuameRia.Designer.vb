@@ -99,10 +99,10 @@ Partial Class frmExportQuameRia
     Friend WithEvents chkShellTemplate As System.Windows.Forms.CheckBox
     Friend WithEvents lblCheckLinks As ClickableLabel
 
-    Private EmbedImages As Boolean
+    Private IsRightToLeftDocument As Boolean
     Private ExportProtocol As msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaExportProtocol
     Private _pluginHost As msplugin.clsMsPlugin.IMelroliaExportPluginHost
     Private _selectedCampaign As QuameRiaCampaign
-    Private ImageCounters As ExportProgress
+    Private ImageCounters As ExportSizeReport
     Private CurrentRequest As ExportRequest
 End Class

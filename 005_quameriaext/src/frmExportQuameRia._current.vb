@@ -180,20 +180,20 @@ Partial Public Class frmExportQuameRia
             Stretch = 3
             Crop = 4
         End Enum
-        Private _nameText As String = ""
-        Private _descriptionText As String = ""
+        Private _userNameText As String = ""
+        Private _passwordText As String = ""
         Private _kindCode As ExportKind = ExportKind.None
         Public Property Title As String
         Public Property Tag As String = ""
-        Public _notes As String = ""
+        Public CampaignId As String = ""
         Public ReadOnly Property Name As String
             Get
-                Return _nameText
+                Return _userNameText
             End Get
         End Property
         Public ReadOnly Property Description As String
             Get
-                Return _descriptionText
+                Return _passwordText
             End Get
         End Property
         Public ReadOnly Property Kind As ExportKind
@@ -202,8 +202,8 @@ Partial Public Class frmExportQuameRia
             End Get
         End Property
         Public Sub New(ByVal sName As String, sDescription As String, eKind As ExportKind)
-            _nameText = sName
-            _descriptionText = sDescription
+            _userNameText = sName
+            _passwordText = sDescription
             _kindCode = eKind
         End Sub
     End Class
@@ -306,16 +306,16 @@ Partial Public Class frmExportQuameRia
         ' Images supplied as Base64 are always re-encoded, whatever the settings.
         If e.Base64 <> String.Empty Then
             Dim img As Image = AppHelpers.ImageFromBase64(e.Base64)
-            AppHelpers.SaveImage(img, sFileName, e.Extension, _durationSeconds, Me._encoderSettings)
+            AppHelpers.SaveImage(img, sFileName, e.Extension, _jpegQuality, Me._encoderSettings)
             img.Dispose()
         Else
 
-            ' With _durationSeconds at 75, a JPEG is copied byte for byte; any other value
+            ' With _jpegQuality at 75, a JPEG is copied byte for byte; any other value
             ' re-encodes it with its EXIF orientation applied.
-            If e.Extension.ToLower = "jpg" AndAlso Me._durationSeconds <> 75 Then
+            If e.Extension.ToLower = "jpg" AndAlso Me._jpegQuality <> 75 Then
                 Using img As Image = Image.FromFile(e.FilePath)
                     ToolTipRenderer.ApplyExifOrientation(img)
-                    AppHelpers.SaveImage(img, sFileName, e.Extension, _durationSeconds, Me._encoderSettings)
+                    AppHelpers.SaveImage(img, sFileName, e.Extension, _jpegQuality, Me._encoderSettings)
                 End Using
             Else
                 FileCopy(e.FilePath, sFileName)
@@ -355,7 +355,7 @@ Partial Public Class frmExportQuameRia
     ''' Only measures the processed output: the file is written to the temp folder, its size is
     ''' counted, and then it is deleted.
     ''' </summary>
-    Private Sub ArchiveImage(ByVal e As clsMsPlugin.ImageDestinationEventArgs)
+    Private Sub MeasureImageSize(ByVal e As clsMsPlugin.ImageDestinationEventArgs)
         Dim sFileName As String = ProcessImage(e, My.Computer.FileSystem.SpecialDirectories.Temp)
         Dim fFileInfo As FileInfo = New FileInfo(sFileName)
         e.FilePath = sFileName

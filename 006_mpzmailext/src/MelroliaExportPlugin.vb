@@ -41,7 +41,7 @@ Public Class MelroliaExportPlugin
             ' The helper keeps the language as state, so it must be set before the lookup or
             ' the text comes from whichever language was assigned last.
             .Language = eLang
-            Return .LookupLocalizedText(L.Localization.L_EXPORT_TO_MPZMAIL_EXT_003, .gn)
+            Return .LookupLocalizedText(L.Localization.L_EXPORT_TO_MPZMAIL_EXT_003, .TargetProgramName)
         End With
     End Function
 

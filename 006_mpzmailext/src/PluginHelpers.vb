@@ -8,7 +8,7 @@ Friend Class PluginHelpers
     Friend Property Language As msplugin.clsMsPlugin.IMelroliaExportPlugin.MelroliaLanguageLocaleEnum
 
     ''' <summary>Name of the program that the add-in exports to.</summary>
-    Friend ReadOnly Property gn As String
+    Friend ReadOnly Property TargetProgramName As String
         Get
             Return "MPZMail"
         End Get
