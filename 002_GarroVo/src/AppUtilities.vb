@@ -1252,7 +1252,7 @@ Friend Module AppUtilities
   ''' <summary>
   ''' The folder of the automatic backups of the document in work.
   ''' </summary>
-  Public ReadOnly Property lfv As String
+  Public ReadOnly Property AutoSaveFolder As String
     Get
       Return EnsureFolder(IO.Path.Combine(WorkFolder, "AutoSave"))
     End Get
@@ -1397,7 +1397,7 @@ Friend Module AppUtilities
   ''' <summary>
   ''' The folder that a downloaded setup is unpacked into, made when missing.
   ''' </summary>
-  Public ReadOnly Property lff As String
+  Public ReadOnly Property SetupFolder As String
     Get
       Return EnsureFolder(IO.Path.Combine(UserTempPath, "setup"))
     End Get
@@ -1406,17 +1406,17 @@ Friend Module AppUtilities
   ''' <summary>
   ''' The shell's folder of the path (a folder or a zip archive), whose items can be copied.
   ''' </summary>
-  Public Function hps(ByVal sPath As String) As Shell32.Folder
+  Public Function GetShellFolder(ByVal sPath As String) As Shell32.Folder
     Return New Shell32.Shell().NameSpace(sPath)
   End Function
 
   ''' <summary>
-  ''' Starts the setup unpacked into lff with the system's installer; the error's text, or ""
+  ''' Starts the setup unpacked into SetupFolder with the system's installer; the error's text, or ""
   ''' when it started.
   ''' </summary>
-  Public Function hmb() As String
+  Public Function StartSetupInstaller() As String
     Try
-      Process.Start(New ProcessStartInfo("msiexec.exe", "/i """ & IO.Path.Combine(lff, "GarroVo Setup.msi") & """") With {.UseShellExecute = True})
+      Process.Start(New ProcessStartInfo("msiexec.exe", "/i """ & IO.Path.Combine(SetupFolder, "GarroVo Setup.msi") & """") With {.UseShellExecute = True})
       Return String.Empty
     Catch ex As Exception When TypeOf ex Is ComponentModel.Win32Exception OrElse TypeOf ex Is IO.FileNotFoundException OrElse TypeOf ex Is InvalidOperationException
       Return ex.Message
@@ -1655,10 +1655,10 @@ Friend Module AppUtilities
   Public ReadOnly iaLightGrayWinXP As Color = Color.FromArgb(236, 233, 216)
   Public ReadOnly icWinXPBlue As Color = Color.FromArgb(49, 106, 197)
   Public ReadOnly icHotWinXPBlue As Color = Color.FromArgb(182, 189, 210)
-  Public ReadOnly led As Color = HighlightColor
-  Public ReadOnly leo As Color = Color.FromArgb(51, 51, 51)
-  Public ReadOnly lew As Color = Color.FromArgb(204, 204, 204)
-  Public ReadOnly len As Color = Color.FromArgb(245, 245, 245)
+  Public ReadOnly MenuHighlightColor As Color = HighlightColor
+  Public ReadOnly DarkTextColor As Color = Color.FromArgb(51, 51, 51)
+  Public ReadOnly LightGrayColor As Color = Color.FromArgb(204, 204, 204)
+  Public ReadOnly HoverBackColor As Color = Color.FromArgb(245, 245, 245)
   Public glb_NormalColor As Color = Color.Transparent
   Public glb_HoverColor As Color = HoverColor
   Public glb_ColorBase As Integer
@@ -1877,7 +1877,7 @@ Friend Module AppUtilities
   ''' A path for a temporary file of that name, in the program's temporary folder; the file is
   ''' deleted when the program ends.
   ''' </summary>
-  Public Function hle(ByVal sName As String) As String
+  Public Function GetTempFilePath(ByVal sName As String) As String
     Dim sFile As String = IO.Path.Combine(UserTempPath, If(String.IsNullOrEmpty(sName), IO.Path.GetRandomFileName(), sName))
     RegisterTempFile(sFile)
     Return sFile
@@ -1943,7 +1943,7 @@ Friend Module AppUtilities
   ''' <summary>
   ''' The installed fonts as the font list shows them (filled by the font worker).
   ''' </summary>
-  Public Property lgs As FontListItem()
+  Public Property FontList As FontListItem()
     Get
       Return m_aoFontList
     End Get
@@ -1978,7 +1978,7 @@ Friend Module AppUtilities
   ''' A picture of the control that owns the window handle, as it is drawn now; Nothing for a
   ''' handle that is no control of this program.
   ''' </summary>
-  Public Function hii(ByVal hWnd As IntPtr) As Image
+  Public Function CaptureControl(ByVal hWnd As IntPtr) As Image
     Dim oControl As Control = Control.FromHandle(hWnd)
     If oControl Is Nothing OrElse oControl.Width <= 0 OrElse oControl.Height <= 0 Then Return Nothing
     Dim oBmp As New Bitmap(oControl.Width, oControl.Height)
@@ -1989,7 +1989,7 @@ Friend Module AppUtilities
   ''' <summary>
   ''' The innermost first child window of the window (the browser's document window).
   ''' </summary>
-  Public Function hpm(ByVal hWnd As IntPtr) As IntPtr
+  Public Function GetInnermostChildWindow(ByVal hWnd As IntPtr) As IntPtr
     Dim hChild As IntPtr = GetWindow(hWnd, GW_CHILD)
     Do While hChild <> IntPtr.Zero
       hWnd = hChild
@@ -2001,7 +2001,7 @@ Friend Module AppUtilities
   ''' <summary>
   ''' Makes the folder anew, empty.
   ''' </summary>
-  Public Sub hkf(ByVal sFolder As String)
+  Public Sub RecreateFolder(ByVal sFolder As String)
     If IO.Directory.Exists(sFolder) Then IO.Directory.Delete(sFolder, True)
     IO.Directory.CreateDirectory(sFolder)
   End Sub
@@ -2048,7 +2048,7 @@ Friend Module AppUtilities
   ''' <summary>
   ''' Draws a tooltip's text centred on the dark tooltip colour.
   ''' </summary>
-  Public Sub hox(ByVal g As Graphics, ByVal sText As String, ByVal oFont As Font, ByVal rcBounds As Rectangle)
+  Public Sub DrawSimpleTooltip(ByVal g As Graphics, ByVal sText As String, ByVal oFont As Font, ByVal rcBounds As Rectangle)
     Using oBrush As New SolidBrush(ToolTipDarkBack)
       g.FillRectangle(oBrush, rcBounds)
     End Using
@@ -2063,7 +2063,7 @@ Friend Module AppUtilities
   ''' </summary>
   Public Sub DrawDefaultTooltip(ByVal e As DrawToolTipEventArgs, ByVal oFont As Font, Optional ByVal oOwner As ToolTip = Nothing)
     If oOwner Is Nothing Then
-      hox(e.Graphics, e.ToolTipText, oFont, e.Bounds)
+      DrawSimpleTooltip(e.Graphics, e.ToolTipText, oFont, e.Bounds)
       Exit Sub
     End If
     Using oBrush As New SolidBrush(ToolTipDarkBack)
@@ -2287,7 +2287,7 @@ Friend Module AppUtilities
   ''' <summary>
   ''' The colour of the text of a preview switch that is not chosen.
   ''' </summary>
-  Public ReadOnly lfc As Color = InactiveIconColor
+  Public ReadOnly InactiveSwitchTextColor As Color = InactiveIconColor
 
   ''' <summary>
   ''' An icon drawn from a source as RenderMenuIcon draws it.
@@ -2416,13 +2416,13 @@ Friend Module AppUtilities
   ''' <summary>
   ''' The palettes (one row a palette) and the id of the palette in use.
   ''' </summary>
-  Public ReadOnly Property lfx As DataSet
+  Public ReadOnly Property Palettes As DataSet
     Get
       Return _glb_Palettes
     End Get
   End Property
 
-  Public ReadOnly Property lfy As Integer
+  Public ReadOnly Property CurrentPaletteId As Integer
     Get
       Return _glb_PaletteCurrentID
     End Get
@@ -2432,7 +2432,7 @@ Friend Module AppUtilities
   ''' True when two snapshots (of the composits) hold the same bytes: a change that left them as
   ''' they were keeps none for its undo.
   ''' </summary>
-  Public Function hhb(ByVal ab1() As Byte, ByVal ab2() As Byte) As Boolean
+  Public Function SnapshotsEqual(ByVal ab1() As Byte, ByVal ab2() As Byte) As Boolean
     Return BytesEqual(ab1, ab2)
   End Function
 

@@ -43,7 +43,7 @@ Friend Class ScrollArrowButton
 <System.ComponentModel.Browsable(True)> _
 <System.ComponentModel.Category("Appearance")> _
 <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Visible)> _
-<System.ComponentModel.Description("The direction of the arrow")> Public Property kyo() As ScrollDirection
+<System.ComponentModel.Description("The direction of the arrow")> Public Property Direction() As ScrollDirection
         Get
             Return m_eDirection
         End Get

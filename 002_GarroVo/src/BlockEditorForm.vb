@@ -62,14 +62,14 @@ Friend Class BlockEditorForm
     End Sub
 
     ''' <summary>The id the block was saved under (BlockId reads the same).</summary>
-    Public ReadOnly Property jwi() As Integer
+    Public ReadOnly Property SavedBlockId() As Integer
         Get
             Return m_iSavedBlockId
         End Get
     End Property
 
     ''' <summary>The block's category box; the editor selects that group after OK.</summary>
-    Public ReadOnly Property jvm() As ComboBox
+    Public ReadOnly Property CategoryComboBox() As ComboBox
         Get
             Return Me.BlockCategoryComboBox
         End Get

@@ -29,7 +29,7 @@ Partial Friend Class BlockPropertiesForm
 	Private m_sBlockSaveGuid As String
 
 	'- Access
-	Public ReadOnly Property SelectedCategoryIndex As Integer
+	Public ReadOnly Property NewLibraryId As Integer
 		Get
 			' Returns m_iNewLibraryId, not the position of an item in the category combo box.
 			Return m_iNewLibraryId
@@ -41,7 +41,7 @@ Partial Friend Class BlockPropertiesForm
 			Return m_sCategory
 		End Get
 	End Property
-	Public ReadOnly Property DescriptionText As String
+	Public ReadOnly Property BlockSaveGuid As String
 		Get
 			' Returns m_sBlockSaveGuid, not the contents of the description text box.
 			Return m_sBlockSaveGuid
@@ -69,7 +69,7 @@ Partial Friend Class BlockPropertiesForm
 		End Get
 	End Property
 
-	Public ReadOnly Property jyl As String
+	Public ReadOnly Property ImageCategory As String
 		Get
 			Return m_sCategory
 		End Get

@@ -104,7 +104,7 @@ Friend Class BlockStyle
 #Region " Copy and text form "
 
     ''' <summary>
-    ''' Takes every setting of oSource (fzz does the same); the border and the two fonts are
+    ''' Takes every setting of oSource (AssignFrom does the same); the border and the two fonts are
     ''' copied, not shared.
     ''' </summary>
     Public Sub CopyFrom(ByVal oSource As BlockStyle)
@@ -112,7 +112,7 @@ Friend Class BlockStyle
         ButtonStyle = oSource.ButtonMode
     End Sub
 
-    Public Sub fzz(ByVal oSource As BlockStyle)
+    Public Sub AssignFrom(ByVal oSource As BlockStyle)
         CopyFrom(oSource)
     End Sub
 

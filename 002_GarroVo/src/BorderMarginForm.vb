@@ -66,7 +66,7 @@ Friend Class BorderMarginForm
 #End Region 'Event Handlers
 
 #Region "Constructor"
-    ''' <summary>Edits a copy of the image style oStyle: its border and margins. OK hands the copy back (kih).</summary>
+    ''' <summary>Edits a copy of the image style oStyle: its border and margins. OK hands the copy back (ResultStyle).</summary>
     Public Sub New(ByVal oStyle As BorderSettings2)
         InitializeComponent()
         m_oImgStyle = New BorderSettings2
@@ -76,7 +76,7 @@ Friend Class BorderMarginForm
     Private m_oResult As BorderSettings2
 
     ''' <summary>The image style OK took; Nothing after Cancel.</summary>
-    Public ReadOnly Property kih() As BorderSettings2
+    Public ReadOnly Property ResultStyle() As BorderSettings2
         Get
             Return m_oResult
         End Get

@@ -40,7 +40,7 @@ Partial Friend Class BorderSettingsForm
 
 	''' <summary>
 	''' Edits the borders, margins, background and alignment of a block or column (eViewMode) in
-	''' oFormat; oDefaultFormat is the format it had. fcy writes the changes into oFormat after OK,
+	''' oFormat; oDefaultFormat is the format it had. WriteSettings writes the changes into oFormat after OK,
 	''' so Cancel leaves it as it was. bIsStyle: the format is a style's; bApplyToAll starts kmc.
 	''' </summary>
 	Public Sub New(ByVal eViewMode As ViewMode, ByRef oFormat As NewsletterEditor.CellFormat, ByRef oDefaultFormat As NewsletterEditor.CellFormat, ByVal bIsStyle As Boolean, ByRef bApplyToAll As Boolean)
@@ -126,7 +126,7 @@ Partial Friend Class BorderSettingsForm
 	End Sub
 
 	''' <summary>Writes the dialog's settings into the format given (after OK).</summary>
-	Public Sub fcy()
+	Public Sub WriteSettings()
 		Dim aoStyle As FontListComboBox() = {Me.StyleLeftImc, Me.StyleTopImc, Me.StyleRightImc, Me.StyleBottomImc}
 		Dim aoColor As ColorPalettePicker() = {Me.LeftCcb, Me.TopCcb, Me.RightCcb, Me.BottomCcb}
 		Dim aoSize As NumericUpDown() = {Me.SizeLeftNud, Me.SizeTopNud, Me.SizeRightNud, Me.SizeBottomNud}

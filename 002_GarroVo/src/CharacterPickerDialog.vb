@@ -198,13 +198,13 @@ Partial Class CharacterPickerDialog
         Public Sub New()
         End Sub
 
-        ''' <summary>Takes the window hWnd; its messages reach MessageProc once jfa is True.</summary>
+        ''' <summary>Takes the window hWnd; its messages reach MessageProc once Subclassed is True.</summary>
         Public Sub New(ByVal hWnd As IntPtr)
             AssignHandle(hWnd)
         End Sub
 
         ''' <summary>True: each message of the window goes to MessageProc first, and a handled one stops there.</summary>
-        Public Property jfa As Boolean
+        Public Property Subclassed As Boolean
             Get
                 Return m_Subclassed
             End Get

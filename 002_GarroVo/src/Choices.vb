@@ -35,7 +35,7 @@ Friend Module Choices
     ''' The picture of image element oImage (its src: a file, a file:// address or a data: URI)
     ''' at iPercent of its shown size; Nothing when the source cannot be read.
     ''' </summary>
-    Friend Function gyu(ByVal oImage As HtmlElement, ByVal iPercent As Integer) As Image
+    Friend Function LoadElementImage(ByVal oImage As HtmlElement, ByVal iPercent As Integer) As Image
         Dim sSrc As String = GetAttribute(oImage, "src")
         Dim oSource As Image = Nothing
         If sSrc.StartsWith("data:", StringComparison.OrdinalIgnoreCase) AndAlso sSrc.Contains(";base64,") Then

@@ -60,7 +60,7 @@ Friend Class ColorPalettePicker
         RaiseEvent DropDownClosed(Me, EventArgs.Empty)
     End Sub
 
-    ''' <summary>The colour showing in the swatch (kkh is the same colour, as the designer sets it).</summary>
+    ''' <summary>The colour showing in the swatch (CurrentColor is the same colour, as the designer sets it).</summary>
     Public Property SelectedColor As Color
         Get
             Return m_oCol
@@ -71,7 +71,7 @@ Friend Class ColorPalettePicker
         End Set
     End Property
 
-    Public Property kkh As Color
+    Public Property CurrentColor As Color
         Get
             Return SelectedColor
         End Get
@@ -81,7 +81,7 @@ Friend Class ColorPalettePicker
     End Property
 
     ''' <summary>The colour of the Default swatch.</summary>
-    Public Property kki As Color
+    Public Property DefaultColor As Color
         Get
             Return _DefaultColor
         End Get
@@ -91,7 +91,7 @@ Friend Class ColorPalettePicker
     End Property
 
     ''' <summary>Whether the drop down shows a Default swatch.</summary>
-    Public Property kkl As Boolean
+    Public Property DefaultEnabled As Boolean
         Get
             Return m_bDefaultEnabled
         End Get
@@ -101,7 +101,7 @@ Friend Class ColorPalettePicker
     End Property
 
     ''' <summary>The text colour of the History label.</summary>
-    Public Property kkj As Color
+    Public Property HistoryLabelColor As Color
         Get
             Return _HistoryLabelColor
         End Get
@@ -111,7 +111,7 @@ Friend Class ColorPalettePicker
     End Property
 
     ''' <summary>Whether the drop down shows a Transparent swatch.</summary>
-    Public Property kkk As Boolean
+    Public Property TransparentEnabled As Boolean
         Get
             Return m_bTransparentEnabled
         End Get

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Partial Friend Class BrowserEvents
+Partial Friend Class ColorPicker
 #Region " Events "
 
 #Region " ColorChanged "
@@ -166,13 +166,13 @@ Partial Friend Class BrowserEvents
 	''' <summary>
 	''' Kept per instance, so each picker can hold a different default; it starts as Color.Empty.
 	''' </summary>
-	''' <summary>The colour shown as chosen, set without raising CurrentColorCommitted (kno is the same).</summary>
+	''' <summary>The colour shown as chosen, set without raising CurrentColorCommitted (ShownColor is the same).</summary>
 	Public Sub SetSelectedColor(ByVal oColor As Color)
 		Me.m_oCol = oColor
 		Me.Invalidate()
 	End Sub
 
-	Public Property kno() As Color
+	Public Property ShownColor() As Color
 		Get
 			Return Me.m_oCol
 		End Get
@@ -244,7 +244,7 @@ Partial Friend Class BrowserEvents
 	Public Property FormShowAtCursor() As Boolean = True
 
 	''' <summary>The image and tooltip of the toolbar's colour picker (pipette) button.</summary>
-	Public Sub fiw(ByVal oImage As Image, ByVal sToolTip As String)
+	Public Sub SetPickerButton(ByVal oImage As Image, ByVal sToolTip As String)
 		If ColorToolbar Is Nothing Then Return
 		Dim oButton As ToolStripItem = ColorToolbar.Items("Picker")
 		If oButton Is Nothing Then

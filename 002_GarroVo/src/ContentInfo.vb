@@ -68,7 +68,7 @@ Friend Class ButtonElement
         End Get
     End Property
 
-    Public ReadOnly Property kth() As String
+    Public ReadOnly Property Id() As String
         Get
             Return ElementId
         End Get
@@ -101,7 +101,7 @@ Friend Class ButtonElement
     ''' <summary>
     ''' The button's HTML with its settings written in: a button from the page keeps its markup
     ''' and gets its link, text, alignment and lock anew; a new button is a link styled by Style.
-    ''' Result, HtmlCode and kti give the same.
+    ''' Result, HtmlCode and Html give the same.
     ''' </summary>
     Public ReadOnly Property ButtonHtml() As String
         Get
@@ -145,7 +145,7 @@ Friend Class ButtonElement
         End Get
     End Property
 
-    Public ReadOnly Property kti() As String
+    Public ReadOnly Property Html() As String
         Get
             Return ButtonHtml
         End Get

@@ -50,7 +50,7 @@ Friend Module DpiScaler
   ''' <summary>
   ''' The image fitted into a square of iSize pixels, centred on the colour.
   ''' </summary>
-  Public Function bdl(ByVal oImage As Image, ByVal clrBack As Color, ByVal iSize As Integer) As Image
+  Public Function FitImageToSquare(ByVal oImage As Image, ByVal clrBack As Color, ByVal iSize As Integer) As Image
     If oImage Is Nothing Then Return Nothing
     Dim snRatio As Single = Math.Min(CSng(iSize / oImage.Width), CSng(iSize / oImage.Height))
     Dim iW As Integer = Math.Max(1, CInt(oImage.Width * snRatio))

@@ -1,7 +1,7 @@
 Option Strict On
 
 
-Friend Class DragEffects
+Friend Class DragHandleForm
     Private m_eDragIcon As DragEffect
     Public Event DragStop(sender As Object, e As DragStopEventArgs)
     Private m_bWasCancelled As Boolean

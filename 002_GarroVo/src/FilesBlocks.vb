@@ -427,7 +427,7 @@ Partial Friend Class HtmlBlock : Implements IDisposable
         End Get
     End Property
 
-    ''' <summary>The block's lock (IsLocked, LockStyles and krx are the same lock as Locked).</summary>
+    ''' <summary>The block's lock (IsLocked, LockStyles and IsBlockLocked are the same lock as Locked).</summary>
     Public ReadOnly Property IsLocked() As Boolean
         Get
             Return _Locked
@@ -443,14 +443,14 @@ Partial Friend Class HtmlBlock : Implements IDisposable
         End Set
     End Property
 
-    Public ReadOnly Property krx() As Boolean
+    Public ReadOnly Property IsBlockLocked() As Boolean
         Get
             Return _Locked
         End Get
     End Property
 
     ''' <summary>The block is a spacer: it has no cells or style of its own to edit.</summary>
-    Public ReadOnly Property ksb() As Boolean
+    Public ReadOnly Property IsSpacerBlock() As Boolean
         Get
             Return m_bIsSpacer
         End Get
@@ -563,7 +563,7 @@ Partial Friend Class HtmlBlock : Implements IDisposable
     ''' The widths of the block's cells as text, which ColumnWidths reads back: each row's cell
     ''' widths (their width attribute) joined by ",", the rows joined by ";".
     ''' </summary>
-    Public ReadOnly Property kso() As String
+    Public ReadOnly Property CellWidths() As String
         Get
             If Grid() Is Nothing Then Return String.Empty
             Dim lstRows As New List(Of String)
@@ -578,7 +578,7 @@ Partial Friend Class HtmlBlock : Implements IDisposable
         End Get
     End Property
 
-    ''' <summary>Gives the block's cells the widths that kso gave (cells beyond the text keep theirs).</summary>
+    ''' <summary>Gives the block's cells the widths that CellWidths gave (cells beyond the text keep theirs).</summary>
     Public WriteOnly Property ColumnWidths() As String
         Set(ByVal value As String)
             If Grid() Is Nothing OrElse String.IsNullOrEmpty(value) Then Return
@@ -658,7 +658,7 @@ Partial Friend Class HtmlBlock : Implements IDisposable
     ''' <summary>
     ''' The block as an undo step keeps it: a DataSet (written as XML with its schema) of one
     ''' table "Block" with one row: its HTML, lock, CSS and whether the style is its own.
-    ''' BorderStyleBlock, Content, Markup, Group, ImageSize and ksk give the same.
+    ''' BorderStyleBlock, Content, Markup, Group, ImageSize and Snapshot give the same.
     ''' </summary>
     Public ReadOnly Property ContentData() As Byte()
         Get
@@ -705,7 +705,7 @@ Partial Friend Class HtmlBlock : Implements IDisposable
         End Get
     End Property
 
-    Public ReadOnly Property ksk() As Byte()
+    Public ReadOnly Property Snapshot() As Byte()
         Get
             Return ContentData
         End Get

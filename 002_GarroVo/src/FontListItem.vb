@@ -36,14 +36,14 @@ Friend Class FontListItem
 		m_bIsFontList = bIsFontList
 	End Sub
 
-	''' <summary>The text shown: for a font entry its font name (kpt reads the same).</summary>
+	''' <summary>The text shown: for a font entry its font name (FontName reads the same).</summary>
 	Public ReadOnly Property DisplayText() As String
 		Get
 			Return If(m_sText, String.Empty)
 		End Get
 	End Property
 
-	Public ReadOnly Property kpt() As String
+	Public ReadOnly Property FontName() As String
 		Get
 			Return DisplayText
 		End Get

@@ -55,7 +55,7 @@ Partial Friend Class FontSettingsForm
 
     ''' <summary>
     ''' Edits the text and link styles of the header, title, body and footer; eTab is the tab shown
-    ''' first. The styles given are not changed: OK hands back edited copies (kmu to knb).
+    ''' first. The styles given are not changed: OK hands back edited copies (FontHeader to LinkFooter).
     ''' </summary>
     Public Sub New(ByVal oFontHeader As FontSettings, ByVal oLinkHeader As LinkStyle,
                    ByVal oFontTitle As FontSettings, ByVal oLinkTitle As LinkStyle,
@@ -90,49 +90,49 @@ Partial Friend Class FontSettingsForm
 
 #Region "Results"
 
-    Public ReadOnly Property kmu As FontSettings
+    Public ReadOnly Property FontHeader As FontSettings
         Get
             Return m_oFontHeader
         End Get
     End Property
-    Public ReadOnly Property kmv As LinkStyle
+    Public ReadOnly Property LinkHeader As LinkStyle
         Get
             Return m_oLinkHeader
         End Get
     End Property
-    Public ReadOnly Property kmw As FontSettings
+    Public ReadOnly Property FontTitle As FontSettings
         Get
             Return m_oFontTitle
         End Get
     End Property
-    Public ReadOnly Property kmx As LinkStyle
+    Public ReadOnly Property LinkTitle As LinkStyle
         Get
             Return m_oLinkTitle
         End Get
     End Property
-    Public ReadOnly Property kmy As FontSettings
+    Public ReadOnly Property FontBody As FontSettings
         Get
             Return m_oFontBody
         End Get
     End Property
-    Public ReadOnly Property kmz As LinkStyle
+    Public ReadOnly Property LinkBody As LinkStyle
         Get
             Return m_oLinkBody
         End Get
     End Property
-    Public ReadOnly Property kna As FontSettings
+    Public ReadOnly Property FontFooter As FontSettings
         Get
             Return m_oFontFooter
         End Get
     End Property
-    Public ReadOnly Property knb As LinkStyle
+    Public ReadOnly Property LinkFooter As LinkStyle
         Get
             Return m_oLinkFooter
         End Get
     End Property
 
     ''' <summary>The tab shown last; the editor opens the dialog on it next time.</summary>
-    Public ReadOnly Property knc As NewsletterEditor.DocumentPart
+    Public ReadOnly Property LastTab As NewsletterEditor.DocumentPart
         Get
             Return m_eTab
         End Get

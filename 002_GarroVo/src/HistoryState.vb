@@ -4,7 +4,7 @@ Imports System.IO.Compression
 ''' A snapshot of one editor change: what changed, where it sits in the document, and the view
 ''' position and zoom needed to restore it.
 ''' </summary>
-Friend Class ContentEvents
+Friend Class HistoryState
 
 #Region "Enumerations"
 

@@ -2,5 +2,5 @@
 ''' The main window as the host that opens a newsletter file (MelroliaExportForm.OpenFile).
 ''' </summary>
 Friend Interface IDocumentHost
-    Sub afn(ByVal sFilePath As String)
+    Sub OpenFile(ByVal sFilePath As String)
 End Interface

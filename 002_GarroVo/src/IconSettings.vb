@@ -67,7 +67,7 @@ Friend Class IconSettings
         End Set
     End Property
 
-    ''' <summary>Takes every setting of oSource (ham does the same).</summary>
+    ''' <summary>Takes every setting of oSource (AssignFrom does the same).</summary>
     Public Sub CopyFrom(ByVal oSource As IconSettings)
         If oSource Is Nothing Then Return
         OuterMargins = oSource.OuterMargins
@@ -78,7 +78,7 @@ Friend Class IconSettings
         _IconSpacing = oSource._IconSpacing
     End Sub
 
-    Public Sub ham(ByVal oSource As IconSettings)
+    Public Sub AssignFrom(ByVal oSource As IconSettings)
         CopyFrom(oSource)
     End Sub
 

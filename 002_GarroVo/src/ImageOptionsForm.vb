@@ -35,7 +35,7 @@ Friend Class ImageOptionsForm
 	''' <summary>
 	''' Edits the social bar oSocial: the look of its icons. OK writes into oSocial; Cancel leaves it.
 	''' tPreviewBackcolor is the colour behind the bar; bViewURL: the links show as addresses, not as
-	''' the preview (the editor keeps that choice, jyb, for next time).
+	''' the preview (the editor keeps that choice, ViewUrl, for next time).
 	''' </summary>
 	Public Sub New(ByVal oSocial As ContentTransform, ByVal tPreviewBackcolor As Color, ByVal bViewURL As Boolean)
 		InitializeComponent()
@@ -45,7 +45,7 @@ Friend Class ImageOptionsForm
 	End Sub
 
 	''' <summary>Whether the links showed as addresses when the dialog closed.</summary>
-	Public ReadOnly Property jyb As Boolean
+	Public ReadOnly Property ViewUrl As Boolean
 		Get
 			Return m_bViewURL
 		End Get

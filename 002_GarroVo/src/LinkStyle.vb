@@ -123,7 +123,7 @@ Friend Class LinkStyle
         End Set
     End Property
 
-    ''' <summary>Takes every setting of oSource (gxw does the same).</summary>
+    ''' <summary>Takes every setting of oSource (AssignFrom does the same).</summary>
     Public Sub CopyFrom(ByVal oSource As LinkStyle)
         If oSource Is Nothing Then Return
         BackColor = oSource.BackColor
@@ -132,7 +132,7 @@ Friend Class LinkStyle
         FontStyle = oSource.FontStyle
     End Sub
 
-    Public Sub gxw(ByVal oSource As LinkStyle)
+    Public Sub AssignFrom(ByVal oSource As LinkStyle)
         CopyFrom(oSource)
     End Sub
 

@@ -29,24 +29,24 @@ Partial Friend Class MelroliaExportForm
             Dim content As New ElementContent(element, topElement, bottomElement, Document.DocumentGuid)
             If content Is Nothing Then Exit Sub
             With content
-                .kzk = alignment
+                .ImageAlignment = alignment
             End With
-            Dim styleId As String = StringTable.htk("", 63259) & content.kzc.Replace(StringTable.htk("", 58975), String.Empty)
+            Dim styleId As String = StringTable.htk("", 63259) & content.Id.Replace(StringTable.htk("", 58975), String.Empty)
             Dim styleElement As HtmlElement = MainBrowser.Document.GetElementById(styleId)
             If styleElement Is Nothing Then Exit Sub
-            ApplyStyle(StringTable.htk("", 63172), ContentEvents.ChangeKind.ImageStyle, styleElement.OuterHtml, False, styleId, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 63172), HistoryState.ChangeKind.ImageStyle, styleElement.OuterHtml, False, styleId, Nothing, "", "", False, Nothing, 0)
             If Document.ApplyImageContent(element, content, False) = True Then
-                Dim newHtml As String = content.kzt
+                Dim newHtml As String = content.OuterHtml
                 styleElement.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.UpdateSelection()
                 ToolbarTimer.Enabled = True
-                ApplyStyle(StringTable.htk("", 63172), ContentEvents.ChangeKind.ImageStyle, newHtml, True, styleId, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.htk("", 63172), HistoryState.ChangeKind.ImageStyle, newHtml, True, styleId, Nothing, "", "", False, Nothing, 0)
                 UpdateSelectedElementControls()
             Else
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
 
         Catch ex As Exception
-            ToolbarTimer.Enabled = True : UndoRedo.hdb()
+            ToolbarTimer.Enabled = True : UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 62286), "", False)
         End Try
     End Sub
@@ -56,21 +56,21 @@ Partial Friend Class MelroliaExportForm
             Dim transform As New ContentTransform(element)
             If transform Is Nothing Then Exit Sub
             With transform
-                .lbn = alignment
+                .HorizontalAlignment = alignment
             End With
-            ApplyStyle(StringTable.htk("", 60568), ContentEvents.ChangeKind.Social, element.OuterHtml, False, element.Id, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 60568), HistoryState.ChangeKind.Social, element.OuterHtml, False, element.Id, Nothing, "", "", False, Nothing, 0)
             If Document.ApplySocialTransform(element, transform) = True Then
-                Dim newHtml As String = transform.lbt
-                ApplyStyle(StringTable.htk("", 60568), ContentEvents.ChangeKind.Social, newHtml, True, element.Id, Nothing, "", "", False, Nothing, 0)
+                Dim newHtml As String = transform.OuterHtml
+                ApplyStyle(StringTable.htk("", 60568), HistoryState.ChangeKind.Social, newHtml, True, element.Id, Nothing, "", "", False, Nothing, 0)
                 element.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.UpdateSelection()
                 ToolbarTimer.Enabled = True
                 RefreshToolbarState()
             Else
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
 
         Catch ex As Exception
-            ToolbarTimer.Enabled = True : UndoRedo.hdb()
+            ToolbarTimer.Enabled = True : UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 61315), "", False)
         End Try
     End Sub
@@ -87,22 +87,22 @@ Partial Friend Class MelroliaExportForm
             Dim content As New ElementContent(element, topElement, bottomElement, Document.DocumentGuid)
             If content Is Nothing Then Exit Sub
             content.Locked = locked
-            Dim styleId As String = StringTable.htk("", 63259) & content.kzc.Replace(StringTable.htk("", 58975), String.Empty)
+            Dim styleId As String = StringTable.htk("", 63259) & content.Id.Replace(StringTable.htk("", 58975), String.Empty)
             Dim styleElement As HtmlElement = MainBrowser.Document.GetElementById(styleId)
             If styleElement Is Nothing Then Exit Sub
-            ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageStyle, styleElement.OuterHtml, False, styleId, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 62727), HistoryState.ChangeKind.ImageStyle, styleElement.OuterHtml, False, styleId, Nothing, "", "", False, Nothing, 0)
             If Document.ApplyImageContent(element, content, False) = True Then
-                Dim newHtml As String = content.kzt
+                Dim newHtml As String = content.OuterHtml
                 styleElement.OuterHtml = newHtml : ToolbarTimer.Enabled = False : Document.UpdateSelection()
                 ToolbarTimer.Enabled = True
-                ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageStyle, newHtml, True, styleId, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.htk("", 62727), HistoryState.ChangeKind.ImageStyle, newHtml, True, styleId, Nothing, "", "", False, Nothing, 0)
                 UpdateSelectedElementControls()
             Else
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
 
         Catch ex As Exception
-            ToolbarTimer.Enabled = False : UndoRedo.hdb()
+            ToolbarTimer.Enabled = False : UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 58138), "", False)
         End Try
     End Sub
@@ -137,7 +137,7 @@ Partial Friend Class MelroliaExportForm
                 LoadingIndicator.Text = StringFormatter.Format(StringTable.htk("", 60585)) : m_iLoadingProgressTotal = elementIds.Count : m_iLoadingProgressCurrent = 0 : LoadingIndicator.Visible = True : SetLightboxVisible(True, True, 0UI)
             End If
 
-            If silent = False Then ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageAllLock, Not locked, False, "", Nothing, "", "", False, Nothing, 0)
+            If silent = False Then ApplyStyle(StringTable.htk("", 62727), HistoryState.ChangeKind.ImageAllLock, Not locked, False, "", Nothing, "", "", False, Nothing, 0)
 
             Dim lockValue As String = String.Empty
             If locked = True Then lockValue = StringTable.htk("", 62646) Else lockValue = StringTable.htk("", 58604)
@@ -160,11 +160,11 @@ Partial Friend Class MelroliaExportForm
                 element.SetAttribute(StringTable.htk("", 58878), lockValue)
             Next
 
-            If silent = False Then ApplyStyle(StringTable.htk("", 62727), ContentEvents.ChangeKind.ImageAllLock, locked, True, "", Nothing, "", "", False, Nothing, 0)
+            If silent = False Then ApplyStyle(StringTable.htk("", 62727), HistoryState.ChangeKind.ImageAllLock, locked, True, "", Nothing, "", "", False, Nothing, 0)
             ToolbarTimer.Enabled = False : Document.UpdateSelection() : ToolbarTimer.Enabled = True
         Catch ex As Exception
             ToolbarTimer.Enabled = True
-            If silent = False Then UndoRedo.hdb()
+            If silent = False Then UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 58881), "", False)
         End Try
 SkipDoingAll:
@@ -244,19 +244,19 @@ SkipDoingAll:
 
             Dim element As HtmlElement = Document.GetSelectedTextElement()
             If element Is Nothing Then Exit Sub
-            ApplyStyle(StringTable.htk("", 62414), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 62414), HistoryState.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
 
             If Document.ApplyFormat(StyleModel.ColorMode.LineHeight, scale) = True Then
                 Document.CleanupContent() : Document.UpdateSelection() : element = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(element))
             Else
-                UndoRedo.hdb() : Exit Sub
+                UndoRedo.DropPendingStep() : Exit Sub
             End If
             If element Is Nothing Then Throw New Exception(StringFormatter.Format(StringTable.htk("", 63549)))
-            ApplyStyle(StringTable.htk("", 62414), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 62414), HistoryState.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
             RefreshFormatControls()
 
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 59904), "", False)
         End Try
     End Sub
@@ -266,19 +266,19 @@ SkipDoingAll:
 
             Dim element As HtmlElement = Document.GetSelectedTextElement()
             If element Is Nothing Then Exit Sub
-            ApplyStyle(StringTable.htk("", 62925), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 62925), HistoryState.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
 
             If Document.ApplyDocumentPartFont(part) = True Then
                 Document.CleanupContent() : Document.UpdateSelection() : element = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(element))
             Else
-                UndoRedo.hdb() : Exit Sub
+                UndoRedo.DropPendingStep() : Exit Sub
             End If
             If element Is Nothing Then Throw New Exception(StringFormatter.Format(StringTable.htk("", 63549)))
-            ApplyStyle(StringTable.htk("", 62925), ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 62925), HistoryState.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
             RefreshFormatControls()
 
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 57968), "", False)
         End Try
     End Sub
@@ -296,14 +296,14 @@ SkipDoingAll:
         Try
             Dim element As HtmlElement = Document.GetCurrentTextBlock()
             If element Is Nothing Then Exit Sub
-            ApplyStyle(String.Empty, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(String.Empty, HistoryState.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
             Dim sMargin As String = If(bOn, "0", String.Empty)
             element.Style = StyleModel.SetCssValue(StyleModel.SetCssValue(element.Style, "margin-top", sMargin), "margin-bottom", sMargin)
             Document.UpdateSelection()
-            ApplyStyle(String.Empty, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(String.Empty, HistoryState.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
             RefreshFormatControls()
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, String.Empty, "", False)
         End Try
     End Sub
@@ -316,13 +316,13 @@ SkipDoingAll:
         Try
             Dim element As HtmlElement = Document.GetCurrentTextBlock()
             If element Is Nothing Then Exit Sub
-            ApplyStyle(String.Empty, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(String.Empty, HistoryState.ChangeKind.TextEdit, element.OuterHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
             element.SetAttribute(StyleModel.ATTR_SUCCESSFAILURE, If(String.IsNullOrEmpty(element.GetAttribute(StyleModel.ATTR_SUCCESSFAILURE)), "1", String.Empty))
             Document.UpdateSelection()
-            ApplyStyle(String.Empty, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(String.Empty, HistoryState.ChangeKind.TextEdit, element.OuterHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
             RefreshFormatControls()
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, String.Empty, "", False)
         End Try
     End Sub

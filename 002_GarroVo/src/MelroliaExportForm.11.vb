@@ -33,7 +33,7 @@ Partial Friend Class MelroliaExportForm
             For i As Integer = 0 To Me.icbFontFamily.Items.Count - 1
                 Dim oIt As FontListItem = TryCast(Me.icbFontFamily.Items(i), FontListItem)
                 If oIt Is Nothing Then Continue For
-                Dim sFont As String = StringFormatter.Normalize(oIt.kpt)
+                Dim sFont As String = StringFormatter.Normalize(oIt.FontName)
                 oStyle = CType(-1, Choices.ChoiceKind)
                 oStyle = CType(Val(oIt.Tag), Choices.ChoiceKind)
                 If oStyle > -1 Then sFont = AppUtilities.GetChoice(oStyle).FontFamily
@@ -52,7 +52,7 @@ Partial Friend Class MelroliaExportForm
             Me.m_oLastTextBackColor = oTps.BackColor
             Me.FontEraseButton.Enabled = Me.Document.CanRemoveFormat
             Dim oSel As LinkData = Me.Document.CurrentLink
-            Me.TextPanelButton3.Enabled = (Not oSel Is Nothing AndAlso oSel.laj.Length > 0)
+            Me.TextPanelButton3.Enabled = (Not oSel Is Nothing AndAlso oSel.Href.Length > 0)
 
 
             If Me.Document.HasSuccessFailureStyle Then
@@ -87,7 +87,7 @@ Partial Friend Class MelroliaExportForm
                         If Not oImg Is Nothing Then
                             ' Add normal, highlighted, and selected versions of the image...
                             Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImage, oImg, Color.Transparent, 0), StringFormatter.Normalize(oIt.Tag.ToString) & "_UP")
-                            Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImage, oImg, AppUtilities.led, 0), StringFormatter.Normalize(oIt.Tag.ToString) & "_HL")
+                            Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImage, oImg, AppUtilities.MenuHighlightColor, 0), StringFormatter.Normalize(oIt.Tag.ToString) & "_HL")
                             Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImage, oImg, Color.Transparent, -1), StringFormatter.Normalize(oIt.Tag.ToString) & "_SL")
                             Me.UpdateItemImage(oIt)
                         End If
@@ -131,7 +131,7 @@ Partial Friend Class MelroliaExportForm
         If TypeOf oImgObj Is Byte() Then oImg = AppUtilities.RenderMenuIcon(oImgObj, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0)
         If Not oImg Is Nothing Then
             Dim iSzImage As Integer = AppUtilities.ScaleDpi(24) : Dim iSzImageY As Integer = AppUtilities.ScaleDpi(24)
-            Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImageY, oImg, AppUtilities.led, 0), s_ImgBaseKey & "_HL")
+            Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImageY, oImg, AppUtilities.MenuHighlightColor, 0), s_ImgBaseKey & "_HL")
             Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImageY, oImg, Color.Transparent, 0), s_ImgBaseKey & "_UP")
             Me.m_oOnOffBtnColl.Add(Me.CreateTintedBitmap(iSzImage, iSzImageY, oImg, Color.Transparent, -1), s_ImgBaseKey & "_SL")
             Return True

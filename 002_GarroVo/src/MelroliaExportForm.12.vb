@@ -6,8 +6,8 @@ Partial Friend Class MelroliaExportForm
     Private m_oLastTextForeColor As Color
     Private m_oLastTextBackColor As Color
 
-    Private WithEvents DropDownForeColorPicker As BrowserEvents
-    Private WithEvents DropDownBackColorPicker As BrowserEvents
+    Private WithEvents DropDownForeColorPicker As ColorPicker
+    Private WithEvents DropDownBackColorPicker As ColorPicker
 
 
     ''' <summary>Scales an image, be it a Bitmap or a byte-array ( = PNG blob)</summary>
@@ -210,7 +210,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub HostColorPickerInDropDown(cmb As ToolStripDropDownButton, ctrl As BrowserEvents)
+    Private Sub HostColorPickerInDropDown(cmb As ToolStripDropDownButton, ctrl As ColorPicker)
         Dim bBorder As Boolean = False
         ctrl.ShowBorder = bBorder
         ctrl.BackColor = AppUtilities.BackColorLightGray
@@ -241,7 +241,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnForeColorPickerResized(sender As Object, e As BrowserEvents.HostSizeChangedEventArgs) Handles DropDownForeColorPicker.HostSizeChanged
+    Private Sub OnForeColorPickerResized(sender As Object, e As ColorPicker.HostSizeChangedEventArgs) Handles DropDownForeColorPicker.HostSizeChanged
         Try
             Dim th As ToolStripControlHost = TryCast(FontForeColorButton.DropDown.Items(0), ToolStripControlHost)
             If th IsNot Nothing Then
@@ -259,7 +259,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnBackColorPickerResized(sender As Object, e As BrowserEvents.HostSizeChangedEventArgs) Handles DropDownBackColorPicker.HostSizeChanged
+    Private Sub OnBackColorPickerResized(sender As Object, e As ColorPicker.HostSizeChangedEventArgs) Handles DropDownBackColorPicker.HostSizeChanged
         Try
             Dim th As ToolStripControlHost = TryCast(FontBackColorButton.DropDown.Items(0), ToolStripControlHost)
             If th IsNot Nothing Then

@@ -57,7 +57,7 @@ Partial Friend Class MelroliaExportForm
             If ModifyEl Is Nothing Then Exit Sub
 
             ApplyStyle(StringTable.GetString("", 60540), _
-                       ContentEvents.ChangeKind.ImageStyle, _
+                       HistoryState.ChangeKind.ImageStyle, _
                        ModifyEl.OuterHtml, _
                        False, _
                        ElementId, _
@@ -90,7 +90,7 @@ Partial Friend Class MelroliaExportForm
             Me.ToolbarTimer.Enabled = True
 
             ApplyStyle(StringTable.GetString("", 60540), _
-                       ContentEvents.ChangeKind.ImageStyle, _
+                       HistoryState.ChangeKind.ImageStyle, _
                        FinalHtml, _
                        True, _
                        ElementId, _
@@ -166,7 +166,7 @@ FinishLine:
             If SelectedEl Is Nothing Then Exit Sub
 
             ApplyStyle(StringTable.GetString("", 58315), _
-                       ContentEvents.ChangeKind.TextEdit, _
+                       HistoryState.ChangeKind.TextEdit, _
                        SelectedEl.OuterHtml, _
                        False, _
                        ElementHelper.GetElementId(SelectedEl), _
@@ -223,7 +223,7 @@ FinishLine:
             End If
 
             ApplyStyle(StringTable.GetString("", 58315), _
-                       ContentEvents.ChangeKind.TextEdit, _
+                       HistoryState.ChangeKind.TextEdit, _
                        SelectedEl.OuterHtml, _
                        True, _
                        ElementHelper.GetElementId(SelectedEl), _

@@ -111,7 +111,7 @@ Partial Class MelroliaExportForm
                     Using dlg As New FileBrowserForm(sCloudFilename, MainBrowser.Document.GetElementById(StringTable.GetString("", 60187)), imgHTMLImages, lstSaveFiles, Document, Me)
                         dlg.ShowDialog()
                         If (dlg.sReturnFileName <> String.Empty) Then
-                            If (UndoRedo IsNot Nothing) Then UndoRedo.hcj()
+                            If (UndoRedo IsNot Nothing) Then UndoRedo.MarkSaved()
                             m_sCloudFileName = dlg.sReturnFileName
                         End If
                     End Using

@@ -191,7 +191,7 @@ Partial Friend Class MelroliaExportForm
                 Dim strNewText As String = "", newTagData() As Byte = Nothing
                 Dim sNewRTB_Plain As String = "", sNewRTB_RTF As String = "", bNewUsesHTML As Boolean = False
                 Dim oldTagData() As Byte = Nothing, nOldPosition As Integer = 0
-                ApplyStyle(sTagName, CType(nTagType, ContentEvents.ChangeKind), nTagData, bRtfTag, strNewText, newTagData, sNewRTB_Plain, sNewRTB_RTF, bNewUsesHTML, oldTagData, nOldPosition)
+                ApplyStyle(sTagName, CType(nTagType, HistoryState.ChangeKind), nTagData, bRtfTag, strNewText, newTagData, sNewRTB_Plain, sNewRTB_RTF, bNewUsesHTML, oldTagData, nOldPosition)
 
                 Dim bMatchFound As Boolean = False
                 Using frmSetup As LinksDialog = New LinksDialog(Document, Me)
@@ -202,7 +202,7 @@ Partial Friend Class MelroliaExportForm
                 End Using
 
                 If bMatchFound Then
-                    ApplyStyle(ResStrings.StockPhotosTagName, ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(ResStrings.StockPhotosTagName, HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                     ResetBlockNavigation()
                     bResult = True
                 Else

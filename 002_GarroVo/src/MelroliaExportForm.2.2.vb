@@ -2,14 +2,14 @@ Partial Class MelroliaExportForm
 
     Private Sub EditHyperlink(element As HtmlElement, skipDialog As Boolean)
         Try
-            Dim mea As New ButtonElement(element)
-            If mea Is Nothing Then Exit Sub
+            Dim oButton As New ButtonElement(element)
+            If oButton Is Nothing Then Exit Sub
             Dim lnk As LinkData = Nothing
             Dim bNewWindow As Boolean = False
             If skipDialog Then
-                lnk = New LinkData() With {.Title = mea.TextTitle}
+                lnk = New LinkData() With {.Title = oButton.TextTitle}
             Else
-                Using frLin As New LinkEditorForm(mea)
+                Using frLin As New LinkEditorForm(oButton)
                     SetLightboxVisible(True, True, 0)
                     If frLin.ShowDialog(Me) = DialogResult.OK Then
                         lnk = frLin.ResultLink
@@ -19,18 +19,18 @@ Partial Class MelroliaExportForm
                 End Using
             End If
             If lnk IsNot Nothing Then
-                mea.TextTitle = lnk.Title
-                mea.Link = lnk.Url
-                mea.TargetBlank = bNewWindow
+                oButton.TextTitle = lnk.Title
+                oButton.Link = lnk.Url
+                oButton.TargetBlank = bNewWindow
                 ' Round-trip the element.
-                Dim nw As HtmlElement = MainBrowser.Document.GetElementById(mea.ElementId)
+                Dim nw As HtmlElement = MainBrowser.Document.GetElementById(oButton.ElementId)
                 If nw Is Nothing Then Exit Sub
-                ApplyStyle(StringTable.GetText("Insert/Update button", 62624), ContentEvents.ChangeKind.Button, nw.OuterHtml, False, ElementHelper.GetElementId(nw), Nothing, "", "", False, Nothing, 0)
-                If Document.UpdateButtonBar(element, mea, False) Then
+                ApplyStyle(StringTable.GetText("Insert/Update button", 62624), HistoryState.ChangeKind.Button, nw.OuterHtml, False, ElementHelper.GetElementId(nw), Nothing, "", "", False, Nothing, 0)
+                If Document.UpdateButtonBar(element, oButton, False) Then
                     ' Successful insert-or-update, and new button prepared.
-                    Dim s As String = mea.ButtonHtml
+                    Dim s As String = oButton.ButtonHtml
                     nw.OuterHtml = s
-                    ApplyStyle(StringTable.GetText("Insert/Update button", 62624), ContentEvents.ChangeKind.Button, s, True, ElementHelper.GetElementId(nw), Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.GetText("Insert/Update button", 62624), HistoryState.ChangeKind.Button, s, True, ElementHelper.GetElementId(nw), Nothing, "", "", False, Nothing, 0)
                     RefreshContentsAfterUndoStack()
                 Else
                     UndoRedo.CancelPendingStep()

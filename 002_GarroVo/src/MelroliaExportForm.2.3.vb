@@ -13,7 +13,7 @@ Partial Friend Class MelroliaExportForm
 
             '* Create a new undo step.
             Call ApplyStyle(StringTable.GetString("", 58315), _
-                            ContentEvents.ChangeKind.TextEdit, _
+                            HistoryState.ChangeKind.TextEdit, _
                             em.OuterHtml, _
                             False, _
                             ElementHelper.GetElementId(em), _
@@ -37,7 +37,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
             Call ApplyStyle(StringTable.GetString("", 58315), _
-                            ContentEvents.ChangeKind.TextEdit, _
+                            HistoryState.ChangeKind.TextEdit, _
                             em.OuterHtml, _
                             True, _
                             ElementHelper.GetElementId(em), _
@@ -102,7 +102,7 @@ FinishLine:
 
             '* Create a new undo step.
             Call ApplyStyle(StringTable.GetString("", 59737), _
-                            ContentEvents.ChangeKind.CellEdit, _
+                            HistoryState.ChangeKind.CellEdit, _
                             Cell.InnerHtml, _
                             False, _
                             Cell.Id, _
@@ -116,7 +116,7 @@ FinishLine:
             If Document.CommitCellEdit() = False Then GoTo vbError
 
             Call ApplyStyle(StringTable.GetString("", 59737), _
-                            ContentEvents.ChangeKind.CellEdit, _
+                            HistoryState.ChangeKind.CellEdit, _
                             Cell.InnerHtml, _
                             True, _
                             Cell.Id, _

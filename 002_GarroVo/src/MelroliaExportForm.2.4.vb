@@ -5,39 +5,39 @@ Partial Friend Class MelroliaExportForm
     Private m_eLibraryView As MelroliaLibraryViewEnum
     Private m_oLibraryMenuIconNormal As Image
     Private m_oLibraryMenuIconHot As Image
-    Private Function MapLibraryViewToItemKind(ByVal e As MelroliaLibraryViewEnum) As ElementTypes.ElementKind
-        Dim eReturn As ElementTypes.ElementKind = ElementTypes.ElementKind.None
+    Private Function MapLibraryViewToItemKind(ByVal e As MelroliaLibraryViewEnum) As StyleLibraryControl.ElementKind
+        Dim eReturn As StyleLibraryControl.ElementKind = StyleLibraryControl.ElementKind.None
         Try
             Select Case e
                 Case MelroliaLibraryViewEnum.Blocks
-                    eReturn = ElementTypes.ElementKind.Block
+                    eReturn = StyleLibraryControl.ElementKind.Block
                 Case MelroliaLibraryViewEnum.Images
-                    eReturn = ElementTypes.ElementKind.Image
+                    eReturn = StyleLibraryControl.ElementKind.Image
                 Case MelroliaLibraryViewEnum.Buttons
-                    eReturn = ElementTypes.ElementKind.Button
+                    eReturn = StyleLibraryControl.ElementKind.Button
                 Case MelroliaLibraryViewEnum.Texts
-                    eReturn = ElementTypes.ElementKind.Text
+                    eReturn = StyleLibraryControl.ElementKind.Text
                 Case MelroliaLibraryViewEnum.Socials
-                    eReturn = ElementTypes.ElementKind.Social
+                    eReturn = StyleLibraryControl.ElementKind.Social
             End Select
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("7pGd2MPi2Y_S-NvS4851", 63092), "", False)
         End Try
         Return eReturn
     End Function
-    Private Sub SyncLibraryViewFromItem(ByVal sender As Object, ByVal e As ElementTypes.AreaEventArgs) Handles LibrariesElements.ButtonClick
+    Private Sub SyncLibraryViewFromItem(ByVal sender As Object, ByVal e As StyleLibraryControl.AreaEventArgs) Handles LibrariesElements.ButtonClick
         Try
             Dim oType As MelroliaLibraryViewEnum = Nothing
             Select Case e.Area
-                Case ElementTypes.ElementKind.Block
+                Case StyleLibraryControl.ElementKind.Block
                     oType = MelroliaLibraryViewEnum.Blocks
-                Case ElementTypes.ElementKind.Image
+                Case StyleLibraryControl.ElementKind.Image
                     oType = MelroliaLibraryViewEnum.Images
-                Case ElementTypes.ElementKind.Button
+                Case StyleLibraryControl.ElementKind.Button
                     oType = MelroliaLibraryViewEnum.Buttons
-                Case ElementTypes.ElementKind.Text
+                Case StyleLibraryControl.ElementKind.Text
                     oType = MelroliaLibraryViewEnum.Texts
-                Case ElementTypes.ElementKind.Social
+                Case StyleLibraryControl.ElementKind.Social
                     oType = MelroliaLibraryViewEnum.Socials
             End Select
             If oType = Nothing Then Exit Sub
@@ -50,8 +50,8 @@ Partial Friend Class MelroliaExportForm
         Try
             If [Enum].IsDefined(GetType(MelroliaLibraryViewEnum), e) = False Then Exit Sub
             If m_eLibraryView = e Then Exit Sub
-            Dim oMgrLibrary As ElementTypes = LibrariesElements
-            Dim iLibraryType As ElementTypes.ElementKind = MapLibraryViewToItemKind(e)
+            Dim oMgrLibrary As StyleLibraryControl = LibrariesElements
+            Dim iLibraryType As StyleLibraryControl.ElementKind = MapLibraryViewToItemKind(e)
             oMgrLibrary.ShowTabFromType(iLibraryType)
             For Each ctl As Control In pnlLeft.Controls
                 Dim pnl As Panel = TryCast(ctl, Panel)

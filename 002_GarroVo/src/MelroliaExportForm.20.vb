@@ -216,15 +216,15 @@ Partial Friend Class MelroliaExportForm
                 Exit Sub
             End If
 
-            Dim ut As PanelItem = TryCast(pToolDown.Tag, PanelItem)
+            Dim oPanelItem As PanelItem = TryCast(pToolDown.Tag, PanelItem)
 
 
-            If ut Is Nothing Then
+            If oPanelItem Is Nothing Then
                 Exit Sub
             End If
 
             If bForceCall Then
-                ut.mnHover = CType(-1, PanelItem.PanelSelectState)
+                oPanelItem.mnHover = CType(-1, PanelItem.PanelSelectState)
             End If
 
 
@@ -249,7 +249,7 @@ Partial Friend Class MelroliaExportForm
             If bAllInActions Then
                 eHovered = PanelItem.PanelSelectState.Selected
 
-                If ut.mbAdvanced Then
+                If oPanelItem.mbAdvanced Then
                     eHovered = PanelItem.PanelSelectState.TopSelect
                 Else
                     'point is always relative to control
@@ -259,16 +259,16 @@ Partial Friend Class MelroliaExportForm
                     End If
                 End If
 
-                If ut.mnHover = eHovered Then
+                If oPanelItem.mnHover = eHovered Then
                     Exit Sub
                 End If
-                ut.mnHover = eHovered
+                oPanelItem.mnHover = eHovered
             Else
                 'are we hovering?
-                If ut.mnHover = PanelItem.PanelSelectState.UnSelected Then
+                If oPanelItem.mnHover = PanelItem.PanelSelectState.UnSelected Then
                     Exit Sub
                 End If
-                ut.mnHover = PanelItem.PanelSelectState.UnSelected
+                oPanelItem.mnHover = PanelItem.PanelSelectState.UnSelected
 
             End If
 
@@ -281,22 +281,22 @@ Partial Friend Class MelroliaExportForm
                 g.PageUnit = GraphicsUnit.Pixel
 
                 If bAllInActions Then
-                    g.Clear(ut.mcHoverSelected)
+                    g.Clear(oPanelItem.mcHoverSelected)
                 Else
-                    g.Clear(ut.mcNormal)
+                    g.Clear(oPanelItem.mcNormal)
                 End If
 
-                Dim colorSelected As Color = ut.mcNormal
-                If ut.mnHover = PanelItem.PanelSelectState.TopSelect Then
-                    colorSelected = ut.mcHoverSelected
+                Dim colorSelected As Color = oPanelItem.mcNormal
+                If oPanelItem.mnHover = PanelItem.PanelSelectState.TopSelect Then
+                    colorSelected = oPanelItem.mcHoverSelected
                 End If
                 Using brSelected As New SolidBrush(colorSelected)
                     g.FillRectangle(brSelected, New Rectangle(New Point(0, 0), New Size(pToolDown.Size.Width, pToolDown.Size.Height - nPanelHeightDesign)))
                 End Using
 
-                Dim colorBar As Color = ut.mcSecondColor
-                If (ut.mbAdvanced AndAlso bAllInActions) OrElse ut.mnHover = PanelItem.PanelSelectState.Selected Then
-                    colorBar = ut.mcHoverSelected
+                Dim colorBar As Color = oPanelItem.mcSecondColor
+                If (oPanelItem.mbAdvanced AndAlso bAllInActions) OrElse oPanelItem.mnHover = PanelItem.PanelSelectState.Selected Then
+                    colorBar = oPanelItem.mcHoverSelected
                 End If
                 Using br As New SolidBrush(colorBar)
                     g.FillRectangle(br, New Rectangle(New Point(0, pToolDown.Size.Height - nPanelHeightDesign), New Size(pToolDown.Size.Width, nPanelHeightDesign)))
@@ -305,31 +305,31 @@ Partial Friend Class MelroliaExportForm
 
                 Dim nPadding As Integer = CInt(AppUtilities.ScaleDpi(10))
                 'draw image
-                If ut.imEdit IsNot Nothing Then
+                If oPanelItem.imEdit IsNot Nothing Then
                     Dim rcImage As Rectangle = Rectangle.Empty
                     If LocaleSettings.IsRightToLeft Then
-                        rcImage = New Rectangle(pToolDown.Size.Width - nPadding - ut.imEdit.Width, CInt(AppUtilities.ScaleDpi(10)), ut.imEdit.Width, ut.imEdit.Height)
+                        rcImage = New Rectangle(pToolDown.Size.Width - nPadding - oPanelItem.imEdit.Width, CInt(AppUtilities.ScaleDpi(10)), oPanelItem.imEdit.Width, oPanelItem.imEdit.Height)
                     Else
-                        rcImage = New Rectangle(nPadding, CInt(AppUtilities.ScaleDpi(10)), ut.imEdit.Width, ut.imEdit.Height)
+                        rcImage = New Rectangle(nPadding, CInt(AppUtilities.ScaleDpi(10)), oPanelItem.imEdit.Width, oPanelItem.imEdit.Height)
                     End If
 
-                    Select Case ut.mnHover
+                    Select Case oPanelItem.mnHover
                         Case PanelItem.PanelSelectState.TopSelect
-                            g.DrawImage(ut.imSqueeze, rcImage, New Rectangle(0, 0, ut.imSqueeze.Width, ut.imSqueeze.Height), GraphicsUnit.Pixel)
+                            g.DrawImage(oPanelItem.imSqueeze, rcImage, New Rectangle(0, 0, oPanelItem.imSqueeze.Width, oPanelItem.imSqueeze.Height), GraphicsUnit.Pixel)
                         Case Else
-                            g.DrawImage(ut.imEdit, rcImage, New Rectangle(0, 0, ut.imEdit.Width, ut.imEdit.Height), GraphicsUnit.Pixel)
+                            g.DrawImage(oPanelItem.imEdit, rcImage, New Rectangle(0, 0, oPanelItem.imEdit.Width, oPanelItem.imEdit.Height), GraphicsUnit.Pixel)
                     End Select
                 End If
 
                 'draw text
                 Using sf As New StringFormat
                     Dim rcText As New Rectangle(nPadding, pToolDown.Size.Height - nPanelHeightDesign, pToolDown.Size.Width - (nPadding * 2), nPanelHeightDesign)
-                    Dim colorText As Color = ut.mcText
-                    If (bAllInActions AndAlso ut.mbAdvanced) OrElse ut.mnHover = PanelItem.PanelSelectState.Selected Then
+                    Dim colorText As Color = oPanelItem.mcText
+                    If (bAllInActions AndAlso oPanelItem.mbAdvanced) OrElse oPanelItem.mnHover = PanelItem.PanelSelectState.Selected Then
                         colorText = Color.White
                     End If
 
-                    If ut.txtData.Length > 0 Then
+                    If oPanelItem.txtData.Length > 0 Then
                         g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.ClearTypeGridFit
                         g.TextContrast = 12
                         sf.LineAlignment = StringAlignment.Center
@@ -342,12 +342,12 @@ Partial Friend Class MelroliaExportForm
                             nFontSize = 9
                         End If
                         Using f As Font = AppUtilities.CreateFont(nFontSize, FontStyle.Regular)
-                            DpiScaler.DrawText(g, CStr(ut.txtData), f, colorText, rcText, sf, System.Drawing.Text.TextRenderingHint.SystemDefault, colorBar)
+                            DpiScaler.DrawText(g, CStr(oPanelItem.txtData), f, colorText, rcText, sf, System.Drawing.Text.TextRenderingHint.SystemDefault, colorBar)
                         End Using
                     End If
 
                     'draw arrow as triangle
-                    If ut.mnHover > PanelItem.PanelSelectState.UnSelected AndAlso Not ut.mbAdvanced Then
+                    If oPanelItem.mnHover > PanelItem.PanelSelectState.UnSelected AndAlso Not oPanelItem.mbAdvanced Then
                         Using br As New SolidBrush(colorText)
                             Dim sizeTriangle As Integer = DpiScaler.Scale(6)
                             Dim p1 As Point = Point.Empty
@@ -366,7 +366,7 @@ Partial Friend Class MelroliaExportForm
                         End Using
                     End If
 
-                    If ut.txtExtraAtRight.Length <> 0 Then
+                    If oPanelItem.txtExtraAtRight.Length <> 0 Then
                         Dim rcLicense As Rectangle = New Rectangle(0, 0, pToolDown.Size.Width, pToolDown.Size.Height)
                         Dim nOffsetInPixels As Integer = DpiScaler.Scale(2)
                         rcLicense.Offset(-nOffsetInPixels, nOffsetInPixels)
@@ -379,9 +379,9 @@ Partial Friend Class MelroliaExportForm
 
                         Using fLic As Font = AppUtilities.CreateFont(9, FontStyle.Bold)
                             Dim nOffset2 As Integer = DpiScaler.Scale(1)
-                            Dim CharRangeLic() As CharacterRange = {New CharacterRange(0, ut.txtExtraAtRight.Length)}
+                            Dim CharRangeLic() As CharacterRange = {New CharacterRange(0, oPanelItem.txtExtraAtRight.Length)}
                             sf.SetMeasurableCharacterRanges(CharRangeLic)
-                            Dim srcLicenseRanges() As Region = g.MeasureCharacterRanges(ut.txtExtraAtRight, fLic, New RectangleF(Point.Empty, New Size(1000, 1000)), sf)
+                            Dim srcLicenseRanges() As Region = g.MeasureCharacterRanges(oPanelItem.txtExtraAtRight, fLic, New RectangleF(Point.Empty, New Size(1000, 1000)), sf)
                             If srcLicenseRanges.Length <> 0 Then
                                 Dim rcLicenseWidth As RectangleF = srcLicenseRanges(0).GetBounds(g)
                                 Dim sizeText As SizeF = rcLicenseWidth.Size
@@ -408,19 +408,19 @@ Partial Friend Class MelroliaExportForm
                                 srcLicenseRanges = Nothing
                             End If
                             rcLicense.X += nOffset2
-                            DpiScaler.DrawText(g, ut.txtExtraAtRight, fLic, Color.White, rcLicense, sf, System.Drawing.Text.TextRenderingHint.AntiAliasGridFit, Nothing)
+                            DpiScaler.DrawText(g, oPanelItem.txtExtraAtRight, fLic, Color.White, rcLicense, sf, System.Drawing.Text.TextRenderingHint.AntiAliasGridFit, Nothing)
                         End Using
                     End If
 
-                    If ut.imExport IsNot Nothing Then
-                        g.DrawImageUnscaled(ut.imExport, DpiScaler.Scale(76), 0)
+                    If oPanelItem.imExport IsNot Nothing Then
+                        g.DrawImageUnscaled(oPanelItem.imExport, DpiScaler.Scale(76), 0)
                     End If
                 End Using
             End Using
 
             AppUtilities.SafeDispose(pToolDown.BackgroundImage)
             pToolDown.BackgroundImage = bmp
-            pToolDown.Tag = ut
+            pToolDown.Tag = oPanelItem
         Catch ex As Exception
             AppUtilities.LogError(ex, "", "", False)
         End Try

@@ -264,7 +264,7 @@ Partial Class MelroliaExportForm
             Using frmTemplates As New TemplateSelectionForm
                 With frmTemplates
                     .Hide()
-                    m_tTemplateBackground = frmTemplates.zGetEmptyBackground()
+                    m_tTemplateBackground = frmTemplates.GetGalleryLayout()
                 End With
                 frmTemplates.Close()
             End Using
@@ -336,7 +336,7 @@ Partial Class MelroliaExportForm
         Try
             If (Not m_frmTemplates Is Nothing) Then
                 With m_frmTemplates
-                    .zReload(m_tTemplateBackground)
+                    .ReloadGallery(m_tTemplateBackground)
                 End With
             End If
 

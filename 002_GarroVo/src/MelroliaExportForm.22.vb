@@ -329,7 +329,7 @@ Partial Friend Class MelroliaExportForm
                     iDirection = -1
                     '#backup here thumb and save in m_imgTPAnimation
                     AppUtilities.SafeDispose(m_imgTPAnimation)
-                    Using imgPanelCapture As System.Drawing.Image = AppUtilities.hii(TemplatePanelHost.Handle)
+                    Using imgPanelCapture As System.Drawing.Image = AppUtilities.CaptureControl(TemplatePanelHost.Handle)
                         If imgPanelCapture IsNot Nothing Then
                             Dim iCaptureHeaderHeight As Int32 = TemplatePanelHost.RowStyles(0).Height
                             Dim iCaptureTemplateHeight As Int32 = TemplatePanelHost.RowStyles(1).Height + TemplatePanelHost.RowStyles(2).Height + TemplatePanelHost.RowStyles(3).Height

@@ -418,10 +418,10 @@ Partial Friend Class MelroliaExportForm
 
             ' ### Record the change only when something was modified.
             If bSave AndAlso (sTitle <> m_sTPLastSavedTitle OrElse sPreheader <> m_sTPLastSavedPreheader) Then
-                ApplyStyle(StringTable.GetString("", 63013), ContentEvents.ChangeKind.TitleAndPreheader, m_sTPLastSavedPreheader, False, m_sTPLastSavedTitle, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 63013), HistoryState.ChangeKind.TitleAndPreheader, m_sTPLastSavedPreheader, False, m_sTPLastSavedTitle, Nothing, "", "", False, Nothing, 0)
                 m_sTPLastSavedTitle = sTitle
                 m_sTPLastSavedPreheader = sPreheader
-                ApplyStyle(StringTable.GetString("", 63013), ContentEvents.ChangeKind.TitleAndPreheader, m_sTPLastSavedPreheader, True, m_sTPLastSavedTitle, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 63013), HistoryState.ChangeKind.TitleAndPreheader, m_sTPLastSavedPreheader, True, m_sTPLastSavedTitle, Nothing, "", "", False, Nothing, 0)
             End If
 
         Catch ex As Exception

@@ -9,10 +9,10 @@ Partial Friend Class MelroliaExportForm
             .PbPreheaderDesktopPreview.Image = .m_tPreheaderPreviewIcons.DesktopActive
             .PbPreheaderMobilePreview.Image = .m_tPreheaderPreviewIcons.MobileInactive
             .PbPreheaderDesktopPreview.ForeColor = Color.White
-            .PbPreheaderMobilePreview.ForeColor = AppUtilities.lfc
+            .PbPreheaderMobilePreview.ForeColor = AppUtilities.InactiveSwitchTextColor
           Case Else
             .PbPreheaderDesktopPreview.Image = .m_tPreheaderPreviewIcons.DesktopInactive
-            .PbPreheaderDesktopPreview.ForeColor = AppUtilities.lfc
+            .PbPreheaderDesktopPreview.ForeColor = AppUtilities.InactiveSwitchTextColor
             .PbPreheaderMobilePreview.ForeColor = Color.White
             Select Case .m_ePreheaderPreviewMobile
               Case MobileOrientation.Horizontal
@@ -219,9 +219,9 @@ Partial Friend Class MelroliaExportForm
                   End If
                   partDate = String.Empty
                   If datePartIndex = 0 AndAlso m_dtPreheaderDateTime.Date = Now.Date Then
-                    partDate = m_dtPreheaderDateTime.ToString(My.Application.htv.DateTimeFormat.ShortTimePattern)
+                    partDate = m_dtPreheaderDateTime.ToString(My.Application.StartupCulture.DateTimeFormat.ShortTimePattern)
                   Else
-                    partDate = m_dtPreheaderDateTime.AddDays(-datePartIndex).Date.ToString(My.Application.htv.DateTimeFormat.ShortDatePattern)
+                    partDate = m_dtPreheaderDateTime.AddDays(-datePartIndex).Date.ToString(My.Application.StartupCulture.DateTimeFormat.ShortDatePattern)
                   End If
                   g.DrawString(partDate, Me.Font, Brushes.Black, zoneRect, sf)
                 Next

@@ -203,9 +203,9 @@ Partial Friend Class MelroliaExportForm
 #End Region
 
 #Region "Undo/Redo functionality"
-    Private WithEvents UndoRedo As ExportJob
+    Private WithEvents UndoRedo As UndoHistory
 
-    Private Sub ApplyStyle(sHtml As String, eEdit As ContentEvents.ChangeKind, oFocus As Object, bAddToUndoStack As Boolean, Optional sElementId As String = "", Optional bSavedImage As Byte() = Nothing, Optional sStyleName As String = "", Optional sStyleNameCurrent As String = "", Optional bStyleNameIsMasterButton As Boolean = False, Optional oThumbnailMenuBytes As Byte() = Nothing, Optional iInitialWidth As Integer = 0)
+    Private Sub ApplyStyle(sHtml As String, eEdit As HistoryState.ChangeKind, oFocus As Object, bAddToUndoStack As Boolean, Optional sElementId As String = "", Optional bSavedImage As Byte() = Nothing, Optional sStyleName As String = "", Optional sStyleNameCurrent As String = "", Optional bStyleNameIsMasterButton As Boolean = False, Optional oThumbnailMenuBytes As Byte() = Nothing, Optional iInitialWidth As Integer = 0)
         Dim iScrollLeft As Integer = MainBrowser.Document.GetElementsByTagName(StringTable.GetString("", 61124))(0).ScrollLeft
         Dim iScrollTop As Integer = MainBrowser.Document.GetElementsByTagName(StringTable.GetString("", 61124))(0).ScrollTop
         Dim iZoomLevel As Integer = Document.ZoomLevel
@@ -284,7 +284,7 @@ Partial Friend Class MelroliaExportForm
         PerformRedo()
     End Sub
 
-    Private Sub RestoreEditorState(tEvent As ContentEvents)
+    Private Sub RestoreEditorState(tEvent As HistoryState)
         Try
             ToolbarTimer.Enabled = False
             If tEvent.ElementId = String.Empty Then
@@ -322,7 +322,7 @@ Partial Friend Class MelroliaExportForm
 
             Document.SelectedCellId = tEvent.SelectedCellId
 
-            Dim eEdit As ContentEvents.ChangeKind = tEvent.Kind
+            Dim eEdit As HistoryState.ChangeKind = tEvent.Kind
             Me.m_bHoldSelectionUpdate = True
             SetZoomLevel(tEvent.ZoomLevel, False)
             If MainBrowser.Document.GetElementsByTagName(StringTable.GetString("", 61124))(0).ScrollLeft <> tEvent.ScrollLeft Then MainBrowser.Document.GetElementsByTagName(StringTable.GetString("", 61124))(0).ScrollLeft = tEvent.ScrollLeft

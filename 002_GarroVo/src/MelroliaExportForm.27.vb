@@ -24,7 +24,7 @@ Partial Friend Class MelroliaExportForm
     ''' <summary>
     ''' Processes responses from the plugin MelroliaExport
     ''' </summary>
-    Private Sub UpdateElementMarkup(e As ContentEvents)
+    Private Sub UpdateElementMarkup(e As HistoryState)
         Try
             If Document Is Nothing Then Exit Sub
             If e Is Nothing Then Exit Sub
@@ -42,20 +42,20 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.LogError(ex, StringTable.GetString("", 60218), "", False)
         End Try
     End Sub
-    Private Sub ApplySocialStyle(e As ContentEvents)
+    Private Sub ApplySocialStyle(e As HistoryState)
         Try
             If Document Is Nothing Then Exit Try
             If e Is Nothing Then Exit Try
-            If e.ContentType <> ContentEvents.ChangeKind.SocialStyle Then Exit Try
+            If e.ContentType <> HistoryState.ChangeKind.SocialStyle Then Exit Try
             Dim conteElement = MainBrowser.Document.GetElementById(e.ElementId)
             If conteElement Is Nothing Then Exit Try
-            Dim erg As New ContentTransform(conteElement)
-            If erg Is Nothing Then Exit Try
+            Dim oSocial As New ContentTransform(conteElement)
+            If oSocial Is Nothing Then Exit Try
             m_bHoldSelectionUpdate = True
             ToolbarTimer.Enabled = False
-            erg.Style.SocialList = e.ControlId
-            Document.ApplyList(conteElement, erg)
-            conteElement.InnerHtml = erg.ListXhtml
+            oSocial.Style.SocialList = e.ControlId
+            Document.ApplyList(conteElement, oSocial)
+            conteElement.InnerHtml = oSocial.ListXhtml
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 59450), "", False)
         End Try
@@ -65,11 +65,11 @@ Partial Friend Class MelroliaExportForm
     ''' <summary>
     ''' Processes responses from the plugin MelroliaExport
     ''' </summary>
-    Private Sub FocusParagraphRtl(e As ContentEvents)
+    Private Sub FocusParagraphRtl(e As HistoryState)
         Try
             If Document Is Nothing Then Exit Sub
             If e Is Nothing Then Exit Sub
-            If e.ContentType <> ContentEvents.ChangeKind.ParagraphRTL Then Exit Sub
+            If e.ContentType <> HistoryState.ChangeKind.ParagraphRTL Then Exit Sub
             Dim er = MainBrowser.Document.GetElementById(e.ElementId)
             If er Is Nothing Then Exit Sub
             er.Focus()
@@ -82,21 +82,21 @@ Partial Friend Class MelroliaExportForm
     ''' <summary>
     ''' Processes responses from the plugin MelroliaExport
     ''' </summary>
-    Private Sub ApplyBodyRtl(e As ContentEvents)
+    Private Sub ApplyBodyRtl(e As HistoryState)
         Try
             If Document Is Nothing Then Exit Sub
             If e Is Nothing Then Exit Sub
-            If e.ContentType <> ContentEvents.ChangeKind.BodyRTL Then Exit Sub
+            If e.ContentType <> HistoryState.ChangeKind.BodyRTL Then Exit Sub
             Document.BodyRtl = (e.Position <> 0)
         Catch Ex As Exception
             AppUtilities.LogError(Ex, StringTable.GetString("", 62696), "", False)
         End Try
     End Sub
-    Private Sub ApplyCellStyle(e As ContentEvents)
+    Private Sub ApplyCellStyle(e As HistoryState)
         Try
             If Document Is Nothing Then Exit Sub
             If e Is Nothing Then Exit Sub
-            If e.ContentType <> ContentEvents.ChangeKind.CellStyle Then Exit Sub
+            If e.ContentType <> HistoryState.ChangeKind.CellStyle Then Exit Sub
             If e.ElementId = String.Empty Then Exit Sub
             Dim c As String = e.ControlId
             If c = String.Empty Then Exit Sub
@@ -112,11 +112,11 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.LogError(Ex, StringTable.GetString("", 60345), "", False)
         End Try
     End Sub
-    Private Sub ApplyCellLock(e As ContentEvents)
+    Private Sub ApplyCellLock(e As HistoryState)
         Try
             If Document Is Nothing Then Exit Sub
             If e Is Nothing Then Exit Sub
-            If e.ContentType <> ContentEvents.ChangeKind.CellLockStyle Then Exit Sub
+            If e.ContentType <> HistoryState.ChangeKind.CellLockStyle Then Exit Sub
             If e.ElementId = String.Empty Then Exit Sub
             Dim LockStyle As Boolean = e.Position <> 0
             Dim tables = MainBrowser.Document.All(e.ElementId)
@@ -182,13 +182,13 @@ Partial Friend Class MelroliaExportForm
                             m_iLoadingProgressTotal = 0
                             LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 62758))
                             LoadingIndicator.Visible = True
-                            ApplyStyle(StringTable.GetString("", 60489), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 60489), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
                             If Document.mBlockAddMaintainWidthResize(Me, e) = True Then
 
                                 LoadingIndicator.Text = StringFormatter.Format(StringTable.GetString("", 60555))
                                 LoadingIndicator.Refresh()
                                 Document.RefreshLayout(True)
-                                ApplyStyle(StringTable.GetString("", 60489), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                                ApplyStyle(StringTable.GetString("", 60489), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                             Else
                                 UndoRedo.CancelPendingStep()
                             End If

@@ -41,7 +41,7 @@ Partial Friend Class MelroliaExportForm
             End Select
 
             Call Me.ApplyStyle(EmojiText, _
-                               ContentEvents.ChangeKind.TextEdit, _
+                               HistoryState.ChangeKind.TextEdit, _
                                CurrentTable.OuterHtml, _
                                False, _
                                ElementHelper.GetElementId(CurrentTable), _
@@ -69,7 +69,7 @@ Partial Friend Class MelroliaExportForm
                 '* Save the undo data.
                 '******************************************
                 Me.ApplyStyle(EmojiText, _
-                              ContentEvents.ChangeKind.TextEdit, _
+                              HistoryState.ChangeKind.TextEdit, _
                               CurrentTable.OuterHtml, _
                               True, _
                               ElementHelper.GetElementId(CurrentTable), _

@@ -21,7 +21,7 @@ Partial Friend Class MelroliaExportForm
         m_sLastTextContextWord = String.Empty
 
         ' Show spell checking menus
-        If My.Application.hua IsNot Nothing Then
+        If My.Application.SpellCheck IsNot Nothing Then
             Try
                 ' Initialize word to use for suggestions and errors
                 m_sLastTextContextWord = Document.GetWordAt(e)
@@ -33,10 +33,10 @@ Partial Friend Class MelroliaExportForm
                 Dim bHasErrors As Boolean = False
                 Dim bHasSuggestions As Boolean = False
                 If m_sLastTextContextWord.Length > 0 Then
-                    alRet = My.Application.hua.GetErrors(m_sLastTextContextWord)
+                    alRet = My.Application.SpellCheck.GetErrors(m_sLastTextContextWord)
                     bHasErrors = (alRet IsNot Nothing AndAlso alRet.Count > 0)
 
-                    alSugs = My.Application.hua.GetSuggestions(m_sLastTextContextWord)
+                    alSugs = My.Application.SpellCheck.GetSuggestions(m_sLastTextContextWord)
                     bHasSuggestions = (alSugs IsNot Nothing AndAlso alSugs.Count > 0)
                 End If
 
@@ -104,8 +104,8 @@ Partial Friend Class MelroliaExportForm
                 Dim alLanguages As List(Of String) = Nothing
                 Dim sCurrentLanguage As String = ""
 
-                alLanguages = My.Application.hua.SupportedLanguages
-                sCurrentLanguage = My.Application.hua.LanguageTag
+                alLanguages = My.Application.SpellCheck.SupportedLanguages
+                sCurrentLanguage = My.Application.SpellCheck.LanguageTag
 
                 If alLanguages IsNot Nothing AndAlso alLanguages.Count > 0 Then
                     If bAdded Then AddMenuSeparator(Nothing)
@@ -208,23 +208,23 @@ Partial Friend Class MelroliaExportForm
 
             Static bColorImagesSet As Boolean = False
             If bColorImagesSet = False Then
-                ContextMenuTextColor.fiw(AppUtilities.RenderMenuIcon(My.Resources.iom, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F), StringFormatter.Format("", New String() {}))
+                ContextMenuTextColor.SetPickerButton(AppUtilities.RenderMenuIcon(My.Resources.iom, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F), StringFormatter.Format("", New String() {}))
             End If
 
             tsmiFont = AddSubMenuItem(" Font Color", My.Resources.ion, True)
             AddHandler tsmiFont.DropDownOpening, AddressOf OnDropDownOpening
             AddHandler tsmiFont.DropDownOpened, AddressOf OnDropDownOpened
-            ContextMenuTextColor.kno = m_oLastTextForeColor
+            ContextMenuTextColor.ShownColor = m_oLastTextForeColor
             AddColorSwatchToMenu(tsmiFont, ContextMenuTextColor)
 
             If bColorImagesSet = False Then
-                ContextMenuTextBackColor.fiw(AppUtilities.RenderMenuIcon(My.Resources.iom, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F), StringFormatter.Format("", New String() {}))
+                ContextMenuTextBackColor.SetPickerButton(AppUtilities.RenderMenuIcon(My.Resources.iom, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F), StringFormatter.Format("", New String() {}))
             End If
 
             tsmiFont = AddSubMenuItem(" Background Color", My.Resources.ioj, True)
             AddHandler tsmiFont.DropDownOpening, AddressOf OnDropDownOpening
             AddHandler tsmiFont.DropDownOpened, AddressOf OnDropDownOpened
-            ContextMenuTextBackColor.kno = m_oLastTextBackColor
+            ContextMenuTextBackColor.ShownColor = m_oLastTextBackColor
             AddColorSwatchToMenu(tsmiFont, ContextMenuTextBackColor)
 
             ' Split line formating
@@ -242,7 +242,7 @@ Partial Friend Class MelroliaExportForm
             tMenuitem = AddMenuItem("", My.Resources.iox, 13, True, Nothing, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
             Dim oLink As LinkData = Document.CurrentLink
-            Dim bHasLink As Boolean = oLink IsNot Nothing AndAlso oLink.laj.Length > 0
+            Dim bHasLink As Boolean = oLink IsNot Nothing AndAlso oLink.Href.Length > 0
             tMenuitem = AddMenuItem("", My.Resources.ipj, 36, bHasLink, Nothing, False, False)
             AddHandler tMenuitem.Click, AddressOf OnMenuItemClick3
 

@@ -91,7 +91,7 @@ Partial Friend Class MelroliaExportForm
                 SetupWebClient = New WebClient
                 SetupWebClient.Proxy = AppUtilities.DefaultProxy
 
-                m_sSetupTempFile = AppUtilities.hle(StringTable.htk("", 57622))
+                m_sSetupTempFile = AppUtilities.GetTempFilePath(StringTable.htk("", 57622))
                 m_iSetupProgress = 0
                 m_iSetupTotBytes = 0
                 m_iSetupBytesReceived = 0
@@ -244,7 +244,7 @@ Partial Friend Class MelroliaExportForm
                 rc.Height = rc.Height - AppUtilities.ScaleDpi(2)
 
                 Using ft As Font = AppUtilities.CreateFont(8, FontStyle.Regular)
-                    DpiScaler.DrawText(e.Graphics, strPercent, ft, AppUtilities.leo, rc, sf, TextRenderingHint.SystemDefault, Nothing)
+                    DpiScaler.DrawText(e.Graphics, strPercent, ft, AppUtilities.DarkTextColor, rc, sf, TextRenderingHint.SystemDefault, Nothing)
                 End Using
             End Using
 
@@ -280,7 +280,7 @@ Partial Friend Class MelroliaExportForm
             'Draw filled part
             If iEndPixelPos1 > iStartPixelPos1 Then
                 Dim rcLine1 As Rectangle = New Rectangle(iStartPixelPos1, iDarkLineTop, iEndPixelPos1 - iStartPixelPos1, iDarkLineBottom - iDarkLineTop)
-                Using br As SolidBrush = New SolidBrush(AppUtilities.leo)
+                Using br As SolidBrush = New SolidBrush(AppUtilities.DarkTextColor)
                     e.Graphics.FillRectangle(br, rcLine1)
                 End Using
             End If
@@ -289,7 +289,7 @@ Partial Friend Class MelroliaExportForm
             'Draw part 2 (empty) only if part 1 (filled) does not show the entire progress bar
             If iEndPixelPos2 > iStartPixelPos2 Then
                 Dim rcLine2 As Rectangle = New Rectangle(iStartPixelPos2, iDarkLineTop, iEndPixelPos2 - iStartPixelPos2, iDarkLineBottom - iDarkLineTop)
-                Using br As SolidBrush = New SolidBrush(AppUtilities.lew)
+                Using br As SolidBrush = New SolidBrush(AppUtilities.LightGrayColor)
                     e.Graphics.FillRectangle(br, rcLine2)
                 End Using
             End If

@@ -71,7 +71,7 @@ Partial Friend Class MelroliaExportForm
         LoadEditorTemplate()
         FieldsBrowser.ObjectForScripting = m_ofsTPNotifications
 
-        UndoRedo = New ExportJob(Me)
+        UndoRedo = New UndoHistory(Me)
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.initializingengine,,", New String() {}), False)
 
@@ -323,7 +323,7 @@ Partial Friend Class MelroliaExportForm
             .DropDown.BackColor = AppUtilities.TOOL_INTERFACE_COLOUR
         End With
         tspUndo.BackColor = Me.BackColor
-        BlockDragHandler = New DragEffects
+        BlockDragHandler = New DragHandleForm
         BlockDragHandler.Hide()
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.hintsenginewhichmaydelaystartup,,", New String() {}), False)
@@ -407,9 +407,9 @@ Partial Friend Class MelroliaExportForm
         End If
 
         MainToolTip.OwnerDraw = True
-        LibrariesElements.kjb = ElementTypes.HeaderKind.Library
-        StylesElements.kjb = ElementTypes.HeaderKind.Style
-        jai.kjb = ElementTypes.HeaderKind.Selector
+        LibrariesElements.HeaderType = StyleLibraryControl.HeaderKind.Library
+        StylesElements.HeaderType = StyleLibraryControl.HeaderKind.Style
+        jai.HeaderType = StyleLibraryControl.HeaderKind.Selector
 
         My.Application.SetLoadingStatus(StringFormatter.Format("loading.templatewizardinterface,,", New String() {}), False)
 

@@ -48,9 +48,9 @@ Partial Friend Class MelroliaExportForm
             If lsDocs.Count <> 0 Then
                 Dim MyRecents As New JumpListCustomCategory(StringFormatter.Format(StringTable.GetText("", 58786)))
                 For Each ls As String In lsDocs
-                    Dim ile As IO.FileInfo = New IO.FileInfo(ls)
-                    Dim jli As New JumpListLink(sIconPath, ile.Name) With {.IconReference = New IconReference(sIconPath, 0), .Arguments = ls}
-                    MyRecents.AddJumpListItems(jli)
+                    Dim oFileInfo As IO.FileInfo = New IO.FileInfo(ls)
+                    Dim oLink As New JumpListLink(sIconPath, oFileInfo.Name) With {.IconReference = New IconReference(sIconPath, 0), .Arguments = ls}
+                    MyRecents.AddJumpListItems(oLink)
                 Next
                 jumplist1.AddCustomCategories(MyRecents)
             End If

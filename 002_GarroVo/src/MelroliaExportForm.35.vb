@@ -15,7 +15,7 @@ Partial Friend Class MelroliaExportForm
             If Document IsNot Nothing Then
                 Document.Close()
             End If
-            LibrariesElements.kjc = ElementTypes.ElementKind.None
+            LibrariesElements.SelectorKind = StyleLibraryControl.ElementKind.None
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.GetString("", 61192), "", False)
         End Try
@@ -251,20 +251,20 @@ Partial Friend Class MelroliaExportForm
             If Document Is Nothing Then
                 Return
             End If
-            Dim kind As ElementTypes.ElementKind = ElementTypes.ElementKind.None
+            Dim kind As StyleLibraryControl.ElementKind = StyleLibraryControl.ElementKind.None
             Dim topPadding, labelMargin, panelPadding As Integer
             Dim toolbar As CustomToolStrip
             Select Case True
                 Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 58975))
-                    kind = ElementTypes.ElementKind.Image
+                    kind = StyleLibraryControl.ElementKind.Image
                 Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 58231))
-                    kind = ElementTypes.ElementKind.Button
+                    kind = StyleLibraryControl.ElementKind.Button
                 Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 62476))
-                    kind = ElementTypes.ElementKind.Social
+                    kind = StyleLibraryControl.ElementKind.Social
                 Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 60292))
-                    kind = ElementTypes.ElementKind.Cell
+                    kind = StyleLibraryControl.ElementKind.Cell
                 Case Document.SelectedElementId.StartsWith(StringTable.GetString("", 62052))
-                    kind = ElementTypes.ElementKind.Block
+                    kind = StyleLibraryControl.ElementKind.Block
                 Case Else
                     If MainBrowser.Document Is Nothing Then
                         Return
@@ -286,7 +286,7 @@ Partial Friend Class MelroliaExportForm
                         If StringFormatter.Normalize(String.Empty & element.GetAttribute(StringTable.GetString("", 60684))) = StringTable.GetString("", 62509) Then
                             Dim domDocument As mshtml.IHTMLDocument2 = CType(MainBrowser.Document.DomDocument, mshtml.IHTMLDocument2)
                             If domDocument IsNot Nothing AndAlso domDocument.selection IsNot Nothing AndAlso TypeOf domDocument.selection Is mshtml.IHTMLSelectionObject2 Then
-                                kind = ElementTypes.ElementKind.Text
+                                kind = StyleLibraryControl.ElementKind.Text
                                 Exit Do
                             End If
                         Else
@@ -329,18 +329,18 @@ Partial Friend Class MelroliaExportForm
             End If
             toolbar = Nothing
             Select Case kind
-                Case ElementTypes.ElementKind.Text
+                Case StyleLibraryControl.ElementKind.Text
                     toolbar = TextPanel
                     toolbar.Margin = New Padding(DpiScaler.Scale(3), 0, 0, 0)
-                Case ElementTypes.ElementKind.Image
+                Case StyleLibraryControl.ElementKind.Image
                     toolbar = ToolPanel1
-                Case ElementTypes.ElementKind.Button
+                Case StyleLibraryControl.ElementKind.Button
                     toolbar = ToolPanel2
-                Case ElementTypes.ElementKind.Social
+                Case StyleLibraryControl.ElementKind.Social
                     toolbar = ToolPanel3
-                Case ElementTypes.ElementKind.Cell
+                Case StyleLibraryControl.ElementKind.Cell
                     toolbar = ToolPanel4
-                Case ElementTypes.ElementKind.Block
+                Case StyleLibraryControl.ElementKind.Block
                     toolbar = BlockPanel
                     UpdateBlockStyleVisibility()
             End Select

@@ -57,15 +57,15 @@ Partial Friend Class MelroliaExportForm
                         Return
                     End If
                     '
-                    Dim sOuterHtml As String = tColumn.kzt
+                    Dim sOuterHtml As String = tColumn.OuterHtml
                     tImageRect.OuterHtml = sOuterHtml
                     '
                     Dim composits() As Byte = Nothing
                     If String.Empty & oElem.GetAttribute(StringTable.htk("", 63012)) <> String.Empty Then
-                        composits = Document.Composits.iqu
+                        composits = Document.Composits.SnapshotData
                     End If
                     '
-                    ApplyStyle(StringTable.htk("", 57375), ContentEvents.ChangeKind.ImageEdit, sOuterHtml, True, sImageRectElementId, composits, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.htk("", 57375), HistoryState.ChangeKind.ImageEdit, sOuterHtml, True, sImageRectElementId, composits, "", "", False, Nothing, 0)
                 End If
             End If
             Document.ClearSelection()
@@ -85,7 +85,7 @@ Partial Friend Class MelroliaExportForm
                 End If
                 .sMaskFile = String.Empty
             End With
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
         End Try
     End Sub
 
@@ -100,32 +100,32 @@ Partial Friend Class MelroliaExportForm
                         Dim tColumn As HtmlBlock = Document.GetContainingBlock(m_sLastResizedColumn)
                         Select Case m_eLastResizedImageType
                             Case StyleModel.CompositeMode.None
-                                ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.kso, False, tColumn.Id, Nothing, "", "", False, Nothing, 0)
+                                ApplyStyle(StringTable.htk("", 63589), HistoryState.ChangeKind.ResizeColumn, tColumn.CellWidths, False, tColumn.Id, Nothing, "", "", False, Nothing, 0)
                             Case StyleModel.CompositeMode.PlainImagesOnly
-                                ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.ksk, False, tColumn.Id, Nothing, "", "", False, Nothing, 0)
+                                ApplyStyle(StringTable.htk("", 63589), HistoryState.ChangeKind.ResizeColumn, tColumn.Snapshot, False, tColumn.Id, Nothing, "", "", False, Nothing, 0)
                             Case StyleModel.CompositeMode.IncludeComposits
-                                ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.ksk, False, tColumn.Id, Document.Composits.iqu, "", "", False, Nothing, 0)
+                                ApplyStyle(StringTable.htk("", 63589), HistoryState.ChangeKind.ResizeColumn, tColumn.Snapshot, False, tColumn.Id, Document.Composits.SnapshotData, "", "", False, Nothing, 0)
                         End Select
                 End Select
                 Select Case Document.EndPagePartResize()
                     Case StyleModel.ResizePart.None
-                        UndoRedo.hdb()
+                        UndoRedo.DropPendingStep()
 
                     Case StyleModel.ResizePart.Column
                         Dim tColumn As HtmlBlock = Document.GetContainingBlock(m_sLastResizedColumn)
                         Select Case m_eLastResizedImageType
                             Case StyleModel.CompositeMode.None
-                                ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.kso, True, tColumn.Id, Nothing, "", "", False, Nothing, 0)
+                                ApplyStyle(StringTable.htk("", 63589), HistoryState.ChangeKind.ResizeColumn, tColumn.CellWidths, True, tColumn.Id, Nothing, "", "", False, Nothing, 0)
                             Case StyleModel.CompositeMode.PlainImagesOnly
-                                ApplyStyle(StringTable.htk("", 63589), ContentEvents.ChangeKind.ResizeColumn, tColumn.ksk, True, tColumn.Id, Nothing, "", "", False, Nothing, 0)
+                                ApplyStyle(StringTable.htk("", 63589), HistoryState.ChangeKind.ResizeColumn, tColumn.Snapshot, True, tColumn.Id, Nothing, "", "", False, Nothing, 0)
                             Case StyleModel.CompositeMode.IncludeComposits
-                                ApplyStyle(StringTable.htk("", 59819), ContentEvents.ChangeKind.ResizeColumn, tColumn.ksk, True, tColumn.Id, Document.Composits.iqu, "", "", False, Nothing, 0)
+                                ApplyStyle(StringTable.htk("", 59819), HistoryState.ChangeKind.ResizeColumn, tColumn.Snapshot, True, tColumn.Id, Document.Composits.SnapshotData, "", "", False, Nothing, 0)
                         End Select
                     Case StyleModel.ResizePart.TopMargin
-                        ApplyStyle(StringTable.htk("", 63509), ContentEvents.ChangeKind.ResizeTop, Document.ResizedTopMargin, True, "", Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.htk("", 63509), HistoryState.ChangeKind.ResizeTop, Document.ResizedTopMargin, True, "", Nothing, "", "", False, Nothing, 0)
                     Case StyleModel.ResizePart.Row
                         Dim tStyle As mshtml.IHTMLElement = TryCast(MainBrowser.Document.GetElementById(m_sLastResizedRow).DomElement, mshtml.IHTMLElement)
-                        ApplyStyle(StringTable.htk("", 61991), ContentEvents.ChangeKind.ResizeRow, CInt(Val(tStyle.style.height)), True, m_sLastResizedRow, Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.htk("", 61991), HistoryState.ChangeKind.ResizeRow, CInt(Val(tStyle.style.height)), True, m_sLastResizedRow, Nothing, "", "", False, Nothing, 0)
                 End Select
             ElseIf Document.IsImageResizing Then
                 Document.SetDragCursor(StyleModel.DragKind.Wait)
@@ -135,9 +135,9 @@ Partial Friend Class MelroliaExportForm
                         Dim oImageElement As HtmlElement = MainBrowser.Document.All(m_sLastResizedImage)
                         Dim tImage As HtmlBlock = Document.GetContainingBlock(m_sLastResizedImage)
                         If String.Empty & oImageElement.GetAttribute(StringTable.htk("", 63012)) = String.Empty Then
-                            ApplyStyle(StringTable.htk("", 62907), ContentEvents.ChangeKind.ResizeImage, tImage.ksk, True, tImage.Id, Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(StringTable.htk("", 62907), HistoryState.ChangeKind.ResizeImage, tImage.Snapshot, True, tImage.Id, Nothing, "", "", False, Nothing, 0)
                         Else
-                            ApplyStyle(StringTable.htk("", 62907), ContentEvents.ChangeKind.ResizeImage, tImage.ksk, True, tImage.Id, Document.Composits.iqu, "", "", False, Nothing, 0)
+                            ApplyStyle(StringTable.htk("", 62907), HistoryState.ChangeKind.ResizeImage, tImage.Snapshot, True, tImage.Id, Document.Composits.SnapshotData, "", "", False, Nothing, 0)
                         End If
                         Document.RebuildContainingBlock(tImage.Id)
                     End If
@@ -152,7 +152,7 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.LogError(ex, StringTable.htk("", 63689), "", False)
         End Try
         bResizeUpdate = False
-        UndoRedo.hdb()
+        UndoRedo.DropPendingStep()
     End Sub
 
 #Region "Events"

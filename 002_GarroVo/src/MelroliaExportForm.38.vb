@@ -40,7 +40,7 @@ Partial Friend Class MelroliaExportForm
 			If String.Empty & oImageRectElement.GetAttribute(StringTable.GetString("", 63012)) <> String.Empty Then
 				bImgRectSrcImage = Document.Composits.baUndoSrcImage
 			End If
-			ApplyStyle(StringTable.GetString("", 57375), ContentEvents.ChangeKind.ImageEdit, oImageElement.OuterHtml, False, oImageElement.Id, bImgRectSrcImage, "", "", False, Nothing, 0)
+			ApplyStyle(StringTable.GetString("", 57375), HistoryState.ChangeKind.ImageEdit, oImageElement.OuterHtml, False, oImageElement.Id, bImgRectSrcImage, "", "", False, Nothing, 0)
 
 			Dim sError As String = String.Empty
 			Dim eResult As StyleModel.ImageRectResult = Document.StartImageRect(Me.m_tImageRectInfo, sError)

@@ -281,12 +281,12 @@ Partial Friend Class MelroliaExportForm
                 If Not eTarget Is Nothing Then
 
                     m_sLastResizedImage = sImageId
-                    Dim jhg As HtmlBlock = Me.Document.GetBlockEntry(m_sLastResizedImage)
+                    Dim oImageBlock As HtmlBlock = Me.Document.GetBlockEntry(m_sLastResizedImage)
                     If ((String.Empty & eTarget.GetAttribute(StringTable.GetString("", 63012))) = String.Empty) Then
                         Me.ApplyStyle(
                             StringTable.GetString("", 62907), _
-                            ContentEvents.ChangeKind.ResizeImage, _
-                            CType(jhg.ImageSize, Object), _
+                            HistoryState.ChangeKind.ResizeImage, _
+                            CType(oImageBlock.ImageSize, Object), _
                             False, _
                             eTarget.Id, _
                             Nothing, _
@@ -298,8 +298,8 @@ Partial Friend Class MelroliaExportForm
                     Else
                         Me.ApplyStyle(
                             StringTable.GetString("", 62907), _
-                             ContentEvents.ChangeKind.ResizeImage, _
-                             CType(jhg.ImageSize, Object), _
+                             HistoryState.ChangeKind.ResizeImage, _
+                             CType(oImageBlock.ImageSize, Object), _
                              False, _
                              eTarget.Id, _
                              Document.Composits.ImageData, _
@@ -357,7 +357,7 @@ Partial Friend Class MelroliaExportForm
                     Case StyleModel.ResizePart.TopMargin
                         Me.ApplyStyle(
                             StringTable.GetString("", 63509), _
-                            ContentEvents.ChangeKind.ResizeTop, _
+                            HistoryState.ChangeKind.ResizeTop, _
                             CType(Me.Document.TopMargin, Object), _
                             False, _
                             String.Empty, _
@@ -370,13 +370,13 @@ Partial Friend Class MelroliaExportForm
 
                     Case StyleModel.ResizePart.Row
                         m_sLastResizedRow = eClicked.Id.Replace(StringTable.GetString("", 59364), String.Empty)
-                        Dim ieh As IHTMLElement = TryCast( _
+                        Dim oRowElement As IHTMLElement = TryCast( _
                             MainBrowser.Document.GetElementById(m_sLastResizedRow).DomElement, _
                         IHTMLElement)
 
 
 
-                        Me.ApplyStyle(StringTable.GetString("", 61991), ContentEvents.ChangeKind.ResizeRow, CType(CInt(Val(ieh.style.height)), Object), False, m_sLastResizedRow, Nothing, "", "", False, Nothing, 0)
+                        Me.ApplyStyle(StringTable.GetString("", 61991), HistoryState.ChangeKind.ResizeRow, CType(CInt(Val(oRowElement.style.height)), Object), False, m_sLastResizedRow, Nothing, "", "", False, Nothing, 0)
 
                 End Select
 

@@ -49,7 +49,7 @@ Partial Class MelroliaExportForm
 	Friend WithEvents MenuExtraPanel2 As MenuPanel
 	Friend WithEvents tlpLibraries As TableLayoutPanel
 	Friend WithEvents LibrariesInfoLabel As Label
-	Friend WithEvents LibrariesElements As ElementTypes
+	Friend WithEvents LibrariesElements As StyleLibraryControl
 	Friend WithEvents TemplatePanelHost As FocusScrollTableLayoutPanel
 	Friend WithEvents tlpTPFields As FocusScrollTableLayoutPanel
 	Friend WithEvents lblTPTitle As Label
@@ -116,13 +116,13 @@ Partial Class MelroliaExportForm
 	Friend WithEvents LibrariesHeaderPicture As PictureBox
 	Friend WithEvents RightLayout As TableLayoutPanel
 	Friend WithEvents pnlStyles As MenuPanel
-	Friend WithEvents jai As ElementTypes
+	Friend WithEvents jai As StyleLibraryControl
 	Friend WithEvents PageBackColorCombo As ColorPalettePicker
 	Friend WithEvents tlpStyles As TableLayoutPanel
 	Friend WithEvents StyleBackColorLabel As Label
 	Friend WithEvents StyleExpandLabel As Label
 	Friend WithEvents StylePaletteLabel As Label
-	Friend WithEvents StylesElements As ElementTypes
+	Friend WithEvents StylesElements As StyleLibraryControl
 	Friend WithEvents tlpStyleSave As TableLayoutPanel
 	Friend WithEvents SavePagePicture As PictureBox
 	Friend WithEvents DeletePagePicture As PictureBox
@@ -415,7 +415,7 @@ Partial Class MelroliaExportForm
 		Me.MenuExtraPanel2 = New MenuPanel()
 		Me.tlpLibraries = New System.Windows.Forms.TableLayoutPanel()
 		Me.LibrariesInfoLabel = New System.Windows.Forms.Label()
-		Me.LibrariesElements = New ElementTypes()
+		Me.LibrariesElements = New StyleLibraryControl()
 		Me.TemplatePanelHost = New FocusScrollTableLayoutPanel()
 		Me.tlpTPFields = New FocusScrollTableLayoutPanel()
 		Me.lblTPTitle = New System.Windows.Forms.Label()
@@ -482,13 +482,13 @@ Partial Class MelroliaExportForm
 		Me.LibrariesHeaderPicture = New System.Windows.Forms.PictureBox()
 		Me.RightLayout = New System.Windows.Forms.TableLayoutPanel()
 		Me.pnlStyles = New MenuPanel()
-		Me.jai = New ElementTypes()
+		Me.jai = New StyleLibraryControl()
 		Me.PageBackColorCombo = New ColorPalettePicker()
 		Me.tlpStyles = New System.Windows.Forms.TableLayoutPanel()
 		Me.StyleBackColorLabel = New System.Windows.Forms.Label()
 		Me.StyleExpandLabel = New System.Windows.Forms.Label()
 		Me.StylePaletteLabel = New System.Windows.Forms.Label()
-		Me.StylesElements = New ElementTypes()
+		Me.StylesElements = New StyleLibraryControl()
 		Me.tlpStyleSave = New System.Windows.Forms.TableLayoutPanel()
 		Me.SavePagePicture = New System.Windows.Forms.PictureBox()
 		Me.DeletePagePicture = New System.Windows.Forms.PictureBox()
@@ -1163,9 +1163,9 @@ Partial Class MelroliaExportForm
 		Me.LibrariesElements.Location = New System.Drawing.Point(0, 0)
 		Me.LibrariesElements.Margin = New System.Windows.Forms.Padding(0)
 		Me.LibrariesElements.Name = StringTable.htk("", 59686)
-		Me.LibrariesElements.kjc = ElementTypes.ElementKind.None
+		Me.LibrariesElements.SelectorKind = StyleLibraryControl.ElementKind.None
 		Me.LibrariesElements.Size = New System.Drawing.Size(300, 48)
-		Me.LibrariesElements.kjb = ElementTypes.HeaderKind.Library
+		Me.LibrariesElements.HeaderType = StyleLibraryControl.HeaderKind.Library
 		Me.LibrariesElements.TabIndex = 0
 		'
 		'TemplatePanelHost
@@ -1563,7 +1563,7 @@ Partial Class MelroliaExportForm
 		'ContentUpArrow1
 		'
 		Me.ContentUpArrow1.BackColor = Color.FromArgb(63, 63, 63)
-		Me.ContentUpArrow1.kyo = ScrollArrowButton.ScrollDirection.Up
+		Me.ContentUpArrow1.Direction = ScrollArrowButton.ScrollDirection.Up
 		Me.ContentUpArrow1.Dock = DockStyle.Fill
 		Me.ContentUpArrow1.Location = New System.Drawing.Point(0, 0)
 		Me.ContentUpArrow1.Margin = New System.Windows.Forms.Padding(0)
@@ -1574,7 +1574,7 @@ Partial Class MelroliaExportForm
 		'ContentDownArrow1
 		'
 		Me.ContentDownArrow1.BackColor = Color.FromArgb(63, 63, 63)
-		Me.ContentDownArrow1.kyo = ScrollArrowButton.ScrollDirection.Down
+		Me.ContentDownArrow1.Direction = ScrollArrowButton.ScrollDirection.Down
 		Me.ContentDownArrow1.Dock = DockStyle.Fill
 		Me.ContentDownArrow1.Location = New System.Drawing.Point(0, 358)
 		Me.ContentDownArrow1.Margin = New System.Windows.Forms.Padding(0)
@@ -1586,7 +1586,7 @@ Partial Class MelroliaExportForm
 		'
 		Me.ContentComboBox1.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
 		CType(Me.ContentComboBox1, ComboBox).BackColor = Color.FromArgb(102, 102, 102)
-		Me.ContentComboBox1.koj = ""
+		Me.ContentComboBox1.CueBanner = ""
 		Me.ContentComboBox1.Cursor = Cursors.Default
 		Me.ContentComboBox1.DrawMode = DrawMode.OwnerDrawVariable
 		Me.ContentComboBox1.DropDownHeight = 200
@@ -1596,8 +1596,8 @@ Partial Class MelroliaExportForm
 		CType(Me.ContentComboBox1, ComboBox).ForeColor = SystemColors.InactiveCaption
 		Me.ContentComboBox1.FormattingEnabled = True
 		Me.ContentComboBox1.IntegralHeight = False
-		Me.ContentComboBox1.kol = False
-		Me.ContentComboBox1.kon = 12
+		Me.ContentComboBox1.IsImageSearch = False
+		Me.ContentComboBox1.ListItemHeight = 12
 		Me.ContentComboBox1.Location = New System.Drawing.Point(DESIGN_MENU_BORDER, DESIGN_MENU_SIZE_HEIGHT)
 		Me.ContentComboBox1.Margin = New System.Windows.Forms.Padding(0)
 		Me.ContentComboBox1.Name = StringTable.htk("", 60585)
@@ -1694,7 +1694,7 @@ Partial Class MelroliaExportForm
 		'ContentUpArrow2
 		'
 		Me.ContentUpArrow2.BackColor = Color.FromArgb(63, 63, 63)
-		Me.ContentUpArrow2.kyo = ScrollArrowButton.ScrollDirection.Up
+		Me.ContentUpArrow2.Direction = ScrollArrowButton.ScrollDirection.Up
 		Me.ContentUpArrow2.Dock = DockStyle.Fill
 		Me.ContentUpArrow2.Location = New System.Drawing.Point(0, 0)
 		Me.ContentUpArrow2.Margin = New System.Windows.Forms.Padding(0)
@@ -1705,7 +1705,7 @@ Partial Class MelroliaExportForm
 		'ContentDownArrow2
 		'
 		Me.ContentDownArrow2.BackColor = Color.FromArgb(63, 63, 63)
-		Me.ContentDownArrow2.kyo = ScrollArrowButton.ScrollDirection.Down
+		Me.ContentDownArrow2.Direction = ScrollArrowButton.ScrollDirection.Down
 		Me.ContentDownArrow2.Dock = DockStyle.Fill
 		Me.ContentDownArrow2.Location = New System.Drawing.Point(0, 328)
 		Me.ContentDownArrow2.Margin = New System.Windows.Forms.Padding(0)
@@ -1717,7 +1717,7 @@ Partial Class MelroliaExportForm
 		'
 		Me.ContentComboBox2.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
 		CType(Me.ContentComboBox2, ComboBox).BackColor = Color.FromArgb(102, 102, 102)
-		Me.ContentComboBox2.koj = ""
+		Me.ContentComboBox2.CueBanner = ""
 		Me.ContentComboBox2.Cursor = Cursors.Default
 		Me.ContentComboBox2.DrawMode = DrawMode.OwnerDrawVariable
 		Me.ContentComboBox2.DropDownHeight = 200
@@ -1726,8 +1726,8 @@ Partial Class MelroliaExportForm
 		CType(Me.ContentComboBox2, ComboBox).ForeColor = SystemColors.InactiveCaption
 		Me.ContentComboBox2.FormattingEnabled = True
 		Me.ContentComboBox2.IntegralHeight = False
-		Me.ContentComboBox2.kol = False
-		Me.ContentComboBox2.kon = 12
+		Me.ContentComboBox2.IsImageSearch = False
+		Me.ContentComboBox2.ListItemHeight = 12
 		Me.ContentComboBox2.Location = New System.Drawing.Point(DESIGN_MENU_BORDER, 98)
 		Me.ContentComboBox2.Margin = New System.Windows.Forms.Padding(0)
 		Me.ContentComboBox2.Name = StringTable.htk("", 61824)
@@ -1807,7 +1807,7 @@ Partial Class MelroliaExportForm
 		'ContentUpArrow3
 		'
 		Me.ContentUpArrow3.BackColor = Color.FromArgb(63, 63, 63)
-		Me.ContentUpArrow3.kyo = ScrollArrowButton.ScrollDirection.Up
+		Me.ContentUpArrow3.Direction = ScrollArrowButton.ScrollDirection.Up
 		Me.ContentUpArrow3.Dock = DockStyle.Fill
 		Me.ContentUpArrow3.Location = New System.Drawing.Point(0, 0)
 		Me.ContentUpArrow3.Margin = New System.Windows.Forms.Padding(0)
@@ -1818,7 +1818,7 @@ Partial Class MelroliaExportForm
 		'ContentDownArrow3
 		'
 		Me.ContentDownArrow3.BackColor = Color.FromArgb(63, 63, 63)
-		Me.ContentDownArrow3.kyo = ScrollArrowButton.ScrollDirection.Down
+		Me.ContentDownArrow3.Direction = ScrollArrowButton.ScrollDirection.Down
 		Me.ContentDownArrow3.Dock = DockStyle.Fill
 		Me.ContentDownArrow3.Location = New System.Drawing.Point(0, 346)
 		Me.ContentDownArrow3.Margin = New System.Windows.Forms.Padding(0)
@@ -1830,7 +1830,7 @@ Partial Class MelroliaExportForm
 		'
 		Me.ContentComboBox3.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
 		CType(Me.ContentComboBox3, ComboBox).BackColor = Color.FromArgb(102, 102, 102)
-		Me.ContentComboBox3.koj = ""
+		Me.ContentComboBox3.CueBanner = ""
 		Me.ContentComboBox3.Cursor = Cursors.Default
 		Me.ContentComboBox3.DrawMode = DrawMode.OwnerDrawVariable
 		Me.ContentComboBox3.DropDownHeight = 200
@@ -1839,8 +1839,8 @@ Partial Class MelroliaExportForm
 		CType(Me.ContentComboBox3, ComboBox).ForeColor = SystemColors.InactiveCaption
 		Me.ContentComboBox3.FormattingEnabled = True
 		Me.ContentComboBox3.IntegralHeight = False
-		Me.ContentComboBox3.kol = False
-		Me.ContentComboBox3.kon = 12
+		Me.ContentComboBox3.IsImageSearch = False
+		Me.ContentComboBox3.ListItemHeight = 12
 		Me.ContentComboBox3.Location = New System.Drawing.Point(DESIGN_MENU_BORDER, DESIGN_MENU_SIZE_HEIGHT)
 		Me.ContentComboBox3.Margin = New System.Windows.Forms.Padding(0)
 		Me.ContentComboBox3.Name = StringTable.htk("", 60530)
@@ -1920,7 +1920,7 @@ Partial Class MelroliaExportForm
 		'ContentUpArrow4
 		'
 		Me.ContentUpArrow4.BackColor = Color.FromArgb(63, 63, 63)
-		Me.ContentUpArrow4.kyo = ScrollArrowButton.ScrollDirection.Up
+		Me.ContentUpArrow4.Direction = ScrollArrowButton.ScrollDirection.Up
 		Me.ContentUpArrow4.Dock = DockStyle.Fill
 		Me.ContentUpArrow4.Location = New System.Drawing.Point(0, 0)
 		Me.ContentUpArrow4.Margin = New System.Windows.Forms.Padding(0)
@@ -1931,7 +1931,7 @@ Partial Class MelroliaExportForm
 		'ContentDownArrow4
 		'
 		Me.ContentDownArrow4.BackColor = Color.FromArgb(63, 63, 63)
-		Me.ContentDownArrow4.kyo = ScrollArrowButton.ScrollDirection.Down
+		Me.ContentDownArrow4.Direction = ScrollArrowButton.ScrollDirection.Down
 		Me.ContentDownArrow4.Dock = DockStyle.Fill
 		Me.ContentDownArrow4.Location = New System.Drawing.Point(0, 353)
 		Me.ContentDownArrow4.Margin = New System.Windows.Forms.Padding(0)
@@ -1943,7 +1943,7 @@ Partial Class MelroliaExportForm
 		'
 		Me.ContentComboBox4.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
 		CType(Me.ContentComboBox4, ComboBox).BackColor = Color.FromArgb(102, 102, 102)
-		Me.ContentComboBox4.koj = ""
+		Me.ContentComboBox4.CueBanner = ""
 		Me.ContentComboBox4.Cursor = Cursors.Default
 		Me.ContentComboBox4.DrawMode = DrawMode.OwnerDrawVariable
 		Me.ContentComboBox4.DropDownHeight = 200
@@ -1952,8 +1952,8 @@ Partial Class MelroliaExportForm
 		CType(Me.ContentComboBox4, ComboBox).ForeColor = SystemColors.InactiveCaption
 		Me.ContentComboBox4.FormattingEnabled = True
 		Me.ContentComboBox4.IntegralHeight = False
-		Me.ContentComboBox4.kol = False
-		Me.ContentComboBox4.kon = 12
+		Me.ContentComboBox4.IsImageSearch = False
+		Me.ContentComboBox4.ListItemHeight = 12
 		Me.ContentComboBox4.Location = New System.Drawing.Point(DESIGN_MENU_BORDER, DESIGN_MENU_SIZE_HEIGHT)
 		Me.ContentComboBox4.Margin = New System.Windows.Forms.Padding(1)
 		Me.ContentComboBox4.Name = StringTable.htk("", 59464)
@@ -2022,7 +2022,7 @@ Partial Class MelroliaExportForm
 		'BlocksUpArrow
 		'
 		Me.BlocksUpArrow.BackColor = Color.FromArgb(63, 63, 63)
-		Me.BlocksUpArrow.kyo = ScrollArrowButton.ScrollDirection.Up
+		Me.BlocksUpArrow.Direction = ScrollArrowButton.ScrollDirection.Up
 		Me.BlocksUpArrow.Dock = DockStyle.Fill
 		Me.BlocksUpArrow.Location = New System.Drawing.Point(0, 0)
 		Me.BlocksUpArrow.Margin = New System.Windows.Forms.Padding(0)
@@ -2033,7 +2033,7 @@ Partial Class MelroliaExportForm
 		'BlocksDownArrow
 		'
 		Me.BlocksDownArrow.BackColor = Color.FromArgb(63, 63, 63)
-		Me.BlocksDownArrow.kyo = ScrollArrowButton.ScrollDirection.Down
+		Me.BlocksDownArrow.Direction = ScrollArrowButton.ScrollDirection.Down
 		Me.BlocksDownArrow.Dock = DockStyle.Fill
 		Me.BlocksDownArrow.Location = New System.Drawing.Point(0, 415)
 		Me.BlocksDownArrow.Margin = New System.Windows.Forms.Padding(0)
@@ -2045,7 +2045,7 @@ Partial Class MelroliaExportForm
 		'
 		Me.BlocksComboBox.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
 		CType(Me.BlocksComboBox, ComboBox).BackColor = Color.FromArgb(102, 102, 102)
-		Me.BlocksComboBox.koj = ""
+		Me.BlocksComboBox.CueBanner = ""
 		Me.BlocksComboBox.Cursor = Cursors.Default
 		Me.BlocksComboBox.DrawMode = DrawMode.OwnerDrawVariable
 		Me.BlocksComboBox.DropDownHeight = 200
@@ -2055,8 +2055,8 @@ Partial Class MelroliaExportForm
 		CType(Me.BlocksComboBox, ComboBox).ForeColor = SystemColors.InactiveCaption
 		Me.BlocksComboBox.FormattingEnabled = True
 		Me.BlocksComboBox.IntegralHeight = False
-		Me.BlocksComboBox.kol = False
-		Me.BlocksComboBox.kon = 12
+		Me.BlocksComboBox.IsImageSearch = False
+		Me.BlocksComboBox.ListItemHeight = 12
 		Me.BlocksComboBox.Location = New System.Drawing.Point(DESIGN_MENU_BORDER, 0)
 		Me.BlocksComboBox.Margin = New System.Windows.Forms.Padding(0)
 		Me.BlocksComboBox.Name = StringTable.htk("", 58572)
@@ -2145,9 +2145,9 @@ Partial Class MelroliaExportForm
 		Me.jai.kjd = True
 		Me.jai.Location = New System.Drawing.Point(DESIGN_MENU_BORDER, 412)
 		Me.jai.Name = StringTable.htk("", 58443)
-		Me.jai.kjc = ElementTypes.ElementKind.None
+		Me.jai.SelectorKind = StyleLibraryControl.ElementKind.None
 		Me.jai.Size = New System.Drawing.Size(188, 98)
-		Me.jai.kjb = ElementTypes.HeaderKind.Library
+		Me.jai.HeaderType = StyleLibraryControl.HeaderKind.Library
 		Me.jai.TabIndex = 4
 		Me.jai.Text = StringTable.htk("", 61057)
 		'
@@ -2155,17 +2155,17 @@ Partial Class MelroliaExportForm
 		'
 		Me.PageBackColorCombo.Anchor = AnchorStyles.Top Or AnchorStyles.Right
 		Me.PageBackColorCombo.BackColor = Color.LightSteelBlue
-		Me.PageBackColorCombo.kkh = Color.Silver
-		Me.PageBackColorCombo.kki = Color.Silver
-		Me.PageBackColorCombo.kkl = False
+		Me.PageBackColorCombo.CurrentColor = Color.Silver
+		Me.PageBackColorCombo.DefaultColor = Color.Silver
+		Me.PageBackColorCombo.DefaultEnabled = False
 		Me.PageBackColorCombo.Font = New System.Drawing.Font(StringTable.htk("", 63315), 9.0!, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
-		Me.PageBackColorCombo.kkj = SystemColors.ControlText
+		Me.PageBackColorCombo.HistoryLabelColor = SystemColors.ControlText
 		Me.PageBackColorCombo.Location = New System.Drawing.Point(211, 246)
 		Me.PageBackColorCombo.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
 		Me.PageBackColorCombo.Name = StringTable.htk("", 58086)
 		Me.PageBackColorCombo.Size = New System.Drawing.Size(42, 22)
 		Me.PageBackColorCombo.TabIndex = 3
-		Me.PageBackColorCombo.kkk = False
+		Me.PageBackColorCombo.TransparentEnabled = False
 		'
 		'tlpStyles
 		'
@@ -2254,9 +2254,9 @@ Partial Class MelroliaExportForm
 		Me.StylesElements.Location = New System.Drawing.Point(0, 110)
 		Me.StylesElements.Margin = New System.Windows.Forms.Padding(0)
 		Me.StylesElements.Name = StringTable.htk("", 57648)
-		Me.StylesElements.kjc = ElementTypes.ElementKind.None
+		Me.StylesElements.SelectorKind = StyleLibraryControl.ElementKind.None
 		Me.StylesElements.Size = New System.Drawing.Size(188, 310)
-		Me.StylesElements.kjb = ElementTypes.HeaderKind.Library
+		Me.StylesElements.HeaderType = StyleLibraryControl.HeaderKind.Library
 		Me.StylesElements.TabIndex = 3
 		Me.StylesElements.Text = StringTable.htk("", 61057)
 		'
@@ -2324,16 +2324,16 @@ Partial Class MelroliaExportForm
 		'
 		Me.cboStyles.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
 		CType(Me.cboStyles, ComboBox).BackColor = Color.FromArgb(102, 102, 102)
-		Me.cboStyles.koj = ""
+		Me.cboStyles.CueBanner = ""
 		Me.cboStyles.DrawMode = DrawMode.OwnerDrawVariable
 		Me.cboStyles.DropDownHeight = 506
 		Me.cboStyles.DropDownStyle = ComboBoxStyle.DropDownList
 		Me.cboStyles.DropDownWidth = 188
 		Me.cboStyles.FlatStyle = FlatStyle.Popup
 		Me.cboStyles.IntegralHeight = False
-		Me.cboStyles.kol = False
+		Me.cboStyles.IsImageSearch = False
 		Me.cboStyles.ItemHeight = 19
-		Me.cboStyles.kon = 12
+		Me.cboStyles.ListItemHeight = 12
 		Me.cboStyles.Location = New System.Drawing.Point(DESIGN_MENU_BORDER, 4)
 		Me.cboStyles.Margin = New System.Windows.Forms.Padding(0)
 		Me.cboStyles.MaxDropDownItems = DESIGN_MENU_BORDER

@@ -11,12 +11,12 @@ Partial Friend Class MelroliaExportForm
     Inherits Form
     Implements clsMsPlugin.IMelroliaExportPluginHost, IEditorHost, IDocumentHost
 
-    Private WithEvents ContextMenuPageBackColor As BrowserEvents
-    Private WithEvents ContextMenuTextColor As BrowserEvents
-    Private WithEvents ContextMenuTextBackColor As BrowserEvents
+    Private WithEvents ContextMenuPageBackColor As ColorPicker
+    Private WithEvents ContextMenuTextColor As ColorPicker
+    Private WithEvents ContextMenuTextBackColor As ColorPicker
 
 
-    Private Sub AddColorSwatchToMenu(ByVal mnu As ToolStripMenuItem, ByVal itmColorPicker As BrowserEvents)
+    Private Sub AddColorSwatchToMenu(ByVal mnu As ToolStripMenuItem, ByVal itmColorPicker As ColorPicker)
         With itmColorPicker
             .DropShadowEnabled = False
             .BackColor = mnu.BackColor
@@ -236,7 +236,7 @@ Partial Friend Class MelroliaExportForm
             Dim hst As ToolStripControlHost = TryCast(tsmOwner.DropDownItems(0), ToolStripControlHost)
             If hst Is Nothing Then Return
 
-            Dim cop As BrowserEvents = TryCast(hst.Control, BrowserEvents)
+            Dim cop As ColorPicker = TryCast(hst.Control, ColorPicker)
             If cop Is Nothing Then Return
 
             Select Case True
@@ -260,7 +260,7 @@ Partial Friend Class MelroliaExportForm
         If tsmOwner IsNot Nothing Then
             Dim hst As ToolStripControlHost = TryCast(tsmOwner.DropDownItems(0), ToolStripControlHost)
             If hst IsNot Nothing Then
-                Dim cop As BrowserEvents = TryCast(hst.Control, BrowserEvents)
+                Dim cop As ColorPicker = TryCast(hst.Control, ColorPicker)
                 If cop IsNot Nothing Then
                     cop.Focus()
                 End If
@@ -268,7 +268,7 @@ Partial Friend Class MelroliaExportForm
         End If
     End Sub
 
-    Private Sub OnExportStarted(ByVal sender As Object, ByVal e As BrowserEvents.CommonDialogOpenEventArgs) Handles ContextMenuPageBackColor.CommonDialogOpen, ContextMenuTextColor.CommonDialogOpen, ContextMenuTextBackColor.CommonDialogOpen
+    Private Sub OnExportStarted(ByVal sender As Object, ByVal e As ColorPicker.CommonDialogOpenEventArgs) Handles ContextMenuPageBackColor.CommonDialogOpen, ContextMenuTextColor.CommonDialogOpen, ContextMenuTextBackColor.CommonDialogOpen
         e.Host = Me
 
         m_iLoadingProgressCurrent = 0
@@ -283,9 +283,9 @@ Partial Friend Class MelroliaExportForm
         SetLightboxVisible(False, True, 0UI)
     End Sub
 
-    Private Sub OnSwatchSizeChanged(ByVal sender As Object, ByVal e As BrowserEvents.HostSizeChangedEventArgs) Handles ContextMenuPageBackColor.HostSizeChanged, ContextMenuTextColor.HostSizeChanged, ContextMenuTextBackColor.HostSizeChanged
+    Private Sub OnSwatchSizeChanged(ByVal sender As Object, ByVal e As ColorPicker.HostSizeChangedEventArgs) Handles ContextMenuPageBackColor.HostSizeChanged, ContextMenuTextColor.HostSizeChanged, ContextMenuTextBackColor.HostSizeChanged
         Try
-            Dim itm As BrowserEvents = TryCast(sender, BrowserEvents)
+            Dim itm As ColorPicker = TryCast(sender, ColorPicker)
             If itm Is Nothing Then Return
 
             Dim hst As ToolStripControlHost = TryCast(itm.Tag, ToolStripControlHost)
@@ -309,7 +309,7 @@ Partial Friend Class MelroliaExportForm
         End Try
     End Sub
 
-    Private Sub OnSwatchColorSelected(ByVal sender As Object, ByVal e As BrowserEvents.ColorChangedEventArgs) Handles ContextMenuPageBackColor.CurrentColorCommitted, ContextMenuTextColor.CurrentColorCommitted, ContextMenuTextBackColor.CurrentColorCommitted
+    Private Sub OnSwatchColorSelected(ByVal sender As Object, ByVal e As ColorPicker.ColorChangedEventArgs) Handles ContextMenuPageBackColor.CurrentColorCommitted, ContextMenuTextColor.CurrentColorCommitted, ContextMenuTextBackColor.CurrentColorCommitted
         Try
             If sender Is ContextMenuPageBackColor Then
                 ApplyPageColor(e.Color, True)
@@ -340,15 +340,15 @@ Partial Friend Class MelroliaExportForm
                 Select Case tsmNew.Tag
                     Case 1
                         If Document.BodyRtl Then
-                            ApplyStyle(StringTable.GetString("", 58046), ContentEvents.ChangeKind.BodyRTL, True, False, "", Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 58046), HistoryState.ChangeKind.BodyRTL, True, False, "", Nothing, "", "", False, Nothing, 0)
                             Document.BodyRtl = False
-                            ApplyStyle(StringTable.GetString("", 58046), ContentEvents.ChangeKind.BodyRTL, False, True, "", Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 58046), HistoryState.ChangeKind.BodyRTL, False, True, "", Nothing, "", "", False, Nothing, 0)
                         End If
                     Case 2
                         If Document.BodyRtl = False Then
-                            ApplyStyle(StringTable.GetString("", 58046), ContentEvents.ChangeKind.BodyRTL, False, False, "", Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 58046), HistoryState.ChangeKind.BodyRTL, False, False, "", Nothing, "", "", False, Nothing, 0)
                             Document.BodyRtl = True
-                            ApplyStyle(StringTable.GetString("", 58046), ContentEvents.ChangeKind.BodyRTL, True, True, "", Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 58046), HistoryState.ChangeKind.BodyRTL, True, True, "", Nothing, "", "", False, Nothing, 0)
                         End If
                     Case 3
                         SaveDocument(False, "")

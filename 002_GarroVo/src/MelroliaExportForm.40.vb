@@ -130,7 +130,7 @@ Partial Friend Class MelroliaExportForm
                 SetLightboxVisible(True, True, 0UI)
                 If oCellDialog.ShowDialog(Me) = DialogResult.OK Then
                     bApplyToAll = oCellDialog.kmc.Checked
-                    oCellDialog.fcy()
+                    oCellDialog.WriteSettings()
                     bResult = True
                     Dim sMessage As String = StringTable.htk("", 62534)
                     If eTarget = BorderSettingsForm.ViewMode.Column Then
@@ -194,7 +194,7 @@ Partial Friend Class MelroliaExportForm
             m_fCellSize = New frmBlockWidthQuery(Document, m_oStyleTable)
             If m_fCellSize.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
-                lColWidths = m_fCellSize.jga
+                lColWidths = m_fCellSize.CellWidths
 
             End If
             AppUtilities.SafeDispose(m_fCellSize)
@@ -203,15 +203,15 @@ Partial Friend Class MelroliaExportForm
                 Exit Try
             End If
 
-            ApplyStyle(StringTable.htk("", 60219), ContentEvents.ChangeKind.BlockContents, m_oStyleTable.ksk, False, m_oStyleTable.Id, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 60219), HistoryState.ChangeKind.BlockContents, m_oStyleTable.Snapshot, False, m_oStyleTable.Id, Nothing, "", "", False, Nothing, 0)
             If Not Document.ApplyColumnWidths(m_oStyleTable, lColWidths) Then
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
-            ApplyStyle(StringTable.htk("", 60219), ContentEvents.ChangeKind.BlockContents, m_oStyleTable.ksk, True, m_oStyleTable.Id, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 60219), HistoryState.ChangeKind.BlockContents, m_oStyleTable.Snapshot, True, m_oStyleTable.Id, Nothing, "", "", False, Nothing, 0)
 
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 60403), "", False)
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
         Finally
             SetLightboxVisible(False, True, 0UI)
         End Try
@@ -250,7 +250,7 @@ Partial Friend Class MelroliaExportForm
 #Region "Static Functions"
 
 
-    Friend Sub OpenFile(ByVal sFilePath As String) Implements IDocumentHost.afn
+    Friend Sub OpenFile(ByVal sFilePath As String) Implements IDocumentHost.OpenFile
         LoadDocument(sFilePath, False, True, True, True, True, Nothing, False, False)
     End Sub
 

@@ -70,7 +70,7 @@ Partial Friend Class MelroliaExportForm
                 Throw New Exception(StringFormatter.Format(StringTable.htk("", 62588)))
             End If
 
-            Dim tempPath As String = AppUtilities.hle(StringTable.htk("", 59064))
+            Dim tempPath As String = AppUtilities.GetTempFilePath(StringTable.htk("", 59064))
             IO.File.WriteAllBytes(tempPath, data)
             data = Nothing
             System.GC.Collect()
@@ -100,7 +100,7 @@ Partial Friend Class MelroliaExportForm
                 Throw New Exception(StringTable.htk("", 59811))
             End If
 
-            If UndoRedo IsNot Nothing Then UndoRedo.hcj()
+            If UndoRedo IsNot Nothing Then UndoRedo.MarkSaved()
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 58273), "", False)

@@ -40,12 +40,12 @@ Partial Friend Class MelroliaExportForm
 
                         Dim lsError As String = String.Empty
                         Me.Cursor = Cursors.WaitCursor
-                        ApplyStyle(StringTable.htk("x/P6HQmikrbXe8LXaNr/Yw==", 57929), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.htk("x/P6HQmikrbXe8LXaNr/Yw==", 57929), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
                         If Document.gnm(lsError) Then
                             ResetBlockNavigation()
-                            ApplyStyle(StringTable.htk("x/P6HQmikrbXe8LXaNr/Yw==", 57929), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(StringTable.htk("x/P6HQmikrbXe8LXaNr/Yw==", 57929), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                         Else
-                            UndoRedo.hdb()
+                            UndoRedo.DropPendingStep()
                             If lsError.Length > 0 Then Throw New Exception(lsError)
                         End If
                         Me.Cursor = Cursors.Default
@@ -70,15 +70,15 @@ Partial Friend Class MelroliaExportForm
                             End If
                         End If
 
-                        ApplyStyle(StringTable.htk("yP0N9JH0u9EHINWCToE1Ng==", 57351), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.htk("yP0N9JH0u9EHINWCToE1Ng==", 57351), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
 
                         Dim lsError As String = String.Empty
                         Me.Cursor = Cursors.WaitCursor
                         If Document.gnn(lsError) Then
                             ResetBlockNavigation()
-                            ApplyStyle(StringTable.htk("yP0N9JH0u9EHINWCToE1Ng==", 57351), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(StringTable.htk("yP0N9JH0u9EHINWCToE1Ng==", 57351), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                         Else
-                            UndoRedo.hdb()
+                            UndoRedo.DropPendingStep()
                             If lsError.Length > 0 Then Throw New Exception(lsError)
                         End If
                         Me.Cursor = Cursors.Default
@@ -109,7 +109,7 @@ Partial Friend Class MelroliaExportForm
                 Dim lsError As String = String.Empty
                 Me.Cursor = Cursors.WaitCursor
                 If Document.gnn(lsError) Then
-                    UndoRedo.hdd()
+                    UndoRedo.ClearHistory()
                     UpdateMapOverlay(True)
                     ResetAutoSave(True)
                     UpdateUndoRedoButtons()
@@ -120,7 +120,7 @@ Partial Friend Class MelroliaExportForm
                 Me.Cursor = Cursors.Default
             End If
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("vHTQKb62UUsztKomZ40CM7wm46BDLrhlF6AWDvyl2k4=", 60416), "", False)
         End Try
     End Sub
@@ -149,7 +149,7 @@ Partial Friend Class MelroliaExportForm
                 CurrentFile = String.Empty
                 TextEditTimer.Enabled = False
                 If mNeCustLstSetupLoad Then
-                    UndoRedo.hdd()
+                    UndoRedo.ClearHistory()
                     UpdateMapOverlay(True)
                     ResetAutoSave(True)
                     UpdateUndoRedoButtons()

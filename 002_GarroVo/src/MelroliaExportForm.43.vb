@@ -57,7 +57,7 @@ Partial Friend Class MelroliaExportForm
 				If iIndex > 0 AndAlso iIndex < Document.Blocks.Count Then
 					sNextId = Document.Blocks(iIndex + 1).Id
 				End If
-				ApplyStyle(StringTable.GetString("", 59899), ContentEvents.ChangeKind.BlockDelete, oBlock.Content, False, sNextId, abComposits, sPreviousId, "", False, Nothing, 0)
+				ApplyStyle(StringTable.GetString("", 59899), HistoryState.ChangeKind.BlockDelete, oBlock.Content, False, sNextId, abComposits, sPreviousId, "", False, Nothing, 0)
 				abComposits = Nothing
 			End If
 
@@ -70,7 +70,7 @@ Partial Friend Class MelroliaExportForm
 				If eCompositeMode = StyleModel.CompositeMode.IncludeComposits Then
 					abComposits = Document.Composits.Data
 				End If
-				ApplyStyle(StringTable.GetString("", 59899), ContentEvents.ChangeKind.BlockDelete, New Byte(0) {}, True, sBlockId, abComposits, "", "", False, Nothing, 0)
+				ApplyStyle(StringTable.GetString("", 59899), HistoryState.ChangeKind.BlockDelete, New Byte(0) {}, True, sBlockId, abComposits, "", "", False, Nothing, 0)
 			End If
 
 			ResetBlockNavigation()
@@ -95,7 +95,7 @@ Partial Friend Class MelroliaExportForm
 			If oBlock Is Nothing Then Return
 
 			Dim oFormat As StyleModel.CellFormat = oBlock.Format.Clone()
-			ApplyStyle(StringTable.GetString("", 61920), ContentEvents.ChangeKind.BlockStyle, oFormat.StyleText, False, sBlockId, Nothing, "", "", False, Nothing, 0)
+			ApplyStyle(StringTable.GetString("", 61920), HistoryState.ChangeKind.BlockStyle, oFormat.StyleText, False, sBlockId, Nothing, "", "", False, Nothing, 0)
 
 			Dim lstImages As List(Of StyleModel.BlockImage) = Document.GetImages(String.Empty)
 			If ShowCellFormatDialog(BorderSettingsForm.ViewMode.Block, oFormat, Document.DefaultStyleBlock, False, oBlock.Format.DontStackCells) Then
@@ -103,7 +103,7 @@ Partial Friend Class MelroliaExportForm
 				oBlock.Format = oFormat
 				oBlock.IsModified = True
 				oBlock.Rebuild()
-				ApplyStyle(StringTable.GetString("", 61920), ContentEvents.ChangeKind.BlockStyle, oFormat.StyleText, True, sBlockId, Nothing, "", "", False, Nothing, 0)
+				ApplyStyle(StringTable.GetString("", 61920), HistoryState.ChangeKind.BlockStyle, oFormat.StyleText, True, sBlockId, Nothing, "", "", False, Nothing, 0)
 				ResetBlockNavigation()
 				AddBlocksWithWidthCheck(lstImages)
 			Else

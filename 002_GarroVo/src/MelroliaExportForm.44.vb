@@ -15,9 +15,9 @@ Partial Friend Class MelroliaExportForm
 
             If includeChildren Then
                 Me.Cursor = Cursors.WaitCursor
-                ApplyStyle(StringTable.Localize("Change block borders", 60711), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.Localize("Change block borders", 60711), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
             Else
-                ApplyStyle(StringTable.Localize("Toggle block borders lock", 60092), ContentEvents.ChangeKind.BlockLock, Not useSidesToggle, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.Localize("Toggle block borders lock", 60092), HistoryState.ChangeKind.BlockLock, Not useSidesToggle, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
             End If
 
             Dim result As Boolean = False
@@ -31,9 +31,9 @@ Partial Friend Class MelroliaExportForm
 
             If result Then
                 If includeChildren Then
-                    ApplyStyle(StringTable.Localize("Change block borders", 60711), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.Localize("Change block borders", 60711), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
                 Else
-                    ApplyStyle(StringTable.Localize("Toggle block borders lock", 60092), ContentEvents.ChangeKind.BlockLock, useSidesToggle, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.Localize("Toggle block borders lock", 60092), HistoryState.ChangeKind.BlockLock, useSidesToggle, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
                 End If
             Else
                 UndoRedo.CancelPendingStep()
@@ -63,7 +63,7 @@ Partial Friend Class MelroliaExportForm
             If blockData.LockStyles Then Exit Sub
             If blockData.isInvisibleForOutlook Then Exit Sub
 
-            ApplyStyle(StringTable.Localize("Change style block", 62548), ContentEvents.ChangeKind.BlockStyle, blockData.StyleBlock.ID, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.Localize("Change style block", 62548), HistoryState.ChangeKind.BlockStyle, blockData.StyleBlock.ID, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
 
             Dim images As List(Of StyleModel.BlockImage) = Document.GetBlockImages(String.Empty)
 
@@ -72,7 +72,7 @@ Partial Friend Class MelroliaExportForm
             blockData.HasIndividualStyle = True
 
             Document.RefreshBlockStyles()
-            ApplyStyle(StringTable.Localize("Change style block", 62548), ContentEvents.ChangeKind.BlockStyle, blockData.StyleBlock.ID, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.Localize("Change style block", 62548), HistoryState.ChangeKind.BlockStyle, blockData.StyleBlock.ID, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
 
             AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.Localize("Change style block", 57979))
             Document.FinishAction()
@@ -96,7 +96,7 @@ Partial Friend Class MelroliaExportForm
             If blockData Is Nothing Then Return
             If blockData.isInvisibleForOutlook Then Exit Sub
 
-            ApplyStyle(StringTable.Localize("Change block contents", 62800), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.Localize("Change block contents", 62800), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
 
             Dim images As List(Of StyleModel.BlockImage) = Document.GetBlockImages(blockData.Id)
 
@@ -106,7 +106,7 @@ Partial Friend Class MelroliaExportForm
             Dim resultFlag As Boolean = False
 
             If Document.ApplyStylesToContents(blockData, kinds, True, False, resultX, resultY, resultFlag) Then
-                ApplyStyle(StringTable.Localize("Change block contents", 62800), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.Localize("Change block contents", 62800), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
                 Document.RefreshBlockStyles()
 
                 AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.Localize("", 58295))
@@ -133,12 +133,12 @@ Partial Friend Class MelroliaExportForm
             Dim blockData As HtmlBlock = Document.FindBlockDataById(id)
             If blockData Is Nothing Then Exit Sub
 
-            ApplyStyle(StringTable.Localize("Toggle block lock", 58821), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.Localize("Toggle block lock", 58821), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
 
             If Document.ToggleBlock(id) Then
                 blockData = Document.FindBlockDataById(id)
 
-                ApplyStyle(StringTable.Localize("Toggle block lock", 58821), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.Localize("Toggle block lock", 58821), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
 
                 Document.DoRefreshToolBorders(id)
                 Document.FinishAction()
@@ -169,12 +169,12 @@ Partial Friend Class MelroliaExportForm
             End If
 
             Dim blockId As String = blockData.Id
-            ApplyStyle(StringTable.Localize("", 58500), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockId, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.Localize("", 58500), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockId, Nothing, "", "", False, Nothing, 0)
 
             If Document.UpdateBlockArray(id) <> 0 Then
                 blockData = Document.FindBlockDataById(id)
 
-                ApplyStyle(StringTable.Localize("", 58500), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockId, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.Localize("", 58500), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockId, Nothing, "", "", False, Nothing, 0)
 
                 Document.DoRefreshToolBorders(id)
                 Document.FinishAction()
@@ -196,13 +196,13 @@ Partial Friend Class MelroliaExportForm
             Dim blockData As HtmlBlock = Document.FindBlockDataById(id)
             If blockData Is Nothing Then Exit Sub
 
-            ApplyStyle(StringTable.Localize("", 62695), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.Localize("", 62695), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
 
             Dim images As List(Of StyleModel.BlockImage) = Document.GetBlockImages(String.Empty)
 
             If Document.ApplyBlockLayout(id) Then
                 blockData = Document.FindBlockDataById(id)
-                ApplyStyle(StringTable.Localize("", 62695), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.Localize("", 62695), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
 
                 Document.DoRefreshToolBorders(id)
                 Document.FinishAction()
@@ -237,12 +237,12 @@ Partial Friend Class MelroliaExportForm
             End If
 
             Dim blockId As String = blockData.Id
-            ApplyStyle(StringTable.Localize("", 61611), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockId, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.Localize("", 61611), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockId, Nothing, "", "", False, Nothing, 0)
 
             If Document.UpdateCellArray(id) <> 0 Then
                 blockData = Document.FindBlockDataById(id)
 
-                ApplyStyle(StringTable.Localize("", 61611), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockId, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.Localize("", 61611), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockId, Nothing, "", "", False, Nothing, 0)
 
                 Document.DoRefreshToolBorders(id)
                 Document.FinishAction()
@@ -277,7 +277,7 @@ Partial Friend Class MelroliaExportForm
                     header = StringTable.Localize("", 62706)
             End Select
 
-            ApplyStyle(header, ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(header, HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, Nothing, "", "", False, Nothing, 0)
 
             Dim images As List(Of StyleModel.BlockImage) = Document.GetBlockImages(String.Empty)
             Dim res As Boolean = False
@@ -297,7 +297,7 @@ Partial Friend Class MelroliaExportForm
 
                 blockData = Document.FindBlockDataById(id)
 
-                ApplyStyle(header, ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(header, HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, Nothing, "", "", False, Nothing, 0)
 
                 Document.DoRefreshToolBorders(id)
                 Document.FinishAction()
@@ -330,13 +330,13 @@ Partial Friend Class MelroliaExportForm
 
             Dim blockId As String = blockData.Id
 
-            ApplyStyle(StringTable.Localize("", 59319), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockId, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.Localize("", 59319), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockId, Nothing, "", "", False, Nothing, 0)
 
             Dim images As List(Of StyleModel.BlockImage) = Document.GetBlockImages(String.Empty)
 
             If Document.SplitJoinedCell(id) Then
                 blockData = Document.FindBlockDataById(blockId)
-                ApplyStyle(StringTable.Localize("", 59319), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockId, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.Localize("", 59319), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockId, Nothing, "", "", False, Nothing, 0)
 
                 Document.DoRefreshToolBorders(blockData.Id)
                 Document.CommitChanges()
@@ -372,7 +372,7 @@ Partial Friend Class MelroliaExportForm
                 compositeData = Document.Composits.Data
             End If
 
-            ApplyStyle(StringTable.Localize("", 59528), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, compositeData, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.Localize("", 59528), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, False, blockData.Id, compositeData, "", "", False, Nothing, 0)
 
             compositeData = Nothing
 
@@ -384,7 +384,7 @@ Partial Friend Class MelroliaExportForm
                 End If
 
                 blockData = Document.FindBlockDataById(blockId)
-                ApplyStyle(StringTable.Localize("", 59528), ContentEvents.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, compositeData, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.Localize("", 59528), HistoryState.ChangeKind.BlockContents, blockData.BorderStyleBlock, True, blockData.Id, compositeData, "", "", False, Nothing, 0)
 
                 Document.DoRefreshToolBorders(blockId)
                 Document.FinishAction()
@@ -422,7 +422,7 @@ Partial Friend Class MelroliaExportForm
             Dim cellFormat As StyleModel.CellFormat = Document.GetCellFormat(cellId)
             If cellFormat Is Nothing Then Exit Sub
 
-            ApplyStyle(StringTable.Localize("", 59887), ContentEvents.ChangeKind.CellStyle, cellFormat.ID, False, cellId, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.Localize("", 59887), HistoryState.ChangeKind.CellStyle, cellFormat.ID, False, cellId, Nothing, "", "", False, Nothing, 0)
 
             Dim images As List(Of StyleModel.BlockImage) = Document.GetBlockImages(cellId)
 
@@ -432,7 +432,7 @@ Partial Friend Class MelroliaExportForm
                     Throw New Exception(StringTable.Localize("", 62408))
                 End If
 
-                ApplyStyle(StringTable.Localize("", 59887), ContentEvents.ChangeKind.CellStyle, cellFormat.ID, True, cellId, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.Localize("", 59887), HistoryState.ChangeKind.CellStyle, cellFormat.ID, True, cellId, Nothing, "", "", False, Nothing, 0)
 
                 Document.DoRefreshToolBorders(cellId)
                 AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.Localize("", 59987))

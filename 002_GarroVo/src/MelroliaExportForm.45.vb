@@ -13,12 +13,12 @@ Partial Friend Class MelroliaExportForm
 			If block IsNot Nothing Then
 
 				If Not block.IsLocked Then
-					ApplyStyle(StringTable.GetText("", 58058), ContentEvents.ChangeKind.BlockContents, block.ContentData, False, block.Id, Nothing, "", "", False, Nothing, 0)
+					ApplyStyle(StringTable.GetText("", 58058), HistoryState.ChangeKind.BlockContents, block.ContentData, False, block.Id, Nothing, "", "", False, Nothing, 0)
 					Dim images As List(Of StyleModel.BlockImage) = Document.GetBlockImages(elementId)
 					If Document.RemoveEmptyContent(elementId, StyleModel.BlockKinds.Cell Or StyleModel.BlockKinds.Header Or StyleModel.BlockKinds.Title Or StyleModel.BlockKinds.Body Or StyleModel.BlockKinds.Footer Or StyleModel.BlockKinds.Image Or StyleModel.BlockKinds.Button Or StyleModel.BlockKinds.Social, True, False, False) Then
 						block = Document.GetBlockEntry(elementId)
 						block.Reload()
-						ApplyStyle(StringTable.GetText("", 58058), ContentEvents.ChangeKind.BlockContents, block.ContentData, True, block.Id, Nothing, "", "", False, Nothing, 0)
+						ApplyStyle(StringTable.GetText("", 58058), HistoryState.ChangeKind.BlockContents, block.ContentData, True, block.Id, Nothing, "", "", False, Nothing, 0)
 						Document.RefreshElement(elementId)
 						AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.GetText("", 59580))
 						Document.NotifyDocumentChanged()
@@ -56,7 +56,7 @@ Partial Friend Class MelroliaExportForm
 					actionName = StringTable.GetText("", 60704)
 			End Select
 
-			ApplyStyle(actionName, ContentEvents.ChangeKind.BlockContents, block.ContentData, False, block.Id, Nothing, "", "", False, Nothing, 0)
+			ApplyStyle(actionName, HistoryState.ChangeKind.BlockContents, block.ContentData, False, block.Id, Nothing, "", "", False, Nothing, 0)
 			Dim images As List(Of StyleModel.BlockImage) = Document.GetBlockImages(String.Empty)
 
 			Dim result As StyleModel.JoinResult = StyleModel.JoinResult.Failed
@@ -74,7 +74,7 @@ Partial Friend Class MelroliaExportForm
 
 			If result = StyleModel.JoinResult.Success Then
 				block = Document.GetBlockEntry(cellId)
-				ApplyStyle(actionName, ContentEvents.ChangeKind.BlockContents, block.ContentData, True, block.Id, Nothing, "", "", False, Nothing, 0)
+				ApplyStyle(actionName, HistoryState.ChangeKind.BlockContents, block.ContentData, True, block.Id, Nothing, "", "", False, Nothing, 0)
 				Document.RefreshElement(cellId)
 
 				Document.ClearSelection()
@@ -116,14 +116,14 @@ Partial Friend Class MelroliaExportForm
 				If block Is Nothing Then Return
 
 				If Not block.IsLocked Then
-					ApplyStyle(StringTable.GetText("", 58936), ContentEvents.ChangeKind.CellStyle, cellFormat.StyleText, False, cellId, Nothing, "", "", False, Nothing, 0)
+					ApplyStyle(StringTable.GetText("", 58936), HistoryState.ChangeKind.CellStyle, cellFormat.StyleText, False, cellId, Nothing, "", "", False, Nothing, 0)
 
 					Dim images As List(Of StyleModel.BlockImage) = Document.GetBlockImages(String.Empty)
 					If ShowCellFormatDialog(BorderSettingsForm.ViewMode.Column, cellFormat, Document.DefaultStyleCell, False, False) Then
 						Dim cellElement As HtmlElement = MainBrowser.Document.GetElementById(cellId)
 						Dim blIsWidthSet As Boolean = (Val(String.Concat(String.Empty, cellElement.GetAttribute(StringTable.GetText("", 60357)))) <> 0)
 						If Document.ApplyCellFormat(cellId, cellFormat, True, False, blIsWidthSet, True) Then
-							ApplyStyle(StringTable.GetText("", 58936), ContentEvents.ChangeKind.CellStyle, cellFormat.StyleText, True, cellId, Nothing, "", "", False, Nothing, 0)
+							ApplyStyle(StringTable.GetText("", 58936), HistoryState.ChangeKind.CellStyle, cellFormat.StyleText, True, cellId, Nothing, "", "", False, Nothing, 0)
 							If MainBrowser.Document.GetElementById(cellId) IsNot Nothing Then
 
 								Document.RefreshElement(cellId)
@@ -248,7 +248,7 @@ Partial Friend Class MelroliaExportForm
 			Dim domElement As mshtml.IHTMLElement = TryCast(pageElement.DomElement, mshtml.IHTMLElement)
 			If domElement Is Nothing Then Return
 			If recordUndo Then
-				ApplyStyle(StringTable.GetText("", 61764), ContentEvents.ChangeKind.PageColor, Document.PageColor.ToArgb, False, "", Nothing, "", "", False, Nothing, 0)
+				ApplyStyle(StringTable.GetText("", 61764), HistoryState.ChangeKind.PageColor, Document.PageColor.ToArgb, False, "", Nothing, "", "", False, Nothing, 0)
 			End If
 			Document.PageColor = color
 			Dim htmlColor As String = Choices.ToHtmlColor(color)
@@ -264,7 +264,7 @@ Partial Friend Class MelroliaExportForm
 			UpdateStyleList(True, String.Empty, Nothing)
 
 			If recordUndo Then
-				ApplyStyle(StringTable.GetText("", 61764), ContentEvents.ChangeKind.PageColor, Document.PageColor.ToArgb, True, "", Nothing, "", "", False, Nothing, 0)
+				ApplyStyle(StringTable.GetText("", 61764), HistoryState.ChangeKind.PageColor, Document.PageColor.ToArgb, True, "", Nothing, "", "", False, Nothing, 0)
 			End If
 		Catch ex As Exception
 			If recordUndo Then

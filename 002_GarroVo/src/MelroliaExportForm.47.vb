@@ -205,8 +205,8 @@ Partial Friend Class MelroliaExportForm
                     End Select
 
                     Dim abPayload() As Byte = Nothing
-                    Dim asns As BlockAddOutcome = ConfirmBlockAdd(elBlock, laContinouosScrollAdaptLayer)
-                    Select Case asns
+                    Dim eOutcome As BlockAddOutcome = ConfirmBlockAdd(elBlock, laContinouosScrollAdaptLayer)
+                    Select Case eOutcome
                         Case BlockAddOutcome.Cancel
                             GoTo cancel
                         Case BlockAddOutcome.AdaptNewsletterAndImages 'save and adapt newsletter
@@ -278,7 +278,7 @@ Partial Friend Class MelroliaExportForm
 
 
                     Dim bAdaptNewsletter As Boolean = False
-                    Select Case asns
+                    Select Case eOutcome
                         Case BlockAddOutcome.AdaptNewsletterOnly
                             Document.AdaptContents(-1)
                         Case BlockAddOutcome.AdaptNewsletterAndImages
@@ -298,8 +298,8 @@ Partial Friend Class MelroliaExportForm
 
                     If iOldInstanceCuont <> Document.ModelVersion Then
                         'do allow layer previews
-                        For Each sdf As HtmlBlock In Document.Blocks
-                            If sdf.Id <> elBlock.Id Then Document.RenderPreview(sdf)
+                        For Each oBlock As HtmlBlock In Document.Blocks
+                            If oBlock.Id <> elBlock.Id Then Document.RenderPreview(oBlock)
                         Next
                     End If
 
@@ -316,10 +316,10 @@ Partial Friend Class MelroliaExportForm
                     If m_oAsyncSave.Kind = AsyncSaveJob.JobType.FactoryBlockAdd Then Document.LoadImages(m_oAsyncSave.FactoryBlock.ImageIds)      'im not sure but the poster script loads images via the image manager, didnt want to tamper with it
 
                     If Not abPayload Is Nothing AndAlso abPayload.Length > 0 Then
-                        ApplyStyle(StringTable.GetString("", 61878), ContentEvents.ChangeKind.ContentsChange, abPayload, False, "", Nothing, "", "", False, Nothing, iOldInstanceCuont)
+                        ApplyStyle(StringTable.GetString("", 61878), HistoryState.ChangeKind.ContentsChange, abPayload, False, "", Nothing, "", "", False, Nothing, iOldInstanceCuont)
                         'newsletter
                         abPayload = Nothing
-                        ApplyStyle(StringTable.GetString("", 61878), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.GetString("", 61878), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                     Else
                         Dim bNeedsCurrentLayerData As Boolean = False
                         Select Case m_oAsyncSave.Kind 'populate abCustomBlock from where we did the save
@@ -331,11 +331,11 @@ Partial Friend Class MelroliaExportForm
                         Dim abNewsletter() As Byte = Nothing
                         If Not bNeedsCurrentLayerData Then abNewsletter = Document.Composits.Data
 
-                        ApplyStyle(StringTable.GetString("", 61878), ContentEvents.ChangeKind.BlockAdd, elBlock.Id, False, "", abCustomBlock, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.GetString("", 61878), HistoryState.ChangeKind.BlockAdd, elBlock.Id, False, "", abCustomBlock, "", "", False, Nothing, 0)
                         Dim previousInstanceIndex As Integer = Document.Blocks.FindIndex(elBlock.Id)
                         Dim isNextBlockId As String = String.Empty
                         If previousInstanceIndex > 1 Then isNextBlockId = Document.Blocks.Item(previousInstanceIndex - 1).Id
-                        ApplyStyle(StringTable.GetString("", 61878), ContentEvents.ChangeKind.BlockAdd, elBlock.Markup, True, isNextBlockId, abNewsletter, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.GetString("", 61878), HistoryState.ChangeKind.BlockAdd, elBlock.Markup, True, isNextBlockId, abNewsletter, "", "", False, Nothing, 0)
                     End If
 
                     RestartLibraryTimer()

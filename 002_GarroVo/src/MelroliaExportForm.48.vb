@@ -102,7 +102,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region "Image Gallery Drag/Drop"
 
-    Private WithEvents BlockDragHandler As DragEffects
+    Private WithEvents BlockDragHandler As DragHandleForm
 
     Private Sub BeginBlockDrag(ByVal iInsertLibraryId As Integer, ByVal oDragImage As System.Drawing.Image, ByVal TopCenter As System.Drawing.Point, ByVal eLibraryOperation As LibraryOperation, ByVal bImageGalleryDragging As Boolean, ByVal e As System.Windows.Forms.HtmlElement)
 
@@ -125,15 +125,15 @@ Partial Friend Class MelroliaExportForm
                      LibraryOperation.BlockDeleteRestore, LibraryOperation.ResDeleteRestore
                     'move/copy operation. Is it a copy or a move? 
                     If My.Computer.Keyboard.CtrlKeyDown Then
-                        BlockDragHandler.DragOperation = DragEffects.DragEffect.Copy
+                        BlockDragHandler.DragOperation = DragHandleForm.DragEffect.Copy
                         Document.SetCursor(StyleModel.DragKind.DragCopy)
                     Else
-                        BlockDragHandler.DragOperation = DragEffects.DragEffect.Move
+                        BlockDragHandler.DragOperation = DragHandleForm.DragEffect.Move
                         Document.SetCursor(StyleModel.DragKind.DragMove)
                     End If
                 Case Else
                     'drag image lib block only currently allowed by move in Melrolia Mode
-                    BlockDragHandler.DragOperation = DragEffects.DragEffect.Move
+                    BlockDragHandler.DragOperation = DragHandleForm.DragEffect.Move
                     Document.SetCursor(StyleModel.DragKind.DragMove)
             End Select
 

@@ -108,7 +108,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub OnLibraryDragOver(ByVal sender As Object, ByVal e As DragEffects.DragOverEventArgs) Handles BlockDragHandler.DragOverY
+    Private Sub OnLibraryDragOver(ByVal sender As Object, ByVal e As DragHandleForm.DragOverEventArgs) Handles BlockDragHandler.DragOverY
         Dim panelOffset As Point
 
         Try

@@ -40,8 +40,8 @@ Partial Friend Class MelroliaExportForm
                 Case 15
                     EditTextItem()
                 Case 20, 21
-                    Dim webb As HtmlElement = Document.GetCurrentTextBlock()
-                    If webb Is Nothing Then
+                    Dim oTextBlock As HtmlElement = Document.GetCurrentTextBlock()
+                    If oTextBlock Is Nothing Then
                         Return
                     End If
                     Dim texttd As StyleModel.TextDirection = StyleModel.TextDirection.LeftToRight
@@ -49,9 +49,9 @@ Partial Friend Class MelroliaExportForm
                         texttd = StyleModel.TextDirection.RightToLeft
                     End If
                     Dim oStyleDefTextDir As StyleModel.TextDirection = Document.GetTextDirection()
-                    ApplyStyle(StringTable.GetString("", 58169), ContentEvents.ChangeKind.ParagraphRTL, oStyleDefTextDir, False, ElementHelper.GetElementId(webb), Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.GetString("", 58169), HistoryState.ChangeKind.ParagraphRTL, oStyleDefTextDir, False, ElementHelper.GetElementId(oTextBlock), Nothing, "", "", False, Nothing, 0)
                     If Document.SetParagraphTextDirection(texttd) Then
-                        ApplyStyle(StringTable.GetString("", 58169), ContentEvents.ChangeKind.ParagraphRTL, texttd, True, ElementHelper.GetElementId(webb), Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.GetString("", 58169), HistoryState.ChangeKind.ParagraphRTL, texttd, True, ElementHelper.GetElementId(oTextBlock), Nothing, "", "", False, Nothing, 0)
                     Else
                         UndoRedo.Refresh()
                     End If
@@ -81,8 +81,8 @@ Partial Friend Class MelroliaExportForm
                 Case 201 To 214
                     ApplyStyleSelection(tsi.Text, CType(-1, Choices.ChoiceKind))
                 Case 300 To 307
-                    Dim cho As FontSettings.LineHeightStep = CType(Val(tsi.Tag) - 302, FontSettings.LineHeightStep)
-                    ApplyTextEdit(cho)
+                    Dim eLineHeight As FontSettings.LineHeightStep = CType(Val(tsi.Tag) - 302, FontSettings.LineHeightStep)
+                    ApplyTextEdit(eLineHeight)
                 Case 310
                     ApplyFormatFlag(tsi.Image Is Nothing)
                 Case 401
@@ -96,11 +96,11 @@ Partial Friend Class MelroliaExportForm
                 Case 1000
                     Document.ReplaceWordAt(m_tLastTextContextMousePos, tsi.Text)
                 Case 1001
-                    My.Application.hua.AddWord(m_sLastTextContextWord)
+                    My.Application.SpellCheck.AddWord(m_sLastTextContextWord)
                 Case 1002
-                    My.Application.hua.IgnoreWord(m_sLastTextContextWord)
+                    My.Application.SpellCheck.IgnoreWord(m_sLastTextContextWord)
                 Case 1100 To 1199
-                    My.Application.hua.LanguageTag = tsi.Text
+                    My.Application.SpellCheck.LanguageTag = tsi.Text
                 Case 1200 To 1299
                     Dim kind As Choices.ChoiceKind = CType(tsi.Tag - 1200, Choices.ChoiceKind)
                     Select Case kind
@@ -341,17 +341,17 @@ Partial Friend Class MelroliaExportForm
             Dim element As HtmlElement = Document.GetSelectedTextElement()
             If element Is Nothing OrElse MainBrowser.Document Is Nothing Then Exit Sub
             Dim sId As String = ElementHelper.GetElementId(element)
-            ApplyStyle(sCommand, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, False, sId, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(sCommand, HistoryState.ChangeKind.TextEdit, element.OuterHtml, False, sId, Nothing, "", "", False, Nothing, 0)
             MainBrowser.Document.ExecCommand(sCommand, False, Nothing)
             element = MainBrowser.Document.GetElementById(sId)
             If element Is Nothing Then
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
                 Exit Sub
             End If
-            ApplyStyle(sCommand, ContentEvents.ChangeKind.TextEdit, element.OuterHtml, True, sId, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(sCommand, HistoryState.ChangeKind.TextEdit, element.OuterHtml, True, sId, Nothing, "", "", False, Nothing, 0)
             RefreshFormatControls()
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, sCommand, "", False)
         End Try
     End Sub

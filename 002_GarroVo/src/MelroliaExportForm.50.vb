@@ -22,7 +22,7 @@ Partial Friend Class MelroliaExportForm
 
 #Region "COPY & PASTE & DELETE"
 
-    Private Sub ProcessDrop(ByVal sender As Object, ByVal e As DragEffects.DragStopEventArgs) Handles BlockDragHandler.DragStop
+    Private Sub ProcessDrop(ByVal sender As Object, ByVal e As DragHandleForm.DragStopEventArgs) Handles BlockDragHandler.DragStop
         DropDelayTimer.Stop()
         Static bDropInProgress As Boolean = False
         If bDropInProgress Then

@@ -77,7 +77,7 @@ Partial Friend Class MelroliaExportForm
                 bCompositCancel = DocumentBytes
             End If
 
-            ApplyStyle(sDialogText, ContentEvents.ChangeKind.ContentsChange, bCompositCancel, False, "", Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(sDialogText, HistoryState.ChangeKind.ContentsChange, bCompositCancel, False, "", Nothing, "", "", False, Nothing, 0)
             bCompositCancel = Nothing
 
 
@@ -106,7 +106,7 @@ Partial Friend Class MelroliaExportForm
 
             m_sNextTabSelection = oAddedLibItem.Id
 
-            ApplyStyle(sDialogText, ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(sDialogText, HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
 
         Catch ex As Exception
             UndoRedo.CancelPendingStep()

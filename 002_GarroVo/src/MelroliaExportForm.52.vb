@@ -300,9 +300,9 @@ Partial Friend Class MelroliaExportForm
 
       If Val("" & heButtonBar.GetAttribute(StringTable.GetString("", 60357))) <> 0 Then Exit Sub
 
-      ApplyStyle(StringTable.GetString("", 61280), ContentEvents.ChangeKind.Button, hepictureID.OuterHtml, False, sSelectedTag, Nothing, "", "", False, Nothing, 0)
+      ApplyStyle(StringTable.GetString("", 61280), HistoryState.ChangeKind.Button, hepictureID.OuterHtml, False, sSelectedTag, Nothing, "", "", False, Nothing, 0)
 
-      Dim dnc As List(Of StyleModel.BlockImage) = Document.GetButtonbarData(String.Empty)
+      Dim lstButtonBarData As List(Of StyleModel.BlockImage) = Document.GetButtonbarData(String.Empty)
 
       Dim tmpHasButtonBarData As Boolean = Document.HasButtonBarData(sSelectedTag)
 
@@ -317,13 +317,13 @@ Partial Friend Class MelroliaExportForm
         hepictureID = MainBrowser.Document.GetElementById(sSelectedTag)
         If hepictureID Is Nothing Then Throw New Exception(StringFormatter.Format(StringTable.GetString("", 63549), New String() {}))
 
-        ApplyStyle(StringTable.GetString("", 61280), ContentEvents.ChangeKind.Button, hepictureID.OuterHtml, True, sSelectedTag, Nothing, "", "", False, Nothing, 0)
+        ApplyStyle(StringTable.GetString("", 61280), HistoryState.ChangeKind.Button, hepictureID.OuterHtml, True, sSelectedTag, Nothing, "", "", False, Nothing, 0)
 
         AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.GetString("", 61622))
 
         Document.ReloadAndRefreshFromDB()
 
-        AddBlocksWithWidthCheck(dnc)
+        AddBlocksWithWidthCheck(lstButtonBarData)
       Else
         UndoRedo.CancelPendingStep()
       End If

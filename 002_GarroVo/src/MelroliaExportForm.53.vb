@@ -26,7 +26,7 @@ Partial Friend Class MelroliaExportForm
                             SetLightboxVisible(True, True, 0UI)
                             Using frm As New MessageDialog(StringFormatter.Format(StringTable.htk("", 57601)), StringTable.htk("", 62583), StringTable.htk("", 60785))
                                 frm.ShowDialog(Me)
-                                AppUtilities.SaveSetting(StringTable.htk("", 61887), Not (frm.jff.Checked))
+                                AppUtilities.SaveSetting(StringTable.htk("", 61887), Not (frm.FlagCheckBox.Checked))
                             End Using
                             SetLightboxVisible(False, True, 0UI)
                         End If
@@ -41,24 +41,24 @@ Partial Friend Class MelroliaExportForm
                         Dim AddImageItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.htk("", 62591)) & StringTable.htk("", 59775)), ToolStripMenuItem)
                         AddImageItem.Image = AppUtilities.RenderMenuIcon(My.Resources.ibm, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0F)
                         AddImageItem.Tag = 1
-                        AddImageItem.BackColor = AppUtilities.led
+                        AddImageItem.BackColor = AppUtilities.MenuHighlightColor
                         AddImageItem.ForeColor = Color.White
-                        AddHandler AddImageItem.Click, AddressOf pmn_Click
-                        DirectCast(PageContextMenu.Items.Add(StringTable.htk("", 61008)), ToolStripSeparator).BackColor = AppUtilities.led
+                        AddHandler AddImageItem.Click, AddressOf OnImageLibraryMenuClick
+                        DirectCast(PageContextMenu.Items.Add(StringTable.htk("", 61008)), ToolStripSeparator).BackColor = AppUtilities.MenuHighlightColor
 
                         Dim ApplySelectedLibOptionItem As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.htk("", 60271)) & StringTable.htk("", 59775)), ToolStripMenuItem)
                         ApplySelectedLibOptionItem.Image = AppUtilities.RenderMenuIcon(My.Resources.ilh, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0F)
                         ApplySelectedLibOptionItem.Tag = 2
-                        ApplySelectedLibOptionItem.BackColor = AppUtilities.led
+                        ApplySelectedLibOptionItem.BackColor = AppUtilities.MenuHighlightColor
                         ApplySelectedLibOptionItem.ForeColor = Color.White
-                        AddHandler ApplySelectedLibOptionItem.Click, AddressOf pmn_Click
+                        AddHandler ApplySelectedLibOptionItem.Click, AddressOf OnImageLibraryMenuClick
 
                         Dim ApplyWithOption As ToolStripMenuItem = DirectCast(PageContextMenu.Items.Add(StringFormatter.Format(StringTable.htk("", 63739), ContentComboBox3.Text)), ToolStripMenuItem)
                         ApplyWithOption.Image = AppUtilities.RenderMenuIcon(My.Resources.ieq, RotateFlipType.RotateNoneFlipNone, PageContextMenu.ImageScalingSize, Nothing, True, 0F)
                         ApplyWithOption.Tag = 3
-                        ApplyWithOption.BackColor = AppUtilities.led
+                        ApplyWithOption.BackColor = AppUtilities.MenuHighlightColor
                         ApplyWithOption.ForeColor = Color.White
-                        AddHandler ApplyWithOption.Click, AddressOf pmn_Click
+                        AddHandler ApplyWithOption.Click, AddressOf OnImageLibraryMenuClick
 
                         PageContextMenu.Tag = id
                         PageContextMenu.Show(pcb, m.Location)
@@ -73,10 +73,10 @@ Partial Friend Class MelroliaExportForm
         End Try
 
     End Sub
-    Private Sub pmn_Click(ByVal e As Object, ByVal m As System.EventArgs)
+    Private Sub OnImageLibraryMenuClick(ByVal e As Object, ByVal m As System.EventArgs)
         Try
-            Dim pme As ToolStripMenuItem = TryCast(e, ToolStripMenuItem)
-            While (pme IsNot Nothing)
+            Dim oMenuItem As ToolStripMenuItem = TryCast(e, ToolStripMenuItem)
+            While (oMenuItem IsNot Nothing)
 
                 Dim id As Integer = 0
                 Dim iPreviewId As Integer = CInt(Val(PageContextMenu.Tag))
@@ -92,7 +92,7 @@ Partial Friend Class MelroliaExportForm
                     End If
                 Next
 
-                Select Case (Val(pme.Tag))
+                Select Case (Val(oMenuItem.Tag))
                     Case 3
                         DeleteLibraryItems(MelroliaLibraryViewEnum.Images, sCategory)
                         Exit While
@@ -106,7 +106,7 @@ Partial Friend Class MelroliaExportForm
                     Exit Sub
                 End If
 
-                Select Case Val(pme.Tag)
+                Select Case Val(oMenuItem.Tag)
                     Case 1
                         ShowImageOptions(id, rPreviewBounds)
                     Case 2
@@ -168,7 +168,7 @@ Partial Friend Class MelroliaExportForm
                 With (frm)
                     Select Case (.ShowDialog(Me))
                         Case Windows.Forms.DialogResult.OK
-                            Dim oRemovedImageId As String = frm.jyl
+                            Dim oRemovedImageId As String = frm.ImageCategory
                             PopulateLibraryCombo(AppUtilities.glb_ImageData, ContentComboBox3, oRemovedImageId, False)
                             SetLibraryView(MelroliaLibraryViewEnum.Images)
                             RefreshOnDataChange(AppUtilities.glb_ImageData, e, True)
@@ -284,7 +284,7 @@ Partial Friend Class MelroliaExportForm
                 Exit Sub
             End If
 
-            ApplyStyle(StringTable.htk("", 58373), ContentEvents.ChangeKind.ImageStyle, iconDiv.OuterHtml, False, strSocialDivElemId, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 58373), HistoryState.ChangeKind.ImageStyle, iconDiv.OuterHtml, False, strSocialDivElemId, Nothing, "", "", False, Nothing, 0)
 
             Dim aobjListOfNodesContainingThisClass As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(strChangedClassId)
 
@@ -294,16 +294,16 @@ Partial Friend Class MelroliaExportForm
                 If (iconDiv Is Nothing) Then
                     Throw New Exception(StringTable.htk("", 59727))
                 End If
-                ApplyStyle(StringTable.htk("", 58373), ContentEvents.ChangeKind.ImageStyle, iconDiv.OuterHtml, True, strSocialDivElemId, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.htk("", 58373), HistoryState.ChangeKind.ImageStyle, iconDiv.OuterHtml, True, strSocialDivElemId, Nothing, "", "", False, Nothing, 0)
                 AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 61483))
                 Document.UpdateSelection()
                 AddBlocksWithWidthCheck(aobjListOfNodesContainingThisClass)
             Else
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
 
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 58253), "", False)
         Finally
             SetLightboxVisible(False, True, 0UI)

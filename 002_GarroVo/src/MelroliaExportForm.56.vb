@@ -236,16 +236,16 @@ Partial Friend Class MelroliaExportForm
                 If BOL_DialogResult = True Then
                     Dim brds_Crop As New Rectangle(Point.Empty, Img_Image.Size)
                     Dim BOL_Cropped As Boolean = False
-                    Using tfsq As frmImageCrop = AppUtilities.ShowCropDialog(Me, [Type], STR_Image_FilePath, INT_Image_ID, brds_Crop, ElementContent.CropMode.Crop, BOL_Cropped)
-                        If tfsq Is Nothing Then
+                    Using frmCrop As frmImageCrop = AppUtilities.ShowCropDialog(Me, [Type], STR_Image_FilePath, INT_Image_ID, brds_Crop, ElementContent.CropMode.Crop, BOL_Cropped)
+                        If frmCrop Is Nothing Then
                             AppUtilities.SafeDispose(Img_Image)
                         Else
                             If BOL_Cropped Then
                                 AppUtilities.SafeDispose(Img_Image)
-                                Img_Image = DpiScaler.CopyImage(tfsq.Canvas.Image)
+                                Img_Image = DpiScaler.CopyImage(frmCrop.Canvas.Image)
 
-                                brds_Details = New Rectangle((tfsq.CropRectangle.Left / tfsq.ScaleFactor), (tfsq.CropRectangle.Top / tfsq.ScaleFactor), _
-                                                                 (tfsq.CropRectangle.Width / tfsq.ScaleFactor), (tfsq.CropRectangle.Height / tfsq.ScaleFactor))
+                                brds_Details = New Rectangle((frmCrop.CropRectangle.Left / frmCrop.ScaleFactor), (frmCrop.CropRectangle.Top / frmCrop.ScaleFactor), _
+                                                                 (frmCrop.CropRectangle.Width / frmCrop.ScaleFactor), (frmCrop.CropRectangle.Height / frmCrop.ScaleFactor))
                             Else
                                 brds_Details = brds_Crop
                             End If

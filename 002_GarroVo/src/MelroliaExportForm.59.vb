@@ -127,7 +127,7 @@ Partial Friend Class MelroliaExportForm
             Using imgListImageMask As New Bitmap(a_atPanel.ClientSize.Width, a_atPanel.ClientSize.Height)
                 Using objListBuffer As Graphics = Graphics.FromImage(imgListImageMask)
 
-                    objListBuffer.[Clear](lew)
+                    objListBuffer.[Clear](LightGrayColor)
 
                     '---> Draw visible objects
                     Dim iDrawIndex As Integer = 0
@@ -257,7 +257,7 @@ Partial Friend Class MelroliaExportForm
 
             For Each cdElement In m_atContinouosScrollPreviewData(eView).LibraryData
 
-                If cdElement.Category = cbItem.kpb Then
+                If cdElement.Category = cbItem.EnglishName Then
                     iJumpTo = cdElement.PreviewBounds.Top - m_iPreviewListOffset + (DpiScaler.Scale(1))
                     Exit For
                 End If
@@ -370,7 +370,7 @@ Partial Friend Class MelroliaExportForm
                         g.[Clear](eButton)
                         eFont = eButton
                     Else
-                        g.[Clear](led)
+                        g.[Clear](MenuHighlightColor)
 
                         Dim bgRect As New Rectangle(Point.Empty, szTarget)
 

@@ -167,12 +167,12 @@ Partial Friend Class MelroliaExportForm
                     Dim o As String = StringTable.GetString("ImageEditorAspectLockIconID", 63259) & kk.ElementId.Replace(StringTable.GetString("ImageElementIDPrefix", 58975), String.Empty)
                     Dim lk As HtmlElement = MainBrowser.Document.GetElementById(o)
                     If lk IsNot Nothing Then
-                        ApplyStyle(StringTable.GetString("ImageEditorLabelStyle", 58817), ContentEvents.ChangeKind.ImageEdit, lk.OuterHtml, False, o, Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.GetString("ImageEditorLabelStyle", 58817), HistoryState.ChangeKind.ImageEdit, lk.OuterHtml, False, o, Nothing, "", "", False, Nothing, 0)
                         If Document.UpdateImageContent(k, kk, False) Then
                             Dim oy As String = kk.Html
                             lk.OuterHtml = oy
 
-                            ApplyStyle(StringTable.GetString("ImageEditorLabelStyle", 58817), ContentEvents.ChangeKind.ImageEdit, oy, True, o, Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("ImageEditorLabelStyle", 58817), HistoryState.ChangeKind.ImageEdit, oy, True, o, Nothing, "", "", False, Nothing, 0)
                             UpdateSelectedElementControls()
                         Else
                             UndoRedo.Refresh()

@@ -104,14 +104,14 @@ Partial Friend Class MelroliaExportForm
             Dim sSourceBlockId As String = oSourceIdHistoryInfo.Id
 
             If oSourceIdHistoryInfo.Id = oTargetIdHistoryInfo.Id Then
-                ApplyStyle(sLabel, ContentEvents.ChangeKind.ElementMove,
+                ApplyStyle(sLabel, HistoryState.ChangeKind.ElementMove,
                            m_oAsyncSave.HTMLCID.ProcessedHTML,
                            False,
                            oSourceIdHistoryInfo.Id,
                            m_oAsyncSave.HTMLCID.HTMLCID_ProcessBytes,
                            "", "", False, Nothing, 0)
             Else
-                ApplyStyle(sLabel, ContentEvents.ChangeKind.ElementMove,
+                ApplyStyle(sLabel, HistoryState.ChangeKind.ElementMove,
                            m_oAsyncSave.HTMLCID.ProcessedHTML,
                            False,
                            oSourceIdHistoryInfo.Id,
@@ -224,14 +224,14 @@ Partial Friend Class MelroliaExportForm
                 End If
 
                 If oSourceIdHistoryInfo.Id = oTargetIdHistoryInfo.Id Then
-                    ApplyStyle(sLabel, ContentEvents.ChangeKind.ElementMove,
+                    ApplyStyle(sLabel, HistoryState.ChangeKind.ElementMove,
                                oSourceIdHistoryInfo.Group,
                                True,
                                oSourceIdHistoryInfo.Id,
                                aHistoryReplaceTargetBytes,
                                "", "", False, Nothing, 0)
                 Else
-                    ApplyStyle(sLabel, ContentEvents.ChangeKind.ElementMove,
+                    ApplyStyle(sLabel, HistoryState.ChangeKind.ElementMove,
                                oSourceIdHistoryInfo.Group,
                                True,
                                oSourceIdHistoryInfo.Id,
@@ -249,11 +249,11 @@ Partial Friend Class MelroliaExportForm
                         Exit Sub
                     Case BodyWidthAction.AdaptNewsletterAndImages
 
-                        ApplyStyle(StringTable.GetString("", 60489), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.GetString("", 60489), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
                         If m_oAsyncSave.HTMLCID.AllImageSizeOrResolutionChecks_Silent(Me) Then
 
                             Document.CompositeImages_CreateFiles(True)
-                            ApplyStyle(StringTable.GetString("", 60489), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 60489), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                         Else
                             UndoRedo.UndoRecent()
                         End If
@@ -418,7 +418,7 @@ Partial Friend Class MelroliaExportForm
                 Throw New Exception(StringFormatter.Format(StringTable.GetString("", 57739), New String() {}))
             End If
 
-            ApplyStyle(sHistoryLable, ContentEvents.ChangeKind.BlockContents,
+            ApplyStyle(sHistoryLable, HistoryState.ChangeKind.BlockContents,
                        oIdHistoryInfo.Group,
                        False,
                        oIdHistoryInfo.Id, m_oAsyncSave.HTMLCID.HTMLCID_ProcessBytes,
@@ -456,7 +456,7 @@ Partial Friend Class MelroliaExportForm
 
                 oIdHistoryInfo = Document.ElementInfo_FromElement(m_tLibraryDragInfo.CellId)
 
-                ApplyStyle(sHistoryLable, ContentEvents.ChangeKind.BlockContents,
+                ApplyStyle(sHistoryLable, HistoryState.ChangeKind.BlockContents,
                            oIdHistoryInfo.Group,
                            True,
                            oIdHistoryInfo.Id, aHistoryTargetBytes,
@@ -469,11 +469,11 @@ Partial Friend Class MelroliaExportForm
                         Exit Sub
                     Case BodyWidthAction.AdaptNewsletterAndImages
 
-                        ApplyStyle(StringTable.GetString("", 60489), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.GetString("", 60489), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
                         If m_oAsyncSave.HTMLCID.AllImageSizeOrResolutionChecks_Silent(Me) Then
 
                             Document.CompositeImages_CreateFiles(True)
-                            ApplyStyle(StringTable.GetString("", 60489), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 60489), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                         Else
                             UndoRedo.UndoRecent()
                         End If

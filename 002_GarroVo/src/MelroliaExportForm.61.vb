@@ -245,33 +245,33 @@ Partial Friend Class MelroliaExportForm
     ''' <summary>
     ''' Opens the style editor that matches the element kind
     ''' </summary>
-    Private Sub DispatchElementAction(ByVal sender As Object, ByVal e As ElementTypes.AreaEventArgs) Handles StylesElements.StyleClick
+    Private Sub DispatchElementAction(ByVal sender As Object, ByVal e As StyleLibraryControl.AreaEventArgs) Handles StylesElements.StyleClick
         Select Case e.Area
-            Case ElementTypes.ElementKind.Newsletter
+            Case StyleLibraryControl.ElementKind.Newsletter
 
                 EditNewsletterStyle()
 
-            Case ElementTypes.ElementKind.Block
+            Case StyleLibraryControl.ElementKind.Block
 
                 EditBlockStyle()
 
-            Case ElementTypes.ElementKind.Cell
+            Case StyleLibraryControl.ElementKind.Cell
 
                 EditCellStyle()
 
-            Case ElementTypes.ElementKind.Image
+            Case StyleLibraryControl.ElementKind.Image
 
                 EditImageStyle()
 
-            Case ElementTypes.ElementKind.Button
+            Case StyleLibraryControl.ElementKind.Button
 
                 EditButtonStyle()
 
-            Case ElementTypes.ElementKind.Text
+            Case StyleLibraryControl.ElementKind.Text
 
                 EditTextStyles()
 
-            Case ElementTypes.ElementKind.Social
+            Case StyleLibraryControl.ElementKind.Social
 
                 EditSocialStyle()
 
@@ -281,20 +281,20 @@ Partial Friend Class MelroliaExportForm
     ''' <summary>
     ''' Sets the translated caption of the element kind.
     ''' </summary>
-    Private Sub SetElementCaption(ByVal sender As Object, ByVal e As ElementTypes.LibraryEventArgs) Handles StylesElements.StyleApplyTooltip
+    Private Sub SetElementCaption(ByVal sender As Object, ByVal e As StyleLibraryControl.LibraryEventArgs) Handles StylesElements.StyleApplyTooltip
         Try
             Select Case e.Area
-                Case ElementTypes.ElementKind.Block
+                Case StyleLibraryControl.ElementKind.Block
                     e.ToolTipText = StringFormatter.Format(StringTable.GetString("", 62086))
-                Case ElementTypes.ElementKind.Cell
+                Case StyleLibraryControl.ElementKind.Cell
                     e.ToolTipText = StringFormatter.Format(StringTable.GetString("", 59772))
-                Case ElementTypes.ElementKind.Image
+                Case StyleLibraryControl.ElementKind.Image
                     e.ToolTipText = StringFormatter.Format(StringTable.GetString("", 59464))
-                Case ElementTypes.ElementKind.Button
+                Case StyleLibraryControl.ElementKind.Button
                     e.ToolTipText = StringFormatter.Format(StringTable.GetString("", 59058))
-                Case ElementTypes.ElementKind.Social
+                Case StyleLibraryControl.ElementKind.Social
                     e.ToolTipText = StringFormatter.Format(StringTable.GetString("", 60202))
-                Case ElementTypes.ElementKind.Text
+                Case StyleLibraryControl.ElementKind.Text
                     e.ToolTipText = StringFormatter.Format(StringTable.GetString("", 62335))
             End Select
         Catch ex As Exception
@@ -365,19 +365,19 @@ Partial Friend Class MelroliaExportForm
                     Select Case nAskChange
                         Case 1
                             'Resize body
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.BodyWidth, False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), HistoryState.ChangeKind.ResizeBody, Document.BodyWidth, False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 2
                             'Resize body(Include images)
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyResizeUndoData(False, False), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), HistoryState.ChangeKind.ResizeBody, Document.GetBodyResizeUndoData(False, False), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 3
                             'Resize body(Include composits)
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyResizeUndoData(True, False), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), HistoryState.ChangeKind.ResizeBody, Document.GetBodyResizeUndoData(True, False), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 4
                             'BodyRTL
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyRTL, Document.BodyRtl, False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), HistoryState.ChangeKind.BodyRTL, Document.BodyRtl, False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 5
                             'BodyBgColor
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyBgColor, Document.PageColor.ToArgb(), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), HistoryState.ChangeKind.BodyBgColor, Document.PageColor.ToArgb(), False, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                     End Select
 
                     Me.m_bIsNewsletterStyle = True
@@ -411,19 +411,19 @@ Partial Friend Class MelroliaExportForm
                     Select Case nAskChange
                         Case 1
                             'Resize body
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.BodyWidth, True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), HistoryState.ChangeKind.ResizeBody, Document.BodyWidth, True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 2
                             'Resize body(Include images)
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyResizeUndoData(False, False), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), HistoryState.ChangeKind.ResizeBody, Document.GetBodyResizeUndoData(False, False), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 3
                             'Resize body(Include composits)
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.ResizeBody, Document.GetBodyResizeUndoData(True, False), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), HistoryState.ChangeKind.ResizeBody, Document.GetBodyResizeUndoData(True, False), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 4
                             'BodyRTL
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyRTL, Document.BodyRtl, True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), HistoryState.ChangeKind.BodyRTL, Document.BodyRtl, True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                         Case 5
                             'BodyBgColor
-                            ApplyStyle(StringTable.GetString("", 61194), ContentEvents.ChangeKind.BodyBgColor, Document.PageColor.ToArgb(), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
+                            ApplyStyle(StringTable.GetString("", 61194), HistoryState.ChangeKind.BodyBgColor, Document.PageColor.ToArgb(), True, String.Empty, Nothing, String.Empty, String.Empty, False, Nothing, 0)
                     End Select
 
                     If bDidSetNewSplit Then

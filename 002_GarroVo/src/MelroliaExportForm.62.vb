@@ -15,7 +15,7 @@ Partial Friend Class MelroliaExportForm
                 Exit Sub
             End If
 
-            ApplyStyle(StringTable.htk("", 62959), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 62959), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
 
             'Set the cursor to the wait state.
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -32,13 +32,13 @@ Partial Friend Class MelroliaExportForm
             'refresh design area 
             If (Document.ApplyDefaultStyles(StyleModel.BlockKinds.Block, True, False, 0, 0, False, Nothing)) Then
                 Me.UpdateStyleList(True, String.Empty, Nothing)
-                ApplyStyle(StringTable.htk("", 62959), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.htk("", 62959), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
                 AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 62534))
                 Document.UpdateSelection()
                 Me.AddBlocksWithWidthCheck(course_index_mark_selected)
             Else
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
 
             Me.SetLightboxVisible(False, True, 0)
@@ -47,7 +47,7 @@ Partial Friend Class MelroliaExportForm
             Me.Cursor = System.Windows.Forms.Cursors.Default
             FocusBrowserDocument()
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 59109), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             If Not AppUtilities.SilentMode Then
@@ -67,7 +67,7 @@ Partial Friend Class MelroliaExportForm
                 Exit Sub
             End If
 
-            ApplyStyle(StringTable.htk("", 60516), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 60516), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
 
             'Set the cursor to the wait state.
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -84,13 +84,13 @@ Partial Friend Class MelroliaExportForm
             'refresh design area 
             If (Document.ApplyDefaultStyles(StyleModel.BlockKinds.Cell, True, False, 0, 0, False, Nothing)) Then
                 Me.UpdateStyleList(True, String.Empty, Nothing)
-                ApplyStyle(StringTable.htk("", 60516), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.htk("", 60516), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
                 AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 61190))
                 Document.UpdateSelection()
                 Me.AddBlocksWithWidthCheck(course_index_mark_selected)
             Else
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
 
             Me.SetLightboxVisible(False, True, 0)
@@ -99,7 +99,7 @@ Partial Friend Class MelroliaExportForm
             Me.Cursor = System.Windows.Forms.Cursors.Default
             FocusBrowserDocument()
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 62520), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             If Not AppUtilities.SilentMode Then
@@ -134,22 +134,22 @@ Partial Friend Class MelroliaExportForm
                 Me.SetLightboxVisible(True, True, 0)
                 If System.Windows.Forms.DialogResult.OK = dialog.ShowDialog(Me) Then
 
-                    fontheader = dialog.kmu
-                    linkheader = dialog.kmv
+                    fontheader = dialog.FontHeader
+                    linkheader = dialog.LinkHeader
 
-                    fontTitle = dialog.kmw
-                    linkTitle = dialog.kmx
+                    fontTitle = dialog.FontTitle
+                    linkTitle = dialog.LinkTitle
 
-                    fontBody = dialog.kmy
-                    linkBody = dialog.kmz
+                    fontBody = dialog.FontBody
+                    linkBody = dialog.LinkBody
 
-                    fontFooter = dialog.kna
-                    linkFooter = dialog.knb
+                    fontFooter = dialog.FontFooter
+                    linkFooter = dialog.LinkFooter
 
                     dialogAccepted = True
                 End If
 
-                m_eTextStyleFormTab = dialog.knc
+                m_eTextStyleFormTab = dialog.LastTab
             End Using
 
             If Not dialogAccepted Then Exit Sub
@@ -158,52 +158,52 @@ Partial Friend Class MelroliaExportForm
             Dim changed As Boolean = False
 
             If Not Document.DefaultFontHeader.Equals(fontheader) Then
-                Document.DefaultFontHeader.guo(fontheader)
+                Document.DefaultFontHeader.AssignFrom(fontheader)
                 changedStyle = changedStyle Or StyleModel.BlockKinds.Header
                 changed = True
             End If
 
             If Not Document.DefaultLinkHeader.Equals(linkheader) Then
-                Document.DefaultLinkHeader.gxw(linkheader)
+                Document.DefaultLinkHeader.AssignFrom(linkheader)
                 changedStyle = changedStyle Or StyleModel.BlockKinds.Header
                 changed = True
             End If
 
 
             If Not Document.DefaultFontTitle.Equals(fontTitle) Then
-                Document.DefaultFontTitle.guo(fontTitle)
+                Document.DefaultFontTitle.AssignFrom(fontTitle)
                 changedStyle = changedStyle Or StyleModel.BlockKinds.Title
                 changed = True
             End If
 
             If Not Document.DefaultLinkTitle.Equals(linkTitle) Then
-                Document.DefaultLinkTitle.gxw(linkTitle)
+                Document.DefaultLinkTitle.AssignFrom(linkTitle)
                 changedStyle = changedStyle Or StyleModel.BlockKinds.Title
                 changed = True
             End If
 
 
             If Not Document.DefaultFontBody.Equals(fontBody) Then
-                Document.DefaultFontBody.guo(fontBody)
+                Document.DefaultFontBody.AssignFrom(fontBody)
                 changedStyle = changedStyle Or StyleModel.BlockKinds.Body
                 changed = True
             End If
 
             If Not Document.DefaultLinkBody.Equals(linkBody) Then
-                Document.DefaultLinkBody.gxw(linkBody)
+                Document.DefaultLinkBody.AssignFrom(linkBody)
                 changedStyle = changedStyle Or StyleModel.BlockKinds.Body
                 changed = True
             End If
 
 
             If Not Document.DefaultFontFooter.Equals(fontFooter) Then
-                Document.DefaultFontFooter.guo(fontFooter)
+                Document.DefaultFontFooter.AssignFrom(fontFooter)
                 changedStyle = changedStyle Or StyleModel.BlockKinds.Footer
                 changed = True
             End If
 
             If Not Document.DefaultLinkFooter.Equals(linkFooter) Then
-                Document.DefaultLinkFooter.gxw(linkFooter)
+                Document.DefaultLinkFooter.AssignFrom(linkFooter)
                 changedStyle = changedStyle Or StyleModel.BlockKinds.Footer
                 changed = True
             End If
@@ -218,20 +218,20 @@ Partial Friend Class MelroliaExportForm
                 My.Application.DoEvents()
             End While
 
-            Me.ApplyStyle(StringTable.htk("", 60652), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+            Me.ApplyStyle(StringTable.htk("", 60652), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
 
             Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
             'refresh design area 
             If (Document.ApplyDefaultStyles(changedStyle, True, False, 0, 0, False, Nothing)) Then
                 Me.UpdateStyleList(True, String.Empty, Nothing)
-                ApplyStyle(StringTable.htk("", 60652), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.htk("", 60652), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
                 AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 59893))
                 Document.UpdateSelection()
                 Me.AddBlocksWithWidthCheck(course_index_mark_selected)
             Else
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
 
             Me.SetLightboxVisible(False, True, 0)
@@ -240,7 +240,7 @@ Partial Friend Class MelroliaExportForm
             Me.Cursor = System.Windows.Forms.Cursors.Default
             FocusBrowserDocument()
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 61583), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             If Not AppUtilities.SilentMode Then
@@ -258,7 +258,7 @@ Partial Friend Class MelroliaExportForm
             Using dialog As New BorderMarginForm(Document.DefaultStyleImage)
                 Me.SetLightboxVisible(True, True, 0)
                 If System.Windows.Forms.DialogResult.OK = dialog.ShowDialog(Me) Then
-                    styleImage = dialog.kih
+                    styleImage = dialog.ResultStyle
                 End If
             End Using
 
@@ -271,27 +271,27 @@ Partial Friend Class MelroliaExportForm
                 My.Application.DoEvents()
             End While
 
-            Me.ApplyStyle(StringTable.htk("", 60527), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+            Me.ApplyStyle(StringTable.htk("", 60527), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
 
             Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
             'refresh design area 
             If (Document.ApplyDefaultStyles(StyleModel.BlockKinds.Image, True, False, 0, 0, False, Nothing)) Then
                 Me.UpdateStyleList(True, String.Empty, Nothing)
-                ApplyStyle(StringTable.htk("", 60527), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.htk("", 60527), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
                 AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 58947))
                 Document.UpdateSelection()
                 Me.AddBlocksWithWidthCheck(course_index_mark_selected)
             Else
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
 
             Me.SetLightboxVisible(False, True, 0)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             FocusBrowserDocument()
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 57582), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             If Not AppUtilities.SilentMode Then
@@ -309,12 +309,12 @@ Partial Friend Class MelroliaExportForm
             Using dialog As New StyleEditorForm2(Document.DefaultStyleButton)
                 Me.SetLightboxVisible(True, True, 0)
                 If System.Windows.Forms.DialogResult.OK = dialog.ShowDialog(Me) Then
-                    defaultstylebutton = dialog.khq
+                    defaultstylebutton = dialog.ResultStyle
                 End If
             End Using
 
             If defaultstylebutton Is Nothing Then Exit Sub
-            Document.DefaultStyleButton.fzz(defaultstylebutton)
+            Document.DefaultStyleButton.AssignFrom(defaultstylebutton)
 
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             Dim startTime As ULong = System.Convert.ToUInt64(AppUtilities.GetTickCount() + 100)
@@ -322,27 +322,27 @@ Partial Friend Class MelroliaExportForm
                 My.Application.DoEvents()
             End While
 
-            Me.ApplyStyle(StringTable.htk("", 62951), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+            Me.ApplyStyle(StringTable.htk("", 62951), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
 
             Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
             'refresh design area 
             If (Document.ApplyDefaultStyles(StyleModel.BlockKinds.Button, True, False, 0, 0, False, Nothing)) Then
                 Me.UpdateStyleList(True, String.Empty, Nothing)
-                ApplyStyle(StringTable.htk("", 62951), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.htk("", 62951), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
                 AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 61363))
                 Document.UpdateSelection()
                 Me.AddBlocksWithWidthCheck(course_index_mark_selected)
             Else
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
 
             Me.SetLightboxVisible(False, True, 0)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             FocusBrowserDocument()
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 57894), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             If Not AppUtilities.SilentMode Then
@@ -358,7 +358,7 @@ Partial Friend Class MelroliaExportForm
         Try
             Dim defaultstylesocial As New IconSettings()
             Dim temdefaultstylesocial As IconSettings = defaultstylesocial
-            temdefaultstylesocial.ham(Document.DefaultStyleSocial) 'copy 
+            temdefaultstylesocial.AssignFrom(Document.DefaultStyleSocial) 'copy 
 
             Dim dialogAccepted As Boolean = False
 
@@ -380,27 +380,27 @@ Partial Friend Class MelroliaExportForm
                 My.Application.DoEvents()
             End While
 
-            Me.ApplyStyle(StringTable.htk("", 59889), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+            Me.ApplyStyle(StringTable.htk("", 59889), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
 
             Dim course_index_mark_selected As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
             'refresh design area 
             If (Document.ApplyDefaultStyles(StyleModel.BlockKinds.Social, True, False, 0, 0, False, Nothing)) Then
                 Me.UpdateStyleList(True, String.Empty, Nothing)
-                ApplyStyle(StringTable.htk("", 59889), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.htk("", 59889), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                 Me.ResetBlockNavigation()
                 AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 59787))
                 Document.UpdateSelection()
                 Me.AddBlocksWithWidthCheck(course_index_mark_selected)
             Else
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
 
             Me.SetLightboxVisible(False, True, 0)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             FocusBrowserDocument()
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 60143), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             If Not AppUtilities.SilentMode Then
@@ -413,7 +413,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub EditDocumentBodyStyle(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
-            Dim tabtype As Integer = AppUtilities.lfy
+            Dim tabtype As Integer = AppUtilities.CurrentPaletteId
             Dim dlgResult As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Cancel
 
             Using dialog As StyleEditorForm3 = New StyleEditorForm3(Document)
@@ -430,17 +430,17 @@ Partial Friend Class MelroliaExportForm
                 While (AppUtilities.GetTickCount() <= startTime)
                     My.Application.DoEvents()
                 End While
-                Me.ApplyStyle(StringTable.htk("", 62950), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+                Me.ApplyStyle(StringTable.htk("", 62950), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
                 If Document.ApplyDefaultStylesToAll(tabtype) Then
                     Me.UpdateStyleList(True, String.Empty, Nothing)
-                    ApplyStyle(StringTable.htk("", 62950), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.htk("", 62950), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                     Me.ResetBlockNavigation()
                     MainBrowser.Document.Body.Style = Document.GetBodyStyle(12)
                     MainBrowser.Visible = False
                     MainBrowser.Visible = True
                     AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.htk("", 63436))
                 Else
-                    UndoRedo.hdb()
+                    UndoRedo.DropPendingStep()
                 End If
                 Me.SetLightboxVisible(False, True, 0)
                 'Set the cursor to default
@@ -449,7 +449,7 @@ Partial Friend Class MelroliaExportForm
             End If
             DrawSelectedColorIcon()
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 61016), "", False)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             If Not AppUtilities.SilentMode Then

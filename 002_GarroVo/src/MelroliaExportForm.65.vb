@@ -157,7 +157,7 @@ Partial Friend Class MelroliaExportForm
                 LoadingIndicator.Refresh()
 
                 ApplyStyle("",
-                    ContentEvents.ChangeKind.ContentsChange,
+                    HistoryState.ChangeKind.ContentsChange,
                     DocumentBytes, False, "", Nothing, "",
                     m_oLastValidStyle.StyleName, m_oLastValidStyle.IsCustom, Nothing, 0
                     )
@@ -165,7 +165,7 @@ Partial Friend Class MelroliaExportForm
 
             If ApplySelectedStyle(True) Then
                 ApplyStyle("",
-                    ContentEvents.ChangeKind.ContentsChange,
+                    HistoryState.ChangeKind.ContentsChange,
                     DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0
                     )
 

@@ -355,7 +355,7 @@ Partial Friend Class MelroliaExportForm
 
             ' Previous template has changed, so store this change so that we can
             ' put it back if undo performed
-            ApplyStyle(StringTable.GetString("", 63309), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.GetString("", 63309), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
 
             Dim oFlags as StyleModel.BlockKinds
             oFlags = StyleModel.BlockKinds.Block Or StyleModel.BlockKinds.Cell Or StyleModel.BlockKinds.Header Or StyleModel.BlockKinds.Title Or StyleModel.BlockKinds.Body Or StyleModel.BlockKinds.Footer Or _
@@ -379,7 +379,7 @@ Partial Friend Class MelroliaExportForm
 
                 ' Previous template has changed, so store this change so that we can
                 ' put it back if undo performed
-                ApplyStyle(StringTable.GetString("", 63309), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 63309), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
 
                 AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, StringTable.GetString("", 59860))
 

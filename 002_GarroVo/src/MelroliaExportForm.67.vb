@@ -177,7 +177,7 @@ Partial Class MelroliaExportForm
             m_oStyleAniImage = bmpTemp
 
             Application.DoEvents()
-            Using bmp As Bitmap = CType(AppUtilities.hii(Me.tlpStyles.Handle), Bitmap)
+            Using bmp As Bitmap = CType(AppUtilities.CaptureControl(Me.tlpStyles.Handle), Bitmap)
                 Me.m_oStyleAniImage = New Bitmap(Me.tlpStyles.Width, StylesElements.Height)
                 Using g As Graphics = Graphics.FromImage(Me.m_oStyleAniImage)
                     g.Clear(Me.tlpStyles.BackColor)
@@ -203,7 +203,7 @@ Partial Class MelroliaExportForm
                 g.Clear(Color.Transparent)
 
                 ' get this style source row
-                Dim oRowData() As DataRow = AppUtilities.lfx.Tables(0).Select(My.Resources.gip & AppUtilities.lfy)
+                Dim oRowData() As DataRow = AppUtilities.Palettes.Tables(0).Select(My.Resources.gip & AppUtilities.CurrentPaletteId)
                 If oRowData.Length = 0 Then Exit Sub
 
                 ' draw the border
@@ -284,13 +284,13 @@ Partial Class MelroliaExportForm
     Private Sub OnSwatchSelected(ByVal sender As Object, ByVal e As EventArgs) Handles StylePaletteLabel.MouseEnter, StyleBackColorLabel.MouseEnter
         Try
             Dim c As Label = CType(sender, Label)
-            c.BackColor = AppUtilities.len
+            c.BackColor = AppUtilities.HoverBackColor
             Select Case True
                 Case c Is Me.StylePaletteLabel
-                    Me.StylesElements.kjc = ElementTypes.ElementKind.StylePalette
+                    Me.StylesElements.SelectorKind = StyleLibraryControl.ElementKind.StylePalette
 
                 Case c Is Me.StyleBackColorLabel
-                    Me.StylesElements.kjc = ElementTypes.ElementKind.StyleBackground
+                    Me.StylesElements.SelectorKind = StyleLibraryControl.ElementKind.StyleBackground
             End Select
         Catch ex As Exception
             AppUtilities.LogError(ex, "Failed to update palette or background color preview", "", False)
@@ -301,8 +301,8 @@ Partial Class MelroliaExportForm
     Private Sub OnSwatchReset(ByVal sender As Object, ByVal e As EventArgs) Handles StylePaletteLabel.MouseLeave, StyleBackColorLabel.MouseLeave
         Try
             If Document Is Nothing Then Exit Sub
-            CType(sender, Label).BackColor = AppUtilities.led
-            Me.StylesElements.kjc = ElementTypes.ElementKind.None
+            CType(sender, Label).BackColor = AppUtilities.MenuHighlightColor
+            Me.StylesElements.SelectorKind = StyleLibraryControl.ElementKind.None
 
         Catch ex As Exception
             AppUtilities.LogError(ex, "Failed to restore palette color preview", "", False)
@@ -338,17 +338,17 @@ Partial Class MelroliaExportForm
 
         Select Case m_eLastSelectedObjectType
             Case StyleModel.ElementKind.Block
-                Me.jai.kjc = ElementTypes.ElementKind.Block
+                Me.jai.SelectorKind = StyleLibraryControl.ElementKind.Block
             Case StyleModel.ElementKind.Cell
-                Me.jai.kjc = ElementTypes.ElementKind.Cell
+                Me.jai.SelectorKind = StyleLibraryControl.ElementKind.Cell
             Case StyleModel.ElementKind.Image
-                Me.jai.kjc = ElementTypes.ElementKind.Image
+                Me.jai.SelectorKind = StyleLibraryControl.ElementKind.Image
             Case StyleModel.ElementKind.Button
-                Me.jai.kjc = ElementTypes.ElementKind.Button
+                Me.jai.SelectorKind = StyleLibraryControl.ElementKind.Button
             Case StyleModel.ElementKind.Social
-                jai.kjc = ElementTypes.ElementKind.Social
+                jai.SelectorKind = StyleLibraryControl.ElementKind.Social
             Case Else
-                Me.jai.kjc = ElementTypes.ElementKind.None
+                Me.jai.SelectorKind = StyleLibraryControl.ElementKind.None
         End Select
     End Sub
 

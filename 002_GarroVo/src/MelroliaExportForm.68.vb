@@ -21,7 +21,7 @@ Partial Friend Class MelroliaExportForm
     Private Const CS_REVERSE_LOOKUP_BACKGROUND_IMAGE As String = "Background image"
     Private Const CS_DEFAULT_UNDO_CAPTION_BUTTON As String = "Button"
 
-    Private Sub HandleElementAction(ByVal e As Object, ByVal m As ElementTypes.AreaEventArgs) Handles jai.ButtonClick
+    Private Sub HandleElementAction(ByVal e As Object, ByVal m As StyleLibraryControl.AreaEventArgs) Handles jai.ButtonClick
         Try
             'do we need to change the current tab selection on the next screen?
             If m_sNextTabSelection <> String.Empty Then
@@ -29,15 +29,15 @@ Partial Friend Class MelroliaExportForm
             End If
 
             Select Case m.Area
-                Case ElementTypes.ElementKind.Block
+                Case StyleLibraryControl.ElementKind.Block
                     If m_sNextTabSelection.StartsWith(CS_ELEMENT_ID_BACKGROUND) Then
                         ApplyEditTarget(False)
                     Else
                         Document.UpdateSelection(StyleModel.ElementKind.Block, My.Computer.Keyboard.ShiftKeyDown)
                     End If
-                Case ElementTypes.ElementKind.Cell
+                Case StyleLibraryControl.ElementKind.Cell
                     Document.UpdateSelection(StyleModel.ElementKind.Cell, My.Computer.Keyboard.ShiftKeyDown)
-                Case ElementTypes.ElementKind.Image
+                Case StyleLibraryControl.ElementKind.Image
                     'did we just choose a background image? if so, set the tab as background image
                     If m_sNextTabSelection.StartsWith(CS_ELEMENT_ID_BACKGROUND_IMAGE) Then
                         ApplyEditTarget(False)
@@ -45,7 +45,7 @@ Partial Friend Class MelroliaExportForm
                         Document.UpdateSelection(StyleModel.ElementKind.Image, My.Computer.Keyboard.ShiftKeyDown)
                     End If
 
-                Case ElementTypes.ElementKind.Button
+                Case StyleLibraryControl.ElementKind.Button
                     ' button that causes a hop-over
                     If m_sNextTabSelection.StartsWith(CS_ELEMENT_ID_FOR_HOP) Then
                         ApplyEditTarget(False)
@@ -53,14 +53,14 @@ Partial Friend Class MelroliaExportForm
                         Document.UpdateSelection(StyleModel.ElementKind.Button, My.Computer.Keyboard.ShiftKeyDown)
                     End If
 
-                Case ElementTypes.ElementKind.Social
+                Case StyleLibraryControl.ElementKind.Social
                     If m_sNextTabSelection.StartsWith(StringTable.htk("", 59781)) Then
                         ApplyEditTarget(False)
                     Else
                         Document.UpdateSelection(StyleModel.ElementKind.Social, My.Computer.Keyboard.ShiftKeyDown)
                     End If
 
-                Case ElementTypes.ElementKind.SelectorDeselect
+                Case StyleLibraryControl.ElementKind.SelectorDeselect
                     'no content selected
                     Document.ClearSelection()
                     m.ResetCursor = True
@@ -103,10 +103,10 @@ Partial Friend Class MelroliaExportForm
                 Dim oImage = New ElementContent(e, oStyleElement, oFirstElement, Document.DocumentGuid)
 
                 Dim bg_Color As Color = Document.GetBackgroundColor(e)                                         'get the colour of a parent style item. If null then white is approritate
-                Dim sGUID() As Byte = Document.Composits.iqu
+                Dim sGUID() As Byte = Document.Composits.SnapshotData
 
                 'this can be a MOVEABLE TABLE, a Layer or an Image. Check.
-                Dim sElementId As String = StringTable.htk("", 63259) & oImage.kzc.Replace(CS_ELEMENT_ID_BACKGROUND_IMAGE, String.Empty)
+                Dim sElementId As String = StringTable.htk("", 63259) & oImage.Id.Replace(CS_ELEMENT_ID_BACKGROUND_IMAGE, String.Empty)
                 Dim HTMLOriginalElement As HtmlElement = MainBrowser.Document.GetElementById(sElementId)
                 If HTMLOriginalElement Is Nothing Then
                     Exit Sub
@@ -131,7 +131,7 @@ Partial Friend Class MelroliaExportForm
                     frm = New GarroVo.frmImages(e, oImage, Document.DefaultStyleImage, bg_Color, Document.Composits, m, Document.DocumentGuid)
                 End If
                 Dim sError As String = String.Empty
-                If frm.__nda994ae702706699db344975(Me) = DialogResult.OK Then
+                If frm.ShowModal(Me) = DialogResult.OK Then
 
                     'switch to "working message"
                     LoadingIndicator.Text = StringFormatter.Format("Formatting movable table...", New String() {})
@@ -140,8 +140,8 @@ Partial Friend Class MelroliaExportForm
 
                     Application.DoEvents()
                     'get the new image values
-                    newLayerImageData = frm.iuh
-                    sError = frm.iui
+                    newLayerImageData = frm.ResultContent
+                    sError = frm.ErrorMessage
                     AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Edit, "MoveableTable")
                 End If
                 frm.Dispose()
@@ -152,12 +152,12 @@ Partial Friend Class MelroliaExportForm
                     Exit Do
                 End If
 
-                Dim sMoveableTableDetectionGUID() As Byte = Document.Composits.iqu
-                Dim bManualRichMediaDetection As Boolean = AppUtilities.hhb(sGUID, sMoveableTableDetectionGUID)
+                Dim sMoveableTableDetectionGUID() As Byte = Document.Composits.SnapshotData
+                Dim bManualRichMediaDetection As Boolean = AppUtilities.SnapshotsEqual(sGUID, sMoveableTableDetectionGUID)
                 If bManualRichMediaDetection Then
-                    ApplyStyle("Dropped image", ContentEvents.ChangeKind.ImageEdit, sOldImageHTML, False, sElementId, Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle("Dropped image", HistoryState.ChangeKind.ImageEdit, sOldImageHTML, False, sElementId, Nothing, "", "", False, Nothing, 0)
                 Else
-                    ApplyStyle("Dropped image", ContentEvents.ChangeKind.ImageEdit, sOldImageHTML, False, sElementId, sGUID, "", "", False, Nothing, 0)
+                    ApplyStyle("Dropped image", HistoryState.ChangeKind.ImageEdit, sOldImageHTML, False, sElementId, sGUID, "", "", False, Nothing, 0)
                 End If
 
                 Dim OldUndoState As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(ElementHelper.GetElementId(e))
@@ -168,16 +168,16 @@ Partial Friend Class MelroliaExportForm
                 If Document.ApplyImageContent(e, newLayerImageData, False) Then
 
                     'set the image and keep the new properties
-                    sInnerHtml_Bookmark = newLayerImageData.kzt
+                    sInnerHtml_Bookmark = newLayerImageData.OuterHtml
                     HTMLOriginalElement.OuterHtml = sInnerHtml_Bookmark
                     'we want the DOM to be updated IMMEDIATELY not at idle
                     ToolbarTimer.Enabled = False
                     Document.UpdateSelection()      'get it to refresh the table's properties panel
                     ToolbarTimer.Enabled = True
                     If bManualRichMediaDetection Then
-                        ApplyStyle("Dropped image", ContentEvents.ChangeKind.ImageEdit, sInnerHtml_Bookmark, True, sElementId, Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle("Dropped image", HistoryState.ChangeKind.ImageEdit, sInnerHtml_Bookmark, True, sElementId, Nothing, "", "", False, Nothing, 0)
                     Else
-                        ApplyStyle("Dropped image", ContentEvents.ChangeKind.ImageEdit, sInnerHtml_Bookmark, True, sElementId, sMoveableTableDetectionGUID, "", "", False, Nothing, 0)
+                        ApplyStyle("Dropped image", HistoryState.ChangeKind.ImageEdit, sInnerHtml_Bookmark, True, sElementId, sMoveableTableDetectionGUID, "", "", False, Nothing, 0)
                     End If
                     sInnerHtml_Bookmark = String.Empty
                     sMoveableTableDetectionGUID = Nothing
@@ -186,11 +186,11 @@ Partial Friend Class MelroliaExportForm
                     AddBlocksWithWidthCheck(OldUndoState)
                 Else
                     'we cancel the image change
-                    UndoRedo.hdb()
+                    UndoRedo.DropPendingStep()
                 End If
 
                 'do it again
-                e = MainBrowser.Document.All.Item(oImage.kzc)
+                e = MainBrowser.Document.All.Item(oImage.Id)
 
                 If e Is Nothing Then
                     Exit Do
@@ -215,7 +215,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As Exception
             ToolbarTimer.Enabled = True
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, "cmdEditImage_Click", "", False)
             LoadingIndicator.Visible = False
             If AppUtilities.SilentMode = False Then
@@ -246,30 +246,30 @@ Partial Friend Class MelroliaExportForm
                 Dim bIsImageLink As Boolean = String.Empty & e.GetAttribute("ST250") <> String.Empty
                 Dim sGUID() As Byte = Nothing
                 If bIsImageLink Then
-                    sGUID = Document.Composits.iqu
+                    sGUID = Document.Composits.SnapshotData
                 End If
 
-                ApplyStyle("Dropped image", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, False, e2.Id, sGUID, "", "", False, Nothing, 0)
+                ApplyStyle("Dropped image", HistoryState.ChangeKind.CellEdit, e2.InnerHtml, False, e2.Id, sGUID, "", "", False, Nothing, 0)
 
                 If Document.CommitImageCellEdit(e, True, String.Empty) Then
                     e2.InnerHtml = Document.GetCellModelHtml(e2.Id)  'generate the current innerHTML
 
                     Dim sGUID2() As Byte = Nothing
                     If bIsImageLink Then
-                        sGUID2 = Document.Composits.iqu
+                        sGUID2 = Document.Composits.SnapshotData
                     End If
-                    ApplyStyle("Dropped image", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, True, e2.Id, sGUID2, "", "", False, Nothing, 0)
+                    ApplyStyle("Dropped image", HistoryState.ChangeKind.CellEdit, e2.InnerHtml, True, e2.Id, sGUID2, "", "", False, Nothing, 0)
                     Document.ClearSelection()
                 Else
                     'stop the editing of this instance immedately
-                    UndoRedo.hdb()
+                    UndoRedo.DropPendingStep()
                 End If
                 'done, nothing more to do. exit stage left
                 Exit Do
             Loop
 
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, "cmdEditCell_Click", "", False)
             If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
@@ -291,22 +291,22 @@ Partial Friend Class MelroliaExportForm
                     Exit Do
                 End If
 
-                ApplyStyle("Hop-over editor", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, False, e2.Id, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle("Hop-over editor", HistoryState.ChangeKind.CellEdit, e2.InnerHtml, False, e2.Id, Nothing, "", "", False, Nothing, 0)
 
                 If Document.CommitHopOverCellEdit(e) Then
                     e2.InnerHtml = Document.GetCellModelHtml(e2.Id)
 
-                    ApplyStyle("Hop-over editor", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, True, e2.Id, Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle("Hop-over editor", HistoryState.ChangeKind.CellEdit, e2.InnerHtml, True, e2.Id, Nothing, "", "", False, Nothing, 0)
                     Document.ClearSelection()
                 Else
-                    UndoRedo.hdb()
+                    UndoRedo.DropPendingStep()
                 End If
 
                 Exit Do
             Loop
 
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, "cmdEditHopper_Click", "", False)
             If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
@@ -336,24 +336,24 @@ Partial Friend Class MelroliaExportForm
                     'r would be nothing if the dialog was closed
                     If dr = DialogResult.OK Then
 
-                        Dim x As HtmlElement = MainBrowser.Document.GetElementById(oParent.kth)
+                        Dim x As HtmlElement = MainBrowser.Document.GetElementById(oParent.Id)
                         Do While Not x Is Nothing
 
-                            ApplyStyle(CS_DEFAULT_UNDO_CAPTION_BUTTON, ContentEvents.ChangeKind.Button, x.OuterHtml, False, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(CS_DEFAULT_UNDO_CAPTION_BUTTON, HistoryState.ChangeKind.Button, x.OuterHtml, False, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
 
                             Dim OldUndoState As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
-                            Dim oFinalProperties As ButtonElement = frm.ehg(False)      'back the OK'd properties
+                            Dim oFinalProperties As ButtonElement = frm.GetEditedButton(False)      'back the OK'd properties
                             If Document.ApplyButtonElement(e, oFinalProperties, False) Then
                                 'they said OK
                                 Application.DoEvents()
 
                                 'get its NEW html
-                                Dim sHTML As String = oFinalProperties.kti
+                                Dim sHTML As String = oFinalProperties.Html
 
                                 x.OuterHtml = sHTML
 
-                                ApplyStyle(CS_DEFAULT_UNDO_CAPTION_BUTTON, ContentEvents.ChangeKind.Button, sHTML, True, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
+                                ApplyStyle(CS_DEFAULT_UNDO_CAPTION_BUTTON, HistoryState.ChangeKind.Button, sHTML, True, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
 
                                 'we want the DOM to be updated IMMEDIATELY not at idle
                                 ToolbarTimer.Enabled = False
@@ -362,7 +362,7 @@ Partial Friend Class MelroliaExportForm
                                 AddBlocksWithWidthCheck(OldUndoState)
                                 AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Edit, "Button")
                             Else
-                                UndoRedo.hdb()
+                                UndoRedo.DropPendingStep()
                             End If
                             Exit Do
                         Loop
@@ -375,7 +375,7 @@ Partial Friend Class MelroliaExportForm
 
 
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             ToolbarTimer.Enabled = True
             AppUtilities.LogError(ex, "CreateButtonLink", "", False)
             If AppUtilities.SilentMode = False Then
@@ -412,16 +412,16 @@ Partial Friend Class MelroliaExportForm
                     If dr = DialogResult.OK Then
 
                         'do an EDIT
-                        ApplyStyle("Social Icons", ContentEvents.ChangeKind.Social, sOldImageHTML, False, e.Id, Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle("Social Icons", HistoryState.ChangeKind.Social, sOldImageHTML, False, e.Id, Nothing, "", "", False, Nothing, 0)
 
                         Dim OldUndoState As List(Of StyleModel.BlockImage) = Document.GetPercentWidthImagesOfClass(String.Empty)
 
                         If Document.ApplySocialTransform(e, oImage) = True Then
                             'get the new HTML
                             Application.DoEvents()
-                            Dim sHTML As String = oImage.lbt
+                            Dim sHTML As String = oImage.OuterHtml
 
-                            ApplyStyle("Social Icons", ContentEvents.ChangeKind.Social, sHTML, True, e.Id, Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle("Social Icons", HistoryState.ChangeKind.Social, sHTML, True, e.Id, Nothing, "", "", False, Nothing, 0)
                             e.OuterHtml = sHTML
                             'we want the DOM to be updated IMMEDIATELY not at idle
                             ToolbarTimer.Enabled = False
@@ -430,19 +430,19 @@ Partial Friend Class MelroliaExportForm
                             AddBlocksWithWidthCheck(OldUndoState)
                             AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Edit, "Social links")
                         Else
-                            UndoRedo.hdb()
+                            UndoRedo.DropPendingStep()
                         End If
 
                     End If
 
-                    m_bSocialFormViewURL = frmLS.jyb   'the amended from
+                    m_bSocialFormViewURL = frmLS.ViewUrl   'the amended from
                     SetLightboxVisible(False, True, 0)
                 End Using
 
                 Exit Do
             Loop
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, "cmdEditSocial_Click", "", False)
             If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
@@ -464,22 +464,22 @@ Partial Friend Class MelroliaExportForm
                     Exit Do
                 End If
 
-                ApplyStyle("Social links editor", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, False, e2.Id, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle("Social links editor", HistoryState.ChangeKind.CellEdit, e2.InnerHtml, False, e2.Id, Nothing, "", "", False, Nothing, 0)
 
                 If Document.CommitSocialLinksCellEdit(e) = True Then
                     e2.InnerHtml = Document.GetCellModelHtml(e2.Id)
-                    ApplyStyle("Social links editor", ContentEvents.ChangeKind.CellEdit, e2.InnerHtml, True, e2.Id, Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle("Social links editor", HistoryState.ChangeKind.CellEdit, e2.InnerHtml, True, e2.Id, Nothing, "", "", False, Nothing, 0)
                     Document.ClearSelection()
                 Else
                     'undo the container object
-                    UndoRedo.hdb()
+                    UndoRedo.DropPendingStep()
                 End If
 
                 Exit Do
             Loop
 
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, "cmdEditSocial_Click", "", False)
             If AppUtilities.SilentMode = False Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
@@ -499,8 +499,8 @@ Partial Friend Class MelroliaExportForm
         'do this once
         If m_bMailHTMLViewerHooked = False Then
             Try
-                WebBrowserSubClass = New CharacterPickerDialog.WindowSubclass(AppUtilities.hpm(MainBrowser.Handle))
-                WebBrowserSubClass.jfa = True
+                WebBrowserSubClass = New CharacterPickerDialog.WindowSubclass(AppUtilities.GetInnermostChildWindow(MainBrowser.Handle))
+                WebBrowserSubClass.Subclassed = True
 
                 m_bMailHTMLViewerHooked = True
 

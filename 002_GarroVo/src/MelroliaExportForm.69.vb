@@ -33,12 +33,12 @@ Partial Friend Class MelroliaExportForm
                     Dim nmhdr As CharacterPickerDialog.NotifyHeader = DirectCast(Runtime.InteropServices.Marshal.PtrToStructure(e.LParam, GetType(CharacterPickerDialog.NotifyHeader)), CharacterPickerDialog.NotifyHeader)
                     If nmhdr.code = TTN_SHOW AndAlso (m_ptrBrowserTooltipHwnd = IntPtr.Zero OrElse TooltipSubClass Is Nothing) Then
                         TooltipSubClass = New CharacterPickerDialog.WindowSubclass(nmhdr.hwndFrom)
-                        TooltipSubClass.jfa = True
+                        TooltipSubClass.Subclassed = True
                         m_ptrBrowserTooltipHwnd = nmhdr.hwndFrom
                     ElseIf nmhdr.code = TTN_SHOW AndAlso TooltipSubClass.Handle <> nmhdr.hwndFrom Then
                         TooltipSubClass.ReleaseHandle() : TooltipSubClass = Nothing
                         TooltipSubClass = New CharacterPickerDialog.WindowSubclass(nmhdr.hwndFrom)
-                        TooltipSubClass.jfa = True
+                        TooltipSubClass.Subclassed = True
                         m_ptrBrowserTooltipHwnd = nmhdr.hwndFrom
                     End If
 
@@ -82,7 +82,7 @@ Partial Friend Class MelroliaExportForm
                     Dim leg = System.Drawing.Graphics.FromHwnd(e.HWnd)
                     Try
                         Dim lRect As New Rectangle(0, 0, lrc.Right - lrc.Left, lrc.Bottom - lrc.Top)
-                        AppUtilities.hox(leg, lss, Me.Font, lRect)
+                        AppUtilities.DrawSimpleTooltip(leg, lss, Me.Font, lRect)
                     Finally
                         If leg IsNot Nothing Then leg.Dispose()
                     End Try
@@ -98,7 +98,7 @@ Partial Friend Class MelroliaExportForm
     Private Sub BuildContextMenu(ByVal e As Object, ByVal m As EventArgs) Handles LibrariesTitleLabel.Click
         If Not AppUtilities.DeveloperMode Then Return
         Try
-            Using loDs = My.Application.huj
+            Using loDs = My.Application.BlockLibraryCopy
                 If My.Computer.Keyboard.CtrlKeyDown Then
                     For Each lrow As DataRow In loDs.Tables(0).Rows
                         If lrow(StringTable.htk("", 57912)) = m_iLastEditedBlock Then
@@ -121,7 +121,7 @@ Partial Friend Class MelroliaExportForm
                 Dim loM = DirectCast(loCms.Items.Add(StringTable.htk("", 63079)), ToolStripMenuItem)
                 loM.Tag = 0
                 loM.BackColor = Color.White
-                loM.ForeColor = AppUtilities.led
+                loM.ForeColor = AppUtilities.MenuHighlightColor
                 AddHandler loM.Click, AddressOf OnContextMenuItemClick6
                 Dim loSep = DirectCast(loCms.Items.Add(StringTable.htk("", 61008)), ToolStripSeparator)
                 loSep.BackColor = Color.White
@@ -133,18 +133,18 @@ Partial Friend Class MelroliaExportForm
                         lsCategory = lrow(StringTable.htk("", 58765))
                         loCategory = DirectCast(loCms.Items.Add(lsCategory), ToolStripMenuItem)
                         loCategory.BackColor = Color.White
-                        loCategory.ForeColor = AppUtilities.led
+                        loCategory.ForeColor = AppUtilities.MenuHighlightColor
                     End If
                     Dim loSubMenuItem = DirectCast(CallByName(loCategory.DropDownItems, StringTable.htk("", 61894), CallType.Get, lrow(StringTable.htk("", 57912)) & StringTable.htk("", 59433) & lrow(StringTable.htk("", 58577))), ToolStripMenuItem)
                     loSubMenuItem.Tag = lrow(StringTable.htk("", 57912))
                     loSubMenuItem.BackColor = Color.White
-                    loSubMenuItem.ForeColor = AppUtilities.led
+                    loSubMenuItem.ForeColor = AppUtilities.MenuHighlightColor
                     Dim lsSnippetPath = IO.Path.Combine(AppUtilities.BlockLibraryPath, lrow(StringTable.htk("", 60941)))
                     If IO.Directory.Exists(lsSnippetPath) = True Then
                         lsSnippetPath = IO.Path.Combine(lsSnippetPath, StringTable.htk("", 62810))
                         If IO.File.Exists(lsSnippetPath) = True Then
                             Dim ltBytes = IO.File.ReadAllBytes(lsSnippetPath)
-                            loSubMenuItem.Image = DpiScaler.bdl(DpiScaler.ImageFromBytes(ltBytes, True), Color.White, 128)
+                            loSubMenuItem.Image = DpiScaler.FitImageToSquare(DpiScaler.ImageFromBytes(ltBytes, True), Color.White, 128)
                             loSubMenuItem.ImageScaling = ToolStripItemImageScaling.None
                             ltBytes = Nothing
                         End If
@@ -180,12 +180,12 @@ Partial Friend Class MelroliaExportForm
             Using loDyn As New BlockEditorForm(e)
                 Dim loResult = loDyn.ShowDialog(Me)
                 If loResult = DialogResult.OK Then
-                    m_iLastEditedBlock = loDyn.jwi
+                    m_iLastEditedBlock = loDyn.SavedBlockId
                     Dim lb As Boolean = False
 
                     LockInterface(lb)
 
-                    PopulateLibraryCombo(loDyn.jvm.Text, False)
+                    PopulateLibraryCombo(loDyn.CategoryComboBox.Text, False)
 
                     HandleWindowRefresh(m_iLastEditedBlock, True)
 

@@ -37,7 +37,7 @@ Partial Friend Class MelroliaExportForm
                 Return
             End If
 
-            ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.Button, el.OuterHtml, False, ElementHelper.GetElementId(el), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(k_strTagSS_SocialButtonStyle, HistoryState.ChangeKind.Button, el.OuterHtml, False, ElementHelper.GetElementId(el), Nothing, "", "", False, Nothing, 0)
 
             Btn.Toggled = Not Btn.Toggled
 
@@ -48,7 +48,7 @@ Partial Friend Class MelroliaExportForm
 
                 el.OuterHtml = str
 
-                ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.Button, str, True, ElementHelper.GetElementId(el), Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(k_strTagSS_SocialButtonStyle, HistoryState.ChangeKind.Button, str, True, ElementHelper.GetElementId(el), Nothing, "", "", False, Nothing, 0)
 
                 RefreshToolbarState()
             Else
@@ -181,7 +181,7 @@ Partial Friend Class MelroliaExportForm
                 Exit Try
             End If
 
-            ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.SocialStyle, SI.Style.Html, False, ElementHelper.GetElementId(setval), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(k_strTagSS_SocialButtonStyle, HistoryState.ChangeKind.SocialStyle, SI.Style.Html, False, ElementHelper.GetElementId(setval), Nothing, "", "", False, Nothing, 0)
 
             m_bHoldSelectionUpdate = True
 
@@ -195,7 +195,7 @@ Partial Friend Class MelroliaExportForm
 
                 Document.EndEdit()
 
-                ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.SocialStyle, NewSI.Style.Html, True, ElementHelper.GetElementId(setval), Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(k_strTagSS_SocialButtonStyle, HistoryState.ChangeKind.SocialStyle, NewSI.Style.Html, True, ElementHelper.GetElementId(setval), Nothing, "", "", False, Nothing, 0)
 
             Else
                 UndoRedo.CancelStep()
@@ -232,7 +232,7 @@ Partial Friend Class MelroliaExportForm
                             Exit Sub
                         End If
 
-                        ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.Social, el.OuterHtml, False, strCurElementID, Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(k_strTagSS_SocialButtonStyle, HistoryState.ChangeKind.Social, el.OuterHtml, False, strCurElementID, Nothing, "", "", False, Nothing, 0)
 
                         Dim lstBlocks As List(Of StyleModel.BlockImage) = Document.GetBlockImages(strCurElementID)
                         Dim NewSI As ContentTransform = Document.BuildRestoredSocial(el.Id)
@@ -243,7 +243,7 @@ Partial Friend Class MelroliaExportForm
 
                             el.OuterHtml = str
 
-                            ApplyStyle(k_strTagSS_SocialButtonStyle, ContentEvents.ChangeKind.Social, str, True, strCurElementID, Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle(k_strTagSS_SocialButtonStyle, HistoryState.ChangeKind.Social, str, True, strCurElementID, Nothing, "", "", False, Nothing, 0)
 
                             AppUtilities.AddJournalEntry(AppUtilities.CommandKind.StyleElementChange, "shrink social buttons")
 
@@ -291,7 +291,7 @@ Partial Friend Class MelroliaExportForm
     End Sub
 
 
-    Private Sub ApplyAlignment(esa As StyleModel.Alignment)
+    Private Sub ApplyAlignment(alignment As StyleModel.Alignment)
 
         Dim el As HtmlElement
 
@@ -304,7 +304,7 @@ Partial Friend Class MelroliaExportForm
                 el = MainBrowser.Document.All(strElId)
 
                 If Not el Is Nothing Then
-                    ApplySocialWidget(el, esa)
+                    ApplySocialWidget(el, alignment)
                 End If
             End If
         Catch ex As Exception
@@ -447,13 +447,13 @@ Partial Friend Class MelroliaExportForm
 
             SI.Group_bVertical = Not SI.Group_bVertical
 
-            ApplyStyle(k_strTagSS_SocialButton, ContentEvents.ChangeKind.Social, el.OuterHtml, False, el.Id, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(k_strTagSS_SocialButton, HistoryState.ChangeKind.Social, el.OuterHtml, False, el.Id, Nothing, "", "", False, Nothing, 0)
 
             If Document.EditSocialTransform(el, SI) Then
                 Dim Str As String
                 Str = SI.Result
 
-                ApplyStyle(k_strTagSS_SocialButton, ContentEvents.ChangeKind.Social, Str, True, el.Id, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(k_strTagSS_SocialButton, HistoryState.ChangeKind.Social, Str, True, el.Id, Nothing, "", "", False, Nothing, 0)
 
                 el.OuterHtml = Str
 

@@ -30,8 +30,8 @@ Partial Class MelroliaExportForm
 
             'set target path
             Dim strTargetPath As String
-            strTargetPath = AppUtilities.hle("updates")
-            AppUtilities.hkf(strTargetPath)
+            strTargetPath = AppUtilities.GetTempFilePath("updates")
+            AppUtilities.RecreateFolder(strTargetPath)
 
             m_iDLProgress = 0
             m_iDLTotBytes = 0
@@ -81,16 +81,16 @@ Partial Class MelroliaExportForm
             'copy the setup files
             Dim domShell As Shell32.Folder
 
-            domShell = AppUtilities.hps(AppUtilities.lff)
-            Dim domSetupFolder As Shell32.Folder = AppUtilities.hps(strTargetPath)
+            domShell = AppUtilities.GetShellFolder(AppUtilities.SetupFolder)
+            Dim domSetupFolder As Shell32.Folder = AppUtilities.GetShellFolder(strTargetPath)
             domShell.CopyHere(domSetupFolder.Items, 1044)
 
 
             'setup files have correct name
             Dim strSetupFullPath As String
-            strSetupFullPath = My.Computer.FileSystem.CombinePath(AppUtilities.lff, "GarroVo Setup.msi")
+            strSetupFullPath = My.Computer.FileSystem.CombinePath(AppUtilities.SetupFolder, "GarroVo Setup.msi")
             Dim strSetupAltFullPath As String
-            strSetupAltFullPath = My.Computer.FileSystem.CombinePath(AppUtilities.lff, "GarroVo Setup Advanced.msi")
+            strSetupAltFullPath = My.Computer.FileSystem.CombinePath(AppUtilities.SetupFolder, "GarroVo Setup Advanced.msi")
             j += 1
             If Dir(strSetupFullPath) = "" Then
                 Throw New Exception(strErrorPrefix & "  Failed to validate or launch the setup:  " & j)
@@ -103,7 +103,7 @@ Partial Class MelroliaExportForm
 
             'launch setup
             Dim strLaunchError As String
-            strLaunchError = AppUtilities.hmb()
+            strLaunchError = AppUtilities.StartSetupInstaller()
             If strLaunchError.Length() Then
                 Throw New Exception(strErrorPrefix & "  Failed to validate or launch the setup:  " & strLaunchError)
             End If
@@ -144,12 +144,12 @@ Partial Class MelroliaExportForm
 
                     If uploaderMsgResult = MsgBoxResult.Yes Then
                         Dim strSerial As String = String.Empty
-                        ApplyStyle("To re-activate your serial for GarroVo, enter your e-mail address.", ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle("To re-activate your serial for GarroVo, enter your e-mail address.", HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
                         If Document.gnm(strSerial) Then
                             ResetBlockNavigation()
-                            ApplyStyle("To re-activate your serial for GarroVo, enter your e-mail address.", ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                            ApplyStyle("To re-activate your serial for GarroVo, enter your e-mail address.", HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                         Else
-                            UndoRedo.hdb()
+                            UndoRedo.DropPendingStep()
                             If strSerial.Length <> 0 Then
                                 Throw New Exception(strSerial)
                             End If
@@ -164,7 +164,7 @@ Partial Class MelroliaExportForm
                 Throw New Exception(StringFormatter.Format("Download Failed."))
             End If
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, "Failed to download the latest version of the library.  Re-run auto-updater when you are online.", "", False)
             If Not AppUtilities.SilentMode Then
                 ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
@@ -227,7 +227,7 @@ Partial Class MelroliaExportForm
                 d = o
                 d.Height -= AppUtilities.ScaleDpi(2)
                 Using fDLStatusFont As Font = AppUtilities.CreateFont(8, System.Drawing.FontStyle.Regular)
-                    DpiScaler.DrawText(e.Graphics, szStatusBarText, fDLStatusFont, AppUtilities.leo, d, stringFormatProgressText, System.Drawing.Text.TextRenderingHint.SystemDefault, Nothing)
+                    DpiScaler.DrawText(e.Graphics, szStatusBarText, fDLStatusFont, AppUtilities.DarkTextColor, d, stringFormatProgressText, System.Drawing.Text.TextRenderingHint.SystemDefault, Nothing)
                 End Using
             End Using
 
@@ -267,14 +267,14 @@ Partial Class MelroliaExportForm
 
                 Else
                     Dim barRectWhite As Rectangle = New Rectangle(iDLBytesSpot, iProgressTop, y2 - iDLBytesSpot, iProgressBot - iProgressTop)
-                    Using brushBarWhite As SolidBrush = New SolidBrush(AppUtilities.leo)
+                    Using brushBarWhite As SolidBrush = New SolidBrush(AppUtilities.DarkTextColor)
                         e.Graphics.FillRectangle(brushBarWhite, barRectWhite)
                     End Using
                 End If
 
                 If x2 > iDLBytesOffset Then
                     Dim barRectGray As Rectangle = New Rectangle(iDLBytesOffset, iProgressTop, x2 - iDLBytesOffset, iProgressBot - iProgressTop)
-                    Using brushBarGray As SolidBrush = New SolidBrush(AppUtilities.lew)
+                    Using brushBarGray As SolidBrush = New SolidBrush(AppUtilities.LightGrayColor)
                         e.Graphics.FillRectangle(brushBarGray, barRectGray)
                     End Using
                 End If
@@ -315,9 +315,9 @@ Partial Class MelroliaExportForm
                         Exit Sub
                     End If
                     If wait Then
-                        Dim soff As UInt64
-                        soff = AppUtilities.GetTickCount() + MENU_MIN_WAIT
-                        While AppUtilities.GetTickCount() <= soff
+                        Dim ulWaitUntil As UInt64
+                        ulWaitUntil = AppUtilities.GetTickCount() + MENU_MIN_WAIT
+                        While AppUtilities.GetTickCount() <= ulWaitUntil
                             My.Application.DoEvents()
                         End While
                     End If
@@ -358,7 +358,7 @@ Partial Class MelroliaExportForm
 
     Private Function CaptureBackgroundBitmap(ByVal alpha As Byte) As Bitmap
         Dim bmpPartOfScreen As Bitmap = Nothing
-        Using bmpScreenShot As Bitmap = AppUtilities.hii(Me.Handle)
+        Using bmpScreenShot As Bitmap = AppUtilities.CaptureControl(Me.Handle)
             Dim screenPnt As Point = Me.PointToScreen(New Point(0, 0))
 
             'Create a new Bitmap and new Graphic Object

@@ -58,11 +58,11 @@ Partial Friend Class MelroliaExportForm
             End If
 
             Dim sHtml As String = Document.GetElementHtml(element.Id)
-            ApplyStyle(StringTable.GetString("", 63565), ContentEvents.ChangeKind.TextEdit, sHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.GetString("", 63565), HistoryState.ChangeKind.TextEdit, sHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
 
             If Document.EndTextEdit(False) = StyleModel.StyleOption.Text Then
                 sHtml = Document.GetElementHtml(element.Id)
-                ApplyStyle(StringTable.GetString("", 63565), ContentEvents.ChangeKind.TextEdit, sHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 63565), HistoryState.ChangeKind.TextEdit, sHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
                 Document.UpdateSelection()
             Else
                 UndoRedo.DiscardLast()
@@ -94,11 +94,11 @@ Partial Friend Class MelroliaExportForm
             End If
 
             Dim sHtml As String = Document.GetElementHtml(element.Id)
-            ApplyStyle(StringTable.GetString("", 60595), ContentEvents.ChangeKind.TextEdit, sHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.GetString("", 60595), HistoryState.ChangeKind.TextEdit, sHtml, False, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
 
             If Document.PasteFromClipboard() Then
                 sHtml = Document.GetElementHtml(element.Id)
-                ApplyStyle(StringTable.GetString("", 60595), ContentEvents.ChangeKind.TextEdit, sHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 60595), HistoryState.ChangeKind.TextEdit, sHtml, True, ElementHelper.GetElementId(element), Nothing, "", "", False, Nothing, 0)
                 Document.UpdateSelection()
             Else
                 UndoRedo.DiscardLast()
@@ -163,14 +163,14 @@ Partial Friend Class MelroliaExportForm
         m_sContextRow = String.Empty
         m_tLastTextContextMousePos = Nothing
         m_sLastTextContextWord = String.Empty
-        ContextMenuPageBackColor = New BrowserEvents()
-        ContextMenuTextColor = New BrowserEvents()
-        ContextMenuTextBackColor = New BrowserEvents()
+        ContextMenuPageBackColor = New ColorPicker()
+        ContextMenuTextColor = New ColorPicker()
+        ContextMenuTextBackColor = New ColorPicker()
         m_oLastTextForeColor = Color.Transparent
         m_oLastTextBackColor = Color.Transparent
         m_oOnOffBtnColl = New Collection()
-        DropDownForeColorPicker = New BrowserEvents()
-        DropDownBackColorPicker = New BrowserEvents()
+        DropDownForeColorPicker = New ColorPicker()
+        DropDownBackColorPicker = New ColorPicker()
         MenuOpenTimer = New System.Windows.Forms.Timer() With {.Interval = DESIGN_MENU_BORDER, .Enabled = False}
         m_ulMenuMinWait = 0UL
         m_bMenuOnQuickAction = False

@@ -26,12 +26,12 @@ Partial Friend Class MelroliaExportForm
             Dim raw() As Byte = Me.Document.BuildFilePayload(Me.m_bAutoSaveRtl, Me.m_lstAutoSaveComposits, Nothing)
             If (raw Is Nothing) Then Exit Sub
             If (raw.Length = 0) Then Exit Sub
-            Dim packed() As Byte = StringFormatter.bgh(raw)
+            Dim packed() As Byte = StringFormatter.CompressBytes(raw)
             If (packed Is Nothing) Then Exit Sub
             If (packed.Length = 0) Then Exit Sub 'nothing to do
             raw = Nothing
             If (packed.Length < 20) Then Throw New Exception(StringFormatter.Format(StringTable.htk("", 62588), New String() {})) 'too small for a template
-            Dim model As StyleModel = StyleModel.FromFilePayload(StringFormatter.bgi(packed), Nothing, False, Nothing, True) 'to validate it is valid
+            Dim model As StyleModel = StyleModel.FromFilePayload(StringFormatter.DecompressBytes(packed), Nothing, False, Nothing, True) 'to validate it is valid
             If (model Is Nothing) Then
                 Throw New Exception(StringFormatter.Format(StringTable.htk("", 60703), New String() {})) 'unsigned
             End If
@@ -45,7 +45,7 @@ Partial Friend Class MelroliaExportForm
             IO.File.Move(tempPath, savePath)
             Dim docName As String = Me.Document.DocumentGuid
             If (docName <> String.Empty) Then
-                Dim copyPath As String = IO.Path.Combine(AppUtilities.lfv, docName & StringTable.htk("", 60347)) 'as stand-alone
+                Dim copyPath As String = IO.Path.Combine(AppUtilities.AutoSaveFolder, docName & StringTable.htk("", 60347)) 'as stand-alone
                 If (IO.File.Exists(copyPath)) Then IO.File.Delete(copyPath)
                 IO.File.Copy(savePath, copyPath)
             End If
@@ -107,7 +107,7 @@ Partial Friend Class MelroliaExportForm
     ''' <remarks></remarks>
     Private Sub DeleteStaleFiles()
         Try
-            Dim files As String() = IO.Directory.GetFiles(AppUtilities.lfv, StringTable.htk("", 62320))
+            Dim files As String() = IO.Directory.GetFiles(AppUtilities.AutoSaveFolder, StringTable.htk("", 62320))
             For Each fileName As String In files
                 Dim filePath As String = fileName
                 Dim info As New IO.FileInfo(filePath)
@@ -133,7 +133,7 @@ Partial Friend Class MelroliaExportForm
 
     Private Sub LoadFontListWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker8.DoWork
         Try
-            Dim fonts As FontListItem() = AppUtilities.lgs
+            Dim fonts As FontListItem() = AppUtilities.FontList
             e.Result = fonts
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 62442), "", False)
@@ -145,7 +145,7 @@ Partial Friend Class MelroliaExportForm
             Dim ex As Exception = e.Error 'normal end => nothing
             Select Case True
                 Case (ex Is Nothing) 'normal end
-                    AppUtilities.lgs = CType(e.Result, FontListItem())
+                    AppUtilities.FontList = CType(e.Result, FontListItem())
             End Select
         Catch exs As Exception
             AppUtilities.LogError(exs, StringTable.htk("", 60710), "", False)
@@ -157,7 +157,7 @@ Partial Friend Class MelroliaExportForm
         Dim result As Byte() = Nothing
         Try
             If (Me.Document Is Nothing) Then Exit Try
-            result = StringFormatter.bgh(Me.Document.GetFilePayload(True, flag))
+            result = StringFormatter.CompressBytes(Me.Document.GetFilePayload(True, flag))
 
             Dim thumbnail As Image = Nothing
             Using img As Image = Me.Document.RenderNewsletterImage()
@@ -227,7 +227,7 @@ try_bytes:
                 If (m Is Nothing) OrElse (m.Length = 0) Then
                     m = IO.File.ReadAllBytes(path) : If (m.Length = 0) Then GoTo earlyExit
                 End If
-                m = StringFormatter.bgi(m)
+                m = StringFormatter.DecompressBytes(m)
             End If
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 61394), "", False)
@@ -261,7 +261,7 @@ try_bytes:
             If (m Is Nothing) OrElse (m.Length = 0) Then
                 m = data : If (m.Length = 0) Then GoTo earlyExit
             End If
-            m = StringFormatter.bgi(m)
+            m = StringFormatter.DecompressBytes(m)
         Catch ex As Exception
             AppUtilities.LogError(ex, StringTable.htk("", 61394), "", False)
         End Try
@@ -331,7 +331,7 @@ earlyExit:
     Private Sub CaptureMapBase(ByVal element As HtmlElement)
         Try
             If (element Is Nothing) Then Exit Try
-            Me.m_imgMapBase = Choices.gyu(element, 100)
+            Me.m_imgMapBase = Choices.LoadElementImage(element, 100)
         Catch ex As Exception
 
         Finally

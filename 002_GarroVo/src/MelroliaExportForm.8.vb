@@ -176,7 +176,7 @@ Partial Friend Class MelroliaExportForm
             Dim styleFormat = Document.ReadCellFormat(id)
             If styleFormat Is Nothing Then Return
 
-            ApplyStyle(StringTable.htk("", 62265), ContentEvents.ChangeKind.CellStyle, styleFormat.CssText, False, id, Nothing, "", "", False, Nothing, 0)
+            ApplyStyle(StringTable.htk("", 62265), HistoryState.ChangeKind.CellStyle, styleFormat.CssText, False, id, Nothing, "", "", False, Nothing, 0)
 
             styleFormat.VAlign = e
 
@@ -185,15 +185,15 @@ Partial Friend Class MelroliaExportForm
             If Document.SetCellFormat(id, styleFormat, True, False, locked, True) Then
                 styleFormat = Document.ReadCellFormat(id)
 
-                ApplyStyle(StringTable.htk("", 62265), ContentEvents.ChangeKind.CellStyle, styleFormat.CssText, True, id, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.htk("", 62265), HistoryState.ChangeKind.CellStyle, styleFormat.CssText, True, id, Nothing, "", "", False, Nothing, 0)
                 Document.RebuildContainingBlock(id)
                 Document.UpdateSelection()
                 UpdateMenuState()
             Else
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 58643), "", False)
         End Try
     End Sub
@@ -236,20 +236,20 @@ Partial Friend Class MelroliaExportForm
 
             If e Then
                 Cursor = Cursors.WaitCursor
-                ApplyStyle(StringTable.htk("", 62323), ContentEvents.ChangeKind.BlockContents, block.ksk, False, block.Id, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.htk("", 62323), HistoryState.ChangeKind.BlockContents, block.Snapshot, False, block.Id, Nothing, "", "", False, Nothing, 0)
             Else
-                ApplyStyle(StringTable.htk("", 57962), ContentEvents.ChangeKind.CellLockStyle, locked, False, id, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.htk("", 57962), HistoryState.ChangeKind.CellLockStyle, locked, False, id, Nothing, "", "", False, Nothing, 0)
             End If
             locked = Not locked
             element.SetAttribute(StringTable.htk("", 60357), CStr(IIf(locked, StringTable.htk("", 62646), StringTable.htk("", 58604))))
             If Document.SetCellLock(element, locked, e) Then
                 If e Then
-                    ApplyStyle(StringTable.htk("", 62323), ContentEvents.ChangeKind.BlockContents, block.ksk, True, block.Id, Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.htk("", 62323), HistoryState.ChangeKind.BlockContents, block.Snapshot, True, block.Id, Nothing, "", "", False, Nothing, 0)
                 Else
-                    ApplyStyle(StringTable.htk("", 57962), ContentEvents.ChangeKind.CellLockStyle, locked, True, id, Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.htk("", 57962), HistoryState.ChangeKind.CellLockStyle, locked, True, id, Nothing, "", "", False, Nothing, 0)
                 End If
             Else
-                UndoRedo.hdb()
+                UndoRedo.DropPendingStep()
             End If
 
             If e Then Document.RebuildContainingBlock(id)
@@ -258,7 +258,7 @@ Partial Friend Class MelroliaExportForm
 
             Return
         Catch ex As Exception
-            UndoRedo.hdb()
+            UndoRedo.DropPendingStep()
             AppUtilities.LogError(ex, StringTable.htk("", 60314), "", False)
             Return
         Finally
@@ -286,7 +286,7 @@ Partial Friend Class MelroliaExportForm
 
             'Style
             BlockPanelButton7.DropDownItems.Clear()
-            If block.krx Then
+            If block.IsBlockLocked Then
                 BlockPanelButton7.Tag = StringTable.htk("", 61446)
                 BlockPanelButton7.ToolTipText = StringFormatter.Format(StringTable.htk("", 59021), New String() {})
 
@@ -311,7 +311,7 @@ Partial Friend Class MelroliaExportForm
                 secondItem.Tag = 25
                 AddHandler secondItem.Click, AddressOf OnDesignMenuClicked
             End If
-            BlockPanelButton8.Enabled = Not block.krx
+            BlockPanelButton8.Enabled = Not block.IsBlockLocked
 
             ApplyPrefixedItemForeColor(BlockPanelButton7, False, StringTable.htk("", 63113))
             Exit While

@@ -154,13 +154,13 @@ Partial Friend Class MelroliaExportForm
                         End If
                 End Select
             End If
-            ApplyStyle("", ContentEvents.ChangeKind.TextEdit, familyElement.OuterHtml, False, ElementHelper.GetElementId(familyElement), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle("", HistoryState.ChangeKind.TextEdit, familyElement.OuterHtml, False, ElementHelper.GetElementId(familyElement), Nothing, "", "", False, Nothing, 0)
             If Document.ApplyFormat(StyleModel.ColorMode.Family, sFont) = True Then
                 Document.CleanupContent()
                 Document.UpdateSelection()
                 familyElement = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(familyElement))
                 If (familyElement Is Nothing) Then Throw New Exception(StringFormatter.Format("Internal error", New String() {}))
-                ApplyStyle("", ContentEvents.ChangeKind.TextEdit, familyElement.OuterHtml, True, ElementHelper.GetElementId(familyElement), Nothing, "", "", False, Nothing, 0)
+                ApplyStyle("", HistoryState.ChangeKind.TextEdit, familyElement.OuterHtml, True, ElementHelper.GetElementId(familyElement), Nothing, "", "", False, Nothing, 0)
                 RefreshFormatControls()
             Else
                 UndoRedo.DiscardPending()
@@ -197,13 +197,13 @@ Partial Friend Class MelroliaExportForm
         Try
             Dim sizeElement As HtmlElement = Document.GetSelectedTextElement()
             If sizeElement Is Nothing Then Exit Sub
-            ApplyStyle("", ContentEvents.ChangeKind.TextEdit, sizeElement.OuterHtml, False, ElementHelper.GetElementId(sizeElement), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle("", HistoryState.ChangeKind.TextEdit, sizeElement.OuterHtml, False, ElementHelper.GetElementId(sizeElement), Nothing, "", "", False, Nothing, 0)
             If Document.ApplyFormat(StyleModel.ColorMode.Size, iSize) = True Then
                 Document.CleanupContent()
                 Document.UpdateSelection()
                 sizeElement = MainBrowser.Document.GetElementById(ElementHelper.GetElementId(sizeElement))
                 If (sizeElement Is Nothing) Then Throw New Exception(StringFormatter.Format("Internal error", New String() {}))
-                ApplyStyle("", ContentEvents.ChangeKind.TextEdit, sizeElement.OuterHtml, True, ElementHelper.GetElementId(sizeElement), Nothing, "", "", False, Nothing, 0)
+                ApplyStyle("", HistoryState.ChangeKind.TextEdit, sizeElement.OuterHtml, True, ElementHelper.GetElementId(sizeElement), Nothing, "", "", False, Nothing, 0)
                 RefreshFormatControls()
             Else
                 UndoRedo.DiscardPending()
@@ -229,11 +229,11 @@ Partial Friend Class MelroliaExportForm
             End While
             If parentElement Is Nothing Then Exit Sub
             ' Grab the undo buffer.
-            ApplyStyle("Create link", ContentEvents.ChangeKind.Button, parentElement.OuterHtml, False, ElementHelper.GetElementId(parentElement), Nothing, "", "", False, Nothing, 0)
+            ApplyStyle("Create link", HistoryState.ChangeKind.Button, parentElement.OuterHtml, False, ElementHelper.GetElementId(parentElement), Nothing, "", "", False, Nothing, 0)
             ' Make the link.
             If Document.CreateLink(parentElement, eAlign) = True Then
                 ' Store the redo buffer.
-                ApplyStyle("Create link", ContentEvents.ChangeKind.Button, parentElement.OuterHtml, True, ElementHelper.GetElementId(parentElement), Nothing, "", "", False, Nothing, 0)
+                ApplyStyle("Create link", HistoryState.ChangeKind.Button, parentElement.OuterHtml, True, ElementHelper.GetElementId(parentElement), Nothing, "", "", False, Nothing, 0)
                 UpdateLinkState()
             Else
                 UndoRedo.DiscardPending()

@@ -36,11 +36,11 @@ Partial Class MelroliaExportForm
 
             If Not tCell Is Nothing AndAlso Not m_tTextUndo.ParentCellHtml = tCell.InnerHtml Then
                'add the undo storage
-               ApplyStyle(StringTable.GetString("", 63599), ContentEvents.ChangeKind.CellEdit, m_tTextUndo.ParentCellHtml, False, tCell.Id, Nothing, "", "", False, Nothing, 0)
+               ApplyStyle(StringTable.GetString("", 63599), HistoryState.ChangeKind.CellEdit, m_tTextUndo.ParentCellHtml, False, tCell.Id, Nothing, "", "", False, Nothing, 0)
 
                If Document.RebuildCell(tCell, False) Then
                   'ok the undo worked, add the redo
-                  ApplyStyle(StringTable.GetString("", 63599), ContentEvents.ChangeKind.CellEdit, tCell.InnerHtml, True, tCell.Id, Nothing, "", "", False, Nothing, 0)
+                  ApplyStyle(StringTable.GetString("", 63599), HistoryState.ChangeKind.CellEdit, tCell.InnerHtml, True, tCell.Id, Nothing, "", "", False, Nothing, 0)
 
                   'say what we did
                   AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Edit, StringTable.GetString("", 59893))
@@ -57,12 +57,12 @@ Partial Class MelroliaExportForm
             If x.OuterHtml <> m_tTextUndo.Html Then
 
                'add the undo storage
-               ApplyStyle(StringTable.GetString("", 63599), ContentEvents.ChangeKind.TextEdit, m_tTextUndo.Html, False, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
+               ApplyStyle(StringTable.GetString("", 63599), HistoryState.ChangeKind.TextEdit, m_tTextUndo.Html, False, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
 
                If Document.CommitTextEdit() Then
 
                   'ok the undo worked, add the redo
-                  ApplyStyle(StringTable.GetString("", 63599), ContentEvents.ChangeKind.TextEdit, x.OuterHtml, True, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
+                  ApplyStyle(StringTable.GetString("", 63599), HistoryState.ChangeKind.TextEdit, x.OuterHtml, True, ElementHelper.GetElementId(x), Nothing, "", "", False, Nothing, 0)
 
                   'say what we did
                   AppUtilities.AddJournalEntry(AppUtilities.CommandKind.Edit, StringTable.GetString("", 59893))
@@ -90,7 +90,7 @@ Partial Class MelroliaExportForm
    End Sub
 
 
-   Private Sub OnCommandReceived(ByVal e As Object, ByVal m As ExportJob.StepEventArgs) Handles UndoRedo.StepChanged
+   Private Sub OnCommandReceived(ByVal e As Object, ByVal m As UndoHistory.StepEventArgs) Handles UndoRedo.StepChanged
       '-------------------------------------------------------------------------------
       ' Purpose: this function processes the undo/redo request from the undo function
       '          which retrieved data from the database
@@ -111,91 +111,91 @@ Partial Class MelroliaExportForm
 
          Select Case m.Entry.Kind
 
-            Case ContentEvents.ChangeKind.CellStyle
+            Case HistoryState.ChangeKind.CellStyle
                'recreate the style from the stored html
                ApplyCellStyle(m.Entry)
 
-            Case ContentEvents.ChangeKind.BodyRTL
+            Case HistoryState.ChangeKind.BodyRTL
                'recreate the style from the stored html
                ApplyBodyRtl(m.Entry)
 
-            Case ContentEvents.ChangeKind.ParagraphRTL
+            Case HistoryState.ChangeKind.ParagraphRTL
                'recreate the style from the stored html
                FocusParagraphRtl(m.Entry)
 
-            Case ContentEvents.ChangeKind.SocialStyle
+            Case HistoryState.ChangeKind.SocialStyle
                'recreate the style from the stored html
                ApplySocialStyle(m.Entry)
 
-            Case ContentEvents.ChangeKind.TextEdit, ContentEvents.ChangeKind.Button, ContentEvents.ChangeKind.ImageStyle,
-                 ContentEvents.ChangeKind.ImageEdit, ContentEvents.ChangeKind.Social
+            Case HistoryState.ChangeKind.TextEdit, HistoryState.ChangeKind.Button, HistoryState.ChangeKind.ImageStyle,
+                 HistoryState.ChangeKind.ImageEdit, HistoryState.ChangeKind.Social
                'recreate the text from the stored html
                UpdateElementMarkup(m.Entry)
 
-            Case ContentEvents.ChangeKind.ImageAllLock
+            Case HistoryState.ChangeKind.ImageAllLock
                SetAllElementsLocked(m.Entry.Position <> 0, True)
 
-            Case ContentEvents.ChangeKind.CellEdit
+            Case HistoryState.ChangeKind.CellEdit
                'recreate the text from the stored html
                ApplyCellEdit(m.Entry)
 
-            Case ContentEvents.ChangeKind.ResizeBody
+            Case HistoryState.ChangeKind.ResizeBody
                'recreate the page size from a stored position value
                ApplyResizeBody(m.Entry)
 
-            Case ContentEvents.ChangeKind.ResizeColumn
+            Case HistoryState.ChangeKind.ResizeColumn
                'recreate the page size from a stored position value
                ApplyResizeColumn(m.Entry)
 
-            Case ContentEvents.ChangeKind.ResizeTop
+            Case HistoryState.ChangeKind.ResizeTop
                'recreate the page size from a stored position value
                ApplyResizeTop(m.Entry)
 
-            Case ContentEvents.ChangeKind.ResizeRow
+            Case HistoryState.ChangeKind.ResizeRow
                'recreate the page size from a stored position value
                ApplyResizeRow(m.Entry)
 
-            Case ContentEvents.ChangeKind.ResizeImage
+            Case HistoryState.ChangeKind.ResizeImage
                'recreate the size from stored position value
                ApplyResizeImage(m.Entry)
 
-            Case ContentEvents.ChangeKind.BlockDelete
+            Case HistoryState.ChangeKind.BlockDelete
                'recreate the block from the undo and delete from the undo table
                ApplyBlockDelete(m.Entry)
 
-            Case ContentEvents.ChangeKind.BlockStyle
+            Case HistoryState.ChangeKind.BlockStyle
                'recreate the block from the undo and delete from the undo table
                ApplyBlockStyle(m.Entry)
 
-            Case ContentEvents.ChangeKind.BlockLock
+            Case HistoryState.ChangeKind.BlockLock
                'recreate the block from the undo and delete from the undo table
                ApplyBlockLock(m.Entry)
 
-            Case ContentEvents.ChangeKind.BlockContents
+            Case HistoryState.ChangeKind.BlockContents
                'recreate the block from stored html
                ApplyBlockContents(m.Entry)
 
-            Case ContentEvents.ChangeKind.ContentsChange
+            Case HistoryState.ChangeKind.ContentsChange
                'recreate the reordered blocks from stored json
                ApplyContentsChange(m.Entry)
 
-            Case ContentEvents.ChangeKind.TitleAndPreheader
+            Case HistoryState.ChangeKind.TitleAndPreheader
                'recreate the title and preheader
                ApplyTitleAndPreheader(m.Entry)
 
-            Case ContentEvents.ChangeKind.PageColor
+            Case HistoryState.ChangeKind.PageColor
                'recreate the page color
                ApplyPageColor(m.Entry)
 
-            Case ContentEvents.ChangeKind.ElementMove
+            Case HistoryState.ChangeKind.ElementMove
                'recreate the element move
                ApplyElementMove(m.Entry)
 
-            Case ContentEvents.ChangeKind.BlockAdd
+            Case HistoryState.ChangeKind.BlockAdd
                'recreate the new block
                ApplyBlockAdd(m.Entry)
 
-            Case ContentEvents.ChangeKind.CellLockStyle
+            Case HistoryState.ChangeKind.CellLockStyle
                'recreate the style from the stored html
                ApplyCellLock(m.Entry)
 
@@ -234,13 +234,13 @@ lReset:
    ''' </summary>
    ''' <param name="e"></param>
    ''' <remarks></remarks>
-   Private Sub ApplyBlockAdd(e As ContentEvents)
+   Private Sub ApplyBlockAdd(e As HistoryState)
 
       Try
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.BlockAdd Then Return
+         If Not e.Kind = HistoryState.ChangeKind.BlockAdd Then Return
 
          'get after the before add block
          If e.IsRedo Then
@@ -311,13 +311,13 @@ lReset:
    ''' </summary>
    ''' <param name="e"></param>
    ''' <remarks></remarks>
-   Private Sub ApplyElementMove(e As ContentEvents)
+   Private Sub ApplyElementMove(e As HistoryState)
 
       Try
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.ElementMove Then Return
+         If Not e.Kind = HistoryState.ChangeKind.ElementMove Then Return
 
          Dim tMovedElement As HtmlBlock = Document.FindBlock(e.Header)
 
@@ -359,7 +359,7 @@ lReset:
    End Sub
 
 
-   Private Sub ApplyPageColor(e As ContentEvents)
+   Private Sub ApplyPageColor(e As HistoryState)
       '-------------------------------------------------------------------------------
       ' Purpose: Recreates a stored page background color.
       ' Inputs : e - the undo/redo object.
@@ -376,7 +376,7 @@ lReset:
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.PageColor Then Return
+         If Not e.Kind = HistoryState.ChangeKind.PageColor Then Return
 
          ApplyPageColor(Color.FromArgb(e.Position), False)
 
@@ -387,7 +387,7 @@ lReset:
 
    End Sub
 
-   Private Sub ApplyTitleAndPreheader(e As ContentEvents)
+   Private Sub ApplyTitleAndPreheader(e As HistoryState)
       '-------------------------------------------------------------------------------
       ' Purpose: Recreates an edited title and preheader.
       ' Inputs : e - the undo/redo object.
@@ -404,7 +404,7 @@ lReset:
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.TitleAndPreheader Then Return
+         If Not e.Kind = HistoryState.ChangeKind.TitleAndPreheader Then Return
 
          'the ControlId is the length and existence of the preheaders nbsp's
          Document.Preheader = e.ControlId
@@ -422,7 +422,7 @@ lReset:
 
    End Sub
 
-   Private Sub ApplyContentsChange(e As ContentEvents)
+   Private Sub ApplyContentsChange(e As HistoryState)
       '-------------------------------------------------------------------------------
       ' Purpose: Recreates a reordered blocks.
       ' Inputs : e - the undo/redo object.
@@ -439,7 +439,7 @@ lReset:
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.ContentsChange Then Return
+         If Not e.Kind = HistoryState.ChangeKind.ContentsChange Then Return
 
          'turn on change notification
          m_sNewProgressCaption = StringTable.GetString("", 58157)
@@ -457,7 +457,7 @@ lReset:
 
    End Sub
 
-   Private Sub ApplyBlockContents(e As ContentEvents)
+   Private Sub ApplyBlockContents(e As HistoryState)
       '-------------------------------------------------------------------------------
       ' Purpose: this function reloads the previous block
       ' Inputs : e - the undo/redo object.
@@ -474,7 +474,7 @@ lReset:
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.BlockContents Then Return
+         If Not e.Kind = HistoryState.ChangeKind.BlockContents Then Return
 
          Dim mBlock As HtmlBlock = Document.FindBlock(e.Header)
 
@@ -514,7 +514,7 @@ lReset:
 
    End Sub
 
-   Private Sub ApplyBlockLock(e As ContentEvents)
+   Private Sub ApplyBlockLock(e As HistoryState)
       '-------------------------------------------------------------------------------
       ' Purpose: this function recreates a Block lock/unlock from the previously wrtten
       '          Undo entry.
@@ -532,7 +532,7 @@ lReset:
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.BlockLock Then Return
+         If Not e.Kind = HistoryState.ChangeKind.BlockLock Then Return
 
          'reset the block lock values
          Dim mBlock As HtmlBlock = Document.FindBlock(e.Header)
@@ -552,13 +552,13 @@ lReset:
    ''' </summary>
    ''' <param name="e"></param>
    ''' <remarks></remarks>
-   Private Sub ApplyBlockStyle(e As ContentEvents)
+   Private Sub ApplyBlockStyle(e As HistoryState)
 
       Try
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.BlockStyle Then Return
+         If Not e.Kind = HistoryState.ChangeKind.BlockStyle Then Return
 
          If e.ControlId = String.Empty Then Return
 
@@ -594,13 +594,13 @@ lReset:
    ''' </summary>
    ''' <param name="e">A record of the undo table row and the undo parameters.</param>
    ''' <remarks></remarks>
-   Private Sub ApplyBlockDelete(e As ContentEvents)
+   Private Sub ApplyBlockDelete(e As HistoryState)
 
       Try
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.BlockDelete Then Return
+         If Not e.Kind = HistoryState.ChangeKind.BlockDelete Then Return
 
          'get the block and block info
          Dim bBlock As Byte() = e.BlockData
@@ -661,7 +661,7 @@ lReset:
 
    End Sub
 
-   Private Sub ApplyResizeImage(e As ContentEvents)
+   Private Sub ApplyResizeImage(e As HistoryState)
       '-------------------------------------------------------------------------------
       ' Purpose: this function recreates a resize image from the previously wrtten
       '          Undo entry.
@@ -679,7 +679,7 @@ lReset:
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.ResizeImage Then Return
+         If Not e.Kind = HistoryState.ChangeKind.ResizeImage Then Return
 
          If e.Header = String.Empty Then Return
 
@@ -715,13 +715,13 @@ lReset:
    ''' </summary>
    ''' <param name="e">A record of the undo table row and the undo parameters.</param>
    ''' <remarks></remarks>
-   Private Sub ApplyResizeRow(e As ContentEvents)
+   Private Sub ApplyResizeRow(e As HistoryState)
 
       Try
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If e.Kind <> ContentEvents.ChangeKind.ResizeRow Then Return
+         If e.Kind <> HistoryState.ChangeKind.ResizeRow Then Return
 
          If e.Header = String.Empty Then Return
 
@@ -750,7 +750,7 @@ lReset:
 
    End Sub
 
-   Private Sub ApplyResizeTop(e As ContentEvents)
+   Private Sub ApplyResizeTop(e As HistoryState)
       '-------------------------------------------------------------------------------
       ' Purpose: this function recreates a top resize
       ' Inputs : e - the undo/redo object.
@@ -767,7 +767,7 @@ lReset:
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.ResizeTop Then Return
+         If Not e.Kind = HistoryState.ChangeKind.ResizeTop Then Return
 
          'reset the size of the page
          Document.TopHeight = e.Position
@@ -787,7 +787,7 @@ lReset:
 
    End Sub
 
-   Private Sub ApplyResizeColumn(e As ContentEvents)
+   Private Sub ApplyResizeColumn(e As HistoryState)
       '-------------------------------------------------------------------------------
       ' Purpose: this function recreates a column resize
       ' Inputs : e - the undo/redo object.
@@ -804,7 +804,7 @@ lReset:
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.ResizeColumn Then Return
+         If Not e.Kind = HistoryState.ChangeKind.ResizeColumn Then Return
 
          Select Case e.ControlId
             Case String.Empty
@@ -856,7 +856,7 @@ lReset:
 
    End Sub
 
-   Private Sub ApplyResizeBody(e As ContentEvents)
+   Private Sub ApplyResizeBody(e As HistoryState)
       '-------------------------------------------------------------------------------
       ' Purpose: this function recreates a body resize
       ' Inputs : e - the undo/redo object.
@@ -873,7 +873,7 @@ lReset:
 
          If Document Is Nothing Then Return
          If e Is Nothing Then Return
-         If Not e.Kind = ContentEvents.ChangeKind.ResizeBody Then Return
+         If Not e.Kind = HistoryState.ChangeKind.ResizeBody Then Return
 
          'reset the size of the page
          Dim iLeft As Integer = e.Position
@@ -896,7 +896,7 @@ lReset:
 
    End Sub
 
-   Private Sub ApplyCellEdit(e As ContentEvents)
+   Private Sub ApplyCellEdit(e As HistoryState)
       '-------------------------------------------------------------------------------
       ' Purpose: this function recreates a table cell from the previously wrtten
       '          Undo entry.

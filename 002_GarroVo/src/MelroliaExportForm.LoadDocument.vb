@@ -49,7 +49,7 @@ Partial Friend Class MelroliaExportForm
             End If
 
             If bResetHistory Then
-                UndoRedo.hdd()
+                UndoRedo.ClearHistory()
                 UpdateMapOverlay(True)
                 ResetAutoSave(True)
                 UpdateUndoRedoButtons()

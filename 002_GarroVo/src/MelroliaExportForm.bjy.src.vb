@@ -9,7 +9,7 @@ Partial Friend Class MelroliaExportForm
     Private Sub BuildElementMenu2(ByVal e As HtmlElement)
         m_oContextMenuElm = e
         Dim oShape As HtmlBlock = Document.GetContainingBlock(e.Id)
-        If oShape IsNot Nothing AndAlso (Not oShape.ksb) Then
+        If oShape IsNot Nothing AndAlso (Not oShape.IsSpacerBlock) Then
             Dim oCellStyle As StyleModel.CellFormat = Document.ReadCellFormat(m_oContextMenuElm.Id)
             If oCellStyle IsNot Nothing Then
                 Dim bBorderExists As Boolean = Document.HasCellLeft(e.Id)
@@ -176,7 +176,7 @@ Partial Friend Class MelroliaExportForm
                     PageContextMenu.Items.Clear()
                     AddHandler AddMenuItem("_2261_S_RWqt_Ajq_TD_Uvbpdg_DQ_Qdum_", My.Resources.ine, 1, True, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
                     Dim sTxt As String = String.Empty
-                    If oParams.kzd.Length = 0 Then
+                    If oParams.ImageFile.Length = 0 Then
                         sTxt = "_473_O_Xcld_Js_PIA_Ynnel"
                     Else
                         sTxt = "_1281_B_Aoxm_Pia_Ynnel"
@@ -184,7 +184,7 @@ Partial Friend Class MelroliaExportForm
                     If oParams.VideoImageSource = ElementContent.VideoSourceKind.File Then
                         AddHandler AddMenuItem(sTxt, My.Resources.inb, 15, True, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
                         AddHandler AddMenuItem("_2775_DSP_TD_Pia_Ynnel_DQ_Qdum_Ni_Javaqd", My.Resources.inh, 2, True, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
-                        AddHandler AddMenuItem("_2615_T_Qdum_DQ_Kdnms_Fd_Pia_Ynnel_DQ_Qdum", My.Resources.inr, 16, oParams.kzm.Length > 0, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
+                        AddHandler AddMenuItem("_2615_T_Qdum_DQ_Kdnms_Fd_Pia_Ynnel_DQ_Qdum", My.Resources.inr, 16, oParams.LinkUrl.Length > 0, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
                     End If
                     If oParams.Locked Then
                         AddHandler AddMenuItem("_3045_Qs_QR_Nl_Adenmsn_Fd_Obskla_Js_Pia_Ynnel", My.Resources.ini, 10, True, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
@@ -194,11 +194,11 @@ Partial Friend Class MelroliaExportForm
 
                     AddMenuSeparator(Nothing)
 
-                    AddHandler AddMenuItem("_1228_G_CP_Pj_Obskla", My.Resources.imz, 3, True, Nothing, False, oParams.kzk = StyleModel.Alignment.Left).Click, AddressOf OnMainMenuItemClick
-                    AddHandler AddMenuItem("_3852_HY_Pjmiay_CPECT_Obskla", My.Resources.imy, 4, True, Nothing, False, oParams.kzk = StyleModel.Alignment.Center).Click, AddressOf OnMainMenuItemClick
-                    AddHandler AddMenuItem("_4720_Y_CP_Pjmiay_Obskla", My.Resources.ina, 5, True, Nothing, False, oParams.kzk = StyleModel.Alignment.Right).Click, AddressOf OnMainMenuItemClick
-                    AddHandler AddMenuItem("_2665_Yp_Poh_Js_PHS_Sizjh_Td", My.Resources.inf, 13, True, Nothing, False, oParams.kzk = StyleModel.Alignment.FloatLeft).Click, AddressOf OnMainMenuItemClick
-                    AddHandler AddMenuItem("_1962_Ldm_Poh_Js_PHS_Sizjh_Td", My.Resources.ing, 14, True, Nothing, False, oParams.kzk = StyleModel.Alignment.FloatRight).Click, AddressOf OnMainMenuItemClick
+                    AddHandler AddMenuItem("_1228_G_CP_Pj_Obskla", My.Resources.imz, 3, True, Nothing, False, oParams.ImageAlignment = StyleModel.Alignment.Left).Click, AddressOf OnMainMenuItemClick
+                    AddHandler AddMenuItem("_3852_HY_Pjmiay_CPECT_Obskla", My.Resources.imy, 4, True, Nothing, False, oParams.ImageAlignment = StyleModel.Alignment.Center).Click, AddressOf OnMainMenuItemClick
+                    AddHandler AddMenuItem("_4720_Y_CP_Pjmiay_Obskla", My.Resources.ina, 5, True, Nothing, False, oParams.ImageAlignment = StyleModel.Alignment.Right).Click, AddressOf OnMainMenuItemClick
+                    AddHandler AddMenuItem("_2665_Yp_Poh_Js_PHS_Sizjh_Td", My.Resources.inf, 13, True, Nothing, False, oParams.ImageAlignment = StyleModel.Alignment.FloatLeft).Click, AddressOf OnMainMenuItemClick
+                    AddHandler AddMenuItem("_1962_Ldm_Poh_Js_PHS_Sizjh_Td", My.Resources.ing, 14, True, Nothing, False, oParams.ImageAlignment = StyleModel.Alignment.FloatRight).Click, AddressOf OnMainMenuItemClick
 
                     AddMenuSeparator(Nothing)
                     Dim bCanPaste As Boolean = Clipboard.ContainsData("ImgParams") OrElse Clipboard.ContainsData("ImgSrc") OrElse Clipboard.ContainsData("ImgSrc_Text")
@@ -209,12 +209,12 @@ Partial Friend Class MelroliaExportForm
                     AddHandler AddMenuItem("_3004_N_Pas_Yam_HX_Qjoy_Ql_Pia_Ynnel_Gkid_Pj_GK_AJ_XTM_FP_", Nothing, 103, True, mnuPaste, False, False).Click, AddressOf OnMainMenuItemClick
                     AddHandler AddMenuItem("_4887_Aj_Pa_Hkcj_Af_Niaajrah_EX_", My.Resources.inm, 106, bCanPaste, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
 
-                    If oParams.kzo Then
+                    If oParams.StyleLocked Then
                         AddHandler AddMenuItem("_4085_N_Nddks_TD_Gbvfibu_Js_Maymock_P_TGO_Olesi", My.Resources.ilj, 17, True, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
                     Else
                         AddHandler AddMenuItem("_3823_Q_Kdnms_Pia_Jd_Gaalag_", My.Resources.ilk, 17, True, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
                     End If
-                    AddHandler AddMenuItem("_4887_Aj_Pa_Hkcj_Af_Niaajrah_EX_", My.Resources.ino, 18, Not oParams.kzo, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
+                    AddHandler AddMenuItem("_4887_Aj_Pa_Hkcj_Af_Niaajrah_EX_", My.Resources.ino, 18, Not oParams.StyleLocked, Nothing, False, False).Click, AddressOf OnMainMenuItemClick
                     AddMenuSeparator(Nothing)
 
                     AddHandler AddMenuItem("_3463_S_Kba_Pia_Ynnel_Js_Pjgturl", My.Resources.ikj, 6, True, Nothing, False, False).Click, AddressOf OnMainMenuItemClick

@@ -76,7 +76,7 @@ Partial Friend Class MelroliaExportForm
             Catch exImg As Exception
                 AppUtilities.LogError(exImg, StringTable.htk("", 62556), "", False)
             End Try
-            menuItem.BackColor = AppUtilities.led
+            menuItem.BackColor = AppUtilities.MenuHighlightColor
             menuItem.Enabled = itemEnabled
             menuItem.ForeColor = Color.White
             menuItem.Checked = isChecked
@@ -92,7 +92,7 @@ Partial Friend Class MelroliaExportForm
         If itemImage IsNot Nothing Then
             menuItem.Image = AppUtilities.RenderMenuIcon(itemImage, RotateFlipType.RotateNoneFlipNone, Nothing, Nothing, True, 0.0F)
         End If
-        menuItem.BackColor = AppUtilities.led
+        menuItem.BackColor = AppUtilities.MenuHighlightColor
         menuItem.Enabled = itemEnabled
         menuItem.ForeColor = Color.White
         Return menuItem
@@ -105,7 +105,7 @@ Partial Friend Class MelroliaExportForm
         Else
             separator = parentItem.DropDownItems.Add(StringTable.htk("", 61008))
         End If
-        separator.BackColor = AppUtilities.led
+        separator.BackColor = AppUtilities.MenuHighlightColor
         separator.ForeColor = Color.White
         Return separator
     End Function
@@ -118,7 +118,7 @@ Partial Friend Class MelroliaExportForm
                 Return
             End If
             PageContextMenu.Items.Clear()
-            If Not entry.ksb Then
+            If Not entry.IsSpacerBlock Then
                 AddHandler AddMenuItem(StringTable.htk("", 61263), My.Resources.ili, 1, True, Nothing, False, False).Click, AddressOf OnContextMenuItemClick
                 If AppUtilities.DeveloperMode Then
                     AddHandler AddMenuItem(StringTable.htk("", 60219), My.Resources.hxe, 4, entry.Table.Rows(0).Cells.Count > 1, Nothing, False, False).Click, AddressOf OnContextMenuItemClick
@@ -128,7 +128,7 @@ Partial Friend Class MelroliaExportForm
             AddHandler AddMenuItem(StringTable.htk("", 59622), My.Resources.ilf, 6, True, Nothing, False, False).Click, AddressOf OnContextMenuItemClick
             AddHandler AddMenuItem(StringTable.htk("", 61065), My.Resources.ill, 7, Clipboard.ContainsData(StringTable.htk("", 61118)), Nothing, False, False).Click, AddressOf OnContextMenuItemClick
             AddMenuSeparator()
-            If Not entry.ksb Then
+            If Not entry.IsSpacerBlock Then
                 Dim oSubMenuItm As ToolStripMenuItem = AddSubMenuItem(StringTable.htk("", 62252), My.Resources.ilg)
                 AddHandler AddMenuItem(StringTable.htk("", 59794), Nothing, DESIGN_MENU_BORDER, True, oSubMenuItm, False, False).Click, AddressOf OnContextMenuItemClick
                 AddMenuSeparator(oSubMenuItm)
@@ -142,12 +142,12 @@ Partial Friend Class MelroliaExportForm
                                             Clipboard.ContainsData(StringTable.htk("", 60422)) OrElse _
                                             Clipboard.ContainsData(StringTable.htk("", 60149))
                 AddHandler AddMenuItem(StringTable.htk("", 62698), My.Resources.ilm, 15, bHasStyles, Nothing, False, False).Click, AddressOf OnContextMenuItemClick
-                If entry.krx Then
+                If entry.IsBlockLocked Then
                     oSubMenuItm = AddSubMenuItem(StringTable.htk("", 62750), My.Resources.ilj)
                 Else
                     oSubMenuItm = AddSubMenuItem(StringTable.htk("", 62954), My.Resources.ilk)
                 End If
-                If entry.krx Then
+                If entry.IsBlockLocked Then
                     AddHandler AddMenuItem(StringTable.htk("", 58579), Nothing, 2, True, oSubMenuItm, False, False).Click, AddressOf OnContextMenuItemClick
                     AddHandler AddMenuItem(StringTable.htk("", 61006), Nothing, 20, True, oSubMenuItm, False, False).Click, AddressOf OnContextMenuItemClick
                 Else
@@ -155,7 +155,7 @@ Partial Friend Class MelroliaExportForm
                     AddHandler AddMenuItem(StringTable.htk("", 58858), Nothing, 21, True, oSubMenuItm, False, False).Click, AddressOf OnContextMenuItemClick
                 End If
                 oSubMenuItm = AddSubMenuItem(StringTable.htk("", 62875), My.Resources.ilo)
-                AddHandler AddMenuItem(StringTable.htk("", 63610), Nothing, 16, Not entry.krx, oSubMenuItm, False, False).Click, AddressOf OnContextMenuItemClick
+                AddHandler AddMenuItem(StringTable.htk("", 63610), Nothing, 16, Not entry.IsBlockLocked, oSubMenuItm, False, False).Click, AddressOf OnContextMenuItemClick
                 AddHandler AddMenuItem(StringTable.htk("", 60452), Nothing, 22, True, oSubMenuItm, False, False).Click, AddressOf OnContextMenuItemClick
                 AddMenuSeparator()
             End If

@@ -270,7 +270,7 @@ Partial Class MelroliaExportForm
                         'CHECK IF DRAG MOVING AND SWITCHING CONTROL TO COPY
                         If m_bDragMoveFormShown Then
                             'create copy of dragged elements
-                            BlockDragHandler.Effect = DragEffects.DragEffect.Copy
+                            BlockDragHandler.Effect = DragHandleForm.DragEffect.Copy
                             BlockDragHandler.UpdateDragFeedback()
                             Document.SetDragKind(StyleModel.DragKind.DragCopy)
                         End If
@@ -331,7 +331,7 @@ Partial Class MelroliaExportForm
                     Exit Sub
                 End If
 
-                ApplyStyle(tElementType, ContentEvents.ChangeKind.CellEdit, oElementToRemove.InnerHtml, False, oElementToRemove.Id, btXmlWorkingBuffer, "", "", False, Nothing, 0)
+                ApplyStyle(tElementType, HistoryState.ChangeKind.CellEdit, oElementToRemove.InnerHtml, False, oElementToRemove.Id, btXmlWorkingBuffer, "", "", False, Nothing, 0)
 
             End If
 
@@ -365,7 +365,7 @@ Partial Class MelroliaExportForm
                             btNewDocXmlWorkingBuffer = Nothing
                         End If
                     End If
-                    ApplyStyle(tElementType, ContentEvents.ChangeKind.CellEdit, oElement.InnerHtml, True, oElement.Id, btNewDocXmlWorkingBuffer, "", "", False, Nothing, 0)
+                    ApplyStyle(tElementType, HistoryState.ChangeKind.CellEdit, oElement.InnerHtml, True, oElement.Id, btNewDocXmlWorkingBuffer, "", "", False, Nothing, 0)
                     Document.ResetCommandState()
 
                 Case StyleModel.StyleOption.Text
@@ -392,14 +392,14 @@ Partial Class MelroliaExportForm
 
 
             If oTextSelectionType = StyleModel.StyleOption.Block Then
-                ApplyStyle(StringTable.GetString("", 61065), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 61065), HistoryState.ChangeKind.ContentsChange, DocumentBytes, False, "", Nothing, "", "", False, Nothing, 0)
             ElseIf oTextSelectionType = StyleModel.StyleOption.Text Then
                 Dim oCell As HtmlElement = Document.GetActiveCell()
                 If oCell Is Nothing Then
                     Exit Sub
                 End If
                 Dim tCellGuid As String = Document.GetCellGuid(oCell.Id)
-                ApplyStyle(StringTable.GetString("", 60285), ContentEvents.ChangeKind.TextEdit, tCellGuid, False, ElementHelper.GetElementId(oCell), Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 60285), HistoryState.ChangeKind.TextEdit, tCellGuid, False, ElementHelper.GetElementId(oCell), Nothing, "", "", False, Nothing, 0)
             ElseIf oTextSelectionType = StyleModel.StyleOption.CellStyle OrElse oTextSelectionType = StyleModel.StyleOption.CellStyleLayout Then
                 bRedoCellStyle = True
             ElseIf oTextSelectionType = StyleModel.StyleOption.BlockStyle OrElse oTextSelectionType = StyleModel.StyleOption.BlockStyleLayout Then
@@ -423,7 +423,7 @@ Partial Class MelroliaExportForm
                 If oCellStyle Is Nothing Then
                     Exit Sub
                 End If
-                ApplyStyle(StringTable.GetString("", 61752), ContentEvents.ChangeKind.CellStyle, oCellStyle.StyleText, False, sContent, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 61752), HistoryState.ChangeKind.CellStyle, oCellStyle.StyleText, False, sContent, Nothing, "", "", False, Nothing, 0)
             ElseIf bRedoBlockStyle Then
 
                 Dim oStyleCheck As HtmlBlock = Document.FindBlockEntry(sContent)
@@ -436,7 +436,7 @@ Partial Class MelroliaExportForm
                 If oBlockStyle Is Nothing Then
                     Exit Sub
                 End If
-                ApplyStyle(StringTable.GetString("", 63707), ContentEvents.ChangeKind.BlockStyle, oBlockStyle.StyleText, False, sContent, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 63707), HistoryState.ChangeKind.BlockStyle, oBlockStyle.StyleText, False, sContent, Nothing, "", "", False, Nothing, 0)
             End If
             bRedoCellStyle = False
             bRedoBlockStyle = False
@@ -448,7 +448,7 @@ Partial Class MelroliaExportForm
 
                 Select Case oSelectionType
                     Case StyleModel.StyleOption.Block
-                        ApplyStyle(StringTable.GetString("", 61065), ContentEvents.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.GetString("", 61065), HistoryState.ChangeKind.ContentsChange, DocumentBytes, True, "", Nothing, "", "", False, Nothing, 0)
                     Case StyleModel.StyleOption.Text
 
                         Dim oCell As HtmlElement = Document.GetActiveCell()
@@ -457,7 +457,7 @@ Partial Class MelroliaExportForm
                         End If
                         Dim tCellGuid As String = Document.GetCellGuid(oCell.Id)
 
-                        ApplyStyle(StringTable.GetString("", 60285), ContentEvents.ChangeKind.TextEdit, tCellGuid, True, ElementHelper.GetElementId(oCell), Nothing, "", "", False, Nothing, 0)
+                        ApplyStyle(StringTable.GetString("", 60285), HistoryState.ChangeKind.TextEdit, tCellGuid, True, ElementHelper.GetElementId(oCell), Nothing, "", "", False, Nothing, 0)
                     Case StyleModel.StyleOption.CellStyle, StyleModel.StyleOption.CellStyleLayout
                         bRedoCellStyle = True
                     Case StyleModel.StyleOption.BlockStyle, StyleModel.StyleOption.BlockStyleLayout
@@ -475,7 +475,7 @@ Partial Class MelroliaExportForm
                     If oCellStyle Is Nothing Then
                         Throw New Exception(StringTable.GetString("", 62408))
                     End If
-                    ApplyStyle(StringTable.GetString("", 61752), ContentEvents.ChangeKind.CellStyle, oCellStyle.StyleText, True, sContent, Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.GetString("", 61752), HistoryState.ChangeKind.CellStyle, oCellStyle.StyleText, True, sContent, Nothing, "", "", False, Nothing, 0)
                     Document.UpdateStyleSelection(sContent) 'make sure to update the style dropdown and marquee
                 ElseIf bRedoBlockStyle Then
                     Document.RefreshBlockStyles()
@@ -483,7 +483,7 @@ Partial Class MelroliaExportForm
                     If oBlockStyle Is Nothing Then
                         Throw New Exception(StringTable.GetString("", 61557))
                     End If
-                    ApplyStyle(StringTable.GetString("", 63707), ContentEvents.ChangeKind.BlockStyle, oBlockStyle.StyleText, True, sContent, Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.GetString("", 63707), HistoryState.ChangeKind.BlockStyle, oBlockStyle.StyleText, True, sContent, Nothing, "", "", False, Nothing, 0)
                 End If
 
 
@@ -526,7 +526,7 @@ Partial Class MelroliaExportForm
                 End If
 
                 Dim sStyleBeforeChange As String = oElementMain.OuterHtml
-                ApplyStyle(StringTable.GetString("", 60195), ContentEvents.ChangeKind.ImageStyle, sStyleBeforeChange, False, tWrapId, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 60195), HistoryState.ChangeKind.ImageStyle, sStyleBeforeChange, False, tWrapId, Nothing, "", "", False, Nothing, 0)
             ElseIf e.StartsWith(StringTable.GetString("", 60363)) Then
                 Dim oElementButton As HtmlElement = MainBrowser.Document.GetElementById(e)
                 If oElementButton Is Nothing Then
@@ -534,7 +534,7 @@ Partial Class MelroliaExportForm
                 End If
 
                 Dim sStyleBeforeChange As String = oElementButton.OuterHtml
-                ApplyStyle(StringTable.GetString("", 62773), ContentEvents.ChangeKind.Button, sStyleBeforeChange, False, e, Nothing, "", "", False, Nothing, 0)
+                ApplyStyle(StringTable.GetString("", 62773), HistoryState.ChangeKind.Button, sStyleBeforeChange, False, e, Nothing, "", "", False, Nothing, 0)
 
             End If
 
@@ -560,13 +560,13 @@ Partial Class MelroliaExportForm
                         Exit Sub
                     End If
 
-                    ApplyStyle(StringTable.GetString("", 60195), ContentEvents.ChangeKind.ImageStyle, oElement.OuterHtml, True, tId, Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.GetString("", 60195), HistoryState.ChangeKind.ImageStyle, oElement.OuterHtml, True, tId, Nothing, "", "", False, Nothing, 0)
                 ElseIf e.StartsWith(StringTable.GetString("", 60363)) Then
                     Dim oElement As HtmlElement = MainBrowser.Document.GetElementById(e)
                     If oElement Is Nothing Then
                         Exit Sub
                     End If
-                    ApplyStyle(StringTable.GetString("", 62773), ContentEvents.ChangeKind.Button, oElement.OuterHtml, True, e, Nothing, "", "", False, Nothing, 0)
+                    ApplyStyle(StringTable.GetString("", 62773), HistoryState.ChangeKind.Button, oElement.OuterHtml, True, e, Nothing, "", "", False, Nothing, 0)
                 End If
 
 
@@ -598,7 +598,7 @@ Partial Class MelroliaExportForm
                 Select Case e
                     Case Keys.ControlKey, Keys.LControlKey, Keys.RControlKey
                         'SWITCHING CONTROL BACK TO MOVE
-                        BlockDragHandler.Effect = DragEffects.DragEffect.Move
+                        BlockDragHandler.Effect = DragHandleForm.DragEffect.Move
                         BlockDragHandler.UpdateDragFeedback()
                         Document.SetDragKind(StyleModel.DragKind.DragMove)
                         Exit Sub

@@ -80,7 +80,7 @@ Partial Friend Class MessageDialog
     End Sub
 
     ''' <summary>The check box under the note (the "don't show again" flag).</summary>
-    Friend ReadOnly Property jff As CheckBox
+    Friend ReadOnly Property FlagCheckBox As CheckBox
         Get
             Return Me.chkFlag
         End Get

@@ -23,7 +23,7 @@ Friend Class BlockComboBox
 	Private WithEvents m_oTmrCloseDown As Timer
 
 	''' <summary>The grey text shown while the box is empty.</summary>
-	Public Property koj As String
+	Public Property CueBanner As String
 		Get
 			Return m_sCueBanner
 		End Get
@@ -34,7 +34,7 @@ Friend Class BlockComboBox
 	End Property
 
 	''' <summary>The box searches images (its list holds image categories).</summary>
-	Public Property kol As Boolean
+	Public Property IsImageSearch As Boolean
 		Get
 			Return m_bIsImageSearch
 		End Get
@@ -46,7 +46,7 @@ Friend Class BlockComboBox
 	Private m_iItemHeight As Integer = 12
 
 	''' <summary>The height of an item of the owner-drawn drop list.</summary>
-	Public Property kon As Integer
+	Public Property ListItemHeight As Integer
 		Get
 			Return m_iItemHeight
 		End Get

@@ -258,7 +258,7 @@ Partial Class StockImagePickerForm
         Dim sUrl As String = m_oSelection.FileExtension
         Dim sExtension As String = IO.Path.GetExtension(New Uri(sUrl).AbsolutePath)
         If sExtension = String.Empty Then sExtension = ".jpg"
-        Dim sFile As String = AppUtilities.hle(m_oSelection.Source.ToString() & "_" & m_oSelection.ServiceImageId & sExtension)
+        Dim sFile As String = AppUtilities.GetTempFilePath(m_oSelection.Source.ToString() & "_" & m_oSelection.ServiceImageId & sExtension)
         Using oClient As New WebClient With {.Proxy = AppUtilities.DefaultProxy}
             oClient.DownloadFile(sUrl, sFile)
         End Using

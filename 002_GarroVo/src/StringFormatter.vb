@@ -113,7 +113,7 @@ Friend Module StringFormatter
   ''' <summary>
   ''' Packs a document's bytes (GZip). Nothing gives Nothing.
   ''' </summary>
-  Public Function bgh(ByVal abData() As Byte) As Byte()
+  Public Function CompressBytes(ByVal abData() As Byte) As Byte()
     If abData Is Nothing Then Return Nothing
     Using oOut As New MemoryStream()
       Using oZip As New GZipStream(oOut, CompressionMode.Compress, True)
@@ -124,9 +124,9 @@ Friend Module StringFormatter
   End Function
 
   ''' <summary>
-  ''' Unpacks bytes that bgh packed. Nothing gives Nothing; bytes that are no GZip data throw.
+  ''' Unpacks bytes that CompressBytes packed. Nothing gives Nothing; bytes that are no GZip data throw.
   ''' </summary>
-  Public Function bgi(ByVal abPacked() As Byte) As Byte()
+  Public Function DecompressBytes(ByVal abPacked() As Byte) As Byte()
     If abPacked Is Nothing Then Return Nothing
     Using oIn As New GZipStream(New MemoryStream(abPacked), CompressionMode.Decompress)
       Using oOut As New MemoryStream()

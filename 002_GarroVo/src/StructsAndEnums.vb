@@ -51,7 +51,7 @@ Friend Class FontSettings
         End Set
     End Property
 
-    ''' <summary>Takes every setting of oSource (guo does the same).</summary>
+    ''' <summary>Takes every setting of oSource (AssignFrom does the same).</summary>
     Public Sub CopyFrom(ByVal oSource As FontSettings)
         If oSource Is Nothing Then Return
         Size = oSource.Size
@@ -63,7 +63,7 @@ Friend Class FontSettings
         m_sUnsupportedCss = oSource.m_sUnsupportedCss
     End Sub
 
-    Public Sub guo(ByVal oSource As FontSettings)
+    Public Sub AssignFrom(ByVal oSource As FontSettings)
         CopyFrom(oSource)
     End Sub
 
@@ -214,7 +214,7 @@ Friend Class ElementContent
         End Get
     End Property
 
-    Public ReadOnly Property kzc() As String
+    Public ReadOnly Property Id() As String
         Get
             Return ElementId
         End Get
@@ -227,7 +227,7 @@ Friend Class ElementContent
     End Property
 
     ''' <summary>How the image stands in its paragraph (ParagraphAlignment reads the same).</summary>
-    Public Property kzk() As NewsletterEditor.Alignment
+    Public Property ImageAlignment() As NewsletterEditor.Alignment
         Get
             Return _Alignment
         End Get
@@ -244,7 +244,7 @@ Friend Class ElementContent
     End Property
 
     ''' <summary>The image's style is locked against the style templates.</summary>
-    Public ReadOnly Property kzo() As Boolean
+    Public ReadOnly Property StyleLocked() As Boolean
         Get
             Return _StyleLock
         End Get
@@ -321,7 +321,7 @@ Friend Class ElementContent
 
     ''' <summary>
     ''' The HTML of the element around the image (else of the image) with the image's settings
-    ''' written in: alignment, title, locks and its link. kzt and ModifyDOMHtml give the same.
+    ''' written in: alignment, title, locks and its link. OuterHtml and ModifyDOMHtml give the same.
     ''' </summary>
     Public ReadOnly Property Html() As String
         Get
@@ -356,7 +356,7 @@ Friend Class ElementContent
         End Get
     End Property
 
-    Public ReadOnly Property kzt() As String
+    Public ReadOnly Property OuterHtml() As String
         Get
             Return Html
         End Get
@@ -373,14 +373,14 @@ Friend Class ElementContent
 #Region "Image, link and video"
 
     ''' <summary>The file the image shows (its src); empty for an image without a picture.</summary>
-    Public ReadOnly Property kzd() As String
+    Public ReadOnly Property ImageFile() As String
         Get
             Return If(m_sImgFile, String.Empty)
         End Get
     End Property
 
     ''' <summary>The address the image links to; empty for none.</summary>
-    Public ReadOnly Property kzm() As String
+    Public ReadOnly Property LinkUrl() As String
         Get
             Return If(_Link, String.Empty)
         End Get
@@ -416,10 +416,10 @@ Friend Class ElementContent
 
         Public Property ImageLeftAlign() As Boolean
             Get
-                Return m_oOwner.kzk <> NewsletterEditor.Alignment.Right AndAlso m_oOwner.kzk <> NewsletterEditor.Alignment.FloatRight
+                Return m_oOwner.ImageAlignment <> NewsletterEditor.Alignment.Right AndAlso m_oOwner.ImageAlignment <> NewsletterEditor.Alignment.FloatRight
             End Get
             Set(ByVal value As Boolean)
-                m_oOwner.kzk = If(value, NewsletterEditor.Alignment.Left, NewsletterEditor.Alignment.Right)
+                m_oOwner.ImageAlignment = If(value, NewsletterEditor.Alignment.Left, NewsletterEditor.Alignment.Right)
             End Set
         End Property
     End Class
@@ -617,7 +617,7 @@ Friend Class LinkData
         End Set
     End Property
 
-    ''' <summary>The address the link goes to, empty for none (LinkStructure and laj give the same).</summary>
+    ''' <summary>The address the link goes to, empty for none (LinkStructure and Href give the same).</summary>
     Public ReadOnly Property Url() As String
         Get
             Return If(_Link, String.Empty)
@@ -644,7 +644,7 @@ Friend Class LinkData
         End Get
     End Property
 
-    Public ReadOnly Property laj() As String
+    Public ReadOnly Property Href() As String
         Get
             Return Url
         End Get
@@ -882,7 +882,7 @@ Friend Class ContentTransform
 
 #Region "Settings"
 
-    ''' <summary>How the bar stands in its cell (Group_HorizAlign reads the same; lbn sets it).</summary>
+    ''' <summary>How the bar stands in its cell (Group_HorizAlign reads the same; HorizontalAlignment sets it).</summary>
     Public ReadOnly Property Alignment() As NewsletterEditor.Alignment
         Get
             Return _Alignment
@@ -895,7 +895,7 @@ Friend Class ContentTransform
         End Get
     End Property
 
-    Public WriteOnly Property lbn() As NewsletterEditor.Alignment
+    Public WriteOnly Property HorizontalAlignment() As NewsletterEditor.Alignment
         Set(ByVal value As NewsletterEditor.Alignment)
             _Alignment = value
             _HasChanged = True
@@ -927,7 +927,7 @@ Friend Class ContentTransform
     ''' <summary>
     ''' The bar's HTML with its settings written in: its alignment and lock, and each icon sized,
     ''' rounded, spaced and coloured as Style says, side by side or one under the other.
-    ''' lbt, HtmlCode and SocialOutput give the same; ListXhtml gives what is inside the bar.
+    ''' OuterHtml, HtmlCode and SocialOutput give the same; ListXhtml gives what is inside the bar.
     ''' </summary>
     Public ReadOnly Property Result() As String
         Get
@@ -935,7 +935,7 @@ Friend Class ContentTransform
         End Get
     End Property
 
-    Public ReadOnly Property lbt() As String
+    Public ReadOnly Property OuterHtml() As String
         Get
             Return Result
         End Get

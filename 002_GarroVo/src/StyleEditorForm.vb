@@ -37,7 +37,7 @@ Partial Class StyleEditorForm
 
     ''' <summary>
     ''' The button as the controls set it: bPreview gives a separate copy (for a preview), else the
-    ''' button given takes the settings and is handed back. ehg reads the same.
+    ''' button given takes the settings and is handed back. GetEditedButton reads the same.
     ''' </summary>
     Public Function GetButton(ByVal bPreview As Boolean) As ButtonElement
         Dim oButton As ButtonElement = m_oInitButton
@@ -52,7 +52,7 @@ Partial Class StyleEditorForm
         Return oButton
     End Function
 
-    Public Function ehg(ByVal bPreview As Boolean) As ButtonElement
+    Public Function GetEditedButton(ByVal bPreview As Boolean) As ButtonElement
         Return GetButton(bPreview)
     End Function
 

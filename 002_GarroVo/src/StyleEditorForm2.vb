@@ -22,7 +22,7 @@ Friend Class StyleEditorForm2
 
     Private ReadOnly Property PreviewContent As ButtonElement
 
-    ''' <summary>The working copy that the controls edit; OK hands it back (khq).</summary>
+    ''' <summary>The working copy that the controls edit; OK hands it back (ResultStyle).</summary>
     Private m_oStyle As BlockStyle
     Private m_oResult As BlockStyle
 
@@ -39,7 +39,7 @@ Friend Class StyleEditorForm2
     End Sub
 
     ''' <summary>The button style OK took; Nothing after Cancel.</summary>
-    Public ReadOnly Property khq As BlockStyle
+    Public ReadOnly Property ResultStyle As BlockStyle
         Get
             Return m_oResult
         End Get

@@ -121,7 +121,7 @@ Partial Friend Class StyleItem
 		End Get
 	End Property
 
-	''' <summary>The name the item was made with, the same in every language (Purpose and kpb read it too).</summary>
+	''' <summary>The name the item was made with, the same in every language (Purpose and EnglishName read it too).</summary>
 	Public ReadOnly Property Id() As String
 		Get
 			Return m_sEnglishName
@@ -134,7 +134,7 @@ Partial Friend Class StyleItem
 		End Get
 	End Property
 
-	Public ReadOnly Property kpb() As String
+	Public ReadOnly Property EnglishName() As String
 		Get
 			Return m_sEnglishName
 		End Get

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class ElementTypes
+Partial Class StyleLibraryControl
     Inherits System.Windows.Forms.Control
 
     'Required by the Windows Form Designer

@@ -1,7 +1,7 @@
 Option Explicit On
 Option Strict On
 
-Friend Class ElementTypes
+Friend Class StyleLibraryControl
     Inherits System.Windows.Forms.Control
 
 #Region "Class Values"
@@ -217,12 +217,12 @@ Friend Class ElementTypes
 #End Region 'Control Coords
 
 #Region "Public Properties"
-    Public Property kjb As HeaderKind
+    Public Property HeaderType As HeaderKind
 
     ''' <summary>
     ''' Auto-property; starts as Newsletter until assigned.
     ''' </summary>
-    Public Property kjc As ElementKind
+    Public Property SelectorKind As ElementKind
 
     Public Property kjd As Boolean
 

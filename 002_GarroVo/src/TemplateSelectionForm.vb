@@ -167,7 +167,7 @@ Partial Friend Class TemplateSelectionForm
     Private m_bConvertEpsResources As Boolean
     Private m_tBackground As TemplateBackgroundInfo
 
-    ''' <summary>A gallery that only measures itself (zGetEmptyBackground).</summary>
+    ''' <summary>A gallery that only measures itself (GetGalleryLayout).</summary>
     Public Sub New()
         InitializeComponent()
     End Sub
@@ -175,7 +175,7 @@ Partial Friend Class TemplateSelectionForm
     ''' <summary>
     ''' The template gallery of the editor oExportHost for the document oHtml: tBackground is the
     ''' layout of the thumbnails (LayoutRegistry) and bBackgroundWorkerStillRunning tells that the
-    ''' editor is still checking for new templates (zReload brings them in).
+    ''' editor is still checking for new templates (ReloadGallery brings them in).
     ''' </summary>
     Public Sub New(ByVal oExportHost As IMelroliaExportPluginHost, ByVal oHtml As NewsletterEditor, ByVal tBackground As TemplateBackgroundInfo, ByVal bBackgroundWorkerStillRunning As Boolean)
         Me.New()
@@ -211,12 +211,12 @@ Partial Friend Class TemplateSelectionForm
     End Property
 
     ''' <summary>The width and column count of the gallery's thumbnail area, for the editor to lay the thumbnails out.</summary>
-    Public Function zGetEmptyBackground() As TemplateBackgroundInfo
+    Public Function GetGalleryLayout() As TemplateBackgroundInfo
         Return New TemplateBackgroundInfo With {.iInClientWidth = Me.PreviewPanel.ClientSize.Width, .iInColNum = COLNUM}
     End Function
 
     ''' <summary>Takes the thumbnails anew after the editor laid them out again (new templates came in).</summary>
-    Public Sub zReload(ByVal tBackground As TemplateBackgroundInfo)
+    Public Sub ReloadGallery(ByVal tBackground As TemplateBackgroundInfo)
         m_tBackground = tBackground
         m_bBackgroundWorkerStillRunning = False
         ShowGallery()

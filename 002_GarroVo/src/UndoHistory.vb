@@ -4,7 +4,7 @@ Imports System.IO.Compression
 ''' Keeps a list of UndoEntry items. Each entry holds one state to apply when undoing and one to
 ''' apply when redoing. The Byte type caps the level limit at 255.
 ''' </summary>
-Friend Class ExportJob
+Friend Class UndoHistory
 
 #Region "Members"
 
@@ -16,10 +16,10 @@ Friend Class ExportJob
 
         ''' <summary> Meta data for undo cycle</summary>
         '''
-        Public Property UndoState As ContentEvents
+        Public Property UndoState As HistoryState
         ''' <summary> Meta data for redo cycle</summary>
         '''
-        Public Property RedoState As ContentEvents
+        Public Property RedoState As HistoryState
 
     End Class
 
@@ -63,9 +63,9 @@ Friend Class ExportJob
         ''' <summary>
         ''' May be Nothing; handlers should check before use.
         ''' </summary>
-        Private m_oData As ContentEvents
+        Private m_oData As HistoryState
 
-        Public Sub New(ByVal eDir As StepDirection, ByVal oData As ContentEvents)
+        Public Sub New(ByVal eDir As StepDirection, ByVal oData As HistoryState)
             m_eDir = eDir
             m_oData = oData
         End Sub
@@ -78,7 +78,7 @@ Friend Class ExportJob
 
         ''' <summary> The state data of the step </summary>
         '''
-        Public ReadOnly Property Entry As ContentEvents
+        Public ReadOnly Property Entry As HistoryState
             Get
                 Return m_oData
             End Get
@@ -130,10 +130,10 @@ Friend Class ExportJob
     ''' after it (True: the waiting step gets its redo state and joins the history, which drops the
     ''' steps that were undone and, past the level limit, the oldest step).
     ''' </summary>
-    Public Sub AddState(ByVal oData As Object, ByVal iBodyWidth As Integer, ByVal eKind As ContentEvents.ChangeKind, ByVal sDescription As String, ByVal sElementId As String, ByVal sSecondaryId As String, ByVal iScrollLeft As Integer, ByVal iScrollTop As Integer, ByVal iZoom As Integer, ByVal sSelectedCellId As String, ByVal sSelectedElementId As String, ByVal sStyleName As String, ByVal bStyleIsMasterButton As Boolean, ByVal abComposite As Byte(), ByVal bAddToUndoStack As Boolean, ByVal abContainer As Byte())
+    Public Sub AddState(ByVal oData As Object, ByVal iBodyWidth As Integer, ByVal eKind As HistoryState.ChangeKind, ByVal sDescription As String, ByVal sElementId As String, ByVal sSecondaryId As String, ByVal iScrollLeft As Integer, ByVal iScrollTop As Integer, ByVal iZoom As Integer, ByVal sSelectedCellId As String, ByVal sSelectedElementId As String, ByVal sStyleName As String, ByVal bStyleIsMasterButton As Boolean, ByVal abComposite As Byte(), ByVal bAddToUndoStack As Boolean, ByVal abContainer As Byte())
         If bAddToUndoStack AndAlso Not m_bWaitingCommit Then Exit Sub ' no state before the change: nothing to undo to
 
-        Dim oState As New ContentEvents(oData, iBodyWidth, eKind, sDescription, sElementId, sSecondaryId, iScrollLeft, iScrollTop, iZoom, sSelectedCellId, sSelectedElementId, sStyleName, bStyleIsMasterButton, abComposite, bAddToUndoStack, abContainer)
+        Dim oState As New HistoryState(oData, iBodyWidth, eKind, sDescription, sElementId, sSecondaryId, iScrollLeft, iScrollTop, iZoom, sSelectedCellId, sSelectedElementId, sStyleName, bStyleIsMasterButton, abComposite, bAddToUndoStack, abContainer)
 
         If Not bAddToUndoStack Then
             CancelPendingStep()
@@ -170,7 +170,7 @@ Friend Class ExportJob
     End Sub
 
     ''' <summary> The document was saved: HasChanges is False until the next step. </summary>
-    Public Sub hcj()
+    Public Sub MarkSaved()
         m_bFileSaved = True
     End Sub
 
@@ -240,14 +240,14 @@ Friend Class ExportJob
     ''' <summary> The undo reloads the whole document (the form shows its progress) </summary>
     Public ReadOnly Property UndoIsSlow As Boolean
         Get
-            Return m_iUndoCurr > 0 AndAlso m_lstStates(m_iUndoCurr - 1).UndoState.Kind = ContentEvents.ChangeKind.ContentsChange
+            Return m_iUndoCurr > 0 AndAlso m_lstStates(m_iUndoCurr - 1).UndoState.Kind = HistoryState.ChangeKind.ContentsChange
         End Get
     End Property
 
     ''' <summary> The redo reloads the whole document (the form shows its progress) </summary>
     Public ReadOnly Property RedoIsSlow As Boolean
         Get
-            Return RedoCount > 0 AndAlso m_lstStates(RedoIndex).RedoState.Kind = ContentEvents.ChangeKind.ContentsChange
+            Return RedoCount > 0 AndAlso m_lstStates(RedoIndex).RedoState.Kind = HistoryState.ChangeKind.ContentsChange
         End Get
     End Property
 
@@ -270,7 +270,7 @@ Friend Class ExportJob
 
     ' The form's pieces call CancelPendingStep under these names too.
 
-    Public Sub hdb()
+    Public Sub DropPendingStep()
         CancelPendingStep()
     End Sub
 
@@ -306,9 +306,9 @@ Friend Class ExportJob
         CancelPendingStep()
     End Sub
 
-    ' ... and Clear as hdd.
+    ' ... and Clear as ClearHistory.
 
-    Public Sub hdd()
+    Public Sub ClearHistory()
         Clear()
     End Sub
 

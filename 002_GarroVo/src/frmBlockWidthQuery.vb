@@ -71,7 +71,7 @@ Partial Friend Class frmBlockWidthQuery
     End Sub
 
     ''' <summary>The widths that OK took (pixels, in Current); empty until OK.</summary>
-    Public ReadOnly Property jga As NewsletterEditor.CellSizeInfo()
+    Public ReadOnly Property CellWidths As NewsletterEditor.CellSizeInfo()
         Get
             Return If(m_atRet, New NewsletterEditor.CellSizeInfo() {})
         End Get

@@ -165,10 +165,10 @@ Partial Class frmImages
     ''' <summary>
     ''' Gets the dropdown backcolor
     ''' </summary>
-    Private WithEvents m_oDropDownBackcolor As BrowserEvents
-    Private WithEvents m_oDropDownRtfBackcolor As BrowserEvents
-    Private WithEvents m_oDropDownRtfTextColor As BrowserEvents
-    Private WithEvents m_oDropDownRtfTextBackColor As BrowserEvents
+    Private WithEvents m_oDropDownBackcolor As ColorPicker
+    Private WithEvents m_oDropDownRtfBackcolor As ColorPicker
+    Private WithEvents m_oDropDownRtfTextColor As ColorPicker
+    Private WithEvents m_oDropDownRtfTextBackColor As ColorPicker
 
     ''' <summary>
     ''' Enumerates toolbar view mode
@@ -197,7 +197,7 @@ Partial Class frmImages
     ''' <summary>
     ''' Last showing color picket
     ''' </summary>
-    Private m_oShownColorDropDown As BrowserEvents
+    Private m_oShownColorDropDown As ColorPicker
 
     Private m_bToolbarColorDropppingDown As Boolean
 
@@ -354,17 +354,17 @@ Partial Class frmImages
     End Sub
 
     ''' <summary>Shows the dialog over Owner (the editor's name for ShowDialog).</summary>
-    Public Function __nda994ae702706699db344975(ByVal Owner As Form) As DialogResult
+    Public Function ShowModal(ByVal Owner As Form) As DialogResult
         Return ShowDialog(Owner)
     End Function
 
-    Public ReadOnly Property iuh() As ElementContent
+    Public ReadOnly Property ResultContent() As ElementContent
         Get
             Return m_oResult
         End Get
     End Property
 
-    Public ReadOnly Property iui() As String
+    Public ReadOnly Property ErrorMessage() As String
         Get
             Return m_sError
         End Get

@@ -279,7 +279,7 @@ Partial Class ElementRegistry
 
     ' The callers read the same snapshot (Data) under these names.
 
-    Public ReadOnly Property iqu() As Byte()
+    Public ReadOnly Property SnapshotData() As Byte()
         Get
             Return Data
         End Get

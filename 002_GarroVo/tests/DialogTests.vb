@@ -107,7 +107,7 @@ Public Class DialogTests
                                                        Press(frm.lblOk)
                                                    End Sub)
             Assert.Equal(DialogResult.OK, eResult)
-            Assert.Equal({"c1:400", "c2:200"}, frm.jga.Select(Function(t) t.CellID & ":" & t.Current).ToArray())
+            Assert.Equal({"c1:400", "c2:200"}, frm.CellWidths.Select(Function(t) t.CellID & ":" & t.Current).ToArray())
         End Using
     End Sub
 
@@ -284,8 +284,8 @@ Public Class DialogTests
                              Press(frm.TextSelector, 5, frm.TextSelector.ClientSize.Height \ 2)
                              Press(If(bOk, frm.lblOk, frm.lblEsc))
                          End Sub)
-                Assert.Equal(If(bOk, 20, 14), frm.kmy.Size)
-                Assert.Equal(bOk, (frm.kmy.Effect And FontStyle.Bold) <> 0)
+                Assert.Equal(If(bOk, 20, 14), frm.FontBody.Size)
+                Assert.Equal(bOk, (frm.FontBody.Effect And FontStyle.Bold) <> 0)
             End Using
         Next
         Assert.Equal(14, oDoc.DefaultFontBody.Size)
@@ -322,7 +322,7 @@ Public Class DialogTests
                                                    End Sub)
             Assert.Equal(DialogResult.OK, eResult)
             Assert.True(bShown)
-            frm.fcy()
+            frm.WriteSettings()
         End Using
         Assert.Equal({3, 3, 3, 3}, {oFormat.Left.BorderSize, oFormat.Top.BorderSize, oFormat.Right.BorderSize, oFormat.Bottom.BorderSize})
     End Sub

@@ -17,7 +17,7 @@ Public Class DialogTests2
                              frm.NudMarginTop.Value = 8
                              Press(If(bOk, frm.lblOk, frm.lblEsc))
                          End Sub)
-                If bOk Then Assert.Equal({2, 8, 8}, {frm.kih.BorderSize, frm.kih.Margins.Left, frm.kih.Margins.Bottom}) Else Assert.Null(frm.kih)
+                If bOk Then Assert.Equal({2, 8, 8}, {frm.ResultStyle.BorderSize, frm.ResultStyle.Margins.Left, frm.ResultStyle.Margins.Bottom}) Else Assert.Null(frm.ResultStyle)
             End Using
         Next
         Assert.Equal(New Padding(5), oStyle.Margins)
@@ -50,7 +50,7 @@ Public Class DialogTests2
                              frm.BorderSizeBox.Value = 3
                              Press(If(bOk, frm.lblOk, frm.lblEsc))
                          End Sub)
-                If bOk Then Assert.Equal({24, 3}, {frm.khq.IconSize, frm.khq.BorderStyle.BorderSize}) Else Assert.Null(frm.khq)
+                If bOk Then Assert.Equal({24, 3}, {frm.ResultStyle.IconSize, frm.ResultStyle.BorderStyle.BorderSize}) Else Assert.Null(frm.ResultStyle)
             End Using
         Next
         Assert.Equal(16, oStyle.IconSize)
@@ -69,7 +69,7 @@ Public Class DialogTests2
                              Click(frm._lblLinkTitles)
                              Press(If(bOk, frm.lblOk, frm.lblEsc))
                          End Sub)
-                Assert.False(frm.jyb)
+                Assert.False(frm.ViewUrl)
             End Using
             Assert.Equal(If(bOk, 10, 4), oSocial.Style.Spacing)
         Next
@@ -95,7 +95,7 @@ Public Class DialogTests2
                                                    End Sub)
             Assert.True(bStayed)
             Assert.Equal(DialogResult.OK, eResult)
-            Assert.Equal(4, frm.jwi)
+            Assert.Equal(4, frm.SavedBlockId)
         End Using
         Assert.Equal({CObj(4), "Hero", "Headers"}, oFactory.Tables(0).Rows(1).ItemArray.Take(3).ToArray())
     End Sub
@@ -188,7 +188,7 @@ Public Class DialogTests2
                          frm.MarginTopInput.Value = 4
                          Press(frm.lblOk)
                      End Sub)
-            Assert.Same(oImage, frm.iuh)
+            Assert.Same(oImage, frm.ResultContent)
         End Using
         Dim oStyle As BorderSettings2 = oImage.ImageStyleOf(Nothing)
         Assert.Equal({300, 150, 2, 4}, {oImage.ImageSize.Width, oImage.ImageSize.Height, oStyle.BorderSize, oStyle.Margins.Right})
@@ -210,16 +210,16 @@ Public Class DialogTests2
 
     <Fact>
     Public Sub StylePanelAndLibraryTabsNameTheKindClicked()
-        Dim eStyle, eLibrary As ElementTypes.ElementKind
-        Using oStyles As New ElementTypes With {.kjb = ElementTypes.HeaderKind.Style, .Size = New Size(188, 310)},
-              oLibraries As New ElementTypes With {.kjb = ElementTypes.HeaderKind.Library, .Size = New Size(300, 48)}
+        Dim eStyle, eLibrary As StyleLibraryControl.ElementKind
+        Using oStyles As New StyleLibraryControl With {.HeaderType = StyleLibraryControl.HeaderKind.Style, .Size = New Size(188, 310)},
+              oLibraries As New StyleLibraryControl With {.HeaderType = StyleLibraryControl.HeaderKind.Library, .Size = New Size(300, 48)}
             AddHandler oStyles.StyleClick, Sub(s, e) eStyle = e.Area
             AddHandler oLibraries.ButtonClick, Sub(s, e) eLibrary = e.Area
             Dim oClick As Reflection.MethodInfo = GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             oClick.Invoke(oStyles, {New MouseEventArgs(MouseButtons.Left, 1, 10, 100, 0)})
             oClick.Invoke(oLibraries, {New MouseEventArgs(MouseButtons.Left, 1, 130, 10, 0)})
         End Using
-        Assert.Equal({ElementTypes.ElementKind.Cell, ElementTypes.ElementKind.Button}, {eStyle, eLibrary})
+        Assert.Equal({StyleLibraryControl.ElementKind.Cell, StyleLibraryControl.ElementKind.Button}, {eStyle, eLibrary})
     End Sub
 
     <Fact>

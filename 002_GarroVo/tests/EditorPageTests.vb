@@ -61,7 +61,7 @@ Public MustInherit Class EditorFormTest
             oDoc.Blocks.Add(New HtmlBlock("b" & i, "<table id=""b" & i & """ width=""100%""><tr><td>" & asCells(i - 1) & "</td></tr></table>"), "", "")
         Next
         Dim sFile As String = Path.Combine(m_sDir, "spring.nl")
-        File.WriteAllBytes(sFile, StringFormatter.bgh(oDoc.BuildFilePayload(False, Nothing, Nothing)))
+        File.WriteAllBytes(sFile, StringFormatter.CompressBytes(oDoc.BuildFilePayload(False, Nothing, Nothing)))
         Assert.True(CBool(Invoke("LoadDocument", sFile, False, True, True, True, True, Nothing, False, False)))
         Return sFile
     End Function

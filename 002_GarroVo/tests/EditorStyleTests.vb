@@ -22,9 +22,9 @@ Public Class EditorStyleTests
     End Sub
 
     ''' <summary>Clicks the style panel's area of eKind and gives the dialog that it opened to act, which closes it.</summary>
-    Private Function ClickStyleArea(ByVal eKind As ElementTypes.ElementKind, ByVal act As Action(Of Form)) As Form
-        Dim oPanel As ElementTypes = m_oForm.StylesElements
-        Dim aKinds As ElementTypes.ElementKind() = oPanel.AreaKinds()
+    Private Function ClickStyleArea(ByVal eKind As StyleLibraryControl.ElementKind, ByVal act As Action(Of Form)) As Form
+        Dim oPanel As StyleLibraryControl = m_oForm.StylesElements
+        Dim aKinds As StyleLibraryControl.ElementKind() = oPanel.AreaKinds()
         Dim iIndex As Integer = Array.IndexOf(aKinds, eKind)
         Dim oOpened As Form = Nothing
         Using tmr As New Timer With {.Interval = 50}
@@ -50,7 +50,7 @@ Public Class EditorStyleTests
     Public Sub PageSettingsShowTheWidthAndColourOfTheOpenedNewsletter()
         OpenOrangeNewsletter()
         Dim iWidth As Decimal = 0, tColor As Color = Color.Empty
-        Dim oDialog As Form = ClickStyleArea(ElementTypes.ElementKind.Newsletter, Sub(f)
+        Dim oDialog As Form = ClickStyleArea(StyleLibraryControl.ElementKind.Newsletter, Sub(f)
                                                                                       Dim dlg As PageColorDialog = CType(f, PageColorDialog)
                                                                                       iWidth = dlg.nudBodyWidth.Value
                                                                                       tColor = dlg.ccbPagecolor.SelectedColor
@@ -61,14 +61,14 @@ Public Class EditorStyleTests
     End Sub
 
     <Theory>
-    <InlineData(ElementTypes.ElementKind.Block, GetType(BorderSettingsForm))>
-    <InlineData(ElementTypes.ElementKind.Image, GetType(BorderMarginForm))>
-    <InlineData(ElementTypes.ElementKind.Button, GetType(StyleEditorForm2))>
-    <InlineData(ElementTypes.ElementKind.Text, GetType(FontSettingsForm))>
-    <InlineData(ElementTypes.ElementKind.Social, GetType(LayoutSettingsForm))>
+    <InlineData(StyleLibraryControl.ElementKind.Block, GetType(BorderSettingsForm))>
+    <InlineData(StyleLibraryControl.ElementKind.Image, GetType(BorderMarginForm))>
+    <InlineData(StyleLibraryControl.ElementKind.Button, GetType(StyleEditorForm2))>
+    <InlineData(StyleLibraryControl.ElementKind.Text, GetType(FontSettingsForm))>
+    <InlineData(StyleLibraryControl.ElementKind.Social, GetType(LayoutSettingsForm))>
     Public Sub EachAreaOfTheStylePanelOpensItsStyleDialog(ByVal iKind As Integer, ByVal tDialog As Type)
         OpenOrangeNewsletter()
-        Dim oDialog As Form = ClickStyleArea(CType(iKind, ElementTypes.ElementKind), Sub(f)
+        Dim oDialog As Form = ClickStyleArea(CType(iKind, StyleLibraryControl.ElementKind), Sub(f)
                                                     End Sub)
         Assert.NotNull(oDialog)
         Assert.Equal(tDialog, oDialog.GetType())

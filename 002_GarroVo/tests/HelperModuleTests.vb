@@ -68,9 +68,9 @@ Public Class HelperModuleTests
     <Fact>
     Public Sub DocumentBytesArePackedAndUnpacked()
         Dim abData() As Byte = Text.Encoding.UTF8.GetBytes(New String("x"c, 500))
-        Dim abPacked() As Byte = StringFormatter.bgh(abData)
+        Dim abPacked() As Byte = StringFormatter.CompressBytes(abData)
         Assert.True(abPacked.Length < abData.Length)
-        Assert.Equal(abData, StringFormatter.bgi(abPacked))
+        Assert.Equal(abData, StringFormatter.DecompressBytes(abPacked))
     End Sub
 
 End Class

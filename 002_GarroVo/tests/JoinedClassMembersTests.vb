@@ -26,12 +26,12 @@ Public Class JoinedClassMembersTests
     <Fact>
     Public Sub ColumnWidthsGoBackIntoTheCells()
         Dim oBlock As HtmlBlock = HtmlBlock.FromHtml(String.Format(TWO_CELLS, ""), "b1", Nothing)
-        Dim sBefore As String = oBlock.kso
+        Dim sBefore As String = oBlock.CellWidths
         Assert.Equal("100,200", sBefore)
         oBlock.ColumnWidths = "250,50"
         Assert.Contains("width=""250""", oBlock.OuterHtml)
         oBlock.ColumnWidths = sBefore
-        Assert.Equal("100,200", oBlock.kso)
+        Assert.Equal("100,200", oBlock.CellWidths)
     End Sub
 
     <Fact>

@@ -20,11 +20,11 @@ Public Class MyApplicationTests
     Public Sub TheSpellCheckerItHandsOutChecksText()
         Thread.CurrentThread.CurrentUICulture = New CultureInfo("en-US")
         Dim oApp As New GarroVo.My.MyApplication()
-        Assert.Null(oApp.hua)
+        Assert.Null(oApp.SpellCheck)
         oApp.EnsureInitialized()
-        Assert.Single(oApp.hua.GetErrors("The quikc brown fox"))
-        Assert.Empty(oApp.hua.GetErrors("The quick brown fox"))
-        Assert.Contains("spelling", oApp.hua.GetSuggestions("speling"))
+        Assert.Single(oApp.SpellCheck.GetErrors("The quikc brown fox"))
+        Assert.Empty(oApp.SpellCheck.GetErrors("The quick brown fox"))
+        Assert.Contains("spelling", oApp.SpellCheck.GetSuggestions("speling"))
     End Sub
 
     <Fact>

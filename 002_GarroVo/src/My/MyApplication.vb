@@ -152,7 +152,7 @@ Namespace My
         ''' <summary>
         ''' The spell checker; Nothing until EnsureInitialized has made it.
         ''' </summary>
-        Public ReadOnly Property hua As clsMsPlugin.IMelroliaSpellCheck
+        Public ReadOnly Property SpellCheck As clsMsPlugin.IMelroliaSpellCheck
             Get
                 Return m_oSpellCheck
             End Get
@@ -166,7 +166,7 @@ Namespace My
         ''' <summary>
         ''' The culture the program started in.
         ''' </summary>
-        Public ReadOnly Property htv As CultureInfo
+        Public ReadOnly Property StartupCulture As CultureInfo
             Get
                 Return m_oDefCultureInfo
             End Get
@@ -199,7 +199,7 @@ Namespace My
         ''' <summary>
         ''' A copy of the block library, for the caller to dispose.
         ''' </summary>
-        Public ReadOnly Property huj As DataSet
+        Public ReadOnly Property BlockLibraryCopy As DataSet
             Get
                 Return AppUtilities.glb_BlockData.Copy()
             End Get
