@@ -1,7 +1,7 @@
 Namespace My
 
     ' The application's settings, as the designer keeps them; OnCreateMainForm (the main form,
-    ' MelroliaExportForm) stands in MelroliaExportForm.MyApplication.vb beside the form's pieces.
+    ' MelroliaExportForm) stands in MyApplication.MainForm.vb.
     Partial Friend Class MyApplication
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>

@@ -2,8 +2,7 @@ Imports Microsoft.VisualBasic.ApplicationServices
 
 Namespace My
 
-    ' The parts of My.MyApplication that reach the main form: they are built with the form's pieces
-    ' (the file name puts them under the form's <Compile Remove>).
+    ' The parts of My.MyApplication that reach the main form.
     Partial Friend Class MyApplication
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>

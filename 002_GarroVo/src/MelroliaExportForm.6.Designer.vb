@@ -1,4 +1,0 @@
-Partial Class MelroliaExportForm
-    Inherits System.Windows.Forms.Form
-
-End Class
