@@ -70,7 +70,7 @@ Partial Friend Class MelroliaExportForm
                     SetLightboxVisible(False, True, 0)
 
                 Case 15
-                    MsgBox(LocRM.GetString("tRenewalOrders") & CStr(AppUtilities.GetPromoMessage(True)), MsgBoxStyle.Information)
+                    MsgBox(LocRM.GetString("tRenewalOrders") & AppUtilities.GetPromoMessage(True), MsgBoxStyle.Information)
 
             End Select
         Catch exp As Exception
@@ -342,7 +342,7 @@ Partial Friend Class MelroliaExportForm
                             nFontSize = 9
                         End If
                         Using f As Font = AppUtilities.CreateFont(nFontSize, FontStyle.Regular)
-                            DpiScaler.DrawText(g, CStr(oPanelItem.txtData), f, colorText, rcText, sf, System.Drawing.Text.TextRenderingHint.SystemDefault, colorBar)
+                            DpiScaler.DrawText(g, oPanelItem.txtData, f, colorText, rcText, sf, System.Drawing.Text.TextRenderingHint.SystemDefault, colorBar)
                         End Using
                     End If
 

@@ -128,7 +128,7 @@ Partial Friend Class MelroliaExportForm
         Try
             For Each oEntry As StyleItem In cboStyles.Items
                 Dim oItem As StyleItem = oEntry
-                If Not CBool(oItem.IsHeader) Then
+                If Not oItem.IsHeader Then
                     Dim oData As StyleItem.PageStyle2 = oItem.Data
                     If oData IsNot Nothing Then
                         If oData.IsFactory Then

@@ -24,7 +24,7 @@ Partial Friend Class MelroliaExportForm
             End If
             Dim selectedName As String = String.Empty
             Dim selectedItem As StyleItem = CType(cboStyles.SelectedItem, StyleItem)
-            If selectedItem IsNot Nothing AndAlso Not CBool(selectedItem.IsHeader) Then selectedName = selectedItem.StyleName
+            If selectedItem IsNot Nothing AndAlso Not selectedItem.IsHeader Then selectedName = selectedItem.StyleName
             Dim styleName As String = CType(cboStyles, ComboBox).Text
             If styleName.StartsWith(StringTable.GetString("", 62920)) Then styleName = styleName.Substring(2)
             Dim prompt As String = String.Empty
@@ -54,7 +54,7 @@ get_name:
                     existingName = existingName.Trim.ToLower
                     If existingName = lowerName OrElse StringFormatter.Format(existingName).ToLower = lowerName Then
                         If CBool(existingRow(StringTable.GetString("", 59701))) Then
-                            Dim message As String = StringFormatter.Format(StringTable.GetString("", 59611), CStr(styleName))
+                            Dim message As String = StringFormatter.Format(StringTable.GetString("", 59611), styleName)
                             ShowMessageBox(message, AppUtilities.MessageSeverity.Exclamation, True)
                             GoTo get_name
                         Else
@@ -64,14 +64,14 @@ get_name:
                 Next
 
                 If lowerName = StringTable.GetString("", 61081) Then
-                    Dim reservedMessage As String = StringFormatter.Format(StringTable.GetString("", 59611), CStr(styleName))
+                    Dim reservedMessage As String = StringFormatter.Format(StringTable.GetString("", 59611), styleName)
                     ShowMessageBox(reservedMessage, AppUtilities.MessageSeverity.Exclamation, True)
                     GoTo get_name
                 End If
             End If
 
             If Not IsValidStyleName(styleName) Then
-                Dim invalidMessage As String = StringFormatter.Format(StringTable.GetString("", 59981), CStr(styleName))
+                Dim invalidMessage As String = StringFormatter.Format(StringTable.GetString("", 59981), styleName)
                 ShowMessageBox(invalidMessage, AppUtilities.MessageSeverity.Exclamation, True)
                 GoTo get_name
             End If
@@ -199,7 +199,7 @@ get_name:
                     End If
 
                     styleItem = New StyleItem(styleName, False, True)
-                    ApplyDefaultColors(styleItem, CStr(styleName))
+                    ApplyDefaultColors(styleItem, styleName)
                     If styleItem.Data IsNot Nothing Then
                         styleItem.Data.Icon = Document.GetStyleImage()
                     End If
@@ -207,7 +207,7 @@ get_name:
                     cboStyles.SelectedItem = styleItem
                     m_oLastValidStyle = CType(cboStyles.SelectedItem, StyleItem)
                 Else
-                    ApplyDefaultColors(styleItem, CStr(styleName))
+                    ApplyDefaultColors(styleItem, styleName)
                     If styleItem.Data IsNot Nothing Then
                         styleItem.Data.Icon = Document.GetStyleImage()
                     End If

@@ -132,7 +132,7 @@ Partial Friend Class MelroliaExportForm
 			End If
 
 			Dim iNewId As Integer = 0
-			Using dlgLibrary As New BlockPropertiesForm(oBlock, CType(Document.GetPreviewImage(True, New Size()), Image), Document, sLibraryName)
+			Using dlgLibrary As New BlockPropertiesForm(oBlock, Document.GetPreviewImage(True, New Size()), Document, sLibraryName)
 				SetLightboxVisible(True, True, 0UI)
 				If dlgLibrary.ShowDialog(Me) = DialogResult.OK Then
 					m_iLoadingProgressTotal = 2

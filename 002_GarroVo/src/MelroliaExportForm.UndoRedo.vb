@@ -290,7 +290,7 @@ Partial Friend Class MelroliaExportForm
             If tEvent.ElementId = String.Empty Then
                 Document.ClearSelection()
             Else
-                Dim tElement As HtmlElement = CType(MainBrowser.Document.All(tEvent.ElementId), HtmlElement)
+                Dim tElement As HtmlElement = MainBrowser.Document.All(tEvent.ElementId)
                 If tElement IsNot Nothing Then
                     If Document.SelectedElementId = tEvent.ElementId Then
                         Document.ClearSelection()
