@@ -286,7 +286,7 @@ Partial Friend Class MelroliaExportForm
                         ' Restore element style to original
                         oStyleCurrent = TryCast(cboStyles.SelectedItem, StyleItem)
 
-                        If Not (oStyleCurrent Is Nothing) Then
+                        If Not (oStyleCurrent Is Nothing) AndAlso StylePrevious IsNot Nothing Then
                             oStyleCurrent.Data.Settings = StylePrevious.Settings
                         End If
 
@@ -294,7 +294,7 @@ Partial Friend Class MelroliaExportForm
                             Document.CurrentStyleData = New StyleItem.PageStyle2
                         End If
 
-                        Document.CurrentStyleData.Settings = StylePrevious.Settings
+                        If StylePrevious IsNot Nothing Then Document.CurrentStyleData.Settings = StylePrevious.Settings
 
                 End Select
 
@@ -305,6 +305,7 @@ Partial Friend Class MelroliaExportForm
 
         Catch ex As System.Exception
 
+            SetLightboxVisible(False, True, 0UI)
             AppUtilities.LogError(ex, StringTable.GetString("", 60177), "", False)
             If AppUtilities.SilentMode = False Then   ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
 

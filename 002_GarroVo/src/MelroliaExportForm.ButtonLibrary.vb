@@ -253,7 +253,7 @@ Partial Friend Class MelroliaExportForm
 
       'Delete dir
       Dim sButtonDir As String = System.IO.Path.Combine(AppUtilities.ButtonLibraryPath, sButtonDataNode)
-      If IO.Directory.Exists(sButtonDir) Then
+      If sButtonDataNode <> String.Empty AndAlso IO.Directory.Exists(sButtonDir) Then
         Try
           IO.Directory.Delete(sButtonDir, True)
         Catch

@@ -208,6 +208,7 @@ Partial Friend Class MelroliaExportForm
       SaveDocument(True, fileName)
     Catch ex As Exception
       AppUtilities.LogError(ex, StringTable.GetText("", 60023), "", False)
+      ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Exclamation, True)
     End Try
   End Sub
 

@@ -231,7 +231,7 @@ Partial Friend Class MelroliaExportForm
             Next
             AppUtilities.SaveLibraryData(AppUtilities.glb_ImageData, LibraryOperation.Image)
             Dim imgPath As String = Path.Combine(AppUtilities.ImageLibraryPath, strDirName)
-            If (Directory.Exists(imgPath)) Then
+            If strDirName <> String.Empty AndAlso Directory.Exists(imgPath) Then
                 Try
                     Directory.Delete(imgPath, True)
                 Catch ex As Exception

@@ -962,7 +962,7 @@ Partial Class MelroliaExportForm
 		Me.MenuLayout.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 124.0!))
 		Me.MenuLayout.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 124.0!))
 		Me.MenuLayout.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 70.0!))
-		Me.MenuLayout.Controls.Add(Me.MenuExtraPanel1, 0, 0)
+		Me.MenuLayout.Controls.Add(Me.MenuExtraPanel1, 1, 0)
 		Me.MenuLayout.Controls.Add(Me.LogoPanel, 0, 0)
 		Me.MenuLayout.Controls.Add(Me.MenuHelpPanel, 8, 0)
 		Me.MenuLayout.Controls.Add(Me.MenuOpenPanel, 4, 0)

@@ -30,6 +30,8 @@ Partial Friend Class MelroliaExportForm
             Using frm As New CategoryDialog(LibraryOperation.Image, album, fi_Current.Directory.Name)
                 If frm.ShowDialog(Me) = DialogResult.OK Then
                     album = frm.AlbumName
+                Else
+                    album = String.Empty
                 End If
             End Using
 

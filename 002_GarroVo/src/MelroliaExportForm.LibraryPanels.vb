@@ -193,7 +193,7 @@ Partial Friend Class MelroliaExportForm
             End Select
 
             If _cbo.SelectedIndex < 0 Then Exit Sub
-            Dim _rows() As DataRow = _data.Tables(0).Select("Category = " & StringFormatter.EscapeFilterValue(e) & "")
+            Dim _rows() As DataRow = _data.Tables(0).Select("Category = '" & StringFormatter.EscapeFilterValue(e) & "'")
             If _rows.Length = 0 Then
                 ShowMessageBox(StringFormatter.Format("There are no resources in the specified category. (Category: {0})", New String() {e}), AppUtilities.MessageSeverity.Exclamation, True)
                 Exit Sub

@@ -247,12 +247,12 @@ Partial Friend Class MelroliaExportForm
                         Dim nImageActualHeight As Integer = 0
 
                         'resize images to fit image area
-                        If CInt(oDataRow("height")) > nImageAreaWidth Then
+                        If CInt(oDataRow("width")) > nImageAreaWidth Then
                             nItemWidth = nImageAreaWidth
-                            nItemHeight = CInt((CInt(oDataRow("width")) * nItemWidth) / CInt(oDataRow("height")))
+                            nItemHeight = CInt((CInt(oDataRow("height")) * nItemWidth) / CInt(oDataRow("width")))
                         Else
-                            nItemWidth = CInt(oDataRow("height"))
-                            nItemHeight = CInt(oDataRow("width"))
+                            nItemWidth = CInt(oDataRow("width"))
+                            nItemHeight = CInt(oDataRow("height"))
                             nVerticalbandWidth = CInt((nImageAreaWidth - nItemWidth) / 2)
                         End If
 

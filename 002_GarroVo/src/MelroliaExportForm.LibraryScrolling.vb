@@ -84,7 +84,7 @@ Partial Friend Class MelroliaExportForm
 
         For Each row As DataRow In rows
 
-            Dim block As LibraryBlock
+            Dim block As New LibraryBlock
             block.Category = CStr(row(StringTable.GetString("", 58856)))
 
             If row(StringTable.GetString("", 57912)) >= 1000000 Then

@@ -348,6 +348,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
             Else
                 AutoSaveTimer.Interval = AUTOSAVE_RPTDELAY
                 AutoSaveTimer.Enabled = True
+                Exit Sub
             End If
             StartAutoSave()
         Catch ex As Exception

@@ -169,6 +169,7 @@ Partial Friend Class MelroliaExportForm
                         cboStyles.Items.RemoveAt(nCurrentRecentIndex) 'remove old recent entry
 
                         'update or add recent item
+                        srtNewStyleName = p_strStyleName
                         Dim oRecentStyleInfo As New StyleItem(p_strStyleName, False, True)
                         oRecentStyleInfo.IsRecent = True 'mark as recent
 

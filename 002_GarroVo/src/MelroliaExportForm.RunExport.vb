@@ -119,6 +119,7 @@ Partial Friend Class MelroliaExportForm
             End Select
             SetLightboxVisible(False, True, 0UI)
         Catch ex As Exception
+            SetLightboxVisible(False, True, 0UI)
             AppUtilities.LogError(ex, ResStrings.Errors_ButtonClick, "", False)
             If Not AppUtilities.ErrorMessageBoxWasShown AndAlso Not AppUtilities.ErrorMessageBoxWasShown Then ShowMessageBox(ex.Message, AppUtilities.MessageSeverity.Critical, True)
         End Try

@@ -104,7 +104,7 @@ Partial Friend Class MelroliaExportForm
                 Dim iTooLongCounter As Integer = 0
 
                 While Not m_bSetupComplete
-                    If e.Cancel Then
+                    If BackgroundWorker3.CancellationPending Then
                         SetupWebClient.CancelAsync()
                         Exit Sub
                     End If
@@ -188,6 +188,7 @@ Partial Friend Class MelroliaExportForm
 
     'Download finished
     Private Sub OnDownloadFinished(sender As Object, e As AsyncCompletedEventArgs) Handles SetupWebClient.DownloadFileCompleted
+        If e.Error IsNot Nothing OrElse e.Cancelled Then m_iSetupTotBytes = 0
         m_bSetupComplete = True
     End Sub
 

@@ -29,9 +29,7 @@ Partial Friend Class MelroliaExportForm
                     Select Case columnName
                         Case "ShowLabel" : columnType = GetType(Boolean)
                         Case "AccentColor", "LabelforeColor", "TitleForecolor",
-                            "TitleForegroundColor", "ForegroundColor", "Style_BackColor",
-                            "Style_ListTextYearHTMLColor", "Style_ListTextEmailHTMLcolor", "Style_ListTextPhoneHTMLcolor",
-                            "Style_ListTextFaxHTMLcolor", "Style_UnformattedLinkHTMLColor"
+                            "TitleForegroundColor", "ForegroundColor"
                             columnType = GetType(Integer)
                         Case Else : columnType = GetType(String)
                     End Select

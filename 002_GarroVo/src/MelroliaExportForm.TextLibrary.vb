@@ -72,7 +72,7 @@ Partial Friend Class MelroliaExportForm
                 End While
             End If
 
-            bCompositCancel = m_oAsyncSave.CompositDuringCancel
+            If m_oAsyncSave IsNot Nothing Then bCompositCancel = m_oAsyncSave.CompositDuringCancel
             If bCompositCancel Is Nothing OrElse bCompositCancel.Length = 0 Then
                 bCompositCancel = DocumentBytes
             End If
@@ -368,7 +368,7 @@ Partial Friend Class MelroliaExportForm
             AppUtilities.SaveLibraryData(AppUtilities.glb_TextData, LibraryOperation.Text)
             Dim sFull As String = IO.Path.Combine(AppUtilities.LibraryFolder, sDelete)
             ' Delete folder
-            If System.IO.Directory.Exists(sFull) Then
+            If sDelete <> String.Empty AndAlso System.IO.Directory.Exists(sFull) Then
                 Try
                     System.IO.Directory.Delete(sFull, True)
                 Catch ex As Exception

@@ -289,9 +289,8 @@ Partial Friend Class MelroliaExportForm
                                 kind = StyleLibraryControl.ElementKind.Text
                                 Exit Do
                             End If
-                        Else
-                            element = element.Parent
                         End If
+                        element = element.Parent
                     Loop
             End Select
             If kind = Val(ToolbarTimer.Tag) Then

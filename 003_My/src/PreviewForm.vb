@@ -163,6 +163,7 @@ Public Class PreviewForm
                 Throw New Exception(CStr("File not found"))
             End If
 
+            m_bDocComplete = False
             MainBrowser.Navigate(fn)
 
             Dim tStart As Integer = Environment.TickCount + 1000 * 20
