@@ -127,4 +127,76 @@ Public Class EditorPageTests
         Assert.Contains("Spring news", sHtml)
     End Sub
 
+    <Fact>
+    Public Sub TheMenuBarShowsTheLogoFirstAndTheExtraPanelInItsOwnColumn()
+        Assert.Equal(0, m_oForm.MenuLayout.GetPositionFromControl(m_oForm.LogoPanel).Column)
+        Assert.Equal(1, m_oForm.MenuLayout.GetPositionFromControl(m_oForm.MenuExtraPanel1).Column)
+    End Sub
+
+    <Fact>
+    Public Sub TheRecentStyleTakesTheNameOfTheStyleChosen()
+        OpenNewsletter(Sub(d)
+                           d.DefaultStyleCell = New NewsletterEditor.CellFormat() : d.DefaultStyleBlock = New NewsletterEditor.CellFormat()
+                           d.DefaultFontBody = New FontSettings() : d.DefaultFontTitle = New FontSettings()
+                           d.DefaultStyleButton = New BlockStyle With {.TitleStyle = New FontSettings()}
+                       End Sub, "<p>Seeds and tools.</p>")
+        m_oForm.cboStyles.Items.Insert(0, New StyleItem("Forest", False, True) With {.IsRecent = True})
+        Invoke("UpdateStyleList", True, "Ocean", Nothing)
+        Assert.Equal("Ocean", CType(Field("_Document"), NewsletterEditor).SelectedStyleName)
+    End Sub
+
+    <Fact>
+    Public Sub ConfirmingAStyleDeletionWithNoStyleChosenUncoversTheEditor()
+        Using tmr As New Timer With {.Interval = 50}
+            AddHandler tmr.Tick, Sub()
+                                     Dim oDialog As StyleDeleteForm = Application.OpenForms.OfType(Of StyleDeleteForm)().FirstOrDefault()
+                                     If oDialog Is Nothing Then Return
+                                     tmr.Stop()
+                                     DialogTests.Press(oDialog.lblOk)
+                                 End Sub
+            tmr.Start()
+            DialogTests.Click(m_oForm.DeletePagePicture)
+        End Using
+        ' The lightbox is taken down, and its wait cursor with it.
+        Assert.Equal(Cursors.Default, m_oForm.pnlLightbox.Cursor)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingALibraryItemNoLongerListedKeepsTheLibraryFolders()
+        For Each oCombo As ComboBox In {m_oForm.ContentComboBox1, m_oForm.ContentComboBox2, m_oForm.ContentComboBox3}
+            oCombo.Items.Add("Mine")
+            oCombo.SelectedIndex = 0
+        Next
+        Dim oEmpty As New DataSet()
+        oEmpty.Tables.Add()
+        AppUtilities.glb_TextData = oEmpty
+        AppUtilities.glb_ButtonData = oEmpty.Copy()
+        AppUtilities.glb_ImageData = oEmpty.Copy()
+        Dim asKept As String() = {Path.Combine(AppUtilities.LibraryFolder, "kept"), Path.Combine(AppUtilities.ButtonLibraryPath, "kept"), Path.Combine(AppUtilities.ImageLibraryPath, "kept")}
+        For Each sFile As String In asKept
+            File.WriteAllText(sFile, "")
+        Next
+        Invoke("RemoveTextItem", 1000001, Drawing.Rectangle.Empty, False)
+        Invoke("DeleteButtonById", 1000001, Drawing.Rectangle.Empty, False)
+        Invoke("DeleteImageById", 1000001, Drawing.Rectangle.Empty, False)
+        Assert.All(asKept, Sub(f) Assert.True(File.Exists(f)))
+        Array.ForEach(asKept, AddressOf File.Delete)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingALibraryCategoryDeletesItsItemsAndTheirFolders()
+        m_oForm.ContentComboBox3.Items.Add("My photos")
+        m_oForm.ContentComboBox3.SelectedIndex = 0
+        Dim oData As New DataSet()
+        oData.Tables.Add().Columns.Add("Category", GetType(String))
+        oData.Tables(0).Rows.Add("My photos")
+        oData.Tables(0).Rows.Add("Other")
+        AppUtilities.glb_ImageData = oData
+        Dim sFolder As String = Path.Combine(AppUtilities.ImageLibraryPath, "My photos")
+        Directory.CreateDirectory(sFolder)
+        Invoke("DeleteLibraryItems", MelroliaLibraryViewEnum.Images, "My photos")
+        Assert.False(Directory.Exists(sFolder))
+        Assert.Equal("Other", oData.Tables(0).Rows.Cast(Of DataRow)().Single()(0))
+    End Sub
+
 End Class

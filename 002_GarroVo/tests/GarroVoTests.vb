@@ -37,4 +37,23 @@ Public Class GarroVoTests
         Assert.True(bDisposed)
     End Sub
 
+    <Fact>
+    Public Sub AUserLibraryFileIsReadBackAndAFileOfAnotherTypeIsRefused()
+        ' The formatter as the form's LoadLibraryFile sets it up.
+        Dim oFormatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter() With {.Binder = New Global.GarroVo.LibrarySerializationBinder()}
+        Dim oData As New DataSet()
+        oData.Tables.Add().Columns.Add("Category", GetType(String))
+        oData.Tables(0).Rows.Add("Mine")
+        Using oStream As New IO.MemoryStream()
+            oFormatter.Serialize(oStream, New Global.GarroVo.MelroliaUserLibrary() With {.ImageData = oData, .ImageCount = 1})
+            oStream.Position = 0
+            Assert.Equal("Mine", CType(oFormatter.Deserialize(oStream), Global.GarroVo.MelroliaUserLibrary).ImageData.Tables(0).Rows(0)(0))
+        End Using
+        Using oStream As New IO.MemoryStream()
+            oFormatter.Serialize(oStream, New Collections.Hashtable())
+            oStream.Position = 0
+            Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() oFormatter.Deserialize(oStream))
+        End Using
+    End Sub
+
 End Class
