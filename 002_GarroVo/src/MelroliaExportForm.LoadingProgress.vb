@@ -337,7 +337,7 @@ Partial Friend Class MelroliaExportForm : Inherits Form : Implements msplugin.cl
     End Function
 
     '''<summary>
-    '''Restarts the auto save timer and starts an auto save.
+    '''Restarts the auto save timer and starts an auto save; while the form is disabled it only tries again later.
     '''</summary>
     '''<remarks></remarks>
     Private Sub OnAutoSaveTick(ByVal sender As Object, ByVal e As EventArgs) Handles AutoSaveTimer.Tick
