@@ -55,7 +55,7 @@ Partial Friend Class MelroliaExportForm
             End With
             Dim latestNumber As Integer = CInt(Val(latestVersion))
             Dim currentNumber As Integer = CInt(Val(currentVersion))
-            Dim isRevision As Boolean = (currentVersion.Substring(9) <> latestVersion.Substring(9))
+            Dim isRevision As Boolean = (currentVersion.Substring(0, 9) = latestVersion.Substring(0, 9))
             If registrationState >= AppUtilities.MelroliaRegistrationStateEnum.Basic Then
                 Dim licenseCode = String.Empty
                 AppUtilities.ReadLicenseCode(product.Code, licenseCode)
